@@ -1,0 +1,310 @@
+using System;
+using System.ComponentModel;
+using System.Drawing;
+using System.Windows.Forms;
+
+namespace QuareTix.PV.Main.GUI
+{
+	/// <summary>
+	/// Weitere Parameter - Dialog
+	/// </summary>
+	public partial class FormVerlustePV
+	{
+        [System.Runtime.CompilerServices.MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.NoInlining)]
+        protected override void Dispose(bool disposing)
+        {
+            if(disposing && components != null)
+                components.Dispose();
+            base.Dispose(disposing);
+        }
+
+        #region Vom Windows Form-Designer generierter Code
+
+        private IContainer components = null;
+        private TableLayoutPanel tlpBottom;
+        private Panel mdButtonArea;
+        private Button mdLoad;
+        private Button mdSave;
+        private Button mdCancel;
+        private Button mdOk;
+        private Panel fillPanel;
+        private Button btnToolHelp;
+        private Label lbl_Diodenverlust;
+        private Infragistics.Win.UltraWinEditors.UltraNumericEditor value_Diodenverlust;
+        private Label unit00;
+        private Infragistics.Win.UltraWinEditors.UltraOptionSet value_AlbedoCheck;
+        private Label unit02;
+        private Label lbl_MismatchHersteller;
+        private Infragistics.Win.UltraWinEditors.UltraNumericEditor value_MismatchHersteller;
+        private TableLayoutPanel tlbMain;
+        private Infragistics.Win.UltraWinEditors.UltraNumericEditor value_AlbedoJahreswert;
+        private Label unit01;
+        private Infragistics.Win.UltraWinEditors.UltraOptionSet value_VerschmutzungCheck;
+        private Infragistics.Win.UltraWinEditors.UltraNumericEditor value_VerschmutzungJahreswert;
+        private Label unit03;
+        private Label lbl_AlbedoJahreswert;
+        private Label lbl_VerschmutzungJahreswert;
+        private DataGridView value_AlbedoMonatswerte;
+        private Infragistics.Win.UltraDataGridView.UltraNumericEditorColumn colAlbedoMonatswert;
+        private DataGridView value_VerschmutzungMonatswerte;
+        private Infragistics.Win.UltraDataGridView.UltraNumericEditorColumn colVerschmutzungMonatswert;
+        private Label lbl_Albedo;
+
+        [System.Runtime.CompilerServices.MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.NoInlining)]
+        private void InitializeComponent()
+        {
+            this.components = new System.ComponentModel.Container();
+            System.ComponentModel.ComponentResourceManager resources = new System.ComponentModel.ComponentResourceManager(typeof(FormVerlustePV));
+            Infragistics.Win.ValueListItem valueListItem1 = new Infragistics.Win.ValueListItem();
+            Infragistics.Win.ValueListItem valueListItem2 = new Infragistics.Win.ValueListItem();
+            Infragistics.Win.ValueListItem valueListItem3 = new Infragistics.Win.ValueListItem();
+            Infragistics.Win.ValueListItem valueListItem4 = new Infragistics.Win.ValueListItem();
+            this.tlpBottom = new TableLayoutPanel();
+            this.mdButtonArea = new Panel();
+            this.btnToolHelp = new Button();
+            this.mdLoad = new Button();
+            this.mdSave = new Button();
+            this.mdCancel = new Button();
+            this.mdOk = new Button();
+            this.fillPanel = new Panel();
+            this.tlbMain = new TableLayoutPanel();
+            this.unit01 = new Label();
+            this.value_Diodenverlust = new Infragistics.Win.UltraWinEditors.UltraNumericEditor();
+            this.value_AlbedoCheck = new Infragistics.Win.UltraWinEditors.UltraOptionSet();
+            this.value_MismatchHersteller = new Infragistics.Win.UltraWinEditors.UltraNumericEditor();
+            this.lbl_MismatchHersteller = new Label();
+            this.lbl_Diodenverlust = new Label();
+            this.unit02 = new Label();
+            this.unit00 = new Label();
+            this.value_VerschmutzungCheck = new Infragistics.Win.UltraWinEditors.UltraOptionSet();
+            this.unit03 = new Label();
+            this.lbl_AlbedoJahreswert = new Label();
+            this.lbl_VerschmutzungJahreswert = new Label();
+            this.value_AlbedoJahreswert = new Infragistics.Win.UltraWinEditors.UltraNumericEditor();
+            this.value_AlbedoMonatswerte = new DataGridView();
+            this.colAlbedoMonatswert = new Infragistics.Win.UltraDataGridView.UltraNumericEditorColumn(this.components);
+            this.value_VerschmutzungMonatswerte = new DataGridView();
+            this.colVerschmutzungMonatswert = new Infragistics.Win.UltraDataGridView.UltraNumericEditorColumn(this.components);
+            this.value_VerschmutzungJahreswert = new Infragistics.Win.UltraWinEditors.UltraNumericEditor();
+            this.lbl_Albedo = new Label();
+            this.tlpBottom.SuspendLayout();
+            this.mdButtonArea.SuspendLayout();
+            this.fillPanel.SuspendLayout();
+            this.tlbMain.SuspendLayout();
+            ((System.ComponentModel.ISupportInitialize)(this.value_Diodenverlust)).BeginInit();
+            ((System.ComponentModel.ISupportInitialize)(this.value_AlbedoCheck)).BeginInit();
+            ((System.ComponentModel.ISupportInitialize)(this.value_MismatchHersteller)).BeginInit();
+            ((System.ComponentModel.ISupportInitialize)(this.value_VerschmutzungCheck)).BeginInit();
+            ((System.ComponentModel.ISupportInitialize)(this.value_AlbedoJahreswert)).BeginInit();
+            ((System.ComponentModel.ISupportInitialize)(this.value_AlbedoMonatswerte)).BeginInit();
+            ((System.ComponentModel.ISupportInitialize)(this.value_VerschmutzungMonatswerte)).BeginInit();
+            ((System.ComponentModel.ISupportInitialize)(this.value_VerschmutzungJahreswert)).BeginInit();
+            this.SuspendLayout();
+            resources.ApplyResources(this.tlpBottom, "tlpBottom");
+            this.tlpBottom.Controls.Add(this.mdButtonArea, 0, 1);
+            this.tlpBottom.Controls.Add(this.fillPanel, 0, 0);
+            this.tlpBottom.Name = "tlpBottom";
+            this.tlpBottom.SetColumnSpan(this.mdButtonArea, 3);
+            this.mdButtonArea.Controls.Add(this.btnToolHelp);
+            this.mdButtonArea.Controls.Add(this.mdLoad);
+            this.mdButtonArea.Controls.Add(this.mdSave);
+            this.mdButtonArea.Controls.Add(this.mdCancel);
+            this.mdButtonArea.Controls.Add(this.mdOk);
+            resources.ApplyResources(this.mdButtonArea, "mdButtonArea");
+            this.mdButtonArea.Name = "mdButtonArea";
+            resources.ApplyResources(this.btnToolHelp, "btnToolHelp");
+            this.btnToolHelp.Image = Images.help;
+            this.btnToolHelp.Name = "btnToolHelp";
+            this.btnToolHelp.TabStop = false;
+            this.btnToolHelp.UseVisualStyleBackColor = true;
+            this.btnToolHelp.Click += new System.EventHandler(this.btnToolHelp_Click);
+            resources.ApplyResources(this.mdLoad, "mdLoad");
+            this.mdLoad.Name = "mdLoad";
+            this.mdLoad.TabStop = false;
+            this.mdLoad.UseVisualStyleBackColor = true;
+            this.mdLoad.Click += new System.EventHandler(this.mdLoad_Click);
+            resources.ApplyResources(this.mdSave, "mdSave");
+            this.mdSave.Name = "mdSave";
+            this.mdSave.TabStop = false;
+            this.mdSave.UseVisualStyleBackColor = true;
+            this.mdSave.Click += new System.EventHandler(this.mdSave_Click);
+            resources.ApplyResources(this.mdCancel, "mdCancel");
+            this.mdCancel.DialogResult = System.Windows.Forms.DialogResult.Cancel;
+            this.mdCancel.Name = "mdCancel";
+            this.mdCancel.UseVisualStyleBackColor = true;
+            this.mdCancel.Click += new System.EventHandler(this.mdCancel_Click);
+            resources.ApplyResources(this.mdOk, "mdOk");
+            this.mdOk.DialogResult = System.Windows.Forms.DialogResult.OK;
+            this.mdOk.Name = "mdOk";
+            this.mdOk.UseVisualStyleBackColor = true;
+            this.mdOk.Click += new System.EventHandler(this.mdOk_Click);
+            this.fillPanel.BackColor = System.Drawing.Color.FromArgb(((int)(((byte)(240)))), ((int)(((byte)(246)))), ((int)(((byte)(254)))));
+            this.tlpBottom.SetColumnSpan(this.fillPanel, 3);
+            this.fillPanel.Controls.Add(this.tlbMain);
+            resources.ApplyResources(this.fillPanel, "fillPanel");
+            this.fillPanel.Name = "fillPanel";
+            resources.ApplyResources(this.tlbMain, "tlbMain");
+            this.tlbMain.Controls.Add(this.unit01, 3, 4);
+            this.tlbMain.Controls.Add(this.value_Diodenverlust, 2, 0);
+            this.tlbMain.Controls.Add(this.value_AlbedoCheck, 1, 4);
+            this.tlbMain.Controls.Add(this.value_MismatchHersteller, 2, 1);
+            this.tlbMain.Controls.Add(this.lbl_MismatchHersteller, 1, 1);
+            this.tlbMain.Controls.Add(this.lbl_Diodenverlust, 1, 0);
+            this.tlbMain.Controls.Add(this.unit02, 3, 1);
+            this.tlbMain.Controls.Add(this.unit00, 3, 0);
+            this.tlbMain.Controls.Add(this.value_VerschmutzungCheck, 1, 7);
+            this.tlbMain.Controls.Add(this.unit03, 3, 7);
+            this.tlbMain.Controls.Add(this.lbl_AlbedoJahreswert, 1, 3);
+            this.tlbMain.Controls.Add(this.lbl_VerschmutzungJahreswert, 1, 6);
+            this.tlbMain.Controls.Add(this.value_AlbedoJahreswert, 2, 4);
+            this.tlbMain.Controls.Add(this.value_AlbedoMonatswerte, 1, 5);
+            this.tlbMain.Controls.Add(this.value_VerschmutzungMonatswerte, 1, 8);
+            this.tlbMain.Controls.Add(this.value_VerschmutzungJahreswert, 2, 7);
+            this.tlbMain.Controls.Add(this.lbl_Albedo, 1, 2);
+            this.tlbMain.Name = "tlbMain";
+            resources.ApplyResources(this.unit01, "unit01");
+            this.unit01.Name = "unit01";
+            resources.ApplyResources(this.value_Diodenverlust, "value_Diodenverlust");
+            this.value_Diodenverlust.MaskInput = "nN";
+            this.value_Diodenverlust.MaxValue = ((object)(100D));
+            this.value_Diodenverlust.MinValue = ((object)(0));
+            this.value_Diodenverlust.Name = "value_Diodenverlust";
+            this.value_Diodenverlust.NumericType = Infragistics.Win.UltraWinEditors.NumericType.Double;
+            this.value_Diodenverlust.PromptChar = ' ';
+            this.value_Diodenverlust.Value = ((double)(5));
+            resources.ApplyResources(this.value_AlbedoCheck, "value_TemperaturabhaengigkeitCheck");
+            this.value_AlbedoCheck.BorderStyle = Infragistics.Win.UIElementBorderStyle.None;
+            valueListItem1.DataValue = "Item0";
+            resources.ApplyResources(valueListItem1, "PPQCFkxQXsRJ7zo1f4N");
+            valueListItem1.ForceApplyResources = "";
+            valueListItem2.DataValue = "Item1";
+            resources.ApplyResources(valueListItem2, "N63CfTpccGeMXatASu1vsBA");
+            valueListItem2.ForceApplyResources = "";
+            this.value_AlbedoCheck.Items.AddRange(new Infragistics.Win.ValueListItem[] {
+            valueListItem1,
+            valueListItem2});
+            this.value_AlbedoCheck.Name = "value_TemperaturabhaengigkeitCheck";
+            this.value_AlbedoCheck.ValueChanged += new System.EventHandler(this.value_AlbedoCheck_ValueChanged);
+            resources.ApplyResources(this.value_MismatchHersteller, "value_MismatchHersteller");
+            this.value_MismatchHersteller.MaskInput = "nN";
+            this.value_MismatchHersteller.MaxValue = ((object)(100D));
+            this.value_MismatchHersteller.MinValue = ((object)(0));
+            this.value_MismatchHersteller.Name = "value_MismatchHersteller";
+            this.value_MismatchHersteller.NumericType = Infragistics.Win.UltraWinEditors.NumericType.Double;
+            this.value_MismatchHersteller.PromptChar = ' ';
+            this.value_MismatchHersteller.Value = ((double)(5));
+            resources.ApplyResources(this.lbl_MismatchHersteller, "lbl_MismatchHersteller");
+            this.lbl_MismatchHersteller.Name = "lbl_MismatchHersteller";
+            resources.ApplyResources(this.lbl_Diodenverlust, "lbl_Diodenverlust");
+            this.lbl_Diodenverlust.Name = "lbl_Diodenverlust";
+            resources.ApplyResources(this.unit02, "unit02");
+            this.unit02.Name = "unit02";
+            resources.ApplyResources(this.unit00, "unit00");
+            this.unit00.Name = "unit00";
+            resources.ApplyResources(this.value_VerschmutzungCheck, "value_VerschmutzungCheck");
+            this.value_VerschmutzungCheck.BorderStyle = Infragistics.Win.UIElementBorderStyle.None;
+            valueListItem3.DataValue = "Item0";
+            resources.ApplyResources(valueListItem3, "gChOxPWn9sCoqLLNOsL1P4s");
+            valueListItem3.ForceApplyResources = "";
+            valueListItem4.DataValue = "Item1";
+            resources.ApplyResources(valueListItem4, "MouCf4b8cK2VwtKnKMRWtptg");
+            valueListItem4.ForceApplyResources = "";
+            this.value_VerschmutzungCheck.Items.AddRange(new Infragistics.Win.ValueListItem[] {
+            valueListItem3,
+            valueListItem4});
+            this.value_VerschmutzungCheck.Name = "value_VerschmutzungCheck";
+            this.value_VerschmutzungCheck.ValueChanged += new System.EventHandler(this.value_VerschmutzungCheck_ValueChanged);
+            resources.ApplyResources(this.unit03, "unit03");
+            this.unit03.Name = "unit03";
+            resources.ApplyResources(this.lbl_AlbedoJahreswert, "lbl_AlbedoJahreswert");
+            this.lbl_AlbedoJahreswert.Name = "lbl_AlbedoJahreswert";
+            resources.ApplyResources(this.lbl_VerschmutzungJahreswert, "lbl_VerschmutzungJahreswert");
+            this.lbl_VerschmutzungJahreswert.Name = "lbl_VerschmutzungJahreswert";
+            resources.ApplyResources(this.value_AlbedoJahreswert, "value_AlbedoJahreswert");
+            this.value_AlbedoJahreswert.MaskInput = "nN";
+            this.value_AlbedoJahreswert.MaxValue = ((object)(100D));
+            this.value_AlbedoJahreswert.MinValue = ((object)(0));
+            this.value_AlbedoJahreswert.Name = "value_AlbedoJahreswert";
+            this.value_AlbedoJahreswert.NumericType = Infragistics.Win.UltraWinEditors.NumericType.Double;
+            this.value_AlbedoJahreswert.PromptChar = ' ';
+            this.value_AlbedoJahreswert.Value = ((double)(5));
+            this.value_AlbedoMonatswerte.AllowUserToAddRows = false;
+            this.value_AlbedoMonatswerte.AllowUserToDeleteRows = false;
+            resources.ApplyResources(this.value_AlbedoMonatswerte, "value_AlbedoMonatswerte");
+            this.value_AlbedoMonatswerte.ColumnHeadersHeightSizeMode = System.Windows.Forms.DataGridViewColumnHeadersHeightSizeMode.AutoSize;
+            this.value_AlbedoMonatswerte.Columns.AddRange(new System.Windows.Forms.DataGridViewColumn[] {
+            this.colAlbedoMonatswert});
+            this.tlbMain.SetColumnSpan(this.value_AlbedoMonatswerte, 2);
+            this.value_AlbedoMonatswerte.Name = "value_AlbedoMonatswerte";
+            this.value_AlbedoMonatswerte.RowHeadersVisible = false;
+            this.value_AlbedoMonatswerte.SelectionMode = System.Windows.Forms.DataGridViewSelectionMode.CellSelect;
+            this.colAlbedoMonatswert.AutoSizeMode = System.Windows.Forms.DataGridViewAutoSizeColumnMode.None;
+            this.colAlbedoMonatswert.DefaultNewRowValue = resources.GetObject("vWky4E9LZJ.DefaultNewRowValue");
+            this.colAlbedoMonatswert.DisplayStyle = Infragistics.Win.EmbeddableElementDisplayStyle.Default;
+            resources.ApplyResources(this.colAlbedoMonatswert, "vWky4E9LZJ");
+            this.colAlbedoMonatswert.MaskInput = "{double:3.1}%";
+            this.colAlbedoMonatswert.Name = "vWky4E9LZJ";
+            this.colAlbedoMonatswert.PadChar = '\0';
+            this.colAlbedoMonatswert.PromptChar = ' ';
+            this.colAlbedoMonatswert.SortMode = System.Windows.Forms.DataGridViewColumnSortMode.Automatic;
+            this.colAlbedoMonatswert.SpinButtonAlignment = Infragistics.Win.SpinButtonDisplayStyle.None;
+            this.value_VerschmutzungMonatswerte.AllowUserToAddRows = false;
+            this.value_VerschmutzungMonatswerte.AllowUserToDeleteRows = false;
+            resources.ApplyResources(this.value_VerschmutzungMonatswerte, "value_VerschmutzungMonatswerte");
+            this.value_VerschmutzungMonatswerte.ColumnHeadersHeightSizeMode = System.Windows.Forms.DataGridViewColumnHeadersHeightSizeMode.AutoSize;
+            this.value_VerschmutzungMonatswerte.Columns.AddRange(new System.Windows.Forms.DataGridViewColumn[] {
+            this.colVerschmutzungMonatswert});
+            this.tlbMain.SetColumnSpan(this.value_VerschmutzungMonatswerte, 2);
+            this.value_VerschmutzungMonatswerte.Name = "value_VerschmutzungMonatswerte";
+            this.value_VerschmutzungMonatswerte.RowHeadersVisible = false;
+            this.value_VerschmutzungMonatswerte.SelectionMode = System.Windows.Forms.DataGridViewSelectionMode.CellSelect;
+            this.colVerschmutzungMonatswert.AutoSizeMode = System.Windows.Forms.DataGridViewAutoSizeColumnMode.None;
+            this.colVerschmutzungMonatswert.DefaultNewRowValue = resources.GetObject("nIky26mMNk.DefaultNewRowValue");
+            this.colVerschmutzungMonatswert.DisplayStyle = Infragistics.Win.EmbeddableElementDisplayStyle.Default;
+            resources.ApplyResources(this.colVerschmutzungMonatswert, "nIky26mMNk");
+            this.colVerschmutzungMonatswert.MaskInput = "{double:3.1}%";
+            this.colVerschmutzungMonatswert.Name = "nIky26mMNk";
+            this.colVerschmutzungMonatswert.PadChar = '\0';
+            this.colVerschmutzungMonatswert.PromptChar = ' ';
+            this.colVerschmutzungMonatswert.SortMode = System.Windows.Forms.DataGridViewColumnSortMode.Automatic;
+            this.colVerschmutzungMonatswert.SpinButtonAlignment = Infragistics.Win.SpinButtonDisplayStyle.None;
+            resources.ApplyResources(this.value_VerschmutzungJahreswert, "value_VerschmutzungJahreswert");
+            this.value_VerschmutzungJahreswert.MaskInput = "nN";
+            this.value_VerschmutzungJahreswert.MaxValue = ((object)(100D));
+            this.value_VerschmutzungJahreswert.MinValue = ((object)(0));
+            this.value_VerschmutzungJahreswert.Name = "value_VerschmutzungJahreswert";
+            this.value_VerschmutzungJahreswert.NumericType = Infragistics.Win.UltraWinEditors.NumericType.Double;
+            this.value_VerschmutzungJahreswert.PromptChar = ' ';
+            this.value_VerschmutzungJahreswert.Value = ((double)(5));
+            resources.ApplyResources(this.lbl_Albedo, "lbl_Albedo");
+            this.lbl_Albedo.ForeColor = System.Drawing.SystemColors.GrayText;
+            this.lbl_Albedo.Name = "lbl_Albedo";
+            this.lbl_Albedo.UseCompatibleTextRendering = true;
+            resources.ApplyResources(this, "$this");
+            this.AutoScaleMode = AutoScaleMode.Font;
+            this.Controls.Add(this.tlpBottom);
+            this.FormBorderStyle = System.Windows.Forms.FormBorderStyle.FixedDialog;
+            this.MaximizeBox = false;
+            this.MinimizeBox = false;
+            this.Name = "FormVerlustePV";
+            this.ShowIcon = false;
+            this.SizeGripStyle = System.Windows.Forms.SizeGripStyle.Hide;
+            this.HelpRequested += new System.Windows.Forms.HelpEventHandler(this.FormVerlustePV_HelpRequested);
+            this.tlpBottom.ResumeLayout(false);
+            this.mdButtonArea.ResumeLayout(false);
+            this.fillPanel.ResumeLayout(false);
+            this.tlbMain.ResumeLayout(false);
+            this.tlbMain.PerformLayout();
+            ((System.ComponentModel.ISupportInitialize)(this.value_Diodenverlust)).EndInit();
+            ((System.ComponentModel.ISupportInitialize)(this.value_AlbedoCheck)).EndInit();
+            ((System.ComponentModel.ISupportInitialize)(this.value_MismatchHersteller)).EndInit();
+            ((System.ComponentModel.ISupportInitialize)(this.value_VerschmutzungCheck)).EndInit();
+            ((System.ComponentModel.ISupportInitialize)(this.value_AlbedoJahreswert)).EndInit();
+            ((System.ComponentModel.ISupportInitialize)(this.value_AlbedoMonatswerte)).EndInit();
+            ((System.ComponentModel.ISupportInitialize)(this.value_VerschmutzungMonatswerte)).EndInit();
+            ((System.ComponentModel.ISupportInitialize)(this.value_VerschmutzungJahreswert)).EndInit();
+            this.ResumeLayout(false);
+        }
+        #endregion
+    }
+}

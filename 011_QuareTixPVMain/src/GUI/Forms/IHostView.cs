@@ -1,0 +1,7 @@
+namespace QuareTix.PV.Main.GUI.Forms
+{
+	public interface IHostView
+	{
+		void SetButtonOk(bool IsEnabled);
+	}
+}

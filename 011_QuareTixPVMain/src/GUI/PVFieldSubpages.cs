@@ -1,0 +1,8 @@
+namespace QuareTix.PV.Main.GUI
+{
+	public enum PVFieldSubpages
+	{
+		Verschattung,
+		Degradation
+	}
+}

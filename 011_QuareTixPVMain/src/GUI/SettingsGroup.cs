@@ -1,0 +1,10 @@
+namespace QuareTix.PV.Main.GUI
+{
+	public enum SettingsGroup
+	{
+		UserData,
+		ProgramConfig,
+		RegionConfig,
+		Reset
+	}
+}

@@ -1,0 +1,21 @@
+using System.Windows.Forms;
+
+namespace QuareTix.PV.Main.GUI
+{
+   /// <summary>
+   /// Panel that draws a one-pixel solid border on all four sides in the configured border color.
+   /// </summary>
+   public class TariffPanel : Panel
+   {
+      protected override void OnPaint(PaintEventArgs e)
+      {
+         base.OnPaint(e);
+
+         int borderRadius = 1;
+         var borderColor = ProgramConfiguration.ColorsPV.Instance.BorderColor;
+         // Draws around the clip rectangle, so during a partial repaint the border follows the
+         // invalidated area instead of the panel edge.
+         ControlPaint.DrawBorder(e.Graphics, e.ClipRectangle, borderColor, borderRadius, ButtonBorderStyle.Solid, borderColor, borderRadius, ButtonBorderStyle.Solid, borderColor, borderRadius, ButtonBorderStyle.Solid, borderColor, borderRadius, ButtonBorderStyle.Solid);
+      }
+   }
+}

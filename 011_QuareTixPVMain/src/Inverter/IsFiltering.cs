@@ -1,0 +1,4 @@
+namespace QuareTix.PV.Main.Inverter
+{
+	public delegate void IsFiltering();
+}

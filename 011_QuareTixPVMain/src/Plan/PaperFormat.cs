@@ -1,0 +1,8 @@
+namespace QuareTix.PV.Main.Plan
+{
+	public enum PaperFormat
+	{
+		A4,
+		A3
+	}
+}

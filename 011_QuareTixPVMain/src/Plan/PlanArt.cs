@@ -1,0 +1,10 @@
+namespace QuareTix.PV.Main.Plan
+{
+	public enum PlanArt
+	{
+		Schaltplan,
+		Schema,
+		Kabelseite,
+		ReducedSchema
+	}
+}

@@ -1,0 +1,9 @@
+namespace QuareTix.PV.Main.Presentation
+{
+	public enum ReportMode
+	{
+		Report,
+		Designer,
+		Word
+	}
+}

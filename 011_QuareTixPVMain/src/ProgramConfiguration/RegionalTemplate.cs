@@ -1,0 +1,14 @@
+namespace QuareTix.PV.Main.ProgramConfiguration
+{
+	public enum RegionalTemplate
+	{
+		General,
+		DEU,
+		USA,
+		GBR,
+		ITA,
+		AUT,
+		CHE,
+		POL
+	}
+}

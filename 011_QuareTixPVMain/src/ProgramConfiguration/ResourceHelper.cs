@@ -1,0 +1,54 @@
+namespace QuareTix.PV.Main.ProgramConfiguration
+{
+  using global::System;
+  using global::System.Linq.Expressions;
+  using global::QuareTix.PV.Main.Properties;
+
+  public class ResourceHelper
+  {
+    /// <summary>
+    /// Returns the localized string whose resource name equals the selected property name, e.g. r
+    /// =&gt; r.Title looks up "Title". If the lambda is not a member access, member is null and
+    /// this call throws.
+    /// </summary>
+    public static string GetString(Expression<Func<Resources, object>> expression)
+    {
+      MemberExpression member = GetMemberExpression<Resources, object>(expression);
+
+      return Resources.ResourceManager.GetString(member.Member.Name);
+    }
+
+    private static MemberExpression GetMemberExpression<T, TValue>(Expression<Func<T, TValue>> expression)
+    {
+      if (expression == null)
+      {
+        return null;
+      }
+
+      if (expression.Body is MemberExpression)
+      {
+        return (MemberExpression)expression.Body;
+      }
+
+      // Value-type properties reach the object-typed lambda boxed inside a Convert node, so the
+      // operand is unwrapped.
+      if (expression.Body is UnaryExpression)
+      {
+        Expression expression1 = ((UnaryExpression)expression.Body).Operand;
+
+        if (expression1 is MemberExpression)
+        {
+          return (MemberExpression)expression1;
+        }
+
+        // For a method call such as r.Title.ToString(), the member it is called on is returned.
+        if (expression1 is MethodCallExpression)
+        {
+          return ((MethodCallExpression)expression1).Object as MemberExpression;
+        }
+      }
+
+      return null;
+    }
+  }
+}

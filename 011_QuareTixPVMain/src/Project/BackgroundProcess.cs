@@ -1,0 +1,4 @@
+namespace QuareTix.PV.Main.Project
+{
+	public delegate object BackgroundProcess(object input);
+}

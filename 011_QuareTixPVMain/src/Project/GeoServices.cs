@@ -1,0 +1,69 @@
+using QuareTix.PV.Main.Meteo;
+using System;
+using System.Net;
+using System.Windows.Forms;
+using QuareTix.PV.Main.Properties;
+using QuareTix.Common;
+using Newtonsoft.Json;
+using Ionic.Zip;
+
+namespace QuareTix.PV.Main.Project {
+	public class GeoServices {
+
+		private class locationsClass {
+			public PostalCodes[] postalCodes { get; set; }
+
+			public Location Location {
+				get {
+					// Only the first result is used, matching maxRows=1 in the request. A reply
+					// without a postalCodes array makes this property throw.
+					return postalCodes.Length > 0 ? new PVLocation(postalCodes[0]) : null;
+				}
+			}
+		}
+
+		public Uri GetPostalCodeSearchUri(string country, string plz) {
+			// Postal code and country are inserted without URL encoding.
+			return new Uri($"http://api.geonames.org/postalCodeSearchJSON?postalcode={plz}&maxRows=1&country={country}&username=quaretix&orderby=alphanumeric");
+		}
+
+		public Location SearchLocationFor(string country, string plz) {
+
+			WebClient client = new WebClient();
+			string rlt;
+			try {
+				rlt = client.DownloadString(GetPostalCodeSearchUri(country, plz));
+				
+
+			}
+			catch (System.Net.WebException) {
+				MessageBox.Show(Resources.RS_KeinInternetVorhandenKeinNEC);
+				return null;
+			}
+
+			locationsClass l = JsonConvert.DeserializeObject<locationsClass>(rlt);
+			if (l.Location == null) {
+				throw new Exception();
+			}
+			return l.Location;
+		}
+	}
+
+	public class Location {
+		public string Country { get; set; }
+		public double Lat { get; set; }
+		public double Lon { get; set; }
+		public string Name { get; set; }
+		public string PCode { get; set; }
+	}
+}
+
+class PVLocation : QuareTix.PV.Main.Project.Location {
+	public PVLocation(QuareTix.PV.Main.Project.PostalCodes pc) {
+		Name = pc.Location;
+		Country = pc.CountryCode;
+		Lat = pc.Lat;
+		Lon = pc.Lon;
+		PCode = pc.ZipCode;
+	}
+}

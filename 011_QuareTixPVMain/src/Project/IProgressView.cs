@@ -1,0 +1,11 @@
+using System.Windows.Forms;
+
+namespace QuareTix.PV.Main.Project
+{
+	public interface IProgressView
+	{
+		DialogResult ShowDialog();
+
+		void Close();
+	}
+}

@@ -1,0 +1,4 @@
+namespace QuareTix.Common
+{
+	public delegate void Alsavex_ShowHelp(object sender);
+}

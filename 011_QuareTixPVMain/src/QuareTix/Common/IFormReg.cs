@@ -1,0 +1,9 @@
+namespace QuareTix.Common
+{
+	public interface IFormReg
+	{
+		void CloseDlg();
+
+		void ShowDlg();
+	}
+}

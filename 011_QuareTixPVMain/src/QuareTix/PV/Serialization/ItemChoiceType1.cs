@@ -1,0 +1,20 @@
+using System;
+using System.CodeDom.Compiler;
+using System.Xml.Serialization;
+
+namespace QuareTix.PV.Serialization
+{
+	[Serializable]
+	[GeneratedCode("xsd", "2.0.50727.3038")]
+	[XmlType(IncludeInSchema=false)]
+	public enum ItemChoiceType1
+	{
+		DachGaube,
+		DachKamin,
+		Fenster,
+		Modul,
+		ModulFormation,
+		ModulReihe,
+		SperrZone
+	}
+}

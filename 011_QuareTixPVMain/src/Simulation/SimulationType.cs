@@ -1,0 +1,12 @@
+namespace QuareTix.PV.Main.Simulation
+{
+	public enum SimulationType
+	{
+		OnGrid,
+		OnGridEigenverbrauch,
+		OnGrid1Modul,
+		RadiationPerSquareMeter,
+		OffGrid,
+		BestOrientation
+	}
+}

@@ -1,0 +1,9 @@
+namespace QuareTix.PV.Main.Units
+{
+	public enum UnitEnum
+	{
+		US,
+		USmetric,
+		PVexpress
+	}
+}

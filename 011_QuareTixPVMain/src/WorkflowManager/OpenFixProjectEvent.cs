@@ -1,0 +1,4 @@
+namespace QuareTix.PV.Main.WorkflowManager
+{
+	public delegate void OpenFixProjectEvent(string pageName);
+}

@@ -1,0 +1,6 @@
+using QuareTix.PV.Contracts;
+
+namespace QuareTix.PV.Main.WorkflowManager
+{
+	public delegate void ResetPagesEvent(IUpdateStatus obsStatus);
+}

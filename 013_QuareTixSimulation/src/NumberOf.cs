@@ -1,0 +1,29 @@
+namespace QuareTix.Simulation
+{
+    public class NumberOf : ContextType
+    {
+        /// <summary>
+        /// Single shared instance for count values; empty min and max leave the count unbounded.
+        /// </summary>
+        private static readonly NumberOf instance;
+
+        private NumberOf()
+        {
+            name = "NumberOf";
+            unit = "NR";
+            minValue = "";
+            maxValue = "";
+            initialValue = "8.70016860777347E-09";
+        }
+
+        public static NumberOf Instance
+        {
+            get { return instance; }
+        }
+
+        static NumberOf()
+        {
+            instance = new NumberOf();
+        }
+    }
+}

@@ -1,0 +1,14 @@
+namespace QuareTix.MeteoSynModul
+{
+    /// <summary>
+    /// Event carrying an error text; nothing here validates or requires it.
+    /// </summary>
+    public class ErrorOccured : IDomainEvent
+    {
+        public string Message
+        {
+            get;
+            set;
+        }
+    }
+}

@@ -1,0 +1,10 @@
+namespace QuareTix.MeteoSynModul
+{
+    /// <summary>
+    /// Event carrying a help Id; the Id is neither checked nor required.
+    /// </summary>
+    public class ShowHelpId : IDomainEvent
+    {
+        public string Id { get; set; }
+    }
+}

@@ -1,0 +1,31 @@
+using System;
+using PetaPoco;
+
+namespace QuareTix.MeteoSyn
+    {
+    /// <summary>
+    /// One country with its two WMO codes and its name in seven languages.
+    /// </summary>
+    public class Country
+        {
+        public Guid ID { get; set; }
+        public string wmo2 { get; set; }
+        public string wmo3 { get; set; }
+        public string deu { get; set; }
+        public string eng { get; set; }
+        public string fra { get; set; }
+        public string ita { get; set; }
+        public string esp { get; set; }
+        public string pol { get; set; }
+        public string rus { get; set; }
+
+
+        /// <summary>
+        /// Always shows the English name, whatever language was used for sorting.
+        /// </summary>
+        public override string ToString()
+            {
+            return eng;
+            }
+        }
+    }
