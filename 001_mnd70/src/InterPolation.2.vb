@@ -723,7 +723,7 @@ ExitTestPoint:
                     ' Inside this region AvgMon is recomputed only for months 0 and 6. Months 1–5
                     ' and 7–11 reuse the last value.
                     If inc2 = 0 Or inc2 = 6 Then
-                        AvgMon = Abs(altitude - mean_2km_altitude(latitude, longitude, inc2))
+                        AvgMon = Abs(altitude - get_mean_2km_altitude(latitude, longitude, inc2))
                     End If
                 Else
                     Dis1 = 30

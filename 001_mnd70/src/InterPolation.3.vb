@@ -349,7 +349,7 @@ Partial Module InterPolation
                         xeast(StationIndex - 1) = CSng(datalist(jmax).Item("lon"))
                         StationNr(StationIndex - 1) = 0
 
-                        If math.NearCH(longitude, latitude) <> 0 AndAlso math.InOutCH(LaKoX, LaKoY, datadir) <> 0 Then
+                        If mnd_math.NearCH(longitude, latitude) <> 0 AndAlso mnd_math.InOutCH(LaKoX, LaKoY, datadir) <> 0 Then
                             ' For sites inside this band (LaKoX 560-680, up to 60 below the
                             ' line -97 + 0.387*LaKoX), station 67350 is pushed 60 km further
                             ' away.
@@ -359,7 +359,7 @@ Partial Module InterPolation
                                 End If
                             End If
                         End If
-                        If math.NearCH(longitude, latitude) <> 0 AndAlso math.InOutCH(LaKoX, LaKoY, datadir) <> 0 Then
+                        If mnd_math.NearCH(longitude, latitude) <> 0 AndAlso mnd_math.InOutCH(LaKoX, LaKoY, datadir) <> 0 Then
                             ' For sites in the band up to 60 above the same line, station
                             ' 67240 is pushed 60 km further away instead.
                             If (LaKoX > 560 And LaKoX < 680) AndAlso (LaKoY > (-97 + 0.387 * LaKoX) And LaKoY < (-97 + 0.387 * LaKoX + 60)) Then
@@ -583,12 +583,12 @@ Partial Module InterPolation
                     ' In the box, hdiff is recomputed only for months 0 and 6. The other
                     ' months reuse the last value.
                     If l = 0 Or l = 6 Then
-                        hdiff = System.Math.Abs(altitude - horizont.mean_2km_altitude(latitude, longitude, CStr(l)))
+                        hdiff = System.Math.Abs(altitude - horizont.get_mean_2km_altitude(latitude, longitude, CStr(l)))
                     End If
                 Else
                     dist22 = 30
                     dist23 = 200
-                    hdiff = System.Math.Abs(altitude - math.AltitudeX_mr(latitude, longitude))
+                    hdiff = System.Math.Abs(altitude - mnd_math.AltitudeX_mr(latitude, longitude))
                 End If
 
                 'blend station values with satellite values

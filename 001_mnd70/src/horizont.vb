@@ -1,3 +1,4 @@
+Imports System.Math
 Imports System.Xml
 
 Module horizont
@@ -398,7 +399,7 @@ Leer:
             If System.Math.Abs(A0) < 0.0001 Then A0 = 0
             Dim AHor As Double
             ' Max keeps the higher of the terrain horizon and the AtanS term for this azimuth.
-            AHor = System.Math.Max(Hor_To_Azi(A), math.AtanS(cosflneig, -sinflneig * A0))
+            AHor = System.Math.Max(Hor_To_Azi(A), mnd_math.AtanS(cosflneig, -sinflneig * A0))
             ZZ = cosflneig * System.Math.Pow(System.Math.Cos(AHor), 2) - sinflneig * (AHor + 0.5 * System.Math.Sin(2 * AHor)) * A0
 
         Catch dumm As Exception
@@ -1063,7 +1064,7 @@ Leer:
         Dim aux As String
         Dim xmlFile As XmlTextReader
 
-        aux = math.KoTrm(latitude, 3) + "," + math.KoTrm(longitude, 3)
+        aux = mnd_math.KoTrm(latitude, 3) + "," + mnd_math.KoTrm(longitude, 3)
 
         uripath = "http://horizon.example/mn_horizon/mn_horizon.aspx?latlon=" + aux + "&altitude=" + Format(altitude, "0")
 

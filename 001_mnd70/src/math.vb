@@ -1,4 +1,4 @@
-Module math
+Module mnd_math
     ''' <summary>
     ''' Reads terrain height from the dtm3 block covering the point. Without that block it uses
     ''' Turbidity.Get_altitude_srtm, then a 12-cells-per-degree global grid. Read errors close

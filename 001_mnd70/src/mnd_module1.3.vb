@@ -200,7 +200,7 @@ Partial Public Module mnd_module1
                             f525602_15.fd(5, jj) = pptman
                             f525602_15.fd(6, jj) = prsman
                             f525602_15.fd(7, jj) = taman
-                            f525602_15.fd(8, jj) = math.rhcalc(tdman, taman)
+                            f525602_15.fd(8, jj) = mnd_math.rhcalc(tdman, taman)
                             ' Direct irradiance is minute global minus minute diffuse.
                             f525602_15.fd(9, jj) = ghmi(dofy, hi * 60 + minOfHour) - dhmi(dofy, hi * 60 + minOfHour)
                             f525602_15.fd(10, jj) = dhmi(dofy, hi * 60 + minOfHour)

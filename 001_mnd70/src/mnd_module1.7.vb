@@ -488,7 +488,7 @@ Partial Public Module mnd_module1
                             ' Humidity is recomputed from the interpolated dew point and
                             ' temperature rather than interpolated itself, so it stays consistent
                             ' with tm.
-                            dat.fd(3, i525600) = math.rhcalc(tdm, tm)
+                            dat.fd(3, i525600) = mnd_math.rhcalc(tdm, tm)
                         Next m
                     Next hi
                 Next dofm

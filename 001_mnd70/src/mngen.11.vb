@@ -1,5 +1,4 @@
 Partial Module mngen
-    Private Const MAXREP As Integer = 10
     Public Sub WindGen()
         Dim wsc As Single, jjj As Integer, i As Integer
         Dim wind() As Integer = New Integer(220) {}

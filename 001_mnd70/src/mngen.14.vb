@@ -3,7 +3,6 @@ Option Explicit On
 
 Partial Module mngen
 
-    Private Const MAXREP As Integer = 10
 
     Sub rainmaker()
         Dim drop, eta, j As Single

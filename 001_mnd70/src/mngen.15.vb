@@ -3,7 +3,6 @@ Option Explicit On
 
 Partial Module mngen
 	
-    Private Const MAXREP As Integer = 10
     Public Sub WindDir()
 
         'Winddirektionen monatsweise verteilen
@@ -151,7 +150,7 @@ Partial Module mngen
             varsh(0) = 0
             For k = 1 To ds * 24 - 1
                 ' This is a first-order autoregressive series with coefficient 0.914.
-                varsh(k) = 0.914 * varsh(k - 1) + math.Gauss()
+                varsh(k) = 0.914 * varsh(k - 1) + mnd_math.Gauss()
             Next
             ' ab(k) gets the hour index holding the k-th largest value of the series. Each pass
             ' picks the largest value below the previous pick, so values at or below -10 are never
@@ -179,7 +178,7 @@ Partial Module mngen
                 Loop
                 'Markoff-Prozess
                 If k > 1 Then
-                    afl0(k) = 0.914 * afl0(k - 1) + 8 * math.Gauss()
+                    afl0(k) = 0.914 * afl0(k - 1) + 8 * mnd_math.Gauss()
                 Else
                     afl0(k) = 0
                 End If
@@ -194,7 +193,7 @@ Partial Module mngen
                 If globaldefinitions.dd(globaldefinitions.dofy, globaldefinitions.hi) > 360 Then globaldefinitions.dd(globaldefinitions.dofy, globaldefinitions.hi) = globaldefinitions.dd(globaldefinitions.dofy, globaldefinitions.hi) - 360
             Next k
         Next
-        math.winddir_proportion()
+        mnd_math.winddir_proportion()
     End Sub
 
 End Module

@@ -179,7 +179,7 @@ Partial Module mngen
                             ' Ground emission uses the same Stefan-Boltzmann constant as
                             ' blackBodyAir, applied to tsurf in kelvin.
                             globaldefinitions.iru(globaldefinitions.dofy, globaldefinitions.hi) = 5.67E-08 * (globaldefinitions.tsurf(globaldefinitions.dofy, globaldefinitions.hi) + 273.15) ^ 4
-                            vaporPressure = math.ep(globaldefinitions.td(globaldefinitions.dofy, globaldefinitions.hi))
+                            vaporPressure = mnd_math.ep(globaldefinitions.td(globaldefinitions.dofy, globaldefinitions.hi))
                             ' An existing positive ird is kept only when STyp = 6 and imp_ld are
                             ' both set. Otherwise ird is computed from vapor pressure at td, ktx
                             ' and air temperature.

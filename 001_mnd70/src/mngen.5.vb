@@ -1,8 +1,5 @@
-Module mngen
+Partial Module mngen
 
-    Const MAXREP As Int32 = 10
-    Dim ktm() As Single
-    Dim ktdmax() As Single
 
     Public Sub KTdGenCs()
         Dim xmean As Single

@@ -1,7 +1,6 @@
 Option Strict Off
 Option Explicit On
 Partial Module mngen
-    Private Const MAXREP As Integer = 10
     ''' <summary>
     ''' Builds a first hourly profile per day by scaling clear-sky Gcs to the daily mean, then
     ''' clamping. ghmpi gets monthly means and, in slot 12, their average.

@@ -158,9 +158,9 @@ Partial Module mngen
                     bigdd = (hildday + hiltdd2) / 2
                 End If
                 If ghdm(dofy) > 0 Then
-                    hiltd = hiltddx + math.Gauss() * bigdd
+                    hiltd = hiltddx + mnd_math.Gauss() * bigdd
                 Else
-                    hiltd = math.Gauss() * bigdd
+                    hiltd = mnd_math.Gauss() * bigdd
                 End If
 
                 If dofy > 0 Then

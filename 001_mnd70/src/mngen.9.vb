@@ -193,9 +193,9 @@ Partial Module mngen
 
                 'gauss normal distribution between +/- standard deviation
                 If ghdm(dofy) > 0 Then
-                    no_tscal = dta + math.Gauss() * dt1aa
+                    no_tscal = dta + mnd_math.Gauss() * dt1aa
                 Else
-                    no_tscal = math.Gauss() * dt1aa
+                    no_tscal = mnd_math.Gauss() * dt1aa
                 End If
 
                 'change from one day to the next is added to the temperature of the previous day

@@ -109,6 +109,11 @@ namespace QuareTix.Common.UnitConversion
         /// when the ID matches.
         /// </summary>
         public Quantity(Guid id, string name, Dimension dimension) { this.ID = id; this.Name = name; this.Dimension = dimension; }
+
+        /// <summary>
+        /// The symbol of this quantity's standard unit in <see cref="UnitConvert.CurrentSystem"/>.
+        /// </summary>
+        public string GetUnitSymbol() { return UnitConvert.Repository.GetStandardUnit(UnitConvert.CurrentSystem.ID, this.ID).Symbol; }
     }
     #endregion
 }

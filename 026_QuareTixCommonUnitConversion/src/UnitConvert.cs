@@ -113,7 +113,7 @@ namespace QuareTix.Common.UnitConversion
 			// NumberStyles.Any also accepts currency symbols, group separators, exponents and
 			// parentheses, so such text parses without error.
 			bool r = Double.TryParse(userValue, NumberStyles.Any, provider, out x);
-			if(r == false) { throw new ArgumentException(string.Format(global::Resources.StringLiterals.Get(17414), userValue)); }
+			if(r == false) { throw new ArgumentException(string.Format(StringLiterals.Get(17414), userValue)); }
 			return ToSIvalue(x, userUnit);
 		}
 
@@ -136,7 +136,7 @@ namespace QuareTix.Common.UnitConversion
 			// or this call fails on a null reference.
 			Unit x = Repository.GetUnit(userUnit);
 			// An unknown symbol is reported as an exception, never as a default unit.
-			if(x == null) { throw new ArgumentOutOfRangeException(string.Format(global::Resources.StringLiterals.Get(17496), userUnit)); }
+			if(x == null) { throw new ArgumentOutOfRangeException(string.Format(StringLiterals.Get(17496), userUnit)); }
 			return ToSIvalue(userValue, x);
 		}
 
@@ -152,7 +152,7 @@ namespace QuareTix.Common.UnitConversion
 		[MethodImpl(MethodImplOptions.NoInlining)]
 		public static double ToSIvalue(string userValue, string userUnit, IFormatProvider provider = null) {
 			Unit x = Repository.GetUnit(userUnit);
-			if(x == null) { throw new ArgumentOutOfRangeException(string.Format(global::Resources.StringLiterals.Get(17536), userUnit)); }
+			if(x == null) { throw new ArgumentOutOfRangeException(string.Format(StringLiterals.Get(17536), userUnit)); }
 			return ToSIvalue(userValue, x, provider);
 		}
 
@@ -187,7 +187,7 @@ namespace QuareTix.Common.UnitConversion
 			if(provider == null) provider = CultureInfo.CurrentCulture;
 			double x;
 			bool r = Double.TryParse(SIvalue, NumberStyles.Any, provider, out x);
-			if(r == false) { throw new ArgumentException(string.Format(global::Resources.StringLiterals.Get(17576), SIvalue)); }
+			if(r == false) { throw new ArgumentException(string.Format(StringLiterals.Get(17576), SIvalue)); }
 			return ToUserValue(x, userUnit);
 		}
 
@@ -205,7 +205,7 @@ namespace QuareTix.Common.UnitConversion
 		public static double ToUserValue(double SIvalue, Quantity quantity) {
 			// The flag is checked first, so with WithAutomaticUnit set nothing is looked up or
 			// converted.
-			if(WithAutomaticUnit) { throw new NotImplementedException(global::Resources.StringLiterals.Get(17680)); }
+			if(WithAutomaticUnit) { throw new NotImplementedException(StringLiterals.Get(17680)); }
 			// CurrentSystem is null after the static constructor, so it must be set before any
 			// quantity-based overload is used.
 			return ToUserValue(SIvalue, Repository.GetStandardUnit(CurrentSystem.ID, quantity.ID));
@@ -224,7 +224,7 @@ namespace QuareTix.Common.UnitConversion
 		/// <exception cref="System.NotImplementedException">Getting thrown if the WithAutomaticUnit flag is set.</exception>
 		[MethodImpl(MethodImplOptions.NoInlining)]
 		public static double ToUserValue(string SIvalue, Quantity quantity, IFormatProvider provider = null) {
-			if(WithAutomaticUnit) { throw new NotImplementedException(global::Resources.StringLiterals.Get(17786)); }
+			if(WithAutomaticUnit) { throw new NotImplementedException(StringLiterals.Get(17786)); }
 			return ToUserValue(SIvalue, Repository.GetStandardUnit(CurrentSystem.ID, quantity.ID), provider);
 		}
 
@@ -244,7 +244,7 @@ namespace QuareTix.Common.UnitConversion
 			if(provider == null) provider = CultureInfo.CurrentCulture;
 			// The format string is built from the places count, so the number of decimals is fixed
 			// whatever the magnitude.
-			string x = ToUserValue(SIvalue, userUnit).ToString(string.Format(global::Resources.StringLiterals.Get(17892), places), provider);
+			string x = ToUserValue(SIvalue, userUnit).ToString(string.Format(StringLiterals.Get(17892), places), provider);
 
 			// Grouping is applied after formatting, on the finished string, using the same
 			// provider's separators.
@@ -265,7 +265,7 @@ namespace QuareTix.Common.UnitConversion
 			if(provider == null) provider = CultureInfo.CurrentCulture;
 			double x;
 			bool r = Double.TryParse(SIvalue, NumberStyles.Any, provider, out x);
-			if(r == false) { throw new ArgumentException(string.Format(global::Resources.StringLiterals.Get(17904), SIvalue)); }
+			if(r == false) { throw new ArgumentException(string.Format(StringLiterals.Get(17904), SIvalue)); }
 			return ToUserValueWithDecimalPlaces(x, userUnit, places, provider);
 		}
 
@@ -280,7 +280,7 @@ namespace QuareTix.Common.UnitConversion
 		[MethodImpl(MethodImplOptions.NoInlining)]
 		public static string ToUserValueWithDecimalPlaces(double SIvalue, Quantity quantity, int places, IFormatProvider provider = null) {
 			if(provider == null) provider = CultureInfo.CurrentCulture;
-			string x = ToUserValue(SIvalue, quantity).ToString(string.Format(global::Resources.StringLiterals.Get(18008), places), provider);
+			string x = ToUserValue(SIvalue, quantity).ToString(string.Format(StringLiterals.Get(18008), places), provider);
 
 			return WithGroupSeparator ? Group(x, provider) : x;
 		}
@@ -299,7 +299,7 @@ namespace QuareTix.Common.UnitConversion
 			if(provider == null) provider = CultureInfo.CurrentCulture;
 			double x;
 			bool r = Double.TryParse(SIvalue, NumberStyles.Any, provider, out x);
-			if(r == false) { throw new ArgumentException(string.Format(global::Resources.StringLiterals.Get(18020), SIvalue)); }
+			if(r == false) { throw new ArgumentException(string.Format(StringLiterals.Get(18020), SIvalue)); }
 			return ToUserValueWithDecimalPlaces(x, quantity, places, provider);
 		}
 
@@ -338,7 +338,7 @@ namespace QuareTix.Common.UnitConversion
 			if(provider == null) provider = CultureInfo.CurrentCulture;
 			double x;
 			bool r = Double.TryParse(SIvalue, NumberStyles.Any, provider, out x);
-			if(r == false) { throw new ArgumentException(string.Format(global::Resources.StringLiterals.Get(18124), SIvalue)); }
+			if(r == false) { throw new ArgumentException(string.Format(StringLiterals.Get(18124), SIvalue)); }
 			return ToUserValueWithSignificantPlaces(x, userUnit, places, provider);
 		}
 
@@ -373,7 +373,7 @@ namespace QuareTix.Common.UnitConversion
 			if (provider == null) provider = CultureInfo.CurrentCulture;
 			double x;
 			bool r = Double.TryParse(SIvalue, NumberStyles.Any, provider, out x);
-			if (r == false) { throw new ArgumentException(string.Format(global::Resources.StringLiterals.Get(18228), SIvalue)); }
+			if (r == false) { throw new ArgumentException(string.Format(StringLiterals.Get(18228), SIvalue)); }
 			return ToUserValueWithSignificantPlaces(x, quantity, places, provider);
 		}
 
@@ -394,12 +394,12 @@ namespace QuareTix.Common.UnitConversion
 		/// <exception cref="System.NotImplementedException">Getting thrown if the AutomaticUnit flag is set.</exception>
 		[MethodImpl(MethodImplOptions.NoInlining)]
 		public static void ToUserValueAndUnitWithDecimalPlaces(double SIvalue, Quantity quantity, int stellen, out string userValue, out string userUnit, IFormatProvider provider = null) {
-			if(WithAutomaticUnit) { throw new NotImplementedException(global::Resources.StringLiterals.Get(18332)); }
+			if(WithAutomaticUnit) { throw new NotImplementedException(StringLiterals.Get(18332)); }
 			if(provider == null) provider = CultureInfo.CurrentCulture;
 
 			// The value is formatted before grouping; grouping works on the text and would be
 			// undone by formatting again.
-			userValue			= ToUserValue(SIvalue, quantity).ToString(string.Format(global::Resources.StringLiterals.Get(18438), stellen), provider);
+			userValue			= ToUserValue(SIvalue, quantity).ToString(string.Format(StringLiterals.Get(18438), stellen), provider);
 			// The symbol comes from the same standard unit of CurrentSystem and quantity that the
 			// conversion used.
 			userUnit			= Repository.GetStandardUnit(CurrentSystem.ID, quantity.ID).Symbol;
@@ -418,7 +418,7 @@ namespace QuareTix.Common.UnitConversion
 		/// <exception cref="System.NotImplementedException">Getting thrown if the AutomaticUnit flag is set.</exception>
 		[MethodImpl(MethodImplOptions.NoInlining)]
 		public static void ToUserValueAndUnitWithSignificantPlaces(double SIvalue, Quantity quantity, int stellen, out string userValue, out string userUnit, IFormatProvider provider = null) {
-			if(WithAutomaticUnit) { throw new NotImplementedException(global::Resources.StringLiterals.Get(18450)); }
+			if(WithAutomaticUnit) { throw new NotImplementedException(StringLiterals.Get(18450)); }
 			if(provider == null) provider = CultureInfo.CurrentCulture;
 
 			userValue			= FormatNumberSpecial(ToUserValue(SIvalue, quantity), stellen, provider);
@@ -437,16 +437,16 @@ namespace QuareTix.Common.UnitConversion
 		/// <exception cref="System.NotImplementedException">Getting thrown if the AutomaticUnit flag is set.</exception>
 		[MethodImpl(MethodImplOptions.NoInlining)]
 		public static string ToUserValueAndUnitWithDecimalPlaces(double SIvalue, Quantity quantity, int stellen, IFormatProvider provider = null) {
-			if(WithAutomaticUnit) { throw new NotImplementedException(global::Resources.StringLiterals.Get(18556)); }
+			if(WithAutomaticUnit) { throw new NotImplementedException(StringLiterals.Get(18556)); }
 			if(provider == null) provider = CultureInfo.CurrentCulture;
 
-			string userValue = ToUserValue(SIvalue, quantity).ToString(string.Format(global::Resources.StringLiterals.Get(18662), stellen), provider);
+			string userValue = ToUserValue(SIvalue, quantity).ToString(string.Format(StringLiterals.Get(18662), stellen), provider);
 			string userUnit = Repository.GetStandardUnit(CurrentSystem.ID, quantity.ID).Symbol;
 			userValue = WithGroupSeparator ? Group(userValue, provider) : userValue;
 
 			// Value and symbol are joined by a fixed literal from the resources, not by anything
 			// from the provider.
-			return userValue + global::Resources.StringLiterals.Get(18674) + userUnit;
+			return userValue + StringLiterals.Get(18674) + userUnit;
 		}
 
 		/// <summary>
@@ -460,14 +460,14 @@ namespace QuareTix.Common.UnitConversion
 		/// <exception cref="System.NotImplementedException">Getting thrown if the AutomaticUnit flag is set.</exception>
 		[MethodImpl(MethodImplOptions.NoInlining)]
 		public static string ToUserValueAndUnitWithSignificantPlaces(double SIvalue, Quantity quantity, int stellen, IFormatProvider provider = null) {
-			if(WithAutomaticUnit) { throw new NotImplementedException(global::Resources.StringLiterals.Get(18680)); }
+			if(WithAutomaticUnit) { throw new NotImplementedException(StringLiterals.Get(18680)); }
 			if(provider == null) provider = CultureInfo.CurrentCulture;
 
 			string userValue = FormatNumberSpecial(ToUserValue(SIvalue, quantity), stellen, provider);
 			string userUnit = Repository.GetStandardUnit(CurrentSystem.ID, quantity.ID).Symbol;
 			userValue = WithGroupSeparator ? Group(userValue, provider) : userValue;
 
-			return userValue + global::Resources.StringLiterals.Get(18786) + userUnit;
+			return userValue + StringLiterals.Get(18786) + userUnit;
 		}
 		#endregion
 
@@ -486,7 +486,7 @@ namespace QuareTix.Common.UnitConversion
 			// places; the number of decimals in the format depends on the magnitude of the value.
 			int size, need;
 
-			string format = global::Resources.StringLiterals.Get(18792);
+			string format = StringLiterals.Get(18792);
 
 			// Zero is handled apart because Log10(0) is negative infinity, which would make size
 			// meaningless.
@@ -507,7 +507,7 @@ namespace QuareTix.Common.UnitConversion
 					// goes to the even neighbour 12.
 					value = Math.Round(value / PotenzBasis10(-need)) * PotenzBasis10(-need);
 
-					format += global::Resources.StringLiterals.Get(18798);
+					format += StringLiterals.Get(18798);
 				} else {
 					format += need;
 				}
@@ -591,7 +591,7 @@ namespace QuareTix.Common.UnitConversion
 				iterRight -= 3;
 			}
 
-			if(hadMinus) result = result.Insert(0, global::Resources.StringLiterals.Get(18804));
+			if(hadMinus) result = result.Insert(0, StringLiterals.Get(18804));
 
 			return result;
 		}

@@ -79,7 +79,7 @@ namespace QuareTix.Common.UnitConversion
         public IEnumerable<AssignedUnit> Systemeinheiten(Guid groesseId)
         {
             // Filtering by this system's ID and the quantity is left to the repository.
-            IList<AssignedUnit> list = UnitConvert.Repository.GetAssignedUnits(ID, groesseId);
+            IEnumerable<AssignedUnit> list = UnitConvert.Repository.GetAssignedUnits(ID, groesseId);
             return list;
         }
         #endregion

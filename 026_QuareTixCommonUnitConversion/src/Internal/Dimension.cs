@@ -72,14 +72,16 @@ namespace QuareTix.Common.UnitConversion.Internal
 
         private void Parse(string text, char delimiter)
         {
-            // The text needs at least seven parts; extra parts are ignored, too few throw
-            // IndexOutOfRangeException, and a part that is not an integer throws FormatException.
+            // Seven parts are read; extra parts are ignored, and a missing part or one that is not
+            // an integer (such as the bracketed texts of the static catalogues) counts as 0.
             var parts = text.Split(new [] {delimiter});
             for (int index = 0; index < DimensionCount; index++)
             {
                 // Invariant culture, so parsing matches the stored text whatever the current
                 // culture is.
-                fFaktoren.Add(int.Parse(parts[index],CultureInfo.InvariantCulture));
+                int faktor;
+                int.TryParse(index < parts.Length ? parts[index] : null, NumberStyles.Integer, CultureInfo.InvariantCulture, out faktor);
+                fFaktoren.Add(faktor);
             }
         }
 
