@@ -19,7 +19,15 @@ namespace QuareTix.Common.CAD
         /// </summary>
         SolidLine,
         DashedLine,
-        DottedLine
+        DottedLine,
+        // Names that 011 uses for the same three kinds of line.
+        Normal = SolidLine,
+        Dashed = DashedLine,
+        Gestrichelt = DashedLine,
+        Strich = DashedLine,
+        Strokeline = DashedLine,
+        Gepunktet = DottedLine,
+        Pointline = DottedLine
     }
     /// <summary>
     /// 规划图中文本的对齐方式
@@ -28,7 +36,18 @@ namespace QuareTix.Common.CAD
     {
         RightAlign,
         CenterAlign,
-        LeftAlign
+        LeftAlign,
+        // Names that 011 uses: the first three are the alignments above, the others its own.
+        Rechts = RightAlign,
+        AlignCenter = CenterAlign,
+        AlignLeft = LeftAlign,
+        BottomLeft,
+        MiddleLeft,
+        LeftMiddle = MiddleLeft,
+        TopLeft,
+        LeftTop = TopLeft,
+        RechtsUnten,
+        VerticalCenter
     }
     /// <summary>
     /// 打印机布局支持类型

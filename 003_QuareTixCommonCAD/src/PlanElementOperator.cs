@@ -70,6 +70,13 @@ namespace QuareTix.Common.CAD {
             Transalation(new Vector2(xMove, yMove), planElements);
         }
 
+        /// <summary>
+        /// Fits the elements into boxToFit with no margin (011 PlanPresenter calls this form).
+        /// </summary>
+        public static void ChangeDimension(BoundingBox boxToFit, List<PlanElement> planElements) {
+            ChangeDimension(boxToFit, planElements, 0, 0);
+        }
+
         public static void ChangeDimensionElement(float factor, PlanElement planElement) {
             ChangeDimensionElements(factor, new List<PlanElement> { planElement });
         }

@@ -14,6 +14,8 @@ namespace QuareTix.Common.Forms
     using System.IO;
     using System.Text;
     using System.Windows.Forms;
+    using LinkClickedEventArgs = System.Windows.Forms.LinkClickedEventArgs;
+    using LinkClickedEventHandler = System.Windows.Forms.LinkClickedEventHandler;
 
     public class FormInfo : Form, IInfoView
     {

@@ -6,15 +6,11 @@ using System.Linq;
 using System.Windows.Forms;
 
 using Infragistics.Win.UltraWinTree;
-using QuareTix.Common.Data;
 
 namespace QuareTix.Common.Forms
 {
     using System.Runtime.CompilerServices;
 
-    using CommonFunctions;
-
-    using QuareTix.Common.CommonFunctions;
 
     /// <summary>
     /// Класс, описывающий глобальные настройки интерфейсных элементов

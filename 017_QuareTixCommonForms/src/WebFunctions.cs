@@ -3,7 +3,6 @@ using System.Windows.Forms;
 using System.ComponentModel;
 using System.Diagnostics;
 
-using QuareTix.Common.Data;
 
 namespace QuareTix.Common.Forms
 {

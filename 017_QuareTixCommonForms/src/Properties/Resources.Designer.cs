@@ -250,6 +250,13 @@ namespace QuareTix.Common.Forms.Properties
             }
         }
         
+        internal static string RS_FontName {
+            [MethodImpl(MethodImplOptions.NoInlining)]
+            get {
+                return ResourceManager.GetString("RS_FontName", resourceCulture);
+            }
+        }
+        
         /// <summary>
         ///   Ищет локализованную строку, похожую на Version.
         /// </summary>
