@@ -126,7 +126,7 @@ namespace QuareTix.SimulationGeneral
             EinstrahlungMinOut.NewValue = JoOutAct[CurrentMinuteOfHour];
             ktCurrent.Value = KtDayProfile[CurrentMinuteOfHour];
 
-            return SimulationStatus.Ok;
+            return SimulationStatus.OK;
         }
 
         [MethodImpl(MethodImplOptions.NoInlining)]
@@ -397,9 +397,10 @@ namespace QuareTix.SimulationGeneral
         {
             // create filename
             // get current directory
-            String currentDir = Path.GetDirectoryName(Process.GetCurrentProcess().MainModule.FileName) + Path.DirectorySeparatorChar;
+            String currentDir = AppDomain.CurrentDomain.BaseDirectory.TrimEnd(Path.DirectorySeparatorChar) + Path.DirectorySeparatorChar;
 
-            // Each file is read relative to the executable directory, not the working directory.
+            // Each file is read from the application base directory (the executable directory; under
+            // Mono the process is the runtime itself), not the working directory.
             String[] files = new String[] { "Ts_mischlage.txt", "Ts_sonnig.txt", "Ts_wechselhaft.txt" };
             char splitChar = Convert.ToChar(";");
 

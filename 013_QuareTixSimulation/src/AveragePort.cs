@@ -115,6 +115,12 @@ namespace QuareTix.Simulation
 			: this(sc, n, i, contextType, PortClassification.Input)
 		{
 		}
+
+		/// <summary>A port without a physical context (UnspecificContext).</summary>
+		public AveragePort(Component c, string n, SimulationInfo i, PortClassification classification)
+			: this(c, n, i, UnspecificContext.Instance, classification)
+		{
+		}
 			
         /// <summary>
         /// The <code>Connection</code> that is used by this <code>QuareTix.Simulation.AveragePort</code>. 

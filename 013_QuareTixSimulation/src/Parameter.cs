@@ -29,7 +29,7 @@ namespace QuareTix.Simulation
             contextType = contendType;
 
             if (contendType.InitialValue != "")
-                value_ = (T)(Convert.ChangeType(contendType.InitialValue, typeof(T), System.Globalization.CultureInfo.InvariantCulture));
+                value_ = InitialValueAs<T>(contendType);
             else
                 value_ = default(T);
         }
@@ -47,10 +47,16 @@ namespace QuareTix.Simulation
             contextType = contendType;
 
             if (contendType.InitialValue != "")
-                value_ = (T)(Convert.ChangeType(contendType.InitialValue, typeof(T), System.Globalization.CultureInfo.InvariantCulture));
+                value_ = InitialValueAs<T>(contendType);
             else
                 value_ = default(T);
         }
+
+        /// <summary>A parameter without a physical context (UnspecificContext).</summary>
+        public Parameter(Component c, string n) : this(c, n, UnspecificContext.Instance) { }
+
+        /// <summary>A parameter of a subcomponent without a physical context (UnspecificContext).</summary>
+        public Parameter(SubComponent c, string n) : this(c, n, UnspecificContext.Instance) { }
 
         /// <summary>
         /// The value of the parameter.
@@ -71,7 +77,7 @@ namespace QuareTix.Simulation
         {
             // Throws if the text cannot be converted to T. The previous value is kept only because
             // the assignment happens after the conversion.
-            value_ = (T)(Convert.ChangeType(textValue, typeof(T), System.Globalization.CultureInfo.InvariantCulture));
+            value_ = FromText<T>(textValue);
         }
 
         /// <summary>

@@ -54,6 +54,12 @@ namespace QuareTix.Simulation
             SetValues(contendType);
         }
 
+        /// <summary>An array parameter without a physical context (UnspecificContext).</summary>
+        public ParameterArray(Component c, string n) : this(c, n, UnspecificContext.Instance) { }
+
+        /// <summary>An array parameter of a subcomponent without a physical context (UnspecificContext).</summary>
+        public ParameterArray(SubComponent c, string n) : this(c, n, UnspecificContext.Instance) { }
+
         /// <summary>
         /// The value of the parameter.
         /// </summary>
@@ -161,12 +167,12 @@ namespace QuareTix.Simulation
                     T[] v = new T[tmp.Length];
                     for (int i = 0; i < tmp.Length; i++)
                     {
-                        v[i] = (T)(Convert.ChangeType(tmp[i], typeof(T), System.Globalization.CultureInfo.InvariantCulture));
+                        v[i] = InitialValueAs<T>(tmp[i]);
                     }
                     value_ = v;
                 }
                 else
-                    value_ = new T[] { (T)(Convert.ChangeType(contextType.InitialValue, typeof(T), System.Globalization.CultureInfo.InvariantCulture)) };
+                    value_ = new T[] { InitialValueAs<T>(contextType.InitialValue) };
             }
             else
                 value_ = new T[] { default(T) };

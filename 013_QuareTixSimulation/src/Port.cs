@@ -93,6 +93,12 @@ namespace QuareTix.Simulation
 		{
 		}
 
+		/// <summary>A port without a physical context (UnspecificContext).</summary>
+		public Port(Component c, string n, SimulationInfo i, PortClassification classification)
+			: this(c, n, i, UnspecificContext.Instance, classification)
+		{
+		}
+
 		#endregion
 
 		#region Properties

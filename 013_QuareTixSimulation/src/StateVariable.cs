@@ -59,6 +59,12 @@ namespace QuareTix.Simulation
             this.contextType = contextType;
         }
 
+        /// <summary>A state variable without a physical context (UnspecificContext).</summary>
+        public StateVariable(Component c, string n, SimulationInfo i) : this(c, n, i, UnspecificContext.Instance) { }
+
+        /// <summary>A state variable of a subcomponent without a physical context (UnspecificContext).</summary>
+        public StateVariable(SubComponent sc, string n, SimulationInfo i) : this(sc, n, i, UnspecificContext.Instance) { }
+
         /// <summary>
         /// The value of the parameter, strictly typed.
         /// </summary>

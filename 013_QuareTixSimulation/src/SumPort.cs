@@ -62,6 +62,12 @@ namespace QuareTix.Simulation
 		{
 		}
 
+		/// <summary>A port without a physical context (UnspecificContext).</summary>
+		public SumPort( Component c, string n, SimulationInfo i, PortClassification classification )
+			: this( c, n, i, UnspecificContext.Instance, classification )
+		{
+		}
+
 		/// <summary>
 		/// Initializes a new <see cref="SumPort"/> instance of
 		/// the type <see cref="SumPort"/>.

@@ -1,5 +1,4 @@
 using QuareTix.Simulation;
-using QuareTix.Simulation.Math;
 using QuareTix.Simulation.MathHelpers;
 
 namespace QuareTix.SimulationElectricalSystems

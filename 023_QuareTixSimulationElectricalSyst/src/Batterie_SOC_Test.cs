@@ -25,7 +25,7 @@ namespace QuareTix.SimulationElectricalSystems
     [MethodImpl(MethodImplOptions.NoInlining)]
     protected override SimulationStatus SimulateTimeStep(ref Nullable<double> requestedStepSize, ref Nullable<double> requestedNextStepSize)
     {
-      SimulationStatus status = SimulationStatus.Done;
+      SimulationStatus status = SimulationStatus.Waiting;
       if (this.P_batt.NewValueAvailable)
       {
         // Converts power times the log interval from seconds to hours, then divides by the

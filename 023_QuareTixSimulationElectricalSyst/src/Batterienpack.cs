@@ -43,7 +43,7 @@ namespace QuareTix.SimulationElectricalSystems
     [MethodImpl(MethodImplOptions.NoInlining)]
     protected override SimulationStatus SimulateTimeStep(ref Nullable<double> requestedStepSize, ref Nullable<double> requestedNextStepSize)
     {
-      SimulationStatus status = SimulationStatus.Done;
+      SimulationStatus status = SimulationStatus.Waiting;
       switch (this.loop)
       {
         case 0:

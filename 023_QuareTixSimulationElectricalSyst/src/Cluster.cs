@@ -808,7 +808,7 @@ namespace QuareTix.SimulationElectricalSystems {
                     SOC.Value = InSOC.NewValue;
                     OutSOC.NewValue = InSOC.NewValue;
                     loop = 0;
-                    status = SimulationStatus.Repeat;
+                    status = SimulationStatus.Success;
                     
                     break;
             }

@@ -30,9 +30,9 @@ namespace QuareTix.SimulationElectricalSystems
 		[MethodImpl(MethodImplOptions.NoInlining)]
 		protected override SimulationStatus SimulateTimeStep(ref double? requestedStepSize, ref double? requestedNextStepSize)
 		{
-			SimulationStatus result = SimulationStatus.Success;
+			SimulationStatus result = SimulationStatus.Waiting;
 			// The output is written only when both current and grid voltage are new; otherwise the
-			// step reports Success without a result.
+			// step waits for them.
 			if (InI.NewValueAvailable && InUNetz.NewValueAvailable)
 			{
 				double num = InI.NewValue * InUNetz.NewValue;

@@ -1,7 +1,6 @@
 using System;
 using System.Collections.Generic;
 using QuareTix.Simulation;
-using QuareTix.Simulation.Math;
 
 namespace QuareTix.SimulationElectricalSystems
 {

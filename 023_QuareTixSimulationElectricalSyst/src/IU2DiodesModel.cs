@@ -328,16 +328,16 @@ namespace QuareTix.SimulationElectricalSystems
         {
             // Module datasheet values are turned into per-cell voltage and per-string current
             // before any diode equation sees them.
-            double uoc = IUDiodeModel.NormalizeVoltage(uocSTC, nrOfCellsPerString, nrOfStrings);
-            double umpp = IUDiodeModel.NormalizeVoltage(umppSTC, nrOfCellsPerString, nrOfStrings);
-            double iscStcCorr = IUDiodeModel.NormalizeCurrent(iscSTC, nrOfStrings);
-            double imppStcCorr = IUDiodeModel.NormalizeCurrent(imppSTC, nrOfStrings);
+            double uoc = IUDiodeModel.UocSTCmodule2cellMiddle(uocSTC, nrOfCellsPerString, nrOfStrings);
+            double umpp = IUDiodeModel.UocSTCmodule2cellMiddle(umppSTC, nrOfCellsPerString, nrOfStrings);
+            double iscStcCorr = IUDiodeModel.CurrentPerString(iscSTC, nrOfStrings);
+            double imppStcCorr = IUDiodeModel.CurrentPerString(imppSTC, nrOfStrings);
             double T0 = 298.15; // 25°C
             double k = 1.3806488e-23;
             double q = 1.602176565e-19;
             double m1 = ModelParameter.M1;
             // The one-diode series resistance fixes the MPP operating point used below.
-            double beta = IU1DiodeModel.CalculateSeriesResistance(uoc, iscStcCorr, umpp, imppStcCorr, m1);
+            double beta = IU1DiodeModel.CalcRsIteration(uoc, iscStcCorr, umpp, imppStcCorr, m1);
 
             double expUmppIr = System.Math.Exp((q * (umpp + imppStcCorr * beta)) / (k * T0)) - 1.0;
             double expUoc = System.Math.Exp((q * uoc) / (k * T0)) - 1.0;
@@ -350,10 +350,10 @@ namespace QuareTix.SimulationElectricalSystems
         [MethodImpl(MethodImplOptions.NoInlining)]
         public static bool CalcutateStandardParameters(double uocSTC, double iscSTC, double umppSTC, double imppSTC, double alphaUoc, double alphaI, int nrOfCellsPerString, int nrOfStrings)
         {
-            double uoc = IUDiodeModel.NormalizeVoltage(uocSTC, nrOfCellsPerString, nrOfStrings);
-            double umpp = IUDiodeModel.NormalizeVoltage(umppSTC, nrOfCellsPerString, nrOfStrings);
-            double iscStcCorr = IUDiodeModel.NormalizeCurrent(iscSTC, nrOfStrings);
-            double imppStcCorr = IUDiodeModel.NormalizeCurrent(imppSTC, nrOfStrings);
+            double uoc = IUDiodeModel.UocSTCmodule2cellMiddle(uocSTC, nrOfCellsPerString, nrOfStrings);
+            double umpp = IUDiodeModel.UocSTCmodule2cellMiddle(umppSTC, nrOfCellsPerString, nrOfStrings);
+            double iscStcCorr = IUDiodeModel.CurrentPerString(iscSTC, nrOfStrings);
+            double imppStcCorr = IUDiodeModel.CurrentPerString(imppSTC, nrOfStrings);
             double T0 = 298.15; // 25°C
             // Eg is in joules here and only becomes eV when stored in EGap.
             double Eg = IUDiodeModel.GetBandgapSiliciumInJoule(T0);
@@ -363,7 +363,7 @@ namespace QuareTix.SimulationElectricalSystems
             double kappa2 = ModelParameter.Kappa2;
 
             // The one-diode series resistance is reused as the two-diode rs and stored as RsSTC.
-            double beta = IU1DiodeModel.CalculateSeriesResistance(uoc, iscStcCorr, umpp, imppStcCorr, m1);
+            double beta = IU1DiodeModel.CalcRsIteration(uoc, iscStcCorr, umpp, imppStcCorr, m1);
 
             double VT101 = CalculateBandgapFactor(Eg, m1, T0);
             double VT102 = CalculateBandgapFactor(Eg, m2, T0);
@@ -391,8 +391,8 @@ namespace QuareTix.SimulationElectricalSystems
             ModelParameter.Cs1 = CalculateCs1(ModelParameter.Cs2, iscStcCorr, imppStcCorr, VT101, VT102, val1, val2, valm1, valm2, valm1e, valm2e, val3, val7, val8);
             ModelParameter.RpSTC = CalculateParallelResistance(uoc, iscStcCorr, beta, ModelParameter.Cs1, ModelParameter.Cs2, VT101, VT102, val1, val2, valm1, valm2, valm1e, valm2e, val7, val8);
             ModelParameter.IphSTC = CalculatePhotoCurrentAtStc(uoc, ModelParameter.RpSTC, ModelParameter.Cs1, ModelParameter.Cs2, VT101, VT102, val1, val2, val7, val8);
-            ModelParameter.C2 = IUDiodeModel.CalculateC2(iscStcCorr, alphaI);
-            ModelParameter.C1 = IUDiodeModel.CalculateC1(ModelParameter.IphSTC, ModelParameter.C2);
+            ModelParameter.C2 = IUDiodeModel.PhotoMod(iscStcCorr, alphaI);
+            ModelParameter.C1 = IUDiodeModel.C1Berechnung(ModelParameter.IphSTC, ModelParameter.C2);
             ModelParameter.Is1STC = CalculateSaturationCurrent1(ModelParameter.Cs1, m1, Eg, kappa1);
             ModelParameter.Is2STC = CalculateSaturationCurrent2(ModelParameter.Cs2, m2, Eg, kappa2);
             ModelParameter.RsSTC = beta;

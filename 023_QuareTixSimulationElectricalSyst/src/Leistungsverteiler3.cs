@@ -66,7 +66,7 @@ namespace QuareTix.SimulationElectricalSystems
     [MethodImpl(MethodImplOptions.NoInlining)]
     protected override SimulationStatus SimulateTimeStep(ref Nullable<double> requestedStepSize, ref Nullable<double> requestedNextStepSize)
     {
-      SimulationStatus status = SimulationStatus.Done;
+      SimulationStatus status = SimulationStatus.Waiting;
       // Two passes per step: voltage first, then current, because the distribution needs both
       // values.
       switch (this.loop)

@@ -17,8 +17,8 @@ namespace QuareTix.SimulationElectricalSystems
         {
             base.TypesOfComponentThatUseThisClass.Add(typeof(Laderegler));
             base.TypesOfComponentThatUseThisClass.Add(typeof(Verteiler));
-            InI = new Port<double>(this, name + "[email protected]@0", parent.Info, CurrentContext.Instance, PortClassification.Input);
-            OutU = new Port<double>(this, name + "[email protected]@S", parent.Info, VoltageContext.Instance, PortClassification.Output);
+            InI = new Port<double>(this, name + "part_InI", parent.Info, CurrentContext.Instance, PortClassification.Input);
+            OutU = new Port<double>(this, name + "part_OutU", parent.Info, VoltageContext.Instance, PortClassification.Output);
         }
     }
 }

@@ -53,30 +53,30 @@ namespace QuareTix.SimulationElectricalSystems
             customY = 0.0;
             kofL = 1.0;
             customZ = 1.0;
-            InKennlinie = new Port<LinearInterpolation>(this, "[email protected]Vn", info, UnspecificContext.Instance, PortClassification.Input);
-            InPDCmaxACAbregelung = new Port<double>(this, "[email protected]@s", info, PowerContext.Instance, PortClassification.Input);
-            InSTCPower = new Port<double>(this, "[email protected]@x", info, PowerContext.Instance, PortClassification.Input);
-            OutPPoptimizerAbregelung = new Port<double>(this, "[email protected]@Q", info, Faktor0bis1.Instance, PortClassification.Output);
-            OutUDC = new Port<double>(this, "[email protected]@c", info, VoltageContext.Instance, PortClassification.Output);
-            OutIDC = new Port<double>(this, "[email protected]@V", info, CurrentContext.Instance, PortClassification.Output);
-            OutPDCTest = new Port<double>(this, "[email protected]@k", info, PowerContext.Instance, PortClassification.Output);
-            OutIFeld = new Port<double>(this, "[email protected]@H", info, CurrentContext.Instance, PortClassification.Output);
-            OutSTCPower = new Port<double>(this, "[email protected]@Vw", info, PowerContext.Instance, PortClassification.Output);
-            Ea = new SumPort(this, "[email protected]@I", info, EnergyContext.Instance, PortClassification.Output);
-            Eb = new SumPort(this, "[email protected]@Y", info, EnergyContext.Instance, PortClassification.Output);
-            EverlustAbregelungU = new SumPort(this, "[email protected]@t", info, EnergyContext.Instance, PortClassification.Output);
-            EverlustAbregelungI = new SumPort(this, "[email protected]@T", info, EnergyContext.Instance, PortClassification.Output);
-            EverlustAbregelungP = new SumPort(this, "[email protected]@6", info, EnergyContext.Instance, PortClassification.Output);
-            EverlustAbregelungPAC = new SumPort(this, "[email protected]@4", info, EnergyContext.Instance, PortClassification.Output);
-            WRcheck = new Parameter<bool>(this, "[email protected]@X", YesNo.Instance);
-            Uwr_min = new Parameter<double>(this, "[email protected]@K", VoltageContext.Instance);
-            Uwr_max = new Parameter<double>(this, "[email protected]@j", VoltageContext.Instance);
-            ETA_Mpp_20 = new Parameter<double>(this, "[email protected]@2", Faktor0bis1.Instance);
-            ETA_Mpp_100 = new Parameter<double>(this, "[email protected]@U", Faktor0bis1.Instance);
-            P_DC_Nenn = new Parameter<double>(this, "[email protected]@T", PowerContext.Instance);
-            I_DC_max = new Parameter<double>(this, "[email protected]@X", CurrentContext.Instance);
-            P_DC_max = new Parameter<double>(this, "[email protected]@P", PowerContext.Instance);
-            Leistungsoptimierer = new Parameter<bool>(this, "[email protected]@k", YesNo.Instance);
+            InKennlinie = new Port<LinearInterpolation>(this, "MPPTracker_InKennlinie", info, UnspecificContext.Instance, PortClassification.Input);
+            InPDCmaxACAbregelung = new Port<double>(this, "InPDCmaxACAbregelung", info, PowerContext.Instance, PortClassification.Input);
+            InSTCPower = new Port<double>(this, "InSTCPower", info, PowerContext.Instance, PortClassification.Input);
+            OutPPoptimizerAbregelung = new Port<double>(this, "MPPTracker_OutPPoptimizerAbregelung", info, Faktor0bis1.Instance, PortClassification.Output);
+            OutUDC = new Port<double>(this, "OutUDC", info, VoltageContext.Instance, PortClassification.Output);
+            OutIDC = new Port<double>(this, "OutIDC", info, CurrentContext.Instance, PortClassification.Output);
+            OutPDCTest = new Port<double>(this, "OutPDCTest", info, PowerContext.Instance, PortClassification.Output);
+            OutIFeld = new Port<double>(this, "MPPTracker_OutIFeld", info, CurrentContext.Instance, PortClassification.Output);
+            OutSTCPower = new Port<double>(this, "OutSTCPower", info, PowerContext.Instance, PortClassification.Output);
+            Ea = new SumPort(this, "MPPTracker_Ea", info, EnergyContext.Instance, PortClassification.Output);
+            Eb = new SumPort(this, "MPPTracker_Eb", info, EnergyContext.Instance, PortClassification.Output);
+            EverlustAbregelungU = new SumPort(this, "MPPTracker_EverlustAbregelungU", info, EnergyContext.Instance, PortClassification.Output);
+            EverlustAbregelungI = new SumPort(this, "MPPTracker_EverlustAbregelungI", info, EnergyContext.Instance, PortClassification.Output);
+            EverlustAbregelungP = new SumPort(this, "MPPTracker_EverlustAbregelungP", info, EnergyContext.Instance, PortClassification.Output);
+            EverlustAbregelungPAC = new SumPort(this, "MPPTracker_EverlustAbregelungPAC", info, EnergyContext.Instance, PortClassification.Output);
+            WRcheck = new Parameter<bool>(this, "WRcheck", YesNo.Instance);
+            Uwr_min = new Parameter<double>(this, "Uwr_min", VoltageContext.Instance);
+            Uwr_max = new Parameter<double>(this, "Uwr_max", VoltageContext.Instance);
+            ETA_Mpp_20 = new Parameter<double>(this, "Wirkungsgrad EtaMpp 20%", Faktor0bis1.Instance);
+            ETA_Mpp_100 = new Parameter<double>(this, "Wirkungsgrad EtaMpp 100%", Faktor0bis1.Instance);
+            P_DC_Nenn = new Parameter<double>(this, "P_DC_nenn", PowerContext.Instance);
+            I_DC_max = new Parameter<double>(this, "I_DCmax", CurrentContext.Instance);
+            P_DC_max = new Parameter<double>(this, "P_DCmax", PowerContext.Instance);
+            Leistungsoptimierer = new Parameter<bool>(this, "Leistungsoptimierer", YesNo.Instance);
         }
         
         private bool IsAbove(double value, double limit)
@@ -288,7 +288,7 @@ namespace QuareTix.SimulationElectricalSystems
         /// </summary>
         protected override SimulationStatus SimulateTimeStep(ref double? requestedStepSize, ref double? requestedNextStepSize)
         {
-            SimulationStatus result = SimulationStatus.OK;
+            SimulationStatus result = SimulationStatus.Waiting;
             switch (loop)
             {
                 case 0:

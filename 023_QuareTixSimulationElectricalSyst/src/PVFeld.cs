@@ -27,6 +27,9 @@ namespace QuareTix.SimulationElectricalSystems
         internal double DCMPPCurrent;
         internal double yMaxPowerVoltageSingle;
         internal double yMaxCurrent;
+        /// <summary>Module area and STC power of the whole field, summed by PVGenerator.</summary>
+        internal double GesamtFlaeche;
+        internal double STCLeistung;
 
         internal LinearInterpolation kennlinie;
         internal LinearInterpolation resistanceLine;
@@ -155,7 +158,7 @@ namespace QuareTix.SimulationElectricalSystems
             if (singleRefMod && identStrings && (noSunblocky || Strang.Count * Strang[0].Count == 1))
             {
                 t0 = Environment.TickCount;
-                Strang[0][0].CalculateUvonIKennlinieVerschattet(info.SimulationTime, info.StepSize, hasLeistungsoptimierer || isMicroInverter);
+                Strang[0][0].pre_berechnung_der_aktuellen_gesamt_erstmal_UI_Kennlinienabschattung(info.SimulationTime, info.StepSize, hasLeistungsoptimierer || isMicroInverter);
                 _techOps[7] += Environment.TickCount - t0;
 
                 if (hasLeistungsoptimierer)
@@ -236,7 +239,7 @@ namespace QuareTix.SimulationElectricalSystems
 
             foreach (PVModul pvMod in moduleImStrang)
             {
-                int incline = pvMod.ActualInclinationAngle(info.SimulationTime, info.StepSize);
+                int incline = pvMod.Berechnung_NeueAbschattungsKurveAnWelcherDatenzeile(info.SimulationTime, info.StepSize);
                 double diffuseShading = pvMod.AbschattungDiffus.Value;
                 KeyValuePair<IRefModul, double[]> key = new KeyValuePair<IRefModul, double[]>(pvMod.RefMod, new double[] { incline, diffuseShading });
 
@@ -256,7 +259,7 @@ namespace QuareTix.SimulationElectricalSystems
                 }
                 else
                 {
-                    pvMod.CalculateUvonIKennlinieVerschattet(info.SimulationTime, info.StepSize, hasLeistungsoptimierer || isMicroInverter);
+                    pvMod.pre_berechnung_der_aktuellen_gesamt_erstmal_UI_Kennlinienabschattung(info.SimulationTime, info.StepSize, hasLeistungsoptimierer || isMicroInverter);
 
                     if (hasLeistungsoptimierer)
                     {
@@ -346,8 +349,8 @@ namespace QuareTix.SimulationElectricalSystems
 
             // These values are taken from the reference module's rated data, not from the
             // calculated curve.
-            DCMPPCurrent = Strang[0][0].RefMod.Modul.Imax * strings;
-            DCMPPVoltage = Strang[0][0].RefMod.Modul.Pmax * modulesPerString - Strang[0][0].RefMod.Modul.Imax * rstrang - DCMPPCurrent * rkabel;
+            DCMPPCurrent = Strang[0][0].RefMod.Modul.Impp * strings;
+            DCMPPVoltage = Strang[0][0].RefMod.Modul.Umpp * modulesPerString - Strang[0][0].RefMod.Modul.Impp * rstrang - DCMPPCurrent * rkabel;
             DCMaxVoltage = resistanceLine.yWerte[0];
             DCMaxCurrent = kennlinie.yWerte[0];
 
@@ -541,7 +544,7 @@ namespace QuareTix.SimulationElectricalSystems
         }
 
         /// <summary>
-        /// Prüft alle Module des Feldes auf IsSunblocky; liefert false, sobald ein Modul zutrifft
+        /// Prüft alle Module des Feldes auf Ergebnis_ist_mit_Abschattung_groesser0; liefert false, sobald ein Modul zutrifft
         /// </summary>
         [MethodImpl(MethodImplOptions.NoInlining)]
         private bool checkNotContainSunblockyInIFeldTrackerValue(SimulationInfo info)
@@ -552,7 +555,7 @@ namespace QuareTix.SimulationElectricalSystems
                 {
                     // The check stops at the first sunblocky module, which sends the calculation
                     // to the per-string path.
-                    if (pVMod.IsSunblocky(info.SimulationTime, info.StepSize))
+                    if (pVMod.Ergebnis_ist_mit_Abschattung_groesser0(info.SimulationTime, info.StepSize))
                         return false;
                 }
             }

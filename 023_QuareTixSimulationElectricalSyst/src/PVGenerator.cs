@@ -4,9 +4,6 @@ using System.Linq;
 using QuareTix.Simulation;
 using QuareTix.Simulation.MathHelpers;
 using QuareTix.Simulation.ObjectInterface;
-using QuareTix.Simulation.Parameters;
-using QuareTix.SimulationLibrary.ModelicaLibrary;
-using QuareTix.SimulationLibrary.ModelicaLibrary.Connectors;
 
 namespace QuareTix.SimulationElectricalSystems
 {
@@ -36,7 +33,7 @@ namespace QuareTix.SimulationElectricalSystems
         private double m_hoehenWinkelSonne;
         private double m_azimutSonne;
         /// <summary>
-        /// Voltage resolution passed to FYIque2soe each time a field characteristic is built.
+        /// Voltage resolution passed to CalculateKennlinie each time a field characteristic is built.
         /// </summary>
         private int m_Voltageprecision = 20;
         /// <summary>
@@ -88,9 +85,9 @@ namespace QuareTix.SimulationElectricalSystems
         ///</summary>
         protected override QuareTix.Simulation.SimulationStatus SimulateTimeStep(ref System.Nullable<double> requestedStepSize, ref System.Nullable<double> requestedNextStepSize)
         {
-            // Returning Continue before loop advances means the step is retried once the missing
+            // Returning Waiting before loop advances means the step is retried once the missing
             // inputs arrive.
-            SimulationStatus status = SimulationStatus.Continue;
+            SimulationStatus status = SimulationStatus.Waiting;
 
             int zeit;
             // Two-phase step. Phase 0 reads the inputs and builds the field curves, then hands
@@ -151,26 +148,26 @@ namespace QuareTix.SimulationElectricalSystems
                     {
                         if (a.Type == typeof(RefPVModulSandia).Name)
                         {
-                            a.Modul.UKGNprd98 = a.Modul.einstrahlungDirektIn.NewValue;
-                            a.Modul.NMJcYeGss = a.Modul.einstrahlungDiffusIn.NewValue;
-                            a.Modul.nONDtS48r = m_hoehenWinkelSonne;
-                            a.Modul.OqK4ph6ZV = m_azimutSonne;
-                            a.Modul.ztbPFD2ZI = a.Modul.aufstellWinkelModulIn.NewValue;
-                            a.Modul.eHd18RVS8 = a.Modul.azimutModulIn.NewValue;
+                            a.Modul.GlobalInPlaneIrradiation = a.Modul.einstrahlungDirektIn.NewValue;
+                            a.Modul.DiffusEinstrahlung = a.Modul.einstrahlungDiffusIn.NewValue;
+                            a.Modul.ToModul = m_hoehenWinkelSonne;
+                            a.Modul.SolarAzimuth = m_azimutSonne;
+                            a.Modul.TiltAngle = a.Modul.aufstellWinkelModulIn.NewValue;
+                            a.Modul.ModuleAzimuth = a.Modul.azimutModulIn.NewValue;
                         }
-                        a.Modul.NMJcYeGss = a.Modul.einstrahlungDiffusIn.NewValue;
-                        a.Modul.rko6eNrRL = a.Modul.G.NewValue;
+                        a.Modul.DiffusEinstrahlung = a.Modul.einstrahlungDiffusIn.NewValue;
+                        a.Modul.Einstrahlung = a.Modul.G.NewValue;
 
                         // Module temperature is worked out from irradiance before soiling is
                         // applied, and it is carried over between steps through mTmodul.
-                        if (a.Modul.CalculateTemperature.Value) a.Modul.mTmodul.Value = a.Modul.EqLUASg9o.k2RGO27RIo(a.Modul.rko6eNrRL, m_temperaturAtDach, a.Modul.mTmodul.Value, m_windspeed);
+                        if (a.Modul.CalculateTemperature.Value) a.Modul.mTmodul.Value = a.Modul.modulThermie.ComputeTModul(a.Modul.Einstrahlung, m_temperaturAtDach, a.Modul.mTmodul.Value, m_windspeed);
                         else a.Modul.mTmodul.Value = m_temperaturAtDach;
                         a.Modul.Tmod.NewValue = a.Modul.mTmodul.Value;
                         // Soiling scales irradiance after the temperature step. For example, G =
                         // 800 with 5 % soiling leaves 760.
-                        a.Modul.rko6eNrRL *= (1 - a.Modul.Verschmutzung(monat));
-                        a.Modul.NMJcYeGss *= (1 - a.Modul.Verschmutzung(monat));
-                        einstrahlungsegalzero = a.Modul.rko6eNrRL > 0;
+                        a.Modul.Einstrahlung *= (1 - a.Modul.Verschmutzung(monat));
+                        a.Modul.DiffusEinstrahlung *= (1 - a.Modul.Verschmutzung(monat));
+                        einstrahlungsegalzero = a.Modul.Einstrahlung > 0;
 
 
                         if (einstrahlungsegalzero)
@@ -182,7 +179,7 @@ namespace QuareTix.SimulationElectricalSystems
                         }
                         // These outputs are written for every module, including ones that were not
                         // simulated this step.
-                        a.Modul.OutU0.NewValue = a.Modul.UqdtWUEQe;
+                        a.Modul.OutU0.NewValue = a.Modul.U0;
                         a.Modul.OutEtaTL.NewValue = a.Modul.BerechneRelativeEta();
 
 
@@ -199,14 +196,14 @@ namespace QuareTix.SimulationElectricalSystems
                         {
 
                             PVFeld pf = i;
-                            pf.TotalArea.NewValue = pf.AyGqV6ryWW;
-                            pf.STCPower.NewValue = pf.IEOqB3copq;
+                            pf.TotalArea.NewValue = pf.GesamtFlaeche;
+                            pf.STCPower.NewValue = pf.STCLeistung;
                             // The last argument is the curtailment factor; 1 builds the
                             // characteristic with no curtailment.
-                            pf.FYIque2soe(m_Voltageprecision, info, 1);
-                            pf.OutKennlinie.NewValue = pf.I14qKpcdL4;
-                            pf.OutUOC.NewValue = pf.WWHqbdsYGm;
-                            pf.OutUMPP.NewValue = pf.DjZqyE9tkn;
+                            pf.CalculateKennlinie(m_Voltageprecision, info, 1);
+                            pf.OutKennlinie.NewValue = pf.kennlinie;
+                            pf.OutUOC.NewValue = pf.DCMaxVoltage;
+                            pf.OutUMPP.NewValue = pf.DCMPPVoltage;
                             // BerechneVerschmutzungsverlust reads the irradiance that was reduced
                             // just above, so this call must come after the module loop.
                             pf.EverlustVerschmutzung.NewValue = BerechneVerschmutzungsverlust(pf, (int)info.StepSize, monat);  //verschmutzungsverluste
@@ -216,8 +213,8 @@ namespace QuareTix.SimulationElectricalSystems
                         foreach (PVFeld i in m_LFelder)
                         {
                             PVFeld pf = i;
-                            pf.TotalArea.NewValue = pf.AyGqV6ryWW;
-                            pf.STCPower.NewValue = pf.IEOqB3copq;
+                            pf.TotalArea.NewValue = pf.GesamtFlaeche;
+                            pf.STCPower.NewValue = pf.STCLeistung;
                             // A one-point characteristic at (0, 0) stands in for a field with no
                             // irradiance.
                             pf.OutKennlinie.NewValue = new LinearInterpolation(new double[1], new double[1]);
@@ -236,7 +233,7 @@ namespace QuareTix.SimulationElectricalSystems
 
 
                 case 1:
-                    status = SimulationStatus.Continue;
+                    status = SimulationStatus.Waiting;
 
                     //Werte von feldern und modulen auswerten
                     foreach (PVFeld i3 in m_LFelder)
@@ -263,7 +260,7 @@ namespace QuareTix.SimulationElectricalSystems
                                 // reads their curves.
                                 if (pf.InPPoptimizerAbregelung != null && pf.InPPoptimizerAbregelung.NewValueAvailable && pf.InPPoptimizerAbregelung.NewValue < 1)
                                 {
-                                    pf.FYIque2soe(m_Voltageprecision, info, pf.InPPoptimizerAbregelung.NewValue);
+                                    pf.CalculateKennlinie(m_Voltageprecision, info, pf.InPPoptimizerAbregelung.NewValue);
                                 }
                             }
                         }
@@ -286,9 +283,9 @@ namespace QuareTix.SimulationElectricalSystems
                             double[] spannungStrang = new double[anzahlStrings];
                             double[] stromStrangMpp = new double[anzahlStrings];
                             double iFeld = pf.InIFeldTracker.NewValue;
-                            // rFCqvetj68 maps the field current to the field voltage, and the
+                            // resistanceLine maps the field current to the field voltage, and the
                             // power follows from that. For example, 8 A at 400 V gives 3200 W.
-                            double uFeld = pf.rFCqvetj68.GetY(iFeld);
+                            double uFeld = pf.resistanceLine.GetY(iFeld);
                             double pFeld = uFeld * iFeld;
                             // The string-side voltage adds the drop across the DC cable. For
                             // example, 400 V + 8 A × 0.5 Ω gives 404 V.
@@ -298,9 +295,9 @@ namespace QuareTix.SimulationElectricalSystems
                             double uMpp = 0;
                             // Searches the sampled points of the field characteristic for the
                             // maximum-power point, which is used as the reference for ohmic gain.
-                            foreach (double u in pf.I14qKpcdL4.xWerte)
+                            foreach (double u in pf.kennlinie.xWerte)
                             {
-                                double iKennlinie = pf.I14qKpcdL4.GetLinearY(u);
+                                double iKennlinie = pf.kennlinie.GetLinearY(u);
                                 if (u * iKennlinie > pMax)
                                 {
                                     pMax = u * iKennlinie;
@@ -312,11 +309,11 @@ namespace QuareTix.SimulationElectricalSystems
 
 
                             int l = 0;
-                            // Loops over Straenge.Value strings; NiPqE97403 and TrlqMhRjb5 must
+                            // Loops over Straenge.Value strings; strang and Strang must
                             // each hold at least that many entries.
                             for (int s = 0; s < anzahlStrings; s++)
                             {
-                                stromStrang[s] = pf.NiPqE97403[s].GetY(uStrang);
+                                stromStrang[s] = pf.strang[s].GetY(uStrang);
 
                                 // The string voltage lies above the common string-side voltage by
                                 // the drop across the string resistance.
@@ -324,27 +321,27 @@ namespace QuareTix.SimulationElectricalSystems
 
                                 verlustStringVerkabelung += stromStrang[s] * stromStrang[s] * pf.Rstrang.Value;
 
-                                stromStrangMpp[s] = pf.NiPqE97403[s].GetY(uStrangMpp);
+                                stromStrangMpp[s] = pf.strang[s].GetY(uStrangMpp);
                                 verlustStringVerkabelungMpp += stromStrangMpp[s] * stromStrangMpp[s] * pf.Rstrang.Value;
 
-                                for (int m = 0; m < pf.TrlqMhRjb5[s].Count; m++)
+                                for (int m = 0; m < pf.Strang[s].Count; m++)
                                 {
                                     double abregelung = 1;
                                     if (pf.InPPoptimizerAbregelung != null && pf.InPPoptimizerAbregelung.NewValueAvailable)
                                     {
                                         abregelung = pf.InPPoptimizerAbregelung.NewValue;
                                     }
-                                    double verlustAnteil = pf.TrlqMhRjb5[s][m].pW59XBZIdl(stromStrang[s], opt, abregelung, info.SimulationTime, info.StepSize);
+                                    double verlustAnteil = pf.Strang[s][m].Berechne_Verlustanteil(stromStrang[s], opt, abregelung, info.SimulationTime, info.StepSize);
 
                                     // Manufacturer mismatch is ignored when there is an optimizer
                                     // or a micro-inverter.
-                                    double mismatchHersteller = (opt || pf.isMicroInverter) ? 0 : pf.TrlqMhRjb5[s][m].RefMod.Modul.Ver_Herstellerangaben.Value;
+                                    double mismatchHersteller = (opt || pf.isMicroInverter) ? 0 : pf.Strang[s][m].RefMod.Modul.Ver_Herstellerangaben.Value;
 
-                                    double abschattung = pf.TrlqMhRjb5[s][m].RatioGlobalAbschattung;
+                                    double abschattung = pf.Strang[s][m].RatioGlobalAbschattung;
 
                                     AbschattungGesamt += abschattung;
 
-                                    double pmpp = pf.TrlqMhRjb5[s][m].Pmpp;
+                                    double pmpp = pf.Strang[s][m].Pmpp;
 
                                     PmoduleGesamtIdeal += pmpp;
 
@@ -361,9 +358,9 @@ namespace QuareTix.SimulationElectricalSystems
 
                                     double pMismatch = pOhneVerluste * (1 - verlustAnteil) * mismatchHersteller;
                                     verlustMismatchUser += pMismatch;
-                                    // JVwhIN8Df is a fractional loss. For example, 0.1 on 1000 W
+                                    // EtaTemperaturverlust is a fractional loss. For example, 0.1 on 1000 W
                                     // adds −1000 × (1 − 1/0.9), which is about +111 W.
-                                    verlustTemperatur += -pOhneVerluste * (1 - 1 / (1 - pf.TrlqMhRjb5[s][m].RefMod.Modul.JVwhIN8Df));
+                                    verlustTemperatur += -pOhneVerluste * (1 - 1 / (1 - pf.Strang[s][m].RefMod.Modul.EtaTemperaturverlust));
                                     l += 1;
                                 }
                             }
@@ -430,18 +427,18 @@ namespace QuareTix.SimulationElectricalSystems
 
         /// <summary>
         /// Returns true as soon as any field module that references cb reports the state checked by
-        /// WCa9vgU9TZ. If there is no match, it returns false.
+        /// Ergebnis_ist_mit_Abschattung_groesser0. If there is no match, it returns false.
         /// </summary>
         private Boolean PruefeModulZustand(IRefModul cb)
         {
             Boolean betroffen = false;
             foreach (PVFeld feld in m_LFelder)
-                foreach (List<PVModul> strang in feld.TrlqMhRjb5)
+                foreach (List<PVModul> strang in feld.Strang)
                     foreach (PVModul modul in strang)
                     {
                         if (modul.RefMod.Equals(cb))
                         {
-                            betroffen |= modul.WCa9vgU9TZ(info.SimulationTime, info.StepSize);
+                            betroffen |= modul.Ergebnis_ist_mit_Abschattung_groesser0(info.SimulationTime, info.StepSize);
                             if (betroffen) return true;
                         }
                     }
@@ -458,10 +455,10 @@ namespace QuareTix.SimulationElectricalSystems
             double verlust = 0;
             for (int s = 0; s < pf.Straenge.Value; s++)
             {
-                foreach (PVModul modul in pf.TrlqMhRjb5[s])
+                foreach (PVModul modul in pf.Strang[s])
                 {
                     double verschmutzung = modul.RefMod.Modul.Verschmutzung(monat);
-                    verlust += modul.RefMod.Modul.rko6eNrRL / (1 - verschmutzung) * verschmutzung * modul.RefMod.Modul.Area.Value;
+                    verlust += modul.RefMod.Modul.Einstrahlung / (1 - verschmutzung) * verschmutzung * modul.RefMod.Modul.Area.Value;
                 }
             }
             return verlust * StepSize;
@@ -506,7 +503,7 @@ namespace QuareTix.SimulationElectricalSystems
                     for (int s = 0; s < pf.Straenge.Value; s++)
                     {
                         List<PVModul> strang = new List<PVModul>();
-                        pf.TrlqMhRjb5.Add(strang);
+                        pf.Strang.Add(strang);
                     }
                     m_LFelder.Add(pf);
                 }
@@ -529,9 +526,9 @@ namespace QuareTix.SimulationElectricalSystems
                     {
                         // Strang is one-based. A value outside 1..Straenge throws an exception
                         // here.
-                        pf.TrlqMhRjb5[mod.Strang.Value - 1].Add(mod);
+                        pf.Strang[mod.Strang.Value - 1].Add(mod);
                     }
-                    mod.tTr9V2UiYi();
+                    mod.Modul_Konstruierte_TemperaturKomponenteInizialisieren();
 
                 }
             }
@@ -548,15 +545,15 @@ namespace QuareTix.SimulationElectricalSystems
                 double stcLeistung = 0;
                 for (int s = 0; s < a.Straenge.Value; s++)
                 {
-                    foreach (PVModul modul in a.TrlqMhRjb5[s])
+                    foreach (PVModul modul in a.Strang[s])
                     {
 
                         areaGesamt += modul.RefMod.Modul.Area.Value;
-                        stcLeistung += modul.RefMod.Modul.rMvT13Nt7;
+                        stcLeistung += modul.RefMod.Modul.PmppSTC;
                     }
                 }
-                a.AyGqV6ryWW = areaGesamt;
-                a.IEOqB3copq = stcLeistung;
+                a.GesamtFlaeche = areaGesamt;
+                a.STCLeistung = stcLeistung;
                 a.Initialise();
             }
 

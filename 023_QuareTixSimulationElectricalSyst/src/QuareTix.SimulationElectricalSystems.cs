@@ -4,7 +4,6 @@ namespace QuareTix.SimulationElectricalSystems
 {
     using QuareTix.Simulation;
     using QuareTix.Simulation.MathHelpers;
-    using QuareTix.SimulationLibrary.Lib.Helper;
     
     
     /// <summary>

@@ -1,13 +1,12 @@
 using System;
 using QuareTix.Simulation;
-using QuareTix.Simulation.Math;
 using System.Runtime.CompilerServices;
 
 namespace QuareTix.SimulationElectricalSystems {
     /// <summary>
     /// Mathematical model of the characteristic of a PVModule.
     /// </summary>
-    public class RefPVModul {
+    public partial class RefPVModul {
         #region variables
 
         /// <summary>
@@ -203,14 +202,14 @@ namespace QuareTix.SimulationElectricalSystems {
             this.Ver_Herstellerangaben = new Parameter<double>(subParent, "Ver_Herstellerangaben", Faktor0bis1.Instance);
             this.Ver_Dioden = new Parameter<double>(subParent, "Ver_Dioden", Faktor0bis1.Instance);
             this.Ver_Verschmutzung = new ParameterArray<double>(subParent, "Ver_Verschmutzung", Faktor0bis1.Instance);
-            // Defaults are parsed from strings that use a comma as the decimal separator.
+            // Defaults are parsed with the invariant culture, so they use a decimal point.
             // Ver_Dioden is positive, so ApplyLoss raises a value with it, while the negative
             // factors lower it.
-            this.Ver_Dioden.SetValueFromString("0,03");
-            this.Ver_Herstellerangaben.SetValueFromString("-0,03");
+            this.Ver_Dioden.SetValueFromString("0.03");
+            this.Ver_Herstellerangaben.SetValueFromString("-0.03");
             // The twelve monthly default factors are separated by ';', and the spaces around them
             // vary. The month passed to Verschmutzung indexes this array directly.
-            this.Ver_Verschmutzung.SetValueFromString("-0,01;  -0,02 ; -0,02; -0,02; -0,03; -0,02; -0,02; -0,02; -0,02; -0,02; -0,02; -0,01");
+            this.Ver_Verschmutzung.SetValueFromString("-0.01;  -0.02 ; -0.02; -0.02; -0.03; -0.02; -0.02; -0.02; -0.02; -0.02; -0.02; -0.01");
 
             this.NoOfDiodes = new Parameter<double>(subParent, "Anzahl Dioden je Modul", NumberOf.Instance);
             this.NrOfCells = new Parameter<int>(subParent, "Anzahl Zellen je Modul", NumberOf.Instance);

@@ -273,15 +273,15 @@ namespace QuareTix.SimulationElectricalSystems
             // STC data.
             Modul.InitialiseParameterArrays();
 
-            Modul.a44ukSKHi = Modul.VeFJCMpkP( Modul.I0STC.Value, Modul.Herstellerabweichung.Value );
-            Modul.T5GmGvaRN = Modul.VeFJCMpkP( Modul.ImppSTC.Value, Modul.Herstellerabweichung.Value );
+            Modul.I0STCKorrigiert = Modul.KorrigiereUmHerstellerabweichung( Modul.I0STC.Value, Modul.Herstellerabweichung.Value );
+            Modul.ImppSTCKorrigiert = Modul.KorrigiereUmHerstellerabweichung( Modul.ImppSTC.Value, Modul.Herstellerabweichung.Value );
 
 
 
             // This branch decides whether the diode parameters are derived from the data sheet
             // values or taken from the parameters of this component. The ratios below read
             // ModelParameter.IphSTC, so that value must be set by the end of either branch.
-            if( Modul.dcasGuq9g == true )
+            if( Modul.KennlinieAusSTC == true )
             {
                 CalculateParameters();
                 Console.WriteLine( PMfE6914T6fpFyDb35.BwIN8DPfyZo0DdGbBJ.gMtDuO6g1e( 14148 ) + IU1DiodeModel.ModelParameter.C1 );
@@ -315,8 +315,8 @@ namespace QuareTix.SimulationElectricalSystems
         {
             // A new thermal model is built on every call to InitialiseThermics, which replaces the
             // earlier one.
-            Modul.EqLUASg9o = new ModulThermieKlassisch( info ) { QPdkNVYHcc = Einbau.Value };
-            Modul.EqLUASg9o.oZIGPkd20y();
+            Modul.modulThermie = new ModulThermieKlassisch( info ) { modultyp = Einbau.Value };
+            Modul.modulThermie.Init();
         }
 
 
@@ -332,7 +332,7 @@ namespace QuareTix.SimulationElectricalSystems
             // no point has positive power, Umpp and Impp stay 0.
             results[ResultPmpp] = 0.0;
             double tModul = Modul.mTmodul.Value;
-            double g = Modul.rko6eNrRL;
+            double g = Modul.Einstrahlung;
             // Converts the band gap from electron volts to joules with the elementary charge, e.g.
             // 1.12 eV becomes about 1.79E-19 J.
             double eGap = EGap.Value * 1.602176565E-19;
@@ -399,10 +399,10 @@ namespace QuareTix.SimulationElectricalSystems
             results[ResultFillFactor] = results[ResultPmpp] / ( results[ResultUoc] * results[ResultIsc] );  // FF(STC)
 
             //generator bekommt werte....
-            Modul.UqdtWUEQe = results[ResultUoc];
-            Modul.QexGRKFrm = results[ResultIsc];
-            Modul.EsWeRQrWE = results[ResultUmpp];
-            Modul.xEYLJ28AH = results[ResultImpp];
+            Modul.U0 = results[ResultUoc];
+            Modul.I0 = results[ResultIsc];
+            Modul.Umpp = results[ResultUmpp];
+            Modul.Impp = results[ResultImpp];
         }
 
         [MethodImpl( MethodImplOptions.NoInlining )]

@@ -104,8 +104,8 @@ namespace QuareTix.SimulationElectricalSystems
         public void InitialiseElectric()
         {
             modul.InitialiseParameterArrays();
-            modul.a44ukSKHi = modul.VeFJCMpkP(modul.I0STC.Value, modul.Herstellerabweichung.Value);
-            modul.T5GmGvaRN = modul.VeFJCMpkP(modul.ImppSTC.Value, modul.Herstellerabweichung.Value);
+            modul.I0STCKorrigiert = modul.KorrigiereUmHerstellerabweichung(modul.I0STC.Value, modul.Herstellerabweichung.Value);
+            modul.ImppSTCKorrigiert = modul.KorrigiereUmHerstellerabweichung(modul.ImppSTC.Value, modul.Herstellerabweichung.Value);
             // Otherwise the parameters entered here are copied into the shared model, and only
             // this branch sets Kappa1.
             if (Cs1.Equals(0) || Calculate2DStandardParameters.Value)
@@ -134,17 +134,17 @@ namespace QuareTix.SimulationElectricalSystems
             // Runs once at 1000 W/m² and 298.15 K, the standard test conditions, so the maximum
             // power point fields are filled before they are multiplied on the next line.
             Simulate(1000.0, 298.15);
-            modul.rMvT13Nt7 = modul.xEYLJ28AH * modul.EsWeRQrWE;
+            modul.PmppSTC = modul.Impp * modul.Umpp;
         }
 
         [MethodImpl(MethodImplOptions.NoInlining)]
         public void InitialiseThermics(SimulationInfo info)
         {
-            modul.EqLUASg9o = new ModulThermieKlassisch(info)
+            modul.modulThermie = new ModulThermieKlassisch(info)
             {
-                QPdkNVYHcc = Einbau.Value
+                modultyp = Einbau.Value
             };
-            modul.EqLUASg9o.oZIGPkd20y();
+            modul.modulThermie.Init();
         }
 
         [MethodImpl(MethodImplOptions.NoInlining)]
@@ -155,35 +155,35 @@ namespace QuareTix.SimulationElectricalSystems
             SchonGerechneteUvonIKennlinie = new ConcurrentDictionary<string, LinearInterpolation>();
             // At or below 1.0 the curves collapse to zero below. GetI and GetU test the same
             // threshold.
-            if (modul.rko6eNrRL > 1.0)
+            if (modul.Einstrahlung > 1.0)
             {
-                LinearInterpolation[] characteristics = Simulate(modul.rko6eNrRL, modul.mTmodul.Value);
-                double mppPower = modul.EsWeRQrWE * modul.xEYLJ28AH;
+                LinearInterpolation[] characteristics = Simulate(modul.Einstrahlung, modul.mTmodul.Value);
+                double mppPower = modul.Umpp * modul.Impp;
                 if (mppPower > 0.0)
                 {
                     // Efficiency shift relative to 298.15 K, e.g. dEta_dT = -0.004 and 318.15 K
                     // give 0.004 * 20 = 0.08.
                     double efficiencyChange = (0.0 - modul.dEta_dT.Value) * (modul.mTmodul.Value - 298.15);
-                    modul.JVwhIN8Df = efficiencyChange;
+                    modul.EtaTemperaturverlust = efficiencyChange;
                 }
                 else
                 {
-                    modul.JVwhIN8Df = 0.0;
+                    modul.EtaTemperaturverlust = 0.0;
                 }
                 UvonIKennlinie = characteristics[0];
                 IvonUKennlinie = characteristics[1];
                 if (withDiffuse)
                 {
-                    LinearInterpolation[] diffuseCharacteristics = Simulate(modul.NMJcYeGss, modul.mTmodul.Value);
+                    LinearInterpolation[] diffuseCharacteristics = Simulate(modul.DiffusEinstrahlung, modul.mTmodul.Value);
                     UvonIKennlinieDiffus = diffuseCharacteristics[0];
                 }
                 return;
             }
-            modul.UqdtWUEQe = 0.0;
-            modul.QexGRKFrm = 0.0;
-            modul.EsWeRQrWE = 0.0;
-            modul.xEYLJ28AH = 0.0;
-            modul.JVwhIN8Df = 0.0;
+            modul.U0 = 0.0;
+            modul.I0 = 0.0;
+            modul.Umpp = 0.0;
+            modul.Impp = 0.0;
+            modul.EtaTemperaturverlust = 0.0;
             // This is a single-point curve at the origin, and the diffuse curve then shares the
             // same instance.
             UvonIKennlinie = new LinearInterpolation(new double[1], new double[1]);
@@ -211,7 +211,7 @@ namespace QuareTix.SimulationElectricalSystems
             double gamma = IUDiodeModel.GetGamma(Theta, bandgapSiliciumInJoule, M1.Value);
             double gamma2 = IUDiodeModel.GetGamma(Theta, bandgapSiliciumInJoule, M2.Value);
             double thermalVoltage2 = IUDiodeModel.GetThermalVoltage(298.15);
-            double is0 = IUDiodeModel.GetIs0(modul.U0STC.Value, modul.a44ukSKHi, modul.NrOfCells.Value,NrOfStrings.Value, thermalVoltage2);
+            double is0 = IUDiodeModel.GetIs0(modul.U0STC.Value, modul.I0STCKorrigiert, modul.NrOfCells.Value,NrOfStrings.Value, thermalVoltage2);
             double iS = IUDiodeModel.GetIs(is0, Theta, bandgapSiliciumInEV, thermalVoltage);
             double uShort = IUDiodeModel.GetUoc(photoCurrent, iS, thermalVoltage);
             double saturationCurrent = IUDiodeModel.GetSaturationCurrent(IU2DiodesModel.ModelParameter.Cs1, theta, gamma);
@@ -220,7 +220,7 @@ namespace QuareTix.SimulationElectricalSystems
             // RpSTC. G must be non-zero.
             parallelResistance = IU2DiodesModel.ModelParameter.RpSTC * Math.Pow(1000.0 / G, 1.0);
             double irradianceFactor = 1.0;
-            if (modul.dcasGuq9g)
+            if (modul.KennlinieAusSTC)
             {
                 // The current factor rises linearly from 0.98 at G = 0 to 1.0 at 1000 W/m² (0.99
                 // at 500). With this option the resistance uses the weaker exponent 0.25, so 500
@@ -307,10 +307,10 @@ namespace QuareTix.SimulationElectricalSystems
             double openCircuitVoltage = voltages[0] * (double)modul.NrOfCells.Value / (double)NrOfStrings.Value;
             double moduleMppVoltage = mppVoltage * ((double)modul.NrOfCells.Value / (double)NrOfStrings.Value);
             double moduleMppCurrent = mppCurrent * ((double)NrOfStrings.Value * irradianceFactor);
-            modul.UqdtWUEQe = openCircuitVoltage;
-            modul.QexGRKFrm = shortCircuitCurrent;
-            modul.EsWeRQrWE = moduleMppVoltage;
-            modul.xEYLJ28AH = moduleMppCurrent;
+            modul.U0 = openCircuitVoltage;
+            modul.I0 = shortCircuitCurrent;
+            modul.Umpp = moduleMppVoltage;
+            modul.Impp = moduleMppCurrent;
             // The whole curve is rescaled only after the maximum power point has been taken from
             // the per-cell values.
             for (int i = 0; i < 20; i++)
@@ -334,7 +334,7 @@ namespace QuareTix.SimulationElectricalSystems
         public double GetI(double u)
         {
             // Below the threshold the module delivers no current, whatever the voltage.
-            if (modul.rko6eNrRL > 1.0)
+            if (modul.Einstrahlung > 1.0)
             {
                 return IvonUKennlinie.GetLinearY(u);
             }
@@ -344,7 +344,7 @@ namespace QuareTix.SimulationElectricalSystems
         [MethodImpl(MethodImplOptions.NoInlining)]
         public double GetU(double i)
         {
-            if (modul.rko6eNrRL > 1.0)
+            if (modul.Einstrahlung > 1.0)
             {
                 return UvonIKennlinie.GetLinearY(i);
             }

@@ -104,8 +104,8 @@ namespace QuareTix.SimulationElectricalSystems {
         public void InitialiseThermics(SimulationInfo info) {
             // Thermics is set up before the electrical part, and Initialise creates the
             // coefficient object only after both, so Simulate must not run before Initialise.
-            Modul.Thermik = new ModulThermieKlassisch(info) { Einbau = Einbau.Value };
-            Modul.Thermik.Initialise();
+            Modul.modulThermie = new ModulThermieKlassisch(info) { modultyp = Einbau.Value };
+            Modul.modulThermie.Init();
         }
         public void Simulate(bool withDiffuse) {
             // The cache is replaced on each step, so curves never carry over between steps.

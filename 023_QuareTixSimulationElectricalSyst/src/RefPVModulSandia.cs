@@ -104,8 +104,8 @@ namespace QuareTix.SimulationElectricalSystems
             // The irradiance corrections for Isc and Impp come from the STC values and the
             // manufacturer deviation, and Simulate reads them as TKs and TKm, so this must run
             // before Simulate.
-            Modul.TKs = Modul.strahlungsKorrektur(Modul.I0STC.Value, Modul.Herstellerabweichung.Value);
-            Modul.TKm = Modul.strahlungsKorrektur(Modul.ImppSTC.Value, Modul.Herstellerabweichung.Value);
+            Modul.TKs = Modul.KorrigiereUmHerstellerabweichung(Modul.I0STC.Value, Modul.Herstellerabweichung.Value);
+            Modul.TKm = Modul.KorrigiereUmHerstellerabweichung(Modul.ImppSTC.Value, Modul.Herstellerabweichung.Value);
         }
 
         //
@@ -132,7 +132,7 @@ namespace QuareTix.SimulationElectricalSystems
             _k = new double[8];
             _k[_ix_PMPP] = 0.0;
             double directIrra = Modul.GlobalInPlaneIrradiation;
-            double diffusIrra = Modul.DiffuseIrradiation;
+            double diffusIrra = Modul.DiffusEinstrahlung;
             double diffusIrra2 = Modul.DifflowOnModul;
             double temp = Modul.TModuleTemperatureC.Value;
             double zenitwinkelDEG = SandiaModel.GetAngleDEG(Modul.ToModul);

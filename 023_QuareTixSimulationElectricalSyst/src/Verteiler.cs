@@ -3,7 +3,6 @@ using System.Collections.Generic;
 using System.Linq;
 using System.Runtime.CompilerServices;
 using QuareTix.Simulation;
-using QuareTix.Simulation.Math;
 
 namespace QuareTix.SimulationElectricalSystems {
     /// <summary>

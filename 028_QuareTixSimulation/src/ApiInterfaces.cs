@@ -112,7 +112,10 @@ namespace QuareTix.Simulation
     public enum ExceptionPolicy
     {
         Debug,
-        Release
+        Release,
+        ThrowException = Debug,
+        notify = Release,
+        Silent = Release
     };
 
     /// <summary>
@@ -129,7 +132,30 @@ namespace QuareTix.Simulation
         RequestIteration,
         EndIterationProcessAndStep,
         EndIterationProcessAndSuccess,
-        StopSimulation
+        StopSimulation,
+        /// <summary>Reported by no component; the engine warns about it inside an iteration.</summary>
+        Index,
+
+        // The component libraries name their results in their own words. Each name stands for the
+        // engine value that its use in the component means: no progress (Waiting), a pass done
+        // within the step (Step), the step done (Success), a smaller step asked (reduction), stop.
+        NotReady = Waiting, TimestepUnprocessed = Waiting, NoProgress = Waiting, Invalid = Waiting,
+        NoNewDataAvailable = Waiting, IncompleteInput = Waiting, WAITING_FOR_INPUT = Waiting,
+        ComponentInProgress = Waiting, NotConverged = Waiting, Ok = Waiting, NoChange = Waiting,
+        NotCalculated = Waiting, Normal = Waiting, Stay = Waiting, InvalidDataOrCalculation = Waiting,
+        TimeLimited = Waiting, MinStep = Waiting,
+        OK = Success, Successful = Success, Valid = Success, FinishedTimeStep = Success,
+        Complete = Success, Done = Success, COMPUTATION_NEEDED = Success, SumNeeded = Success,
+        Converged = Success, Pause = Success, ok = Success, Resolved = Success, Ready = Success,
+        Continue = Success, Accept = Success, IterationFinished = Success, Finished = Success,
+        GoOn = Success, ComplexAccess = Success, TimeStepCompleted = Success,
+        MoreIterationNeeded = Step, Reset = Step, PartStepFinished = Step, Resume = Step, go = Step,
+        Recalculate = Step, MoreIterations = Step, Incomplete = Step, Iterate = Step, RollBack = Step,
+        NotFinished = Step, ReDo = Step, IterationStarted = Step, IterationNeeded = Step,
+        IteratingPropertiesOfComponent = Step,
+        StepSizeChanged = RequestTimeStepReduction, RepeatStepWithNewStepSize = RequestTimeStepReduction,
+        Repeat = RequestTimeStepReduction, Request = RequestTimeStepReduction,
+        userBreak = StopSimulation, StopSimNow = StopSimulation
     }
 
     public delegate void ChangeDelegate(bool state);
@@ -154,7 +180,12 @@ namespace QuareTix.Simulation
     {
         Neutral,
         Input,
-        Output
+        Output,
+        // Further names used by the component libraries; nothing branches on a classification.
+        Normal, Unclassified, None,
+        Need, OUTPUT, Offer,
+        Static, Dynamic, DynamicOutput, ElectricalInput, ElectricalOutput, ClassifiedCurrentSynchronized,
+        ClassifiedConstrainedConstArgs, InPort, OutPort, Conveyor, Cell
     }
 
     static class ValueSeparator

@@ -66,7 +66,7 @@ namespace QuareTix.Simulation
             : this(n, i)
         {
             // A subcomponent's port is named after the enclosing parent, so FullName reads
-            // "parent:port".
+            // "parent_port".
             parentName = sc.ParentName;
             sc.Ports.Add(this);
         }
@@ -85,7 +85,7 @@ namespace QuareTix.Simulation
         public ContextType Context { [MethodImpl(MethodImplOptions.NoInlining)] get { return contextType; } }
         public PortClassification Classification { [MethodImpl(MethodImplOptions.NoInlining)] get { return classification; } }
         public String Name { [MethodImpl(MethodImplOptions.NoInlining)] get { return name; } }
-        public String FullName { [MethodImpl(MethodImplOptions.NoInlining)] get { return parentName + ":" + name; } }
+        public String FullName { [MethodImpl(MethodImplOptions.NoInlining)] get { return parentName + "_" + name; } }
         public bool LogThis { [MethodImpl(MethodImplOptions.NoInlining)] get { return logThis; } [MethodImpl(MethodImplOptions.NoInlining)] set { logThis = value; } }
 
         public bool Logging { [MethodImpl(MethodImplOptions.NoInlining)]  get { return LogThis; } }

@@ -211,11 +211,12 @@ namespace QuareTix.Simulation
                     "\r\nMinimal time step: " + lMinStepSize);
             }
 
-            // Time starts one log interval before the start time, so the first step of
-            // lMaxStepSize has room to land on the first log point.
+            // Time starts one log interval before the start time, so the first step lands on the
+            // first log point; a maximum step longer than the log interval would overshoot it and
+            // every later log point.
             currentTime = lStartTime - lLogInterval;
             lSummaryAusgabe = StartTime;
-            stepSize = lMaxStepSize;
+            stepSize = Math.Min(lMaxStepSize, lLogInterval);
             MainTimeColumn = new DataLogger<double>(NumberOfLogintervals);
             SummaryPreviousTimeColumn = new DataLogger<string>(NumberOfLogintervals);
             SummaryCurrentTimeColumn = new DataLogger<string>(NumberOfLogintervals);

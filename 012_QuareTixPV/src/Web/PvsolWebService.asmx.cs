@@ -45,7 +45,7 @@ namespace QuareTix.PV.Web
                     PvModuleEfficiency = pvsolWsInput.PvAreaOutput,
                     PvModulesInclination = pvsolWsInput.PvModulesInclination,
                     PvModulesAzimut = pvsolWsInput.PvModulesAzimut,
-                    TempDir = @"C:\tmp",
+                    TempDir = Path.GetTempPath(),
                     XmlInputFile = xmlFile,
                     MeteoInfoFile = @"~/Tools/MeteoInfo.txt",
                     PvModuleAreaDb = 0.825608,

@@ -41,7 +41,7 @@ namespace ModulThermieModelle
             return 1;
         }
         [MethodImpl(MethodImplOptions.NoInlining)]
-        internal override void oZIGPkd20y()
+        internal override void Init()
         {
             // Montageart, not Bauweise, is passed to the coefficient lookups. Montageart values
             // other than 0 and 1 give A, B and DeltaT of 0.
@@ -51,7 +51,7 @@ namespace ModulThermieModelle
             DeltaT = SandiaModel.GetDeltaT(Modultyp, Montageart);
         }
         [MethodImpl(MethodImplOptions.NoInlining)]
-        internal override double k2RGO27RIo(double E_gz, double T_u, double T_z, double v_rel)
+        internal override double ComputeTModul(double E_gz, double T_u, double T_z, double v_rel)
         {
             // T_u is taken in kelvin and the module temperature in °C; adding 273.15 returns
             // kelvin again.

@@ -82,16 +82,16 @@ namespace QuareTix.Simulation.xmlInterface
                         maxStepSize = stopTime;
                     }
 
-                    myTimeController = new TimeController(startTime, logInterval, stopTime, minStepSize, maxStepSize);
+                    myTimeController = new TimeController(startTime, stopTime, logInterval, minStepSize, maxStepSize);
                 }
                 else
                 {
-                    myTimeController = new TimeController(startTime, logInterval, stopTime, minStepSize, stopTime);                    
+                    myTimeController = new TimeController(startTime, stopTime, logInterval, minStepSize, stopTime);                    
                 }
             }
             else
             {
-                myTimeController = new TimeController(startTime, logInterval, stopTime);                
+                myTimeController = new TimeController(startTime, stopTime, logInterval);                
             }            
 
             info.SetTimeControler(myTimeController);        
@@ -112,7 +112,7 @@ namespace QuareTix.Simulation.xmlInterface
                 string _namespace = componentNode.Attributes[eIOTCwgtN7fvJXNYMS.emYpxP33xAq8jO8oJ1.eopWKtZX1(4892)].InnerText;
                 string typeName = componentNode.Attributes[eIOTCwgtN7fvJXNYMS.emYpxP33xAq8jO8oJ1.eopWKtZX1(4904)].InnerText;
                 
-                Component newComponent = ComponentFactory.Instance.CreateComponent(name, _namespace, typeName, p.Info);
+                Component newComponent = ComponentFactory.Instance.CreateComponent(name, typeName, _namespace, p.Info);
                 // The component is added to the plant before its values are read. Connections
                 // resolve components by name through the plant, so every component must be in
                 // place before AddConnectionsToPlant runs.
@@ -198,7 +198,7 @@ namespace QuareTix.Simulation.xmlInterface
                 subComponentName = subComponentNode.Attributes[eIOTCwgtN7fvJXNYMS.emYpxP33xAq8jO8oJ1.eopWKtZX1(5126)].InnerText;
                 subComponentTypeName = subComponentNode.Attributes[eIOTCwgtN7fvJXNYMS.emYpxP33xAq8jO8oJ1.eopWKtZX1(5138)].InnerText;
                 
-                subComponent = ComponentFactory.Instance.CreateSubComponent(c, subComponentTypeName, subComponentName);
+                subComponent = ComponentFactory.Instance.CreateSubComponent(c, subComponentName, subComponentTypeName);
 
                 string paramName;
                 string paramValueString;

@@ -132,7 +132,7 @@ namespace QuareTix.PV.Extension.WebService
                     double res1 = 0;
 
                     //Jahresertrag
-                    simUmgebung.ReturnResult<double>(StringTable.Functions.GetString(350), StringTable.Functions.GetString(362), ref res4, ref Unit);
+                    simUmgebung.ReturnResult<double>(StringTable.Functions.GetString(350), StringTable.Functions.GetString(362), out res4, out Unit);
                     // Adds up every time-step result into one yearly total; res4 must have been
                     // filled by ReturnResult or this throws.
                     res4.ToList().ForEach(m => res1 += m);

@@ -1,0 +1,1 @@
+<%@ WebService Language="C#" Class="QuareTix.PV.Web.PvsolWebService" %>

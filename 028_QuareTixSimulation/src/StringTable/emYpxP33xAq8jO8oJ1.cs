@@ -1,0 +1,13 @@
+// Stand-in for the absent string table of this assembly. The real class hides the framework's
+// own texts behind numbers; they are not recovered here. Every call returns an opaque
+// placeholder made from the number alone.
+namespace eIOTCwgtN7fvJXNYMS
+{
+    internal static class emYpxP33xAq8jO8oJ1
+    {
+        internal static string eopWKtZX1(int number)
+        {
+            return "s" + number.ToString(System.Globalization.CultureInfo.InvariantCulture);
+        }
+    }
+}

@@ -1,0 +1,199 @@
+using System;
+using System.Collections.Generic;
+using System.Globalization;
+using System.IO;
+using System.Linq;
+using System.Threading;
+using QuareTix.Simulation;
+using Xunit;
+
+namespace QuareTix.Simulation.Tests
+{
+    public class SimulationJobTests : IDisposable
+    {
+        private const string General = "QuareTix.SimulationGeneral";
+        private const string Electrical = "QuareTix.SimulationElectricalSystems";
+        private const double Year = 31536000;
+        private readonly string resultFile = Path.Combine(Path.GetTempPath(), "simtest_" + Guid.NewGuid().ToString("N") + ".dat");
+
+        public SimulationJobTests()
+        {
+            Thread.CurrentThread.CurrentCulture = CultureInfo.InvariantCulture;
+        }
+
+        public void Dispose()
+        {
+            if (File.Exists(resultFile)) File.Delete(resultFile);
+        }
+
+        /// <summary>
+        /// Meteo (radiation rising linearly from 200 to 600 W/m² over the year) times a constant
+        /// area of 2 m², and a sun position at 50° north.
+        /// </summary>
+        private static PlantDto SmallPlant()
+        {
+            PlantDto plant = new PlantDto();
+            plant.ComponentInterfaces.Add(new ComponentDto("Meteo", "Meteo", Electrical)
+                .With("time", "0;8760").With("einstrahlung", "0.2;0.6").With("temperatur", "10;10").With("ZeitEinheit", "3600"));
+            plant.ComponentInterfaces.Add(new ComponentDto("Flaeche", "KonstanteVorgabe", General).With("KonstanteVorgabe_wert", "2"));
+            plant.ComponentInterfaces.Add(new ComponentDto("Leistung", "Multiplikation", General));
+            plant.ComponentInterfaces.Add(new ComponentDto("Sonne", "SonnenStand_DIN5034", General)
+                .With("breitenGrad", (50 * Math.PI / 180).ToString("R", CultureInfo.InvariantCulture)).With("laengenGrad", "0").With("zeitZone", "0"));
+            plant.ConnectionInterfaces.Add(new ConnectionDto("Meteo", "OutG", "Leistung", "Multiplikation_Faktor1"));
+            plant.ConnectionInterfaces.Add(new ConnectionDto("Flaeche", "KonstanteVorgabe_wertOut", "Leistung", "Multiplikation_Faktor2"));
+            return plant;
+        }
+
+        private static SimulationInfosDto OneYearHourly()
+        {
+            return new SimulationInfosDto { startTime = 0, stopTime = Year, logInterval = 3600, minimalTimeStep = 60 };
+        }
+
+        private static double[] Column(List<object[]> results, string fullName)
+        {
+            object[] row = results.Single(r => fullName.Equals(r[0]));
+            return row.Skip(1).Select(v => Convert.ToDouble(v, CultureInfo.InvariantCulture)).ToArray();
+        }
+
+        [Fact]
+        public void PlantFromDescriptionRunsAYearAndLogsComputedValues()
+        {
+            SimulationFrameworkManager manager = new SimulationFrameworkManager();
+            string hash = manager.LoadSystem(SmallPlant(), OneYearHourly());
+            manager.SetLogging("Leistung", "Multiplikation_Produkt");
+            manager.SetLogging("Sonne", "hoehenWinkelSonne_Out");
+            manager.FilePath = resultFile;
+            List<int> progress = new List<int>();
+            manager.OnSimStep = (perMille, day) => progress.Add(perMille);
+
+            manager.StartSimulation();
+
+            Assert.False(string.IsNullOrEmpty(hash));
+            Assert.True(File.Exists(resultFile));
+            Assert.Equal(1000, progress.Last());
+            List<object[]> results = manager.ReturnResults();
+            double[] power = Column(results, "Leistung_Multiplikation_Produkt");
+            Assert.Equal(8760, power.Length);
+            // Hour k sees its mean radiation 200 + 400 (k + 0.5) / 8760 W/m², on 2 m².
+            Assert.Equal(2 * (200.0 + 400.0 * 0.5 / 8760), power[0], 6);
+            Assert.Equal(2 * (200.0 + 400.0 * 8759.5 / 8760), power[8759], 6);
+            double energyKWh = power.Sum() * 3600 / 3.6e6;
+            Assert.Equal(7008.0, energyKWh, 6);
+
+            double[] elevation = Column(results, "Sonne_hoehenWinkelSonne_Out");
+            // Highest sun at 50° N is 90 - 50 + 23.44 degrees (summer solstice noon), lowest noon
+            // sun 90 - 50 - 23.44 degrees (winter solstice).
+            double max = elevation.Max() * 180 / Math.PI;
+            Assert.InRange(max, 62.5, 63.5);
+            int june21 = 171 * 24, dec21 = 354 * 24;
+            Assert.InRange(elevation.Skip(june21).Take(24).Max() * 180 / Math.PI, 62.5, 63.5);
+            Assert.InRange(elevation.Skip(dec21).Take(24).Max() * 180 / Math.PI, 16.0, 16.7);
+        }
+
+        [Fact]
+        public void PlantFromXmlFileRunsAYearTheSameWay()
+        {
+            SimulationFrameworkManager manager = new SimulationFrameworkManager();
+            manager.LoadSystem(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "Data", "SmallPlant.xml"));
+            manager.FilePath = resultFile;
+
+            manager.StartSimulation();
+
+            double[] power = Column(manager.ReturnResults(), "Leistung_Multiplikation_Produkt");
+            Assert.Equal(8760, power.Length);
+            Assert.Equal(7008.0, power.Sum() * 3600 / 3.6e6, 6);
+        }
+
+        /// <summary>
+        /// One string of ten 250 W modules (reference module after the PVSol model) behind an
+        /// MPP tracker, wired as the application's plant builder wires a grid-connected field.
+        /// </summary>
+        private static PlantDto PvPlant()
+        {
+            PlantDto plant = new PlantDto();
+            plant.ComponentInterfaces.Add(new ComponentDto("Meteo", "Meteo", Electrical)
+                .With("time", "0;8760").With("einstrahlung", "0.2;0.6").With("temperatur", "10;10").With("ZeitEinheit", "3600"));
+            plant.ComponentInterfaces.Add(new ComponentDto("Diffus", "KonstanteVorgabe", General).With("KonstanteVorgabe_wert", "0"));
+            ComponentDto generator = new ComponentDto("PVGen", "PVGenerator", Electrical);
+            generator.PartInterfaces.Add(new PartDto("Ref1", "RefPVModulPVSol")
+                .With("PVModulID", "R1").With("Modulfläche", "1.63").With("Calculate module Temperature?", "True")
+                .With("Anzahl Dioden je Modul", "3").With("Anzahl Zellen je Modul", "60").With("Zelltyp (nach http://www.cells.example/solar/SIMUL.HTM)", "2")
+                .With("Strings liegen längs ('LÄNGS') oder quer ('QUER') zum Dachfirst?", "1")
+                .With("Amps in STC", "8.8").With("Volts in STC", "37.5").With("Maximaler Stromwert in STC", "8.2").With("Maximaler Spannungswert in STC", "30.5")
+                .With("Änderung Volts mit Temperatur", "-0.12").With("Änderung Amps mit Temperatur", "0.004").With("Änderung Effizienz mit Temperatur", "-0.0045")
+                .With("Vertrauensbereich laut Hersteller", "0").With("Ver_Herstellerangaben", "0").With("Ver_Dioden", "0").With("Ver_Verschmutzung", "0")
+                .With("Einstrahlung für die Kennlinie", "200").With("Kurzschlußstrom für die Kennlinie", "1.76").With("Leerlaufspannung für die Kennlinie", "35.6")
+                .With("Spannung im MPP für die Kennlinie", "29.6").With("Strom im MPP für die Kennlinie", "1.62").With("Einbau", "0"));
+            generator.PartInterfaces.Add(new PartDto("Feld1", "PVFeld").With("Id", "F1").With("Rstrang", "0").With("RkabelDC", "0").With("Straenge", "1").With("LeistungsOptimiererInfo", ""));
+            for (int i = 1; i <= 10; i++)
+            {
+                generator.PartInterfaces.Add(new PartDto("M" + i, "PVModul").With("Ref", "R1").With("PVFeld", "F1").With("Strang", "1")
+                    .With("ZeitReihe", "0").With("AbschattungsgradHorizontal", "0").With("AbschattungsgradVertikal", "0").With("AbschattungDiffus", "0"));
+            }
+            plant.ComponentInterfaces.Add(generator);
+            plant.ComponentInterfaces.Add(new ComponentDto("Tracker", "MPPTracker", Electrical)
+                .With("WRcheck", "0").With("Uwr_min", "0").With("Uwr_max", "1000").With("P_DC_nenn", "1").With("P_DCmax", "100000").With("I_DCmax", "1000")
+                .With("Wirkungsgrad EtaMpp 20%", "1").With("Wirkungsgrad EtaMpp 100%", "1"));
+            plant.ComponentInterfaces.Add(new ComponentDto("Rueckfuehrung", "AusgangGleichEingang", General));
+            plant.ConnectionInterfaces.Add(new ConnectionDto("Meteo", "OutT", "PVGen", "InTumgebung"));
+            plant.ConnectionInterfaces.Add(new ConnectionDto("Meteo", "OutG", "PVGen", "Ref1 G"));
+            plant.ConnectionInterfaces.Add(new ConnectionDto("Diffus", "KonstanteVorgabe_wertOut", "PVGen", "Ref1 diffuseEinstrahlungIn"));
+            plant.ConnectionInterfaces.Add(new ConnectionDto("PVGen", "Feld1.OutKennlinie", "Tracker", "MPPTracker_InKennlinie"));
+            plant.ConnectionInterfaces.Add(new ConnectionDto("PVGen", "Feld1.PMAX_PV_STC", "Tracker", "InSTCPower"));
+            plant.ConnectionInterfaces.Add(new ConnectionDto("Tracker", "MPPTracker_OutIFeld", "PVGen", "Feld1.InIFeldTracker"));
+            plant.ConnectionInterfaces.Add(new ConnectionDto("Tracker", "MPPTracker_OutPPoptimizerAbregelung", "PVGen", "Feld1.InPPoptimizerAbregelung"));
+            plant.ConnectionInterfaces.Add(new ConnectionDto("Tracker", "OutPDCTest", "Rueckfuehrung", "ValueIn"));
+            plant.ConnectionInterfaces.Add(new ConnectionDto("Rueckfuehrung", "ValueOut", "Tracker", "InPDCmaxACAbregelung"));
+            return plant;
+        }
+
+        [Fact]
+        public void PvFieldBehindTrackerYieldsItsRatedPowerTimesIrradiation()
+        {
+            SimulationFrameworkManager manager = new SimulationFrameworkManager();
+            manager.LoadSystem(PvPlant(), OneYearHourly());
+            manager.SetLogging("PVGen", "E");
+            manager.SetLogging("Tracker", "MPPTracker_Ea");
+            manager.SetLogging("Tracker", "OutUDC");
+            manager.FilePath = resultFile;
+
+            manager.StartSimulation();
+
+            List<object[]> results = manager.ReturnResults();
+            double[] generator = Column(results, "PVGen_E");
+            double[] tracker = Column(results, "Tracker_MPPTracker_Ea");
+            double[] voltage = Column(results, "Tracker_OutUDC");
+            // 2.5 kWp under 200 W/m² (first hour): about 500 W at about ten times Umpp.
+            Assert.InRange(generator[0] / 3600, 450, 520);
+            Assert.InRange(voltage[0], 10 * 29.0, 10 * 31.5);
+            // The tracker passes on what the field delivers (tracker efficiency 1).
+            Assert.Equal(generator.Sum(), tracker.Sum(), 3);
+            // A year at 400 W/m² on average is 3504 kWh/m²; the field yields close to 2.5 kWp times that.
+            double kWh = generator.Sum() / 3.6e6;
+            Assert.InRange(kWh, 0.9 * 2.5 * 3504, 2.5 * 3504);
+        }
+
+        [Fact]
+        public void ConnectionBetweenPortsOfDifferentTypesIsRefused()
+        {
+            PlantDto plant = SmallPlant();
+            plant.ComponentInterfaces.Add(new ComponentDto("Tracker", "MPPTracker", Electrical));
+            // A radiation value (double) cannot feed the tracker's characteristic curve input.
+            plant.ConnectionInterfaces.Add(new ConnectionDto("Meteo", "OutT", "Tracker", "MPPTracker_InKennlinie"));
+            SimulationFrameworkManager manager = new SimulationFrameworkManager();
+
+            SimulationFrameworkException e = Assert.Throws<SimulationFrameworkException>(() => manager.LoadSystem(plant, OneYearHourly()));
+            Assert.Contains("MPPTracker_InKennlinie", e.Message);
+        }
+
+        [Fact]
+        public void LogIntervalLongerThanTheRunIsRefusedAtStart()
+        {
+            SimulationFrameworkManager manager = new SimulationFrameworkManager();
+            manager.LoadSystem(SmallPlant(), new SimulationInfosDto { startTime = 0, stopTime = 3600, logInterval = 7200, minimalTimeStep = 60 });
+            manager.FilePath = resultFile;
+
+            Assert.Throws<SimulationException>(() => manager.StartSimulation());
+        }
+    }
+}
