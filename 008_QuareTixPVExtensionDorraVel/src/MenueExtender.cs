@@ -21,7 +21,7 @@ namespace QuareTix.PV.Extension.DorraVel
 
         public string BeforeMenuItemId
         {
-            get { return "ProjectToOfferMenueItem"; }
+            get { return "PV5-36"; }
         }
 
         public string[] ErrorMessages
@@ -44,7 +44,7 @@ namespace QuareTix.PV.Extension.DorraVel
         public void OnClick(PluginProjectDataModel pluginProjectDataModel)
         {
             var endpoint =
-                new EndpointAddress(@"http://crm-service.example/SecurityServices/ieQWebService/ieQSolarPVWebservice.asmx");
+                new EndpointAddress(PluginSettings.CrmServiceAddress);
 
             try
             {
@@ -164,7 +164,7 @@ namespace QuareTix.PV.Extension.DorraVel
             try
             {
                 var endpoint =
-                    new EndpointAddress(@"http://crm-service.example/SecurityServices/ieQWebService/ieQSolarPVWebservice.asmx");
+                    new EndpointAddress(PluginSettings.CrmServiceAddress);
 
                 var client = new ieQSolarPVWebserviceSoapClient(GetBinding(), endpoint);
                 var customer = client.GetCostumer("testuser");
@@ -265,16 +265,6 @@ namespace QuareTix.PV.Extension.DorraVel
                                                           ProxyCredentialType =
                                                               System.ServiceModel.HttpProxyCredentialType.None,
                                                           Realm = ""
-                                                      },
-                                              Message =
-                                                  new BasicHttpMessageSecurity
-                                                      {
-                                                          AlgorithmSuite =
-                                                              System.ServiceModel.Security.SecurityAlgorithmSuite.
-                                                              Default,
-                                                          ClientCredentialType =
-                                                              System.ServiceModel.BasicHttpMessageCredentialType.
-                                                              UserName
                                                       }
                                           }
 
