@@ -80,9 +80,9 @@ namespace QuareTix.PV.IoC
                 .LifeStyle.Transient
             );
 
-            // A non-empty product connection string is reused here, so both contexts then point at
-            // the same database.
-            connectionStringProductDb = IoCFactory.m_IoCFactoryConfiguration.ConnectionStringProductDb.Equals(string.Empty) ? GetConsumptionConnectionString() : IoCFactory.m_IoCFactoryConfiguration.ConnectionStringProductDb;
+            // A given consumption connection string is used as it is; otherwise it is built from
+            // ConsumptionSdfFilePath.
+            connectionStringProductDb = string.IsNullOrEmpty(IoCFactory.m_IoCFactoryConfiguration.ConnectionStringConsumptionDb) ? GetConsumptionConnectionString() : IoCFactory.m_IoCFactoryConfiguration.ConnectionStringConsumptionDb;
 
             m_WindsorContainer.Register
             (
@@ -93,6 +93,7 @@ namespace QuareTix.PV.IoC
 
             // Every public class in these assemblies is registered under its default interfaces,
             // e.g. a class named Foo as IFoo.
+            if (IoCFactory.CanLoad("QuareTix.PV.3AOP"))
             m_WindsorContainer.Register
             (
                 Types.FromAssemblyNamed("QuareTix.PV.3AOP")
@@ -100,6 +101,7 @@ namespace QuareTix.PV.IoC
                 .WithService.DefaultInterfaces()
                 .LifestyleTransient()
             );
+            if (IoCFactory.CanLoad("QuareTix.PV.Facades"))
             m_WindsorContainer.Register
             (
                 Castle.MicroKernel.Registration.AllTypes.FromAssemblyNamed("QuareTix.PV.Facades")
@@ -108,9 +110,20 @@ namespace QuareTix.PV.IoC
                 .LifestyleTransient()
             );
 
+            if (IoCFactory.CanLoad("QuareTix.PV.Adapter"))
             m_WindsorContainer.Register
             (
                 Castle.MicroKernel.Registration.Types.FromAssemblyNamed("QuareTix.PV.Adapter")
+                .Where(n => n.IsClass && n.IsPublic)
+                .WithService.DefaultInterfaces()
+                .LifestyleTransient()
+            );
+
+            // The repositories (IRepository<T> and the product repositories) live in QuareTix.PV.DB.
+            if (IoCFactory.CanLoad("QuareTix.PV.DB"))
+            m_WindsorContainer.Register
+            (
+                Castle.MicroKernel.Registration.Types.FromAssemblyNamed("QuareTix.PV.DB")
                 .Where(n => n.IsClass && n.IsPublic)
                 .WithService.DefaultInterfaces()
                 .LifestyleTransient()
@@ -125,6 +138,23 @@ namespace QuareTix.PV.IoC
                 .WithService.DefaultInterfaces()
                 .LifestyleTransient()
             );
+        }
+
+        /// <summary>
+        /// True when the named assembly can be loaded. QuareTix.PV.3AOP, QuareTix.PV.Facades and
+        /// QuareTix.PV.Adapter are built by no part, so their registrations are skipped.
+        /// </summary>
+        private static bool CanLoad(string assemblyName)
+        {
+            try
+            {
+                System.Reflection.Assembly.Load(assemblyName);
+                return true;
+            }
+            catch (System.IO.FileNotFoundException)
+            {
+                return false;
+            }
         }
 
         /// <summary>

@@ -187,6 +187,12 @@ namespace QuareTix.PV.DB
         public void ImportFromAccess(bool includeUserDs, AlsavexUpdateEventHandler alsavex_UpdateEventHandler)
         {
             AlsavexUpdateEventHandler1 = alsavex_UpdateEventHandler;
+            // The Jet OLE DB provider exists only on Windows; elsewhere (Mono) even an unused
+            // OleDbConnection fails in its finalizer, so the import is reported before one is made.
+            if (Environment.OSVersion.Platform != PlatformID.Win32NT)
+            {
+                throw new NotSupportedException(string.Format(Properties.Resource.RS_AccessImportNichtVerfuegbar, _dbfile));
+            }
             #region  prepare
             const string sConnection = @"Provider=Microsoft.JET.OLEDB.4.0;Data Source=" + "{0}";
 
@@ -572,8 +578,8 @@ namespace QuareTix.PV.DB
                     }
 
                     int cellType;
-                    if (row[PvsolDb20Structure._DB_ZellTyp] != DBNull.Value)
-                        cellType = Convert.ToInt32(row[PvsolDb20Structure._DB_ZellTyp]);
+                    if (row[PvsolDb20Structure._DB_Zelltyp] != DBNull.Value)
+                        cellType = Convert.ToInt32(row[PvsolDb20Structure._DB_Zelltyp]);
                     else
                         cellType = 0;
 

@@ -18,7 +18,7 @@ namespace QuareTix.PV.DB {
     public class DBEntitySerializer : IDisposable {
         private const string PV_DB_NAMESPACE = "QuareTix.PV.DB";
         private const string PV_MODEL_NAMESPACE = "QuareTix.PV.Contracts.Model";
-        private const string STR_Context = "PVDB3Context";
+        private const string STR_Context = "PvDbContext";
 
         #region Tags
 
@@ -179,9 +179,8 @@ namespace QuareTix.PV.DB {
             // is mapped here to the GUID that is the current key. The reference is set only by
             // EntityKey, so no PV_CellType object is created.
             var aGUID = PVCellTypNames.GetGuidForCellType(keyXML_deSer.Value.ToInt());
-            // The entity set is qualified with the model namespace and the context name, which
-            // gives "QuareTix.PV.Contracts.Model.PVDB3Context".
-            var anEntityKey = new EntityKey(PV_MODEL_NAMESPACE + "." + STR_Context, "PV_CellType", aGUID);
+            // The key names the entity set of the product context, "PvDbContext.PV_CellTypeSet".
+            var anEntityKey = new EntityKey(STR_Context + ".PV_CellTypeSet", "ID", aGUID);
             pvModule.PV_CellTypeReference.EntityKey = anEntityKey;
             return pvModule;
         }
@@ -328,31 +327,31 @@ namespace QuareTix.PV.DB {
             XElement batnorm = (from XElement xel in batData.Elements() where xel.Name.LocalName.Equals("BatteryTypes") select xel).FirstOrDefault();
             XElement keyXML_deSer = getKeyValueXML(batnorm);
             var aGUID = BatteryTypesNames.GetGuidForBatteryType(keyXML_deSer.Value.ToInt());
-            aBsAdptr.BatteryTypesReference.EntityKey = new EntityKey(PV_MODEL_NAMESPACE + "." + STR_Context, "BatteryTypes", aGUID);
+            aBsAdptr.BatteryTypesReference.EntityKey = new EntityKey(STR_Context + ".BatteryTypes", "ID", aGUID);
 
             // batteryapplications ref
             batnorm = (from XElement xel in batData.Elements() where xel.Name.LocalName.Equals("BatteryApplications") select xel).FirstOrDefault();
             keyXML_deSer = getKeyValueXML(batnorm);
             aGUID = BatteryApplicationsNames.GetGuidForIntId(keyXML_deSer.Value.ToInt());
-            aBsAdptr.BatteryApplicationsReference.EntityKey = new EntityKey(PV_MODEL_NAMESPACE + "." + STR_Context, "BatteryApplications", aGUID);
+            aBsAdptr.BatteryApplicationsReference.EntityKey = new EntityKey(STR_Context + ".BatteryApplications", "ID", aGUID);
 
             // batteryconst ref
             batnorm = (from XElement xel in batData.Elements() where xel.Name.LocalName.Equals("BatteryConstructions") select xel).FirstOrDefault();
             keyXML_deSer = getKeyValueXML(batnorm);
             aGUID = BatteryConstructionsNames.GetGuidForIntId(keyXML_deSer.Value.ToInt());
-            aBsAdptr.BatteryConstructionsReference.EntityKey = new EntityKey(PV_MODEL_NAMESPACE + "." + STR_Context, "BatteryConstructions", aGUID);
+            aBsAdptr.BatteryConstructionsReference.EntityKey = new EntityKey(STR_Context + ".BatteryConstructions", "ID", aGUID);
 
             // batteryfenceconst ref
             batnorm = (from XElement xel in batData.Elements() where xel.Name.LocalName.Equals("BatteryFenceConstructions") select xel).FirstOrDefault();
             keyXML_deSer = getKeyValueXML(batnorm);
             aGUID = BatteryFenceConstructionsNames.GetGuidForIntId(keyXML_deSer.Value.ToInt());
-            aBsAdptr.BatteryFenceConstructionsReference.EntityKey = new EntityKey(PV_MODEL_NAMESPACE + "." + STR_Context, "BatteryFenceConstructions", aGUID);
+            aBsAdptr.BatteryFenceConstructionsReference.EntityKey = new EntityKey(STR_Context + ".BatteryFenceConstructions", "ID", aGUID);
 
             // batterynorms ref
             batnorm = (from XElement xel in batData.Elements() where xel.Name.LocalName.Equals("BatteryNorms") select xel).FirstOrDefault();
             keyXML_deSer = getKeyValueXML(batnorm);
             aGUID = BatteryNormsNames.GetGuidForBatteryNorm(keyXML_deSer.Value.ToInt());
-            aBsAdptr.BatteryNormsReference.EntityKey = new EntityKey(PV_MODEL_NAMESPACE + "." + STR_Context, "BatteryNorms", aGUID);
+            aBsAdptr.BatteryNormsReference.EntityKey = new EntityKey(STR_Context + ".BatteryNorms", "ID", aGUID);
             return aBsAdptr;
         }
 

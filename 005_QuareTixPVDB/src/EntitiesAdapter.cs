@@ -115,7 +115,7 @@ namespace QuareTix.PV.DB
         /// </summary>
         /// <param name="localProdContext">The local prod context.</param>
         /// <param name="currentNewProduct">The current new product.</param>
-        private void UpdateOriginalProduct(PvDbContext localProdContext, Product currentNewProduct)
+        private void UpdateOriginalProduct(PvDbContext localProdContext, QuareTix.PV.Contracts.Model.Product currentNewProduct)
         {
             // Loads the child collections and the company reference from the source context. The
             // loops below and ApplyCurrentValues then see the full set of children, not only those
@@ -217,7 +217,7 @@ namespace QuareTix.PV.DB
                 }
             }
 
-            ((ObjectSet<Product>)Context.Products).ApplyCurrentValues(currentNewProduct);
+            ((ObjectSet<QuareTix.PV.Contracts.Model.Product>)Context.Products).ApplyCurrentValues(currentNewProduct);
         }
 
         /// <summary>
@@ -225,7 +225,7 @@ namespace QuareTix.PV.DB
         /// </summary>
         /// <param name="localProdContext">The local prod context.</param>
         /// <param name="newProduct">The new product.</param>
-        private void AddNewProduct(PvDbContext localProdContext, Product newProduct)
+        private void AddNewProduct(PvDbContext localProdContext, QuareTix.PV.Contracts.Model.Product newProduct)
         {
             // Child collections are loaded only when not yet loaded, so repeated calls do not
             // query the source again.
@@ -287,7 +287,7 @@ namespace QuareTix.PV.DB
         /// </summary>
         /// <param name="targetProduct">The target product.</param>
         /// <param name="sourceProduct">The source product.</param>
-        private void MergeLocalizedProductNames(Product targetProduct, Product sourceProduct)
+        private void MergeLocalizedProductNames(QuareTix.PV.Contracts.Model.Product targetProduct, QuareTix.PV.Contracts.Model.Product sourceProduct)
         {
             // This is a deferred projection over the target's own collection, so the loop
             // enumerates the live target collection.
@@ -318,7 +318,7 @@ namespace QuareTix.PV.DB
             // The path is wrapped in single quotes so that a path containing spaces or semicolons
             // stays a single Data Source value.
             string ConnectionString = string.Format("Data Source='{0}'", sdfFileName);
-            // The entity connection string combines the compact provider, the EntModel metadata
+            // The entity connection string combines the compact provider, the EfModel metadata
             // resources from any loaded assembly, and the store connection string.
             EntityConnectionStringBuilder entityBuilder = new EntityConnectionStringBuilder()
             {
@@ -326,7 +326,7 @@ namespace QuareTix.PV.DB
                 Provider = "System.Data.SqlServerCe.3.5",
 
                 //Metadata property	- the model to be used, e.g. "res://*/ProductModel.csdl|res://*/ProductModel.ssdl|res://*/ProductModel.msl"
-                Metadata = "res://*/EntModel.csdl|res://*/EntModel.ssdl|res://*/EntModel.msl",
+                Metadata = "res://*/EfModel.csdl|res://*/EfModel.ssdl|res://*/EfModel.msl",
 
                 //ProviderConnectionString property	- the underlying data source connection string
                 ProviderConnectionString = ConnectionString
@@ -793,14 +793,14 @@ namespace QuareTix.PV.DB
                     SendMessage(ProductTypeInfo._CompananyType, company.Name, Properties.Resource.RS_NeuerEintrag, alsavex_UpdateEventHandler, default(Guid), default(Guid), company.ID);
                     // The entity is created new with the local user as creator. Only the listed
                     // fields plus IsUserDefined are taken from the file.
-                    var comp = Company.CreateCompany(company.ID, company.Name, company.UpdatedAt, company.CreatedAt, Environment.UserName);
+                    var comp = QuareTix.PV.Contracts.Model.Company.CreateCompany(company.ID, company.Name, company.UpdatedAt, company.CreatedAt, Environment.UserName);
                     comp.Name = company.Name;
                     comp.IsUserDefined = company.IsUserDefined;
                     Context.CompanySet.AddObject(comp);
                 }
                 else
                 {
-                    ((ObjectSet<Company>)Context.CompanySet).ApplyCurrentValues(company);
+                    ((ObjectSet<QuareTix.PV.Contracts.Model.Company>)Context.CompanySet).ApplyCurrentValues(company);
                 }
             }
             Context.SaveChanges();
@@ -1120,7 +1120,7 @@ namespace QuareTix.PV.DB
             string entityConnString = new EntityConnectionStringBuilder()
             {
                 Provider = "System.Data.SqlServerCe",                                              
-                Metadata = "res://*/EntModel.csdl|res://*/EntModel.ssdl|res://*/EntModel.msl",
+                Metadata = "res://*/EfModel.csdl|res://*/EfModel.ssdl|res://*/EfModel.msl",
                 ProviderConnectionString = ConnectionString
             }.ToString();
 

@@ -2,7 +2,6 @@ using System.Linq.Expressions;
 using QuareTix.PV.Contracts;
 using QuareTix.PV.Contracts.Model;
 using System.Collections.Generic;
-using QuareTix.PV.Contracts.CaptionResolver;
 using QuareTix.Common;
 using System.Data.Objects;
  

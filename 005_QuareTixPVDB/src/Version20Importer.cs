@@ -155,7 +155,7 @@ namespace QuareTix.PV.DB
 
             //Zelltype setzen
             Guid zell_id = PVCellTypNames.GetGuidForCellType(mod20.PV_CellTyp.ID);
-            EntityKey ze_key = new EntityKey("PvDbContext.CellTypSet", "ID", zell_id);
+            EntityKey ze_key = new EntityKey("PvDbContext.PV_CellTypeSet", "ID", zell_id);
             module.PV_CellTypeReference.EntityKey = ze_key;
 
             //Product Attributes setzen

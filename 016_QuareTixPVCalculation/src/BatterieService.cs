@@ -5,7 +5,6 @@ using System.Linq;
 using QuareTix.Simulation;
 using System.Diagnostics;
 using System.Collections;
-using QuareTix.Simulation.Math;
 using QuareTix.PV.Contracts;
 using QuareTix.PV.Contracts.Model;
 using System.Data.Objects.DataClasses;

@@ -1,6 +1,5 @@
 using AutoMapper;
 using QuareTix.PV.Contracts;
-using QuareTix.PV.Contracts.Extensions.Model;
 using QuareTix.PV.Contracts.Model;
 using System;
 using System.Linq;

@@ -11,7 +11,7 @@ namespace QuareTix.PV.Calculation
         public DemandTariffValidator()
         {
             // The only rule is that City must be non-null.
-            RuleFor(p => p.City).NotNull();
+            RuleFor(p => p.City_1).NotNull();
         }
     }
 }

@@ -9,6 +9,16 @@ namespace QuareTix.PV.Calculation
 	{
 		private readonly object _entity;
 
+		public static string Err4 => "Fehler im STC Punkt: MPP-Spannung [ERR-4]";
+
+		public static string Err5 => "Fehler im Teillastpunkt: Uoc [ERR-5]";
+
+		public static string Err6 => "Fehler im Teillastpunkt: Isc [ERR-6]";
+
+		public static string Err7 => "Fehler im Teillastpunkt: Umpp [ERR-7]";
+
+		public static string Err8 => "Fehler im Teillastpunkt: Impp [ERR-8]";
+
 		public static string FuellFaktor => Resource.RS_Fuellfaktor;
 
 		public static string TeilFuellFaktor => Resource.RS_Fuellfaktor_bei_Teillast;
@@ -29,8 +39,8 @@ namespace QuareTix.PV.Calculation
 		}
 
 		/// <summary>
-		/// Looks up the description of a property through the field info of the "PVBattery" product
-		/// attribute, whatever type the entity is.
+		/// Looks up the description of a property through the field info of the product attribute
+		/// of the entity's class; empty when the class has none.
 		/// </summary>
 		public string GetDescription(string propertyname)
 		{
@@ -52,11 +62,11 @@ namespace QuareTix.PV.Calculation
 		}
 
 		/// <summary>
-		/// Always builds a new attribute, so the null checks in the callers never take effect here.
+		/// The product attribute of the entity's class, or null when the class has none.
 		/// </summary>
 		private AlsavexProduct3Attribute getAlsavexProductAttribute()
 		{
-			return new AlsavexProduct3Attribute("PVBattery");
+			return (AlsavexProduct3Attribute)System.Attribute.GetCustomAttribute(_entity.GetType(), typeof(AlsavexProduct3Attribute));
 		}
 
 		/// <summary>

@@ -7,21 +7,12 @@ using System.Data.Entity;
 using System.Xml;
 using System.Xml.Linq;
 using QuareTix.Simulation;
-using QuareTix.Simulation.IO;
-using QuareTix.SimulationElectricalSystems.TestBench;
-using QuareTix.Simulation.Information;
 using System.Reflection;
-using QuareTix.SimulationElectricalSystems.Model.Interfaces;
-using QuareTix.SimulationElectricalSystems.Model;
-using QuareTix.Simulation.Math;
 using AutoMapper;
 using QuareTix.PV.ViewModels;
 using FluentValidation.Results;
-using QuareTix.PV.Validation;
-using QuareTix.PV.Serialization.Wrapper;
 using QuareTix.Common;
 using QuareTix.PV.Calculation.Simulation;
-using QuareTix.SimulationElectricalSystems.Model.Converter.Curves;
 
 namespace QuareTix.PV.Calculation
 {

@@ -10,7 +10,6 @@ using System.Linq;
 using QuareTix.Common;
 using QuareTix.PV.Contracts;
 using QuareTix.PV.Contracts.Model;
-using QuareTix.PV.Contracts.Model.PropertyCalculate;
 using AutoMapper;
 using QuareTix.PV.DB;
 using QuareTix.PV.ViewModels;

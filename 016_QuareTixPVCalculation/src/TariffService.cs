@@ -126,7 +126,7 @@ namespace QuareTix.PV.Calculation
                     TariffRangeValue rangeValue = concept.TariffRangeValues.FirstOrDefault();
                     switch (concept.Concept)
                     {
-                        case (int)DemandTariffConcept.Basic:
+                        case (int)DemandTariffConcept.Base:
 #pragma warning disable 612
                             vm.BaseTariff = rangeValue.Value.Value;
 #pragma warning restore 612
@@ -303,7 +303,7 @@ namespace QuareTix.PV.Calculation
                             }
                             break;
 
-                        case ProductionTariffConcept.Roughage:
+                        case ProductionTariffConcept.Generation:
                             model.GenerationTariff.TariffUnit = GetLocalizedTariffUnit(concept.TariffUnit);
                             model.GenerationTariff.IsExpense = concept.IsExpense_;
                              foreach (var range in rangeValues)
@@ -703,7 +703,7 @@ namespace QuareTix.PV.Calculation
                 TariffRangeValue rangeValue = concept.TariffRangeValues.FirstOrDefault();
                 switch (concept.Concept)
                 {
-                    case (int)DemandTariffConcept.Basic:
+                    case (int)DemandTariffConcept.Base:
 #pragma warning disable 612
                         rangeValue.Value = demandTariffViewModel.BaseTariff;
 #pragma warning restore 612

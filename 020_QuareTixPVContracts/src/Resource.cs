@@ -1381,6 +1381,158 @@ namespace QuareTix.PV.Contracts
                 return ResourceManager.GetString("RS_Zusatzgeneratoren", resourceCulture);
             }
         }
+        /// <summary>
+        ///   Sucht eine lokalisierte Zeichenfolge, die A ähnelt.
+        /// </summary>
+        internal static string RS_A {
+            get {
+                return ResourceManager.GetString("RS_A", resourceCulture);
+            }
+        }
+        
+        /// <summary>
+        ///   Sucht eine lokalisierte Zeichenfolge, die Own data set value ähnelt.
+        /// </summary>
+        internal static string RS_EigenerDatensatzWert {
+            get {
+                return ResourceManager.GetString("RS_EigenerDatensatzWert", resourceCulture);
+            }
+        }
+        
+        /// <summary>
+        ///   Sucht eine lokalisierte Zeichenfolge, die J/(kg K) ähnelt.
+        /// </summary>
+        internal static string RS_JkgK {
+            get {
+                return ResourceManager.GetString("RS_JkgK", resourceCulture);
+            }
+        }
+        
+        /// <summary>
+        ///   Sucht eine lokalisierte Zeichenfolge, die No entry ähnelt.
+        /// </summary>
+        internal static string RS_KeinEintrag {
+            get {
+                return ResourceManager.GetString("RS_KeinEintrag", resourceCulture);
+            }
+        }
+        
+        /// <summary>
+        ///   Sucht eine lokalisierte Zeichenfolge, die %/°C ähnelt.
+        /// </summary>
+        internal static string RS_PercentPerC {
+            get {
+                return ResourceManager.GetString("RS_PercentPerC", resourceCulture);
+            }
+        }
+        
+        /// <summary>
+        ///   Sucht eine lokalisierte Zeichenfolge, die % ähnelt.
+        /// </summary>
+        internal static string RS_Prozent {
+            get {
+                return ResourceManager.GetString("RS_Prozent", resourceCulture);
+            }
+        }
+        
+        /// <summary>
+        ///   Sucht eine lokalisierte Zeichenfolge, die s ähnelt.
+        /// </summary>
+        internal static string RS_S {
+            get {
+                return ResourceManager.GetString("RS_S", resourceCulture);
+            }
+        }
+        
+        /// <summary>
+        ///   Sucht eine lokalisierte Zeichenfolge, die V ähnelt.
+        /// </summary>
+        internal static string RS_V {
+            get {
+                return ResourceManager.GetString("RS_V", resourceCulture);
+            }
+        }
+        
+        /// <summary>
+        ///   Sucht eine lokalisierte Zeichenfolge, die W ähnelt.
+        /// </summary>
+        internal static string RS_W {
+            get {
+                return ResourceManager.GetString("RS_W", resourceCulture);
+            }
+        }
+        
+        /// <summary>
+        ///   Sucht eine lokalisierte Zeichenfolge, die 0 ähnelt.
+        /// </summary>
+        internal static string RS_Zahl {
+            get {
+                return ResourceManager.GetString("RS_Zahl", resourceCulture);
+            }
+        }
+        
+        /// <summary>
+        ///   Sucht eine lokalisierte Zeichenfolge, die pcs. ähnelt.
+        /// </summary>
+        internal static string RS_cnt {
+            get {
+                return ResourceManager.GetString("RS_cnt", resourceCulture);
+            }
+        }
+        
+        /// <summary>
+        ///   Sucht eine lokalisierte Zeichenfolge, die kW ähnelt.
+        /// </summary>
+        internal static string RS_kW {
+            get {
+                return ResourceManager.GetString("RS_kW", resourceCulture);
+            }
+        }
+        
+        /// <summary>
+        ///   Sucht eine lokalisierte Zeichenfolge, die kg ähnelt.
+        /// </summary>
+        internal static string RS_kg {
+            get {
+                return ResourceManager.GetString("RS_kg", resourceCulture);
+            }
+        }
+        
+        /// <summary>
+        ///   Sucht eine lokalisierte Zeichenfolge, die mOhm ähnelt.
+        /// </summary>
+        internal static string RS_mOhm {
+            get {
+                return ResourceManager.GetString("RS_mOhm", resourceCulture);
+            }
+        }
+        
+        /// <summary>
+        ///   Sucht eine lokalisierte Zeichenfolge, die mm ähnelt.
+        /// </summary>
+        internal static string RS_mm {
+            get {
+                return ResourceManager.GetString("RS_mm", resourceCulture);
+            }
+        }
+        
+        /// <summary>
+        ///   Sucht eine lokalisierte Zeichenfolge, die  ähnelt.
+        /// </summary>
+        internal static string RS_ohneWert {
+            get {
+                return ResourceManager.GetString("RS_ohneWert", resourceCulture);
+            }
+        }
+        
+        /// <summary>
+        ///   Sucht eine lokalisierte Zeichenfolge, die transformerless ähnelt.
+        /// </summary>
+        internal static string RS_trafoLosX {
+            get {
+                return ResourceManager.GetString("RS_trafoLosX", resourceCulture);
+            }
+        }
     }
 #pragma warning restore 1591
 }

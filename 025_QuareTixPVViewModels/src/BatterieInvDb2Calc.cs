@@ -3,7 +3,6 @@ namespace QuareTix.PV.ViewModels
     #region using
     using System;
     using System.Collections.Generic;
-    using QuareTix.PV.Model;
     using QuareTix.Common;
     #endregion
 

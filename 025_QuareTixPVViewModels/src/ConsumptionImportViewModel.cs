@@ -6,8 +6,6 @@ namespace QuareTix.PV.ViewModels
     using System.Windows;
     using System.Windows.Input;
     using System.Collections.Generic;
-    using QuareTix.PV.Model;
-    using QuareTix.Common.Messaging;
     using QuareTix.Common;
 
     using System.Globalization;

@@ -1,7 +1,5 @@
 using System.Collections.Generic;
 using System.Windows.Input;
-using QuareTix.PV.Databases.Data;
-using QuareTix.Common.WPF;
 
 namespace QuareTix.PV.ViewModels
 {

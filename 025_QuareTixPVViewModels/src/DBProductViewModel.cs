@@ -1,6 +1,5 @@
 using System.Collections.Generic;
 using System.Windows;
-using QuareTix.PV.Databases.Data;
 
 namespace QuareTix.PV.ViewModels
 {

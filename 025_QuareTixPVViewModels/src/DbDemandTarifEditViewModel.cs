@@ -2,7 +2,6 @@ using System;
 using System.Collections.Generic;
 using System.Linq;
 using System.Windows.Input;
-using QuareTix.PV.ViewModels.Properties;
 
 namespace QuareTix.PV.ViewModels
 {

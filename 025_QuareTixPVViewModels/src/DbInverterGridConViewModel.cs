@@ -1,7 +1,3 @@
-using QuareTix.Basics;
-using QuareTix.PV.Model.Solver.MNA;
-using QuareTix.PV.Model.Solver.Mppt;
-using QuareTix.PV.Model.Systems;
 using System;
 using System.Collections.Generic;
 using System.Collections.ObjectModel;

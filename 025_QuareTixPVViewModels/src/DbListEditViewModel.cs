@@ -1,5 +1,3 @@
-using QuareTix.Basics;
-using QuareTix.PV.Model.Basics;
 using System;
 using System.Collections.Generic;
 using System.Windows.Input;

@@ -1,4 +1,3 @@
-using QuareTix.Common.WPF;
 
 namespace QuareTix.PV.ViewModels
 {

@@ -12,18 +12,7 @@ namespace QuareTix.PV.DB.Version20
     using System.Xml;
     using System.Xml.Linq;
     using QuareTix.Common;
-    using QuareTix.Common.Contracts;
-    using QuareTix.Common.Contracts.Dimension;
-    using QuareTix.Common.Logging;
-    using QuareTix.Common.Services;
-    using QuareTix.Contracts.Archive;
-    using QuareTix.Contracts.IO;
-    using QuareTix.Contracts.Model.Hardware;
-    using QuareTix.Contracts.Model.SimInput;
     using QuareTix.PV.Contracts.Model;
-    using QuareTix.PV.Contracts.Model.ChartData;
-    using QuareTix.PV.Contracts.Model.ChartData.Profiles;
-    using QuareTix.PV.Contracts.Model.SimInput;
 
     /// <summary>
     /// extensions for the ef project

@@ -10,10 +10,6 @@ namespace QuareTix.PV.DB.Version20
     using QuareTix.Common;
     using QuareTix.PV.Contracts;
     using QuareTix.PV.Contracts.Model;
-    using QuareTix.PV.Contracts.Model.ChartData;
-    using QuareTix.PV.Contracts.Model.ChartData.Profiles;
-    using QuareTix.PV.Contracts.Model.SimInput;
-    using QuareTix.PV.Contracts.Model.SimInput.InputParameters;
 
     /// <summary>
     /// a solar cell type with the modules that use it

@@ -197,6 +197,8 @@ namespace QuareTix.PV.DB.Version20
         public static string _DB_Winkelk = "Winkelk";
 
         public static string _DB_Zelltyp = "Zelltyp";
+        public static string _DB_ParallelBetrieb = "Parallelbetrieb";
+        public static string _DB_ZellGroesse_ID = "ZellGroesse_ID";
 
         /// <summary>
         /// Lower-case first letters are kept as stored. Name matching may be case-sensitive

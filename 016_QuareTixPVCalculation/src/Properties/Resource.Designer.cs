@@ -729,5 +729,32 @@ namespace QuareTix.PV.Calculation.Properties {
                 return ResourceManager.GetString("RS_zB_Kinos", resourceCulture);
             }
         }
+        
+        /// <summary>
+        ///   Sucht eine lokalisierte Zeichenfolge, die * ähnelt.
+        /// </summary>
+        internal static string RS_WKK {
+            get {
+                return ResourceManager.GetString("RS_WKK", resourceCulture);
+            }
+        }
+        
+        /// <summary>
+        ///   Sucht eine lokalisierte Zeichenfolge, die € ähnelt.
+        /// </summary>
+        internal static string RS_Euro {
+            get {
+                return ResourceManager.GetString("RS_Euro", resourceCulture);
+            }
+        }
+        
+        /// <summary>
+        ///   Sucht eine lokalisierte Zeichenfolge, die % ähnelt.
+        /// </summary>
+        internal static string RS_Prozent {
+            get {
+                return ResourceManager.GetString("RS_Prozent", resourceCulture);
+            }
+        }
     }
 }

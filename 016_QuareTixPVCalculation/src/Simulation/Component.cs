@@ -10,7 +10,7 @@ namespace QuareTix.PV.Calculation.Simulation
     /// <summary>
     /// Both constructors create all four lists, so the Add methods need no null checks.
     /// </summary>
-    public class Component : IComponent
+    public class Component : QuareTix.Simulation.ObjectInterface.IComponent
     {
         #region Attributes
 

@@ -2,12 +2,6 @@ using System.Collections.Generic;
 using System.Runtime.CompilerServices;
 using System.Data.Entity;
 using QuareTix.Simulation;
-using QuareTix.Simulation.IO;
-using QuareTix.SimulationElectricalSystems.TestBench;
-using QuareTix.Simulation.Information;
-using QuareTix.SimulationElectricalSystems.Model.Interfaces;
-using QuareTix.SimulationElectricalSystems.Model;
-using QuareTix.Simulation.Math;
 using AutoMapper;
 using QuareTix.PV.ViewModels;
 

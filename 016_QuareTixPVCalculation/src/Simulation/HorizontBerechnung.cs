@@ -1,17 +1,8 @@
 using System.Collections.Generic;
 using QuareTix.Simulation;
-using QuareTix.Simulation.PPhysics.PPhysicalUnits;
-using QuareTix.Simulation.Structs;
-using QuareTix.Simulation.VariableSetsValues;
-using QuareTix.Simulation.Sets;
 
-using QuareTix.SimulationGeneral.VariableSetsValues;
 using QuareTix.SimulationGeneral;
 using QuareTix.SimulationGeneral.Methods;
-using QuareTix.SimulationGeneral.VariableSetElectricalDevices;
-using QuareTix.SimulationGeneral.VariableSetsValuesDefinitions;
-using QuareTix.SimulationGeneral.RegCmpB;
-using QuareTix.SimulationGeneral.RegCmpBDefinitions;
 using System.Runtime.CompilerServices;
 namespace QuareTix.PV.Calculation.Simulation
 {

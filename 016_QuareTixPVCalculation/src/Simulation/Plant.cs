@@ -6,7 +6,6 @@ namespace QuareTix.PV.Calculation.Simulation
     using System;
     using System.Collections.Generic;
 
-    using QuareTix.PV.Contracts.Entities;
     using QuareTix.Common;
 
     /// <summary>

@@ -51,6 +51,11 @@ namespace QuareTix.PV.Calculation.Simulation
         public static string pn_Aufstellwinkel = "Aufstellwinkel (°, 0 oben)";
         public static string pn_Ausrichtung = "Ausrichtung (°, 180 Süden)";
         public static string pn_Albedo = "Albedo";
+        /// <summary>
+        /// Name of the voltage result of a component and the ID attribute of a cosmetics node.
+        /// </summary>
+        public static string U = "U";
+        public static string ID = "ID";
         public static string pn_ID ="ID";
         public static string pn_ID_Bilanz = "ID (für Bilanz)";
         public static string pn_RefModID_Bilanz = "RefPVModulID (für Bilanz)";

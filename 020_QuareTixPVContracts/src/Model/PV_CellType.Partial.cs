@@ -1,7 +1,6 @@
 using System.Data.Objects.DataClasses;
 using System.Runtime.CompilerServices;
 using System.Xml.Serialization;
-using QuareTix.PV.ViewModels.Constants;
 
 namespace QuareTix.PV.Contracts.Model
 {

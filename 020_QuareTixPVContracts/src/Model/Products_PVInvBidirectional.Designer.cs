@@ -8,8 +8,8 @@ namespace QuareTix.PV.Contracts.Model
 	[global::System.Data.Objects.DataClasses.EdmEntityType(NamespaceName="QuareTix.DB.PV3", Name="Products_PVInvBidirectional")]
 	[global::System.Runtime.Serialization.DataContractAttribute(IsReference=true, Namespace="")]
 	[global::System.Serializable()]
-	[global::QuareTix.Common.AlsavexProduct3("73756A42-891A-4631-8F1A-F9567BE721CE")]
-	public class Products_PVInvBidirectional : Product, global::QuareTix.Common.Data.Model.IProduct
+	[global::QuareTix.PV.Contracts.AlsavexProduct3("73756A42-891A-4631-8F1A-F9567BE721CE")]
+	public class Products_PVInvBidirectional : Product, global::QuareTix.PV.Contracts.IProduct
 	{
 		#region Factory Method
 

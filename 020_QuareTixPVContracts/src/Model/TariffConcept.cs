@@ -4,7 +4,7 @@ using System.ComponentModel;
 using System.Xml.Serialization;
 using System.Runtime.Serialization;
 
-[assembly: EdmRelationship("QuareTix.DB.PV3", "FK_Tariffs_TariffConcepts", "Tariff", System.Data.Metadata.Edm.RelationshipMultiplicity.One, typeof(QuareTix.PV.Contracts.Model.Tariff), "TariffConcepts", System.Data.Metadata.Edm.RelationshipMultiplicity.Many, typeof(QuareTix.PV.Contracts.Model.TariffConcept), true)]
+[assembly: EdmRelationship("QuareTix.DB.PV3", "FK_Tariffs_TariffConcepts", "Tariff", System.Data.Metadata.Edm.RelationshipMultiplicity.One, typeof(QuareTix.PV.Contracts.Model.Tariff), "TariffConcept", System.Data.Metadata.Edm.RelationshipMultiplicity.Many, typeof(QuareTix.PV.Contracts.Model.TariffConcept), true)]
 [assembly: EdmRelationship("QuareTix.DB.PV3", "FK_TariffConcepts_TariffRangeValues", "TariffConcept", System.Data.Metadata.Edm.RelationshipMultiplicity.One, typeof(QuareTix.PV.Contracts.Model.TariffConcept), "TariffRangeValue", System.Data.Metadata.Edm.RelationshipMultiplicity.Many, typeof(QuareTix.PV.Contracts.Model.TariffRangeValue), true)]
 
 namespace QuareTix.PV.Contracts.Model

@@ -1,0 +1,1 @@
+CREATE TABLE [ImportedConsumption] ([ID] UNIQUEIDENTIFIER NOT NULL, [Version] INT, [Name] NVARCHAR(4000) NOT NULL, [Description] NVARCHAR(4000), [CreatedBy] NVARCHAR(4000), [CreatedAt] DATETIME NOT NULL, [UpdatedBy] NVARCHAR(4000), [UpdatedAt] DATETIME NOT NULL, [IsUserDefined] BIT, [NumberOfDays] INT, [Intervall] INT, [Values] IMAGE, PRIMARY KEY ([ID]));

@@ -1,0 +1,23 @@
+// Stand-ins for the obfuscator's helper classes that Model/Company.cs calls (their code is absent).
+// The string table is not decoded: each number gives an opaque placeholder made from it.
+namespace LZisBA7fw3Amwpb2aI
+{
+    internal static class D94wmrHRuMvCY3L0Aq
+    {
+        internal static string QLN8KTLnZ6(int id)
+        {
+            return "S" + id;
+        }
+    }
+}
+
+namespace NEiydwr5Xw3oZNg7Zc
+{
+    internal static class GVd9yjXN3jMqkMqDAi
+    {
+        /// <summary>Start-up hook of the obfuscator; nothing to start here.</summary>
+        internal static void diyvaldzPmEMU()
+        {
+        }
+    }
+}
