@@ -86,8 +86,11 @@ namespace Infragistics.Win
         {
             if (control == null)
                 return;
-            if (!backColor.IsEmpty && (backColor.A == 255 || control is ContainerControl || control is Panel || control is Label || control is ButtonBase))
-                control.BackColor = backColor;
+            if (!backColor.IsEmpty)
+            {
+                // Controls that cannot show a see-through colour refuse it; they keep theirs.
+                try { control.BackColor = backColor; } catch (ArgumentException) { }
+            }
             if (!foreColor.IsEmpty)
                 control.ForeColor = foreColor;
         }

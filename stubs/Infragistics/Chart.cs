@@ -1,45 +1,55 @@
-// Replacement written for QuareTix PV: the Infragistics.Win.UltraWinChart chart control. It is a
-// System.Windows.Forms.DataVisualization chart that turns the settings objects of ChartModel.cs
-// and the bound DataTable into chart areas, series, titles and legend. Own code, written from
-// the project's callers.
+// Replacement written for QuareTix PV: the Infragistics.Win.UltraWinChart chart control. Mono's
+// System.Windows.Forms.DataVisualization is a non-working shell (adding a chart area throws
+// NotImplementedException), so this control draws with GDI+ itself: titles, legend, axes with
+// grid lines, and column, line, area and scatter-line series from the bound DataTable, with
+// tooltips. Own code, written from the project's callers.
 using System;
 using System.Collections;
+using System.Collections.Generic;
+using System.ComponentModel;
 using System.Data;
 using System.Drawing;
-using System.IO;
+using System.Drawing.Drawing2D;
+using System.Globalization;
 using System.Linq;
 using System.Text.RegularExpressions;
 using System.Windows.Forms;
-using System.Windows.Forms.DataVisualization.Charting;
 using Infragistics.UltraChart.Resources;
 using Infragistics.UltraChart.Resources.Appearance;
 using Infragistics.UltraChart.Shared.Styles;
-using DvLegend = System.Windows.Forms.DataVisualization.Charting.Legend;
-using DvSeries = System.Windows.Forms.DataVisualization.Charting.Series;
-using DvTitle = System.Windows.Forms.DataVisualization.Charting.Title;
-using TextOrientation = Infragistics.UltraChart.Shared.Styles.TextOrientation;
 
 namespace Infragistics.Win.UltraWinChart
 {
-    /// <summary>Draws the bound table: each data row is a series, each numeric column a point
-    /// (SwapRowsAndColumns turns this round); scatter-line charts draw X/Y columns.</summary>
-    public class UltraChart : Chart
+    /// <summary>Draws the bound table: each data row is a series and each numeric column a
+    /// category (SwapRowsAndColumns turns this round); scatter-line charts draw X/Y columns.</summary>
+    public class UltraChart : Control, ISupportInitialize
     {
+        private enum Kind { Column, Line, Area, Point }
+
+        private sealed class PlotSeries
+        {
+            internal string Label;
+            internal string LegendText;
+            internal Color Color;
+            internal Kind Kind;
+            internal double[] X;
+            internal double[] Y;
+        }
+
         private ChartType chartType = ChartType.ColumnChart;
+        private readonly ToolTip toolTip = new ToolTip();
+        private string lastTip;
+        private List<PlotSeries> series = new List<PlotSeries>();
+        private string[] categories = new string[0];
         private bool dirty = true;
-        private bool rebuildQueued;
+        private List<(RectangleF area, string text)> hitAreas = new List<(RectangleF, string)>();
 
         public UltraChart()
         {
-            Forward(Axis);
-            Forward(ColorModel);
-            Forward(ColumnChart);
-            Forward(Data);
-            Forward(Legend);
-            Forward(ScatterLineChart);
-            Forward(TitleBottom);
-            Forward(TitleLeft);
-            Forward(TitleTop);
+            SetStyle(ControlStyles.AllPaintingInWmPaint | ControlStyles.OptimizedDoubleBuffer | ControlStyles.ResizeRedraw | ControlStyles.UserPaint, true);
+            BackColor = Color.White;
+            foreach (ChartSettings s in new ChartSettings[] { Axis, ColorModel, ColumnChart, Data, Legend, ScatterLineChart, TitleBottom, TitleLeft, TitleTop })
+                s.Changed += (o, e) => Changed();
             TitleLeft.Visible = TitleBottom.Visible = false;
             Size = new Size(400, 300);
         }
@@ -67,158 +77,64 @@ namespace Infragistics.Win.UltraWinChart
             set { chartType = value; Changed(); }
         }
 
-        public new object DataSource
+        public object DataSource
         {
             get => Data.DataSource;
             set => Data.DataSource = value;
         }
 
-        public new void DataBind() => Data.DataBind();
+        public void DataBind() => Data.DataBind();
+
+        public void BeginInit() { }
+        public void EndInit() => Changed();
 
         /// <summary>Puts a picture of the chart on the clipboard.</summary>
         public void CopyToClipboard()
         {
-            RebuildNow();
-            using (var stream = new MemoryStream())
+            using (var bitmap = new Bitmap(Math.Max(1, Width), Math.Max(1, Height)))
             {
-                SaveImage(stream, ChartImageFormat.Png);
-                stream.Position = 0;
-                using (var image = Image.FromStream(stream))
-                    Clipboard.SetImage(new Bitmap(image));
+                using (var g = Graphics.FromImage(bitmap))
+                    Draw(g, new Rectangle(0, 0, bitmap.Width, bitmap.Height));
+                Clipboard.SetImage(bitmap);
             }
         }
-
-        private void Forward(ChartSettings settings) => settings.Changed += (s, e) => Changed();
 
         private void Changed()
         {
             dirty = true;
-            if (IsHandleCreated && !rebuildQueued && !IsDisposed)
-            {
-                rebuildQueued = true;
-                BeginInvoke((MethodInvoker)RebuildNow);
-            }
-        }
-
-        protected override void OnHandleCreated(EventArgs e)
-        {
-            base.OnHandleCreated(e);
-            RebuildNow();
+            Invalidate();
         }
 
         protected override void OnPaint(PaintEventArgs e)
         {
-            if (dirty)
-                RebuildNow();
             base.OnPaint(e);
+            Draw(e.Graphics, ClientRectangle);
         }
 
-        private void RebuildNow()
+        protected override void OnMouseMove(MouseEventArgs e)
         {
-            rebuildQueued = false;
-            if (!dirty || IsDisposed)
-                return;
-            dirty = false;
-            // Items are removed one by one: the collections' Clear fails under Mono.
-            while (Series.Count > 0)
-                Series.RemoveAt(Series.Count - 1);
-            while (Titles.Count > 0)
-                Titles.RemoveAt(Titles.Count - 1);
-            BorderlineColor = Border.Color;
-            BorderlineWidth = Math.Max(0, Border.Thickness);
-            BorderlineDashStyle = Border.Thickness > 0 ? ChartDashStyle.Solid : ChartDashStyle.NotSet;
-
-            // The area and legend are kept and reset (clearing the collections fails under Mono).
-            if (ChartAreas.Count == 0)
-                ChartAreas.Add(new ChartArea("Default"));
-            var area = ChartAreas[0];
-            area.AxisX.Minimum = area.AxisX.Maximum = area.AxisY.Minimum = area.AxisY.Maximum = double.NaN;
-            area.AxisX.Interval = area.AxisY.Interval = 0;
-            if (!Axis.BackColor.IsEmpty)
-                area.BackColor = Axis.BackColor;
-            ApplyAxis(area.AxisX, Axis.X, false);
-            ApplyAxis(area.AxisY, Axis.Y, true);
-            area.AxisY.IsStartedFromZero = Data.ZeroAligned || chartType == ChartType.ColumnChart;
-
-            AddTitle(TitleTop, Docking.Top, TextOrientation.Horizontal);
-            AddTitle(TitleLeft, Docking.Left, TextOrientation.VerticalLeftFacing);
-            AddTitle(TitleBottom, Docking.Bottom, TextOrientation.Horizontal);
-
-            if (Legends.Count == 0)
-                Legends.Add(new DvLegend("Default"));
-            var legend = Legends[0];
-            legend.Enabled = Legend.Visible;
-            legend.Docking = Legend.Location == LegendLocation.Bottom ? Docking.Bottom : Legend.Location == LegendLocation.Top ? Docking.Top
-                : Legend.Location == LegendLocation.Left ? Docking.Left : Docking.Right;
-            legend.BackColor = Legend.BackgroundColor;
-            legend.BorderColor = Legend.BorderColor;
-            legend.BorderWidth = Legend.BorderThickness;
-            legend.MaximumAutoSize = Math.Max(5, Math.Min(100, Legend.SpanPercentage * 2));
-            if (Legend.Font != null)
-                legend.Font = Legend.Font;
-
-            if (chartType == ChartType.ScatterLineChart || chartType == ChartType.ScatterChart)
-                AddScatterSeries();
-            else
-                AddTableSeries();
-
-            for (int i = 0; i < Series.Count; i++)
+            base.OnMouseMove(e);
+            string tip = null;
+            foreach (var (area, text) in hitAreas)
             {
-                if (Series[i].Color.IsEmpty)
-                    Series[i].Color = ColorModel.ColorOf(i, Series.Count);
+                if (area.Contains(e.Location))
+                    tip = text;
+            }
+            if (tip != lastTip)
+            {
+                lastTip = tip;
+                toolTip.SetToolTip(this, tip);
             }
         }
 
-        private void AddTitle(TitleAppearance t, Docking docking, TextOrientation orientation)
+        protected override void Dispose(bool disposing)
         {
-            if (!t.Visible || string.IsNullOrEmpty(t.Text))
-                return;
-            var title = new DvTitle(t.Text)
-            {
-                Docking = docking,
-                ForeColor = t.FontColor,
-                Alignment = t.HorizontalAlign == StringAlignment.Near ? ContentAlignment.MiddleLeft
-                    : t.HorizontalAlign == StringAlignment.Far ? ContentAlignment.MiddleRight : ContentAlignment.MiddleCenter,
-                TextOrientation = orientation == TextOrientation.VerticalLeftFacing
-                    ? System.Windows.Forms.DataVisualization.Charting.TextOrientation.Rotated270
-                    : System.Windows.Forms.DataVisualization.Charting.TextOrientation.Horizontal,
-            };
-            if (t.Font != null)
-                title.Font = t.Font;
-            Titles.Add(title);
+            if (disposing)
+                toolTip.Dispose();
+            base.Dispose(disposing);
         }
 
-        private static void ApplyAxis(System.Windows.Forms.DataVisualization.Charting.Axis axis, AxisItem item, bool valueAxis)
-        {
-            axis.Enabled = item.Visible ? AxisEnabled.True : AxisEnabled.False;
-            axis.LineColor = item.LineColor;
-            axis.LineWidth = Math.Max(0, item.LineThickness);
-            axis.MajorGrid.Enabled = item.MajorGridLines.Visible;
-            axis.MajorGrid.LineColor = Color.FromArgb(item.MajorGridLines.AlphaLevel, item.MajorGridLines.Color);
-            axis.MajorGrid.LineDashStyle = item.MajorGridLines.DrawStyle == LineDrawStyle.Dot ? ChartDashStyle.Dot
-                : item.MajorGridLines.DrawStyle == LineDrawStyle.Dash ? ChartDashStyle.Dash : ChartDashStyle.Solid;
-            axis.MinorGrid.Enabled = item.MinorGridLines.Visible;
-            axis.MinorGrid.LineColor = item.MinorGridLines.Color;
-            axis.IsLogarithmic = item.NumericAxisType == NumericAxisType.Logarithmic;
-            axis.LabelStyle.Enabled = item.Labels.Visible;
-            axis.LabelStyle.Font = item.Labels.Font;
-            axis.LabelStyle.ForeColor = item.Labels.FontColor;
-            axis.LabelStyle.Angle = item.Labels.Orientation == TextOrientation.Vertical ? -90
-                : item.Labels.Orientation == TextOrientation.VerticalLeftFacing ? 90
-                : item.Labels.Orientation == TextOrientation.Custom ? -item.Labels.OrientationAngle : 0;
-            var format = Regex.Match(item.Labels.ItemFormatString ?? string.Empty, "<DATA_VALUE:([^>]*)>");
-            if (valueAxis && format.Success)
-                axis.LabelStyle.Format = format.Groups[1].Value;
-            if (item.RangeType == AxisRangeType.Custom && item.RangeMax > item.RangeMin)
-            {
-                axis.Minimum = item.RangeMin;
-                axis.Maximum = item.RangeMax;
-                if (item.TickmarkInterval > 0)
-                    axis.Interval = item.TickmarkInterval;
-            }
-            else if (!valueAxis)
-                axis.Interval = 1;
-        }
+        // ---- data ----
 
         private static bool IsNumeric(Type t)
         {
@@ -230,25 +146,41 @@ namespace Infragistics.Win.UltraWinChart
         {
             if (v == null || v is DBNull)
                 return double.NaN;
-            try { return Convert.ToDouble(v, System.Globalization.CultureInfo.InvariantCulture); }
+            try { return Convert.ToDouble(v, CultureInfo.InvariantCulture); }
             catch (Exception) { return double.NaN; }
         }
 
-        private SeriesChartType SeriesType(int seriesIndex)
+        private Kind KindOf(int seriesIndex)
         {
             switch (chartType)
             {
-                case ChartType.LineChart: return SeriesChartType.Line;
-                case ChartType.AreaChart: return SeriesChartType.Area;
-                case ChartType.BarChart: return SeriesChartType.Bar;
-                case ChartType.StackColumnChart: return SeriesChartType.StackedColumn;
-                case ChartType.PieChart: return SeriesChartType.Pie;
-                case ChartType.ColumnLineChart: return seriesIndex == 0 ? SeriesChartType.Column : SeriesChartType.Line;
-                default: return SeriesChartType.Column;
+                case ChartType.LineChart: return Kind.Line;
+                case ChartType.AreaChart: return Kind.Area;
+                case ChartType.ColumnLineChart: return seriesIndex == 0 ? Kind.Column : Kind.Line;
+                case ChartType.ScatterChart:
+                case ChartType.ScatterLineChart: return Kind.Point;
+                default: return Kind.Column;
             }
         }
 
-        private void AddTableSeries()
+        private void BuildSeries()
+        {
+            dirty = false;
+            series = new List<PlotSeries>();
+            categories = new string[0];
+            if (chartType == ChartType.ScatterLineChart || chartType == ChartType.ScatterChart)
+                BuildScatterSeries();
+            else
+                BuildTableSeries();
+            for (int i = 0; i < series.Count; i++)
+            {
+                var c = ColorModel.ColorOf(i, series.Count);
+                series[i].Color = series[i].Kind == Kind.Area ? Color.FromArgb(Math.Min((int)c.A, 190), c) : c;
+                series[i].LegendText = LegendText(series[i].Label);
+            }
+        }
+
+        private void BuildTableSeries()
         {
             var table = Data.BoundTable;
             if (table == null)
@@ -261,141 +193,397 @@ namespace Infragistics.Win.UltraWinChart
 
             if (!Data.SwapRowsAndColumns)
             {
+                categories = numeric.Select(c => c.ColumnName).ToArray();
                 for (int r = 0; r < rows.Count; r++)
-                {
-                    var s = NewSeries(RowLabel(r), Series.Count);
-                    foreach (var c in numeric)
-                        AddPoint(s, c.ColumnName, ToDouble(rows[r][c]));
-                    Series.Add(s);
-                }
+                    series.Add(new PlotSeries { Label = RowLabel(r), Kind = KindOf(r), Y = numeric.Select(c => ToDouble(rows[r][c])).ToArray() });
             }
             else
             {
-                foreach (var c in numeric)
-                {
-                    var s = NewSeries(c.ColumnName, Series.Count);
-                    for (int r = 0; r < rows.Count; r++)
-                        AddPoint(s, RowLabel(r), ToDouble(rows[r][c]));
-                    Series.Add(s);
-                }
+                categories = Enumerable.Range(0, rows.Count).Select(RowLabel).ToArray();
+                for (int c = 0; c < numeric.Count; c++)
+                    series.Add(new PlotSeries { Label = numeric[c].ColumnName, Kind = KindOf(c), Y = rows.Select(r => ToDouble(r[numeric[c]])).ToArray() });
             }
         }
 
-        private static void AddPoint(DvSeries s, string label, double value)
-        {
-            int i = s.Points.AddXY(label, double.IsNaN(value) ? 0 : value);
-            if (double.IsNaN(value))
-                s.Points[i].IsEmpty = true;
-        }
-
-        private DvSeries NewSeries(string label, int index)
-        {
-            var s = new DvSeries("S" + index)
-            {
-                ChartType = SeriesType(index),
-                LegendText = LegendText(label),
-                ToolTip = ToolTip(),
-                BorderWidth = 2,
-            };
-            if (s.ChartType == SeriesChartType.Column || s.ChartType == SeriesChartType.StackedColumn)
-                s["PointWidth"] = Math.Max(0.1, Math.Min(1.0, 0.9 - 0.1 * ColumnChart.ColumnSpacing)).ToString(System.Globalization.CultureInfo.InvariantCulture);
-            if (chartType == ChartType.AreaChart)
-                s.Color = Color.FromArgb(Math.Min((int)ColorModel.AlphaLevel, 200), ColorModel.ColorOf(index, Math.Max(1, index + 1)));
-            return s;
-        }
-
-        private string LegendText(string label)
-        {
-            string format = string.IsNullOrEmpty(Legend.FormatString) ? "<ITEM_LABEL>" : Legend.FormatString;
-            var context = new Hashtable { { "ITEM_LABEL", label }, { "SERIES_LABEL", label }, { "LabelData", label } };
-            string text = Regex.Replace(format, "<([^>:]+)(:[^>]*)?>", m =>
-            {
-                string key = m.Groups[1].Value;
-                if (key == "ITEM_LABEL" || key == "SERIES_LABEL")
-                    return label;
-                var renderer = LabelHash?[key] as IRenderLabel;
-                if (renderer == null && LabelHash != null && LabelHash.Count == 1)
-                    renderer = LabelHash.Values.Cast<object>().First() as IRenderLabel;
-                return renderer != null ? renderer.ToString(context) : label;
-            });
-            return text.Replace("#", "##");
-        }
-
-        private string ToolTip()
-        {
-            if (Tooltips.Format == TooltipStyle.DataXAndY || Tooltips.Format == TooltipStyle.XandY)
-                return "#VALX: #VALY";
-            string format = Tooltips.FormatString;
-            if (string.IsNullOrEmpty(format))
-                return "#VALY";
-            return Regex.Replace(format, "<([^>:]+)(:([^>]*))?>", m =>
-            {
-                switch (m.Groups[1].Value)
-                {
-                    case "SERIES_LABEL": return "#LEGENDTEXT";
-                    case "ITEM_LABEL": return "#AXISLABEL";
-                    case "DATA_VALUE": return m.Groups[3].Success ? "#VALY{" + m.Groups[3].Value + "}" : "#VALY";
-                    case "DATA_VALUE_X": return "#VALX";
-                    case "DATA_VALUE_Y": return "#VALY";
-                    default: return m.Value;
-                }
-            });
-        }
-
-        private void AddScatterSeries()
+        private void BuildScatterSeries()
         {
             var lineTable = ScatterLineChart.LineData.BoundTable ?? ScatterLineChart.LineData.DataSource as DataTable;
             if (lineTable != null)
             {
                 var numeric = lineTable.Columns.Cast<DataColumn>().Where(c => IsNumeric(c.DataType)).ToList();
-                if (numeric.Count >= 2)
+                for (int c = 1; c < numeric.Count; c++)
                 {
-                    for (int c = 1; c < numeric.Count; c++)
-                    {
-                        var s = new DvSeries("L" + c) { ChartType = SeriesChartType.Line, LegendText = LegendText(numeric[c].ColumnName), BorderWidth = 2, ToolTip = "#VALX: #VALY" };
-                        foreach (DataRow row in lineTable.Rows)
-                        {
-                            double x = ToDouble(row[numeric[0]]), y = ToDouble(row[numeric[c]]);
-                            if (!double.IsNaN(x) && !double.IsNaN(y))
-                                s.Points.AddXY(x, y);
-                        }
-                        Series.Add(s);
-                    }
+                    var points = lineTable.Rows.Cast<DataRow>().Select(r => (x: ToDouble(r[numeric[0]]), y: ToDouble(r[numeric[c]])))
+                        .Where(p => !double.IsNaN(p.x) && !double.IsNaN(p.y)).OrderBy(p => p.x).ToList();
+                    series.Add(new PlotSeries { Label = numeric[c].ColumnName, Kind = Kind.Line, X = points.Select(p => p.x).ToArray(), Y = points.Select(p => p.y).ToArray() });
                 }
             }
             var scatterTable = ScatterLineChart.ScatterData.BoundTable ?? ScatterLineChart.ScatterData.DataSource as DataTable ?? Data.BoundTable;
             var scatter = ScatterLineChart.Scatter;
             if (scatterTable != null && scatter.ColumnX < scatterTable.Columns.Count && scatter.ColumnY < scatterTable.Columns.Count)
             {
-                var s = new DvSeries("Scatter")
-                {
-                    ChartType = SeriesChartType.Point,
-                    LegendText = LegendText(scatterTable.Columns[scatter.ColumnY].ColumnName),
-                    ToolTip = "#VALX: #VALY",
-                    MarkerStyle = scatter.Icon == SymbolIcon.Square || scatter.Icon == SymbolIcon.HollowSquare ? MarkerStyle.Square
-                        : scatter.Icon == SymbolIcon.Diamond ? MarkerStyle.Diamond : scatter.Icon == SymbolIcon.Triangle ? MarkerStyle.Triangle
-                        : scatter.Icon == SymbolIcon.Cross ? MarkerStyle.Cross : MarkerStyle.Circle,
-                    MarkerSize = scatter.IconSize == SymbolIconSize.Small ? 5 : scatter.IconSize == SymbolIconSize.Large ? 11 : scatter.IconSize == SymbolIconSize.Size1 ? 3 : 8,
-                };
-                if (scatter.Icon == SymbolIcon.HollowCircle || scatter.Icon == SymbolIcon.HollowSquare)
-                {
-                    s.MarkerColor = Color.White;
-                    s.MarkerBorderColor = ColorModel.ColorOf(Series.Count, Series.Count + 1);
-                    s.MarkerBorderWidth = 2;
-                }
-                foreach (DataRow row in scatterTable.Rows)
-                {
-                    double x = ToDouble(row[scatter.ColumnX]), y = ToDouble(row[scatter.ColumnY]);
-                    if (!double.IsNaN(x) && !double.IsNaN(y))
-                        s.Points.AddXY(x, y);
-                }
-                Series.Add(s);
+                var points = scatterTable.Rows.Cast<DataRow>().Select(r => (x: ToDouble(r[scatter.ColumnX]), y: ToDouble(r[scatter.ColumnY])))
+                    .Where(p => !double.IsNaN(p.x) && !double.IsNaN(p.y)).ToList();
+                series.Add(new PlotSeries { Label = scatterTable.Columns[scatter.ColumnY].ColumnName, Kind = Kind.Point, X = points.Select(p => p.x).ToArray(), Y = points.Select(p => p.y).ToArray() });
             }
-            if (ChartAreas.Count > 0)
+        }
+
+        private string LegendText(string label)
+        {
+            string format = string.IsNullOrEmpty(Legend.FormatString) ? "<ITEM_LABEL>" : Legend.FormatString;
+            var context = new Hashtable { { "ITEM_LABEL", label }, { "SERIES_LABEL", label }, { "LabelData", label } };
+            return Regex.Replace(format, "<([^>:]+)(:[^>]*)?>", m =>
             {
-                ChartAreas[0].AxisX.IsStartedFromZero = false;
-                ChartAreas[0].AxisX.Interval = 0;
-                ChartAreas[0].AxisX.LabelStyle.Format = "0.##";
+                string key = m.Groups[1].Value;
+                if (key == "ITEM_LABEL" || key == "SERIES_LABEL")
+                    return label;
+                // A token names a renderer of LabelHash; with a single renderer, that one is meant.
+                var renderer = LabelHash?[key] as IRenderLabel;
+                if (renderer == null && LabelHash != null && LabelHash.Count == 1)
+                    renderer = LabelHash.Values.Cast<object>().First() as IRenderLabel;
+                return renderer != null ? renderer.ToString(context) : label;
+            });
+        }
+
+        private string TipText(PlotSeries s, int i)
+        {
+            string x = s.X != null ? s.X[i].ToString("0.##", CultureInfo.CurrentCulture) : i < categories.Length ? categories[i] : string.Empty;
+            string y = s.Y[i].ToString("0.##", CultureInfo.CurrentCulture);
+            if (Tooltips.Format == TooltipStyle.DataXAndY || Tooltips.Format == TooltipStyle.XandY || string.IsNullOrEmpty(Tooltips.FormatString))
+                return x + ": " + y;
+            return Regex.Replace(Tooltips.FormatString, "<([^>:]+)(:([^>]*))?>", m =>
+            {
+                switch (m.Groups[1].Value)
+                {
+                    case "SERIES_LABEL": return s.Label;
+                    case "ITEM_LABEL": return x;
+                    case "DATA_VALUE": return m.Groups[3].Success ? s.Y[i].ToString(m.Groups[3].Value, CultureInfo.CurrentCulture) : y;
+                    case "DATA_VALUE_X": return x;
+                    case "DATA_VALUE_Y": return y;
+                    default: return m.Value;
+                }
+            });
+        }
+
+        // ---- drawing ----
+
+        private static string FormatOf(AxisItem axis)
+        {
+            var m = Regex.Match(axis.Labels.ItemFormatString ?? string.Empty, "<DATA_VALUE:([^>]*)>");
+            return m.Success ? m.Groups[1].Value : "0.##";
+        }
+
+        /// <summary>Axis range with "nice" steps, or the custom range.</summary>
+        private static (double min, double max, double step) Range(AxisItem axis, IEnumerable<double> values, bool includeZero)
+        {
+            if (axis.RangeType == AxisRangeType.Custom && axis.RangeMax > axis.RangeMin)
+            {
+                double st = axis.TickmarkInterval > 0 ? axis.TickmarkInterval : NiceStep((axis.RangeMax - axis.RangeMin) / 5);
+                return (axis.RangeMin, axis.RangeMax, st);
+            }
+            var v = values.Where(d => !double.IsNaN(d) && !double.IsInfinity(d)).ToList();
+            double min = v.Count == 0 ? 0 : v.Min(), max = v.Count == 0 ? 1 : v.Max();
+            if (includeZero)
+            {
+                min = Math.Min(0, min);
+                max = Math.Max(0, max);
+            }
+            if (max - min < 1e-12)
+            {
+                max += 1;
+                if (!includeZero || min < 0) min -= 1;
+            }
+            double step = NiceStep((max - min) / 5);
+            return (Math.Floor(min / step) * step, Math.Ceiling(max / step) * step, step);
+        }
+
+        private static double NiceStep(double raw)
+        {
+            if (raw <= 0 || double.IsNaN(raw)) return 1;
+            double mag = Math.Pow(10, Math.Floor(Math.Log10(raw)));
+            double f = raw / mag;
+            return (f <= 1 ? 1 : f <= 2 ? 2 : f <= 5 ? 5 : 10) * mag;
+        }
+
+        private void Draw(Graphics g, Rectangle bounds)
+        {
+            if (dirty)
+                BuildSeries();
+            hitAreas = new List<(RectangleF, string)>();
+            g.SmoothingMode = SmoothingMode.AntiAlias;
+            using (var back = new SolidBrush(BackColor))
+                g.FillRectangle(back, bounds);
+            var r = Rectangle.Inflate(bounds, -4, -4);
+
+            r = DrawTitle(g, TitleTop, r, DockStyle.Top);
+            r = DrawTitle(g, TitleBottom, r, DockStyle.Bottom);
+            r = DrawTitle(g, TitleLeft, r, DockStyle.Left);
+            if (Legend.Visible && series.Count > 0)
+                r = DrawLegend(g, r);
+            if (r.Width > 40 && r.Height > 30)
+                DrawPlot(g, r);
+            if (Border.Thickness > 0)
+            {
+                using (var pen = new Pen(Border.Color, Border.Thickness))
+                    g.DrawRectangle(pen, bounds.X, bounds.Y, bounds.Width - 1, bounds.Height - 1);
+            }
+        }
+
+        private Rectangle DrawTitle(Graphics g, TitleAppearance t, Rectangle r, DockStyle dock)
+        {
+            if (!t.Visible || string.IsNullOrEmpty(t.Text))
+                return r;
+            var font = t.Font ?? Font;
+            var size = g.MeasureString(t.Text, font);
+            int h = (int)Math.Ceiling(size.Height) + 4;
+            using (var brush = new SolidBrush(t.FontColor))
+            using (var sf = new StringFormat { Alignment = t.HorizontalAlign, LineAlignment = StringAlignment.Center })
+            {
+                if (dock == DockStyle.Left)
+                {
+                    var state = g.Save();
+                    g.TranslateTransform(r.X + h / 2f, r.Y + r.Height / 2f);
+                    g.RotateTransform(-90);
+                    sf.Alignment = StringAlignment.Center;
+                    g.DrawString(t.Text, font, brush, new RectangleF(-r.Height / 2f, -h / 2f, r.Height, h), sf);
+                    g.Restore(state);
+                    return new Rectangle(r.X + h, r.Y, r.Width - h, r.Height);
+                }
+                var rect = dock == DockStyle.Top ? new Rectangle(r.X, r.Y, r.Width, h) : new Rectangle(r.X, r.Bottom - h, r.Width, h);
+                g.DrawString(t.Text, font, brush, rect, sf);
+                return dock == DockStyle.Top ? new Rectangle(r.X, r.Y + h, r.Width, r.Height - h) : new Rectangle(r.X, r.Y, r.Width, r.Height - h);
+            }
+        }
+
+        private Rectangle DrawLegend(Graphics g, Rectangle r)
+        {
+            var font = Legend.Font ?? Font;
+            int swatch = 10, gap = 4;
+            var sizes = series.Select(s => g.MeasureString(s.LegendText ?? string.Empty, font)).ToList();
+            bool vertical = Legend.Location == LegendLocation.Right || Legend.Location == LegendLocation.Left;
+            Rectangle area;
+            if (vertical)
+            {
+                int w = Math.Min(r.Width / 2, Math.Max((int)(r.Width * Legend.SpanPercentage / 100.0), (int)sizes.Max(s => s.Width) + swatch + 3 * gap));
+                area = Legend.Location == LegendLocation.Right ? new Rectangle(r.Right - w, r.Y, w, r.Height) : new Rectangle(r.X, r.Y, w, r.Height);
+                r = Legend.Location == LegendLocation.Right ? new Rectangle(r.X, r.Y, r.Width - w, r.Height) : new Rectangle(r.X + w, r.Y, r.Width - w, r.Height);
+            }
+            else
+            {
+                int lines = 1, x = 0;
+                foreach (var s in sizes)
+                {
+                    int iw = (int)s.Width + swatch + 3 * gap;
+                    if (x + iw > r.Width && x > 0) { lines++; x = 0; }
+                    x += iw;
+                }
+                int h = Math.Min(r.Height / 2, lines * ((int)sizes.Max(s => s.Height) + gap) + gap);
+                area = Legend.Location == LegendLocation.Top ? new Rectangle(r.X, r.Y, r.Width, h) : new Rectangle(r.X, r.Bottom - h, r.Width, h);
+                r = Legend.Location == LegendLocation.Top ? new Rectangle(r.X, r.Y + h, r.Width, r.Height - h) : new Rectangle(r.X, r.Y, r.Width, r.Height - h);
+            }
+            if (Legend.BackgroundColor.A > 0)
+                using (var b = new SolidBrush(Legend.BackgroundColor)) g.FillRectangle(b, area);
+            if (Legend.BorderThickness > 0 && Legend.BorderColor.A > 0)
+                using (var p = new Pen(Legend.BorderColor, Legend.BorderThickness)) g.DrawRectangle(p, area);
+
+            float cx = area.X + gap, cy = area.Y + gap;
+            using (var textBrush = new SolidBrush(ForeColor))
+            {
+                for (int i = 0; i < series.Count; i++)
+                {
+                    var size = sizes[i];
+                    if (!vertical && cx + size.Width + swatch + 2 * gap > area.Right && cx > area.X + gap)
+                    {
+                        cx = area.X + gap;
+                        cy += size.Height + gap;
+                    }
+                    if (cy + size.Height > area.Bottom + 1)
+                    {
+                        if (!string.IsNullOrEmpty(Legend.MoreIndicatorText))
+                            g.DrawString(Legend.MoreIndicatorText, font, textBrush, area.X + gap, Math.Max(area.Y, area.Bottom - size.Height));
+                        break;
+                    }
+                    using (var b = new SolidBrush(series[i].Color))
+                        g.FillRectangle(b, cx, cy + (Math.Min(size.Height, font.Height) - swatch) / 2, swatch, swatch);
+                    g.DrawString(series[i].LegendText, font, textBrush, cx + swatch + gap, cy);
+                    if (vertical)
+                        cy += size.Height + gap;
+                    else
+                        cx += size.Width + swatch + 3 * gap;
+                }
+            }
+            return r;
+        }
+
+        private void DrawPlot(Graphics g, Rectangle r)
+        {
+            bool scatter = series.Any(s => s.X != null);
+            bool anyColumn = series.Any(s => s.Kind == Kind.Column || s.Kind == Kind.Area);
+            var yRange = Range(Axis.Y, series.SelectMany(s => s.Y), Data.ZeroAligned || anyColumn);
+            var xRange = scatter ? Range(Axis.X, series.Where(s => s.X != null).SelectMany(s => s.X), false) : (0, 1, 1);
+            string yFormat = FormatOf(Axis.Y);
+            var yFont = Axis.Y.Labels.Font ?? Font;
+            var xFont = Axis.X.Labels.Font ?? Font;
+
+            int yLabelWidth = 0;
+            if (Axis.Y.Visible && Axis.Y.Labels.Visible)
+            {
+                for (double v = yRange.min; v <= yRange.max + yRange.step / 2; v += yRange.step)
+                    yLabelWidth = Math.Max(yLabelWidth, (int)g.MeasureString(v.ToString(yFormat, CultureInfo.CurrentCulture), yFont).Width);
+            }
+            bool verticalX = Axis.X.Labels.Orientation == TextOrientation.Vertical || Axis.X.Labels.Orientation == TextOrientation.VerticalLeftFacing
+                || (Axis.X.Labels.Orientation == TextOrientation.Custom && Math.Abs(Axis.X.Labels.OrientationAngle) > 45);
+            int xLabelHeight = 0;
+            if (Axis.X.Visible && Axis.X.Labels.Visible)
+            {
+                if (scatter || !verticalX)
+                    xLabelHeight = xFont.Height + 4;
+                else
+                    xLabelHeight = Math.Min(r.Height / 3, (int)categories.Select(c => g.MeasureString(c, xFont).Width).DefaultIfEmpty(0).Max() + 4);
+            }
+            var plot = Rectangle.FromLTRB(r.X + yLabelWidth + 6, r.Y + 6, r.Right - 8, r.Bottom - xLabelHeight - 2);
+            if (plot.Width < 10 || plot.Height < 10)
+                return;
+            if (!Axis.BackColor.IsEmpty)
+                using (var b = new SolidBrush(Axis.BackColor)) g.FillRectangle(b, plot);
+
+            float YPos(double v) => (float)(plot.Bottom - (v - yRange.min) / (yRange.max - yRange.min) * plot.Height);
+            float XPos(double v) => (float)(plot.X + (v - xRange.Item1) / (xRange.Item2 - xRange.Item1) * plot.Width);
+
+            // value grid and labels
+            using (var grid = new Pen(Color.FromArgb(Axis.Y.MajorGridLines.AlphaLevel, Axis.Y.MajorGridLines.Color)) { DashStyle = Axis.Y.MajorGridLines.DrawStyle == LineDrawStyle.Dot ? DashStyle.Dot : DashStyle.Solid })
+            using (var labelBrush = new SolidBrush(Axis.Y.Labels.FontColor))
+            using (var sf = new StringFormat { Alignment = StringAlignment.Far, LineAlignment = StringAlignment.Center })
+            {
+                for (double v = yRange.min; v <= yRange.max + yRange.step / 2; v += yRange.step)
+                {
+                    float y = YPos(v);
+                    if (Axis.Y.MajorGridLines.Visible)
+                        g.DrawLine(grid, plot.X, y, plot.Right, y);
+                    if (Axis.Y.Visible && Axis.Y.Labels.Visible)
+                        g.DrawString(v.ToString(yFormat, CultureInfo.CurrentCulture), yFont, labelBrush, new RectangleF(r.X, y - yFont.Height, yLabelWidth + 2, 2 * yFont.Height), sf);
+                }
+            }
+
+            // category or numeric X labels
+            using (var labelBrush = new SolidBrush(Axis.X.Labels.FontColor))
+            using (var sf = new StringFormat { Alignment = StringAlignment.Center, LineAlignment = StringAlignment.Near })
+            using (var grid = new Pen(Color.FromArgb(Axis.X.MajorGridLines.AlphaLevel, Axis.X.MajorGridLines.Color)))
+            {
+                if (scatter)
+                {
+                    for (double v = xRange.Item1; v <= xRange.Item2 + xRange.Item3 / 2; v += xRange.Item3)
+                    {
+                        float x = XPos(v);
+                        if (Axis.X.MajorGridLines.Visible)
+                            g.DrawLine(grid, x, plot.Y, x, plot.Bottom);
+                        if (Axis.X.Visible && Axis.X.Labels.Visible)
+                            g.DrawString(v.ToString("0.##", CultureInfo.CurrentCulture), xFont, labelBrush, x, plot.Bottom + 2, sf);
+                    }
+                }
+                else if (categories.Length > 0 && Axis.X.Visible && Axis.X.Labels.Visible)
+                {
+                    float slot = (float)plot.Width / categories.Length;
+                    float widest = verticalX ? xFont.Height : categories.Max(c => g.MeasureString(c, xFont).Width);
+                    int every = Math.Max(1, (int)Math.Ceiling((widest + 4) / Math.Max(1f, slot)));
+                    for (int i = 0; i < categories.Length; i += every)
+                    {
+                        float cx = plot.X + slot * (i + 0.5f);
+                        if (verticalX)
+                        {
+                            var state = g.Save();
+                            g.TranslateTransform(cx, plot.Bottom + 2);
+                            g.RotateTransform(-90);
+                            g.DrawString(categories[i], xFont, labelBrush, new RectangleF(-xLabelHeight, -xFont.Height / 2f, xLabelHeight, xFont.Height),
+                                new StringFormat { Alignment = StringAlignment.Far });
+                            g.Restore(state);
+                        }
+                        else
+                            g.DrawString(categories[i], xFont, labelBrush, cx, plot.Bottom + 2, sf);
+                    }
+                }
+            }
+
+            // series
+            var columns = series.Where(s => s.Kind == Kind.Column).ToList();
+            float groupWidth = categories.Length == 0 ? 0 : (float)plot.Width / categories.Length;
+            float spacing = Math.Max(0, ColumnChart.ColumnSpacing) * 2;
+            float barWidth = columns.Count == 0 ? 0 : Math.Max(1, (groupWidth * 0.8f - spacing * (columns.Count - 1)) / columns.Count);
+            float zeroY = YPos(Math.Max(yRange.min, Math.Min(yRange.max, 0)));
+            var oldClip = g.Clip;
+            g.SetClip(plot);
+            foreach (var s in series.Where(x => x.Kind == Kind.Area))
+            {
+                var pts = new List<PointF>();
+                for (int i = 0; i < s.Y.Length; i++)
+                    pts.Add(new PointF(plot.X + groupWidth * (i + 0.5f), YPos(double.IsNaN(s.Y[i]) ? 0 : s.Y[i])));
+                if (pts.Count < 2) continue;
+                pts.Add(new PointF(pts[pts.Count - 1].X, zeroY));
+                pts.Add(new PointF(pts[0].X, zeroY));
+                using (var b = new SolidBrush(s.Color)) g.FillPolygon(b, pts.ToArray());
+                for (int i = 0; i < s.Y.Length; i++)
+                    hitAreas.Add((new RectangleF(pts[i].X - 4, plot.Y, 8, plot.Height), s.Label + ": " + TipText(s, i)));
+            }
+            for (int c = 0; c < columns.Count; c++)
+            {
+                var s = columns[c];
+                using (var b = new SolidBrush(s.Color))
+                {
+                    for (int i = 0; i < s.Y.Length; i++)
+                    {
+                        if (double.IsNaN(s.Y[i])) continue;
+                        float x = plot.X + groupWidth * i + groupWidth * 0.1f + c * (barWidth + spacing);
+                        float y = YPos(s.Y[i]);
+                        var rect = new RectangleF(x, Math.Min(y, zeroY), barWidth, Math.Abs(zeroY - y));
+                        g.FillRectangle(b, rect);
+                        hitAreas.Add((rect, TipText(s, i)));
+                    }
+                }
+            }
+            foreach (var s in series.Where(x => x.Kind == Kind.Line || x.Kind == Kind.Point))
+            {
+                var pts = new List<PointF>();
+                for (int i = 0; i < s.Y.Length; i++)
+                {
+                    if (double.IsNaN(s.Y[i])) continue;
+                    var p = new PointF(s.X != null ? XPos(s.X[i]) : plot.X + groupWidth * (i + 0.5f), YPos(s.Y[i]));
+                    pts.Add(p);
+                    hitAreas.Add((new RectangleF(p.X - 5, p.Y - 5, 10, 10), TipText(s, i)));
+                }
+                if (s.Kind == Kind.Line && pts.Count > 1)
+                    using (var pen = new Pen(s.Color, 2)) g.DrawLines(pen, pts.ToArray());
+                if (s.Kind == Kind.Point || pts.Count == 1)
+                    DrawMarkers(g, s, pts);
+            }
+            g.Clip = oldClip;
+
+            using (var axisPen = new Pen(Axis.X.LineColor, Math.Max(1, Axis.X.LineThickness)))
+                if (Axis.X.Visible) g.DrawLine(axisPen, plot.X, plot.Bottom, plot.Right, plot.Bottom);
+            using (var axisPen = new Pen(Axis.Y.LineColor, Math.Max(1, Axis.Y.LineThickness)))
+                if (Axis.Y.Visible) g.DrawLine(axisPen, plot.X, plot.Y, plot.X, plot.Bottom);
+        }
+
+        private void DrawMarkers(Graphics g, PlotSeries s, List<PointF> pts)
+        {
+            var scatter = ScatterLineChart.Scatter;
+            float size = scatter.IconSize == SymbolIconSize.Small ? 5 : scatter.IconSize == SymbolIconSize.Large ? 11 : scatter.IconSize == SymbolIconSize.Size1 ? 3 : 8;
+            bool hollow = scatter.Icon == SymbolIcon.HollowCircle || scatter.Icon == SymbolIcon.HollowSquare;
+            bool square = scatter.Icon == SymbolIcon.Square || scatter.Icon == SymbolIcon.HollowSquare;
+            using (var b = new SolidBrush(s.Color))
+            using (var pen = new Pen(s.Color, 2))
+            {
+                foreach (var p in pts)
+                {
+                    var rect = new RectangleF(p.X - size / 2, p.Y - size / 2, size, size);
+                    if (square)
+                    {
+                        if (hollow) g.DrawRectangle(pen, rect.X, rect.Y, rect.Width, rect.Height); else g.FillRectangle(b, rect);
+                    }
+                    else if (hollow)
+                        g.DrawEllipse(pen, rect);
+                    else
+                        g.FillEllipse(b, rect);
+                }
             }
         }
     }

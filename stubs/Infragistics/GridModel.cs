@@ -522,6 +522,8 @@ namespace Infragistics.Win.UltraWinGrid
                 }
                 else
                     unboundValue = value;
+                if (Column.ValueList is ValueList list)
+                    list.SelectedItemIndex = list.ValueListItems.IndexOfValue(value);
                 Refresh();
             }
         }

@@ -240,6 +240,16 @@ namespace Infragistics.Win.UltraWinTabControl
 
         private readonly List<Control> sharedControls = new List<Control>();
 
+        protected override void OnControlAdded(ControlEventArgs e)
+        {
+            base.OnControlAdded(e);
+            if (e.Control is UltraTabPageControl page && !(page is UltraTabSharedControlsPage))
+            {
+                page.Bounds = DisplayRectangle;
+                page.Visible = selectedTab != null && selectedTab.TabPage == page;
+            }
+        }
+
         protected override void OnLayout(LayoutEventArgs levent)
         {
             var area = DisplayRectangle;
