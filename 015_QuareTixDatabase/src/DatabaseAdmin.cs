@@ -43,7 +43,7 @@ namespace QuareTix.Database
             HelpText helpText = new HelpText(headingInfo);
             helpText.Copyright = new CopyrightInfo("PELMETRA", 2010);
             helpText.AddPreOptionsLine("");
-            helpText.AddPreOptionsLine("Use one of the following options: -e, -i, -c\r\n");
+            helpText.AddPreOptionsLine("Use one of the following options: -e, -i, -r, -u, -m, -s, --reset-most-recent-update\r\n");
             helpText.AddPreOptionsLine("");
             helpText.AddOptions(this);
             return helpText;
@@ -73,7 +73,7 @@ namespace QuareTix.Database
         [Option("s", "show-database-version", HelpText = "Show database version\r\n")]
         public Boolean ShowDatabaseVersion;
 
-        [Option("u", "reset-most-recent-update", HelpText = "Reset most recent product update date\r\n")]
+        [Option(null, "reset-most-recent-update", HelpText = "Reset most recent product update date\r\n")]
         public string ResetMostRecentUpdateDate;
     }
 

@@ -362,8 +362,9 @@ namespace System.Data.SqlServerCe
                 }
                 if (t.Is("CLUSTERED") || t.Is("NONCLUSTERED"))
                     continue;
-                // INSERT [INTO] t, DELETE [FROM] t: T-SQL may leave the keyword out
-                if ((t.Is("INSERT") && !At(tokens, next, "INTO")) || (t.Is("DELETE") && !At(tokens, next, "FROM")))
+                // INSERT [INTO] t, DELETE [FROM] t: T-SQL may leave the keyword out ("ON DELETE CASCADE" is no statement)
+                if ((t.Is("INSERT") && !At(tokens, next, "INTO"))
+                    || (t.Is("DELETE") && !At(tokens, next, "FROM") && !(Prev(tokens, i) >= 0 && tokens[Prev(tokens, i)].Is("ON"))))
                 {
                     result.Add(new Token(Kind.Word, t.Text + (t.Is("INSERT") ? " INTO" : " FROM")));
                     continue;

@@ -2,7 +2,6 @@ using System;
 using System.Data.SqlServerCe;
 using System.Reflection;
 using QuareTix.Database.Conversion;
-using QuareTix.Database.Properties;
 using NHibernate;
 using NHibernate.Cfg;
 

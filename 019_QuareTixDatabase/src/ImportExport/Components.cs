@@ -39,9 +39,11 @@ public class Components
 		/// </summary>
 		[XmlArrayItem(typeof(Absorbermatte))]
 		[XmlArrayItem(typeof(Flachkollektor))]
+		[XmlArrayItem(typeof(Fresnelkollektor))]
 		[XmlArrayItem(typeof(Kessel))]
 		[XmlArrayItem(typeof(LuftWasserWaermepumpe))]
 		[XmlArrayItem(typeof(Luftkollektor))]
+		[XmlArrayItem(typeof(Parabolrinnenkollektor))]
 		[XmlArrayItem(typeof(Roehrenkollektor))]
 		[XmlArrayItem(typeof(SoleWasserWaermepumpe))]
 		[XmlArrayItem(typeof(SystemTemplate))]

@@ -6,9 +6,6 @@ using QuareTix.Database.Model.Common;
 using NHibernate;
 using NHibernate.Criterion;
 using NHibernate.Transform;
-using QuareTix.Database.Model.Kessel;
-using QuareTix.Database.Model.Kollektor;
-using QuareTix.Database.Model.Luftkollektor;
 using QuareTix.Database.Model.Heatpump;
 
 namespace QuareTix.Database.Repositories

@@ -6,7 +6,6 @@ using QuareTix.Database.Helper;
 using QuareTix.Database.Interfaces;
 using QuareTix.Database.Model;
 using QuareTix.Database.Model.Common;
-using QuareTix.Database.Properties;
 using NHibernate;
 using NHibernate.Criterion;
 using NHibernate.Transform;

@@ -19,9 +19,9 @@ namespace QuareTix.Database.Model.Common
     [ComVisible(true)]
     public class Product: IEquatable<Product>
     {
-        private ISet<ProductGrouping> _productGroupings;
-        private ISet<ExclusiveAvailableProducts> _exclusiveAvailability;
-        private ISet<NotAvailableProducts> _nonAvailability;
+        private Iesi.Collections.Generic.ISet<ProductGrouping> _productGroupings;
+        private Iesi.Collections.Generic.ISet<ExclusiveAvailableProducts> _exclusiveAvailability;
+        private Iesi.Collections.Generic.ISet<NotAvailableProducts> _nonAvailability;
         private Guid _ID;
         private int _Versionsnummer;
         private string _Name;
@@ -124,7 +124,7 @@ namespace QuareTix.Database.Model.Common
         /// Set of ExclusiveAvailability
         /// </summary>
         [XmlIgnore]
-        public virtual ISet<ExclusiveAvailableProducts> ExclusiveAvailability
+        public virtual Iesi.Collections.Generic.ISet<ExclusiveAvailableProducts> ExclusiveAvailability
         {
             get { return _exclusiveAvailability; }
             set { _exclusiveAvailability = value; }
@@ -168,7 +168,7 @@ namespace QuareTix.Database.Model.Common
         /// Set of NotAvailableProducts
         /// </summary>
         [XmlIgnore]
-        public virtual ISet<NotAvailableProducts> NonAvailability
+        public virtual Iesi.Collections.Generic.ISet<NotAvailableProducts> NonAvailability
         {
             get { return _nonAvailability; }
             set { _nonAvailability = value; }
@@ -208,7 +208,7 @@ namespace QuareTix.Database.Model.Common
         /// Set of ProductGrouping
         /// </summary>
         [XmlIgnore]
-        public virtual ISet<ProductGrouping> ProductGroupings
+        public virtual Iesi.Collections.Generic.ISet<ProductGrouping> ProductGroupings
         {
             get { return _productGroupings; }
             set { _productGroupings = value; }
