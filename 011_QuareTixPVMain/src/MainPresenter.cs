@@ -609,21 +609,17 @@ namespace QuareTix.PV.Main
         {
             // GoToSelectedItem must be assigned before any navigation, because it is invoked
             // without a null check.
-            GoToSelectedItem(@"Main\MainMask\MainMaskView\MainMaskView.xml");
+            GoToSelectedItem(nameof(MainPagesEnum.ucSystem));
         }
 
-        /// <summary>
-        /// The current view's name is appended to the page path, so the target page key depends on
-        /// the page that is currently shown.
-        /// </summary>
         internal void GoToPvModulSelection()
         {
-            GoToSelectedItem(@"Main\PVModule\PVSelection\PVModulSelectionView.xml" + m_mainView.M_CurrentView.Name);
+            GoToSelectedItem(nameof(MainPagesEnum.ucPvField));
         }
 
         internal void GoToInverterSelection()
         {
-            GoToSelectedItem(@"Main\InverterAndLosses\InverterAndLossesView.xml");
+            GoToSelectedItem(nameof(MainPagesEnum.ucInverters));
         }
 
         public GoToFixPageEvent GoToNextPage { get; set; }

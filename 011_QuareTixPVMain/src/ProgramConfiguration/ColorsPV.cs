@@ -2,7 +2,6 @@ using System.Drawing;
 using System.Windows.Forms;
 using QuareTix.Common;
 using QuareTix.Common.Forms;
-using QuareTix.PV.Main.Classes;
 using Cursors = System.Windows.Forms.Cursors;
 
 namespace QuareTix.PV.Main.ProgramConfiguration

@@ -277,6 +277,8 @@ namespace QuareTix.PV.Main.ProgramConfiguration
             ConfigInfo.DbConfigPath = Path.Combine(AlsavexConfigPath, "PVSol50.pvsdat");
             ConfigInfo.DbConsumptionConfigPath = Path.Combine(AlsavexConfigPath, ProjectInfo.PH_ConsumptionDat);
 
+            // The shared data folder is made here, before the databases are copied into it.
+            Directory.CreateDirectory(commonDocumentsDir);
             // Both folder arguments are the same, so UserDatabase skips its first candidate and
             // only checks the common documents copy.
             ConfigInfo.DbUserPath = UserDatabase(commonDocumentsDir, commonDocumentsDir, ProjectInfo.PH_Userpvsdat);

@@ -10,7 +10,6 @@ using System.Windows.Forms;
 using QuareTix.Common;
 using QuareTix.Common.BinFiles;
 using QuareTix.PV.Calculation;
-using QuareTix.PV.Main.SingleDiagram;
 using QuareTix.PV.Main.Units;
 using System.Runtime.CompilerServices;
 
@@ -194,6 +193,23 @@ namespace QuareTix.PV.Main.ProgramConfiguration
         File.Delete( ConfigInfo.IniPath );
         }
       this.ResetIni = false;
+      }
+
+    /// <summary>
+    /// Writes a fresh ini with the default values (after DeleteIniFile); it becomes the instance.
+    /// </summary>
+    public static void SaveIni()
+      {
+      m_Instance = new IniObj();
+      m_Instance.Save();
+      }
+
+    /// <summary>File name parts the program recognises (project files).</summary>
+    public StringLocationConfig StringLocations { get; } = new StringLocationConfig();
+
+    public class StringLocationConfig
+      {
+      public string ProjectFileExtensionWithoutDot => "project";
       }
 
     /// <summary>

@@ -68,25 +68,26 @@ namespace QuareTix.PV.Main.WorkflowManager
             SetButtonImages(btnPresentation, ConfigInfo.ImageResultsPath);
 
             // These tags replace the designer tags, e.g. btnBack becomes "Back", not "Previous".
-            // They are the ids that ActivateButton, the dictionary and GoToSelectedItem use.
+            // They are the ids that ActivateButton, the dictionary and GoToSelectedItem use: the page
+            // names that WorkflowSetting keys its steps by.
             btnNext.Tag = "Next";
             btnBack.Tag = "Back";
-            btnWelcome.Tag = "Welcome";
-            btnSystemType.Tag = "ProductClassification";
-            btnProjectData.Tag = "ProjectData";
-            btnConsumption.Tag = "Consumption";
-            btnGenerator.Tag = "Generator";
-            btnClusters.Tag = "Clusters";
-            btnBatterySystem.Tag = "BatterySystem";
-            btnDesign3D.Tag = "Dimension";
-            btnPvModules.Tag = "PVModul";
-            btnInverters.Tag = "Inverter";
-            btnCable.Tag = "Cable";
-            btnCircuitPlan.Tag = "Circuit Plan";
-            btnEconomics.Tag = "Economics";
-            btnVariant.Tag = "Variant";
-            btnResults.Tag = "Results";
-            btnPresentation.Tag = "Presentation";
+            btnWelcome.Tag = "ucWelcome";
+            btnSystemType.Tag = "ucSystem";
+            btnProjectData.Tag = "ucProject";
+            btnConsumption.Tag = "ucVerbrauch";
+            btnGenerator.Tag = "ucZusatzgenerator";
+            btnClusters.Tag = "ucClusters";
+            btnBatterySystem.Tag = "ucBatterySystem";
+            btnDesign3D.Tag = "uc3DVisualization";
+            btnPvModules.Tag = "ucPvField";
+            btnInverters.Tag = "ucInverters";
+            btnCable.Tag = "ucCable";
+            btnCircuitPlan.Tag = "ucPlan";
+            btnEconomics.Tag = "ucEconomy";
+            btnVariant.Tag = "ucEconomyOffGrid";
+            btnResults.Tag = "ucResults";
+            btnPresentation.Tag = "ucPresentation";
 
             // Keys come from the Tags set above, so the tags must be assigned first. A duplicate
             // tag would make Add throw.

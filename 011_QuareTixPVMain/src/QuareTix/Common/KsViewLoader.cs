@@ -7,7 +7,6 @@ using System.Windows.Forms;
 using QuareTix.Lib.Forms;
 using QuareTix.PV.Main.ProgramConfiguration;
 using QuareTix.PVSOL.Forms;
-using QuareTix.PV.Main;
 using QuareTix.PV.Main.Properties;
 
 namespace QuareTix.Common

@@ -1,0 +1,111 @@
+// Stand-ins for the string decoders that the resource pieces (Properties/Resources.N.Designer.cs,
+// Resources1.cs) and some inline calls pass numbers (or codes) to, and for the obfuscator's start-up call. The real decoders are absent; nothing is
+// decoded here: each returns an opaque placeholder made from the number, so a lookup of that key
+// finds no text.
+using System.Globalization;
+
+namespace Protection
+{
+    public static class Placeholder
+    {
+        public static string From(int number) => "#" + number.ToString(CultureInfo.InvariantCulture);
+    }
+}
+
+namespace StringProtection
+{
+    public static class ProtectedStrings
+    {
+        public static string Get(int number) => Protection.Placeholder.From(number);
+    }
+}
+
+namespace StringEncryption
+{
+    public static class StringDecryptor
+    {
+        public static string Decrypt(int number) => Protection.Placeholder.From(number);
+    }
+}
+
+namespace ObfuscatedStrings
+{
+    public static class StringTable
+    {
+        public static string Get(int number) => Protection.Placeholder.From(number);
+    }
+}
+
+namespace EncryptedStrings
+{
+    public static class Store
+    {
+        public static string Get(int number) => Protection.Placeholder.From(number);
+    }
+}
+
+namespace StringObfuscation
+{
+    public static class StringTable
+    {
+        public static string Get(int number) => Protection.Placeholder.From(number);
+    }
+}
+
+namespace aXwAfGy1fGx63tr7r63
+{
+    /// <summary>Start-up call of the absent obfuscator runtime, made first in some constructors: nothing to do.</summary>
+    public static class srDfdSyym4H5dckttSb
+    {
+        public static void m6SMr4fz1W51L()
+        {
+        }
+    }
+}
+
+namespace BVk3ZdfH11wpNpQOKAI
+{
+    public static class yVxPwDfImCXTiaalBLi
+    {
+        public static string qu9EHSLpQoZ(int number) => Protection.Placeholder.From(number);
+    }
+}
+
+public static class ProtectedStrings
+{
+    public static string Get(int number) => StringProtection.ProtectedStrings.Get(number);
+
+    public static class Decoder
+    {
+        public static string GetString(int number) => Protection.Placeholder.From(number);
+    }
+}
+
+public static class StringTable
+{
+    public static string Get(int number) => Protection.Placeholder.From(number);
+
+    public static string Get(string number) => "#" + number;
+}
+
+/// <summary>Decoder of hidden file names (photo plan).</summary>
+public static class DataConvertExtensionClass
+{
+    public static string ConvertToUTF(int number) => Protection.Placeholder.From(number);
+}
+
+/// <summary>Decoder of hidden format texts (result export): the placeholder is made from the code.</summary>
+public static class QUtdHJpAiq
+{
+    public static string zYgB9acsRG(string code) => "#" + code;
+}
+
+public static class EncodedStrings
+{
+    public static string Get(int number) => Protection.Placeholder.From(number);
+}
+
+public static class StringDecoder
+{
+    public static string Decode(int number) => Protection.Placeholder.From(number);
+}
