@@ -6,9 +6,9 @@ namespace QuareTix.MeteoSynModul
 {
     public class AllCountriesQuery
     {
-        private readonly Database _db;
+        private readonly PetaPoco.Database _db;
 
-        public AllCountriesQuery(Database db)
+        public AllCountriesQuery(PetaPoco.Database db)
         {
             _db = db;
         }

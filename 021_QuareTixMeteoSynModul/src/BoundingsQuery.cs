@@ -5,9 +5,9 @@ namespace QuareTix.MeteoSynModul
 {
     public class BoundingsQuery
     {
-        private readonly Database _db;
+        private readonly PetaPoco.Database _db;
 
-        public BoundingsQuery(Database db)
+        public BoundingsQuery(PetaPoco.Database db)
         {
             _db = db;
         }

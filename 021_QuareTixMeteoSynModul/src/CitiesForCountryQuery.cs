@@ -5,9 +5,9 @@ namespace QuareTix.MeteoSynModul
 {
     public class CitiesForCountryQuery
     {
-        private readonly Database _db;
+        private readonly PetaPoco.Database _db;
 
-        public CitiesForCountryQuery(Database db)
+        public CitiesForCountryQuery(PetaPoco.Database db)
         {
             _db = db;
         }

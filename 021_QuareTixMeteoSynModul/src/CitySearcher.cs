@@ -12,7 +12,7 @@ namespace QuareTix.MeteoSynModul
         public Uri GetCountryCodeSearchUri(string country, string city)
         {
             // Country and city go into path segments unescaped by this code.
-            string latLonUrl = "http://maps.geodata.example/geoservices/searchcity/{0}/{1}";
+            string latLonUrl = Properties.Settings.Default.GeoServices + "/searchcity/{0}/{1}";
             var locationUri = new Uri(string.Format(latLonUrl, country, city));
             return locationUri;
         }

@@ -91,7 +91,7 @@ namespace QuareTix.MeteoSynModul
                 // Takes "lang" plus three characters, so only two-letter codes such as "lang=de"
                 // parse. If "lang" is not in the command line, IndexOf returns -1 and Substring
                 // throws.
-                string[] options = Environment.CommandLine.Substring(Environment.CommandLine.IndexOf("lang"), "lang".Length + 3).Split('=');
+                string[] options = FeatureToggle.Arguments.Substring(FeatureToggle.Arguments.IndexOf("lang"), "lang".Length + 3).Split('=');
                 if (options.Length == 2)
                 {
                     lang = options[1];

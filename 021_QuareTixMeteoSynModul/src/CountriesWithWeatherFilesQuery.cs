@@ -6,9 +6,9 @@ namespace QuareTix.MeteoSynModul
 {
     public class CountriesWithWeatherFilesQuery
     {
-        private readonly Database _db;
+        private readonly PetaPoco.Database _db;
 
-        public CountriesWithWeatherFilesQuery(Database db)
+        public CountriesWithWeatherFilesQuery(PetaPoco.Database db)
         {
             _db = db;
         }

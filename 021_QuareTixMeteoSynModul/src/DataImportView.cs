@@ -368,7 +368,7 @@ namespace QuareTix.MeteoSynModul
 
             UltraGridColumn column1 = gdHeader.DisplayLayout.Bands[0].Columns[colName];
             column1.ButtonDisplayStyle = Infragistics.Win.UltraWinGrid.ButtonDisplayStyle.Always;
-            column1.Style = ColumnStyle.DropDownList;
+            column1.Style = Infragistics.Win.UltraWinGrid.ColumnStyle.DropDownList;
             column1.ValueList = gdHeader.DisplayLayout.ValueLists[colName];
         }
 

@@ -8,14 +8,22 @@ namespace QuareTix.MeteoSynModul
 		public static String Toggles;
 
 		/// <summary>
-		/// Matching is a case-insensitive substring search over the toggles and the whole command
-		/// line, so "try" also matches any argument or path that contains "try".
+		/// Matching is a case-insensitive substring search over the toggles and the program
+		/// arguments (not the program path), so "try" also matches any argument that contains "try".
 		/// </summary>
 		public static bool IsOn(String toggle)
 		{
-			var t = (Toggles + Environment.CommandLine).ToLower();
+			var t = (Toggles + " " + Arguments).ToLower();
 			return t.Contains(toggle.ToLower());
 			
+		}
+
+		/// <summary>
+		/// The command line without the program path.
+		/// </summary>
+		public static String Arguments
+		{
+			get { return String.Join(" ", Environment.GetCommandLineArgs().Skip(1)); }
 		}
 
 		public static void SetOff(String toggle)

@@ -86,6 +86,23 @@ namespace QuareTix.MeteoSynModul
 			return result;
 		}
 
+		/// <summary>
+		/// Opens a folder, file or web address in the desktop's file manager or browser: explorer.exe on Windows,
+		/// xdg-open elsewhere (which opens the folder of a "/select, file" argument).
+		/// </summary>
+		public static void StartExplorer(string arguments)
+		{
+			if (Environment.OSVersion.Platform == PlatformID.Win32NT)
+			{
+				Process.Start("explorer.exe", arguments);
+				return;
+			}
+			const string select = "/select, ";
+			if (arguments.StartsWith(select))
+				arguments = Path.GetDirectoryName(arguments.Substring(select.Length).Trim('"'));
+			Process.Start(new ProcessStartInfo("xdg-open", "\"" + arguments + "\"") { UseShellExecute = false });
+		}
+
 		public static void OpenInExplorerAndSelect(string path)
 		{
 			if (!String.IsNullOrEmpty(path))
@@ -96,7 +113,7 @@ namespace QuareTix.MeteoSynModul
 				if (File.Exists(path))
 				{
 					cmd += string.Format("\"{0}\"", path);
-					Process.Start("explorer.exe", cmd);
+					StartExplorer(cmd);
 				}
 			}
 		} 

@@ -80,13 +80,13 @@ namespace QuareTix.MeteoSynModul
         {
             // Invariant culture keeps the decimal point, since a comma from a local culture would
             // break the path.
-            string url = string.Format(CultureInfo.InvariantCulture, "http://maps.geodata.example/geoservices/FindNearBy/{0}/{1}", lat, lon);
+            string url = string.Format(CultureInfo.InvariantCulture, Properties.Settings.Default.GeoServices + "/FindNearBy/{0}/{1}", lat, lon);
             return url;
         }
 
         private static String GetLocationUrl(double lat, double lon)
         {
-            string url = String.Format(CultureInfo.InvariantCulture, "http://maps.geodata.example/geoservices/CountrySubdivision/{0}/{1}", lat, lon);
+            string url = String.Format(CultureInfo.InvariantCulture, Properties.Settings.Default.GeoServices + "/CountrySubdivision/{0}/{1}", lat, lon);
             return url;
         }
 
@@ -161,7 +161,7 @@ namespace QuareTix.MeteoSynModul
             
             // Formatted with the current culture; iso2 carries no numbers, so that has no effect
             // here.
-            string url = string.Format("http://maps.geodata.example/geoservices/Boundings/{0}", iso2);
+            string url = string.Format(Properties.Settings.Default.GeoServices + "/Boundings/{0}", iso2);
 
             string response = wc.DownloadString(url);
 
@@ -178,7 +178,7 @@ namespace QuareTix.MeteoSynModul
         /// </summary>
         private String GetCountryCode(double lat, double lon)
         {
-            string url = string.Format(CultureInfo.InvariantCulture, "http://maps.geodata.example/geoservices/CountryCode/{0}/{1}", lat, lon);
+            string url = string.Format(CultureInfo.InvariantCulture, Properties.Settings.Default.GeoServices + "/CountryCode/{0}/{1}", lat, lon);
             var wc = new ProxyfiedWebclient();
             // Strips trailing newline then carriage return; a reply ending "\r\n" keeps its "\r"
             // after the first trim, but only at the end, so the second trim removes it.
@@ -255,7 +255,7 @@ namespace QuareTix.MeteoSynModul
         private Uri GetTimeZoneUri(double lat, double lon)
         {
             var uri = new Uri(string.Format(CultureInfo.InvariantCulture,
-                "http://maps.geodata.example/geoservices/timezone/{0}/{1}", lat, lon));
+                Properties.Settings.Default.GeoServices + "/timezone/{0}/{1}", lat, lon));
             return uri;
 
 
@@ -265,7 +265,7 @@ namespace QuareTix.MeteoSynModul
         {
 
 
-           var uri = new Uri( string.Format(CultureInfo.InvariantCulture, "http://maps.geodata.example/geoservices/topo/{0}/{1}", lat, lon));
+           var uri = new Uri( string.Format(CultureInfo.InvariantCulture, Properties.Settings.Default.GeoServices + "/topo/{0}/{1}", lat, lon));
 
 
             return uri;

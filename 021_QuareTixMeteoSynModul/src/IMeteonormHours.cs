@@ -1,6 +1,6 @@
 namespace QuareTix.MeteoSynModul
 {
-	using mnd_70.mnd_class1;
+	using static mnd_70.mnd_class1;
 
 	public interface IMeteonormHours
 	{

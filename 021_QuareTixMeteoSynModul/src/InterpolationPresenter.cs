@@ -6,11 +6,7 @@ using System.Linq;
 using System.Threading;
 using System.Threading.Tasks;
 using System.Windows.Forms;
-using QuareTix.MeteoSyn.Primitives;
-using QuareTix.MeteoSynModul.Geo;
-using QuareTix.MeteoSynModul.Interface;
 using QuareTix.MeteoSynModul.Properties;
-using QuareTix.MeteoSynModul.Wbv;
 using log4net;
 using Newtonsoft.Json;
 

@@ -4,13 +4,11 @@ using System.ComponentModel;
 using System.Drawing;
 using System.Threading;
 using System.Windows.Forms;
-using QuareTix.MeteoSyn.Data;
-using QuareTix.Solar.Data.Base;
 using log4net;
 
 namespace QuareTix.MeteoSynModul
 {
-  public class InterpolationView : UserControl, IView
+  public class InterpolationView : UserControl
   {
     private DataImportView _dataImportView;
     public static ILog log = LogManager.GetLogger(typeof (InterpolationView));
@@ -190,7 +188,9 @@ namespace QuareTix.MeteoSynModul
       // Country.wmo3 is the value passed to SetSelectedCountry and copied into Location.Country.
       cbCountries.ValueMember = "wmo3";
       cbCountries.DisplayMember = _presenter.GetDisplayMember();
-      CountriesBinding.Sort = _presenter.GetDisplayMember();
+      // A plain list has no sorting (the countries come sorted by the query); only a sortable list takes it.
+      if (CountriesBinding.SupportsSorting)
+        CountriesBinding.Sort = _presenter.GetDisplayMember();
     }
 
     public void SetLocation(Location location)

@@ -9,10 +9,6 @@ using System.Reactive;
 using System.Reactive.Linq;
 using System.Threading;
 using System.Windows.Forms;
-using QuareTix.Infrastruktur.Domain.EventHandling;
-using QuareTix.MeteoSyn;
-using QuareTix.MeteoSynModul.Library;
-using QuareTix.Primitives.Gui;
 using Infragistics.Win;
 using Infragistics.Win.CalcEngine;
 using Infragistics.Win.UltraWinCalcManager;
@@ -21,7 +17,7 @@ using QuareTix.MeteoSynModul.Properties;
 
 namespace QuareTix.MeteoSynModul
 {
-    public class ListView : UserControl, IView
+    public class ListView : UserControl
     {
         private readonly CreateView _createView;
         private Location _last;
@@ -487,7 +483,7 @@ namespace QuareTix.MeteoSynModul
             // 
             // CitiesBinding
             // 
-            this.CitiesBinding.Sort = "Name";
+            // Not bound to any list (its sort "Name" applied nowhere); Mono rejects a sort on a BindingSource without data.
             // 
             // groupBox1
             // 

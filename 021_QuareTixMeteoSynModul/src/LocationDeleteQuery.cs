@@ -4,9 +4,9 @@ namespace QuareTix.MeteoSynModul
 {
     public class LocationDeleteQuery
     {
-        private readonly Database _db;
+        private readonly PetaPoco.Database _db;
 
-        public LocationDeleteQuery(Database db)
+        public LocationDeleteQuery(PetaPoco.Database db)
         {
             _db = db;
         }

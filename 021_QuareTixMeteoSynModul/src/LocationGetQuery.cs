@@ -5,9 +5,9 @@ namespace QuareTix.MeteoSynModul
 {
     public class LocationGetQuery
     {
-        private readonly Database _db;
+        private readonly PetaPoco.Database _db;
 
-        public LocationGetQuery(Database db)
+        public LocationGetQuery(PetaPoco.Database db)
         {
             _db = db;
         }

@@ -1,7 +1,7 @@
 using System;
 using System.Collections.Generic;
+using System.Threading.Tasks;
 using System.Windows.Forms;
-using QuareTix.MeteoSyn.Primitives;
 using Newtonsoft.Json;
 
 namespace QuareTix.MeteoSynModul

@@ -5,7 +5,7 @@ using System.Reactive.Linq;
 
 namespace QuareTix.MeteoSynModul
 {
-    public partial class MapView : UserControl, IView
+    public partial class MapView : UserControl
     {
         private readonly CreateView _createView;
         private MapPresenter _presenter;

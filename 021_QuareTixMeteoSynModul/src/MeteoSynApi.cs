@@ -9,11 +9,20 @@ namespace QuareTix.MeteoSynModul
         private const string Meteosynmodul = "MeteoSyn";
         private const string Selectedlocation = "SelectedLocation";
         private readonly IniFileHelper _iniFile;
+        private readonly IniFileHelper _mainProgramProfile;
+
+        /// <summary>
+        /// Section of the main program's profile file (Meteo/MeteoSynWrapper.cs of the main program) for this program:
+        /// PATH = the program to start, ALP_NAME = the climate file chosen last.
+        /// </summary>
+        private const string MainProgramSection = "MeteoSyn.wbv";
 
         public MeteoSynApi()
         {
             var alsavexConfigPath = ConfigurationHelper.GetAlsavexConfigPath();
             _iniFile = new IniFileHelper(alsavexConfigPath);
+            _mainProgramProfile = new IniFileHelper(System.IO.Path.Combine(
+                System.Environment.GetFolderPath(System.Environment.SpecialFolder.CommonApplicationData), "MeteoSyn\\DB"));
         }
 
         public string GetSelectedCountry()
@@ -52,6 +61,8 @@ namespace QuareTix.MeteoSynModul
             {
                 _iniFile.IniWriteValue(Meteosynmodul, Selectedlocation, location.FileName);
                 _iniFile.IniWriteValue(Meteosynmodul, Country, location.Country);
+                _mainProgramProfile.IniWriteValue(MainProgramSection, "ALP_NAME", location.FileName);
+                _mainProgramProfile.IniWriteValue(MainProgramSection, "PATH", System.Reflection.Assembly.GetEntryAssembly()?.Location ?? string.Empty);
             }
         }
     }

@@ -6,9 +6,7 @@ using System.Threading.Tasks;
 using System.Windows.Forms;
 using System.Threading;
 using QuareTix.Common;
-using QuareTix.MeteoSynModul.Interfaces;
 using log4net;
-using NWbvChanger;
 using System.Diagnostics;
 
 namespace QuareTix.MeteoSynModul
@@ -100,8 +98,16 @@ namespace QuareTix.MeteoSynModul
 
 		#endregion construction
 
-		[DllImport("user32.dll")]
-		public static extern long HideCaret(IntPtr hwnd);
+		[DllImport("user32.dll", EntryPoint = "HideCaret")]
+		private static extern long NativeHideCaret(IntPtr hwnd);
+
+		/// <summary>
+		/// Hides the text cursor of a control; only Windows has the call.
+		/// </summary>
+		public static long HideCaret(IntPtr hwnd)
+		{
+			return Environment.OSVersion.Platform == PlatformID.Win32NT ? NativeHideCaret(hwnd) : 0;
+		}
 
 		#region public methods
 
@@ -591,7 +597,7 @@ namespace QuareTix.MeteoSynModul
 			string desktopFilePath = Path.Combine(
 				Environment.GetFolderPath(Environment.SpecialFolder.CommonApplicationData),
 				"northwind solar\\meteosyn\\logs\\");
-			Process.Start("explorer.exe", desktopFilePath);
+			FileHelper.StartExplorer(desktopFilePath);
 		}
 
 		private void tabControl1_SelectedIndexChanged(object sender, EventArgs e)

@@ -31,9 +31,9 @@ namespace QuareTix.MeteoSynModul
             {
                 throw new FileNotFoundException("mndPath not set");
             }
-            // Normalises to exactly one trailing backslash before use, e.g. C:\mnd\\ becomes
-            // C:\mnd\.
-            mndPath = mndPath.TrimEnd('\\') + "\\";
+            // Normalises to exactly one trailing directory separator before use, e.g. C:\mnd\\ becomes
+            // C:\mnd\ (the generator appends its file names to it).
+            mndPath = mndPath.TrimEnd('\\', '/') + Path.DirectorySeparatorChar;
             // The folder must contain wvdata.rdm; otherwise construction fails with
             // FileNotFoundException.
             if (!File.Exists(Path.Combine(mndPath, "wvdata.rdm")))
@@ -60,6 +60,47 @@ namespace QuareTix.MeteoSynModul
             {
                 return "Meteonorm 7(i)";
             }
+        }
+
+        /// <summary>
+        /// Time zone of the location from the generator's timezone.rdm grid (one record of 361 floats per degree of
+        /// latitude, indexed by longitude, stored negated); more than 3 h away from Fix(lon/15 + 0.5) that estimate
+        /// counts; 0 when the grid cannot be read.
+        /// </summary>
+        public double CalcTZone(Location location)
+        {
+            try
+            {
+                var row = (int)Math.Min(180, Math.Floor(location.Lat) + 91);
+                var col = (int)Math.Floor(location.Lon) + 181;
+                if (col < 1) col += 360;
+                if (col > 360) col -= 360;
+                Array timeBelt = new float[361];
+                int file = Microsoft.VisualBasic.FileSystem.FreeFile();
+                Microsoft.VisualBasic.FileSystem.FileOpen(file, Path.Combine(_mndPath, "timezone.rdm"), Microsoft.VisualBasic.OpenMode.Random,
+                    Microsoft.VisualBasic.OpenAccess.Read, Microsoft.VisualBasic.OpenShare.Default, 1440);
+                try
+                {
+                    Microsoft.VisualBasic.FileSystem.FileGet(file, ref timeBelt, row);
+                }
+                finally
+                {
+                    Microsoft.VisualBasic.FileSystem.FileClose(file);
+                }
+                double tzone = -((float[])timeBelt)[col];
+                double estimate = Math.Truncate(location.Lon / 15d + 0.5);
+                return Math.Abs(tzone - estimate) > 3 ? estimate : tzone;
+            }
+            catch (Exception ex)
+            {
+                Log.Warn("timezone.rdm", ex);
+                return 0;
+            }
+        }
+
+        public MeteonormHours InitializeMeteonormHours()
+        {
+            return new MeteonormHours();
         }
 
         public mnd_class1.f8763_4s Calculate(Location location)

@@ -1,6 +1,6 @@
 using System;
 using mnd_70;
-using mnd_70.mnd_class1;
+using static mnd_70.mnd_class1;
 using QuareTix.Common;
 
 namespace QuareTix.MeteoSynModul

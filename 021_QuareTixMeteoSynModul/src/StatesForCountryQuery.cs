@@ -5,9 +5,9 @@ namespace QuareTix.MeteoSynModul
 {
     public class StatesForCountryQuery
     {
-        private readonly Database _db;
+        private readonly PetaPoco.Database _db;
 
-        public StatesForCountryQuery(Database db)
+        public StatesForCountryQuery(PetaPoco.Database db)
         {
             _db = db;
         }

@@ -6,7 +6,6 @@ using System.Text;
 using System.Threading;
 using System.Threading.Tasks;
 using System.Windows.Forms;
-using QuareTix.Import.File;
 using log4net;
 
 namespace QuareTix.MeteoSynModul
@@ -45,7 +44,7 @@ namespace QuareTix.MeteoSynModul
             // An empty meteo path only triggers a notice here; construction still goes on.
             if (0 == meteoPath.Length)
             {
-                 MessageBox.Show(MeteoSynModul.Properties.Resources.MeteoSynModul_initializeApplication_Es_sind_keine_Klimadaten_installiert_);
+                 MessageBox.Show(Properties.Resources.MeteoSynModul_initializeApplication_Es_sind_keine_Klimadaten_installiert_);
             }
             _view.ShowWbvPath(configObj.GetWbvPath());
             
@@ -173,9 +172,7 @@ namespace QuareTix.MeteoSynModul
 
         public void OpenMeteonormLink()
         {
-            var startInfo = new ProcessStartInfo("explorer",
-                                                 "http://www.meteonorm.com/" + Thread.CurrentThread.CurrentUICulture.TwoLetterISOLanguageName + "/");
-            Process.Start(startInfo);
+            FileHelper.StartExplorer("http://www.meteonorm.com/" + Thread.CurrentThread.CurrentUICulture.TwoLetterISOLanguageName + "/");
         }
 
         public async void ReCreateDatabase()
@@ -183,7 +180,7 @@ namespace QuareTix.MeteoSynModul
             string meteoFolder = ConfigurationHelper.GetMeteoPath(_configObj.IniKey);
             if (0 == meteoFolder.Length)
             {
-                MessageBox.Show(MeteoSynModul.Properties.Resources.MeteoSynModul_initializeApplication_Es_sind_keine_Klimadaten_installiert_);
+                MessageBox.Show(Properties.Resources.MeteoSynModul_initializeApplication_Es_sind_keine_Klimadaten_installiert_);
                 return;
             }
             // Progress created on the UI thread posts ProgressChanged back to it, so the view can
@@ -239,7 +236,7 @@ namespace QuareTix.MeteoSynModul
 
         public void ShowView()
         {
-            string version = string.Format(MeteoSynModul.Properties.Resources.WbvImportPresenter_WbvImportPresenter_Version, Info.GetVersionString());
+            string version = string.Format(Properties.Resources.WbvImportPresenter_WbvImportPresenter_Version, Info.GetVersionString());
             _view.SetVersionString(version);
             _view.Show();
         }
@@ -257,7 +254,7 @@ namespace QuareTix.MeteoSynModul
             string meteoFolder = ConfigurationHelper.GetMeteoUserPath(_configObj.IniKey);
             if (0 == meteoFolder.Length)
             {
-                MessageBox.Show(MeteoSynModul.Properties.Resources.MeteoSynModul_initializeApplication_Es_sind_keine_Klimadaten_installiert_);
+                MessageBox.Show(Properties.Resources.MeteoSynModul_initializeApplication_Es_sind_keine_Klimadaten_installiert_);
             }
             foreach (var file in wbv)
             {

@@ -8,7 +8,10 @@ namespace QuareTix.MeteoSynModul
         /// <summary>
         /// The server counts as reachable only if its answer contains "success".
         /// </summary>
-        private const string TestUrl = "http://maps.example/map/connection";
+        private static string TestUrl
+        {
+            get { return Properties.Settings.Default.MapUrl + "connection"; }
+        }
 
         public bool MapServerIsReachable()
         {

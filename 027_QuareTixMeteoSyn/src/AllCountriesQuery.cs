@@ -7,7 +7,7 @@ namespace QuareTix.MeteoSyn
     class AllCountriesQuery
     {
         #region Constructor
-        public AllCountriesQuery(Database db)
+        public AllCountriesQuery(PetaPoco.Database db)
         {
             _db = db;
         }
@@ -31,7 +31,7 @@ namespace QuareTix.MeteoSyn
         #endregion
 
         #region Member Variables
-        readonly Database _db;
+        readonly PetaPoco.Database _db;
         #endregion
 
     }

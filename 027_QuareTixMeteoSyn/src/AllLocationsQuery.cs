@@ -10,7 +10,7 @@ namespace QuareTix.MeteoSyn
     public class AllLocationsQuery
     {
         #region Constructor
-        public AllLocationsQuery(Database db)
+        public AllLocationsQuery(PetaPoco.Database db)
         {
             _db = db;
         }
@@ -30,7 +30,7 @@ namespace QuareTix.MeteoSyn
         #endregion
 
         #region Member Variables
-        readonly Database _db;
+        readonly PetaPoco.Database _db;
         #endregion
 
     }

@@ -6,7 +6,7 @@ namespace QuareTix.MeteoSyn
     class BoundingsQuery
     {
         #region Constructor
-        public BoundingsQuery(Database db)
+        public BoundingsQuery(PetaPoco.Database db)
         {
             _db = db;
         }
@@ -37,7 +37,7 @@ namespace QuareTix.MeteoSyn
         #endregion
 
         #region Member Variables
-        readonly Database _db;
+        readonly PetaPoco.Database _db;
         #endregion
 
     }

@@ -7,7 +7,7 @@ namespace QuareTix.MeteoSyn
     class CitiesForCountryQuery
     {
         #region Constructor
-        public CitiesForCountryQuery(Database db)
+        public CitiesForCountryQuery(PetaPoco.Database db)
         {
             _db = db;
         }
@@ -53,7 +53,7 @@ namespace QuareTix.MeteoSyn
         #endregion
 
         #region Member Variables
-        readonly Database _db;
+        readonly PetaPoco.Database _db;
         #endregion
 
     }

@@ -9,7 +9,7 @@ namespace QuareTix.MeteoSyn
     class CountriesWithWeatherFilesQuery
     {
         #region Constructor
-        public CountriesWithWeatherFilesQuery(Database db)
+        public CountriesWithWeatherFilesQuery(PetaPoco.Database db)
         {
             _db = db;
         }
@@ -47,7 +47,7 @@ namespace QuareTix.MeteoSyn
         #endregion
 
         #region Member Variables
-        readonly Database _db;
+        readonly PetaPoco.Database _db;
         #endregion
 
     }

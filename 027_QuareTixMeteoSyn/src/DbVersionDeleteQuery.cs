@@ -6,7 +6,7 @@ namespace QuareTix.MeteoSyn
     class DbVersionDeleteQuery
     {
         #region Constructor
-        public DbVersionDeleteQuery(Database db)
+        public DbVersionDeleteQuery(PetaPoco.Database db)
         {
             _db = db;
         }
@@ -28,7 +28,7 @@ namespace QuareTix.MeteoSyn
         #endregion
 
         #region Member Variables
-        readonly Database _db;
+        readonly PetaPoco.Database _db;
         #endregion
 
     }

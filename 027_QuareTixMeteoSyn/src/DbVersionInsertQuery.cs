@@ -6,7 +6,7 @@ namespace QuareTix.MeteoSyn
     class DbVersionInsertQuery
     {
         #region Constructor
-        public DbVersionInsertQuery(Database db)
+        public DbVersionInsertQuery(PetaPoco.Database db)
         {
             _db = db;
         }
@@ -31,7 +31,7 @@ namespace QuareTix.MeteoSyn
         #endregion
 
         #region Member Variables
-        readonly Database _db;
+        readonly PetaPoco.Database _db;
         #endregion
 
     }

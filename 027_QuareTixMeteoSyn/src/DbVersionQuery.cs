@@ -6,7 +6,7 @@ namespace QuareTix.MeteoSyn
     class DbVersionQuery
     {
         #region Constructor
-        public DbVersionQuery(Database db)
+        public DbVersionQuery(PetaPoco.Database db)
         {
             _db = db;
         }
@@ -22,7 +22,7 @@ namespace QuareTix.MeteoSyn
         #endregion
 
         #region Member Variables
-        readonly Database _db;
+        readonly PetaPoco.Database _db;
         #endregion
 
     }

@@ -7,7 +7,7 @@ namespace QuareTix.MeteoSyn
     class EntriesForCountryQuery
     {
         #region Constructor
-        public EntriesForCountryQuery(Database db)
+        public EntriesForCountryQuery(PetaPoco.Database db)
         {
             _db = db;
         }
@@ -46,7 +46,7 @@ namespace QuareTix.MeteoSyn
         #endregion
 
         #region Member Variables
-        readonly Database _db;
+        readonly PetaPoco.Database _db;
         #endregion
 
     }

@@ -7,7 +7,7 @@ namespace QuareTix.MeteoSyn
     class LocationDeleteQuery
     {
         #region Constructor
-        public LocationDeleteQuery(Database db)
+        public LocationDeleteQuery(PetaPoco.Database db)
         {
             _db = db;
         }
@@ -34,7 +34,7 @@ namespace QuareTix.MeteoSyn
         #endregion
 
         #region Member Variables
-        readonly Database _db;
+        readonly PetaPoco.Database _db;
         #endregion
 
     }

@@ -6,7 +6,7 @@ namespace QuareTix.MeteoSyn
     public class LocationIsInDb
     {
         #region Constructor
-        public LocationIsInDb(Database db)
+        public LocationIsInDb(PetaPoco.Database db)
         {
             _db = db;
         }
@@ -54,7 +54,7 @@ namespace QuareTix.MeteoSyn
         #endregion
 
         #region Member Variables
-        readonly Database _db;
+        readonly PetaPoco.Database _db;
         #endregion
     }
 }

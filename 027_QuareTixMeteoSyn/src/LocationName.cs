@@ -17,6 +17,18 @@ namespace QuareTix.MeteoSyn {
       }
     }
 
+    /// <summary>
+    /// The name column of the location-name query, shown as Name.
+    /// </summary>
+    public string Original {
+      get {
+        return name;
+      }
+      set {
+        name = value;
+      }
+    }
+
     public string Name {
       get {
         return name;

@@ -102,10 +102,10 @@ namespace QuareTix.MeteoSyn
             if (string.IsNullOrEmpty(mndPath))
                 throw new FileNotFoundException("Meteonorm Daten können nicht geladen werden.");
 
-            // Exactly one trailing backslash is kept, because the error message below and the DLL
+            // Exactly one trailing directory separator is kept, because the error message below and the DLL
             // call both use the path by plain concatenation. For example "D:\mn7\\" becomes
             // "D:\mn7\".
-            mndPath = mndPath.TrimEnd(new[] { '\\' }) + @"\";
+            mndPath = mndPath.TrimEnd(new[] { '\\', '/' }) + Path.DirectorySeparatorChar;
 
             // sala33.mnd is the location reference file. Without it the DLL reports error 7, so a
             // missing file is caught here at construction instead.

@@ -362,6 +362,12 @@ namespace System.Data.SqlServerCe
                 }
                 if (t.Is("CLUSTERED") || t.Is("NONCLUSTERED"))
                     continue;
+                // COLLATE SQL_..._CI_...: SQLite knows only its own collations; NOCASE compares without case
+                if (t.Kind == Kind.Word && t.Text.StartsWith("SQL_", StringComparison.OrdinalIgnoreCase) && Prev(tokens, i) >= 0 && tokens[Prev(tokens, i)].Is("COLLATE"))
+                {
+                    result.Add(new Token(Kind.Word, t.Text.IndexOf("_CI_", StringComparison.OrdinalIgnoreCase) >= 0 ? "NOCASE" : "BINARY"));
+                    continue;
+                }
                 // INSERT [INTO] t, DELETE [FROM] t: T-SQL may leave the keyword out ("ON DELETE CASCADE" is no statement)
                 if ((t.Is("INSERT") && !At(tokens, next, "INTO"))
                     || (t.Is("DELETE") && !At(tokens, next, "FROM") && !(Prev(tokens, i) >= 0 && tokens[Prev(tokens, i)].Is("ON"))))

@@ -33,6 +33,7 @@ namespace QuareTix.MeteoSynModul.Infrastructure
             // Sets the value that |DataDirectory| in connection strings expands to; it must happen
             // before any database connection is opened.
             AppDomain.CurrentDomain.SetData("DataDirectory", _dataDir);
+            LocationDatabase.EnsureCreated(connectionString, _dataDir);
 
             var settings = new List<NinjectModule>
 			                {

@@ -17,8 +17,8 @@ namespace QuareTix.MeteoSyn.Infrastructure
         {
             Error = false;
             var path = Path.Combine(Environment.GetFolderPath(Environment.SpecialFolder.CommonApplicationData), "MNCall32.dll");
-            IIrradiationConverter irradiationConverter = new IrradiationConverter();
-            ITemperatureConverter temperatureConverter = new TemperatureConverter();
+            IrradiationConverter irradiationConverter = new IrradiationConverter();
+            TemperatureConverter temperatureConverter = new TemperatureConverter();
             
             
             meteonorm7 = new Meteonorm7(path, irradiationConverter, temperatureConverter);

@@ -19,6 +19,14 @@ namespace QuareTix.MeteoSynApi
         private readonly Database db;
         private readonly string MeteoSynDirectory;
 
+        /// <summary>
+        /// Opens the location database of the configured folder (see MeteoSynDatabaseFile), created when absent.
+        /// </summary>
+        public MeteoSynApi()
+            : this(MeteoSynDatabaseFile.EnsureCreated(MeteoSynDatabaseFile.DefaultDirectory()))
+            {
+            }
+
         public MeteoSynApi(string meteoSynDir)
             {
             MeteoSynDirectory = meteoSynDir;

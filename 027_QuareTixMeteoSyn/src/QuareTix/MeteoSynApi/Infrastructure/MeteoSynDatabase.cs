@@ -26,7 +26,7 @@ namespace QuareTix.MeteoSynApi.Infrastructure {
       var loc = query.Execute();
 
       if (loc == null || force) {
-        var path = Path.Combine(meteoFolder, "Meteo.sdf");
+        var path = Path.Combine(meteoFolder, "MeteoSyn.sdf");
         var temp = path + ".temp";
         // The database file is backed up first so that a failed rebuild can be restored from the
         // copy.

@@ -26,11 +26,12 @@ namespace QuareTix.MeteoSynApi.Infrastructure {
       var wf = WbvFileReader.GetFileContent(importWBV);
       lp = WbvLocationMapper.WbvToLocation(wf.Header);
       var locIdQ = new LocationIsInDb(db) { Location = lp };
-      if (locIdQ.Execute() != Guid.Empty) {
+      var existingId = locIdQ.Execute();
+      if (existingId != Guid.Empty) {
         // For an existing location, the database row is updated only when the parsed file name is
         // empty.
         AddFileNameToLocationIfEmpty();
-        return lp.ID;
+        return existingId;
       }
 
       return SaveLocation(importWBV);

@@ -1,4 +1,4 @@
-namespace QuareTix.MeteoSyn.Properties {
+namespace QuareTix.MeteoSynModul.Properties {
     using System;
 
     /// <summary>

@@ -1,0 +1,82 @@
+using System;
+using System.IO;
+using System.Linq;
+using QuareTix.Common;
+using QuareTix.MeteoSynApi;
+using QuareTix.MeteoSynApi.Infrastructure;
+using Xunit;
+
+namespace QuareTix.MeteoSyn.Tests
+{
+    /// <summary>The location database of the main program's climate library, on a fresh database in a temp folder.</summary>
+    public class MeteoSynApiTests : IDisposable
+    {
+        private readonly string dir = Path.Combine(Path.GetTempPath(), "meteosyn-" + Guid.NewGuid().ToString("N"));
+
+        public MeteoSynApiTests()
+        {
+            MeteoSynDatabaseFile.EnsureCreated(dir);
+        }
+
+        public void Dispose()
+        {
+            Directory.Delete(dir, true);
+        }
+
+        private static string WriteWbv(string folder, string name, int from, int to)
+        {
+            Directory.CreateDirectory(folder);
+            var header = new WbvHeader { Name = name, Country = "DEU", Lat = 52.5, Lon = -13.4, TZone = -1, Alt = 34, Gm = 1000000, Tm = 9.5,
+                ZeitraumVon = new DateTime(from, 1, 1), ZeitraumBis = new DateTime(to, 12, 31), DSource = "DWD" };
+            var file = Path.Combine(folder, name + ".wbv");
+            new WBVFileWriter().Write(file, header, new WbvContent());
+            return file;
+        }
+
+        [Fact]
+        public void InitializeDatabaseListsTheClimateFilesOfTheFolderByCountry()
+        {
+            WriteWbv(Path.Combine(dir, "climate"), "Berlin", 2001, 2010);
+            WriteWbv(Path.Combine(dir, "climate", "sub"), "Aachen", 2001, 2010);
+            File.WriteAllText(Path.Combine(dir, "broken.wbv"), "not a climate file");
+            var api = new MeteoSynApi.MeteoSynApi(dir);
+
+            api.InitializeDatabase();
+
+            Assert.Equal(new[] { "Aachen", "Berlin" }, api.GetLocationNamesForCountry("DEU").Select(l => l.Name).ToArray());
+            Assert.Empty(api.GetLocationNamesForCountry("FRA"));
+            var location = api.GetLocation(api.GetLocationNamesForCountry("DEU").First());
+            Assert.Equal("Aachen", location.Name);
+            Assert.Equal(13.4, location.Lon, 6);
+            Assert.True(File.Exists(location.FileName));
+        }
+
+        [Fact]
+        public void CountriesAreSortedByTheChosenLanguage()
+        {
+            var api = new MeteoSynApi.MeteoSynApi(dir);
+
+            var german = api.GetAllCountries(Sortlanguage.deu).Select(c => c.wmo3).ToArray();
+            var english = api.GetAllCountries(Sortlanguage.eng).Select(c => c.wmo3).ToArray();
+
+            Assert.Equal("DEU", german[0]);
+            Assert.Equal("AUT", english[0]);
+        }
+
+        [Fact]
+        public void ImportWbvCopiesTheFileOnceAndReusesTheLocation()
+        {
+            var source = WriteWbv(Path.Combine(dir, "incoming"), "Potsdam", 1991, 2010);
+            var api = new MeteoSynApi.MeteoSynApi(dir);
+
+            var first = api.ImportWbv(source);
+            var second = api.ImportWbv(source);
+
+            Assert.NotEqual(Guid.Empty, first);
+            Assert.Equal(first, second);
+            Assert.True(File.Exists(Path.Combine(dir, "Weather", "DEU", "Potsdam.wbv")));
+            Assert.Single(api.GetLocationNamesForCountry("DEU"));
+            Assert.Throws<FileNotFoundException>(() => api.ImportWbv(Path.Combine(dir, "missing.wbv")));
+        }
+    }
+}
