@@ -29,6 +29,14 @@ namespace QuareTix.PV.DB {
         public string TagPvModule { get { return "Products_PVModule"; } }
         public string TagTarif { get { return "Tariff"; } }
 
+        /// <summary>
+        /// Field names in the inverter entries of a project file of the older format: the field that
+        /// holds the inverter's GUID, and the one that holds its type name (the columns "GUID" and
+        /// "Typ" of the version 2.0 database).
+        /// </summary>
+        public const string INVERTER_ID_TAG = "GUID";
+        public const string INVERTER_GUID_TAG = "Typ";
+
         #endregion Tags
 
         public QuareTix.PV.Contracts.AlsavexEventHandlerWithConfirmation UpdateConfirmation {

@@ -14,6 +14,28 @@ namespace QuareTix.PV.Contracts
         // Token: 0x0400F8B5 RID: 63669
         KeineErgebnisse = 2,
         // Token: 0x0400F8B6 RID: 63670
-        Keine3DVisualisierung = 1
+        Keine3DVisualisierung = 1,
+        // The main program's names for the same six kinds (its message bar shows one image per
+        // value, 0..5, and sorts by them): errors, missing plant/changed objects, results to
+        // renew, simulation blocked, warnings, hints.
+        Error = Fehler,
+        fehler = Fehler,
+        DateiFehler = Fehler,
+        DatenbankFehler = Fehler,
+        FormularFehler = Fehler,
+        SimulationsFehler = Fehler,
+        PRINZIPVoraussetzungFehlt = Fehler,
+        Requirements = Fehler,
+        KeineAnlage = Keine3DVisualisierung,
+        ObjectChanged = Keine3DVisualisierung,
+        Ergebnisse = KeineErgebnisse,
+        NewSimulationNeeded = KeineErgebnisse,
+        SimulationForbidden = KeineSimulation,
+        Warning = Warnung,
+        NichtEmpfohlen = Warnung,
+        Info = Information,
+        Hint = Information,
+        UserHint = Information,
+        ReplacementOfInformation = Information
     }
 }

@@ -157,6 +157,12 @@ namespace QuareTix.Common
             return value.ToDouble();
         }
 
+        /// <summary>Time of day as invariant "HH:mm" text, e.g. from a time editor's value (a DateTime or a text such as "9:0").</summary>
+        public static string ToInvariantTime(this object value)
+        {
+            return Convert.ToDateTime(value, Inv).ToString("HH:mm", Inv);
+        }
+
         #endregion
 
         #region Numbers
@@ -165,6 +171,18 @@ namespace QuareTix.Common
         public static double Round(this double value, int digits)
         {
             return Math.Round(value, digits);
+        }
+
+        /// <summary>Nearest whole number (Math.Round, midpoint to even).</summary>
+        public static double Round(this double value)
+        {
+            return Math.Round(value);
+        }
+
+        /// <summary>Nearest whole number, as <see cref="Round(double)"/>.</summary>
+        public static double RoundToDouble(this double value)
+        {
+            return Math.Round(value);
         }
 
         /// <summary>Nearest whole number, midpoint to even (as Convert.ToInt32).</summary>

@@ -35,6 +35,25 @@ namespace QuareTix.Common
 
         /// <summary>Culture name, e.g. "de".</summary>
         public string LanguageTag { get; private set; }
+
+        /// <summary>The user-interface language of the current thread.</summary>
+        public static Language Instance
+        {
+            get
+            {
+                CultureInfo culture = Thread.CurrentThread.CurrentUICulture;
+                return new Language(culture.NativeName, culture.TwoLetterISOLanguageName);
+            }
+        }
+
+        /// <summary>
+        /// A text of the program's hidden string table by its number. The table is absent and is
+        /// not decoded: the result is an opaque placeholder made from the number.
+        /// </summary>
+        public string this[int number]
+        {
+            get { return "#" + number.ToString(CultureInfo.InvariantCulture); }
+        }
     }
 
     /// <summary>

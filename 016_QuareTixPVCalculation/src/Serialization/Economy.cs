@@ -299,6 +299,9 @@ namespace QuareTix.PV.Serialization
         [XmlArrayItem("Wert")]
         public string[] MonatlicheVerguetung { get; set; }
 
+        /// <summary>File of the feed-in tariff that the project used.</summary>
+        public string EinspeisetarifFilename { get; set; }
+
         public string PVLeistung { get; set; }
 
         public string StromEinspeisungHT { get; set; }

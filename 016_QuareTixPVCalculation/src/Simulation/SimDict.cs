@@ -298,6 +298,13 @@ namespace QuareTix.PV.Calculation.Simulation
         public static string[] KonstanteG = new string[] { "Konstante Einstrahlung", "Technisch->Konstante Einstrahlung", "Konstante Einstrahlung" };
         public static string[] KonstanteU = new string[] { "Konstante Spannung", "Technisch->Konstante Spannung", "Konstante Spannung" };
         public static string[] SocControler = new string[] { "Soc Controler", "Batteriespeicher->SOC_Batterie_Regelung", "SOC_Batterie_Regelung" };
+        /// <summary>
+        /// Suffixes of the SOC controller names: the controllers for the load rejection of consumer
+        /// 1 and 2 and for the generator start.
+        /// </summary>
+        public static string pn_LoadRejectionThreshold1 = " 1";
+        public static string pn_LoadRejectionThreshold2 = " 2";
+        public static string pn_GeneratorControlTime = " Generator";
         public static string[] EnergieBilanz = new string[] { "Energiebilanz", "Einstrahlung->3D->Energiebilanz", "Energiebilanz" };
         public static string[] Netz = new string[]{"Netz","Netz->Netz","Netz"};
         public static string[] Inselnetz = new string[] { "Inselnetz", "Netz->Inselnetz", "Inselnetz" };
@@ -344,6 +351,15 @@ namespace QuareTix.PV.Calculation.Simulation
         public static string[] EnergieBilanzZoneMeteo = new string[] { "EnergieBilanzZoneMeteo", "Einstrahlung->3D->Energiebilanz->EnergieBilanzZoneMeteo" };
         public static string[] EnergieBilanzZonePV = new string[] { "EnergieBilanzZonePV", "Einstrahlung->3D->Energiebilanz->EnergieBilanzZonePV" };
         public static string[] EnergieBilanzZoneWR = new string[] { "EnergieBilanzZoneWR", "Einstrahlung->3D->Energiebilanz->EnergieBilanzZoneWR" };
+        /// <summary>
+        /// Joins the numbers of wiring, inverter and tracker in the energy balance zone names
+        /// ("0:1:2"), as the plant builder names the zones.
+        /// </summary>
+        public static string PV_Interconnections_Separator = ":";
+        /// <summary>
+        /// Unit mark appended to the captions of energy results.
+        /// </summary>
+        public static string EnergyLabelSI = "  [kWh]";
 
         /// <summary>
         /// Names of logged variables rather than ports or parameters. var_SOC and port_SOC have the

@@ -260,6 +260,28 @@ namespace QuareTix.PV.Contracts.Model
     /// </summary>
     public class PVCellTypNames : Dictionary<Guid, string>
     {
+        /// <summary>
+        /// Cell types of the photo plan, by the ids that <see cref="GetIdForCellTypeGuidForPhotoplan"/>
+        /// returns (0 Si monocrystalline and unknown, 1 polycrystalline, 2 amorphous, 3 other,
+        /// 4 EFG, 5 Apex, 6 Ribbon, 7 HIT, 8 CIS); amorphous cells get the layout that fits the
+        /// module's side ratio. No cell type maps to the ids after 8.
+        /// </summary>
+        public enum EnumCellTyp
+        {
+            Konventionelle_Zelle_Standard = 0,
+            Konventionelle_Zelle_Standard_Blau = 1,
+            Amorph_Passend = 2,
+            Speziell_reduziert = 3,
+            quadratisch = 4,
+            quadratisch_gehaftet = 5,
+            narrow_rectangular = 6,
+            Hocheffiziente_Zelle = 7,
+            CIS_Zelle = 8,
+            Energiedach = 9,
+            Amorph = 10,
+            Amorph_Passend_fx3 = 11
+        }
+
         #region static
         /// <summary>
         /// Gibt die Id des CellTyps zurück
