@@ -80,8 +80,8 @@ namespace MeteoSynModul.Tests
             using (var form = new Form())
             {
                 form.Controls.Add(view);
-                // The view's window exists (the presenter hands its updates over by BeginInvoke); it is not shown.
-                Assert.NotEqual(IntPtr.Zero, view.Handle);
+                // Shown, as in the program (the presenter hands its updates over by BeginInvoke).
+                form.Show();
                 var switzerland = _f.Resolve<ICountryModel>().AllCountries.Single(c => c.wmo3 == "CHE");
 
                 presenter.CountrySelected(switzerland);
