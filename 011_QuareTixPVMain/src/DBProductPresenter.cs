@@ -13,7 +13,7 @@ using QuareTix.PV.ViewModels;
 
 namespace QuareTix.PV.Main
 {
-    class DBProductPresenter
+    class DBProductPresenter<T>
         : IProductPresenter
 	{
 		#region constants
@@ -319,7 +319,7 @@ namespace QuareTix.PV.Main
 
 		private IProduct _product;
 
-		public IProduct Product
+		public IProduct SelectedProduct
 		{
 			[MethodImpl(MethodImplOptions.NoInlining)]
 			get { return _product; }

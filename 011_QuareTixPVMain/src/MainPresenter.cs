@@ -5,8 +5,6 @@ using System.Linq;
 using System.Windows.Forms;
 using QuareTix.PV.Main.DB;
 using QuareTix.PV.Main.ErrorHandling;
-using QuareTix.PV.Main.Extensions.Export;
-using QuareTix.PV.Main.Extensions.Import;
 using QuareTix.PV.Main.Inverter;
 using QuareTix.PV.Main.Meteo;
 using QuareTix.PV.Main.Project;
@@ -123,6 +121,30 @@ namespace QuareTix.PV.Main
         public void LoadPage(Page mainPage)
         {
             m_mainView.LoadPage(mainPage);
+        }
+
+        /// <summary>
+        /// Simulates the project (the presentation page's simulation button) and fills the current page
+        /// anew with the results.
+        /// </summary>
+        public void StartSimulation()
+        {
+            SetCursorWaiting();
+            try
+            {
+                new Simulation.SimulationController { MainPresenter = this }.StartSimulation();
+            }
+            finally
+            {
+                SetCursorDefault();
+            }
+            RefreshView();
+        }
+
+        /// <summary>Fills the current page anew from the project (after dialogs that change it).</summary>
+        public void RefreshView()
+        {
+            (m_mainView.M_CurrentView as Page)?.LoadPage();
         }
 
         /// <summary>

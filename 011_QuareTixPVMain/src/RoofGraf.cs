@@ -194,7 +194,7 @@ namespace QuareTix.PV.Main
             var sws = new PvsolWrapper();
 
             // The SI unit system maps to flag 2, and every other system maps to 1.
-            int nFlag = (Units.UnitSystems.CurrentSystem == QuareTix.Common.AlsavexUnits.UnitSystems.SI)? 2 : 1;
+            int nFlag = (Units.UnitSystems.CurrentSystem == Units.UnitEnum.USmetric)? 2 : 1;
             sws.SetUnitSystem(nFlag);
         }
         #endregion

@@ -8,7 +8,6 @@ namespace QuareTix.PV.Main
     using QuareTix.PV.Main.Properties;
     using QuareTix.PV.Main.ProgramConfiguration;
     using QuareTix.PV.Main.Serialization;
-    using QuareTix.PV.Main.ViewModels;
     using QuareTix.Common;
 
     /// <summary>

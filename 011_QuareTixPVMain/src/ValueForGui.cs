@@ -8,7 +8,6 @@ namespace QuareTix.PV.Main
     using QuareTix.Common.UnitConversion;
     using QuareTix.PV.Main.ProgramConfiguration;
     using QuareTix.PV.Main.Properties;
-    using QuareTix.PV.Main.Storage;
     using QuareTix.PV.Main.Units;
 
     public class ValueForGui<T>
@@ -57,7 +56,7 @@ namespace QuareTix.PV.Main
             set;
         }
 
-        public string Max
+        public double Max
         {
             get;
             set;
@@ -67,11 +66,11 @@ namespace QuareTix.PV.Main
         {
             get
             {
-                return this.ConvertToGuiDouble(this.Max);
+                return this.ConvertToGUIValue(this.Max);
             }
         }
 
-        public string Min
+        public double Min
         {
             get;
             set;
@@ -79,7 +78,7 @@ namespace QuareTix.PV.Main
 
         public double MinGui
         {
-            get { return this.ConvertToGuiDouble(this.Min); }
+            get { return this.ConvertToGUIValue(this.Min); }
         }
 
         public Quantity Quantity
@@ -180,9 +179,8 @@ namespace QuareTix.PV.Main
             get
             {
                 double valueDoubleUser;
-                // Value is parsed with the current culture here, while Min and Max are parsed with
-                // the invariant culture, so a T whose text uses a culture-specific decimal
-                // separator round-trips through this path only.
+                // Value is parsed with the current culture here, so a T whose text uses a
+                // culture-specific decimal separator round-trips through this path only.
                 if (!double.TryParse(this.Value.ToString(), out valueDoubleUser))
                 {
                     // A non-numeric T, or a failed parse, reports 0 in SI rather than throwing.
@@ -212,7 +210,7 @@ namespace QuareTix.PV.Main
         public double ConvertToGuiDouble(string vString)
         {
             double valueDoubleUser;
-            // Min and Max are stored as invariant-culture text, so "1.5" means one and a half
+            // The text is read as invariant culture, so "1.5" means one and a half
             // under every UI culture; empty, null or unparsable text yields 0.
             if (!double.TryParse(vString, NumberStyles.Float, CultureInfo.InvariantCulture, out valueDoubleUser))
             {

@@ -2,7 +2,6 @@ using System;
 using System.Windows.Forms;
 using QuareTix.Common.Forms;
 using QuareTix.PV.Main.Model.Economy.EconomyPVSOL;
-using QuareTix.PV.Main.Model.Economy.EconomyOffGrid;
 using QuareTix.PV.Main.EconomyOffGrid;
 using QuareTix.PV.Main.EconomyPVSOL;
 using QuareTix.PV.Main.BackUpGenerator;
@@ -123,7 +122,8 @@ namespace QuareTix.PV.Main
           try
           {
 
-            Helper.GetDefaultValues(instance);
+            // The user default values (defaults archive) over the new project.
+            Serializer.LoadProjekt(instance);
           }
           catch (Exception)
           {
@@ -182,6 +182,42 @@ namespace QuareTix.PV.Main
       }
 
     }
+    /// <summary>Module voltages at the check points of the wiring limits (module and area chosen by the caller).</summary>
+    public ModulUndElementCalculator PvFieldData
+    {
+      get { return ModulUndElementCalculator.Instance; }
+    }
+
+    /// <summary>The module areas of the current project.</summary>
+    public static ModuleAreaList MyDBData
+    {
+      get { return Instance.PVModule.Modulfelder; }
+    }
+
+    /// <summary>Folder of the photo plan inside a project archive.</summary>
+    public string PhotoplanSubDir
+    {
+      get { return "Photoplan"; }
+    }
+
+    /// <summary>Puts the user's default values of the AC grid into the given model.</summary>
+    public void SetStandardParam(ACNetzModel acNetz)
+    {
+      Load.LoadAcNetz(Serializer.GetProject(), acNetz);
+    }
+
+    /// <summary>Stores the given AC grid values as the user's defaults, which SetStandardParam reads back.</summary>
+    public void ReCalcNetz(ACNetzModel acNetz)
+    {
+      M3E6kizdadsSVc3gE8.DefaultValuesWriter.SaveAcGridDefaults(acNetz);
+    }
+
+    /// <summary>The report settings of the project.</summary>
+    public void SaveReportSettings(QuareTix.PV.Main.Presentation.ReportModel reportSettings)
+    {
+      this.Result.ReportConfig = reportSettings;
+    }
+
     [System.Runtime.CompilerServices.MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.NoInlining)]
     public List< Guid > UsedTariffs()
     {

@@ -151,17 +151,17 @@ namespace QuareTix.PV.Main.Authorization
                                                  new FinancialAnalysisType("00")
                                                      {
                                                          FinancialAnalysisNameResource =
-                                                             (Resources r) => Resources.RS_Volleinspeisung,Page = MainPagesEnum.ucEconomy
+                                                             r => Resources.RS_Volleinspeisung,Page = MainPagesEnum.ucEconomy
                                                      },
                                                  new FinancialAnalysisType("01")
                                                      {
                                                          FinancialAnalysisNameResource =
-                                                             (Resources r) => Resources.RS_Ueberschusseinspeisung, Page = MainPagesEnum.ucEconomy
+                                                             r => Resources.RS_Ueberschusseinspeisung, Page = MainPagesEnum.ucEconomy
                                                      },
                                                  new FinancialAnalysisType("02")
                                                      {
                                                          FinancialAnalysisNameResource =
-                                                             (Resources r) => Resources.RS_PreisProKWh, Page = MainPagesEnum.ucEconomyOffGrid
+                                                             r => Resources.RS_PreisProKWh, Page = MainPagesEnum.ucEconomyOffGrid
                                                      }
                                              };
 

@@ -7,12 +7,10 @@ using System.Resources;
 using CableInterfaces;
 using DictionaryMaster;
 #endif
-using QuareTix.Common.Extensions;
 using QuareTix.PV.Main.Inverter;
 #if GROUNDED
 using QuareTix.Simulation.Grounded.Contracts;
 #else
-using QuareTix.Simulation.Contracts;
 #endif
 
 namespace QuareTix.PV.Main.Cable

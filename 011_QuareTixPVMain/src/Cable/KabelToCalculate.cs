@@ -3,7 +3,6 @@ using System.Collections.Generic;
 using System.Linq;
 using QuareTix.PV.Main.Inverter;
 using QuareTix.PV.Main.PvField;
-using QuareTix.PV.Main.Strings;
 using QuareTix.PV.Main.Units;
 using QuareTix.Common.UnitConversion;
 using QuareTix.PV.Main.Properties;

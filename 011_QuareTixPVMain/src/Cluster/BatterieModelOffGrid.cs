@@ -209,5 +209,63 @@ namespace QuareTix.PV.Main.Cluster
             Zyklus2 = ValueForGUIFactory.GenerateValueForGUI<double>(GUIValueIds.Zyklus2);
             Zyklus3 = ValueForGUIFactory.GenerateValueForGUI<double>(GUIValueIds.Zyklus3);
         }
+
+        /// <summary>
+        /// The user's default charge control, kept next to the user's default values.
+        /// </summary>
+        private static string ChargeDefaultsPath
+        {
+            get
+            {
+                return System.IO.Path.Combine(System.IO.Path.GetDirectoryName(QuareTix.PV.Main.ProgramConfiguration.ConfigInfo.DefaultValuesUserPath), "Laderegelung.xml");
+            }
+        }
+
+        private Dictionary<string, Func<object>> ChargeValuesToStore()
+        {
+            return new Dictionary<string, Func<object>>
+            {
+                { "CalculateLadeMax", () => CalculateLadeMax.Value }, { "LadeMaxProzent", () => LadeMaxProzent.Value },
+                { "UseStandardLoadValues", () => UseStandardLoadValues.Value },
+                { "Lade1", () => Lade1.Value }, { "Lade2", () => Lade2.Value }, { "Lade3", () => Lade3.Value },
+                { "ULade1", () => ULade1.Value }, { "ULade2", () => ULade2.Value }, { "ULade3", () => ULade3.Value },
+                { "ULadeFloat", () => ULadeFloat.Value }, { "Zyklus2", () => Zyklus2.Value }, { "Zyklus3", () => Zyklus3.Value }
+            };
+        }
+
+        /// <summary>
+        /// Stores the charge control values of this battery as the user's default.
+        /// </summary>
+        public void StoreZBatteryModelsParms()
+        {
+            var root = new System.Xml.Linq.XElement("Laderegelung",
+                ChargeValuesToStore().Select(kv => new System.Xml.Linq.XElement(kv.Key,
+                    Convert.ToString(kv.Value(), System.Globalization.CultureInfo.InvariantCulture))));
+            root.Save(ChargeDefaultsPath);
+        }
+
+        /// <summary>
+        /// Loads the user's default charge control into this battery; values never stored keep
+        /// their current value.
+        /// </summary>
+        public void RestoreZBatteryModelsParms()
+        {
+            if (!System.IO.File.Exists(ChargeDefaultsPath)) return;
+            var root = System.Xml.Linq.XElement.Load(ChargeDefaultsPath);
+            Func<string, string> read = name => root.Element(name) == null ? null : root.Element(name).Value;
+            var inv = System.Globalization.CultureInfo.InvariantCulture;
+            if (read("CalculateLadeMax") != null) CalculateLadeMax.Value = Convert.ToBoolean(read("CalculateLadeMax"));
+            if (read("UseStandardLoadValues") != null) UseStandardLoadValues.Value = Convert.ToBoolean(read("UseStandardLoadValues"));
+            foreach (var value in new[] {
+                new KeyValuePair<string, ValueForGui<double>>("LadeMaxProzent", LadeMaxProzent),
+                new KeyValuePair<string, ValueForGui<double>>("Lade1", Lade1), new KeyValuePair<string, ValueForGui<double>>("Lade2", Lade2),
+                new KeyValuePair<string, ValueForGui<double>>("Lade3", Lade3), new KeyValuePair<string, ValueForGui<double>>("ULade1", ULade1),
+                new KeyValuePair<string, ValueForGui<double>>("ULade2", ULade2), new KeyValuePair<string, ValueForGui<double>>("ULade3", ULade3),
+                new KeyValuePair<string, ValueForGui<double>>("ULadeFloat", ULadeFloat), new KeyValuePair<string, ValueForGui<double>>("Zyklus2", Zyklus2),
+                new KeyValuePair<string, ValueForGui<double>>("Zyklus3", Zyklus3) })
+            {
+                if (read(value.Key) != null) value.Value.Value = Convert.ToDouble(read(value.Key), inv);
+            }
+        }
     }
 }

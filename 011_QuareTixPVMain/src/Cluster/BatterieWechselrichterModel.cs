@@ -61,5 +61,27 @@ namespace QuareTix.PV.Main.Cluster
             SocStufe2 = ValueForGUIFactory.GenerateValueForGUI<int>(GUIValueIds.BatterieschonbetriebSOCStufe2);
             SocStufe3 = ValueForGUIFactory.GenerateValueForGUI<int>(GUIValueIds.BatterieschonbetriebSOCStufe3);
         }
+
+        /// <summary>
+        /// Puts the four switching times of the battery protection mode back to their defaults.
+        /// </summary>
+        public void RestoreTimeSettingsToDefault()
+        {
+            Time1Stufe1 = ValueForGUIFactory.GenerateValueForGUI<string>(GUIValueIds.BatterieschonbetriebTime1Stufe1);
+            Time2Stufe1 = ValueForGUIFactory.GenerateValueForGUI<string>(GUIValueIds.BatterieschonbetriebTime2Stufe1);
+            Time1Stufe2 = ValueForGUIFactory.GenerateValueForGUI<string>(GUIValueIds.BatterieschonbetriebTime1Stufe2);
+            Time2Stufe2 = ValueForGUIFactory.GenerateValueForGUI<string>(GUIValueIds.BatterieschonbetriebTime2Stufe2);
+        }
+
+        /// <summary>
+        /// Puts switching times and state-of-charge levels back to the factory values.
+        /// </summary>
+        public void RestoreParametersToFactoryDefaults()
+        {
+            RestoreTimeSettingsToDefault();
+            SocStufe1 = ValueForGUIFactory.GenerateValueForGUI<int>(GUIValueIds.BatterieschonbetriebSOCStufe1);
+            SocStufe2 = ValueForGUIFactory.GenerateValueForGUI<int>(GUIValueIds.BatterieschonbetriebSOCStufe2);
+            SocStufe3 = ValueForGUIFactory.GenerateValueForGUI<int>(GUIValueIds.BatterieschonbetriebSOCStufe3);
+        }
     }
 }

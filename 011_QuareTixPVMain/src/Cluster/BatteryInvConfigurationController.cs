@@ -1,3 +1,4 @@
+using QuareTix.Common.UnitConversion;
 using QuareTix.Common;
 using QuareTix.PV.Calculation;
 using QuareTix.PV.Main.Cluster;

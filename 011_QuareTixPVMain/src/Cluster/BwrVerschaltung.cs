@@ -1,5 +1,4 @@
 using QuareTix.PV.Calculation;
-using QuareTix.PV.Main.Classes;
 using QuareTix.PV.ViewModels;
 
 namespace QuareTix.PV.Main.Cluster

@@ -5,8 +5,6 @@ namespace QuareTix.PV.Main.Cluster
 	using QuareTix.Common.Forms;
 	using QuareTix.Common.UnitConversion;
 	using QuareTix.PV.Contracts;
-    using QuareTix.PV.Contracts.Clients;
-    using QuareTix.PV.Contracts.Model_Calc;
 
 	public class Cluster
 

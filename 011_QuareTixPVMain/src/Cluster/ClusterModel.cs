@@ -1,5 +1,4 @@
 using QuareTix.PV.Main.Properties;
-using QuareTix.Simulation.Math;
 using QuareTix.Common;
 using System.Xml.Schema;
 using System.Diagnostics.CodeAnalysis;

@@ -44,8 +44,8 @@ namespace QuareTix.PV.Main.Cluster
             // Index 0 is the "ohne MC-Box" entry, so a new configuration starts without a combiner
             // box. That makes MaxCurrent fall back to the summed inverter currents.
             SelectedMcBox = McBoxes[0];
-            SollAutonomieZeit = ValueForGUIFactory.GenerateValueForGUI<double>(QuareTix.PV.ViewModels.GUIValueIds.AutonomieZeitVorgabe);
-            Auslegungsfenster = ValueForGUIFactory.GenerateValueForGUI<int>(QuareTix.PV.ViewModels.GUIValueIds.Auslegungsfenster);
+            SollAutonomieZeit = ValueForGUIFactory.GenerateValueForGUI<double>(GUIValueIds.AutonomieZeitVorgabe);
+            Auslegungsfenster = ValueForGUIFactory.GenerateValueForGUI<int>(GUIValueIds.Auslegungsfenster);
             // Starts with one default cluster, so the totals below never run over an empty list on
             // a fresh model.
             Clusters = new List<ClusterModel>() {new ClusterModel()};

@@ -4,7 +4,6 @@ namespace QuareTix.PV.Main.Consumption
     using Common;
     using QuareTix.Common;
     using QuareTix.Common.UnitConversion;
-    using Contracts.Model_Calc;
 
     public class Consumption2Calc
     {

@@ -3,10 +3,8 @@ using System.Collections.Generic;
 using System.Linq;
 using QuareTix.Common;
 using QuareTix.Common.UnitConversion;
-using QuareTix.PV.Calculation.Auxiliary;
 using QuareTix.PV.Main.PvField;
 using QuareTix.PV.Main.Units;
-using QuareTix.PV.ViewModels.Consumption;
 
 namespace QuareTix.PV.Main.Consumption
 {

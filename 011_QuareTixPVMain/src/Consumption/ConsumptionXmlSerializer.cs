@@ -5,7 +5,6 @@ namespace QuareTix.PV.Main.Consumption
     using System.IO.Compression;
     using System.Xml.Linq;
     using QuareTix.Common;
-    using Contracts.Model_Calc;
 
     public static class ConsumptionXmlSerializer
     {

@@ -1,7 +1,6 @@
 using System;
 using QuareTix.PV.Calculation;
 using QuareTix.PV.ViewModels;
-using QuareTix.Simulation.Math;
 using System.Linq;
 using System.Xml;
 using System.Collections.Generic;
@@ -41,10 +40,10 @@ namespace QuareTix.PV.Main.Consumption
             // The list is built with the flag set to false and then filled from the plant document
             // through the calculator.
             Verbrauchsliste werte = new Verbrauchsliste(false);
-            MyClass calc = new MyClass();
+            var calc = new global::ConsumptionProfiles.ConsumptionXmlProfileReader();
             try
             {
-                werte.AddRange(calc.verbrauchswerteFuerWertetabelle(plant).ToList());
+                werte.AddRange(calc.ReadProfile(plant).ToList());
             }
             catch (Exception ex)
             {

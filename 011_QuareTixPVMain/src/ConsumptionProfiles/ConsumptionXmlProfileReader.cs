@@ -12,7 +12,7 @@ internal class ConsumptionXmlProfileReader{
     [MethodImpl(MethodImplOptions.NoInlining)]
     public double[] ReadProfile(XmlDocument document) {
         // Validation runs first, before any node is selected.
-        XMLValidator.wSVQwNFknq2(document);
+        XMLValidator.validateXmlDoc(document);
         // Indexing [0] throws if no node matches; there is no fallback.
         XmlNode profileNode=document.DocumentElement.SelectNodes(BVk3ZdfH11wpNpQOKAI.yVxPwDfImCXTiaalBLi.qu9EHSLpQoZ(
             51714))[0];

@@ -42,10 +42,10 @@ namespace QuareTix.PV.Main.DB
 
             if (File.Exists(savePath))
             {
-                OverrideConfirmationResult result = mView.OverrideConfirmation(savePath);
-                if (result != OverrideConfirmationResult.No)
+                DialogResult result = (DialogResult)mView.OverrideConfirmation(savePath);
+                if (result != DialogResult.Cancel)
                 {
-                    // Any answer other than No counts as consent to overwrite, and failures in
+                    // Any answer other than Cancel counts as consent to overwrite, and failures in
                     // this branch are not caught.
                     File.Copy(cabPath, savePath, true);
                 }

@@ -125,6 +125,24 @@ namespace QuareTix.PV.Main.DB
       return result;
     }
 
+    // drops the remembered inverter selection entries whose inverter is no longer in the
+    // database (deleted in the product database window)
+    public void SelectedInvertersStillExists()
+    {
+      var oldIdDict = IniObj.Instance.LastSelectedInverters;
+      if (oldIdDict.Count == 0)
+        return;
+      var oldIdList = oldIdDict.Keys.ToList();
+      using (var model = IoCFactory.Resolve<PvDbContext>())
+      {
+        var existing = new InverterGridConService(model).GetInverterQuery().Where(x => oldIdList.Contains(x.ID)).Select(x => x.ID).ToList();
+        foreach (var anId in oldIdList.Where(anId => !existing.Contains(anId)))
+        {
+          oldIdDict.Remove(anId);
+        }
+      }
+    }
+
     public void FilterList(ModuleAreaList areaList)
     {
       var oldIdDict = IniObj.Instance.LastSelectedInverters;

@@ -5,7 +5,6 @@ using QuareTix.PV.Main.ProgramConfiguration;
 using System.Xml.Linq;
 using QuareTix.PV.Contracts;
 using QuareTix.Simulation;
-using QuareTix.PV.ViewModels.Base;
 using QuareTix.Common;
 
 

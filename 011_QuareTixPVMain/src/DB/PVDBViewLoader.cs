@@ -20,6 +20,7 @@ using QuareTix.PV.Main.GUI.Forms;
 using QuareTix.PV.Main.GUI.UserControls;
 using QuareTix.PV.Main.Meteo;
 using QuareTix.PV.Main.Model.DB;
+using QuareTix.PV.Main.Presenter.DBEdit;
 using QuareTix.PV.Main.ProgramConfiguration;
 using QuareTix.PV.Main.Project;
 using QuareTix.PV.Main.Serialization;
@@ -819,7 +820,7 @@ namespace QuareTix.PV.Main.DB
         [System.Runtime.CompilerServices.MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.NoInlining)]
         public void UpdateMeteoSynDb()
         {
-            var meteoSynApi = new MeteoSynApi();
+            var meteoSynApi = new QuareTix.MeteoSynApi.MeteoSynApi();
             meteoSynApi.InitializeDatabase(false);
         }
 
@@ -967,7 +968,7 @@ namespace QuareTix.PV.Main.DB
         public void ExportDb()
         {
             var presnter = new DBExportPresenter();
-            var view = new DbExportView(presnter);
+            var view = new Export.DBExportView(presnter);
             presnter.IDBExportView = view;
            
             view.ShowDialog();
@@ -979,18 +980,18 @@ namespace QuareTix.PV.Main.DB
             var updateProgress = GetProgressView();
             var dbVersionChecker = new DbVersionChecker() { Version = ProgramInfo.DbVersion };
 
-            var presenter = new DbImportPresenter
+            var presenter = new DBImport.DBImportPresenter
             {
-                FeatureSettings = FeatureSettings.Inst,
-                IDbVersionChecker = dbVersionChecker,
-                UpdateProgress = this,
-                iConstraintsManager = GetConstraintManager(),
+                IFeaturesManager = FeatureSettings.Inst,
+                IDBVersionChecker = dbVersionChecker,
+                IDbViewLoader = this,
+                IConstraintManager = GetConstraintManager(),
                 DefaultDir = ConfigInfo.UserDir,
-                FormUpdateProgress = updateProgress
+                IDBUpdateProgress = updateProgress
             };
             var importView = new DbImportView(presenter);
-            presenter.IDbImportView = importView;
-            presenter.cbDomain();
+            presenter.View = importView;
+            presenter.Init();
             importView.ShowDialog();
         }
         

@@ -892,6 +892,24 @@ namespace QuareTix.PV.Main.DB {
         }
 
         /// <summary>
+        /// Legt eine Kopie des Produkts als neues, benutzerdefiniertes Produkt derselben Firma an.
+        /// </summary>
+        [MethodImpl(MethodImplOptions.NoInlining)]
+        public IProduct CopyProduct(IProduct source) {
+            using (var context = IoCFactory.Resolve<PvDbContext>()) {
+                var sourceId = source.ID;
+                TEntity s = this.GetEntitySet(context).First(a => a.ID == sourceId);
+                TEntity p = context.CopyProduct(s);
+                p.ID = Guid.NewGuid();
+                p.IsUserDefined = true;
+                p.Company = s.Company;
+                context.AddToProducts(p);
+                context.SaveChanges();
+                return p;
+            }
+        }
+
+        /// <summary>
         /// Löscht eine Firma aus den Favoriten.
         /// </summary>
         /// <param name="companyGuid">

@@ -3,6 +3,7 @@ using System.Runtime.CompilerServices;
 using QuareTix.PV.Contracts.Model;
 using QuareTix.PV.DB.Version20;
 using QuareTix.PV.IoC;
+using Product = QuareTix.PV.Contracts.Model.Product;
 
 
 namespace QuareTix.PV.Main.DB

@@ -1,10 +1,7 @@
 using System.Collections.Generic;
 using System.Drawing;
-using QuareTix.PV.Contracts.Economy;
-using QuareTix.PV.Contracts.Main;
 using QuareTix.Common.Forms;
 using QuareTix.PV.ViewModels;
-using QuareTix.Simulation.Math;
 
 namespace QuareTix.PV.Main.Economy
 {

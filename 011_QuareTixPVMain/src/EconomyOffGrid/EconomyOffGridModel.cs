@@ -11,13 +11,13 @@ namespace QuareTix.PV.Main.EconomyOffGrid
     {
         public EconomyOffGridModel()
         {
-            Kapitalzins = ValueForGUIFactory.GenerateValueForGUI<double>(QuareTix.PV.ViewModels.GUIValueIds.KapitalzinsOffGrid);
-            Preissteigerung = ValueForGUIFactory.GenerateValueForGUI<double>(QuareTix.PV.ViewModels.GUIValueIds.PreissteigerungOffGrid);
-            Arbeitskosten = ValueForGUIFactory.GenerateValueForGUI<double>(QuareTix.PV.ViewModels.GUIValueIds.ArbeitskostenOffGrid);
-            Brennstoffkosten = ValueForGUIFactory.GenerateValueForGUI<double>(QuareTix.PV.ViewModels.GUIValueIds.BrennstoffkostenOffGrid);
-            Betrachtungszeitraum = ValueForGUIFactory.GenerateValueForGUI<int>(QuareTix.PV.ViewModels.GUIValueIds.BetrachtungszeitraumOffGrid);
-            Kabelkosten = ValueForGUIFactory.GenerateValueForGUI<double>(QuareTix.PV.ViewModels.GUIValueIds.KabelkostenOffGrid);
-            SonstigeKosten = ValueForGUIFactory.GenerateValueForGUI<double>(QuareTix.PV.ViewModels.GUIValueIds.SonstigeKostenOffGrid);
+            Kapitalzins = ValueForGUIFactory.GenerateValueForGUI<double>(GUIValueIds.KapitalzinsOffGrid);
+            Preissteigerung = ValueForGUIFactory.GenerateValueForGUI<double>(GUIValueIds.PreissteigerungOffGrid);
+            Arbeitskosten = ValueForGUIFactory.GenerateValueForGUI<double>(GUIValueIds.ArbeitskostenOffGrid);
+            Brennstoffkosten = ValueForGUIFactory.GenerateValueForGUI<double>(GUIValueIds.BrennstoffkostenOffGrid);
+            Betrachtungszeitraum = ValueForGUIFactory.GenerateValueForGUI<int>(GUIValueIds.BetrachtungszeitraumOffGrid);
+            Kabelkosten = ValueForGUIFactory.GenerateValueForGUI<double>(GUIValueIds.KabelkostenOffGrid);
+            SonstigeKosten = ValueForGUIFactory.GenerateValueForGUI<double>(GUIValueIds.SonstigeKostenOffGrid);
             ProdukteMitPreis = new List<ProduktMitPreis>();
             IsEconomyExtended = false;
         }

@@ -25,7 +25,7 @@ namespace QuareTix.PV.Main.EconomyPVSOL
             City_1 = "Mainz";
             StateId = new Guid("0bcc5178-777c-43d2-be54-c30be972a2ca");
             Name = "E.ON (Germany) Litera 1 GRZ Zoned";
-            TypeOfCostumer = TypeOfCostumer.Standard;
+            TypeOfCostumer = TypeOfCostumer.Residential;
             StateName = "Rheinland-Pfalz";
             UtilityCompanyId = new Guid("51182f05-ecc6-465f-8bec-f7791140b4a5");
             UtilityCompanyName = "E.ON Mitte AG (GER)";

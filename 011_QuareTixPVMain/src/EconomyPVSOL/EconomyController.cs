@@ -40,7 +40,7 @@ namespace QuareTix.PV.Main.EconomyPVSOL
         {
             string path = ConfigInfo.EconomyZipPath;
             // Preparation happens before the model fields are updated and assigned.
-            EconomyPersistenceHelper.Prepare(economyPersistierung);
+            global::EconomyConfiguration.EconomyPathInitializer.SetPaths(economyPersistierung);
             ModelClass.Instance.EconomyModel.PVLeistung = ModelClass.Instance.PVModule.GesamtGeneratorleistung;
             // Yearly AC energy is converted from joules to kWh (1 kWh = 3.6e6 J), so 7.2e9 J gives
             // 2000 kWh.

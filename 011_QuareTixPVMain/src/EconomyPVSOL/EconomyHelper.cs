@@ -3,10 +3,6 @@ using QuareTix.PV.Contracts;
 using QuareTix.PV.Contracts.Model;
 using QuareTix.Simulation;
 
-using QuareTix.Simulation.Units;
-using QuareTix.PV.Contracts.FileObjects;
-using IRpExtension;
-using QuareTix.PV.Contracts.ViewModels;
 
   
 namespace QuareTix.PV.Main.EconomyPVSOL

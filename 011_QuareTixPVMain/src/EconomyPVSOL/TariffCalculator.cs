@@ -1,6 +1,5 @@
 using QuareTix.PV.Main.Model.Economy.EconomyPVSOL;
 using QuareTix.PV.Main.PvField;
-using QuareTix.PV.Main.Verbrauch;
 using System;
 using System.Collections.Generic;
 

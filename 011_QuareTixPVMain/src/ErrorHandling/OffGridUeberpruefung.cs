@@ -6,7 +6,6 @@ using QuareTix.PV.Contracts;
 using QuareTix.PV.Main.BackUpGenerator;
 using QuareTix.PV.Main.Cluster;
 using QuareTix.PV.Main.Consumption;
-using QuareTix.PV.Main.Consumption.Data;
 using QuareTix.PV.Main.Netz;
 
 namespace QuareTix.PV.Main.ErrorHandling

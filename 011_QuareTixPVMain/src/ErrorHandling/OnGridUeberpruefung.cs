@@ -4,9 +4,6 @@ using System.IO;
 using System.Runtime.CompilerServices;
 
 using QuareTix.Common;
-using QuareTix.Common.UI;
-using QuareTix.Common.UI.Interface;
-using QuareTix.Main;
 using QuareTix.Simulation;
 using QuareTix.PV.Calculation;
 using QuareTix.PV.Contracts;
@@ -15,15 +12,12 @@ using QuareTix.PV.IoC;
 using QuareTix.PV.Main;
 using QuareTix.PV.Main.EconomyPVSOL;
 using QuareTix.PV.Main.Consumption;
-using QuareTix.PV.Main.Location;
 using QuareTix.PV.Main.Battery;
 using QuareTix.PV.Main.Cable;
 using QuareTix.PV.Main.PvField;
 using QuareTix.PV.Main.Inverter;
 using QuareTix.PV.Main.Visual3D;
-using QuareTix.PV.Main.Settings;
 using QuareTix.PV.Main.Properties;
-using QuareTix.PV.Main.Languages;
 using Ionic.Zip;
 
 namespace QuareTix.PV.Main.ErrorHandling
@@ -342,7 +336,7 @@ namespace QuareTix.PV.Main.ErrorHandling
         {
             List<Error> errorList = new List<Error>();
             List<AKabel> kabelliste = ModelClass.Instance.KabelData.Kabelliste;
-            KabelToCalculate kabelzuberechen = KabelKontrolle.GetKabelToCalculate();
+            KabelToCalculate kabelzuberechen = KabelToCalculateFactory.Create();
 
             EinKabelToCalculate einkabelzuberechen;
             string toCheck, checksField;

@@ -3,7 +3,6 @@ using System.Drawing;
 using System.Windows.Forms;
 
 using Infragistics.Win.Misc;
-using QuareTix.PV.Main.Misc;
 using QuareTix.PV.ViewModels;
 
 namespace QuareTix.PV.Main.GUI

@@ -268,8 +268,8 @@ namespace QuareTix.PV.Main.GUI
         /// </param>
         private void btnCalc_Click(object sender, EventArgs e)
         {
-            // The current control values are put into a temporary model so the recalculation can
-            // run without committing them to the shared model.
+            // The current control values are put into a temporary model so they can be stored as
+            // the user's defaults without committing them to the shared model.
             var model = new ACNetzModel();
             this.SetACNetz(model);
             ModelClass.Instance.ReCalcNetz(model);

@@ -4,7 +4,6 @@ using System;
 using System.Windows.Forms;
 using System.Linq;
 using QuareTix.Common.Forms;
-using QuareTix.Common.Types;
 using QuareTix.PV.Contracts;
 using QuareTix.PV.Main.Cluster;
 using QuareTix.PV.Main.ProgramConfiguration;

@@ -50,7 +50,7 @@ namespace QuareTix.PV.Main.GUI
 
             txt_Name.Text = ViewModel.Name;
             txt_City.Text = ViewModel.City_1;
-            rbn_cost_private_costumer.Checked = (ViewModel.TypeOfCostumer == TypeOfCostumer.Private);
+            rbn_cost_private_costumer.Checked = (ViewModel.TypeOfCostumer == TypeOfCostumer.Residential);
             // The two radio buttons are always set as opposites, so any customer type other than
             // Private shows as Business.
             rbn_cost_business_costumer.Checked = !rbn_cost_private_costumer.Checked;
@@ -83,11 +83,11 @@ namespace QuareTix.PV.Main.GUI
             // value.
             if (rbn_cost_private_costumer.Checked == false && rbn_cost_business_costumer.Checked == true)
             {
-                ViewModel.TypeOfCostumer = TypeOfCostumer.Business;
+                ViewModel.TypeOfCostumer = TypeOfCostumer.Commercial;
             }
             else if (rbn_cost_private_costumer.Checked == true && rbn_cost_business_costumer.Checked == false)
             {
-                ViewModel.TypeOfCostumer = TypeOfCostumer.Private;
+                ViewModel.TypeOfCostumer = TypeOfCostumer.Residential;
             }
 
             // The editors accept at most 9 integer and 2 decimal digits, with a minimum of 0.

@@ -1,6 +1,5 @@
 using QuareTix.Common.Forms;
 using QuareTix.PV.Main.ProgramConfiguration;
-using QuareTix.PV.Main.SetController;
 using System.Collections.Generic;
 using System.ComponentModel;
 using System.Drawing;

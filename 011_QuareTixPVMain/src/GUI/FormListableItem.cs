@@ -149,7 +149,7 @@ namespace QuareTix.PV.Main.GUI
 
         public void SetGridColumnEditor(int columnIndex)
         {
-            gridItems.DisplayLayout.Override.CellClickAction = CellClickAction.EditAndSelectText;
+            gridItems.DisplayLayout.Override.CellClickAction = Infragistics.Win.UltraWinGrid.CellClickAction.EditAndSelectText;
             gridItems.DisplayLayout.Override.AllowUpdate = Infragistics.Win.DefaultableBoolean.True;
             gridItems.DisplayLayout.Bands[0].Columns[0].CellActivation = Activation.AllowEdit;
 
@@ -663,7 +663,7 @@ namespace QuareTix.PV.Main.GUI
                 }
                 gridItems.BeginUpdate();
                 TreeViewItemViewModel viewModel = (TreeViewItemViewModel)e.NewSelections[0].Tag;
-                ViewModel.SelectedListableItem = viewModel.Id;
+                ViewModel.SelectedListableItem = (Guid)viewModel.Id;
                 ViewModel.CategorySelectedListableItem = (Guid)viewModel.Tag;
                 ViewModel.OnSelectTreeViewItem.Execute(null);
 

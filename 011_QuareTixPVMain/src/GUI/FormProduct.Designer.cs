@@ -128,7 +128,7 @@ namespace QuareTix.PV.Main.GUI {
 			// btnMoveToFavorites
 			// 
 			this.btnMoveToFavorites.DisplayStyle = System.Windows.Forms.ToolStripItemDisplayStyle.Image;
-			this.btnMoveToFavorites.Image = global::Images.favoriten_hinzufuegen;
+			this.btnMoveToFavorites.Image = global::QuareTix.PV.Main.Images.favoriten_hinzufuegen;
 			resources.ApplyResources(this.btnMoveToFavorites, "btnMoveToFavorites");
 			this.btnMoveToFavorites.Name = "btnMoveToFavorites";
 			this.btnMoveToFavorites.Click += new System.EventHandler(this.CopyCompanyToFavorites_Click);
@@ -136,7 +136,7 @@ namespace QuareTix.PV.Main.GUI {
 			// btnRemoveFromfavorites
 			// 
 			this.btnRemoveFromfavorites.DisplayStyle = System.Windows.Forms.ToolStripItemDisplayStyle.Image;
-			this.btnRemoveFromfavorites.Image = global::Images.favoriten_loeschen;
+			this.btnRemoveFromfavorites.Image = global::QuareTix.PV.Main.Images.favoriten_loeschen;
 			resources.ApplyResources(this.btnRemoveFromfavorites, "btnRemoveFromfavorites");
 			this.btnRemoveFromfavorites.Name = "btnRemoveFromfavorites";
 			this.btnRemoveFromfavorites.Click += new System.EventHandler(this.FavorisierterBetreiber_Click);
@@ -159,14 +159,14 @@ namespace QuareTix.PV.Main.GUI {
 			// 
 			// icmAddCompanyToFavorites
 			// 
-			this.icmAddCompanyToFavorites.Image = global::Images.favoriten_hinzufuegen;
+			this.icmAddCompanyToFavorites.Image = global::QuareTix.PV.Main.Images.favoriten_hinzufuegen;
 			this.icmAddCompanyToFavorites.Name = "icmAddCompanyToFavorites";
 			resources.ApplyResources(this.icmAddCompanyToFavorites, "icmAddCompanyToFavorites");
 			this.icmAddCompanyToFavorites.Click += new System.EventHandler(this.icmAddCompanyToFavorites_Click);
 			// 
 			// icmRemoveCompanyFromFavorites
 			// 
-			this.icmRemoveCompanyFromFavorites.Image = global::Images.favoriten_loeschen;
+			this.icmRemoveCompanyFromFavorites.Image = global::QuareTix.PV.Main.Images.favoriten_loeschen;
 			this.icmRemoveCompanyFromFavorites.Name = "icmRemoveCompanyFromFavorites";
 			resources.ApplyResources(this.icmRemoveCompanyFromFavorites, "icmRemoveCompanyFromFavorites");
 			this.icmRemoveCompanyFromFavorites.Click += new System.EventHandler(this.icmRemoveCompanyFromFavorites_Click);
@@ -335,42 +335,42 @@ namespace QuareTix.PV.Main.GUI {
 			// 
 			// icmNewProduct
 			// 
-			this.icmNewProduct.Image = global::Images.neu;
+			this.icmNewProduct.Image = global::QuareTix.PV.Main.Images.neu;
 			this.icmNewProduct.Name = "icmNewProduct";
 			resources.ApplyResources(this.icmNewProduct, "icmNewProduct");
 			this.icmNewProduct.Click += new System.EventHandler(this.NewProduct_Click);
 			// 
 			// icmEditProduct
 			// 
-			this.icmEditProduct.Image = global::Images.bearbeiten;
+			this.icmEditProduct.Image = global::QuareTix.PV.Main.Images.bearbeiten;
 			this.icmEditProduct.Name = "icmEditProduct";
 			resources.ApplyResources(this.icmEditProduct, "icmEditProduct");
 			this.icmEditProduct.Click += new System.EventHandler(this.EditProduct_Click);
 			// 
 			// icmCopyProduct
 			// 
-			this.icmCopyProduct.Image = global::Images.kopieren;
+			this.icmCopyProduct.Image = global::QuareTix.PV.Main.Images.kopieren;
 			this.icmCopyProduct.Name = "icmCopyProduct";
 			resources.ApplyResources(this.icmCopyProduct, "icmCopyProduct");
 			this.icmCopyProduct.Click += new System.EventHandler(this.icmCopyProduct_Click);
 			// 
 			// icmDeleteCategory
 			// 
-			this.icmDeleteCategory.Image = global::Images.loeschen;
+			this.icmDeleteCategory.Image = global::QuareTix.PV.Main.Images.loeschen;
 			this.icmDeleteCategory.Name = "icmDeleteCategory";
 			resources.ApplyResources(this.icmDeleteCategory, "icmDeleteCategory");
 			this.icmDeleteCategory.Click += new System.EventHandler(this.DeleteProduct_Click);
 			// 
 			// icmMoveToFavorites
 			// 
-			this.icmMoveToFavorites.Image = global::Images.favoriten_hinzufuegen;
+			this.icmMoveToFavorites.Image = global::QuareTix.PV.Main.Images.favoriten_hinzufuegen;
 			this.icmMoveToFavorites.Name = "icmMoveToFavorites";
 			resources.ApplyResources(this.icmMoveToFavorites, "icmMoveToFavorites");
 			this.icmMoveToFavorites.Click += new System.EventHandler(this.MoveProductToFavorite_Click);
 			// 
 			// icmRemoveProductFromFavorites
 			// 
-			this.icmRemoveProductFromFavorites.Image = global::Images.favoriten_loeschen;
+			this.icmRemoveProductFromFavorites.Image = global::QuareTix.PV.Main.Images.favoriten_loeschen;
 			this.icmRemoveProductFromFavorites.Name = "icmRemoveProductFromFavorites";
 			resources.ApplyResources(this.icmRemoveProductFromFavorites, "icmRemoveProductFromFavorites");
 			this.icmRemoveProductFromFavorites.Click += new System.EventHandler(this.icmRemoveProductFromFavorites_Click);
@@ -400,7 +400,7 @@ namespace QuareTix.PV.Main.GUI {
 			// btnNewCategory
 			// 
 			this.btnNewCategory.DisplayStyle = System.Windows.Forms.ToolStripItemDisplayStyle.Image;
-			this.btnNewCategory.Image = global::Images.neu;
+			this.btnNewCategory.Image = global::QuareTix.PV.Main.Images.neu;
 			resources.ApplyResources(this.btnNewCategory, "btnNewCategory");
 			this.btnNewCategory.Name = "btnNewCategory";
 			this.btnNewCategory.Tag = "Kategorie";
@@ -409,7 +409,7 @@ namespace QuareTix.PV.Main.GUI {
 			// btnEditProduct
 			// 
 			this.btnEditProduct.DisplayStyle = System.Windows.Forms.ToolStripItemDisplayStyle.Image;
-			this.btnEditProduct.Image = global::Images.bearbeiten;
+			this.btnEditProduct.Image = global::QuareTix.PV.Main.Images.bearbeiten;
 			resources.ApplyResources(this.btnEditProduct, "btnEditProduct");
 			this.btnEditProduct.Name = "btnEditProduct";
 			this.btnEditProduct.Click += new System.EventHandler(this.btnEdit_Click);
@@ -417,7 +417,7 @@ namespace QuareTix.PV.Main.GUI {
 			// btnCopyProduct
 			// 
 			this.btnCopyProduct.DisplayStyle = System.Windows.Forms.ToolStripItemDisplayStyle.Image;
-			this.btnCopyProduct.Image = global::Images.kopieren;
+			this.btnCopyProduct.Image = global::QuareTix.PV.Main.Images.kopieren;
 			resources.ApplyResources(this.btnCopyProduct, "btnCopyProduct");
 			this.btnCopyProduct.Name = "btnCopyProduct";
 			this.btnCopyProduct.Click += new System.EventHandler(this.CopyProduct_Click);
@@ -425,7 +425,7 @@ namespace QuareTix.PV.Main.GUI {
 			// btnDeleteCategory
 			// 
 			this.btnDeleteCategory.DisplayStyle = System.Windows.Forms.ToolStripItemDisplayStyle.Image;
-			this.btnDeleteCategory.Image = global::Images.loeschen;
+			this.btnDeleteCategory.Image = global::QuareTix.PV.Main.Images.loeschen;
 			resources.ApplyResources(this.btnDeleteCategory, "btnDeleteCategory");
 			this.btnDeleteCategory.Name = "btnDeleteCategory";
 			this.btnDeleteCategory.Click += new System.EventHandler(this.btnDelete_Click);
@@ -438,7 +438,7 @@ namespace QuareTix.PV.Main.GUI {
 			// btnColumnChooser
 			// 
 			this.btnColumnChooser.DisplayStyle = System.Windows.Forms.ToolStripItemDisplayStyle.Image;
-			this.btnColumnChooser.Image = global::Images.spalten_auswaehlen;
+			this.btnColumnChooser.Image = global::QuareTix.PV.Main.Images.spalten_auswaehlen;
 			resources.ApplyResources(this.btnColumnChooser, "btnColumnChooser");
 			this.btnColumnChooser.Name = "btnColumnChooser";
 			this.btnColumnChooser.Click += new System.EventHandler(this.ColumnChooser_Click);
@@ -451,7 +451,7 @@ namespace QuareTix.PV.Main.GUI {
 			// uNAddProductToFavorites
 			// 
 			this.uNAddProductToFavorites.DisplayStyle = System.Windows.Forms.ToolStripItemDisplayStyle.Image;
-			this.uNAddProductToFavorites.Image = global::Images.favoriten_hinzufuegen;
+			this.uNAddProductToFavorites.Image = global::QuareTix.PV.Main.Images.favoriten_hinzufuegen;
 			resources.ApplyResources(this.uNAddProductToFavorites, "uNAddProductToFavorites");
 			this.uNAddProductToFavorites.Name = "uNAddProductToFavorites";
 			this.uNAddProductToFavorites.Click += new System.EventHandler(this.moveCompanyToFavorites_Click);
@@ -459,7 +459,7 @@ namespace QuareTix.PV.Main.GUI {
 			// uNRemoveProductFromFavorites
 			// 
 			this.uNRemoveProductFromFavorites.DisplayStyle = System.Windows.Forms.ToolStripItemDisplayStyle.Image;
-			this.uNRemoveProductFromFavorites.Image = global::Images.favoriten_loeschen;
+			this.uNRemoveProductFromFavorites.Image = global::QuareTix.PV.Main.Images.favoriten_loeschen;
 			resources.ApplyResources(this.uNRemoveProductFromFavorites, "uNRemoveProductFromFavorites");
 			this.uNRemoveProductFromFavorites.Name = "uNRemoveProductFromFavorites";
 			this.uNRemoveProductFromFavorites.Click += new System.EventHandler(this.FavorisierteFirma_Click);
@@ -507,7 +507,7 @@ namespace QuareTix.PV.Main.GUI {
 			// btnHelp
 			// 
 			resources.ApplyResources(this.btnHelp, "btnHelp");
-			this.btnHelp.Image = global::Images.help;
+			this.btnHelp.Image = global::QuareTix.PV.Main.Images.help;
 			this.btnHelp.Name = "btnHelp";
 			this.btnHelp.UseVisualStyleBackColor = true;
 			this.btnHelp.Click += new System.EventHandler(this.ShowHelp);
@@ -529,7 +529,7 @@ namespace QuareTix.PV.Main.GUI {
 			// btnRemove
 			// 
 			resources.ApplyResources(this.btnRemove, "btnRemove");
-			this.btnRemove.Image = global::Images.auswahl_loeschen;
+			this.btnRemove.Image = global::QuareTix.PV.Main.Images.auswahl_loeschen;
 			this.btnRemove.Name = "btnRemove";
 			this.btnRemove.UseVisualStyleBackColor = true;
 			this.btnRemove.Click += new System.EventHandler(this.RemoveCompanyFromCategory_Click);
@@ -537,7 +537,7 @@ namespace QuareTix.PV.Main.GUI {
 			// btnAdd
 			// 
 			resources.ApplyResources(this.btnAdd, "btnAdd");
-			this.btnAdd.Image = global::Images.auswahl_hinzufuegen;
+			this.btnAdd.Image = global::QuareTix.PV.Main.Images.auswahl_hinzufuegen;
 			this.btnAdd.Name = "btnAdd";
 			this.btnAdd.UseVisualStyleBackColor = true;
 			this.btnAdd.Click += new System.EventHandler(this.btnAdd_Click);

@@ -269,7 +269,7 @@ namespace QuareTix.PV.Main.GUI {
 		/// had set it to plain text.
 		/// </summary>
 		public void SetGridColumnEditor(int columnIndex) {
-			GridGridBetreiber.DisplayLayout.Override.CellClickAction = CellClickAction.EditAndSelectText;
+			GridGridBetreiber.DisplayLayout.Override.CellClickAction = Infragistics.Win.UltraWinGrid.CellClickAction.EditAndSelectText;
 			GridGridBetreiber.DisplayLayout.Override.AllowUpdate = DefaultableBoolean.True;
 
 			GridGridBetreiber.DisplayLayout.Bands[0].Columns[0].CellActivation = Activation.AllowEdit;

@@ -988,7 +988,7 @@ namespace QuareTix.PV.Main.GUI
             this.labelFeedInTariff.Appearance = appearance3;
             resources.ApplyResources(this.labelFeedInTariff, "labelFeedInTariff");
             this.labelFeedInTariff.Name = "labelFeedInTariff";
-            this.labelFeedInTariff.Padding = new Size(0, 5);
+            this.labelFeedInTariff.Padding = new Padding(0, 5, 0, 5);
             this.tableLayoutPanelContent.SetRowSpan(this.labelFeedInTariff, 2);
             // 
             // labelGenerationTariff
@@ -999,7 +999,7 @@ namespace QuareTix.PV.Main.GUI
             this.labelGenerationTariff.Appearance = appearance4;
             resources.ApplyResources(this.labelGenerationTariff, "labelGenerationTariff");
             this.labelGenerationTariff.Name = "labelGenerationTariff";
-            this.labelGenerationTariff.Padding = new Size(0, 5);
+            this.labelGenerationTariff.Padding = new Padding(0, 5, 0, 5);
             this.tableLayoutPanelContent.SetRowSpan(this.labelGenerationTariff, 2);
             // 
             // dataGridViewGeneration
@@ -1058,7 +1058,7 @@ namespace QuareTix.PV.Main.GUI
             this.labelConsumptionTariff.Appearance = appearance5;
             resources.ApplyResources(this.labelConsumptionTariff, "labelConsumptionTariff");
             this.labelConsumptionTariff.Name = "labelConsumptionTariff";
-            this.labelConsumptionTariff.Padding = new Size(0, 5);
+            this.labelConsumptionTariff.Padding = new Padding(0, 5, 0, 5);
             // 
             // dataGridViewConsumption
             // 

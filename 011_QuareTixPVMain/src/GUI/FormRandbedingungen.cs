@@ -390,7 +390,7 @@ namespace QuareTix.PV.Main.GUI {
             var temp = new VerschaltungsGrenzen();
             var temp2 = new ACNetzModel();
             SpeicherSettings(temp, ModelClass.Instance.ACNetz);
-            StandardEinstellungenSchreiber.Speichern(temp, temp2);
+            M3E6kizdadsSVc3gE8.DefaultValuesWriter.SaveInterconnectionLimitDefaults(temp, temp2);
         }
 
         private void BtnHelpRequested(object sender, HelpEventArgs hlpevent)
@@ -407,7 +407,7 @@ namespace QuareTix.PV.Main.GUI {
         {
             var temp = new VerschaltungsGrenzen();
             var temp2 = new ACNetzModel();
-            StandardEinstellungenLeser.Laden(temp, temp2);
+            Serialization.Serializer.LoadVerschaltungsGrenzen(temp, temp2);
             Ergebnis_Ausgeben(temp, ModelClass.Instance.ACNetz);
         }
 

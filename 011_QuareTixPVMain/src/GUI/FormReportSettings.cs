@@ -256,7 +256,7 @@ namespace QuareTix.PV.Main.GUI
             var settingsPreview = new ReportModel();
             settingsPreview.ConfigureReport();
             this.GetSelection(settingsPreview);
-            PVAnlageModel.Instance.ReportConfig = settingsPreview;
+            ModelClass.Instance.Result.ReportConfig = settingsPreview;
         }
         
         /// <summary>

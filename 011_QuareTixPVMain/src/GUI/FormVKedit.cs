@@ -100,7 +100,7 @@ namespace QuareTix.PV.Main.GUI
 			GetVerschaltungskriterienFromControls(verschaltungskriterien);
 
 			// Aktive VK im Modell-Objekt aktualisieren.
-			Extensions.ModelClass.SetVk(verschaltungskriterien);
+			ModelClass.Instance.InverterData.Verschaltungskriterien = verschaltungskriterien;
 		}
 
 		private IContainer components = null;

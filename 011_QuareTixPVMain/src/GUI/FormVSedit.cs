@@ -413,7 +413,7 @@ namespace QuareTix.PV.Main.GUI
             int installed = _verschaltung.VerschalteteModuleProModulfeld[_tracker.ModuleAreaID];
             lbl_geplanteModule.ForeColor = m_modulArea.UsedModulAnzahl == installed ? ColorsPV.Instance.GreenFont : ColorsPV.Instance.RedFont;
 
-            lbl_geplanteModule.Text = string.Format(Strings.RS_geplanteGenLeistungWpAnzMod,
+            lbl_geplanteModule.Text = string.Format(Resources.RS_geplanteGenLeistungWpAnzMod,
                                                     installed,
                                                     m_modulArea.Modul.CalcGeneratorleistung(installed).Round(1), Resources.RS_kWp);
             lbl_tatsachlicheModule.Text = m_modulArea.UsedModulAnzahl.ToString();

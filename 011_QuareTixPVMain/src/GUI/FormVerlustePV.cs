@@ -7,7 +7,6 @@ using QuareTix.PV.Main.GUI;
 using QuareTix.PV.Main.PvField;
 using QuareTix.PV.Main.ProgramConfiguration;
 using M3E6kizdadsSVc3gE8;
-using mmNIa9IhU5G9X3mnHi;
 
 namespace QuareTix.PV.Main.GUI
 {
@@ -171,14 +170,14 @@ namespace QuareTix.PV.Main.GUI
         {
             var verlustePV = new VerlustePVModul();
             GuiInDaten(verlustePV);
-            dLgrLwtSfRYFG7Ge7p.fU4QeJ3AIqa(verlustePV);
+            DefaultValuesWriter.SaveModuleLossDefaults(verlustePV);
         }
 
 	    [System.Runtime.CompilerServices.MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.NoInlining)]
         private void mdSave_Click(object sender, EventArgs e)
         {
 			var verlustePV = new VerlustePVModul();
-			vfAkScnZVm5l7qkQ89.PZQQ95QlDkJ(verlustePV);
+			Serialization.Serializer.LoadPvLosses(verlustePV);
             DatenInGui(verlustePV);
         }
 	}

@@ -207,7 +207,7 @@ namespace QuareTix.PV.Main.GUI
             BatterySystemModel temp = new BatterySystemModel();
             save(temp.EfficiencyPoints);
 
-            BatteryDefaultsWriter.Save(temp);
+            M3E6kizdadsSVc3gE8.DefaultValuesWriter.SaveEfficiencyPointDefaults(temp);
         }
 
         private void buttonLoadDefault_Click(object sender, EventArgs e)
@@ -215,7 +215,7 @@ namespace QuareTix.PV.Main.GUI
             BatterySystemModel temp = new BatterySystemModel();
 
             // Only the grid and chart are refreshed here. mModel changes only when OK is pressed.
-            BatteryDefaultsReader.Load(temp);
+            Serialization.Serializer.LoadBatteryEfficency(temp);
 
             loadData(temp.EfficiencyPoints);
         }

@@ -5,7 +5,6 @@ using QuareTix.Common;
 using QuareTix.Common.Forms;
 using QuareTix.PV.Main.ProgramConfiguration;
 using QuareTix.PV.Main.Inverter;
-using QuareTix.PV.Main.Language;
 
 namespace QuareTix.PV.Main.GUI
 {

@@ -21,7 +21,6 @@ using Binding = System.Windows.Forms.Binding;
 using Label = System.Windows.Forms.Label;
 using Infragistics.Win.UltraWinTabControl;
 using Infragistics.UltraChart.Resources.Appearance;
-using QuareTix.Simulation.Math;
 using Infragistics.Win.UltraWinEditors;
 using Infragistics.UltraChart.Shared.Events;
 using Infragistics.Win;

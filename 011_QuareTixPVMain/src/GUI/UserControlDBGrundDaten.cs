@@ -22,7 +22,6 @@ using QuareTix.Common.CAD;
 using QuareTix.PV;
 using QuareTix.PV.ViewModels;
 using QuareTix.PV.Main;
-using QuareTix.PV.Main.Release;
 using QuareTix.PV.IoC;
 using QuareTix.PV.Contracts;
 using QuareTix.PV.Serialization;

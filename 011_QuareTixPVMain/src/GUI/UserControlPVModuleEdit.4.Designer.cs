@@ -1852,8 +1852,6 @@ namespace QuareTix.PV.Main.GUI
         private UltraChart characteristicChart;
         private Infragistics.Win.UltraWinTabControl.UltraTabPageControl characteristicTabPage2;
         private Infragistics.Win.UltraWinTabControl.UltraTabPageControl characteristicTabPage3;
-        private Infragistics.Win.UltraWinTabControl.UltraTabPageControl ultraTabPageControl1;
-        private Infragistics.Win.UltraWinTabControl.UltraTabPageControl ultraTabPageControl2;
         private TableLayoutPanel operatingCellTemperatureTableLayoutPanel;
         private UltraLabel lossesAtTemperatureCoeffPmaxLabel;
         private UltraLabel normOperatingCellTemperatureLabel;
@@ -1867,7 +1865,6 @@ namespace QuareTix.PV.Main.GUI
         private UltraNumericEditor lossesAtTemperatureCoeffPmaxEditor;
         private UltraPictureBox operatingCellTemperatureLabelPictureBox;
         private UltraPictureBox operatingCellTemperatureEditorPictureBox;
-        private Infragistics.Win.UltraWinTabControl.UltraTabPageControl ultraTabPageControl3;
         private TableLayoutPanel temperatureCoefficientsTableLayoutPanel;
         private UltraLabel temperatureCoeffPmaxResultLabel;
         private UltraNumericEditor temperatureCoeffVocEditor;
@@ -1882,7 +1879,6 @@ namespace QuareTix.PV.Main.GUI
         private UltraLabel temperatureCoeffPmaxLinearLabel;
         private UltraNumericEditor temperatureCoeffPmaxLinearEditor;
         private CheckBox temperatureCoeffPmaxLinearCheckBox;
-        private Infragistics.Win.UltraWinTabControl.UltraTabPageControl ultraTabPageControl4;
         private TableLayoutPanel efficiencyTableLayoutPanel;
         private UltraNumericEditor netPowerEfficiencyEditor;
         private UltraNumericEditor dampRadIamEditor;
@@ -1900,7 +1896,6 @@ namespace QuareTix.PV.Main.GUI
         private UltraLabel energyBalancingEfficiencyLabel;
         private UltraLabel degradationResultLabel;
         private UltraLabel energyBalancingEfficiencyValueLabel;
-        private Infragistics.Win.UltraWinTabControl.UltraTabPageControl ultraTabPageControl5;
         private TableLayoutPanel ratingTableLayoutPanel;
         private UltraLabel ratingHeaderLabel;
         private UltraLabel ratingLabel1;
@@ -1955,7 +1950,6 @@ namespace QuareTix.PV.Main.GUI
         private UltraLabel ratingValuesLabel8;
         private UltraLabel ratingValuesValueLabel8;
         private UltraLabel ratingModeUnitLabel;
-        private Infragistics.Win.UltraWinTabControl.UltraTabPageControl ultraTabPageControl6;
         private TableLayoutPanel additionalTableLayoutPanel;
         private UltraLabel additionalHeaderLabel;
         private UltraNumericEditor additionalRow5Editor;
@@ -1983,7 +1977,6 @@ namespace QuareTix.PV.Main.GUI
         private UltraNumericEditor additionalRow9Editor;
         private UltraNumericEditor additionalRow10Editor;
         private UltraLabel additionalRow4Label;
-        private Infragistics.Win.UltraWinTabControl.UltraTabPageControl ultraTabPageControl7;
         private TableLayoutPanel characteristicTableLayoutPanel;
         private Infragistics.Win.UltraWinTabControl.UltraTabControl characteristicTabControl;
         private Infragistics.Win.UltraWinTabControl.UltraTabSharedControlsPage characteristicSharedControlsPage;
@@ -1995,9 +1988,6 @@ namespace QuareTix.PV.Main.GUI
         private UltraNumericEditor characteristicEditor2;
         private UltraNumericEditor characteristicEditor3;
         private UltraNumericEditor characteristicEditor4;
-        private Infragistics.Win.UltraWinTabControl.UltraTabControl ultraTabControl1;
-        private Infragistics.Win.UltraWinTabControl.UltraTabSharedControlsPage ultraTabSharedControlsPage1;
-        private Infragistics.Win.UltraWinTabControl.UltraTabPageControl ultraTabPageControl8;
         #endregion
     }
 }

@@ -197,10 +197,7 @@ namespace QuareTix.PV.Main.GUI
             //Schrift und so konfigurieren wegen der Sprache usw..
             QuareTix.Common.Forms.GuiConfig.Instance.ConfigureControls(this);
 
-            pictureBoxAbbieugungswinkel.BorderStyle = UIElementBorderStyle.None;
-            PictureBoxBabnIam.BorderStyle = UIElementBorderStyle.None;
-
-            SelectedTab_changed(tabControlPVModuleEdit.SelectedTab);
+            SelectedTab_changed(ultraTabControl1.SelectedTab);
         }
 
         #endregion Konstruktoren
@@ -212,11 +209,11 @@ namespace QuareTix.PV.Main.GUI
             get
             {
 
-                return tabControlPVModuleEdit.Tabs.IndexOf(tabControlPVModuleEdit.SelectedTab);
+                return ultraTabControl1.Tabs.IndexOf(ultraTabControl1.SelectedTab);
             }
             set
             {
-                tabControlPVModuleEdit.SelectedTab = tabControlPVModuleEdit.Tabs[value];
+                ultraTabControl1.SelectedTab = ultraTabControl1.Tabs[value];
             }
         }
 
@@ -311,9 +308,9 @@ namespace QuareTix.PV.Main.GUI
             SetMaxValuePos();
         }
 
-        internal void AddDoubleValueControl(UserControlDBGrundDaten control)
+        public void AddAllgemeineDatenUC(UserControlDBGrundDaten control)
         {
-            tabControlPVModuleEdit.Tabs[0].TabPage.Controls.Add(control);
+            ultraTabControl1.Tabs[0].TabPage.Controls.Add(control);
         }
 
         private Boolean isDefault(Guid guid)

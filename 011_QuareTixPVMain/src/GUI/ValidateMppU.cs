@@ -57,7 +57,7 @@ namespace QuareTix.PV.Main.GUI
             // Reads the limits and test points from the shared model's current inverter, not from
             // data, so results follow whatever inverter is selected there when this is
             // constructed.
-            MppDTO MppDTO = data.MppWrapper;
+            MppWrapper MppDTO = data.MppWrapper;
 
             VerschaltungsGrenzen verschaltungsgrenzen = ModelClass.Instance.InverterData.Verschaltungsgrenzen;
             

@@ -413,8 +413,7 @@ namespace QuareTix.PV.Main.GUI
 
         private void picVseller_Click(object sender, EventArgs e)
         {
-            var vshScreen = new FormVSUeberpruefung();
-            vshScreen.ShowDialog();   
+            Visual3DViewLoader.ShowSystemCheck();
         }
         #endregion
 

@@ -9,7 +9,6 @@ namespace QuareTix.PV.Main.GUI
     using QuareTix.PV.Main.PvField;
     using QuareTix.PV.Main.ProgramConfiguration;
     using ErrorHandling;
-    using Events;
     using global::QuareTix.Common.Forms;
     using global::QuareTix.PV.Contracts;
     using global::QuareTix.PV.Main.Properties;

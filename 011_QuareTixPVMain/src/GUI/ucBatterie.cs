@@ -112,7 +112,7 @@ namespace QuareTix.PV.Main.GUI
             // Opens the battery picker with the current battery preselected and a filter built
             // from the selected cluster. The choice only replaces the cluster's battery when
             // uomChanged comes back true.
-            List<BatterieDb2Calc> modifiedList = load.LoadBatterieView(false, ids, out uomChanged, new ClusterController().GetBatterieFilter(true, theClusterkonfigurationModel.Clusters[selectedClusterId]));
+            List<BatterieDb2Calc> modifiedList = load.LoadBatterieView(false, ids, ref uomChanged, new ClusterController().GetBatterieFilter(true, theClusterkonfigurationModel.Clusters[selectedClusterId]));
             
             if (uomChanged)
             {
@@ -141,7 +141,7 @@ namespace QuareTix.PV.Main.GUI
             bool uomChanged = false;
             PVDBViewLoader load = new PVDBViewLoader();
             List<BatterieInvDb2Calc> modifiedList
-                = load.LoadInvBatterieView(false, ids, out uomChanged, new ClusterController().GetFilter(true));
+                = load.LoadInvBatterieView(false, ids, ref uomChanged, new ClusterController().GetFilter(true));
 
             if (uomChanged)
             {
@@ -350,9 +350,9 @@ namespace QuareTix.PV.Main.GUI
             // inverter's rated input voltage. Only exact divisors count, so all batteries split
             // into equal strings. Example: 12 batteries of 12 V against 48 V gives divisors
             // 1,2,3,4,6,12 with gaps 36,24,12,0,24,96.
-            for (int i = 1; i <= theClusterkonfigurationModel.Clusters[selectedClusterId].AnzahlBatt; i++)
+            for (int i = 1; i <= theClusterkonfigurationModel.Clusters[selectedClusterId].AnzahlBatt.Value; i++)
             {
-                if (theClusterkonfigurationModel.Clusters[selectedClusterId].AnzahlBatt % i == 0)
+                if (theClusterkonfigurationModel.Clusters[selectedClusterId].AnzahlBatt.Value % i == 0)
                 {
                     AnzgefundeneVerschaltungen.Add(i, Math.Abs((i * batterienennspg) - minGesamtspannung));
                 }

@@ -4,8 +4,6 @@ using System.Drawing;
 using System.Windows.Forms;
 using QuareTix.PV.Main.GUI.UserControls;
 using QuareTix.Common.Forms;
-using QuareTix.PV.Forms;
-using QuareTix.PV.Enums;
 
 namespace QuareTix.PV.Main.GUI
 {

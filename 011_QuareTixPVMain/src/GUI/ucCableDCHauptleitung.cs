@@ -2,7 +2,6 @@ using System.Linq;
 using System.Windows.Forms;
 using QuareTix.Common.Forms;
 using QuareTix.PV.Calculation;
-using QuareTix.PV.Common.Localization;
 using QuareTix.PV.IoC;
 using QuareTix.PV.Main.GUI.UserControls;
 using QuareTix.PV.ViewModels;

@@ -1,14 +1,11 @@
 using System;
 using System.Windows.Forms;
-using QuareTix.PV.Contracts.Calculation;
 using QuareTix.PV.Main.GUI.UserControls;
 using Infragistics.Win.UltraWinEditors;
 using Infragistics.Win;
 
 using QuareTix.Common.Forms;
 using Infragistics.Win.Misc;
-using QuareTix.PV.Main.Controllers;
-using QuareTix.PV.Contracts.Calculation.AnlBaustein;
 using System.Runtime.CompilerServices;
 
 namespace QuareTix.PV.Main.GUI

@@ -1,7 +1,6 @@
 using System.Linq;
 using System.Windows.Forms;
 using QuareTix.Common.Forms;
-using QuareTix.PV.Common.Localization;
 using Infragistics.Win.Misc;
 
 namespace QuareTix.PV.Main.GUI

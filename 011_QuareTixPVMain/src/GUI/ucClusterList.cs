@@ -8,7 +8,6 @@ using System.Linq;
 using System.Windows.Forms;
 using QuareTix.Common.Forms;
 using QuareTix.PV.Main.Cluster;
-using QuareTix.PV.Main.Konstanten;
 using QuareTix.PV.Main.Properties;
 
 #endregion

@@ -6,13 +6,9 @@ using System.Drawing.Text;
 
 using Infragistics.Win.UltraWinTree;
 
-using QuareTix.PV.Main.CAD;
 using QuareTix.PV.Main.Cluster;
-using QuareTix.PV.Main.ContainersAsServices;
 using QuareTix.PV.Main.ErrorHandling;
-using QuareTix.PV.Main.Language;
 using QuareTix.PV.Main.PvField;
-using QuareTix.PV.Main.WirtschaftlichkeitsController;
 using QuareTix.PV.Main.Consumption;
 
 using QuareTix.PV.Main.ProgramConfiguration;
@@ -21,7 +17,6 @@ using QuareTix.PV.Main.Properties;
 using QuareTix.Common;
 using QuareTix.Common.Forms;
 using QuareTix.Common.UnitConversion;
-using ConfigurationManager = QuareTix.PV.Main.ProgramConfiguration.ConfigurationManager;
 using QuareTix.PV.Main.Inverter;
 
 

@@ -4,7 +4,6 @@ using System.Drawing;
 using System.Windows.Forms;
 using Infragistics.Win;
 using QuareTix.Common;
-using QuareTix.PV.Main.Gui;
 using QuareTix.PV.Main.Plan;
 using Infragistics.Win.UltraWinEditors;
 using QuareTix.PV.Main.ProgramConfiguration;
@@ -223,8 +222,9 @@ namespace QuareTix.PV.Main.GUI {
                     b.Save(ms, System.Drawing.Imaging.ImageFormat.Jpeg);
                     // Laedt den Memorystream in ein neues Bild
                     Image img = Image.FromStream(ms);
-                    // Weist dem Dokument das neue Bild zu
-                    xgfx.DrawImage(img, 0, 0);
+                    // Weist dem Dokument das neue Bild zu (PDFsharp liest es aus dem Stream)
+                    ms.Position = 0;
+                    xgfx.DrawImage(XImage.FromStream(ms), 0, 0);
                     // Nun kann das "alte" Bild und der Memorystream entsorgt werden.
                     img.Dispose();
                     ms.Dispose();

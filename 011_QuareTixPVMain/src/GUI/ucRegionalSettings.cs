@@ -5,9 +5,7 @@ using System.Linq;
 using System.Windows.Forms;
 
 using QuareTix.Common;
-using QuareTix.Common.Extensions;
 using QuareTix.Common.Forms;
-using QuareTix.Common.KsViewModels;
 using QuareTix.PV.Contracts;
 using QuareTix.PV.Main.Meteo;
 using QuareTix.PV.Main.Project;

@@ -8,12 +8,9 @@ using System.Linq;
 using Infragistics.Win.Misc;
 using QuareTix.Common;
 using QuareTix.PV.Contracts;
-using QuareTix.PV.Entities;
 
-using QuareTix.PV.Main.Db_Tables;
 using QuareTix.PV.Main.ErrorHandling;
 using QuareTix.PV.Main.Inverter;
-using QuareTix.PV.Main.Language;
 using QuareTix.PV.Main.Meteo;
 using QuareTix.PV.Main.Netz;
 using QuareTix.PV.Main.ProgramConfiguration;
@@ -21,11 +18,8 @@ using QuareTix.PV.Main.Properties;
 using QuareTix.PV.Main.PvField;
 using QuareTix.PV.Main.DB;
 using QuareTix.PV.Main.WorkflowManager;
-using QuareTix.PV.MeteoSyn;
-using QuareTix.PV.Project;
 using QuareTix.PV.Serialization;
 using QuareTix.PV.Main.Visual3D;
-using QuareTix.PV.PvField.Shared;
 
 using Location = QuareTix.MeteoSyn.Location;
 using QuareTix.PV.Main.Project;

@@ -4,7 +4,6 @@ using System.ComponentModel;
 using System.Drawing;
 using System.Windows.Forms;
 using QuareTix.PV.Main.Consumption;
-using QuareTix.PV.Main.DomainController;
 using QuareTix.PV.Main.ErrorHandling;
 using QuareTix.PV.Main.ProgramConfiguration;
 using QuareTix.PV.Main.WorkflowManager;

@@ -109,3 +109,23 @@ public static class StringDecoder
 {
     public static string Decode(int number) => Protection.Placeholder.From(number);
 }
+
+/// <summary>Decoder of hidden texts that some cable pages call as Lang.GetText(number).</summary>
+public static class Lang
+{
+    public static string GetText(int number) => Protection.Placeholder.From(number);
+}
+
+namespace QuareTix.PV.Main.GUI
+{
+    /// <summary>Hidden texts that a cable page reads as Model.Language[number].</summary>
+    public static class Model
+    {
+        public static readonly HiddenTextTable Language = new HiddenTextTable();
+    }
+
+    public sealed class HiddenTextTable
+    {
+        public string this[int number] => Protection.Placeholder.From(number);
+    }
+}

@@ -21,8 +21,8 @@ namespace QuareTix.PV.Main.Inverter
         /// </summary>
         public static void Recalculate()
         {
-            InverterObj inVal = ModelClass.Instance.InverterData;
-            PVModule module = ModelClass.Instance.PVModule;
+            InverterModel inVal = ModelClass.Instance.InverterData;
+            PvGeneratorModel module = ModelClass.Instance.PVModule;
             Recalculate(inVal.Verschaltungsgrenzen, module.Modulfelder);
         }
         /// <summary>

@@ -29,6 +29,11 @@ namespace QuareTix.PV.Main.Inverter
             this.HasTag = this.Cell.Tag != null;
         }
 
+        public GridKonfig(object sender, DataGridViewCellEventArgs e)
+            : this(sender, e.ColumnIndex, e.RowIndex)
+        {
+        }
+
         public bool NotValid { get; private set; }
         public DataGridView Grid { get; private set; }
         public string Value { get; private set; }

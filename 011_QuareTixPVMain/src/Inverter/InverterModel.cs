@@ -1,12 +1,10 @@
 using System;
 using System.Collections.Generic;
 using System.Linq;
-using QuareTix.Common.Extensions;
 using QuareTix.PV.Main.Cable;
 #if GROUNDED
 using QuareTix.Simulation.Grounded.Contracts;
 #else
-using QuareTix.Simulation.Contracts;
 #endif
 
 namespace QuareTix.PV.Main.Inverter

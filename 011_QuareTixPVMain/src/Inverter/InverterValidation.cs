@@ -1,3 +1,4 @@
+using QuareTix.Common;
 using System.Drawing;
 using QuareTix.PV.Main.PvField;
 using QuareTix.PV.Main.Properties;

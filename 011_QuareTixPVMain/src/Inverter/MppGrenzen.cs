@@ -7,7 +7,6 @@ using QuareTix.Common;
 using QuareTix.PV.Contracts;
 using QuareTix.PV.Contracts.Model;
 using QuareTix.PV.Main.PvField;
-using QuareTix.PV.Main.Trace;
 
 
 namespace QuareTix.PV.Main.Inverter

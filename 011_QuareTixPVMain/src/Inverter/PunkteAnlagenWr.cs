@@ -47,8 +47,8 @@ namespace QuareTix.PV.Main.Inverter
             // + 0.75 * 0.4 = 1.1.
             this.OptDimFak = verschaltungsgrenzen.RelMinDimFaktor.Value + 0.75 * (verschaltungsgrenzen.RelMaxDimFaktor.Value - verschaltungsgrenzen.RelMinDimFaktor.Value);
 
-            var abstandMax = (double) System.Math.Abs((double) (this.OptDimFak - verschaltungsgrenzen.AbsMaxDimFaktor));
-            var abstandMin = (double) System.Math.Abs((double) (this.OptDimFak - verschaltungsgrenzen.AbsMinDimFaktor));
+            var abstandMax = (double) System.Math.Abs((double) (this.OptDimFak - verschaltungsgrenzen.AbsMaxDimFaktor.Value));
+            var abstandMin = (double) System.Math.Abs((double) (this.OptDimFak - verschaltungsgrenzen.AbsMinDimFaktor.Value));
 
             // Width is the larger distance from the optimum to either absolute limit, e.g. optimum
             // 1.1 with limits 0.7 and 1.3 gives 0.4.

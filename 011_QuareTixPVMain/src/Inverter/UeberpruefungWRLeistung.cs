@@ -1,3 +1,4 @@
+using QuareTix.Common;
 using QuareTix.PV.Main.PvField;
 
 namespace QuareTix.PV.Main.Inverter

@@ -1,3 +1,4 @@
+using QuareTix.Common;
 using System;
 using System.Collections.Generic;
 using System.Linq;

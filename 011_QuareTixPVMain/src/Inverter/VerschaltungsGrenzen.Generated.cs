@@ -1,4 +1,3 @@
-using QuareTix.PV.ViewModels.Factories;
 
 namespace QuareTix.PV.Main.Inverter
 {

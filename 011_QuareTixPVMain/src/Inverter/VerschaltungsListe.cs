@@ -7,7 +7,6 @@ namespace QuareTix.PV.Main.Inverter
 	using QuareTix.Common.Forms;
 	using QuareTix.PV.Contracts;
 	using QuareTix.PV.Contracts.Model;
-	using QuareTix.PV.Contracts.SqlCeServices;
 	using QuareTix.PV.IoC;
 	using QuareTix.PV.Main.DB;
 	using QuareTix.PV.Main.ErrorHandling;

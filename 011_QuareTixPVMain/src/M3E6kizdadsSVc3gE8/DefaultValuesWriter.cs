@@ -61,10 +61,10 @@ namespace M3E6kizdadsSVc3gE8 {
             // This is a read-modify-write of the stored off-grid defaults. The battery inverter
             // settings are copied into every cluster. With no clusters, the data is saved back
             // unchanged.
-            QuareTix.PV.Serialization.OffGridData offGridData = mmNIa9IhU5G9X3mnHi.vfAkScnZVm5l7qkQ89.aFfQ91jnZZr();
-            F7FRDY8EC7lP9poOdu.QGbY1Ica6FyZv7DLPr clusterWriter = new F7FRDY8EC7lP9poOdu.QGbY1Ica6FyZv7DLPr();
+            QuareTix.PV.Serialization.OffGridData offGridData = QuareTix.PV.Main.Serialization.Serializer.GetOffGridDefault();
+            PVSOLpremium.OffGrid.OffGridDataExporter clusterWriter = new PVSOLpremium.OffGrid.OffGridDataExporter();
             foreach (var cluster in offGridData.ClustersData.Cluster) {
-                clusterWriter.MqNQiyFkRkK(batteriewechselrichterModel, cluster);
+                clusterWriter.FillBatteryInverterData(batteriewechselrichterModel, cluster);
             }
             SaveOffGridDefaults(offGridData);
         }
@@ -75,25 +75,25 @@ namespace M3E6kizdadsSVc3gE8 {
             // The same battery settings go into the battery of each cluster. The loop variable and
             // the saved object refer to the same data, so changes made in the loop are the ones
             // written out.
-            QuareTix.PV.Serialization.OffGridData offGridData = mmNIa9IhU5G9X3mnHi.vfAkScnZVm5l7qkQ89.aFfQ91jnZZr();
+            QuareTix.PV.Serialization.OffGridData offGridData = QuareTix.PV.Main.Serialization.Serializer.GetOffGridDefault();
             QuareTix.PV.Serialization.OffGridData offGridDataForEach = offGridData;
-            F7FRDY8EC7lP9poOdu.QGbY1Ica6FyZv7DLPr clusterWriter = new F7FRDY8EC7lP9poOdu.QGbY1Ica6FyZv7DLPr();
+            PVSOLpremium.OffGrid.OffGridDataExporter clusterWriter = new PVSOLpremium.OffGrid.OffGridDataExporter();
             foreach (var cluster in offGridDataForEach.ClustersData.Cluster) {
-                clusterWriter.dFWQi6PtBn3(batterieModelOffGridData, cluster.Batterie);
+                clusterWriter.FillBatteryData(batterieModelOffGridData, cluster.Batterie);
             }
             SaveOffGridDefaults(offGridData);
         }
 
         [MethodImpl(MethodImplOptions.NoInlining)]
         internal static void SaveAcGridDefaults(QuareTix.PV.Main.Netz.ACNetzModel acNetzModel) {
-            QuareTix.PV.Serialization.PVData pvData = mmNIa9IhU5G9X3mnHi.vfAkScnZVm5l7qkQ89.wvJQ9PQPUbq();
-            QuareTix.PV.Main.Serialization.Save.h3eQe8wUpGQ(pvData.ACNetz, acNetzModel);
+            QuareTix.PV.Serialization.PVData pvData = QuareTix.PV.Main.Serialization.Serializer.GetProject();
+            QuareTix.PV.Main.Serialization.Save.SaveAcSettings(pvData.ACNetz, acNetzModel);
             SavePvDefaults(pvData);
         }
 
         [MethodImpl(MethodImplOptions.NoInlining)]
         internal static void SaveEfficiencyPointDefaults(QuareTix.PV.Main.Battery.BatterySystemModel batterySystemModel) {
-            QuareTix.PV.Serialization.PVData pvData = mmNIa9IhU5G9X3mnHi.vfAkScnZVm5l7qkQ89.wvJQ9PQPUbq();
+            QuareTix.PV.Serialization.PVData pvData = QuareTix.PV.Main.Serialization.Serializer.GetProject();
             // The stored defaults may have no battery system section. One is created so the
             // efficiency points have somewhere to be written.
             if (pvData.Batteriesystem == null)
@@ -104,7 +104,7 @@ namespace M3E6kizdadsSVc3gE8 {
 
         [MethodImpl(MethodImplOptions.NoInlining)]
         internal static void SaveChargeStrategyDefaults(QuareTix.PV.Main.Battery.BatterySystemModel batterySystemModel) {
-            QuareTix.PV.Serialization.PVData pvData = mmNIa9IhU5G9X3mnHi.vfAkScnZVm5l7qkQ89.wvJQ9PQPUbq();
+            QuareTix.PV.Serialization.PVData pvData = QuareTix.PV.Main.Serialization.Serializer.GetProject();
             // This is the same guard as for the efficiency points. Only the charge strategy part
             // of the section is overwritten.
             if (pvData.Batteriesystem == null)
@@ -115,7 +115,7 @@ namespace M3E6kizdadsSVc3gE8 {
 
         [MethodImpl(MethodImplOptions.NoInlining)]
         internal static void SaveMeteoDefaults(QuareTix.PV.Main.Meteo.MeteoModel meteoModel) {
-            QuareTix.PV.Serialization.PVData pvData = mmNIa9IhU5G9X3mnHi.vfAkScnZVm5l7qkQ89.wvJQ9PQPUbq();
+            QuareTix.PV.Serialization.PVData pvData = QuareTix.PV.Main.Serialization.Serializer.GetProject();
             QuareTix.PV.Main.Serialization.Save.SaveMeteoSimulationsParameter(meteoModel, pvData.Meteo);
             SavePvDefaults(pvData);
         }
@@ -123,37 +123,37 @@ namespace M3E6kizdadsSVc3gE8 {
         [MethodImpl(MethodImplOptions.NoInlining)]
         internal static void SaveModuleLossDefaults(
           QuareTix.PV.Main.PvField.VerlustePVModul verlustePvModul) {
-            QuareTix.PV.Serialization.PVData pvData = mmNIa9IhU5G9X3mnHi.vfAkScnZVm5l7qkQ89.wvJQ9PQPUbq();
+            QuareTix.PV.Serialization.PVData pvData = QuareTix.PV.Main.Serialization.Serializer.GetProject();
             foreach (var pvDataModulfelder in pvData.PVModule) {
                 // Every module field gets the same loss settings, so the defaults do not differ
                 // between fields.
-                pvDataModulfelder.Verluste.VerlusteSimulation = QuareTix.PV.Main.Serialization.Save.t9yQeeRxY6P(verlustePvModul);
+                pvDataModulfelder.Verluste.VerlusteSimulation = QuareTix.PV.Main.Serialization.Save.SaveLoseSimulation(verlustePvModul);
             }
             SavePvDefaults(pvData);
         }
 
         [MethodImpl(MethodImplOptions.NoInlining)]
         internal static void SavePriority1Defaults(QuareTix.PV.Main.Consumption.Prio prio) {
-            QuareTix.PV.Serialization.OffGridData offGridData = mmNIa9IhU5G9X3mnHi.vfAkScnZVm5l7qkQ89.aFfQ91jnZZr();
+            QuareTix.PV.Serialization.OffGridData offGridData = QuareTix.PV.Main.Serialization.Serializer.GetOffGridDefault();
             // This writes only into priority 1 of the consumption data. Priority 2 keeps its
             // stored value.
-            new F7FRDY8EC7lP9poOdu.QGbY1Ica6FyZv7DLPr().SSlQiXBPsLt(prio, offGridData.Verbrauch.Prio1);
+            new PVSOLpremium.OffGrid.OffGridDataExporter().FillPrioData(prio, offGridData.Verbrauch.Prio1);
             SaveOffGridDefaults(offGridData);
         }
 
         [MethodImpl(MethodImplOptions.NoInlining)]
         internal static void SavePriority2Defaults(QuareTix.PV.Main.Consumption.Prio prio) {
-            QuareTix.PV.Serialization.OffGridData offGridData = mmNIa9IhU5G9X3mnHi.vfAkScnZVm5l7qkQ89.aFfQ91jnZZr();
+            QuareTix.PV.Serialization.OffGridData offGridData = QuareTix.PV.Main.Serialization.Serializer.GetOffGridDefault();
             // This writes only into priority 2 of the consumption data. Priority 1 keeps its
             // stored value.
-            new F7FRDY8EC7lP9poOdu.QGbY1Ica6FyZv7DLPr().SSlQiXBPsLt(prio, offGridData.Verbrauch.Prio2);
+            new PVSOLpremium.OffGrid.OffGridDataExporter().FillPrioData(prio, offGridData.Verbrauch.Prio2);
             SaveOffGridDefaults(offGridData);
         }
 
         [MethodImpl(MethodImplOptions.NoInlining)]
         internal static void SaveReportDefaults(QuareTix.PV.Main.Presentation.ReportModel reportModel) {
-            QuareTix.PV.Serialization.PVData pvData = mmNIa9IhU5G9X3mnHi.vfAkScnZVm5l7qkQ89.wvJQ9PQPUbq();
-            QuareTix.PV.Main.Serialization.Save.kIgQeGLwflD(pvData.Ergebnisse, reportModel);
+            QuareTix.PV.Serialization.PVData pvData = QuareTix.PV.Main.Serialization.Serializer.GetProject();
+            QuareTix.PV.Main.Serialization.Save.ReportModelToXml(pvData.Ergebnisse, reportModel);
             SavePvDefaults(pvData);
         }
 
@@ -161,18 +161,18 @@ namespace M3E6kizdadsSVc3gE8 {
         internal static void SaveInterconnectionLimitDefaults(
           QuareTix.PV.Main.Inverter.VerschaltungsGrenzen verschaltungsGrenzen,
           QuareTix.PV.Main.Netz.ACNetzModel acNetzModel) {
-            QuareTix.PV.Serialization.PVData pvData = mmNIa9IhU5G9X3mnHi.vfAkScnZVm5l7qkQ89.wvJQ9PQPUbq();
+            QuareTix.PV.Serialization.PVData pvData = QuareTix.PV.Main.Serialization.Serializer.GetProject();
             // The connection limits are stored together with values taken from the AC grid model,
             // so both are passed in.
-            QuareTix.PV.Main.Serialization.Save.iKqQeaVYfap(pvData.Wechselrichter.Verschaltungsgrenzen, verschaltungsGrenzen, acNetzModel);
+            QuareTix.PV.Main.Serialization.Save.SaveInverterGrid(pvData.Wechselrichter.Verschaltungsgrenzen, verschaltungsGrenzen, acNetzModel);
             SavePvDefaults(pvData);
         }
 
         [MethodImpl(MethodImplOptions.NoInlining)]
         internal static void SaveInterconnectionCriteriaDefaults(
           QuareTix.PV.Main.Inverter.VerschaltungsKriterien verschaltungsKriterien) {
-            QuareTix.PV.Serialization.PVData pvData = mmNIa9IhU5G9X3mnHi.vfAkScnZVm5l7qkQ89.wvJQ9PQPUbq();
-            QuareTix.PV.Main.Serialization.Save.D7fQeHUrpON(pvData.Wechselrichter.Verschaltungskriterien, verschaltungsKriterien);
+            QuareTix.PV.Serialization.PVData pvData = QuareTix.PV.Main.Serialization.Serializer.GetProject();
+            QuareTix.PV.Main.Serialization.Save.SaveInverterCriteria(pvData.Wechselrichter.Verschaltungskriterien, verschaltungsKriterien);
             SavePvDefaults(pvData);
         }
 

@@ -42,7 +42,7 @@ namespace QuareTix.PV.Main.Meteo
             m_NotifyOnChanging = notifyOnChanging;
             m_View = view;
             m_ControlModel = new MeteoFastSelectionViewModel();
-            m_MeteoSynApi = new MeteoSynApi();
+            m_MeteoSynApi = new QuareTix.MeteoSynApi.MeteoSynApi();
             m_OnOnShowExtendedSelection = onOnShowExtendedSelection;
             m_SelectedMeteoFileName = selectedMeteoFileName;
         }

@@ -1,15 +1,8 @@
 using System;
 using System.Runtime.CompilerServices;
 using System.Windows.Forms;
-using QuareTix.Calculation.PV.DataModel;
-using QuareTix.Calculation.PV.Helper;
 using QuareTix.Common;
 using QuareTix.Common.UnitConversion;
-using QuareTix.Common.WinForms;
-using QuareTix.PV.Main.Helper;
-using QuareTix.PV.Driver;
-using QuareTix.PV.Main.Language;
-using QuareTix.PV.Main.Dictionary;
 using System.IO;
 using QuareTix.PV.Main.ProgramConfiguration;
 

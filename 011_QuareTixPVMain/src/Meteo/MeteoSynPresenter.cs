@@ -3,22 +3,13 @@ using System.Windows.Forms;
 using QuareTix.Common;
 using QuareTix.Common.CAD;
 using QuareTix.Common.Forms;
-using QuareTix.Meteo.Charts;
-using QuareTix.Meteo.Client;
-using QuareTix.Meteo.Client.Resource;
-using QuareTix.Meteo.SynUI;
 using QuareTix.PV.Extensions;
-using QuareTix.PV.Extensions.Map;
 using QuareTix.PV.Extensions.Contracts;
-using QuareTix.PV.Main.Controls;
 using QuareTix.PV.Main.DB;
-using QuareTix.PV.Main.Models;
 using QuareTix.PV.Main.Model;
 using QuareTix.PV.Main.Properties;
-using QuareTix.PV.Main.User;
 using QuareTix.PV.Serialization;
 using QuareTix.PV.ViewModels;
-using QuareTix.Simulation.Math;
 using Infragistics.Win;
 using Infragistics.Win.Misc;
 using Infragistics.Win.UltraWinChart;
@@ -33,7 +24,6 @@ using QuareTix.PV.Contracts;
 using QuareTix.PV.Contracts.Model;
 using QuareTix.PV.IoC;
 using QuareTix.PV.DB;
-using Development;
 
 namespace QuareTix.PV.Main.Meteo
 {

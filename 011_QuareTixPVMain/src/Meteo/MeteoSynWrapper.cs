@@ -145,9 +145,9 @@ namespace QuareTix.PV.Main.Meteo {
 			var wbvSection = wbvFileName;
 			var wbvLocationKey = ReadWbvFile(wbvSection, "ALP_NAME");
 
-			// When ALP_NAME is anything but "Default", the path passed to the constructor is
-			// returned instead of the stored one.
-			return wbvLocationKey != "Default" ? wbvLocationKeyName : ReadWbvFile(wbvSection, "ALP_NAME");
+			// ALP_NAME holds the file chosen in MeteoSyn; while it is "Default" (nothing chosen), the
+			// path passed to the constructor is kept.
+			return wbvLocationKey != "Default" ? wbvLocationKey : wbvLocationKeyName;
 		}
 		#endregion
 

@@ -7,7 +7,6 @@ using QuareTix.PV.Main.Properties;
 using System.Collections.Generic;
 using System.Linq;
 using System.Drawing;
-using QuareTix.PV.ViewModels.Plan;
 
 
 namespace QuareTix.PV.Main.Plan {

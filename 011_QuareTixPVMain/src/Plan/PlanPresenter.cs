@@ -13,7 +13,6 @@ namespace QuareTix.PV.Main.Plan
     using QuareTix.Common.CAD;
     using QuareTix.PV.Main.Project;
     using QuareTix.PV.Main.ProgramConfiguration;
-    using QuareTix.PV.Main.Schaltplan;
     using QuareTix.PV.Main.Properties;
 
     /// <summary>

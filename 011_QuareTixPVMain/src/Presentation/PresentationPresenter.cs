@@ -1,19 +1,13 @@
 using System;
 using System.Drawing;
 using System.IO;
-using QuareTix.PV.Calculation.Economy;
-using QuareTix.PV.Calculation.Model;
-using QuareTix.PV.Calculation.Simulation.Array;
-using QuareTix.PV.Contracts.Core;
 using QuareTix.PV.Main.ErrorHandling;
-using QuareTix.PV.Main.Main;
 using QuareTix.PV.Main.Plan;
 using QuareTix.PV.Main.PvField;
 using QuareTix.PV.Main.Results;
 using QuareTix.PV.Main.ProgramConfiguration;
 using QuareTix.PV.Main.GUI;
 using QuareTix.PV.Main.Properties;
-using QuareTix.PV.Main.Text;
 using QuareTix.PV.Main.Units;
 
 namespace QuareTix.PV.Main.Presentation

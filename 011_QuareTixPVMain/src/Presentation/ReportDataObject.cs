@@ -1,12 +1,8 @@
 using System;
 using System.Collections.Generic;
 using System.Drawing;
-using QuareTix.PV.Main.Calculation;
 using QuareTix.PV.Main.Economy;
-using QuareTix.PV.Main.Results.evu_Auslegung;
-using QuareTix.PV.Main.Results.Schaltplan;
-using QuareTix.PV.Main.Results.ResultsGroup;
-using QuareTix.PV.ViewModels.SystemParts;
+using static QuareTix.PV.Main.Results.ResultsGroup;
 
 namespace QuareTix.PV.Main.Presentation
 {

@@ -417,12 +417,12 @@ namespace QuareTix.PV.Main.Presentation
 
     private void addLocationAndConsumptionTable()
     {
-      var systemType = new SystemTypeProvider();
+      var systemType = new Authorization.SystemAndEconomySelect();
       ProjectdataModel projData = ModelClass.Instance.ProjectData;
       MeteoModel meteo = ModelClass.Instance.Meteo;
       Table.ZweiSpalten(projData.AnlagenStandort.City.ShortCaption, projData.AnlagenStandort.City.Value);
       Table.ZweiSpalten(ModelClass.Instance.Meteo.GetMeteoValueForGui.Caption, meteo.MeteoName);
-      Table.ZweiSpalten(Properties.Resources.RS_Anlagenart, systemType.GetSystemType().DisplayName);
+      Table.ZweiSpalten(Properties.Resources.RS_Anlagenart, systemType.SelectedProjectType.DisplayName);
 
       // Grid, location and system type are always written. The consumption block only appears for
       // systems that have consumption.
@@ -909,7 +909,7 @@ namespace QuareTix.PV.Main.Presentation
         Table.Bild(new Bitmap(ModelClass.Instance.Visual3DModel.ProjScreenShot));
 
       Table.ZweiSpalten(Properties.Resources.RS_Leer, "");
-      Table.FettText(new SystemTypeProvider().GetSystemType().DisplayName);
+      Table.FettText(new Authorization.SystemAndEconomySelect().SelectedProjectType.DisplayName);
 
       ProjectdataModel projData = ModelClass.Instance.ProjectData;
       Table.ZweiSpalten(projData.AnlagenStandort.City.ShortCaption, projData.AnlagenStandort.City.Value);

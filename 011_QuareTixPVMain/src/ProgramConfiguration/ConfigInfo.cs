@@ -122,6 +122,11 @@ namespace QuareTix.PV.Main.ProgramConfiguration
         /// </summary>
         public static string PhotoPlanVideoPath { [MethodImpl(MethodImplOptions.NoInlining)] get { return Path.Combine(DocumentsDir, Properties.Resources.RS_VideoAuswahl); } }
         public static string PhotoplanDir { [MethodImpl(MethodImplOptions.NoInlining)] get; [MethodImpl(MethodImplOptions.NoInlining)] set; }
+
+        /// <summary>Captions of a wizard's closing and next buttons (battery cluster configuration).</summary>
+        public static string okButtonName => Properties.Resources.ResourceManager.GetString(nameof(okButtonName), Properties.Resources.Culture);
+
+        public static string volgendButtonName => Properties.Resources.ResourceManager.GetString(nameof(volgendButtonName), Properties.Resources.Culture);
         public static string Visu3DDir { [MethodImpl(MethodImplOptions.NoInlining)] get; [MethodImpl(MethodImplOptions.NoInlining)] set; }
         public static string PhotoplanHelpDir { [MethodImpl(MethodImplOptions.NoInlining)] get; [MethodImpl(MethodImplOptions.NoInlining)] set; }
         /// <summary>

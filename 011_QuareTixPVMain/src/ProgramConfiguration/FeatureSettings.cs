@@ -45,6 +45,9 @@ namespace QuareTix.PV.Main.ProgramConfiguration
         List<string> _VisibleMenuItems = null;
         #endregion
 
+        /// <summary>Tag of a menu whose items are shown whatever the features say.</summary>
+        public const string _ParameterToShowAlwaysOnM = "ShowAlways";
+
         #region public properties
         /// <summary>
         /// Gets the inst.

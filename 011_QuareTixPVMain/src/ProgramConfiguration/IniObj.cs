@@ -334,7 +334,7 @@ namespace QuareTix.PV.Main.ProgramConfiguration
         }
 
       // Builds a fresh document, so elements not written here are dropped; only the element read
-      // above with the ProjectName name is carried over, and it is appended after the new one.
+      // above with the ProjectName name is carried over, ahead of the new one.
       m_DocumentIni = new XDocument( new XDeclaration( BaseInformation.XmlVersion, BaseInformation.XmlEncoding, BaseInformation.XmlStandalone ),
                                         new XElement( FileVersionInfos.FilePathBase,
                                                                         this.ProgramGUIConfig.Save(),
@@ -356,8 +356,9 @@ namespace QuareTix.PV.Main.ProgramConfiguration
                                                                         ));
       if( tmpRecentProject != null )
         {
-        // save last loaded Projects
-        m_DocumentIni.Elements().First().Add( tmpRecentProject );
+        // save last loaded Projects; put first, so that the values written above (projects folder,
+        // unit system) are the ones Load reads last and keeps
+        m_DocumentIni.Elements().First().AddFirst( tmpRecentProject );
         }
 
       // Write errors are swallowed, so a failed save leaves the previous file untouched and is not

@@ -6,14 +6,22 @@ namespace QuareTix.PV.Main.ProgramConfiguration
 
   public class ResourceHelper
   {
+    /// <summary>Value and unit, e.g. "5.2 kWp".</summary>
+    public const string ValueFormat = "{0} {1}";
+
+    /// <summary>Caption and value with unit, e.g. "Power: 5.2 kWp".</summary>
+    public const string CaptionAndValueFormat = "{0}: {1}";
+
     /// <summary>
+    /// (TResources: the resource class as the caller's namespace names it, Properties.Resources or
+    /// QuareTix.PV.Main.Resources, which derives from it.)
     /// Returns the localized string whose resource name equals the selected property name, e.g. r
     /// =&gt; r.Title looks up "Title". If the lambda is not a member access, member is null and
     /// this call throws.
     /// </summary>
-    public static string GetString(Expression<Func<Resources, object>> expression)
+    public static string GetString<TResources>(Expression<Func<TResources, object>> expression) where TResources : Resources
     {
-      MemberExpression member = GetMemberExpression<Resources, object>(expression);
+      MemberExpression member = GetMemberExpression<TResources, object>(expression);
 
       return Resources.ResourceManager.GetString(member.Member.Name);
     }

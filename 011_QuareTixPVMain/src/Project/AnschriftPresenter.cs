@@ -8,7 +8,6 @@ using Infragistics.Win.UltraWinTree;
 using AutoMapper;
 using QuareTix.Common;
 using Contracts;
-using MenuNetworkService;
 using Main.Properties;
 
 public class AnschriftPresenter : IAnschriftPresenter

@@ -59,7 +59,7 @@ namespace QuareTix.PV.Main.Project
             get
             {
                 // Throws NullReferenceException if no name resource expression was set.
-                return this.FinancialAnalysisNameResource.GetString();
+                return ProgramConfiguration.ResourceHelper.GetString(this.FinancialAnalysisNameResource);
             }
         }
 

@@ -15,15 +15,26 @@ namespace QuareTix.PV.Main.Project
   public class GeoNamesClient : ClientBase<IGeoNamesClient>, IGeoNamesClient
   {
     /// <summary>
-    /// The endpoint and binding are static, so every client instance shares the same service
-    /// address and settings.
+    /// The binding is static, so every client instance shares the same settings; the address is
+    /// ServiceUri when the client is made.
     /// </summary>
-    private static readonly EndpointAddress geonamesEndpointAddress = new EndpointAddress(new Uri(@"http://api.geonames.org/postalCodeSearchJSON"));
     private static readonly WebHttpBinding endpointBinding = null;
     private static readonly NumberFormatInfo groupNameFormatInfo = null;
     private string lastMessage;
 
     public string LastErrorMessage { get { return this.lastMessage; } }
+
+    /// <summary>
+    /// Base address of the service (the operation's UriTemplate is relative to it): the appSetting
+    /// "GeoNamesUrl", by default http://api.geonames.org/.
+    /// </summary>
+    public static Uri ServiceUri { get; set; } = new Uri(System.Configuration.ConfigurationManager.AppSettings["GeoNamesUrl"] ?? @"http://api.geonames.org/");
+
+    public GeoNamesClient()
+      : base(endpointBinding, new EndpointAddress(ServiceUri))
+    {
+      this.Endpoint.Behaviors.Add(new System.ServiceModel.Description.WebHttpBehavior());
+    }
 
     static GeoNamesClient()
     {

@@ -13,7 +13,7 @@ namespace QuareTix.PV.Main.Project {
 		private class locationsClass {
 			public PostalCodes[] postalCodes { get; set; }
 
-			public Location Location {
+			public GeoLocation Location {
 				get {
 					// Only the first result is used, matching maxRows=1 in the request. A reply
 					// without a postalCodes array makes this property throw.
@@ -24,10 +24,10 @@ namespace QuareTix.PV.Main.Project {
 
 		public Uri GetPostalCodeSearchUri(string country, string plz) {
 			// Postal code and country are inserted without URL encoding.
-			return new Uri($"http://api.geonames.org/postalCodeSearchJSON?postalcode={plz}&maxRows=1&country={country}&username=quaretix&orderby=alphanumeric");
+			return new Uri(GeoNamesClient.ServiceUri, $"postalCodeSearchJSON?postalcode={plz}&maxRows=1&country={country}&username=quaretix&orderby=alphanumeric");
 		}
 
-		public Location SearchLocationFor(string country, string plz) {
+		public GeoLocation SearchLocationFor(string country, string plz) {
 
 			WebClient client = new WebClient();
 			string rlt;
@@ -49,7 +49,7 @@ namespace QuareTix.PV.Main.Project {
 		}
 	}
 
-	public class Location {
+	public class GeoLocation {
 		public string Country { get; set; }
 		public double Lat { get; set; }
 		public double Lon { get; set; }
@@ -58,7 +58,7 @@ namespace QuareTix.PV.Main.Project {
 	}
 }
 
-class PVLocation : QuareTix.PV.Main.Project.Location {
+class PVLocation : QuareTix.PV.Main.Project.GeoLocation {
 	public PVLocation(QuareTix.PV.Main.Project.PostalCodes pc) {
 		Name = pc.Location;
 		Country = pc.CountryCode;

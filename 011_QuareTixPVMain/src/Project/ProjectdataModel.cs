@@ -1,6 +1,5 @@
 using System;
 using System.Drawing;
-using QuareTix.PV.Main.Project.BottomGuiValues;
 
 namespace QuareTix.PV.Main.Project
 {
@@ -73,6 +72,12 @@ namespace QuareTix.PV.Main.Project
         public ValueForGui<DateTime> InbetriebnahmeDatum { get; set; }
 
         public Adresse KundenAdresse { get; set; }
+
+        /// <summary>The site as the project check sees it.</summary>
+        public LocationData LocationData
+        {
+            get { return new LocationData(AnlagenStandort); }
+        }
 
         public ValueForGui<Image> Projektabbildung { get; set; }
 

@@ -4,7 +4,6 @@ using System.Runtime.CompilerServices;
 using System.Text;
 using QuareTix.PV.Main.ProgramConfiguration;
 using QuareTix.PV.Main.Properties;
-using QuareTix.PV.ViewModels.Project;
 
 namespace QuareTix.PV.Main.Project
 {

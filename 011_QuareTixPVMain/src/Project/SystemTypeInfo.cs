@@ -11,7 +11,7 @@ namespace QuareTix.PV.Main.Project
   /// </summary>
   public class SystemTypeInfo
   {
-    private readonly SystemTypeMap m_SystemTypeMap;
+    private readonly Authorization.SystemAndEconomySelect m_SystemTypeMap;
     private string m_EcononmyID;
     private MainPagesEnum m_Economy;
     private string m_ID;
@@ -21,7 +21,7 @@ namespace QuareTix.PV.Main.Project
     [MethodImpl(MethodImplOptions.NoInlining)]
     public SystemTypeInfo()
     {
-      m_SystemTypeMap = new SystemTypeMap();
+      m_SystemTypeMap = new Authorization.SystemAndEconomySelect();
       // Goes through the ID setter, not the field, so m_Pages is filled before any Has* flag can
       // be read.
       ID = Stuff.PVSystemTypePV;
@@ -37,7 +37,7 @@ namespace QuareTix.PV.Main.Project
         m_ID = value;
         // The page list is cached here. If ID is only ever assigned through this setter, the cache
         // always matches the current id.
-        m_Pages = m_SystemTypeMap.GetPagesForSystemType(m_ID);
+        m_Pages = m_SystemTypeMap.GetPageListForSystemType(m_ID);
       }
     }
 
@@ -60,7 +60,7 @@ namespace QuareTix.PV.Main.Project
         // Choosing an economy id switches financial analysis on. Setting WithFinancialAnalysis to
         // false afterwards turns it off again but keeps m_Economy.
         WithFinancialAnalysis = true;
-        m_Economy = m_SystemTypeMap.GetEconomyForSystemType(m_EcononmyID);
+        m_Economy = m_SystemTypeMap.GetPageForFinancialAnalysisType(m_EcononmyID);
       }
     }
 

@@ -547,7 +547,7 @@ namespace QuareTix.PV.Main.PvField
 
 		public void LoadDefault()
 		{
-			this.LoadModuleAreaFromXml();
+			Serialization.Serializer.LoadPVModulData(this);
 		}
 
 		/// <summary>

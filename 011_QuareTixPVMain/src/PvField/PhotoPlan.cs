@@ -273,7 +273,7 @@ namespace QuareTix.PV.Main.PvField
 
         private string GetPhotoPlanUnits()
         {
-            return (UnitSystems.CurrentSystem == UnitSystems.System.Si ?
+            return (UnitSystems.CurrentSystem == Units.UnitEnum.USmetric ?
                 DataConvertExtensionClass.ConvertToUTF(56211) :
                 DataConvertExtensionClass.ConvertToUTF(56195));
         }

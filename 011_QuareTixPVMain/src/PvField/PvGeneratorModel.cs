@@ -5,14 +5,9 @@ using System.IO;
 using System.Data;
 using QuareTix.Common;
 using QuareTix.Common.UnitConversion;
-using QuareTix.Common.XMLManager;
-using QuareTix.Components.GUI;
-using QuareTix.PV.Main.Extensions;
 using QuareTix.PV.Main.Project;
-using QuareTix.PV.Main.Simulation.Degradation;
 using QuareTix.PV.Main.Units;
 using QuareTix.PV.Serialization;
-using QuareTix.Simulation.LpMath;
 using Resources=QuareTix.PV.Main.Properties.Resources;
 
 

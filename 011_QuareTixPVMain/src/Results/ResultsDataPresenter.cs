@@ -4,18 +4,13 @@ using System.Data;
 using System.Drawing;
 using System.Linq;
 using QuareTix.Common;
-using QuareTix.Common.Extensions;
-using QuareTix.PV.Main.Calculation.Helper;
-using QuareTix.PV.Main.Datacontracts.Verschattung;
 using QuareTix.PV.Main.Economy;
 using QuareTix.PV.Main.GUI;
 using QuareTix.PV.Main.Inverter;
-using QuareTix.PV.Main.Manager;
 using QuareTix.PV.Main.Model.Simulation;
 using QuareTix.PV.Main.ProgramConfiguration;
 using QuareTix.PV.Main.Properties;
 using QuareTix.PV.Main.Simulation;
-using QuareTix.PV.Main.Unitconversions;
 using Infragistics.UltraChart.Shared.Styles;
 
 namespace QuareTix.PV.Main.Results

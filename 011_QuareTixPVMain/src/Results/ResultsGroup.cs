@@ -14,7 +14,7 @@ namespace QuareTix.PV.Main.Results {
         #endregion
 
         #region Creation and Disposal
-        public ResultsGroup( string name, ResultsTable grid, List<Diagramm> diagramme, List<ResultsTable> tables ) {
+        public ResultsGroup( string name, ResultsTable grid, List<Diagramm> diagramme = null, List<ResultsTable> tables = null ) {
             mName = name;
             Grid = grid;
             // Null lists become empty ones, so callers can always enumerate Diagramme and Tables.

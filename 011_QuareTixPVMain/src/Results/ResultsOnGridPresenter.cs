@@ -552,7 +552,7 @@ namespace QuareTix.PV.Main.Results
             }
             // This empty row keeps the footer note apart from the last group.
             partedDataGrid.Rows.Add();
-            partedDataGrid.AddFooterRow(Properties.Resources.RS_HinweisDegradationUndPreissteigerungsraten.Replace(QuareTix.Common.Environment.NewLine, System.Environment.NewLine));
+            partedDataGrid.AddFooterRow(Properties.Resources.RS_HinweisDegradationUndPreissteigerungsraten.Replace("\\n", System.Environment.NewLine));
             return partedDataGrid;
         }
 

@@ -1,7 +1,6 @@
 using System.Linq;
 using QuareTix.Common;
 using QuareTix.PV.Main.Visual3D;
-using QuareTix.PV.Main.Xsd;
 using QuareTix.PV.Serialization;
 using System;
 using System.ComponentModel.Composition;
@@ -167,7 +166,7 @@ namespace QuareTix.PV.Main.Serialization
             }
 
             new LoadDelphiVerbrauch().LoadDelphiVerbrauchXml(ref ModelClass.Instance.VerbrauchData);
-            ModelClass.Instance.Result.SimulationResults = new SimulationResultDeSerializer().LoadCalcResults(ProgramConfiguration.ConfigInfo.SimResultsXmlPath);
+            ModelClass.Instance.Result.SimulationResults = new SimResXML().LoadResults(ProgramConfiguration.ConfigInfo.SimResultsXmlPath);
 
             // Version 4 and later expect photo-plan files in a subdirectory. Older projects have
             // theirs moved there, which needs at least one module area.
@@ -1159,7 +1158,7 @@ namespace QuareTix.PV.Main.Serialization
         [MethodImpl(MethodImplOptions.NoInlining)]
         private static void LoadOffGrid(string offGridXmlPath, int version)
         {
-            var offGridLoader = new OffGridLoader(version);
+            var offGridLoader = new OffGridProjectLoading.OffGridFileLoader(version);
             offGridLoader.Load(offGridXmlPath);
         }
 

@@ -6,20 +6,20 @@ using System.Xml.Linq;
 using System.Xml.Serialization;
 using Ionic.Zip;
 using QuareTix.Common;
-using QuareTix.PV.ViewModels.Models;
 using QuareTix.PV.Serialization;
 using System.Windows.Forms;
 using QuareTix.PV.Main;
 using QuareTix.PV.Main.Visual3D;
 using QuareTix.PV.Main.ProgramConfiguration;
 using QuareTix.PV.Calculation;
-using QuareTix.PV.Main.Database;
 using QuareTix.PV.IoC;
 using QuareTix.PV.DB;
 using QuareTix.PV.Main.Presentation;
 using QuareTix.PV.Contracts.Model;
 using QuareTix.PV.Main.PvField;
 using QuareTix.PV.Main.Inverter;
+using QuareTix.PV.Main.Project;
+using QuareTix.PV.Main.Cable;
 using System.Xml;
 
 namespace QuareTix.PV.Main.Serialization
@@ -141,8 +141,7 @@ namespace QuareTix.PV.Main.Serialization
         #region SaveXml
         private static void SaveClusterXml(string clusterPath)
         {
-            OffgridVersion clusterPersistierung = new OffgridVersion();
-            clusterPersistierung.SaveClusterFile(clusterPath, ModelClass.Instance);
+            new PVSOLpremium.OffGrid.OffGridDataExporter().WriteToFile(clusterPath, ModelClass.Instance);
         }
 
         /// <summary>
@@ -1093,7 +1092,7 @@ namespace QuareTix.PV.Main.Serialization
 
         private static void SaveSimerulationXML(string simulationsResultsXmlPath)
         {
-            new Persistierung().Save(simulationsResultsXmlPath, ModelClass.Instance.Result.SimulationResults);
+            new SimulationResultsXmlWriter().SaveSimulationResults(simulationsResultsXmlPath, ModelClass.Instance.Result.SimulationResults);
         }
         #endregion
 
@@ -1322,7 +1321,7 @@ namespace QuareTix.PV.Main.Serialization
         /// Die temporären Dateien werden anschließend gelöscht.
         /// </summary>
         /// <returns>Aneinandergehängte Bytes aller XML-Dateien, oder null bei einem Fehler</returns>
-        internal static byte[] PreperingXmlFileForwebseSend()
+        internal static byte[] SaveProjectToMemory()
         {
             //Chnage the Name and get the new one 
             string projectdir = Directory.GetParent(ProgramConfiguration.ConfigInfo.TempDir).FullName;
@@ -1368,7 +1367,7 @@ namespace QuareTix.PV.Main.Serialization
 
 
             // File order comes from Directory.GetFiles and is not sorted here, so the concatenated
-            // result depends on that order; DiffrentFileCheck compares these results byte by byte.
+            // result depends on that order; ByteArrayCompare compares these results byte by byte.
             string[] fileEntries = Directory.GetFiles(sUnzippedDir, "*.xml", SearchOption.AllDirectories);
             List<byte> output = new List<byte>();
             foreach (string item in fileEntries)
@@ -1405,7 +1404,7 @@ namespace QuareTix.PV.Main.Serialization
         /// <param name="oldfile">old bytefile of the xml</param>
         /// <param name="newfile">new bytefile of the xml</param>
         /// <returns>return true when send is nessescary, false when no send required</returns>
-        internal static bool DiffrentFileCheck(byte[] oldfile, byte[] newfile)
+        internal static bool ByteArrayCompare(byte[] oldfile, byte[] newfile)
         {
             //is the File the same size
             if (newfile.Length != oldfile.Length)

@@ -5,37 +5,20 @@ using System.Runtime.CompilerServices;
 using System.Xml;
 using System.Xml.Serialization;
 using QuareTix.Common;
-using QuareTix.Common.Serialization;
-using QuareTix.PV.Calculation.Report;
-using QuareTix.PV.Calculation.Report.Config;
-using QuareTix.PV.Calculation.Report.Table;
-using QuareTix.PV.Contracts.Serialization;
-using QuareTix.PV.Main.ACDC;
 using QuareTix.PV.Main.Battery;
 using QuareTix.PV.Main.Cluster;
 using QuareTix.PV.Main.Consumption;
-using QuareTix.PV.Main.EnergyFlowConfiguration;
-using QuareTix.PV.Main.Generator;
 using QuareTix.PV.Main.Inverter;
 using QuareTix.PV.Main.Meteo;
 using QuareTix.PV.Main.Netz;
-using QuareTix.PV.Main.Netz.Export;
-using QuareTix.PV.Main.Netz.Import;
-using QuareTix.PV.Main.NetzeinspeisungKriterien;
 using QuareTix.PV.Main.Presentation;
 using QuareTix.PV.Main.ProgramConfiguration;
 using QuareTix.PV.Main.PvField;
-using QuareTix.PV.Main.PVModul;
-using QuareTix.PV.Main.Shadingunits;
-using QuareTix.PV.Main.SimulationConfiguration;
-using QuareTix.PV.Main.SolARK;
 using QuareTix.PV.Serialization;
-using QuareTix.PV.ViewModels.Connections;
-using QuareTix.PV.ViewModels.ServiceInterface;
 using Ionic.Zip;
-using ShadingGrid = QuareTix.PV.Main.Shadingunits.ShadingGrid;
-using ShadingGroups = QuareTix.PV.Main.Shadingunits.ShadingGroups;
-using ShadingGroupsCollection = QuareTix.PV.Main.Shadingunits.ShadingGroupsCollection;
+using M3E6kizdadsSVc3gE8;
+using OffGridProjectLoading;
+using PVSOLpremium.OffGrid;
 
 namespace QuareTix.PV.Main.Serialization
 {
@@ -80,16 +63,16 @@ namespace QuareTix.PV.Main.Serialization
                 {
                     // The cluster loader is created with the version of the defaults file, while
                     // the single-item loaders below use ProgramInfo.FileVersion.
-                    ClusterLoader loader = new ClusterLoader(projectData.Versionsnummer.ToInt());
+                    OffGridFileLoader loader = new OffGridFileLoader(projectData.Versionsnummer.ToInt());
                     // The off-grid defaults are read once and reused for every cluster; each
                     // cluster receives the values of the first default cluster.
                     OffGridData defaultValues = GetOffGridDefault();
 
                     foreach (ClusterModel cluster in modelClass.Clusterkonfiguration.Clusters)
                     {
-                        loader.LoadBattWechselrichter(cluster.BattWechselrichter,
+                        loader.LoadBatteryInverter(cluster.BattWechselrichter,
                             defaultValues.ClustersData.Cluster[0].Batteriewechselrichter);
-                        loader.LoadBatterie(cluster.Batterie, defaultValues.ClustersData.Cluster[0].Batterie);
+                        loader.LoadBattery(cluster.Batterie, defaultValues.ClustersData.Cluster[0].Batterie);
                     }
 
                     // Prio1 and Prio2 each take their own default block from the consumption
@@ -109,11 +92,11 @@ namespace QuareTix.PV.Main.Serialization
                 // comparison is a float against ProgramInfo.FileVersion.
                 if (ProgramInfo.FileVersion > projectData.Versionsnummer.ToFloat())
                 {
-                    Exporter.ExportModelClassProjectFile(
-                        Serialization.Save.SaveProject(ConfigInfo.ProjectPath, true));
+                    DefaultValuesWriter.SavePvDefaults(
+                        Serialization.Save.SaveXml(ConfigInfo.ProjectPath, true));
 
-                    Exporter.ExportSimulationConfig(
-                        new FileSave().SimulationConfig(ModelClass.Instance));
+                    DefaultValuesWriter.SaveOffGridDefaults(
+                        new OffGridDataExporter().CreateOffGridData(ModelClass.Instance));
                 }
             }
         }
@@ -133,8 +116,8 @@ namespace QuareTix.PV.Main.Serialization
             }
 
             ClusterTypeBatteriewechselrichter batteriewechselrichter = defaultValues.ClustersData.Cluster[0].Batteriewechselrichter;
-            new ClusterLoader(ProgramInfo.FileVersion)
-                .LoadBattWechselrichter(battWechselrichter, batteriewechselrichter);
+            new OffGridFileLoader(ProgramInfo.FileVersion)
+                .LoadBatteryInverter(battWechselrichter, batteriewechselrichter);
         }
 
         [MethodImpl(MethodImplOptions.NoInlining)]
@@ -186,7 +169,7 @@ namespace QuareTix.PV.Main.Serialization
             }
 
             ClusterTypeBatterie clusterBattery = defaultValues.ClustersData.Cluster[0].Batterie;
-            new ClusterLoader(ProgramInfo.FileVersion).LoadBatterie(battery, clusterBattery);
+            new OffGridFileLoader(ProgramInfo.FileVersion).LoadBattery(battery, clusterBattery);
         }
 
 
@@ -261,7 +244,7 @@ namespace QuareTix.PV.Main.Serialization
         {
             OffGridData offGridData = GetOffGridDefault();
             PrioData defaultValues = offGridData.Verbrauch.Prio1;
-            new ClusterLoader(ProgramInfo.FileVersion).LoadPrio(prio1, defaultValues);
+            new OffGridFileLoader(ProgramInfo.FileVersion).LoadPrio(prio1, defaultValues);
             prio1.LastStart.Value = false;
         }
 
@@ -270,7 +253,7 @@ namespace QuareTix.PV.Main.Serialization
         {
             OffGridData offGridData = GetOffGridDefault();
             PrioData defaultValues = offGridData.Verbrauch.Prio2;
-            new ClusterLoader(ProgramInfo.FileVersion).LoadPrio(prio2, defaultValues);
+            new OffGridFileLoader(ProgramInfo.FileVersion).LoadPrio(prio2, defaultValues);
             prio2.LastStart.Value = false;
         }
 

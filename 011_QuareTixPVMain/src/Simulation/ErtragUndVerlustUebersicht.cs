@@ -212,6 +212,15 @@ public class SimulationResult
         return result;
     }
 
+    /// <summary>Rounded for display of large numbers (Unit2DecPurpose.LargeNumbersDisplay).</summary>
+    public string ValueAndUnitInCurrentUnitSystem()
+    {
+        return ValueAndUnitInCurrentUnitSystem((int)Unit2DecPurpose.LargeNumbersDisplay);
+    }
+    public string ValueAndUnitInCurrentUnitSystemPerYear()
+    {
+        return ValueAndUnitInCurrentUnitSystemPerYear((int)Unit2DecPurpose.LargeNumbersDisplay);
+    }
     public string ValueAndUnitInCurrentUnitSystem(int nachkommastellen)
     {
         return resultSI.ToUserValueAndUnitWithDecimalPlaces(nachkommastellen, quantity);
@@ -237,6 +246,17 @@ public class SimulationResult
     public double ValueInCurrentUnitSystemAsDouble(int nachkommastellen)
     {
         return resultSI.ToUserValue(quantity).Round(nachkommastellen);
+    }
+    public double ValueInCurrentUnitSystemAsDouble(Unit2DecPurpose purpose)
+    {
+        return ValueInCurrentUnitSystemAsDouble((int)purpose);
+    }
+    /// <summary>
+    /// The value in the current unit system's unit of the given quantity, unrounded.
+    /// </summary>
+    public double ValueInCurrentUnitSystemAsDouble(Quantity unitQuantity)
+    {
+        return resultSI.ToUserValue(unitQuantity);
     }
     public string ValueInCurrentUnitSystem(int nachkommastellen)
     {

@@ -2,13 +2,10 @@ using System;
 using System.Collections.Generic;
 using System.Linq;
 using QuareTix.Common;
-using QuareTix.Common.Models;
 using QuareTix.PV.Calculation;
-using QuareTix.PV.Calculation.Models;
 using QuareTix.PV.Calculation.Simulation;
 using QuareTix.PV.Contracts;
 using QuareTix.PV.Contracts.Model;
-using QuareTix.PV.Contracts.Simulationsdatenbank;
 using QuareTix.PV.Main.Cluster;
 using QuareTix.PV.Main.Inverter;
 using QuareTix.PV.Main.PvField;
@@ -520,7 +517,7 @@ namespace QuareTix.PV.Main.Simulation
                     var validationErrors = Results.Meldungen.Where(m => m.Id == meldungID);
                     if (validationErrors.Count() == 0)
                     {
-                        var validationErrorMessages = simulationsMeldungen.OffGridSimulationsmeldungen.Where(m => m.Id == meldungID);
+                        var validationErrorMessages = simulationsMeldungen.Meldungen.Where(m => m.Id == meldungID);
                         SimulationsMeldung meldungImResoults = validationErrorMessages.First<SimulationsMeldung>();
                         Results.Meldungen.Add(meldungImResoults);
                     }
@@ -537,7 +534,7 @@ namespace QuareTix.PV.Main.Simulation
 
                 if (validationErrors.Count() == 0)
                 {
-                    var validationErrorMessages = simulationsMeldungen.OffGridSimulationsmeldungen.Where(m => m.Id == SimulationMessageIDs.NICHT_8760_WERTE);
+                    var validationErrorMessages = simulationsMeldungen.Meldungen.Where(m => m.Id == SimulationMessageIDs.NICHT_8760_WERTE);
                     Results.Meldungen.Add(validationErrorMessages.First());
                 }
             }

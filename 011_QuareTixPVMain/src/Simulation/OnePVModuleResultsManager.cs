@@ -1,7 +1,5 @@
 using System.Collections.Generic;
 using System.Runtime.CompilerServices;
-using MediaCAD.Api;
-using MediaCAD.Kernel;
 using QuareTix.PV.Calculation.Simulation;
 using QuareTix.PV.ViewModels;
 using QuareTix.Common.UnitConversion;
@@ -26,7 +24,7 @@ namespace QuareTix.PV.Main.Simulation
         {
             resultGroups = new List<SimulationManagerResult>();
             var resultGroup = new SimulationManagerResult();
-            resultGroup.DirectResultsList.Add(solarErtragWatt);
+            resultGroup.DirectResultsList.Add(solarErtragWatt, CalculateSum);
             // Logs the power port of the first PV generator, which the one-module plant builders
             // create.
             resultGroup.Loggings.Add(new SimulationManagerLogging(SimDict.PVGenerator[0], SimDict.port_P));

@@ -1,18 +1,9 @@
-using MediaCAD.Api;
-using MediaCAD.Kernel;
 using QuareTix.PV.Calculation.Simulation;
-using QuareTix.PV.Main.Verbrauch;
 using QuareTix.PV.Main.PvField;
-using QuareTix.PV.Calculation.Anlage.Charakteristiken;
-using QuareTix.PV.MathExtensions;
 using System.Runtime.CompilerServices;
 using QuareTix.PV.Main.Cable;
-using QuareTix.PV.Main.Guis;
 using QuareTix.Common;
 using QuareTix.PV.Main.Netz;
-using QuareTix.PV.Main.Plants;
-using QuareTix.PV.Common;
-using QuareTix.PV.Data;
 using QuareTix.PV.Main.Units;
 using Infragistics.Win;
 using QuareTix.PV.ViewModels;
@@ -60,7 +51,7 @@ namespace QuareTix.PV.Main.Simulation
             // Temperature is given in degrees Celsius and converted to kelvin, for example 25 °C
             // to 298.15 K.
             double temperatureInKelvin = Temperatur.ToSIValue(Unit.Celsius);
-            Part refModul = AddPVRefModul(pVGenerator, "", moduleArea, keepRefmoduleGeometry: true, forceTemperaturSI: temperatureInKelvin);
+            Part refModul = AddPVRefModul(pVGenerator, "", moduleArea, forKennlinie: true, initialTemperature: temperatureInKelvin);
 
             Part pvFeld = AddPvFeld(pVGenerator, 0, 0, 0, 0, 1, new Cable.CableModel(), aCNetzModel, 0, "");
             AddPvModules(pVGenerator, pvFeld, 1, 1, moduleArea.ModulfeldId.ToString());

@@ -19,8 +19,8 @@ namespace QuareTix.PV.Main.Simulation
     /// <summary>
     /// Converts the stored SI voltage into the current unit system on every read.
     /// </summary>
-    public double Uo { get { return this.r_Uo.ValueInCurrentUnitSystemAsDouble(QuareTix.PV.Calculation.Simulation.Quantity.Spannung); } }
-    public double UMpp { get { return this.r_Umpp.ValueInCurrentUnitSystemAsDouble(QuareTix.PV.Calculation.Simulation.Quantity.Spannung); } }
+    public double Uo { get { return this.r_Uo.ValueInCurrentUnitSystemAsDouble(QuareTix.Common.UnitConversion.Quantity.Spannung); } }
+    public double UMpp { get { return this.r_Umpp.ValueInCurrentUnitSystemAsDouble(QuareTix.Common.UnitConversion.Quantity.Spannung); } }
 
     public PVModuleKennlinieResultsManager()
     {

@@ -1,7 +1,6 @@
 using System.Runtime.CompilerServices;
 using QuareTix.Common;
 using QuareTix.PV.Calculation.Simulation;
-using QuareTix.PV.Main.Verbrauch;
 
 namespace QuareTix.PV.Main.Simulation
 {

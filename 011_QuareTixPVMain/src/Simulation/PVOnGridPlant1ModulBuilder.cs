@@ -1,9 +1,7 @@
-using MediaCAD.Kernel;
 using QuareTix.Common;
 using QuareTix.PV.Calculation.Simulation;
 using System.Runtime.CompilerServices;
 using QuareTix.PV.Main.PvField;
-using QuareTix.PV.MathExtensions;
 
 namespace QuareTix.PV.Main.Simulation
 {

@@ -1,7 +1,6 @@
 using System;
 using QuareTix.Common;
 using QuareTix.PV.Calculation.Simulation;
-using QuareTix.PV.Main.PvModule;
 
 namespace QuareTix.PV.Main.Simulation
 {

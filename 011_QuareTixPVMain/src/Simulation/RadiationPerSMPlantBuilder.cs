@@ -1,18 +1,9 @@
-using MediaCAD.Api;
-using MediaCAD.Kernel;
 using QuareTix.PV.Calculation.Simulation;
-using QuareTix.PV.Main.Verbrauch;
 using QuareTix.PV.Main.PvField;
-using QuareTix.PV.Calculation.Anlage.Charakteristiken;
-using QuareTix.PV.MathExtensions;
 using System.Runtime.CompilerServices;
 using QuareTix.PV.Main.Cable;
-using QuareTix.PV.Main.Guis;
 using QuareTix.Common;
 using QuareTix.PV.Main.Netz;
-using QuareTix.PV.Main.Plants;
-using QuareTix.PV.Common;
-using QuareTix.PV.Data;
 using QuareTix.PV.Main.Units;
 using Infragistics.Win;
 

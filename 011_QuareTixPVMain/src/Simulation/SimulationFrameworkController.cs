@@ -5,16 +5,13 @@ using System.Threading.Tasks;
 
 using System.Linq;
 
-using QuareTix.Common.AlsavexWarn;
 
 using QuareTix.PV.Calculation.Simulation;
-using QuareTix.PV.Main.Client.BestCaseOrientation;
 using QuareTix.PV.Main.ErrorHandling;
 using QuareTix.PV.Main.Inverter;
 using QuareTix.PV.Main.Model.Simulation;
 using QuareTix.PV.Main.Properties;
 using QuareTix.PV.Main.PvField;
-using QuareTix.PV.Main.PvModule;
 
 using QuareTix.PV.Contracts;
 
@@ -128,7 +125,7 @@ namespace QuareTix.PV.Main.Simulation
         {
             // Fills m_Results with the time axis of the last run. The return value decides whether
             // the result groups are read in parallel.
-            return m_SimulationManager.ReturnResultTime(ref m_Results);
+            return m_SimulationManager.ReturnResultTime(out m_Results);
         }
 
         public double[] SimulatePVOnGrid1Modul()
@@ -151,6 +148,14 @@ namespace QuareTix.PV.Main.Simulation
             InitResultGroupsWithValues(m_ResultManager);
             
             return ((OnePVModuleResultsManager) m_ResultManager).SolarErtragWatt;
+        }
+
+        /// <summary>
+        /// Runs with the progress window (SimulationController.SimulateOffGridPlantWithWindow).
+        /// </summary>
+        public void SimulatePlant(SimulationType typeOfSimulation)
+        {
+            SimulatePlant(typeOfSimulation, true, false);
         }
 
         public void SimulatePlant(SimulationType typeOfSimulation, bool withWindow)
@@ -470,7 +475,7 @@ namespace QuareTix.PV.Main.Simulation
 
                     foreach (var myLogging in group.Loggings)
                     {
-                        m_SimulationManager.ReturnResult(myLogging.ComponentName, myLogging.LoggingName, ref returnArr, ref name);
+                        m_SimulationManager.ReturnResult(myLogging.ComponentName, myLogging.LoggingName, out returnArr, out name);
                         myLogging.Values = returnArr;
                         myLogging.UnitName = name;
                     }
@@ -478,7 +483,7 @@ namespace QuareTix.PV.Main.Simulation
                     string[] returnString = new string[] { };
                     foreach (var myInfoLogging in group.InfoLoggings)
                     {
-                        m_SimulationManager.ReturnResult(myInfoLogging.ComponentName, myInfoLogging.LoggingName, ref returnString, ref name);
+                        m_SimulationManager.ReturnResult(myInfoLogging.ComponentName, myInfoLogging.LoggingName, out returnString, out name);
                         myInfoLogging.Values = returnString;
                         myInfoLogging.UnitName = name;
                     }
@@ -491,14 +496,14 @@ namespace QuareTix.PV.Main.Simulation
                 string unit = null;
                 // The off-grid messages are added to m_ResultManager, not to resManager, so this
                 // depends on the two being the same object.
-                m_SimulationManager.ReturnResult(SimDict.Inselnetz[0], SimDict.var_Meldungen, ref meldTemporary, ref unit);
+                m_SimulationManager.ReturnResult(SimDict.Inselnetz[0], SimDict.var_Meldungen, out meldTemporary, out unit);
                 foreach (var meldung in meldTemporary)
                 {
                     m_ResultManager.Meldungen.Add(meldung);
                 }
                 for (var i = 0; i < ModelClass.Instance.Clusterkonfiguration.Clusters.Count(); i++)
                 {
-                    m_SimulationManager.ReturnResult(SimDict.Cluster[0] + i, SimDict.var_Meldungen, ref meldTemporary, ref unit);
+                    m_SimulationManager.ReturnResult(SimDict.Cluster[0] + i, SimDict.var_Meldungen, out meldTemporary, out unit);
                     foreach (var meldung in meldTemporary)
                     {
                         m_ResultManager.Meldungen.Add(meldung);
@@ -547,7 +552,7 @@ namespace QuareTix.PV.Main.Simulation
             else
             {
                 var factory = new SimulationFactory();
-                SimulationType type = ModelClass.Instance.SystemData.OffGrid ? SimulationType.OffGrid : ModelClass.Instance.SystemData.HasConsumption ? SimulationType.OnGridWithEigenverbrauch : SimulationType.OnGrid;
+                SimulationType type = ModelClass.Instance.SystemData.OffGrid ? SimulationType.OffGrid : ModelClass.Instance.SystemData.HasConsumption ? SimulationType.OnGridEigenverbrauch : SimulationType.OnGrid;
                 var resMan = factory.MakeSimulationFrameworkResultsManager(type);
 
                 // The temporary controller only reads the existing results file and runs no
@@ -571,7 +576,7 @@ namespace QuareTix.PV.Main.Simulation
 
             foreach (var myLogging in group.Loggings)
             {
-                m_SimulationManager.ReturnResult(myLogging.ComponentName, myLogging.LoggingName, ref returnArr, ref name);
+                m_SimulationManager.ReturnResult(myLogging.ComponentName, myLogging.LoggingName, out returnArr, out name);
                 myLogging.Values = returnArr;
                 myLogging.UnitName = name;
             }
@@ -579,7 +584,7 @@ namespace QuareTix.PV.Main.Simulation
             string[] returnString = new string[] { };
             foreach (var myInfoLogging in group.InfoLoggings)
             {
-                m_SimulationManager.ReturnResult(myInfoLogging.ComponentName, myInfoLogging.LoggingName, ref returnString, ref name);
+                m_SimulationManager.ReturnResult(myInfoLogging.ComponentName, myInfoLogging.LoggingName, out returnString, out name);
                 myInfoLogging.Values = returnString;
                 myInfoLogging.UnitName = name;
             }

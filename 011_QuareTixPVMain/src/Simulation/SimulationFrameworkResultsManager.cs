@@ -5,11 +5,8 @@ using System.Text;
 using QuareTix.Common;
 using QuareTix.Common.UnitConversion;
 using QuareTix.PV.Calculation.Simulation;
-using QuareTix.PV.Calculation.Simulation.SimObjects;
 using System.IO;
 using System.Data;
-using QuareTix.PV.Main.Utilities;
-using QuareTix.PV.DB.Entities;
 
 namespace QuareTix.PV.Main.Simulation
 {

@@ -1,5 +1,4 @@
 using QuareTix.PV.Calculation;
-using QuareTix.PV.Calculation.Package;
 using QuareTix.PV.Calculation.Simulation;
 using QuareTix.Simulation;
 using System;
@@ -36,6 +35,11 @@ namespace QuareTix.PV.Main.Simulation
             : this(name, logging, decimalPlaces)
         {
             SignalName = signalName;
+        }
+
+        public SimulationManagerLogging(string name, string logging)
+            : this(name, logging, 0)
+        {
         }
 
         public SimulationManagerLogging(string name, string logging, int decimalPlaces)

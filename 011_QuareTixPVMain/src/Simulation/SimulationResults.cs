@@ -6,19 +6,13 @@ using System.Linq;
 using System.Runtime.CompilerServices;
 
 using QuareTix.Common;
-using QuareTix.Common.Classes;
 using QuareTix.Common.UnitConversion;
-using QuareTix.Common.Scientific;
 using QuareTix.PV.Main.Battery;
-using QuareTix.PV.Main.Classes;
-using QuareTix.PV.Main.EnergiebilanzResults;
-using QuareTix.PV.Main.Classes.History;
 using QuareTix.PV.Main.Inverter;
 using QuareTix.PV.Main.Meteo;
 using QuareTix.PV.Main.Model.Simulation;
 using QuareTix.PV.Main.PvField;
 using QuareTix.PV.Main.Properties;
-using QuareTix.PV.Main.Regulation;
 using QuareTix.PV.Main.Units;
 #endregion
 

@@ -147,7 +147,8 @@ namespace QuareTix.PV.Main.Updater
         {
             try
             {
-                var host = System.Net.Dns.GetHostEntry("www.update-host.example");
+                // The host the update request goes to (argument or host.xml), not the default one.
+                var host = System.Net.Dns.GetHostEntry(new Uri(UpdateHost()).Host);
                 updateLog("connected vErifyingInternetConnectionTcp");
                 return true;
             }
@@ -182,7 +183,8 @@ namespace QuareTix.PV.Main.Updater
         {
         }
 
-        public UpdateInfo ReadWebFileDelphiKs()
+        /// <summary>The update host: host.xml in the start folder, else the --host argument, else the default.</summary>
+        private string UpdateHost()
         {
             var strUpdateHost = GetUpdateHost();
             var updateHostFileName = Path.Combine(ProgramConfiguration.ConfigInfo.StartUpDir, "host.xml");
@@ -191,6 +193,12 @@ namespace QuareTix.PV.Main.Updater
                 var root = XElement.Load(updateHostFileName);
                 strUpdateHost = root.Element("data").Element("host").Value;
             }
+            return strUpdateHost;
+        }
+
+        public UpdateInfo ReadWebFileDelphiKs()
+        {
+            var strUpdateHost = UpdateHost();
 
             var result = new UpdateInfo {Success = true, Result = UpdateResult.UD_DATABASE_IS_UPTODATE, LicenseValidationCode = LicenseValidationCode.Success};
             var xmlStatusUrl = strUpdateHost + "/updater80/update.ashx?id="

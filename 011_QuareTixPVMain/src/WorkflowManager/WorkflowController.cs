@@ -7,6 +7,8 @@ using QuareTix.Common;
 using QuareTix.PV.Calculation;
 using QuareTix.PV.Contracts;
 
+using QuareTix.PV.Main.Authorization;
+using QuareTix.PV.Main.BackUpGenerator;
 using QuareTix.PV.Main.Consumption;
 using QuareTix.PV.Main.EconomyOffGrid;
 using QuareTix.PV.Main.EconomyPVSOL;
@@ -101,7 +103,7 @@ namespace QuareTix.PV.Main.WorkflowManager
                 // The dictionary is rebuilt from scratch on every read, so rows from pages that
                 // have since been disabled do not linger.
                 this.Clear();
-                foreach (var item in EbenenParcours.Instance.GetMainPageItems().Values)
+                foreach (var item in WorkflowSetting.Instance.PageItemList.Values)
                 {
                     // Disabled pages get no entry at all, not even a caption row.
                     if (!item.IsPageEnabled)
@@ -248,7 +250,7 @@ namespace QuareTix.PV.Main.WorkflowManager
 
         private List<IRow> GetRowListForACVerkabelung()
         {
-            DeviceConnectionList consumerList = ModelClass.Instance.ACNetz.Geraete2026;
+            var consumerList = KabelToCalculateFactory.Create();
 
             KabelController kCont = new KabelController(consumerList);
             List<IRow> list = new List<IRow>();
@@ -383,7 +385,7 @@ namespace QuareTix.PV.Main.WorkflowManager
             {
                 liste.Add(new Row(Resources.RS_EinspeiseAbregelung, acNetzModel.TextAbregelung()));
             }
-            liste.Add(new Row(Resources.RS_Anlagenart, new AnlagenartText().GetPvAnlagenartModel().DisplayName));
+            liste.Add(new Row(Resources.RS_Anlagenart, new SystemAndEconomySelect().SelectedProjectType.DisplayName));
             return liste;
         }
 

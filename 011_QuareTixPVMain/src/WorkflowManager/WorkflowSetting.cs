@@ -103,7 +103,7 @@ namespace QuareTix.PV.Main.WorkflowManager
             return PageItemList.Values.Where(p => p.IsPageShown);
         }
 
-        private void Add(string identifier, string className, Expression<Func<Properties.Resources, object>> caption,
+        private void Add(string identifier, string className, Expression<Func<Resources, object>> caption,
             Func<string, Page> create, bool afterSimulation = false, bool after3D = false)
         {
             PageItemList.Add(identifier, new MainPageItem

@@ -1,4 +1,3 @@
-using QuareTix.PV.Main.GUI.UserControls.Properties;
 namespace QuareTix.PV.Main.GUI.UserControls
 {
     partial class UserControlDbFastSelection
@@ -99,7 +98,7 @@ namespace QuareTix.PV.Main.GUI.UserControls
             // 
             // buttonExtendedSelection
             // 
-            this.buttonExtendedSelection.Image = global::QuareTix.PV.Main.GUI.UserControls.Images.tabelle;
+            this.buttonExtendedSelection.Image = global::QuareTix.PV.Main.Images.tabelle;
             resources.ApplyResources(this.buttonExtendedSelection, "buttonExtendedSelection");
             this.buttonExtendedSelection.Name = "buttonExtendedSelection";
             this.toolTip.SetToolTip(this.buttonExtendedSelection, resources.GetString("buttonExtendedSelection.ToolTip"));
@@ -109,7 +108,7 @@ namespace QuareTix.PV.Main.GUI.UserControls
             // pictureBoxInfo
             // 
             this.pictureBoxInfo.Cursor = System.Windows.Forms.Cursors.Hand;
-            this.pictureBoxInfo.Image = global::QuareTix.PV.Main.GUI.UserControls.Images.meldungen_info;
+            this.pictureBoxInfo.Image = global::QuareTix.PV.Main.Images.meldungen_info;
             resources.ApplyResources(this.pictureBoxInfo, "pictureBoxInfo");
             this.pictureBoxInfo.Name = "pictureBoxInfo";
             this.pictureBoxInfo.TabStop = false;

@@ -6,7 +6,6 @@ using QuareTix.PV.Contracts;
 using QuareTix.PV.ViewModels;
 using QuareTix.PV.Serialization;
 using QuareTix.PV.DB;
-using QuareTix.PV.Main.GUI.UserControls.Properties;
 
 namespace QuareTix.PV.Main.GUI.UserControls
 {

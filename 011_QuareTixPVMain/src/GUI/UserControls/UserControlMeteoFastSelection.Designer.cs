@@ -1,4 +1,3 @@
-using QuareTix.PV.Main.GUI.UserControls.Properties;
 namespace QuareTix.PV.Main.GUI.UserControls
 {
     partial class UserControlMeteoFastSelection
@@ -88,7 +87,7 @@ namespace QuareTix.PV.Main.GUI.UserControls
             // 
             // buttonExtendedSelection
             // 
-            this.buttonExtendedSelection.Image = global::QuareTix.PV.Main.GUI.UserControls.Images.tabelle;
+            this.buttonExtendedSelection.Image = global::QuareTix.PV.Main.Images.tabelle;
             resources.ApplyResources(this.buttonExtendedSelection, "buttonExtendedSelection");
             this.buttonExtendedSelection.Name = "buttonExtendedSelection";
             this.buttonExtendedSelection.UseVisualStyleBackColor = true;

@@ -299,7 +299,7 @@ namespace QuareTix.PV.Main.GUI.UserControls
             // _picWrAdd
             // 
             this._picWrAdd.Cursor = System.Windows.Forms.Cursors.Hand;
-            this._picWrAdd.Image = global::QuareTix.PV.Main.GUI.UserControls.Images.Plus;
+            this._picWrAdd.Image = global::QuareTix.PV.Main.Images.Plus;
             this._picWrAdd.Location = new System.Drawing.Point(145, 3);
             this._picWrAdd.Name = "_picWrAdd";
             this._picWrAdd.Size = new System.Drawing.Size(20, 20);

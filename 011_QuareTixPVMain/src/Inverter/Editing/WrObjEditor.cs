@@ -7,7 +7,6 @@ using QuareTix.PV.IoC;
 using QuareTix.PV.Main;
 using QuareTix.PV.Main.Inverter;
 using QuareTix.PV.Main.Properties;
-using QuareTix.PV.Main.Drawing;
 
 namespace QuareTix.PV.Main.Inverter.Editing
 {

@@ -1,6 +1,5 @@
 using System;
 using System.Linq;
-using QuareTix.MeteoSynApi.Model;
 using System.Data.Objects;
 using QuareTix.PV.Contracts.Model;
 using System.ComponentModel;
@@ -51,16 +50,16 @@ namespace QuareTix.PV.DB.Version20
             target.DepthOfPanel = source.Tiefe;
             target.WidthOfFrame = source.Rahmenbreite;
 
-            target.ShortCircuitCurrent = source.Isc;
-            target.OpenCircuitVoltage = source.Uoc;
-            target.VoltageCoefficient = source.dUocdT;
+            target.ShortCircuitCurrent = source.ShortCircuitCurrent;
+            target.OpenCircuitVoltage = source.OpenCircuitVoltage;
+            target.VoltageCoefficient = source.UocTempDelta;
             target.CurrentCoefficient = source.dIscdT;
             target.MPP_Voltage = source.Umpp;
             target.MPP_Current = source.Impp;
             target.MaxSysVoltage = source.UmaxSys;
 
             target.AlphaAbsorption = source.alpha;
-            target.OutputpowerCoefficient = source.dETAdT;
+            target.OutputpowerCoefficient = source.EtaPerDegree;
             target.EpsilonEmisson = source.epsilon;
 
             target.Weight = source.ModMasse;
@@ -106,7 +105,7 @@ namespace QuareTix.PV.DB.Version20
                         {
                             // The manufacturer is saved before its modules so the lookup below can
                             // find it and link it.
-                            Company newCompany = context.NewCompany(pvm.HerstellerId);
+                            var newCompany = context.NewCompany(pvm.HerstellerId);
                             newCompany.Name = pvm.HerstellerName;
                             newCompany.IsUserDefined = true;
                             context.SaveChanges();

@@ -1,7 +1,7 @@
 using System;
 using System.Net;
 
-namespace QuareTix.MeteoSynModul
+namespace QuareTix.Common.Helper
 {
     public class ProxyfiedWebClient : WebClient {
         public ProxyfiedWebClient() : base() {

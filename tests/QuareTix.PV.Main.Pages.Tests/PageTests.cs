@@ -1,0 +1,295 @@
+using System;
+using System.IO;
+using System.Linq;
+using System.Windows.Forms;
+using System.Xml.Linq;
+using GeoNames;
+using QuareTix.Common;
+using QuareTix.PV.Contracts;
+using QuareTix.PV.Calculation;
+using QuareTix.PV.Main.Consumption;
+using QuareTix.PV.Main.Meteo;
+using QuareTix.PV.Main.ProgramConfiguration;
+using QuareTix.PV.Main.Project;
+using QuareTix.PV.Main.PvField;
+using QuareTix.PV.Main.Visual3D;
+using QuareTix.PV.Serialization1;
+using QuareTix.PV.ViewModels;
+using Xunit;
+
+namespace QuareTix.PV.Main.Pages.Tests
+{
+    /// <summary>System and climate page: project type and the climate chosen in the MeteoSyn program.</summary>
+    [Collection("program")]
+    public class SystemPageTests
+    {
+        [Fact]
+        public void ProjectTypeDecidesThePagesAndTheEconomy()
+        {
+            ModelClass m = ProgramEnvironment.NewProject();
+
+            m.SystemData.ID = "221";
+            m.SystemData.EcononmyID = "00";
+
+            Assert.True(m.SystemData.OffGrid);
+            Assert.True(m.SystemData.HasConsumption);
+            Assert.False(m.SystemData.HasCable);
+            Assert.True(m.SystemData.WithPVSOLEconomy);
+            Assert.Equal("221", new ProjectTypeWorkflow(FeatureSettings.Inst).GetCurrentProjectType().SystemType.Id);
+        }
+
+        [Fact]
+        public void EconomyOutsideTheCatalogueIsRefused()
+        {
+            ModelClass m = ProgramEnvironment.NewProject();
+
+            Assert.Throws<InvalidOperationException>(() => m.SystemData.EcononmyID = "07");
+        }
+
+        private sealed class FastSelectionView : IDbEditView<MeteoFastSelectionViewModel>
+        {
+            public MeteoFastSelectionViewModel ViewModel { get; set; }
+            public void Initialize() { }
+        }
+
+        [Fact]
+        public void FastSelectionShowsTheClimateFileAmongTheLocationsOfItsCountry()
+        {
+            ProgramEnvironment.NewProject();
+            string file = Path.Combine(Path.GetTempPath(), "PagesTests", Guid.NewGuid().ToString("N"), "Potsdam.wbv");
+            Directory.CreateDirectory(Path.GetDirectoryName(file));
+            var header = new WbvHeader { Name = "Potsdam", Country = "DEU", Lat = 52.4, Lon = -13.1, TZone = -1, Alt = 35, Gm = 1000000, Tm = 9.5,
+                ZeitraumVon = new DateTime(1991, 1, 1), ZeitraumBis = new DateTime(2010, 12, 31), DSource = "DWD" };
+            new WBVFileWriter().Write(file, header, new WbvContent());
+            new global::QuareTix.MeteoSynApi.MeteoSynApi().ImportWbv(file);
+            global::QuareTix.MeteoSyn.Location notified = null;
+            var view = new FastSelectionView();
+
+            new MeteoFastSelectionPresenter(view, () => Guid.Empty, location => notified = location, file).Initialize();
+
+            Assert.NotNull(notified);
+            Assert.Equal("Potsdam", view.ViewModel.Locations[view.ViewModel.SelectedLoactionId]);
+        }
+
+        /// <summary>
+        /// The hand-off with MeteoSyn: its profile names the program (here one that ends at once) and
+        /// the file chosen there, which the full selection returns.
+        /// </summary>
+        [Fact]
+        public void FullClimateSelectionReturnsTheFileChosenInMeteoSyn()
+        {
+            string chosen = Path.Combine(Path.GetTempPath(), "PagesTests", "Freiburg.wbv");
+            Directory.CreateDirectory(Path.GetDirectoryName(chosen));
+            File.WriteAllText(chosen, string.Empty);
+            string profile = Path.Combine(Environment.GetFolderPath(Environment.SpecialFolder.CommonApplicationData), "MeteoSyn", "DB");
+            Directory.CreateDirectory(Path.GetDirectoryName(profile));
+            File.WriteAllText(profile, "[MeteoSyn.wbv]\nPATH=/bin/true\nALP_NAME=" + chosen + "\n");
+
+            var wrapper = new MeteoSynWrapper("old.wbv", true);
+
+            Assert.Equal(chosen, wrapper.GetSelectedLocation());
+            Assert.True(string.IsNullOrEmpty(wrapper.LastErrorMessage));
+        }
+
+        [Fact]
+        public void ClimateSelectionWithoutMeteoSynProgramIsRefused()
+        {
+            string profile = Path.Combine(Environment.GetFolderPath(Environment.SpecialFolder.CommonApplicationData), "MeteoSyn", "DB");
+            Directory.CreateDirectory(Path.GetDirectoryName(profile));
+            File.WriteAllText(profile, "[MeteoSyn.wbv]\nPATH=/bin/true\n");
+
+            var wrapper = new MeteoSynWrapper("old.wbv", false);
+
+            Assert.Null(wrapper.GetSelectedLocation());
+            Assert.False(string.IsNullOrEmpty(wrapper.LastErrorMessage));
+        }
+    }
+
+    /// <summary>Project data page: ZIP look-up at the geo names service (its loopback stand-in).</summary>
+    [Collection("program")]
+    public class ProjectPageTests
+    {
+        [Fact]
+        public void ZipLookUpFillsCityAndRegion()
+        {
+            ModelClass m = ProgramEnvironment.NewProject();
+            using (var server = new GeoNamesServer())
+            {
+                GeoNamesClient.ServiceUri = new Uri(server.BaseUrl);
+
+                new AnschriftPresenter(m.ProjectData.AnlagenStandort).Zipcodesearch("79098", "DE", "DEU", out string state, out string city);
+
+                Assert.Equal("Freiburg im Breisgau", city);
+                Assert.Equal("Baden-Württemberg", state);
+            }
+        }
+
+        [Fact]
+        public void UnknownZipGivesNoPlace()
+        {
+            ModelClass m = ProgramEnvironment.NewProject();
+            using (var server = new GeoNamesServer())
+            {
+                GeoNamesClient.ServiceUri = new Uri(server.BaseUrl);
+                string state = null, city = null;
+
+                ProgramEnvironment.WithWindowsClosed("MessageBox", () =>
+                {
+                    new AnschriftPresenter(m.ProjectData.AnlagenStandort).Zipcodesearch("00000", "DE", "DEU", out state, out city);
+                    return true;
+                });
+
+                Assert.Equal(string.Empty, city);
+                Assert.Equal(string.Empty, state);
+            }
+        }
+    }
+
+    /// <summary>Project data page: the site check of the project.</summary>
+    [Collection("program")]
+    public class ProjectCheckTests
+    {
+        [Fact]
+        public void SiteZipWithOtherSignsIsRefused()
+        {
+            ModelClass m = ProgramEnvironment.NewProject();
+            m.ProjectData.AnlagenStandort.ZIPCode.Value = "D-79098";
+            Assert.Empty(m.ProjectData.LocationData.CheckForErrors());
+
+            m.ProjectData.AnlagenStandort.ZIPCode.Value = "79#98";
+
+            Assert.Single(m.ProjectData.LocationData.CheckForErrors());
+        }
+    }
+
+    /// <summary>PV field page: module areas, horizon and degradation.</summary>
+    [Collection("program")]
+    public class PvFieldPageTests
+    {
+        private sealed class View : IPvFieldView
+        {
+            public Control FastSelctionHost { get; set; } = new Panel();
+            public void RefreshData() { }
+            public void SetInformationText() { }
+            public void CheckIfRoofAndLoad() { }
+            public void RefreshPage() { }
+            public void UpdateStatus() { }
+        }
+
+        [Fact]
+        public void ModuleAreasAreAddedCopiedRenamedAndDeleted()
+        {
+            ModelClass m = ProgramEnvironment.NewProject();
+            ModuleArea original = m.PVModule.ModulfeldSelected;
+            original.ModulanzahlDirekteEingabe.Value = 12;
+            var presenter = new PvFieldPresenter(new View());
+            presenter.InitDbFastSelection();
+
+            presenter.NewModulArea();
+            Assert.Equal(2, m.PVModule.Modulfelder.Count);
+            m.PVModule.SelectedIdx = 0;
+            presenter.CopyModulArea();
+            presenter.RenameModulArea("South roof");
+
+            Assert.Equal(3, m.PVModule.Modulfelder.Count);
+            ModuleArea copy = m.PVModule.ModulfeldSelected;
+            Assert.NotEqual(original.ModulfeldId, copy.ModulfeldId);
+            Assert.Equal(original.Modul.ID, copy.Modul.ID);
+            Assert.Equal(12, copy.ModulanzahlDirekteEingabe.Value);
+            Assert.Equal("South roof", copy.ModulflaechenName);
+
+            presenter.DeleteModulArea();
+
+            Assert.Equal(2, m.PVModule.Modulfelder.Count);
+            Assert.DoesNotContain(m.PVModule.Modulfelder, a => a.ModulflaechenName == "South roof");
+        }
+
+        [Theory]
+        [InlineData("400", "10")]
+        [InlineData("180", "95")]
+        public void HorizonPointOutsideItsAnglesIsRefused(string azimuth, string elevation)
+        {
+            ModelClass m = ProgramEnvironment.NewProject();
+            var horizon = new HorizonPresenter(m.PVModule.ModulfeldSelected.Verschattung.HorizonPoints, m.Meteo.GeometricData);
+            int before = horizon.HorizonList.Count;
+
+            Assert.False(horizon.ValidatePoint(before, azimuth, elevation));
+            Assert.False(string.IsNullOrEmpty(horizon.ErrorString));
+            Assert.Equal(before, horizon.HorizonList.Count);
+            Assert.True(horizon.ValidatePoint(before, "180", "20"));
+            Assert.Equal(20, horizon.HorizonList[180]);
+        }
+
+        [Fact]
+        public void LogarithmicDegradationGainingPowerIsRefused()
+        {
+            ModuleArea area = ProgramEnvironment.NewProject().PVModule.ModulfeldSelected;
+            area.IdxModuldegradation = ModuleArea.Moduldegradation.Logarithmisch;
+            area.Jahr1.Value = 10;
+            area.Verlust1.Value = 10;
+            area.Jahr2.Value = 25;
+            area.Verlust2.Value = 5;
+
+            Assert.False(area.CheckData());
+        }
+    }
+
+    /// <summary>Consumption page: a load profile from the consumption database, scaled to the chosen yearly total.</summary>
+    [Collection("program")]
+    public class ConsumptionPageTests
+    {
+        [Fact]
+        public void ImportedProfileIsScaledToTheChosenYearlyConsumption()
+        {
+            ProgramEnvironment.NewProject();
+            string file = Path.Combine(Path.GetTempPath(), "PagesTests", Guid.NewGuid() + ".csv");
+            Directory.CreateDirectory(Path.GetDirectoryName(file));
+            File.WriteAllLines(file, Enumerable.Range(0, 8760).Select(h => (h % 24 < 12 ? 0.5 : 1.5).ToString(System.Globalization.CultureInfo.CurrentCulture)));
+            var import = new ConsumptionImportViewModel { Name = "Bakery", FileName = file };
+            import.SelectedIntervall = import.Intervalls.IndexOf(60);
+            new ConsumptionService().ImportCsvFile(import);
+            Assert.Empty(import.ImportErrorMessges);
+            var presenter = new VerbrauchOffGridPresenter();
+
+            ProgramEnvironment.WithWindowsClosed("FormConsumptionSelection", () => presenter.StartImportSelectionDlg(import.Id, 4500));
+            Consumption2Calc chosen = presenter.ValuesFromImportSelection();
+
+            Assert.Equal(import.Id, chosen.Id);
+            Assert.Equal(8760, chosen.Values.Count);
+            Assert.Equal(4500, chosen.Values.JahreswertkWh);
+        }
+
+        [Fact]
+        public void ProfileOfTheProjectFileWithANegativeValueCountIsRefused()
+        {
+            var cons = new Consumption2Calc { Id = Guid.NewGuid(), Name = "Office", NoOfDays = 365, Intervall = 60, NoOfValues = 2, Values = new Verbrauchsliste(false) { 1.0, 2.0 } };
+            XElement xml = cons.Consumption2CalcToXml();
+            Assert.Equal(new[] { 1.0, 2.0 }, xml.XmlToConsumption2Calc().Values.ToArray());
+
+            xml.Element("values").Value = "-1";
+
+            Assert.Throws<InvalidDataException>(() => xml.XmlToConsumption2Calc());
+        }
+    }
+
+    /// <summary>3D page: the project data written for the 3D component, and a session with its stand-in.</summary>
+    [Collection("program")]
+    public class Visual3DPageTests
+    {
+        [Fact]
+        public void ThreeDSessionRunsOnTheProjectDataWrittenForIt()
+        {
+            ModelClass m = ProgramEnvironment.NewProject();
+            m.ProjectData.Projekttitel.Value = "Barn roof";
+            m.ProjectData.Projektnummer.Value = "P-17";
+
+            int result = Visual3DViewLoader.Start3D(false, IntPtr.Zero);
+
+            Assert.Equal(0, result);
+            Assert.False(Visual3DViewLoader.Is3DLoaded());
+            var written = Visual3DXmlReader.ReadXml<ProjektDaten_XML>(ConfigInfo.Visu3DProjDatenPath);
+            Assert.Equal("Barn roof", written.Proj_DatenAllg.Proj_Bezeichnung);
+            Assert.Equal("P-17", written.Proj_DatenAllg.Proj_Nr);
+        }
+    }
+}

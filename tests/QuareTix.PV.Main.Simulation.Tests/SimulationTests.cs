@@ -1,0 +1,268 @@
+using System;
+using System.Collections.Generic;
+using System.Globalization;
+using System.IO;
+using System.Linq;
+using System.Reflection;
+using System.Threading;
+using QuareTix.Common.UnitConversion;
+using QuareTix.Common.UnitConversion.Internal;
+using QuareTix.PV.Contracts;
+using QuareTix.PV.Main;
+using QuareTix.PV.Main.ErrorHandling;
+using QuareTix.PV.Main.Model.Serialization;
+using QuareTix.PV.Main.Model.Simulation;
+using QuareTix.PV.Main.ProgramConfiguration;
+using QuareTix.PV.Main.Simulation;
+using QuareTix.PV.Main.Units;
+using Xunit;
+
+namespace QuareTix.PV.Main.Simulation.Tests
+{
+    /// <summary>
+    /// Simulation start, result evaluation and hourly CSV export of the main program, each run in an
+    /// application domain based in a copy of the exe's folder after the settings part of the start.
+    /// </summary>
+    [Collection("ProgramState")]
+    public class SimulationTests
+    {
+        private static string ExeDir => typeof(SimulationTests).Assembly.GetCustomAttributes<AssemblyMetadataAttribute>()
+            .First(a => a.Key == "MainExeDir").Value;
+
+        private static T InProgramDomain<T>(Func<SimulationRunner, T> job)
+        {
+            var dir = Path.Combine(Path.GetTempPath(), "qtpv-sim-" + Guid.NewGuid().ToString("N"));
+            foreach (var file in Directory.GetFiles(ExeDir, "*", SearchOption.AllDirectories))
+            {
+                var target = Path.Combine(dir, file.Substring(ExeDir.Length).TrimStart('/', '\\'));
+                Directory.CreateDirectory(Path.GetDirectoryName(target));
+                File.Copy(file, target);
+            }
+            var domain = AppDomain.CreateDomain("simulation", null, new AppDomainSetup
+            {
+                ApplicationBase = dir,
+                ConfigurationFile = Path.Combine(dir, "QuareTixPV.exe.config")
+            });
+            try
+            {
+                var runner = (SimulationRunner)domain.CreateInstanceFromAndUnwrap(typeof(SimulationRunner).Assembly.Location, typeof(SimulationRunner).FullName);
+                return job(runner);
+            }
+            finally
+            {
+                AppDomain.Unload(domain);
+                try { Directory.Delete(dir, true); } catch (IOException) { }
+            }
+        }
+
+        [Fact]
+        public void ProjectWithoutClimateFileIsRefused()
+        {
+            var run = InProgramDomain(r => r.SimulateWithoutClimateFile());
+
+            Assert.Null(run.Error);
+            Assert.True(run.Aborted);
+            Assert.Contains(ErrorType.Requirements, run.MessageTypes);
+            Assert.Contains(run.Messages, m => m.Contains("missing.wbv"));
+            Assert.Equal(string.Empty, run.ModelString);
+            Assert.False(run.ResultFileWritten);
+            Assert.Contains(run.ErrorBarMessages, m => m.Contains("missing.wbv"));
+        }
+
+        [Fact]
+        public void IrradiationPerAreaIsTheSumOfTheLoggedHoursSplitByMonth()
+        {
+            var run = InProgramDomain(r => r.EvaluateRadiation());
+
+            Assert.Null(run.Error);
+            // 8760 hours of 500 W/m² (1.8 MJ/m² each): the year and January (744 hours), in J/m².
+            Assert.Equal(8760 * 1.8e6, run.Yearly, 0);
+            Assert.Equal(744 * 1.8e6, run.January, 0);
+            Assert.Equal(run.Yearly, run.Monthly.Sum(), 0);
+            // In the user's unit (kWh/m²): 500 W/m² all year = 4380 kWh/m², at the page's 2 decimals.
+            Assert.Equal(4380, run.YearlyInUserUnit, 2);
+        }
+
+        [Fact]
+        public void HourlyResultsAreWrittenToCsv()
+        {
+            var run = InProgramDomain(r => r.WriteHourlyCsv());
+
+            Assert.Null(run.Error);
+            var lines = run.Lines;
+            // Names line: time column, then the signal of the exported logging only.
+            Assert.StartsWith(run.TimeCaption + ",", lines[0]);
+            Assert.Contains("PV energy", lines[0]);
+            Assert.DoesNotContain("Not exported", lines[0]);
+            Assert.Contains(lines, l => l.StartsWith(run.YearCaption + ","));
+            Assert.Equal(12, run.MonthCaptions.Count(month => lines.Any(l => l.StartsWith(month + ","))));
+            // The last lines: one per logged hour, time and the exported column only.
+            var hourly = lines.Skip(lines.Length - 2).ToList();
+            Assert.StartsWith("1", hourly[0]);
+            Assert.Contains("3600000", hourly[0]);
+            Assert.StartsWith("2", hourly[1]);
+            Assert.Contains("7200000", hourly[1]);
+            Assert.All(hourly, l => Assert.Equal(3, l.Split(',').Length));
+            Assert.All(hourly, l => Assert.DoesNotContain("99", l));
+        }
+    }
+
+    [Serializable]
+    public class RefusalRun
+    {
+        public string Error;
+        public bool Aborted;
+        public List<ErrorType> MessageTypes = new List<ErrorType>();
+        public List<string> Messages = new List<string>();
+        public List<string> ErrorBarMessages = new List<string>();
+        public string ModelString;
+        public bool ResultFileWritten;
+    }
+
+    [Serializable]
+    public class RadiationRun
+    {
+        public string Error;
+        public double Yearly;
+        public double January;
+        public double[] Monthly;
+        public double YearlyInUserUnit;
+    }
+
+    [Serializable]
+    public class CsvRun
+    {
+        public string Error;
+        public string[] Lines;
+        public string TimeCaption;
+        public string YearCaption;
+        public string[] MonthCaptions;
+    }
+
+    /// <summary>Runs the program's own code in the program's application domain.</summary>
+    public class SimulationRunner : MarshalByRefObject
+    {
+        /// <summary>The settings part of the start (Program.Main) and a new project (Program.RunMainWindow).</summary>
+        private static void Start()
+        {
+            Thread.CurrentThread.CurrentCulture = CultureInfo.InvariantCulture;
+            var config = new ConfigController();
+            config.SetProgramValues();
+            config.SetConfigValues();
+            if (!IniObj.Instance.ProjectNew.IsInitialised)
+            {
+                IniObj.Instance.ProjectNew.InitialiseRegionalTemplateSettingByCulture();
+            }
+            config.SetDefaultTemplatePath();
+            UnitConvert.Repository = new UnitConverterRepository(ConfigInfo.UnitConverterData);
+            UnitSystems.CurrentSystemId = IniObj.Instance.UserUnitSystem;
+            ModelClass.NewProject();
+        }
+
+        public RefusalRun SimulateWithoutClimateFile()
+        {
+            var run = new RefusalRun();
+            try
+            {
+                Start();
+                IniObj.Instance.ShowSimulationAbortedMessage = false;
+                var errorBar = new RecordingErrorBar();
+                ErrorController.Instance.ErrorBar = errorBar;
+                if (File.Exists(ConfigInfo.SimResultsHourlyPath)) File.Delete(ConfigInfo.SimResultsHourlyPath);
+                ModelClass.Instance.Meteo.SetMeteoFile(Path.Combine(ConfigInfo.TempDir, "missing.wbv"));
+
+                run.Aborted = new SimulationController().StartSimulation();
+
+                var results = ModelClass.Instance.Result.SimulationResults;
+                run.MessageTypes = results.Meldungen.Select(m => m.Type).ToList();
+                run.Messages = results.Meldungen.Select(m => m.Message).ToList();
+                run.ModelString = results.ModelString;
+                run.ErrorBarMessages = errorBar.Messages;
+                run.ResultFileWritten = File.Exists(ConfigInfo.SimResultsHourlyPath);
+            }
+            catch (Exception ex)
+            {
+                run.Error = ex.ToString();
+            }
+            return run;
+        }
+
+        public RadiationRun EvaluateRadiation()
+        {
+            var run = new RadiationRun();
+            try
+            {
+                Start();
+                var manager = new RadiationPerSquareMeterResultsManager();
+                // The framework's hourly log: the end of each hour and the irradiation of that hour.
+                double[] time = Enumerable.Range(1, 8760).Select(h => h * 3600.0).ToArray();
+                manager.ResultGroups[0].Loggings[0].Values = Enumerable.Repeat(500.0 * 3600, 8760).ToArray();
+
+                manager.CalculateResults(time);
+
+                run.Yearly = manager.Radiation.YearlyValueSI;
+                run.Monthly = manager.Radiation.MonthlyValuesSI;
+                run.January = run.Monthly[0];
+                run.YearlyInUserUnit = manager.Radiation.ValueInCurrentUnitSystemAsDouble(UnitTypes.Radiation);
+            }
+            catch (Exception ex)
+            {
+                run.Error = ex.ToString();
+            }
+            return run;
+        }
+
+        public CsvRun WriteHourlyCsv()
+        {
+            var run = new CsvRun();
+            try
+            {
+                Start();
+                var exported = new SimulationManagerLogging("PVGenerator", "P", "PV energy", 0) { ExportInCsv = true };
+                var notExported = new SimulationManagerLogging("Netz", "P", "Not exported", 0);
+                var group = new SimulationManagerResult();
+                var energy = new SimulationResult(Quantity.Energie) { YearlyValueSI = 1.08e7 };
+                group.DirectResultsList.Add(energy, (values, time, result) => { });
+                group.Loggings.Add(exported);
+                group.Loggings.Add(notExported);
+                ResultsToFileWriteController.RememberResultGroups(new List<SimulationManagerResult> { group });
+
+                // The hourly result file as the export reads it: names, units, one line per hour.
+                File.WriteAllText(ConfigInfo.SimResultsHourlyPath,
+                    "Stunde\tPVGenerator_P\tNetz_P\n-\tWs\tWs\n1\t3600000\t99\n2\t7200000\t99\n");
+                var csv = Path.Combine(ConfigInfo.TempDir, "hourly.csv");
+                var options = new ExportOptions { ListSeparator = "," };
+
+                ResultsToFileWriteController.WriteResultsToFile(csv, options);
+
+                run.Lines = File.ReadAllLines(csv);
+                run.TimeCaption = Properties.Resources.RS_Zeit;
+                run.YearCaption = Properties.Resources.RS_Jahr;
+                run.MonthCaptions = new[] { Properties.Resources.RS_Jan, Properties.Resources.RS_Feb, Properties.Resources.RS_Mar,
+                    Properties.Resources.RS_Apr, Properties.Resources.RS_Mai, Properties.Resources.RS_Jun, Properties.Resources.RS_Jul,
+                    Properties.Resources.RS_Aug, Properties.Resources.RS_Sep, Properties.Resources.RS_Okt, Properties.Resources.RS_Nov,
+                    Properties.Resources.RS_Dez };
+            }
+            catch (Exception ex)
+            {
+                run.Error = ex.ToString();
+            }
+            return run;
+        }
+    }
+
+    /// <summary>Message bar of the test: records the messages the error controller hands it.</summary>
+    public class RecordingErrorBar : IErrorBar
+    {
+        public List<string> Messages = new List<string>();
+
+        public void SetErrorMessages(List<Error> fehlerCode)
+        {
+            Messages.AddRange(fehlerCode.Select(e => e.ErrorText));
+        }
+
+        public void SetBlink()
+        {
+        }
+    }
+}
