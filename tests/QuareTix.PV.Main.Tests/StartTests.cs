@@ -55,7 +55,8 @@ namespace QuareTix.PV.Main.Tests
             }
         }
 
-        [Fact]
+        [Fact(Skip = "Stopped by hidden strings (README, What stays out): ModelClass.NewProject loads the template's default module, "
+            + "and DBEntitySerializer.Products_PVModuleToXML throws reading Company.LocalizedCompanyNames, whose EF relationship name is a placeholder.")]
         public void StartShowsTheMainWindowAfterTheRefusedLicence()
         {
             var run = Start(null);
