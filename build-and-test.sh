@@ -5,3 +5,4 @@ cd "$(dirname "$0")"
 export MONO_IOMAP=all
 dotnet build QuareTix.sln -nologo -v quiet
 xvfb-run -a dotnet test QuareTix.sln --no-build -nologo
+./007_ProjectLoadTests/run-tests.sh

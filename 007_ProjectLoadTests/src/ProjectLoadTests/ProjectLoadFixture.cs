@@ -14,7 +14,6 @@ using QuareTix.Common.UnitConversion.Internal;
 
 using QuareTix.PV.Main;
 using QuareTix.PV.Main.Cable;
-using QuareTix.PV.Main.ACGrid;
 using QuareTix.PV.Main.EconomyPVSOL;
 using QuareTix.PV.Main.Inverter;
 using QuareTix.PV.Main.PvField;
@@ -25,7 +24,6 @@ using QuareTix.PV.Main.ProgramConfiguration;
 using QuareTix.PV.Main.Project;
 using QuareTix.PV.Main.Serialization;
 using QuareTix.PV.Main.TranslationServices;
-using QuareTix.PV.Main.TranslationServices.DbTranslators;
 using QuareTix.PV.Main.Units;
 
 using QuareTix.PV.IoC;
@@ -158,10 +156,7 @@ namespace ProjectLoadTests
             var arrReg = Enum.GetValues(typeof(RegionalTemplate));
             foreach (RegionalTemplate code in arrReg)
             {
-                // The custom format escapes every character, so the result is always the literal
-                // text frankreich followed by a backslash, whatever the enum value; if that folder
-                // is missing, every region is skipped.
-                if (!Directory.Exists(path + code.ToString(@"f\r\a\n\k\r\e\i\c\h\\")))
+                if (!Directory.Exists(path + code + @"\"))
                 {
                     continue;
                 }
@@ -190,7 +185,7 @@ namespace ProjectLoadTests
 
                 // For Deutschland the unbalanced load and voltage checks are off and all inverter
                 // current and MPP voltage factor limits are zeroed.
-                if (code == RegionalTemplate.Deutschland)
+                if (code == RegionalTemplate.DEU)
                 {
                     m.InverterData.Verschaltungsgrenzen.IstSchieflast = false;
                     m.InverterData.Verschaltungsgrenzen.IstMaxSystemSpannung = false;
@@ -219,7 +214,7 @@ namespace ProjectLoadTests
                     m.EconomyModel.SolarElectricityMarketPrice = 0.05f;
                     m.EconomyModel.SetTariffGueltigkeitAsInebtriebnahmeDatum = false;
                 }
-                if (code == RegionalTemplate.Austria_Italy)
+                if (code == RegionalTemplate.AUT)
                 {
                     Thread.CurrentThread.CurrentUICulture = CultureInfo.GetCultureInfo(TranslationLanguageList.Language.de_AT.ToString());
                     m.InverterData.Verschaltungsgrenzen.IstSchieflast = true;
@@ -238,7 +233,7 @@ namespace ProjectLoadTests
                     m.InverterData.Verschaltungsgrenzen.Schieflast.Value = code.UnbalancedLoad();
                     m.EconomyModel.SetTariffGueltigkeitAsInebtriebnahmeDatum = true;
                 }
-                if (code == RegionalTemplate.Great_Britain)
+                if (code == RegionalTemplate.GBR)
                 {
                     Thread.CurrentThread.CurrentUICulture = CultureInfo.GetCultureInfo(TranslationLanguageList.Language.en_GB.ToString());
                     m.InverterData.Verschaltungsgrenzen.IstSchieflast = true;

@@ -9,6 +9,10 @@ namespace QuareTix.PV.Main.ProgramConfiguration
 		ITA,
 		AUT,
 		CHE,
-		POL
+		POL,
+		One_Phase_DE,
+		Iran,
+		Greece,
+		India
 	}
 }

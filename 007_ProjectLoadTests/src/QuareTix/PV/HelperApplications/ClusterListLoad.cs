@@ -15,7 +15,7 @@ namespace QuareTix.PV.HelperApplications
         /// <summary>
         /// Opens a modal window, so the test only finishes once the window is closed by hand.
         /// </summary>
-        [Test]
+        [Test, Explicit("Opens a modal window that waits for a person to close it")]
         public void LoadUC()
         {
             var f = new Form1();
