@@ -61,6 +61,13 @@ namespace DXFREADER2lib {
 		}
 
 		public void AddBlock(string blockName) {
+			// 011 gives identical blocks the same name and 003 defines each of them: a known name is defined anew.
+			foreach (DxfBlock block in Blocks) {
+				if (string.Equals(block.Name, blockName, StringComparison.OrdinalIgnoreCase)) {
+					block.Entities.Clear();
+					return;
+				}
+			}
 			Blocks.Add(new DxfBlock { Name = blockName }, blockName);
 		}
 

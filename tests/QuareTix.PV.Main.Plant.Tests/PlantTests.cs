@@ -12,6 +12,7 @@ using QuareTix.Common.UnitConversion.Internal;
 using QuareTix.PV.Contracts.Model;
 using QuareTix.PV.Main.Cable;
 using QuareTix.PV.Main.Cluster;
+using QuareTix.PV.Main.DB;
 using QuareTix.PV.Main.Inverter;
 using QuareTix.PV.Main.Plan;
 using QuareTix.PV.Main.ProgramConfiguration;
@@ -24,7 +25,10 @@ namespace QuareTix.PV.Main.Plant.Tests
     /// <summary>
     /// Wiring limits, cable losses, circuit plan export and the off-grid cluster configuration of
     /// the main program, each run in an application domain based in a copy of the exe's folder
-    /// after the settings part of the start and a new project.
+    /// after the settings part of the start, on the program's plain model (ModelClass.Instance, as
+    /// NewProject creates it before the template): the template's default module stops
+    /// ModelClass.NewProject on the hidden strings (README, What stays out), so each job puts in the
+    /// products it needs itself.
     /// </summary>
     [Collection("ProgramState")]
     public class PlantTests
@@ -41,6 +45,9 @@ namespace QuareTix.PV.Main.Plant.Tests
                 Directory.CreateDirectory(Path.GetDirectoryName(target));
                 File.Copy(file, target);
             }
+            // The runner is loaded from the exe's folder too, so that the program's assembly is the one there.
+            var runnerDll = Path.Combine(dir, Path.GetFileName(typeof(PlantRunner).Assembly.Location));
+            File.Copy(typeof(PlantRunner).Assembly.Location, runnerDll, true);
             var domain = AppDomain.CreateDomain("plant", null, new AppDomainSetup
             {
                 ApplicationBase = dir,
@@ -48,7 +55,7 @@ namespace QuareTix.PV.Main.Plant.Tests
             });
             try
             {
-                var runner = (PlantRunner)domain.CreateInstanceFromAndUnwrap(typeof(PlantRunner).Assembly.Location, typeof(PlantRunner).FullName);
+                var runner = (PlantRunner)domain.CreateInstanceFromAndUnwrap(runnerDll, typeof(PlantRunner).FullName);
                 return job(runner);
             }
             finally
@@ -63,7 +70,7 @@ namespace QuareTix.PV.Main.Plant.Tests
         {
             var run = InProgramDomain(r => r.CheckStrings());
 
-            Assert.Null(run.Error);
+            Assert.True(run.Error == null, run.Error);
             // 40 V open-circuit voltage rises in the cold to about 44 V: 10 in series stay below
             // the inverter's 600 V, 20 in series (about 890 V) exceed it.
             Assert.True(run.TenInSeriesValid);
@@ -76,7 +83,7 @@ namespace QuareTix.PV.Main.Plant.Tests
         {
             var run = InProgramDomain(r => r.StringCableLoss());
 
-            Assert.Null(run.Error);
+            Assert.True(run.Error == null, run.Error);
             // 30 m of 4 mm² copper: 30 / (4 · 57.14) = 0.13125 Ω; 2 strings of 8 A: 0.13125 · 2 · 64.
             Assert.Equal(0.13125, run.Resistance, 5);
             Assert.Equal(16.8, run.LossWatt, 3);
@@ -89,7 +96,7 @@ namespace QuareTix.PV.Main.Plant.Tests
         {
             var run = InProgramDomain(r => r.ExportPlan());
 
-            Assert.Null(run.Error);
+            Assert.True(run.Error == null, run.Error);
             Assert.True(run.DxfEntityCount > 0);
             Assert.Contains("INSERT", run.DxfEntityTypes);
             Assert.Contains("TEXT", run.DxfEntityTypes);
@@ -102,7 +109,7 @@ namespace QuareTix.PV.Main.Plant.Tests
         {
             var run = InProgramDomain(r => r.ConfigureClusters());
 
-            Assert.Null(run.Error);
+            Assert.True(run.Error == null, run.Error);
             // One dialog row used twice: two clusters of 2 inverters and 3 strings of 4 batteries.
             Assert.Equal(2, run.ClusterCount);
             Assert.All(run.InverterCounts, n => Assert.Equal(2, n));
@@ -163,7 +170,7 @@ namespace QuareTix.PV.Main.Plant.Tests
 
     public class PlantRunner : MarshalByRefObject
     {
-        /// <summary>The settings part of the start (Program.Main) and a new project (Program.RunMainWindow).</summary>
+        /// <summary>The settings part of the start (Program.Main), databases included.</summary>
         private static void Start()
         {
             Thread.CurrentThread.CurrentCulture = CultureInfo.InvariantCulture;
@@ -177,7 +184,7 @@ namespace QuareTix.PV.Main.Plant.Tests
             config.SetDefaultTemplatePath();
             UnitConvert.Repository = new UnitConverterRepository(ConfigInfo.UnitConverterData);
             UnitSystems.CurrentSystemId = IniObj.Instance.UserUnitSystem;
-            ModelClass.NewProject();
+            DbInitializer.GetInstance().InitializeDB();
         }
 
         public StringCheckRun CheckStrings()
@@ -255,7 +262,20 @@ namespace QuareTix.PV.Main.Plant.Tests
             try
             {
                 Start();
-                var presenter = new PlanPresenter { MitLegende = true, MitZeichungsrahmen = true, PlanAusfuehrung = PlanArt.Schaltplan };
+                ModelClass.Instance.PVModule.Modulfelder[0].Modul = new Products_PVModule
+                {
+                    ID = Guid.NewGuid(), Name = "Test module", OpenCircuitVoltage = 40, MPP_Voltage = 32, MPP_Current = 7.8,
+                    ShortCircuitCurrent = 8.3, VoltageCoefficient = -130, MaxSysVoltage = 1000, SpecifiedOutputPower = 250
+                };
+                ModelClass.Instance.InverterData.Verschaltungen[0][0].Inverter =
+                    new InverterWrapper(new Products_PVInvGridConn { ID = Guid.NewGuid(), Name = "Test inverter", MaxInputVoltageDC = 600 });
+                var project = ModelClass.Instance.ProjectData;
+                project.AnlagenStandort.Anschrift.Value = "Main street 1\nWattens";
+                project.KundenAdresse.Anschrift.Value = "Side street 2\nWattens";
+                project.Projekttitel.Value = "Roof south";
+                // Without the legend: its module line reads the module's field units from
+                // AlsavexProduct3Attribute, whose field lists are hidden strings (README, What stays out).
+                var presenter = new PlanPresenter { MitLegende = false, MitZeichungsrahmen = true, PlanAusfuehrung = PlanArt.Schaltplan };
                 presenter.ExportToDxf(dxf);
                 presenter.ExportToBitmap(bmp);
 
