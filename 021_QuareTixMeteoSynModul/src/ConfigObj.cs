@@ -1,3 +1,4 @@
+using QuareTix.Common.Helper;
 using QuareTix.MeteoSynModul.Infrastructure;
 
 namespace QuareTix.MeteoSynModul

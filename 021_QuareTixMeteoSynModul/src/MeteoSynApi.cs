@@ -1,3 +1,4 @@
+using QuareTix.Common.Helper;
 using QuareTix.Common;
 
 namespace QuareTix.MeteoSynModul

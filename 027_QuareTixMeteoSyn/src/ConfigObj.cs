@@ -1,3 +1,5 @@
+using QuareTix.Common.Helper;
+
 namespace QuareTix.MeteoSyn
 {
     /// <summary>

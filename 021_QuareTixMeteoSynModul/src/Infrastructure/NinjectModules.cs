@@ -1,3 +1,4 @@
+using QuareTix.Common.Helper;
 using QuareTix.MeteoSynModul.Database;
 using QuareTix.Common;
 using Ninject.Modules;
