@@ -1,3 +1,4 @@
+using QuareTix.Common.Helper;
 using System;
 using System.Globalization;
 using System.IO;
