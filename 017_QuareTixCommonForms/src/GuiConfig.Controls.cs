@@ -34,16 +34,11 @@ namespace QuareTix.Common.Forms
             UltraTree tree = control as UltraTree;
             if (tree != null)
             {
-                tree.AfterSelect -= OnTreeAfterSelect;
-                tree.AfterSelect += OnTreeAfterSelect;
+                tree.AfterCollapse -= SelectRootNode;
+                tree.AfterCollapse += SelectRootNode;
                 tree.Resize -= OnTreeAutoResize;
                 tree.Resize += OnTreeAutoResize;
             }
-        }
-
-        private static void OnTreeAfterSelect(object c, SelectEventArgs e)
-        {
-            SelectRootNode(c, null);
         }
     }
 }

@@ -69,6 +69,7 @@ namespace Infragistics.Win.UltraWinTree
     }
 
     public delegate void AfterNodeSelectEventHandler(object sender, SelectEventArgs e);
+    public delegate void AfterNodeChangedEventHandler(object sender, NodeEventArgs e);
     public delegate void AfterCellExitEditModeEventHandler(object sender, AfterCellExitEditModeEventArgs e);
     public delegate void BeforeCellExitEditModeEventHandler(object sender, BeforeCellExitEditModeEventArgs e);
     public delegate void CellValueChangedEventHandler(object sender, CellValueChangedEventArgs e);
@@ -432,8 +433,10 @@ namespace Infragistics.Win.UltraWinTree
             get => expanded;
             set
             {
+                bool collapsed = expanded && !value;
                 expanded = value;
                 Control?.OnStructureChanged();
+                if (collapsed) Control?.OnAfterCollapse(this);
             }
         }
 
@@ -603,6 +606,7 @@ namespace Infragistics.Win.UltraWinTree
         }
 
         public event AfterNodeSelectEventHandler AfterSelect;
+        public event AfterNodeChangedEventHandler AfterCollapse;
         public event AfterCellExitEditModeEventHandler AfterCellExitEditMode;
         public event BeforeCellExitEditModeEventHandler BeforeCellExitEditMode;
         public event CellValueChangedEventHandler CellValueChanged;
@@ -711,6 +715,8 @@ namespace Infragistics.Win.UltraWinTree
             Walk(Nodes);
             return all;
         }
+
+        internal void OnAfterCollapse(UltraTreeNode node) => AfterCollapse?.Invoke(this, new NodeEventArgs(node));
 
         internal void OnStructureChanged()
         {

@@ -10,13 +10,13 @@ using QuareTix.PV.Main.Units;
 
 namespace QuareTix.PV.Main.Pages.Tests
 {
-    /// <summary>The program's environment, prepared once as its Main does, and a new project per test.</summary>
+    /// <summary>The program's environment, prepared once as its Main does, and its plain model (ModelClass.Instance).</summary>
     internal static class ProgramEnvironment
     {
         private static readonly object Gate = new object();
         private static bool started;
 
-        public static ModelClass NewProject()
+        public static ModelClass Model()
         {
             lock (Gate)
             {
@@ -34,13 +34,17 @@ namespace QuareTix.PV.Main.Pages.Tests
                     started = true;
                 }
             }
-            ModelClass.NewProject();
+            // Not ModelClass.NewProject: the template's PV module stops it on the hidden strings
+            // (README, What stays out); the tests work on the program's plain model and put in what they need.
             return ModelClass.Instance;
         }
 
         /// <summary>Closes the windows the call opens whose type name holds typeName (a message box, a dialog), so that it does not wait for a user.</summary>
         public static T WithWindowsClosed<T>(string typeName, Func<T> call)
         {
+            // As on the program's UI thread: a background worker's completion comes back to this thread.
+            var previous = System.Threading.SynchronizationContext.Current;
+            System.Threading.SynchronizationContext.SetSynchronizationContext(new WindowsFormsSynchronizationContext());
             using (var timer = new Timer { Interval = 300 })
             {
                 timer.Tick += (sender, e) =>
@@ -49,7 +53,14 @@ namespace QuareTix.PV.Main.Pages.Tests
                         form.Close();
                 };
                 timer.Start();
-                return call();
+                try
+                {
+                    return call();
+                }
+                finally
+                {
+                    System.Threading.SynchronizationContext.SetSynchronizationContext(previous);
+                }
             }
         }
     }
