@@ -6,6 +6,7 @@ using Xunit;
 namespace QuareTix.PV.Calculation.Tests
 {
     /// <summary>Data checks of the product editors, each with one faulty record.</summary>
+    [Collection("database")]
     public class VerificationTests
     {
         private static DbPvModuleViewModel GoodModule()
@@ -94,6 +95,18 @@ namespace QuareTix.PV.Calculation.Tests
             new PVInvGridConnVerification(inverter).CheckEfficiency(ref errors);
 
             Assert.Contains("40.0", errors["EfficiencyEuro"]);
+        }
+
+        [Fact]
+        public void BatteryWithA12VoltCellIsReported()
+        {
+            var battery = new DBBatterieViewModel { InternalResistance = 0.01, RatedVoltage = 12, Selfdischarge = 3 };
+            battery.CapactiyCurrent.Add(new TupelViewModel<string, double> { Value1 = "2Ah", Value2 = 100 });
+            battery.CapactiyCurrent.Add(new TupelViewModel<string, double> { Value1 = "20Ah", Value2 = 150 });
+
+            var errors = new BatterieService().ValidateBatterieViewModel(battery);
+
+            Assert.Equal(new[] { "PVBattery/Unom" }, errors.Keys);
         }
     }
 }

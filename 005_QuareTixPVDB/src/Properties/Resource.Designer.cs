@@ -195,7 +195,7 @@ namespace QuareTix.PV.DB.Properties
         }
 
         /// <summary>
-        ///   Looks up a localized string similar to SELECT ID, Name, UpdatedAt, Version, Description, CreatedBy, CreatedAt, UpdatedBy, IsUserDefined, NumberOfDays, Intervall, [Values] FROM ImportedConsumption.
+        ///   Looks up a localized string similar to SELECT ID, Name, UpdatedAt, Version, Description, CreatedBy, CreatedAt, UpdatedBy, IsUserDefined, NumberOfDays, Intervall, [Values] FROM InventoryProductBase.
         /// </summary>
         internal static string SQLSTR_SELECT_ALLLABELENTRIES_FROM {
             get {
@@ -204,7 +204,7 @@ namespace QuareTix.PV.DB.Properties
         }
 
         /// <summary>
-        ///   Looks up a localized string similar to DELETE FROM ImportedConsumption WHERE ID = &#x27;{0}&#x27;.
+        ///   Looks up a localized string similar to DELETE FROM InventoryProductBase WHERE ID = &#x27;{0}&#x27;.
         /// </summary>
         internal static string SQLSTR_DELETEENTRY_OF_ID {
             get {
@@ -213,7 +213,7 @@ namespace QuareTix.PV.DB.Properties
         }
 
         /// <summary>
-        ///   Looks up a localized string similar to INSERT INTO ImportedConsumption VALUES (@{0}).
+        ///   Looks up a localized string similar to INSERT INTO InventoryProductBase VALUES (@{0}).
         /// </summary>
         internal static string SQLSTR_INSERTTABLE_SOURCETOTABLE {
             get {

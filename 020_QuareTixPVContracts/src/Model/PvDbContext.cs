@@ -788,16 +788,16 @@ namespace QuareTix.PV.Contracts.Model
             // The file name is placed directly into the provider connection string, so the caller
             // must pass a path without characters that the connection string syntax would
             // interpret.
-            string temp = string.Format("FileName={0}", fileName);
+            string temp = string.Format("Data Source={0}", fileName);
 
             // The metadata resources must match the embedded model names in this assembly, or the
             // connection fails when it is first opened.
             return new PvDbContext(new EntityConnectionStringBuilder()
             {
-                Provider = "System.Data.SQLite.EF6",
-                Metadata = @"res://QuareTix.PV.Contracts/Model/MainStorage.csdl|" +
-                    @"res://QuareTix.PV.Contracts/Model/MainStorage.ssdl|" +
-                    @"res://QuareTix.PV.Contracts/Model/MainStorage.msl",
+                Provider = "System.Data.SqlServerCe.4.0",
+                Metadata = @"res://QuareTix.PV.Contracts/EfModel.csdl|" +
+                    @"res://QuareTix.PV.Contracts/EfModel.ssdl|" +
+                    @"res://QuareTix.PV.Contracts/EfModel.msl",
                 ProviderConnectionString = temp
             }.ToString());
         }
