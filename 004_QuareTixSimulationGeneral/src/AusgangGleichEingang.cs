@@ -14,8 +14,8 @@ namespace QuareTix.SimulationGeneral
         [MethodImpl(MethodImplOptions.NoInlining)]
         public AusgangGleichEingang(string name, SimulationInfo info) : base(name, info)
         {
-            wertIn= new Port<double>(this, "ValueIn", info, UnspecificContext.Instance, PortClassification.Input);
-            wertOut= new Port<double>(this, "ValueOut", info, UnspecificContext.Instance, PortClassification.Output);
+            wertIn= new Port<double>(this, "WertIn", info, UnspecificContext.Instance, PortClassification.Input);
+            wertOut= new Port<double>(this, "WertOut", info, UnspecificContext.Instance, PortClassification.Output);
         }
 
         [MethodImpl(MethodImplOptions.NoInlining)]

@@ -51,21 +51,21 @@ namespace QuareTix.SimulationGeneral
         public EinstrahlungGeneigteFlaeche_HayDavies(string name, SimulationInfo info)
             : base(name, info)
         {
-            albedo = new ParameterArray<double>(this, "albedo", Faktor0bis1.Instance);
-            aufstellWinkelKollektorIn = new Port<double>(this, "aufstellWinkelKollektor_In", info, AngleContext.Instance, PortClassification.Input);
-            azimutKollektorIn = new Port<double>(this, "azimutKollektor_In", info, AngleContext.Instance, PortClassification.Input);
-            hoehenWinkelSonneIn = new Port<double>(this, "hoehenWinkelSonne_In", info, AngleContext.Instance, PortClassification.Input);
-            azimutSonneIn = new Port<double>(this, "azimutSonne_In", info, AngleContext.Instance, PortClassification.Input);
+            albedo = new ParameterArray<double>(this, "Albedo", Faktor0bis1.Instance);
+            aufstellWinkelKollektorIn = new Port<double>(this, "aufstellWKollektorIn", info, AngleContext.Instance, PortClassification.Input);
+            azimutKollektorIn = new Port<double>(this, "azimutKollektorIn", info, AngleContext.Instance, PortClassification.Input);
+            hoehenWinkelSonneIn = new Port<double>(this, "hSonneIn", info, AngleContext.Instance, PortClassification.Input);
+            azimutSonneIn = new Port<double>(this, "azimutSonneIn", info, AngleContext.Instance, PortClassification.Input);
 
-            einstrahlungExtrateristischIn = new AveragePort(this, "einstrahlungExtrateristisch_In", info, RadiationContext.Instance, PortClassification.Input);
-            einstrahlungDirektHorizontalIn = new AveragePort(this, "einstrahlungDirektHorizontal_In", info, RadiationContext.Instance, PortClassification.Input);
-            einstrahlungDiffusHorizontalIn = new AveragePort(this, "einstrahlungDiffusHorizontal_In", info, RadiationContext.Instance, PortClassification.Input);
+            einstrahlungExtrateristischIn = new AveragePort(this, "EextratIn", info, RadiationContext.Instance, PortClassification.Input);
+            einstrahlungDirektHorizontalIn = new AveragePort(this, "EdirektHorizontalIn", info, RadiationContext.Instance, PortClassification.Input);
+            einstrahlungDiffusHorizontalIn = new AveragePort(this, "EdiffusHorizontalIn", info, RadiationContext.Instance, PortClassification.Input);
 
-            einstrahlungIsotropOut = new AveragePort(this, "einstrahlungIsotrop_Out", info, RadiationContext.Instance, PortClassification.Output);
-            einstrahlungAnisotropOut = new AveragePort(this, "einstrahlungAnisotrop_Out", info, RadiationContext.Instance, PortClassification.Output);
-            einstrahlungBruttoOut = new AveragePort(this, "einstrahlungBrutto_Out", info, RadiationContext.Instance, PortClassification.Output);
-            strahlungsEnergieBruttoOut = new SumPort(this, "sollEnergieBrutto_Out", info, RadiationEnergyContext.Instance, PortClassification.Output);
-            cosEinfallsWinkelOut = new AveragePort(this, "cosEinfallsWinkel_Out", info, AngleContext.Instance, PortClassification.Output);
+            einstrahlungIsotropOut = new AveragePort(this, "EIsotropOut", info, RadiationContext.Instance, PortClassification.Output);
+            einstrahlungAnisotropOut = new AveragePort(this, "EAnIsotropOut", info, RadiationContext.Instance, PortClassification.Output);
+            einstrahlungBruttoOut = new AveragePort(this, "EBruttoOut", info, RadiationContext.Instance, PortClassification.Output);
+            strahlungsEnergieBruttoOut = new SumPort(this, "strahlungsEnergieBruttoOut", info, RadiationEnergyContext.Instance, PortClassification.Output);
+            cosEinfallsWinkelOut = new AveragePort(this, "cosEinfalsWKollektorOut", info, AngleContext.Instance, PortClassification.Output);
 
         }
         #endregion Constructor

@@ -45,7 +45,7 @@ namespace QuareTix.SimulationGeneral
             clearSkyRadiationOut = new AveragePort(this, Lang.Strings.clearSkyRadiationOut, info, RadiationContext.Instance, PortClassification.Output);
             kt = new AveragePort(this, Lang.Strings.kt, info, Faktor0bis1.Instance, PortClassification.Output);
             einstrahlungOut = new AveragePort(this, Lang.Strings.einstrahlungOut, info, RadiationContext.Instance, PortClassification.Output);
-            strahlungsEnergieOut = new SumPort(this, "RadiationEnergySum", info, RadiationEnergyContext.Instance, PortClassification.Output);
+            strahlungsEnergieOut = new SumPort(this, "strahlungsEnergieOut", info, RadiationEnergyContext.Instance, PortClassification.Output);
         }
 
         protected override SimulationStatus SimulateTimeStep(ref double? requestedStepSize, ref double? requestedNextStepSize)

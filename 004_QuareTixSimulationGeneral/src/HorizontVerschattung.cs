@@ -82,17 +82,17 @@ namespace QuareTix.SimulationGeneral
         [MethodImpl(MethodImplOptions.NoInlining)]
         public HorizontVerschattung(string name, SimulationInfo info) : base(name, info)
 		{
-			   HorizontWinkel = new ParameterArray<double>(this, "HorizontWinkel", AngleContext.Instance);
-			   HoehenWinkel = new ParameterArray<double>(this, "HoehenWinkel", AngleContext.Instance);
-			   festerAusrichtungsWinkel = new Parameter<double>(this, "festerAusrichtungsWinkel", AngleContext.Instance);
-			   festerAufstellWinkel = new Parameter<double>(this, "festerAufstellWinkel", AngleContext.Instance);
+			   HorizontWinkel = new ParameterArray<double>(this, "Horizont Winkel (°)", AngleContext.Instance);
+			   HoehenWinkel = new ParameterArray<double>(this, "Höhenwinkel (°)", AngleContext.Instance);
+			   festerAusrichtungsWinkel = new Parameter<double>(this, "Ausrichtung (°, 180 Süden)", AngleContext.Instance);
+			   festerAufstellWinkel = new Parameter<double>(this, "Aufstellwinkel (°, 0 oben)", AngleContext.Instance);
 			   azimutSonneIn = new Port<double>(this, "azimutSonneIn", info, AngleContext.Instance, PortClassification.Input);
-			   hoehenWinkelSonneIn = new Port<double>(this, "hoehenWinkelSonneIn", info, AngleContext.Instance, PortClassification.Input);
-			   einstrahlungIsotropIn = new AveragePort(this, "einstrahlungIsotropIn", info, RadiationContext.Instance, PortClassification.Input);
-			   einstrahlungAnisotropIn = new AveragePort(this, "einstrahlungAnisotropIn", info, RadiationContext.Instance, PortClassification.Input);
-			   einstrahlungIsotropOut = new AveragePort(this, "einstrahlungIsotropOut", info, RadiationContext.Instance, PortClassification.Output);
-			   einstrahlungAnisotropOut = new AveragePort(this, "einstrahlungAnisotropOut", info, RadiationContext.Instance, PortClassification.Output);
-			   einstrahlungBruttoOut = new AveragePort(this, "einstrahlungBruttoOut", info, RadiationContext.Instance, PortClassification.Output);
+			   hoehenWinkelSonneIn = new Port<double>(this, "hSonneIn", info, AngleContext.Instance, PortClassification.Input);
+			   einstrahlungIsotropIn = new AveragePort(this, "EIsotropIn", info, RadiationContext.Instance, PortClassification.Input);
+			   einstrahlungAnisotropIn = new AveragePort(this, "EAnIsotropIn", info, RadiationContext.Instance, PortClassification.Input);
+			   einstrahlungIsotropOut = new AveragePort(this, "EIsotropOut", info, RadiationContext.Instance, PortClassification.Output);
+			   einstrahlungAnisotropOut = new AveragePort(this, "EAnIsotropOut", info, RadiationContext.Instance, PortClassification.Output);
+			   einstrahlungBruttoOut = new AveragePort(this, "EBruttoOut", info, RadiationContext.Instance, PortClassification.Output);
 			   strahlungsEnergieBruttoOut = new SumPort(this, "strahlungsEnergieBruttoOut", info, RadiationEnergyContext.Instance, PortClassification.Output);
 		}
 

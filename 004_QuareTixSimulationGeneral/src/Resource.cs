@@ -1,14 +1,27 @@
 namespace QuareTix.SimulationGeneral
 {
     /// <summary>
-    /// Stand-in for the absent resource table of the component names: the text of a key is the
-    /// key itself.
+    /// Stand-in for the absent resource table of the component names: the names under which the
+    /// main program's plant builders wire these ports and parameters (its SimDict); any other key
+    /// stands for itself.
     /// </summary>
     internal static class Resource
     {
+        static readonly System.Collections.Generic.Dictionary<string, string> Texts = new System.Collections.Generic.Dictionary<string, string>
+        {
+            { "MeteoData_ZeitReihe", "Zeitreihe (h/dd.MM./hh; *=wiederholen)" }, { "MeteoData_einstrahlung", "Einstrahlung (W/m²)" },
+            { "MeteoData_temperatur", "Temperatur (°C)" }, { "MeteoData_einstrahlungOut", "EOut" }, { "MeteoData_temperaturOut", "Tout" },
+            { "MeteoData_strahlungsEnergieBruttoOut", "strahlungsEnergieBruttoOut" },
+            { "Nachfuehrung_artDerNachführung", "Automatische Nachführung" }, { "Nachfuehrung_festerAufstellWinkel", "Aufstellwinkel (°, 0 oben)" },
+            { "Nachfuehrung_festerAusrichtungsWinkel", "Ausrichtung (°, 180 Süden)" }, { "Nachfuehrung_hoehenWinkelSonneIn", "hSonneIn" },
+            { "Nachfuehrung_azimutSonneIn", "azimutSonneIn" }, { "Nachfuehrung_aufstellWinkelKollektorOut", "aufstellWKollektorOut" },
+            { "Nachfuehrung_azimutKollektorOut", "azimutKollektorOut" }, { "KonstanteVorgabe_wert", "()" }, { "KonstanteVorgabe_wertOut", "WertOut" },
+        };
+
         internal static string GetString(string key)
         {
-            return key;
+            string text;
+            return Texts.TryGetValue(key, out text) ? text : key;
         }
     }
 

@@ -53,10 +53,10 @@ namespace QuareTix.SimulationGeneral
         public SonnenStand_DIN5034(string name, SimulationInfo info)
             : base(name, info)
         {
-            breitenGrad = new Parameter<double>(this, "breitenGrad", AngleContext.Instance);
-            laengenGrad = new Parameter<double>(this, "laengenGrad", AngleContext.Instance);
+            breitenGrad = new Parameter<double>(this, "Breitengrad (°)", AngleContext.Instance);
+            laengenGrad = new Parameter<double>(this, "Längengrad (°)", AngleContext.Instance);
 
-            zeitZone = new Parameter<double>(this, "zeitZone");
+            zeitZone = new Parameter<double>(this, "Zeitzone (UTC+...)");
 
             tag = new StateVariable<int>(this, "tag", info);
             einstrahlungExtrateristisch = new StateVariable<double>(this, "einstrahlungExtrateristisch", info, RadiationContext.Instance);
@@ -66,9 +66,9 @@ namespace QuareTix.SimulationGeneral
             sinDeklination = new StateVariable<double>(this, "sinDeklination", info);
             ZGL = new StateVariable<double>(this, "ZGL", info);
 
-            hoehenWinkelSonneOut = new Port<double>(this, "hoehenWinkelSonne_Out", info, AngleContext.Instance, PortClassification.Output);
-            azimutSonneOut = new Port<double>(this, "azimutSonne_Out", info, AngleContext.Instance, PortClassification.Output);
-            einstrahlungExtrateristischOut = new Port<double>(this, "einstrahlungExtrateristisch_Out", info, RadiationContext.Instance, PortClassification.Output);
+            hoehenWinkelSonneOut = new Port<double>(this, "hSonneOut", info, AngleContext.Instance, PortClassification.Output);
+            azimutSonneOut = new Port<double>(this, "azimutSonneOut", info, AngleContext.Instance, PortClassification.Output);
+            einstrahlungExtrateristischOut = new Port<double>(this, "EextratOut", info, RadiationContext.Instance, PortClassification.Output);
         }
 
         #endregion

@@ -109,6 +109,27 @@ namespace QuareTix.PV.Main.Simulation.Tests
             Assert.All(hourly, l => Assert.Equal(3, l.Split(',').Length));
             Assert.All(hourly, l => Assert.DoesNotContain("99", l));
         }
+
+        [Fact]
+        public void FeedInIncentiveIsTheFedInEnergyTimesTheTariffRate()
+        {
+            var run = InProgramDomain(r => r.CalculateTariffs());
+
+            Assert.True(run.Error == null, run.Error);
+            // 100 kWh fed in each month from 1 January, all of it paid at 0.12 per kWh (the
+            // default area's 4.5 kWp lie above the tariff's only grade, 0 kWp): 12 a month, 144 in
+            // the first year.
+            Assert.Equal(12.0, run.FirstMonth, 5);
+            Assert.Equal(144.0, run.FirstYearFeedIn, 5);
+        }
+    }
+
+    [Serializable]
+    public class TariffRun
+    {
+        public string Error;
+        public double FirstMonth;
+        public double FirstYearFeedIn;
     }
 
     [Serializable]
@@ -233,6 +254,38 @@ namespace QuareTix.PV.Main.Simulation.Tests
                 run.Monthly = manager.Radiation.MonthlyValuesSI;
                 run.January = run.Monthly[0];
                 run.YearlyInUserUnit = manager.Radiation.ValueInCurrentUnitSystemAsDouble(UnitTypes.Radiation);
+            }
+            catch (Exception ex)
+            {
+                run.Error = ex.ToString();
+            }
+            return run;
+        }
+
+        public TariffRun CalculateTariffs()
+        {
+            var run = new TariffRun();
+            try
+            {
+                Start(false);
+                var model = ModelClass.Instance;
+                // Commissioned on 1 January, the tariff valid from then on (as the project page sets it).
+                model.ProjectData.InbetriebnahmeDatum.Value = new DateTime(2025, 1, 1);
+                var tariff = model.ProductionTariffList.ProductionTariffModels[0];
+                tariff.Zoning = false;
+                tariff.FeedInTariff.RangeValues = new List<PV.ViewModels.ProductionTariffRangeValues>
+                {
+                    new PV.ViewModels.ProductionTariffRangeValues { Id = Guid.NewGuid(), Range = 100, Key = 0, Value = 0.12 }
+                };
+                model.ProductionTariffList.UpdateTariffGueltigkeit(true, model.ProjectData.InbetriebnahmeDatum.Value);
+                var feedIn = model.Result.SimulationResults.ResultsVerbrauch.Netzeinspeisung;
+                feedIn.MonthlyValuesSI = Enumerable.Repeat(100 * 3.6e6, 12).ToArray();
+                feedIn.YearlyValueSI = 1200 * 3.6e6;
+
+                new SimulationController().CalculateTariffs();
+
+                run.FirstMonth = model.EconomyModel.MonatlicheVerguetung[0];
+                run.FirstYearFeedIn = model.EconomyModel.JaehrlicheEinspeiseverguetung;
             }
             catch (Exception ex)
             {

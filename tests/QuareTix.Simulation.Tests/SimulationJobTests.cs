@@ -35,12 +35,12 @@ namespace QuareTix.Simulation.Tests
             PlantDto plant = new PlantDto();
             plant.ComponentInterfaces.Add(new ComponentDto("Meteo", "Meteo", Electrical)
                 .With("time", "0;8760").With("einstrahlung", "0.2;0.6").With("temperatur", "10;10").With("ZeitEinheit", "3600"));
-            plant.ComponentInterfaces.Add(new ComponentDto("Flaeche", "KonstanteVorgabe", General).With("KonstanteVorgabe_wert", "2"));
+            plant.ComponentInterfaces.Add(new ComponentDto("Flaeche", "KonstanteVorgabe", General).With("()", "2"));
             plant.ComponentInterfaces.Add(new ComponentDto("Leistung", "Multiplikation", General));
             plant.ComponentInterfaces.Add(new ComponentDto("Sonne", "SonnenStand_DIN5034", General)
-                .With("breitenGrad", (50 * Math.PI / 180).ToString("R", CultureInfo.InvariantCulture)).With("laengenGrad", "0").With("zeitZone", "0"));
+                .With("Breitengrad (°)", (50 * Math.PI / 180).ToString("R", CultureInfo.InvariantCulture)).With("Längengrad (°)", "0").With("Zeitzone (UTC+...)", "0"));
             plant.ConnectionInterfaces.Add(new ConnectionDto("Meteo", "OutG", "Leistung", "Multiplikation_Faktor1"));
-            plant.ConnectionInterfaces.Add(new ConnectionDto("Flaeche", "KonstanteVorgabe_wertOut", "Leistung", "Multiplikation_Faktor2"));
+            plant.ConnectionInterfaces.Add(new ConnectionDto("Flaeche", "WertOut", "Leistung", "Multiplikation_Faktor2"));
             return plant;
         }
 
@@ -61,7 +61,7 @@ namespace QuareTix.Simulation.Tests
             SimulationFrameworkManager manager = new SimulationFrameworkManager();
             string hash = manager.LoadSystem(SmallPlant(), OneYearHourly());
             manager.SetLogging("Leistung", "Multiplikation_Produkt");
-            manager.SetLogging("Sonne", "hoehenWinkelSonne_Out");
+            manager.SetLogging("Sonne", "hSonneOut");
             manager.FilePath = resultFile;
             List<int> progress = new List<int>();
             manager.OnSimStep = (perMille, day) => progress.Add(perMille);
@@ -80,7 +80,7 @@ namespace QuareTix.Simulation.Tests
             double energyKWh = power.Sum() * 3600 / 3.6e6;
             Assert.Equal(7008.0, energyKWh, 6);
 
-            double[] elevation = Column(results, "Sonne_hoehenWinkelSonne_Out");
+            double[] elevation = Column(results, "Sonne_hSonneOut");
             // Highest sun at 50° N is 90 - 50 + 23.44 degrees (summer solstice noon), lowest noon
             // sun 90 - 50 - 23.44 degrees (winter solstice).
             double max = elevation.Max() * 180 / Math.PI;
@@ -113,7 +113,7 @@ namespace QuareTix.Simulation.Tests
             PlantDto plant = new PlantDto();
             plant.ComponentInterfaces.Add(new ComponentDto("Meteo", "Meteo", Electrical)
                 .With("time", "0;8760").With("einstrahlung", "0.2;0.6").With("temperatur", "10;10").With("ZeitEinheit", "3600"));
-            plant.ComponentInterfaces.Add(new ComponentDto("Diffus", "KonstanteVorgabe", General).With("KonstanteVorgabe_wert", "0"));
+            plant.ComponentInterfaces.Add(new ComponentDto("Diffus", "KonstanteVorgabe", General).With("()", "0"));
             ComponentDto generator = new ComponentDto("PVGen", "PVGenerator", Electrical);
             generator.PartInterfaces.Add(new PartDto("Ref1", "RefPVModulPVSol")
                 .With("PVModulID", "R1").With("Modulfläche", "1.63").With("Calculate module Temperature?", "True")
@@ -137,13 +137,13 @@ namespace QuareTix.Simulation.Tests
             plant.ComponentInterfaces.Add(new ComponentDto("Rueckfuehrung", "AusgangGleichEingang", General));
             plant.ConnectionInterfaces.Add(new ConnectionDto("Meteo", "OutT", "PVGen", "InTumgebung"));
             plant.ConnectionInterfaces.Add(new ConnectionDto("Meteo", "OutG", "PVGen", "Ref1 G"));
-            plant.ConnectionInterfaces.Add(new ConnectionDto("Diffus", "KonstanteVorgabe_wertOut", "PVGen", "Ref1 diffuseEinstrahlungIn"));
+            plant.ConnectionInterfaces.Add(new ConnectionDto("Diffus", "WertOut", "PVGen", "Ref1 diffuseEinstrahlungIn"));
             plant.ConnectionInterfaces.Add(new ConnectionDto("PVGen", "Feld1.OutKennlinie", "Tracker", "MPPTracker_InKennlinie"));
             plant.ConnectionInterfaces.Add(new ConnectionDto("PVGen", "Feld1.PMAX_PV_STC", "Tracker", "InSTCPower"));
             plant.ConnectionInterfaces.Add(new ConnectionDto("Tracker", "MPPTracker_OutIFeld", "PVGen", "Feld1.InIFeldTracker"));
             plant.ConnectionInterfaces.Add(new ConnectionDto("Tracker", "MPPTracker_OutPPoptimizerAbregelung", "PVGen", "Feld1.InPPoptimizerAbregelung"));
-            plant.ConnectionInterfaces.Add(new ConnectionDto("Tracker", "OutPDCTest", "Rueckfuehrung", "ValueIn"));
-            plant.ConnectionInterfaces.Add(new ConnectionDto("Rueckfuehrung", "ValueOut", "Tracker", "InPDCmaxACAbregelung"));
+            plant.ConnectionInterfaces.Add(new ConnectionDto("Tracker", "OutPDCTest", "Rueckfuehrung", "WertIn"));
+            plant.ConnectionInterfaces.Add(new ConnectionDto("Rueckfuehrung", "WertOut", "Tracker", "InPDCmaxACAbregelung"));
             return plant;
         }
 

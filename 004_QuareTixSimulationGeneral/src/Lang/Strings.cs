@@ -1,8 +1,9 @@
 namespace QuareTix.SimulationGeneral.Lang
 {
     /// <summary>
-    /// Stand-in for the designer class of the absent Strings.resx: each text is the plain name of
-    /// its entry.
+    /// Stand-in for the designer class of the absent Strings.resx: the port and parameter names of
+    /// the horizontal radiation are those the main program's plant builders wire (its SimDict);
+    /// every other text is the plain name of its entry.
     /// </summary>
     internal static class Strings
     {
@@ -14,18 +15,18 @@ namespace QuareTix.SimulationGeneral.Lang
         internal static string einstrahlungAnisotropStrOut { get { return "einstrahlungAnisotropStrOut"; } }
         internal static string einstrahlungBruttoEngOut { get { return "einstrahlungBruttoEngOut"; } }
         internal static string einstrahlungBruttoStrOut { get { return "einstrahlungBruttoStrOut"; } }
-        internal static string einstrahlungDiffusOut { get { return "einstrahlungDiffusOut"; } }
-        internal static string einstrahlungDirektOut { get { return "einstrahlungDirektOut"; } }
-        internal static string einstrahlungIn { get { return "einstrahlungIn"; } }
+        internal static string einstrahlungDiffusOut { get { return "EdiffusOut"; } }
+        internal static string einstrahlungDirektOut { get { return "EdirektOut"; } }
+        internal static string einstrahlungIn { get { return "Ein"; } }
         internal static string einstrahlungIsotropStr { get { return "einstrahlungIsotropStr"; } }
         internal static string einstrahlungIsotropStrOut { get { return "einstrahlungIsotropStrOut"; } }
-        internal static string einstrahlungOut { get { return "einstrahlungOut"; } }
+        internal static string einstrahlungOut { get { return "EOut"; } }
         internal static string einstrahlungSchattierungBasis { get { return "einstrahlungSchattierungBasis"; } }
-        internal static string extraterrReflIn { get { return "extraterrReflIn"; } }
-        internal static string globalrationAbweichung { get { return "globalrationAbweichung"; } }
+        internal static string extraterrReflIn { get { return "EextratIn"; } }
+        internal static string globalrationAbweichung { get { return "Verluste wegen Spektrumsabweichung (%)"; } }
         internal static string kt { get { return "kt"; } }
-        internal static string sunAzimuth { get { return "sunAzimuth"; } }
-        internal static string sunElevation { get { return "sunElevation"; } }
+        internal static string sunAzimuth { get { return "azimutSonneIn"; } }
+        internal static string sunElevation { get { return "hSonneIn"; } }
         internal static string wrongShadowing { get { return "wrongShadowing"; } }
     }
 }
