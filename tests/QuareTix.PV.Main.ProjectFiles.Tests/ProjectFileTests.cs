@@ -7,9 +7,11 @@ using System.Xml.Serialization;
 using QuareTix.Common.UnitConversion;
 using QuareTix.Common.UnitConversion.Internal;
 using QuareTix.PV.Main.DB;
+using QuareTix.PV.Main.Netz;
 using QuareTix.PV.Main.ProgramConfiguration;
 using QuareTix.PV.Main.Serialization;
 using QuareTix.PV.Main.Units;
+using QuareTix.PV.Main.Visual3D;
 using QuareTix.PV.Serialization;
 using Xunit;
 
@@ -47,30 +49,68 @@ namespace QuareTix.PV.Main.ProjectFiles.Tests
             }
         }
 
-        [Fact(Skip = "A new project puts the template's PV module into the project (Load.LoadPvModulData -> Save.AddDbEntryToSaveXmlList -> DBEntitySerializer.Products_PVModuleToXML), which reads Company.LocalizedCompanyNames, whose EF relationship name is a hidden string (README: What stays out, PV core)")]
+        /// <summary>
+        /// New (and Open, which loads the regional template first) stays out: the template's module area
+        /// takes the default PV module, whose Company.LocalizedCompanyNames the product serializer can't
+        /// read (README: What stays out, PV core). A plant without products can be held: the project as
+        /// NewProject creates it, switched to 3D on the system page, which discards the planning.
+        /// </summary>
+        [Fact]
         public void SavedProjectOpensAgainWithTheSameValues()
         {
-            ModelClass.NewProject();
             ModelClass m = ModelClass.Instance;
+            m.SystemData.ID = "112";
+            new Visual3DXmlReader().Read3DAndImportToPVSOL();
             m.ProjectData.Projekttitel.Value = "Roof south";
             m.ProjectData.KundenAdresse.City.Value = "Wattens";
             m.ACNetz.NetzSpannung.Value = 400;
-            m.InverterData.Verschaltungsgrenzen.Schieflast.Value = 5.5;
-            m.InverterData.Verschaltungsgrenzen.IstSchieflast = false;
             string file = NewFileName();
             Save.SaveProject(file);
 
-            ModelClass.NewProject();
-            Assert.NotEqual("Roof south", ModelClass.Instance.ProjectData.Projekttitel.Value);
+            m.ProjectData.Projekttitel.Value = "Roof north";
+            m.ProjectData.KundenAdresse.City.Value = "Hall";
+            m.ACNetz.NetzSpannung.Value = 230;
             Assert.True(LoadFile.TestIfCanLoad(file));
             Load.LoadProject(file);
 
             m = ModelClass.Instance;
+            Assert.Equal("112", m.SystemData.ID);
+            Assert.Empty(m.PVModule.Modulfelder);
+            Assert.True(m.Visual3DModel.LeereAnlage);
             Assert.Equal("Roof south", m.ProjectData.Projekttitel.Value);
             Assert.Equal("Wattens", m.ProjectData.KundenAdresse.City.Value);
             Assert.Equal(400, m.ACNetz.NetzSpannung.Value);
-            Assert.Equal(5.5, m.InverterData.Verschaltungsgrenzen.Schieflast.Value);
-            Assert.False(m.InverterData.Verschaltungsgrenzen.IstSchieflast);
+        }
+
+        /// <summary>The AC grid dialog's "save as default" and "load default" (user defaults archive).</summary>
+        [Fact]
+        public void GridValuesSavedAsDefaultAreLoadedAsDefault()
+        {
+            new ConfigController().ForceCopyDefaultFile();
+            var grid = new ACNetzModel();
+            grid.NetzSpannung.Value = 277;
+            ModelClass.Instance.ReCalcNetz(grid);
+
+            var loaded = new ACNetzModel();
+            ModelClass.Instance.SetStandardParam(loaded);
+            Assert.Equal(277, loaded.NetzSpannung.Value);
+        }
+
+        /// <summary>
+        /// An older-edition archive that the converter (Pvsoldll) can't convert is not imported: result 0,
+        /// the open project stays.
+        /// </summary>
+        [Fact]
+        public void OlderEditionArchiveTheConverterRefusesIsNotImported()
+        {
+            ModelClass.Instance.ProjectData.Projekttitel.Value = "Roof east";
+            string file = Path.ChangeExtension(NewFileName(), ".import");
+            using (ZipArchive zip = ZipFile.Open(file, ZipArchiveMode.Create))
+            using (var writer = new StreamWriter(zip.CreateEntry("project.dat").Open()))
+                writer.Write("older edition");
+
+            Assert.Equal(0, Load.ImportPvsolProject(file));
+            Assert.Equal("Roof east", ModelClass.Instance.ProjectData.Projekttitel.Value);
         }
 
         /// <summary>Below version 3 the program refuses the file; above its own version it is too new.</summary>
@@ -88,7 +128,8 @@ namespace QuareTix.PV.Main.ProjectFiles.Tests
         public void ProjectHeldOpenByAnotherWriterIsNotOpened()
         {
             // A file of the program's own version, written without a product: a saved new project
-            // can't be had here (see SavedProjectOpensAgainWithTheSameValues).
+            // can't be had here (see SavedProjectOpensAgainWithTheSameValues), nor any project file
+            // before the plant is emptied.
             string file = ProjectFileOfVersion(ProgramInfo.FileVersion);
 
             using (new FileStream(file, FileMode.Open, FileAccess.ReadWrite, FileShare.None))

@@ -212,8 +212,9 @@ namespace QuareTix.PV.Main.ProgramConfiguration
             // A configured TempFolder wins only if it already exists; otherwise the new GUID
             // subfolder is used.
             ConfigInfo.DefaultTempDir = DirOrDefaultDir(Settings.Default.TempFolder.Trim(), dir);
-            // The default project path is recomputed because DefaultTempDir has just changed.
+            // The default file paths are recomputed because DefaultTempDir has just changed.
             ConfigInfo.DefaultProjectPath = Path.Combine(ConfigInfo.DefaultTempDir, DefaultProjectFileName);
+            ConfigInfo.OffGridDefaultPath = Path.Combine(ConfigInfo.DefaultTempDir, OffGridSettingsFileName);
             Directory.CreateDirectory(ConfigInfo.DefaultTempDir);
         }
 

@@ -1198,6 +1198,8 @@ namespace QuareTix.PV.Main.Serialization
             {
                 DBEntitySerializer serializer = new DBEntitySerializer();
                 serializer.context = context;
+                // A project without any product from the database has added nothing yet.
+                if (DbElements == null) DbElements = new Dictionary<Guid, XElement>();
 
                 // Distinct only drops repeated references to the same ModuleArea object; equal
                 // module IDs from different areas are merged by the ID-level Distinct below.
@@ -1214,8 +1216,7 @@ namespace QuareTix.PV.Main.Serialization
                     Guid ID = m;
 
                     // Products cached by the Add...ToSaveXmlList methods are written from
-                    // DbElements; only modules and inverters fall back to a database query. This
-                    // line assumes DbElements is not null.
+                    // DbElements; only modules and inverters fall back to a database query.
                     if (DbElements.ContainsKey(ID))
                     {
                         db.Add(DbElements[ID]);
