@@ -1,19 +1,25 @@
 using System;
+using System.Collections.Generic;
+using System.Data;
 using System.IO;
 using System.Linq;
+using System.Windows.Forms;
 using QuareTix.PV.Calculation;
 using QuareTix.PV.Contracts;
 using QuareTix.PV.Contracts.Model;
 using QuareTix.PV.IoC;
 using QuareTix.PV.Main.DB;
+using QuareTix.PV.Main.ProgramConfiguration;
 using QuareTix.PV.ViewModels;
 using Xunit;
 
 namespace QuareTix.PV.Main.Database.Tests
 {
     /// <summary>
-    /// A PV module edited in the database editor (DbPvModuleEditPresenter with PvModuleService)
-    /// on a new product database, wired as the program wires it.
+    /// The Database menu's windows on a new product database, wired as PVDBViewLoader wires them:
+    /// the PV module editor (DbPvModuleEditPresenter with PvModuleService), the product list
+    /// (DBProductPresenter, with the favourites), a product window opened by the loader with its
+    /// editor, and the tariff lists (DbListableItemPresenter with TariffService) with their editors.
     /// </summary>
     [Collection("product database")]
     public sealed class ProductEditTests : IDisposable
@@ -30,9 +36,41 @@ namespace QuareTix.PV.Main.Database.Tests
             }
         }
 
+        /// <summary>The product list window's view: keeps the table and the messages it is handed.</summary>
+        private sealed class ListView : IProductView
+        {
+            public DataTable Table;
+            public readonly List<string> Messages = new List<string>();
+            public DataSet CompanyDataSet { set { } }
+            public bool CrcVisible { set { } }
+            public bool DeleteBtnEnabled { set { } }
+            public bool OKBtnEnabled { set { } }
+            public AlsavexShowHelp OnShowHelp { get; set; }
+            public DataTable ProductTable { set { Table = value; } }
+            public DataTable ProductTypeTable { set { } }
+            public DBProductViewModel TreeViewItemViewModel { set { } }
+            public bool UserDefinedSelected { set { } }
+            public bool WithNotAvailableSelected { set { } }
+            public bool WithProductSelection { set { } }
+            public void FillTreeView() { }
+            public void SelectCompany(Guid companyID) { }
+            public void SelectProduct(Guid productID) { }
+            public void SetGridColumnEditor(int columnIndex) { }
+            public void ShowMessage(string message) { Messages.Add(message); }
+            public void UdateCopyProductBtnStatus() { }
+            public void UpdateCompanyCategoryBtnStatus() { }
+            public void UpdateCompanyFavoritesBtnStatus() { }
+            public void UpdateDeleteProductBtnStatus() { }
+            public void UpdateEditProductBtnStatus() { }
+            public void UpdateNewProductBtnStatus() { }
+            public void UpdateProductFavoritesBtnStatus() { }
+            public void UpdateSelectBtnStatus() { }
+        }
+
         public ProductEditTests()
         {
             Directory.CreateDirectory(folder);
+            QuareTix.Common.Forms.GuiConfig.Instance.ProgrammColors = ColorsPV.Instance;
             System.Data.SqlServerCe.SqlCeProviderFactory.Register();
             foreach (var file in new[] { "QuareTix.PV.sdf", "Consumption.sdf" })
             {
@@ -45,7 +83,7 @@ namespace QuareTix.PV.Main.Database.Tests
             {
                 SdfFilePath = Path.Combine(folder, "QuareTix.PV.sdf"),
                 ConsumptionSdfFilePath = Path.Combine(folder, "Consumption.sdf"),
-                ExeName = "QuareTix.PV.Main.Database.Tests",
+                ExeName = typeof(Favorites).Assembly.GetName().Name,
             });
             using (var context = IoCFactory.Resolve<PvDbContext>())
             {
@@ -53,6 +91,7 @@ namespace QuareTix.PV.Main.Database.Tests
                 var module = context.NewPV_ModuleFromTemplate(moduleId);
                 module.Name = "SW 250";
                 module.IsUserDefined = true;
+                module.IsAvailable = true;
                 module.OpenCircuitVoltage = 37.5;
                 module.ShortCircuitCurrent = 8.6;
                 module.MPP_Voltage = 30.5;
@@ -146,6 +185,234 @@ namespace QuareTix.PV.Main.Database.Tests
                 Assert.Equal(37.5, stored.OpenCircuitVoltage);
                 Assert.Equal(modules.Single(p => p.ID == moduleId).CompanyId, stored.CompanyId);
             }
+        }
+    
+        /// <summary>The PV module list as PVDBViewLoader.LoadPVModuleView sets it up (the presenter is internal).</summary>
+        private static IProductPresenter ModuleList(bool registered, ListView view)
+        {
+            var constraints = new ConstraintManager { IsRegistered = registered };
+            var configuration = new DBProductPresenterConfiguration
+            {
+                IConstraintManager = constraints,
+                IProductRepository = new ProductRepository3<Products_PVModule>(new Favorites(), null, DBProductTypeInfo.PvModuleId, constraints),
+                IdbViewLoader = new PVDBViewLoader(),
+                ProductTypeId = DBProductTypeInfo.PvModuleId,
+            };
+            var type = typeof(PVDBViewLoader).Assembly.GetType("QuareTix.PV.Main.DBProductPresenter`1").MakeGenericType(typeof(Products_PVModule));
+            var presenter = (IProductPresenter)Activator.CreateInstance(type, configuration);
+            presenter.IProductView = view;
+            presenter.Initialize();
+            return presenter;
+        }
+
+        [Fact]
+        public void ModuleListAddsToFavouritesFiltersAndDeletes()
+        {
+            var view = new ListView();
+            var list = ModuleList(true, view);
+            Assert.Equal(0, view.Table.Rows.Count);
+
+            list.SelectedProductID = moduleId;
+            list.AddProductToFavorites();
+            // The company's node under Favourites is chosen in the tree.
+            list.SelectedCompanyID = list.SelectedCompanyID;
+            Assert.Equal(1, view.Table.Rows.Count);
+            Assert.True(new Favorites().IsProductInFavorites(moduleId));
+
+            list.FilterProduct("*250");
+            Assert.Equal(1, view.Table.Rows.Count);
+            list.FilterProduct("XY*");
+            Assert.Equal(0, view.Table.Rows.Count);
+
+            list.SelectedProductID = moduleId;
+            list.DeleteProduct();
+            using (var context = IoCFactory.Resolve<PvDbContext>())
+            {
+                Assert.False(context.Products.Any(p => p.ID == moduleId));
+            }
+        }
+
+        [Fact]
+        public void FavouritesAreKeptWhenReadAndWrittenAgain()
+        {
+            var company = Guid.NewGuid();
+            var country = Guid.NewGuid();
+            new Favorites().AddProduct(company, moduleId);
+            new Favorites().AddTarif(country, Guid.NewGuid());
+
+            var favourites = new Favorites();
+            favourites.AddProduct(company, Guid.NewGuid());
+
+            Assert.True(new Favorites().IsProductInFavorites(moduleId));
+            Assert.True(new Favorites().IsCountryInFavorites(country));
+        }
+
+        [Fact]
+        public void DemoVersionRefusesToDeleteAModule()
+        {
+            var view = new ListView();
+            var list = ModuleList(false, view);
+
+            list.SelectedProductID = moduleId;
+            list.DeleteProduct();
+
+            Assert.Equal(new[] { Properties.Resources.rs_DieseFunktionIstInDerDemoversionNichtVerfuegbar }, view.Messages);
+            Assert.Equal(8.2, StoredMppCurrent(moduleId));
+        }
+
+        /// <summary>Closes what the windows raise: plays the user in the tariff editor first (choices, name, Save).</summary>
+        private static Timer Clicker<TEditor>(string name, string save, params string[] choices)
+        {
+            var timer = new Timer { Interval = 100 };
+            timer.Tick += (sender, e) =>
+            {
+                foreach (var form in Application.OpenForms.Cast<Form>().ToList())
+                {
+                    if (form is TEditor)
+                    {
+                        foreach (var choice in choices)
+                        {
+                            ((ComboBox)form.Controls.Find(choice, true)[0]).SelectedIndex = 0;
+                        }
+                        form.Controls.Find(name, true)[0].Text = "Tariff 2016";
+                        ((Button)form.Controls.Find(save, true)[0]).PerformClick();
+                    }
+                    form.Close();
+                }
+            };
+            timer.Start();
+            return timer;
+        }
+
+        /// <summary>
+        /// A tariff added in the tariff list (PVDBViewLoader.LoadDemandTariffView / LoadProductionTarifView)
+        /// through its editor, then listed, in the favourites and deleted.
+        /// </summary>
+        private void AddFavourAndDelete<TViewModel, TEditor>(bool demand, string name, string save, params string[] choices)
+            where TViewModel : class, IDbItem
+        {
+            var canada = new Guid(DefaultTariffs.CANADA);
+            ConfigInfo.ConfigDir = folder;
+            File.WriteAllText(Path.Combine(folder, Properties.Resources.RS_CountrycodesDeu), "CAN Canada\n");
+            using (var context = IoCFactory.Resolve<PvDbContext>())
+            {
+                var country = Country.CreateCountry(canada, DateTime.Now);
+                country.Name = "Canada";
+                context.CountrySet.AddObject(country);
+                context.SaveChanges();
+                context.ExecuteStoreCommand("INSERT INTO [State] ([ID], [CountryID], [Name], [CreatedAt], [UpdatedAt]) VALUES ({0}, {1}, 'Ontario', {2}, {2})", Guid.NewGuid(), canada, DateTime.Now);
+                context.ExecuteStoreCommand("INSERT INTO [UtilityCompany] ([ID], [CountryID], [Name], [CreatedAt], [UpdatedAt]) VALUES ({0}, {1}, 'Hydro', {2}, {2})", Guid.NewGuid(), canada, DateTime.Now);
+            }
+            var tariffs = new View<ListableItemViewModel>();
+            using (var context = IoCFactory.Resolve<PvDbContext>())
+            {
+                var service = new TariffService(context) { IsDemandTarif = demand, TranslatedCountries = new Dictionary<Guid, string> { { canada, "Canada" } } };
+                new DbListableItemPresenter<TViewModel>(tariffs, new PVDBViewLoader(), service, new DbListableItemPresenterConfiguration(), Guid.Empty).Initialize();
+                using (Clicker<TEditor>(name, save, choices))
+                {
+                    tariffs.ViewModel.NewItem.Execute(null);
+                }
+                Assert.Equal(new[] { "Tariff 2016" }, tariffs.ViewModel.ItemsTable.Rows.Cast<DataRow>().Select(r => r["Name"]));
+                var id = tariffs.ViewModel.SelectedItem;
+                Assert.True(new Favorites().IsTarifInFavorites(id));
+
+                tariffs.ViewModel.DeleteItem.Execute(null);
+            }
+
+            Assert.Equal(0, tariffs.ViewModel.ItemsTable.Rows.Count);
+            using (var context = IoCFactory.Resolve<PvDbContext>())
+            {
+                Assert.False(context.Tariffs.Any());
+            }
+        }
+
+        [Fact]
+        public void DemandTariffAddedInTheEditorIsListedFavouredAndDeleted()
+        {
+            AddFavourAndDelete<DbDemandTarifEditViewModel, GUI.FormDemandTariff>(true, "txt_Name", "btn_Save", "cbo_Countryname", "cbo_Statename", "cbo_utility_company");
+        }
+
+        [Fact]
+        public void FeedInTariffAddedInTheEditorIsListedFavouredAndDeleted()
+        {
+            AddFavourAndDelete<ProductionTariffViewModel, GUI.FormProductionTariff>(false, "textBoxName", "buttonSave", "comboBoxCountry");
+        }
+
+        [Fact]
+        public void GeneratorWindowOfTheDatabaseMenuEditsInTheGeneratorEditor()
+        {
+            ConfigInfo.TempDir = folder;
+            ConfigInfo.ConstraintsPath = "constraints.xml";
+            File.WriteAllText(Path.Combine(folder, "constraints.xml"), "<ConfigConst />");
+            var generatorId = Guid.NewGuid();
+            using (var context = IoCFactory.Resolve<PvDbContext>())
+            {
+                var unit = Guid.NewGuid();
+                context.ExecuteStoreCommand("INSERT INTO [PrimaryEnergyUnits] ([ID], [Name], [UpdatedAt]) VALUES ({0}, 'l', {1})", unit, DateTime.Now);
+                foreach (var fuel in new[] { DBProductTypeInfo.DieselId, new Guid("E75DB48B-82EE-471D-B458-775728045B52") })
+                {
+                    context.ExecuteStoreCommand("INSERT INTO [Fuels] ([ID], [PrimaryEnergyUnitsID], [Name], [UpdatedAt], [CreatedAt], [CreatedBy]) VALUES ({0}, {1}, 'Diesel', {2}, {2}, 'test')", fuel, unit, DateTime.Now);
+                }
+                var generator = context.NewProducts_GeneratorFromTemplate(generatorId);
+                context.AddToProducts(generator);
+                generator.Name = "Diesel 24";
+                generator.IsUserDefined = true;
+                generator.Company = context.CompanySet.First();
+                context.SaveChanges();
+            }
+            string title = null;
+            bool edited = false;
+            Exception failure = null;
+            int ticks = 0;
+            var timer = new Timer { Interval = 100 };
+            // Plays the user: edits the selected generator in the list, closes the editor, then the list.
+            timer.Tick += (sender, e) =>
+            {
+                var forms = Application.OpenForms.Cast<Form>().ToList();
+                var editor = forms.OfType<GUI.FormProductEdit>().FirstOrDefault();
+                var list = forms.OfType<GUI.FormProduct>().FirstOrDefault();
+                // The editor reports in message boxes the fields whose descriptions are hidden strings.
+                var messages = forms.Where(f => f != editor && f != list).ToList();
+                if (++ticks > 100 || failure != null || (edited && editor == null))
+                {
+                    forms.ForEach(f => f.Close());
+                }
+                else if (messages.Count > 0)
+                {
+                    messages.ForEach(f => f.Close());
+                }
+                else if (editor != null)
+                {
+                    edited = true;
+                    editor.Close();
+                }
+                else if (list != null && title == null)
+                {
+                    title = list.Text;
+                    var presenter = (IProductPresenter)list.GetType().GetField("_Presenter", System.Reflection.BindingFlags.NonPublic | System.Reflection.BindingFlags.Instance).GetValue(list);
+                    // The row is clicked and Edit pressed once this tick has returned (the editor is modal).
+                    list.BeginInvoke((Action)(() =>
+                    {
+                        try
+                        {
+                            presenter.SelectedProductID = generatorId;
+                            presenter.ShowSelectedProduct();
+                        }
+                        catch (Exception ex)
+                        {
+                            failure = ex;
+                        }
+                    }));
+                }
+            };
+            timer.Start();
+            bool ok = false;
+            new PVDBViewLoader().LoadGeneratorView(false, new List<Guid> { generatorId }, ref ok, null);
+            timer.Dispose();
+
+            Assert.Null(failure);
+            Assert.Equal(DBProductTypeInfo.ProductNameForProductType(DBProductTypeInfo.GeneratorId), title);
+            Assert.True(edited);
         }
     }
 }

@@ -92,16 +92,14 @@ namespace QuareTix.PV.Main.DB
                 ListableItemFavorites li = null;
                 if (elem.Name.LocalName.Equals(Company))
                 {
-                    // These strings are passed as the labels for new entries. Ids and items come
-                    // from FromXML.
-                    li = new ListableItemFavorites("Unternehmen", "Produkt");
+                    li = new ListableItemFavorites(Company, Product);
                     li.FromXML(elem);
                     company_list.Add(li);
                 }
 
                 //Create country objects from XML
                 if(elem.Name.LocalName.Equals(Country)){                    
-                    li = new ListableItemFavorites("Land", "Tarif");
+                    li = new ListableItemFavorites(Country, Tarif);
                     li.FromXML(elem);
                     country_list.Add(li);
                 }

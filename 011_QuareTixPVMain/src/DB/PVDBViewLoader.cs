@@ -219,9 +219,7 @@ namespace QuareTix.PV.Main.DB
             {
                 dbPresenterConfiguration.SelectedProduct = selectedProductIDs.First();
             }
-            // Fixed product type ID for batteries. The selection list method uses
-            // DBProductTypeInfo.PvBatterieId for the same product type.
-            dbPresenterConfiguration.ProductTypeId = new System.Guid("22509ec7-8f5d-4981-b864-49941ed2c909");
+            dbPresenterConfiguration.ProductTypeId = DBProductTypeInfo.PvBatterieId;
 
             dbPresenterConfiguration.IProductRepository = productPepositoryBatterie;
 
@@ -452,7 +450,7 @@ namespace QuareTix.PV.Main.DB
                 {
                     dbPresenterConfiguration.NotToDeleteProductList.Add(prod);
                 }
-                dbPresenterConfiguration.ProductTypeId = new System.Guid("8047ff65-6a3f-400e-bcab-250e56aba6c4");
+                dbPresenterConfiguration.ProductTypeId = DBProductTypeInfo.GeneratorId;
                 dbPresenterConfiguration.IProductRepository = productPepositoryGen;
                 if (selectedProductIDs.Count > 0)
                 {
@@ -606,7 +604,7 @@ namespace QuareTix.PV.Main.DB
                 // deletion in the dialog.
                 dbPresenterConfiguration.NotToDeleteProductList.Add(clusterModel.BattWechselrichter.Parameter.ID);
             }
-            dbPresenterConfiguration.ProductTypeId = new System.Guid("78f7e6b0-18f0-4e63-9e4e-72b0b4e72e18");
+            dbPresenterConfiguration.ProductTypeId = DBProductTypeInfo.PvInvBidirectionalId;
             dbPresenterConfiguration.IProductRepository = productPepositoryBatterie;
             if (selectedProductIDs.Count > 0)
             {

@@ -129,9 +129,10 @@ namespace QuareTix.PV.Main.GUI
 
         void UpdateView()
         {
-            ListBoxProducts.DataSource = new BindingSource(ViewModel.AvailableCertificates, null);
             if (ViewModel.AvailableCertificates.Count > 0)
             {
+                // Under Mono a BindingSource over an empty dictionary throws.
+                ListBoxProducts.DataSource = new BindingSource(ViewModel.AvailableCertificates, null);
                 ListBoxProducts.DisplayMember = "Name";
                 ListBoxProducts.ValueMember = "ID";
             }
