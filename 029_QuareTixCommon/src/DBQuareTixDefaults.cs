@@ -18,16 +18,12 @@ namespace QuareTix.Common
         public static readonly Guid Generator = new Guid("5d0c3a6e-2f41-4b8a-9c1e-7a2b4f6d8e08");
 
         public static readonly Guid DemandTariff = new Guid("5d0c3a6e-2f41-4b8a-9c1e-7a2b4f6d8e10");
-        public static readonly Guid DemandTariffDE = new Guid("5d0c3a6e-2f41-4b8a-9c1e-7a2b4f6d8e11");
         public static readonly Guid DemandTariffAUT = new Guid("5d0c3a6e-2f41-4b8a-9c1e-7a2b4f6d8e12");
-        public static readonly Guid DemandTariffIT = new Guid("5d0c3a6e-2f41-4b8a-9c1e-7a2b4f6d8e13");
         public static readonly Guid DemandTariffUK = new Guid("5d0c3a6e-2f41-4b8a-9c1e-7a2b4f6d8e14");
         public static readonly Guid DemandTariffUSA = new Guid("5d0c3a6e-2f41-4b8a-9c1e-7a2b4f6d8e15");
 
         public static readonly Guid ProductionTariff = new Guid("5d0c3a6e-2f41-4b8a-9c1e-7a2b4f6d8e20");
-        public static readonly Guid ProductionTariffDE = new Guid("5d0c3a6e-2f41-4b8a-9c1e-7a2b4f6d8e21");
         public static readonly Guid ProductionTariffAUT = new Guid("5d0c3a6e-2f41-4b8a-9c1e-7a2b4f6d8e22");
-        public static readonly Guid ProductionTariffIT = new Guid("5d0c3a6e-2f41-4b8a-9c1e-7a2b4f6d8e23");
         public static readonly Guid ProductionTariffUK = new Guid("5d0c3a6e-2f41-4b8a-9c1e-7a2b4f6d8e24");
         public static readonly Guid ProductionTariffUSA = new Guid("5d0c3a6e-2f41-4b8a-9c1e-7a2b4f6d8e25");
 

@@ -65,8 +65,8 @@ namespace QuareTix.PV.Extension.DorraVel.Tests
 
     /// <summary>
     /// The plug-in as FormMain runs it: composed by MEF from the first DLL of the config folder, its
-    /// item placed after the anchor, its click asking for a user name and fetching that customer
-    /// from the CRM stand-in.
+    /// click asking for a user name and fetching that customer from the CRM stand-in. (Its item's place
+    /// in FormMain's menu: QuareTix.PV.Main.Tests PluginMenuTests.)
     /// </summary>
     public class MenueExtenderTests : IClassFixture<PluginFolder>
     {
@@ -80,28 +80,6 @@ namespace QuareTix.PV.Extension.DorraVel.Tests
         {
             this.folder = folder;
             userDir = Directory.CreateDirectory(Path.Combine(folder.Root, Guid.NewGuid().ToString("N"))).FullName;
-        }
-
-        [Fact]
-        public void Composed_from_the_config_folder_its_item_follows_the_anchor()
-        {
-            var anchor = new ToolStripMenuItem("Import") { Tag = "PV5-36" };
-            var file = new ToolStripMenuItem("Datei");
-            file.DropDownItems.AddRange(new ToolStripItem[] { new ToolStripMenuItem("Neu"), anchor, new ToolStripMenuItem("Speichern") });
-            var strip = new MenuStrip();
-            strip.Items.Add(file);
-
-            var extender = ComposeLikeFormMain().Single();
-            Assert.Equal(folder.ConfigDir, Path.GetDirectoryName(extender.GetType().Assembly.Location));
-
-            // FormMain.LoadExtenders: find the anchor by tag, insert after it in its parent's drop-down.
-            var before = strip.Items.OfType<ToolStripMenuItem>().SelectMany(i => i.DropDownItems.OfType<ToolStripMenuItem>())
-                .FirstOrDefault(i => Equals(i.Tag, extender.BeforeMenuItemId));
-            Assert.NotNull(before);
-            var parent = (ToolStripMenuItem)before.OwnerItem;
-            parent.DropDownItems.Insert(parent.DropDownItems.IndexOf(before) + 1, new ToolStripMenuItem(extender.Name));
-
-            Assert.Equal(new[] { "Neu", "Import", "销售机会获取", "Speichern" }, file.DropDownItems.Cast<ToolStripItem>().Select(i => i.Text));
         }
 
         [Fact]

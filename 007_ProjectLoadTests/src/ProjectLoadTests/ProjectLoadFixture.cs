@@ -201,19 +201,6 @@ namespace ProjectLoadTests
                     m.EconomyModel.SolarElectricityMarketPrice = 0;
                     m.EconomyModel.SetTariffGueltigkeitAsInebtriebnahmeDatum = true;
                 }
-                if (code == RegionalTemplate.One_Phase_DE)
-                {
-                    // The UI culture is set before tariffs are fetched, since the translated
-                    // country names read below may depend on it. It is never reset, so later
-                    // regions keep the last culture set.
-                    Thread.CurrentThread.CurrentUICulture = CultureInfo.GetCultureInfo(TranslationLanguageList.Language.de_DE.ToString());
-                    m.InverterData.Verschaltungsgrenzen.IstSchieflast = true;
-                    m.InverterData.Verschaltungsgrenzen.Schieflast.Value = code.UnbalancedLoad();
-                    m.ProductionTariffList.ProductionTariffModels[0] = GetProductionTariffById(DBQuareTixDefaults.ProductionTariffDE);
-                    m.DemandTariffModel = GetDemandTariffById(DBQuareTixDefaults.DemandTariffDE);
-                    m.EconomyModel.SolarElectricityMarketPrice = 0.05f;
-                    m.EconomyModel.SetTariffGueltigkeitAsInebtriebnahmeDatum = false;
-                }
                 if (code == RegionalTemplate.AUT)
                 {
                     Thread.CurrentThread.CurrentUICulture = CultureInfo.GetCultureInfo(TranslationLanguageList.Language.de_AT.ToString());
@@ -224,15 +211,6 @@ namespace ProjectLoadTests
                     m.EconomyModel.SolarElectricityMarketPrice = 0.10f;
                     m.EconomyModel.SetTariffGueltigkeitAsInebtriebnahmeDatum = true;
                 }
-                // Iran and India keep the tariffs of the loaded template; only the limits and the
-                // tariff validity flag change.
-                if (code == RegionalTemplate.Iran)
-                {
-                    Thread.CurrentThread.CurrentUICulture = CultureInfo.GetCultureInfo(TranslationLanguageList.Language.en_IR.ToString());
-                    m.InverterData.Verschaltungsgrenzen.IstSchieflast = true;
-                    m.InverterData.Verschaltungsgrenzen.Schieflast.Value = code.UnbalancedLoad();
-                    m.EconomyModel.SetTariffGueltigkeitAsInebtriebnahmeDatum = true;
-                }
                 if (code == RegionalTemplate.GBR)
                 {
                     Thread.CurrentThread.CurrentUICulture = CultureInfo.GetCultureInfo(TranslationLanguageList.Language.en_GB.ToString());
@@ -240,23 +218,6 @@ namespace ProjectLoadTests
                     m.InverterData.Verschaltungsgrenzen.Schieflast.Value = code.UnbalancedLoad();
                     m.ProductionTariffList.ProductionTariffModels[0] = GetProductionTariffById(DBQuareTixDefaults.ProductionTariffUK);
                     m.DemandTariffModel = GetDemandTariffById(DBQuareTixDefaults.DemandTariffUK);
-                    m.EconomyModel.SetTariffGueltigkeitAsInebtriebnahmeDatum = true;
-                }
-                if (code == RegionalTemplate.Greece)
-                {
-                    Thread.CurrentThread.CurrentUICulture = CultureInfo.GetCultureInfo(TranslationLanguageList.Language.el_GR.ToString());
-                    m.InverterData.Verschaltungsgrenzen.IstSchieflast = true;
-                    m.InverterData.Verschaltungsgrenzen.Schieflast.Value = code.UnbalancedLoad();
-                    // Greece is given the tariffs with the IT ids.
-                    m.ProductionTariffList.ProductionTariffModels[0] = GetProductionTariffById(DBQuareTixDefaults.ProductionTariffIT);
-                    m.DemandTariffModel = GetDemandTariffById(DBQuareTixDefaults.DemandTariffIT);
-                    m.EconomyModel.SetTariffGueltigkeitAsInebtriebnahmeDatum = true;
-                }
-                if (code == RegionalTemplate.India)
-                {
-                    Thread.CurrentThread.CurrentUICulture = CultureInfo.GetCultureInfo(TranslationLanguageList.Language.hi_IN.ToString());
-                    m.InverterData.Verschaltungsgrenzen.IstSchieflast = true;
-                    m.InverterData.Verschaltungsgrenzen.Schieflast.Value = code.UnbalancedLoad();
                     m.EconomyModel.SetTariffGueltigkeitAsInebtriebnahmeDatum = true;
                 }
                 if (code == RegionalTemplate.USA)

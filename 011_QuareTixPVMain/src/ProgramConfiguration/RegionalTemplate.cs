@@ -9,10 +9,6 @@ namespace QuareTix.PV.Main.ProgramConfiguration
 		ITA,
 		AUT,
 		CHE,
-		POL,
-		One_Phase_DE,
-		Iran,
-		Greece,
-		India
+		POL
 	}
 }

@@ -11,12 +11,8 @@ namespace QuareTix.PV.Main.TranslationServices
         /// </summary>
         public sealed class Language
         {
-            public static readonly Language de_DE = new Language("de-DE");
             public static readonly Language de_AT = new Language("de-AT");
-            public static readonly Language en_IR = new Language("en-IR");
             public static readonly Language en_GB = new Language("en-GB");
-            public static readonly Language el_GR = new Language("el-GR");
-            public static readonly Language hi_IN = new Language("hi-IN");
             public static readonly Language en_US = new Language("en-US");
 
             private readonly string cultureName;

@@ -1,0 +1,49 @@
+using System;
+using System.IO;
+using System.Linq;
+using System.Windows.Forms;
+using QuareTix.Common.UnitConversion;
+using QuareTix.Common.UnitConversion.Internal;
+using QuareTix.PV.IoC;
+using QuareTix.PV.Main.GUI;
+using QuareTix.PV.Main.ProgramConfiguration;
+using QuareTix.PV.Main.Units;
+using Xunit;
+
+namespace QuareTix.PV.Main.Tests
+{
+    /// <summary>
+    /// The main window's constructor loads the menu extension plug-in (008) found among the extension DLLs and puts
+    /// its item after the menu item whose tag the plug-in names. Makes a window: run under xvfb-run -a.
+    /// </summary>
+    [Collection("ProgramState")]
+    public class PluginMenuTests
+    {
+        [Fact]
+        public void ThePluginItemFollowsTheImportItemOfTheFileMenu()
+        {
+            var dir = AppDomain.CurrentDomain.BaseDirectory;
+            var config = new ConfigController();
+            config.SetProgramValues();
+            config.SetConfigValues();
+            config.CreateDirectories();
+            UnitConvert.Repository = new UnitConverterRepository(Path.Combine(dir, "InitialData", "unit_conversion.xml"));
+            UnitSystems.CurrentSystemId = UnitSystems.Systems[0].ID;
+            var sdf = Path.Combine(Path.GetTempPath(), "qtpv-plugin-" + Guid.NewGuid().ToString("N") + ".sdf");
+            File.Copy(Path.Combine(dir, "PVSOLInstallFiles", "QuareTix.PV.sdf"), sdf);
+            System.Data.SqlServerCe.SqlCeProviderFactory.Register();
+            IoCFactory.Initzialize(new IoCFactoryConfiguration { SdfFilePath = sdf, ExeName = Path.GetFileNameWithoutExtension(ProgramInfo.ExeName) });
+            ProgramInfo.ExtensionPaths = new[] { Path.Combine(dir, "plugin", "QuareTix.PV.Extension.DorraVel.dll") };
+
+            using (var form = new FormMain(null))
+            {
+                var file = form.Controls.OfType<MenuStrip>().Single().Items.OfType<ToolStripMenuItem>()
+                    .Single(i => i.Name == "dateiToolStripMenuItem").DropDownItems;
+                var import = file.IndexOfKey("importPvsolToolStripMenuItem");
+
+                Assert.Equal("extenderToolStripMenuItem", file[import + 1].Name);
+                Assert.Equal("销售机会获取", file[import + 1].Text);
+            }
+        }
+    }
+}
