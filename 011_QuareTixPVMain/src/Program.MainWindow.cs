@@ -2,6 +2,7 @@ using System.Windows.Forms;
 using QuareTix.PV.Main.DB;
 using QuareTix.PV.Main.ErrorHandling;
 using QuareTix.PV.Main.GUI;
+using QuareTix.PV.Main.ProgramConfiguration;
 using QuareTix.PV.Main.WorkflowManager;
 
 namespace QuareTix.PV.Main
@@ -35,6 +36,12 @@ namespace QuareTix.PV.Main
             // The presenter's navigation delegates are set here, before anything can navigate.
             var workflow = new WorkflowController { ButtonPanel = buttonPanel, MainPresenter = form.Presenter };
             workflow.ResetMainMethods(statusPanel);
+
+            // The daily update check at start, once the window runs (it continues on the UI context).
+            if (IniObj.Instance.Update.IsOnceADay && IniObj.Instance.Update.LastUpdate < System.DateTime.Today)
+            {
+                form.Shown += (sender, e) => new PVDBViewLoader()._UpdateProgramAndDB(true);
+            }
 
             Application.Run(form);
         }

@@ -43,6 +43,8 @@ namespace QuareTix.PV.Main
             // The language must be set before the first window applies its resources.
             new LanguageList(FeatureSettings.Inst, IniObj.Instance);
 
+            // Products of a former 3.1 database once into the user database (the ini records it).
+            new PVDBViewLoader().ConvertDb31To35();
             DbInitializer.GetInstance().InitializeDB();
 
             new KsViewLoader(ProgramInfo.DomainPv).ShowRegDlg();
