@@ -300,7 +300,6 @@ namespace QuareTix.PV.Main.Database.Tests
                 country.Name = "Canada";
                 context.CountrySet.AddObject(country);
                 context.SaveChanges();
-                context.ExecuteStoreCommand("INSERT INTO [State] ([ID], [CountryID], [Name], [CreatedAt], [UpdatedAt]) VALUES ({0}, {1}, 'Ontario', {2}, {2})", Guid.NewGuid(), canada, DateTime.Now);
                 context.ExecuteStoreCommand("INSERT INTO [UtilityCompany] ([ID], [CountryID], [Name], [CreatedAt], [UpdatedAt]) VALUES ({0}, {1}, 'Hydro', {2}, {2})", Guid.NewGuid(), canada, DateTime.Now);
             }
             var tariffs = new View<ListableItemViewModel>();
@@ -329,13 +328,40 @@ namespace QuareTix.PV.Main.Database.Tests
         [Fact]
         public void DemandTariffAddedInTheEditorIsListedFavouredAndDeleted()
         {
-            AddFavourAndDelete<DbDemandTarifEditViewModel, GUI.FormDemandTariff>(true, "txt_Name", "btn_Save", "cbo_Countryname", "cbo_Statename", "cbo_utility_company");
+            AddFavourAndDelete<DbDemandTarifEditViewModel, GUI.FormDemandTariff>(true, "txt_Name", "btn_Save", "cbo_Countryname", "cbo_utility_company");
         }
 
         [Fact]
         public void FeedInTariffAddedInTheEditorIsListedFavouredAndDeleted()
         {
             AddFavourAndDelete<ProductionTariffViewModel, GUI.FormProductionTariff>(false, "textBoxName", "buttonSave", "comboBoxCountry");
+        }
+
+        [Fact]
+        public void NewGeneratorWithoutCompanyIsMadeFromTheTemplateAndSavedInItsEditor()
+        {
+            var id = new ProductRepository3<Products_Generator>(new Favorites(), null, DBProductTypeInfo.GeneratorId, null).NewProduct(Guid.Empty).ID;
+
+            var productView = new View<DBProductEditViewModel>();
+            var generatorView = new View<DBGeneratorViewModel>();
+            using (var service = new GeneratorService())
+            {
+                new DBGeneratorEditPresenter(productView, generatorView, new View<DBBasicDataViewModel>(), service, null, id, false).Intialize();
+                Assert.Equal(new[] { "Diesel" }, generatorView.ViewModel.AvailableFuels.Values);
+                generatorView.ViewModel.AC_RatedPower = 4.5;
+
+                Assert.True(productView.ViewModel.OKCommand.CanExecute(null));
+                productView.ViewModel.OKCommand.Execute(null);
+            }
+
+            using (var context = IoCFactory.Resolve<PvDbContext>())
+            {
+                var stored = context.Products.OfType<Products_Generator>().Where(p => p.ID == id)
+                    .Select(p => new { p.AC_RatedPower, p.IsUserDefined, Company = p.Company.Name }).Single();
+                Assert.Equal("Enter", stored.Company);
+                Assert.True(stored.IsUserDefined);
+                Assert.Equal(4.5, stored.AC_RatedPower);
+            }
         }
 
         [Fact]
@@ -347,12 +373,6 @@ namespace QuareTix.PV.Main.Database.Tests
             var generatorId = Guid.NewGuid();
             using (var context = IoCFactory.Resolve<PvDbContext>())
             {
-                var unit = Guid.NewGuid();
-                context.ExecuteStoreCommand("INSERT INTO [PrimaryEnergyUnits] ([ID], [Name], [UpdatedAt]) VALUES ({0}, 'l', {1})", unit, DateTime.Now);
-                foreach (var fuel in new[] { DBProductTypeInfo.DieselId, new Guid("E75DB48B-82EE-471D-B458-775728045B52") })
-                {
-                    context.ExecuteStoreCommand("INSERT INTO [Fuels] ([ID], [PrimaryEnergyUnitsID], [Name], [UpdatedAt], [CreatedAt], [CreatedBy]) VALUES ({0}, {1}, 'Diesel', {2}, {2}, 'test')", fuel, unit, DateTime.Now);
-                }
                 var generator = context.NewProducts_GeneratorFromTemplate(generatorId);
                 context.AddToProducts(generator);
                 generator.Name = "Diesel 24";

@@ -64,3 +64,7 @@ INSERT INTO [BatteryFenceConstructions] ([ID], [Name]) VALUES ('c5303cca-a05f-48
 INSERT INTO [BatteryFenceConstructions] ([ID], [Name]) VALUES ('3f38815c-d819-4e78-bf11-0fb58b02c5fd', 'Panzerplatte');
 INSERT INTO [BatteryNorms] ([ID], [Name]) VALUES ('8655cd94-3313-43d0-b1fe-7fda2e61f633', 'Norm 1');
 INSERT INTO [BatteryNorms] ([ID], [Name]) VALUES ('d991cb2c-7cd8-4a3e-b014-4b4fee594e34', 'Norm 2');
+INSERT INTO [Company] ([ID], [IsUserDefined], [Version], [Name], [UpdatedAt], [CreatedAt], [CreatedBy]) VALUES ('10e0946a-622a-439b-9d8c-48cb30c47602', 0, 1, 'Enter', '2015-01-01 00:00:00', '2015-01-01 00:00:00', 'QuareTix');
+INSERT INTO [Fuels] ([ID], [PrimaryEnergyUnitsID], [Name], [UpdatedAt], [CreatedAt], [Position], [IsUserDefined], [CreatedBy]) VALUES ('03defa1a-cc51-45e3-86d9-3db6e26d1af7', '00000000-0000-0000-0000-000000000000', 'Diesel', '2015-01-01 00:00:00', '2015-01-01 00:00:00', 0, 0, 'QuareTix');
+INSERT INTO [Fuels] ([ID], [PrimaryEnergyUnitsID], [Name], [UpdatedAt], [CreatedAt], [Position], [IsUserDefined], [CreatedBy]) VALUES ('e75db48b-82ee-471d-b458-775728045b52', '00000000-0000-0000-0000-000000000000', 'Diesel', '2015-01-01 00:00:00', '2015-01-01 00:00:00', 1, 0, 'QuareTix');
+INSERT INTO [State] ([ID], [CountryID], [Name], [CreatedBy], [CreatedAt], [UpdatedAt], [IsAvailable], [IsUserDefined]) VALUES ('cc3a81e8-bf59-4b9f-9df5-9056edc6ccfb', 'ec3a81e8-bf59-4b9f-9df5-9066edc6ccfc', 'Bundesland', 'QuareTix', '2015-01-01 00:00:00', '2015-01-01 00:00:00', 1, 0);
