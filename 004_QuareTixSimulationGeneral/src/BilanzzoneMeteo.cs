@@ -41,7 +41,7 @@ namespace QuareTix.SimulationGeneral
             base.TypesOfComponentThatUseThisClass.Add(typeof(EnergyBalanceSolarThermal));
 
             // Parameter
-            this.ID = new Parameter<string>(this, "ID", IndikatorString.Instance);
+            this.ID = new Parameter<string>(this, "ID (für Bilanz)", IndikatorString.Instance);
 
             // Ports
             this.MeteoEinstrahlungIn = new Port<double>(this, name + ".Strahlung_Meteo", parent.Info, RadiationContext.Instance, PortClassification.Input);

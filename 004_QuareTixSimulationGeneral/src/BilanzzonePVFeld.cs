@@ -59,8 +59,8 @@ namespace QuareTix.SimulationGeneral {
             MeteoAnFeldCounter = 0;
             AnzahlWR = 1;
             TypesOfComponentThatUseThisClass.Add(typeof(EnergieBilanz));
-            ID = new Parameter<string>(this, "EffizienzZonePVFeldID", IndikatorString.Instance);
-            MeteoID = new ParameterArray<string>(this, "MeteodatenID", IndikatorString.Instance);                        
+            ID = new Parameter<string>(this, "ID (für Bilanz)", IndikatorString.Instance);
+            MeteoID = new ParameterArray<string>(this, "RefPVModulID (für Bilanz)", IndikatorString.Instance);                        
             TotalArea = new Port<double>(this, name + "TotalArea", parent.Info, AreaContext.Instance, PortClassification.Need);
             Verschmutzung = new Port<double>(this, name + "Verschmutzung", parent.Info, EnergyContext.Instance, PortClassification.Need);
             STCPower = new Port<double>(this, name + "STCPower", parent.Info, PowerContext.Instance, PortClassification.Need);

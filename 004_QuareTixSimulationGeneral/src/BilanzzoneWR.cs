@@ -87,7 +87,7 @@ namespace QuareTix.SimulationGeneral
             IndicesOfBilanzZonePV = new List<int>();
             TypesOfComponentThatUseThisClass.Add(typeof(EnergieBilanz));
 
-            ID = new Parameter<String>(this, "ID", IndikatorString.Instance);
+            ID = new Parameter<String>(this, "ID (für Bilanz)", IndikatorString.Instance);
             EWRInput = new SumPort(this, name + ".EWR.Input", parent.Info, EnergyContext.Instance, PortClassification.OUTPUT);
             EWROutput = new SumPort(this, name + ".EWR.Output", parent.Info, EnergyContext.Instance, PortClassification.OUTPUT);
             EetaAnpassungVerlust = new Port<double>(this, name + ".EetaAnpassungVerlust", parent.Info, EnergyContext.Instance, PortClassification.OUTPUT);

@@ -77,7 +77,7 @@ namespace QuareTix.SimulationElectricalSystems
             base.TypesOfComponentThatUseThisClass.Add(typeof(PVGenerator));
 
             this.InPPoptimizerAbregelung = new Port<double>(this, name + ".InPPoptimizerAbregelung", parent.Info, CurrentContext.Instance, PortClassification.Dynamic);
-            this.InIFeldTracker = new Port<double>(this, name + ".InIFeldTracker", parent.Info, CurrentContext.Instance, PortClassification.Dynamic);
+            this.InIFeldTracker = new Port<double>(this, name + "part_InIFeldTracker", parent.Info, CurrentContext.Instance, PortClassification.Dynamic);
             this.OutKennlinie = new Port<LinearInterpolation>(this, name + ".OutKennlinie", parent.Info, UnspecificContext.Instance, PortClassification.Static);
 
             this.EverlustVerschmutzung = new Port<double>(this, name + ".EverlustVerschmutzung", parent.Info, EnergyContext.Instance, PortClassification.Static);
@@ -98,11 +98,11 @@ namespace QuareTix.SimulationElectricalSystems
             this.OutUOC = new Port<double>(this, name + ".UOC", parent.Info, VoltageContext.Instance, PortClassification.Static);
             this.OutUMPP = new Port<double>(this, name + ".UMPP", parent.Info, VoltageContext.Instance, PortClassification.Static);
 
-            this.Id = new Parameter<string>(this, "Id", IndikatorString.Instance);
+            this.Id = new Parameter<string>(this, "ID", IndikatorString.Instance);
             this.Rstrang = new Parameter<double>(this, "Rstrang", Resistance.Instance);
-            this.RkabelDC = new Parameter<double>(this, "RkabelDC", Resistance.Instance);
-            this.Straenge = new Parameter<int>(this, "Straenge", NumberOf.Instance);
-            this.LeistungsOptimiererInfo = new Parameter<string>(this, "LeistungsOptimiererInfo", IndikatorString.Instance);
+            this.RkabelDC = new Parameter<double>(this, "R_kabelDC", Resistance.Instance);
+            this.Straenge = new Parameter<int>(this, "Strings", NumberOf.Instance);
+            this.LeistungsOptimiererInfo = new Parameter<string>(this, "Leistungsoptimierer Info", IndikatorString.Instance);
         }
 
         [MethodImpl(MethodImplOptions.NoInlining)]

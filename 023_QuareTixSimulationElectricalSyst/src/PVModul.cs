@@ -57,9 +57,9 @@ namespace QuareTix.SimulationElectricalSystems
 
             #region Erstelle die Parameter/Felder
 
-            this.Ref = new Parameter<String>(this, "Ref", GuidContext.Instance);                                                           // Verweis auf ein bestimmtes Modul
+            this.Ref = new Parameter<String>(this, "Pv-Modul", GuidContext.Instance);                                                           // Verweis auf ein bestimmtes Modul
 
-            this.PVFeld = new Parameter<String>(this, "PVFeld", IndikatorString.Instance);                                                           // Kennzeichnung der Reihenanordnung der Module
+            this.PVFeld = new Parameter<String>(this, "PV-Feld", IndikatorString.Instance);                                                           // Kennzeichnung der Reihenanordnung der Module
 
             this.Strang = new Parameter<Int32>(this, "Strang", NumberOf.Instance);
 
@@ -69,7 +69,7 @@ namespace QuareTix.SimulationElectricalSystems
 
             this.AbschattungsgradVertikal = new ParameterArray<SByte>(this, "AbschattungsgradVertikal", Faktor0bis1.Instance);      // Diese Faktoren nennen sich auch Shading factor (je nachdem, aus welchen Dokumentationen man die Modellierunge von PV-Anlagen entnimmt)
 
-            this.AbschattungDiffus = new Parameter<Double>(this, "AbschattungDiffus", Faktor0bis1.Instance);                      // Diese Faktoren nennen sich auch Shading factor (je nachdem, aus welchen Dokumentationen man die Modellierunge von PV-Anlagen entnimmt)
+            this.AbschattungDiffus = new Parameter<Double>(this, "Abschattung diffus (%)", Faktor0bis1.Instance);                      // Diese Faktoren nennen sich auch Shading factor (je nachdem, aus welchen Dokumentationen man die Modellierunge von PV-Anlagen entnimmt)
 
             #endregion
 

@@ -183,25 +183,25 @@ namespace QuareTix.SimulationElectricalSystems {
         internal RefPVModul(Component parent, SubComponent subParent, String name) {
             this.mTmodul = new StateVariable<double>(subParent, name + " mTmodul", parent.Info, TemperatureContext.Instance);
 
-            this.G = new Port<double>(subParent, name + " G", parent.Info, RadiationContext.Instance, PortClassification.Input);
+            this.G = new Port<double>(subParent, name + "part_G", parent.Info, RadiationContext.Instance, PortClassification.Input);
 
             this.aufstellWinkelModulIn = new Port<double>(subParent, name + " aufstellWinkelModulIn", parent.Info, AngleContext.Instance, PortClassification.Input); 
             this.azimutModulIn = new Port<double>(subParent, name + " azimutModulIn", parent.Info, AngleContext.Instance, PortClassification.Input); 
             this.einstrahlungDirektIn = new Port<double>(subParent, name + " direkteEinstrahlungIn", parent.Info, RadiationContext.Instance, PortClassification.Input);
-            this.einstrahlungDiffusIn = new Port<double>(subParent, name + " diffuseEinstrahlungIn", parent.Info, RadiationContext.Instance, PortClassification.Input);
+            this.einstrahlungDiffusIn = new Port<double>(subParent, name + "part_einstrahlungDiffusIn", parent.Info, RadiationContext.Instance, PortClassification.Input);
 
             this.Tmod = new Port<double>(subParent, name + " Tmod", parent.Info, TemperatureContext.Instance, PortClassification.Output);
 
             this.OutU0 = new Port<double>(subParent, name + " U Modulanschlüsse", parent.Info, VoltageContext.Instance, PortClassification.Output);
             this.OutEtaTL = new Port<double>(subParent, name + " Modulwirkungsgrad", parent.Info, Faktor0bis1.Instance, PortClassification.Output);
 
-            this.Id = new Parameter<String>(subParent, "PVModulID", GuidContext.Instance);
-            this.Area = new Parameter<double>(subParent, "Modulfläche", UnspecificContext.Instance);
-            this.CalculateTemperature = new Parameter<bool>(subParent, "Calculate module Temperature?", YesNoDefaultYes.Instance);
+            this.Id = new Parameter<String>(subParent, "ID", GuidContext.Instance);
+            this.Area = new Parameter<double>(subParent, "Area", UnspecificContext.Instance);
+            this.CalculateTemperature = new Parameter<bool>(subParent, "Temperatur-Berechnungsmodell", YesNoDefaultYes.Instance);
 
-            this.Ver_Herstellerangaben = new Parameter<double>(subParent, "Ver_Herstellerangaben", Faktor0bis1.Instance);
-            this.Ver_Dioden = new Parameter<double>(subParent, "Ver_Dioden", Faktor0bis1.Instance);
-            this.Ver_Verschmutzung = new ParameterArray<double>(subParent, "Ver_Verschmutzung", Faktor0bis1.Instance);
+            this.Ver_Herstellerangaben = new Parameter<double>(subParent, "Ver_Herstellerangaben (%)", Faktor0bis1.Instance);
+            this.Ver_Dioden = new Parameter<double>(subParent, "Ver_Dioden (%)", Faktor0bis1.Instance);
+            this.Ver_Verschmutzung = new ParameterArray<double>(subParent, "Ver_Verschmutzung (%)", Faktor0bis1.Instance);
             // Defaults are parsed with the invariant culture, so they use a decimal point.
             // Ver_Dioden is positive, so ApplyLoss raises a value with it, while the negative
             // factors lower it.
@@ -211,24 +211,24 @@ namespace QuareTix.SimulationElectricalSystems {
             // vary. The month passed to Verschmutzung indexes this array directly.
             this.Ver_Verschmutzung.SetValueFromString("-0.01;  -0.02 ; -0.02; -0.02; -0.03; -0.02; -0.02; -0.02; -0.02; -0.02; -0.02; -0.01");
 
-            this.NoOfDiodes = new Parameter<double>(subParent, "Anzahl Dioden je Modul", NumberOf.Instance);
-            this.NrOfCells = new Parameter<int>(subParent, "Anzahl Zellen je Modul", NumberOf.Instance);
+            this.NoOfDiodes = new Parameter<double>(subParent, "NoOfDiodes", NumberOf.Instance);
+            this.NrOfCells = new Parameter<int>(subParent, "NrOfCells", NumberOf.Instance);
             // The value is a number that selects the calculation type, in principle the cells per
             // line of the module.
-            this.CellTypeID = new Parameter<int>(subParent, "Zelltyp (nach http://www.cells.example/solar/SIMUL.HTM)", NumberOf.Instance);
-            // Expected values are 'LÄNGS' or 'QUER', as the parameter text shows.
-            this.StringOrientation = new Parameter<string>(subParent, "Strings liegen längs ('LÄNGS') oder quer ('QUER') zum Dachfirst?", IndikatorString.Instance);
+            this.CellTypeID = new Parameter<int>(subParent, "CellTypeID", NumberOf.Instance);
+            // Expected values are 'LÄNGS' or 'QUER'.
+            this.StringOrientation = new Parameter<string>(subParent, "StringOrientation", IndikatorString.Instance);
 
-            this.I0STC = new Parameter<double>(subParent, "Amps in STC", CurrentContext.Instance);
-            this.U0STC = new Parameter<double>(subParent, "Volts in STC", VoltageContext.Instance);
-            this.ImppSTC = new Parameter<double>(subParent, "Maximaler Stromwert in STC", CurrentContext.Instance);
-            this.UmppSTC = new Parameter<double>(subParent, "Maximaler Spannungswert in STC", VoltageContext.Instance);
-            this.dU_dT = new Parameter<double>(subParent, "Änderung Volts mit Temperatur", VoltageByTemperature.Instance);
-            this.dI_dT = new Parameter<double>(subParent, "Änderung Amps mit Temperatur", CurrentByTemperature.Instance);
-            this.dEta_dT = new Parameter<double>(subParent, "Änderung Effizienz mit Temperatur", FaktorByTemperature.Instance);
+            this.I0STC = new Parameter<double>(subParent, "I0-STC", CurrentContext.Instance);
+            this.U0STC = new Parameter<double>(subParent, "U0-STC", VoltageContext.Instance);
+            this.ImppSTC = new Parameter<double>(subParent, "Impp-STC", CurrentContext.Instance);
+            this.UmppSTC = new Parameter<double>(subParent, "Umpp-STC", VoltageContext.Instance);
+            this.dU_dT = new Parameter<double>(subParent, "dU_dT", VoltageByTemperature.Instance);
+            this.dI_dT = new Parameter<double>(subParent, "dI_dT", CurrentByTemperature.Instance);
+            this.dEta_dT = new Parameter<double>(subParent, "dEta_dT", FaktorByTemperature.Instance);
 
             // Stored as a 0..1 factor, like the loss parameters above.
-            this.Herstellerabweichung = new Parameter<double>(subParent, "Vertrauensbereich laut Hersteller", Faktor0bis1.Instance);
+            this.Herstellerabweichung = new Parameter<double>(subParent, "Spezifikationsabweichung", Faktor0bis1.Instance);
         }
 
         #endregion constructors

@@ -32,19 +32,19 @@ namespace QuareTix.SimulationElectricalSystems
             : base(parent, name)
         {
             base.TypesOfComponentThatUseThisClass.Add(typeof(PVGenerator));
-            NrOfStrings = new Parameter<int>(this, "Anzahl der parallel geschalteten Strings", NumberOf.Instance);
-            EGap = new Parameter<double>(this, "Energiedifferenz des Halbleiters", EnergyContext.Instance);
-            C1 = new Parameter<double>(this, "Photoelektrischer Parameter I", CurrentContext.Instance);
-            C2 = new Parameter<double>(this, "Photoelektrischer Parameter II", CurrentContext.Instance);
-            M1 = new Parameter<double>(this, "Zutrittsparameter", CurrentContext.Instance);
-            M2 = new Parameter<double>(this, "Diffusionsparameter", CurrentContext.Instance);
-            Cs1 = new Parameter<double>(this, "Sättigungsdichte I", CurrentContext.Instance);
-            Cs2 = new Parameter<double>(this, "Sättigungsdichte II", CurrentContext.Instance);
-            RsSTC = new Parameter<double>(this, "Serienwiderstand unter Standardtestbedingungen", Resistance.Instance);
-            RpSTC = new Parameter<double>(this, "Parallelwiderstand unter Standardtestbedingungen", Resistance.Instance);
-            IphSTC = new Parameter<double>(this, "Photostrom unter Standardtestbedingungen", CurrentContext.Instance);
+            NrOfStrings = new Parameter<int>(this, "2D_NrOfStrings", NumberOf.Instance);
+            EGap = new Parameter<double>(this, "2D_E_gap", EnergyContext.Instance);
+            C1 = new Parameter<double>(this, "2D_C1", CurrentContext.Instance);
+            C2 = new Parameter<double>(this, "2D_C2", CurrentContext.Instance);
+            M1 = new Parameter<double>(this, "2D_M1", CurrentContext.Instance);
+            M2 = new Parameter<double>(this, "2D_M2", CurrentContext.Instance);
+            Cs1 = new Parameter<double>(this, "2D_CS1", CurrentContext.Instance);
+            Cs2 = new Parameter<double>(this, "2D_CS2", CurrentContext.Instance);
+            RsSTC = new Parameter<double>(this, "2D_Rs", Resistance.Instance);
+            RpSTC = new Parameter<double>(this, "2D_Rp", Resistance.Instance);
+            IphSTC = new Parameter<double>(this, "2D_Iph", CurrentContext.Instance);
             Calculate2DStandardParameters = new Parameter<bool>(this, "2D-Standardparameter berechnen", YesNo.Instance);
-            Einbau = new Parameter<int>(this,"Einbau",IndikatorNumber.Instance);
+            Einbau = new Parameter<int>(this,"Montageart",IndikatorNumber.Instance);
             Modul = new RefPVModul(parent, this, name);
         }
         public RefPVModul Modul

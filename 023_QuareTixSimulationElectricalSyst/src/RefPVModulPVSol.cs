@@ -59,12 +59,12 @@ namespace QuareTix.SimulationElectricalSystems {
         private int anzahlStuetzstellen = 20;
         public RefPVModulPVSol(Component parent, string name) : base(parent, name) {
             TypesOfComponentThatUseThisClass.Add(typeof(PVGenerator));
-            GTL = new Parameter<double>(this, "Einstrahlung für die Kennlinie", RadiationContext.Instance);
-            I0TL = new Parameter<double>(this, "Kurzschlußstrom für die Kennlinie", CurrentContext.Instance);
-            U0TL = new Parameter<double>(this, "Leerlaufspannung für die Kennlinie", VoltageContext.Instance);
-            UmppTL = new Parameter<double>(this, "Spannung im MPP für die Kennlinie", VoltageContext.Instance);
-            ImppTL = new Parameter<double>(this, "Strom im MPP für die Kennlinie", CurrentContext.Instance);
-            Einbau = new Parameter<int>(this, "Einbau", IndikatorNumber.Instance);
+            GTL = new Parameter<double>(this, "G_TL", RadiationContext.Instance);
+            I0TL = new Parameter<double>(this, "I0_TL", CurrentContext.Instance);
+            U0TL = new Parameter<double>(this, "U0_TL", VoltageContext.Instance);
+            UmppTL = new Parameter<double>(this, "Umpp_TL", VoltageContext.Instance);
+            ImppTL = new Parameter<double>(this, "Impp_TL", CurrentContext.Instance);
+            Einbau = new Parameter<int>(this, "Montageart", IndikatorNumber.Instance);
             Modul = new RefPVModul(parent, this, name);
         }
         private void BerechneStandardParameter() {

@@ -116,19 +116,19 @@ namespace QuareTix.Simulation.Tests
             plant.ComponentInterfaces.Add(new ComponentDto("Diffus", "KonstanteVorgabe", General).With("()", "0"));
             ComponentDto generator = new ComponentDto("PVGen", "PVGenerator", Electrical);
             generator.PartInterfaces.Add(new PartDto("Ref1", "RefPVModulPVSol")
-                .With("PVModulID", "R1").With("Modulfläche", "1.63").With("Calculate module Temperature?", "True")
-                .With("Anzahl Dioden je Modul", "3").With("Anzahl Zellen je Modul", "60").With("Zelltyp (nach http://www.cells.example/solar/SIMUL.HTM)", "2")
-                .With("Strings liegen längs ('LÄNGS') oder quer ('QUER') zum Dachfirst?", "1")
-                .With("Amps in STC", "8.8").With("Volts in STC", "37.5").With("Maximaler Stromwert in STC", "8.2").With("Maximaler Spannungswert in STC", "30.5")
-                .With("Änderung Volts mit Temperatur", "-0.12").With("Änderung Amps mit Temperatur", "0.004").With("Änderung Effizienz mit Temperatur", "-0.0045")
-                .With("Vertrauensbereich laut Hersteller", "0").With("Ver_Herstellerangaben", "0").With("Ver_Dioden", "0").With("Ver_Verschmutzung", "0")
-                .With("Einstrahlung für die Kennlinie", "200").With("Kurzschlußstrom für die Kennlinie", "1.76").With("Leerlaufspannung für die Kennlinie", "35.6")
-                .With("Spannung im MPP für die Kennlinie", "29.6").With("Strom im MPP für die Kennlinie", "1.62").With("Einbau", "0"));
-            generator.PartInterfaces.Add(new PartDto("Feld1", "PVFeld").With("Id", "F1").With("Rstrang", "0").With("RkabelDC", "0").With("Straenge", "1").With("LeistungsOptimiererInfo", ""));
+                .With("ID", "R1").With("Area", "1.63").With("Temperatur-Berechnungsmodell", "True")
+                .With("NoOfDiodes", "3").With("NrOfCells", "60").With("CellTypeID", "2")
+                .With("StringOrientation", "1")
+                .With("I0-STC", "8.8").With("U0-STC", "37.5").With("Impp-STC", "8.2").With("Umpp-STC", "30.5")
+                .With("dU_dT", "-0.12").With("dI_dT", "0.004").With("dEta_dT", "-0.0045")
+                .With("Spezifikationsabweichung", "0").With("Ver_Herstellerangaben (%)", "0").With("Ver_Dioden (%)", "0").With("Ver_Verschmutzung (%)", "0")
+                .With("G_TL", "200").With("I0_TL", "1.76").With("U0_TL", "35.6")
+                .With("Umpp_TL", "29.6").With("Impp_TL", "1.62").With("Montageart", "0"));
+            generator.PartInterfaces.Add(new PartDto("Feld1", "PVFeld").With("ID", "F1").With("Rstrang", "0").With("R_kabelDC", "0").With("Strings", "1").With("Leistungsoptimierer Info", ""));
             for (int i = 1; i <= 10; i++)
             {
-                generator.PartInterfaces.Add(new PartDto("M" + i, "PVModul").With("Ref", "R1").With("PVFeld", "F1").With("Strang", "1")
-                    .With("ZeitReihe", "0").With("AbschattungsgradHorizontal", "0").With("AbschattungsgradVertikal", "0").With("AbschattungDiffus", "0"));
+                generator.PartInterfaces.Add(new PartDto("M" + i, "PVModul").With("Pv-Modul", "R1").With("PV-Feld", "F1").With("Strang", "1")
+                    .With("ZeitReihe", "0").With("AbschattungsgradHorizontal", "0").With("AbschattungsgradVertikal", "0").With("Abschattung diffus (%)", "0"));
             }
             plant.ComponentInterfaces.Add(generator);
             plant.ComponentInterfaces.Add(new ComponentDto("Tracker", "MPPTracker", Electrical)
@@ -136,11 +136,11 @@ namespace QuareTix.Simulation.Tests
                 .With("Wirkungsgrad EtaMpp 20%", "1").With("Wirkungsgrad EtaMpp 100%", "1"));
             plant.ComponentInterfaces.Add(new ComponentDto("Rueckfuehrung", "AusgangGleichEingang", General));
             plant.ConnectionInterfaces.Add(new ConnectionDto("Meteo", "OutT", "PVGen", "InTumgebung"));
-            plant.ConnectionInterfaces.Add(new ConnectionDto("Meteo", "OutG", "PVGen", "Ref1 G"));
-            plant.ConnectionInterfaces.Add(new ConnectionDto("Diffus", "WertOut", "PVGen", "Ref1 diffuseEinstrahlungIn"));
+            plant.ConnectionInterfaces.Add(new ConnectionDto("Meteo", "OutG", "PVGen", "Ref1part_G"));
+            plant.ConnectionInterfaces.Add(new ConnectionDto("Diffus", "WertOut", "PVGen", "Ref1part_einstrahlungDiffusIn"));
             plant.ConnectionInterfaces.Add(new ConnectionDto("PVGen", "Feld1.OutKennlinie", "Tracker", "MPPTracker_InKennlinie"));
             plant.ConnectionInterfaces.Add(new ConnectionDto("PVGen", "Feld1.PMAX_PV_STC", "Tracker", "InSTCPower"));
-            plant.ConnectionInterfaces.Add(new ConnectionDto("Tracker", "MPPTracker_OutIFeld", "PVGen", "Feld1.InIFeldTracker"));
+            plant.ConnectionInterfaces.Add(new ConnectionDto("Tracker", "MPPTracker_OutIFeld", "PVGen", "Feld1part_InIFeldTracker"));
             plant.ConnectionInterfaces.Add(new ConnectionDto("Tracker", "MPPTracker_OutPPoptimizerAbregelung", "PVGen", "Feld1.InPPoptimizerAbregelung"));
             plant.ConnectionInterfaces.Add(new ConnectionDto("Tracker", "OutPDCTest", "Rueckfuehrung", "WertIn"));
             plant.ConnectionInterfaces.Add(new ConnectionDto("Rueckfuehrung", "WertOut", "Tracker", "InPDCmaxACAbregelung"));
