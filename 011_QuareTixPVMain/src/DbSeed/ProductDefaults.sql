@@ -34,6 +34,7 @@ INSERT INTO [InvEfficiencyPoint] ([ID], [EtaX], [EtaY], [FK_InvEfficiencyPoints_
   ('5d0c3a6e-2f41-4b8a-9c1e-7a2b4f6d8e41', 5, 90.0, '5d0c3a6e-2f41-4b8a-9c1e-7a2b4f6d8e04'),
   ('5d0c3a6e-2f41-4b8a-9c1e-7a2b4f6d8e42', 10, 94.0, '5d0c3a6e-2f41-4b8a-9c1e-7a2b4f6d8e04'),
   ('5d0c3a6e-2f41-4b8a-9c1e-7a2b4f6d8e43', 20, 96.0, '5d0c3a6e-2f41-4b8a-9c1e-7a2b4f6d8e04'),
+  ('5d0c3a6e-2f41-4b8a-9c1e-7a2b4f6d8e46', 30, 96.5, '5d0c3a6e-2f41-4b8a-9c1e-7a2b4f6d8e04'),
   ('5d0c3a6e-2f41-4b8a-9c1e-7a2b4f6d8e44', 50, 97.0, '5d0c3a6e-2f41-4b8a-9c1e-7a2b4f6d8e04'),
   ('5d0c3a6e-2f41-4b8a-9c1e-7a2b4f6d8e45', 100, 96.5, '5d0c3a6e-2f41-4b8a-9c1e-7a2b4f6d8e04');
 
