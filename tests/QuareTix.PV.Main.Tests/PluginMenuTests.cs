@@ -4,7 +4,7 @@ using System.Linq;
 using System.Windows.Forms;
 using QuareTix.Common.UnitConversion;
 using QuareTix.Common.UnitConversion.Internal;
-using QuareTix.PV.IoC;
+using QuareTix.PV.Main.DB;
 using QuareTix.PV.Main.GUI;
 using QuareTix.PV.Main.ProgramConfiguration;
 using QuareTix.PV.Main.Units;
@@ -27,12 +27,10 @@ namespace QuareTix.PV.Main.Tests
             config.SetProgramValues();
             config.SetConfigValues();
             config.CreateDirectories();
-            UnitConvert.Repository = new UnitConverterRepository(Path.Combine(dir, "InitialData", "unit_conversion.xml"));
+            UnitConvert.Repository = new UnitConverterRepository(ConfigInfo.UnitConverterData);
             UnitSystems.CurrentSystemId = UnitSystems.Systems[0].ID;
-            var sdf = Path.Combine(Path.GetTempPath(), "qtpv-plugin-" + Guid.NewGuid().ToString("N") + ".sdf");
-            File.Copy(Path.Combine(dir, "PVSOLInstallFiles", "QuareTix.PV.sdf"), sdf);
             System.Data.SqlServerCe.SqlCeProviderFactory.Register();
-            IoCFactory.Initzialize(new IoCFactoryConfiguration { SdfFilePath = sdf, ExeName = Path.GetFileNameWithoutExtension(ProgramInfo.ExeName) });
+            DbInitializer.GetInstance().InitializeDB();
             ProgramInfo.ExtensionPaths = new[] { Path.Combine(dir, "plugin", "QuareTix.PV.Extension.DorraVel.dll") };
 
             using (var form = new FormMain(null))
