@@ -213,7 +213,7 @@ namespace QuareTix.PV.Calculation
 				new GenericRepository<BatteryTypes>(Context);
 			// Only the battery type with this fixed ID is offered in the selection.
 			var type =
-				batterieTypesRepository.GetAll().Where(a => a.ID.Equals(new Guid("0b47f66c-5853-424d-ae9d-ce38d4612321"))).FirstOrDefault();
+				batterieTypesRepository.GetAll().Where(a => a.ID.Equals(new Guid("32bbbdef-65db-447a-a73e-9487ebe6a3d7"))).FirstOrDefault();
 			dto.AvailableTypes.Add(type.ID, _batterieTranslation.GetLocalizedAvailableTypes()[type.ID]);
 
 			GenericRepository<BatteryFenceConstructions> fenceConstructionRepository =

@@ -152,28 +152,27 @@ namespace QuareTix.PV.Calculation
                 // Contains on a list is linear, so cost grows with favourites times rows returned.
                 result.AddRange(q.FindAll(fc => idList.Contains(fc.ProductOrTariffId)));
 
-                // Pricing model 0 is tagged as DemandTariffId here, the reverse of the mapping in
-                // buildProductTypeQuery. Discontinued is not inverted on this path, unlike
-                // GetAllDataSetsFromProductType.
+                // Pricing model 0 is tagged as ProductionTariffId here, as in buildProductTypeQuery.
+                // Discontinued is not inverted on this path, unlike GetAllDataSetsFromProductType.
                 query = string.Format("EXEC [Parameter_fastDS2_Tariffs] 0,null");
                 q = new List<DbFastDataset2ViewModel>(db.ExecuteStoreQuery<DbFastDataset2ViewModel>(query));
 
                 foreach (var tariff in q)
                 {
                     DbFastDataset2ViewModel fc = tariff;
-                    fc.ProductTypeId = DBProductTypeInfo.DemandTariffId;
+                    fc.ProductTypeId = DBProductTypeInfo.ProductionTariffId;
                 }
 
                 result.AddRange(q.FindAll(fc => idList.Contains(fc.ProductOrTariffId)));
 
-                // Pricing model 1 rows are tagged ProductionTariffId.
+                // Pricing model 1 rows are tagged DemandTariffId.
                 query = string.Format("EXEC [Parameter_fastDS2_Tariffs] 1,null");
                 q = new List<DbFastDataset2ViewModel>(db.ExecuteStoreQuery<DbFastDataset2ViewModel>(query));
 
                 foreach (var tariff in q)
                 {
                     DbFastDataset2ViewModel fc = tariff;
-                    fc.ProductTypeId = DBProductTypeInfo.ProductionTariffId;
+                    fc.ProductTypeId = DBProductTypeInfo.DemandTariffId;
                 }
 
                 result.AddRange(q.FindAll(fc => idList.Contains(fc.ProductOrTariffId)));

@@ -135,7 +135,10 @@ namespace System.Data.SqlServerCe
                 throw new InvalidOperationException("The connection is not open.");
             if (CommandType == CommandType.StoredProcedure)
                 throw new NotSupportedException("SQL Server Compact has no stored procedures.");
-            string sql = CommandType == CommandType.TableDirect ? "SELECT * FROM [" + CommandText + "]" : SqlCeSqlTranslator.Translate(CommandText, Schemas);
+            var arguments = new List<KeyValuePair<string, object>>();
+            string procedure = CommandType == CommandType.Text ? SqlCeSqlTranslator.ParseExec(CommandText, arguments) : null;
+            string sql = procedure != null ? ProcedureText(procedure, arguments)
+                : CommandType == CommandType.TableDirect ? "SELECT * FROM [" + CommandText + "]" : SqlCeSqlTranslator.Translate(CommandText, Schemas);
             if (string.IsNullOrWhiteSpace(sql))
                 return null;
             var command = new SqliteCommand(sql, Connection.Inner) { CommandTimeout = CommandTimeout };
@@ -144,7 +147,32 @@ namespace System.Data.SqlServerCe
                 command.Transaction = transaction.Inner;
             foreach (SqlCeParameter p in _parameters)
                 command.Parameters.Add(p.ToSqlite());
+            foreach (var argument in arguments)
+                command.Parameters.Add(new SqliteParameter(argument.Key, argument.Value));
             return command;
+        }
+
+        /// <summary>
+        /// "EXEC [name] ...": the text of the procedure, kept in the database's [StoredProcedure] table (its name, its
+        /// parameter names in call order, its SELECT as Mono.Data.Sqlite runs it). Positional arguments take those names;
+        /// ones past the list are dropped.
+        /// </summary>
+        private string ProcedureText(string name, List<KeyValuePair<string, object>> arguments)
+        {
+            using (var lookup = new SqliteCommand("SELECT [Parameters], [Body] FROM [StoredProcedure] WHERE [Name] = @name", Connection.Inner))
+            {
+                lookup.Parameters.Add(new SqliteParameter("@name", name));
+                using (var reader = lookup.ExecuteReader())
+                {
+                    if (!reader.Read())
+                        throw new SqliteException("The stored procedure '" + name + "' does not exist.");
+                    string[] names = reader.IsDBNull(0) ? new string[0] : reader.GetString(0).Split(',');
+                    for (int i = 0; i < arguments.Count && arguments[i].Key == null; i++)
+                        arguments[i] = new KeyValuePair<string, object>(i < names.Length ? names[i].Trim() : null, arguments[i].Value);
+                    arguments.RemoveAll(a => a.Key == null);
+                    return reader.GetString(1);
+                }
+            }
         }
     }
 }

@@ -55,6 +55,41 @@ namespace System.Data.SqlServerCe
             return result.ToString();
         }
 
+        /// <summary>
+        /// "EXEC [name] a, b, ..." or "EXEC [name] @p = a, ...": the procedure's name, with its arguments (parameter name, or
+        /// null where given by position; the value of the literal) added to <paramref name="arguments"/>; null for other text.
+        /// </summary>
+        public static string ParseExec(string sql, List<KeyValuePair<string, object>> arguments)
+        {
+            if (sql == null || !sql.TrimStart().StartsWith("EXEC", StringComparison.OrdinalIgnoreCase))
+                return null;
+            var tokens = Tokenize(sql);
+            int exec = Next(tokens, -1);
+            int name = Next(tokens, exec);
+            if (!(At(tokens, exec, "EXEC") || At(tokens, exec, "EXECUTE")) || name >= tokens.Count)
+                return null;
+            foreach (var part in Split(tokens.GetRange(name + 1, tokens.Count - name - 1), ","))
+            {
+                var argument = Trim(part);
+                if (argument.Count == 0)
+                    continue;
+                int value = Next(argument, 0);
+                bool named = argument[0].Text.StartsWith("@", StringComparison.Ordinal) && At(argument, value, "=");
+                var literal = argument[named ? Next(argument, value) : 0];
+                object v;
+                if (literal.Kind == Kind.String)
+                    v = literal.Text.Substring(1, literal.Text.Length - 2).Replace("''", "'");
+                else if (literal.Is("NULL"))
+                    v = DBNull.Value;
+                else if (long.TryParse(literal.Text, Globalization.NumberStyles.Integer, Globalization.CultureInfo.InvariantCulture, out long n))
+                    v = n;
+                else
+                    v = double.Parse(literal.Text, Globalization.CultureInfo.InvariantCulture);
+                arguments.Add(new KeyValuePair<string, object>(named ? argument[0].Text : null, v));
+            }
+            return tokens[name].Text.Trim('[', ']');
+        }
+
         #region Tokens
 
         private static List<Token> Tokenize(string sql)

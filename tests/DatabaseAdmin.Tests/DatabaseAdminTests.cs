@@ -189,6 +189,28 @@ namespace DatabaseAdmin.Tests
         }
 
         [Fact]
+        public void Update_FindsAGuidNamedInUpperCase_InADatabaseLaidOutBySqlite3()
+        {
+            // As the README lays out a database: sqlite3 file < init.sql (SQL Compact compares GUIDs without case).
+            string db = Path.Combine(_dir, "sqlite3.sdf");
+            using (var process = Process.Start(new ProcessStartInfo("sqlite3", "\"" + db + "\"") { UseShellExecute = false, RedirectStandardInput = true }))
+            using (var reader = new StreamReader(ResourceResolver.GetResourceStream("Sql.init.sql")))
+            {
+                process.StandardInput.Write(reader.ReadToEnd());
+                process.StandardInput.Close();
+                process.WaitForExit();
+            }
+            Guid id = AddProduct(db, new Flachkollektor { Name = "Library Collector", Userdefined = false }, "Standard");
+            string package = UpdatePackage("guid.zip",
+                Tuple.Create("schedule.txt", "products.sql\r\n"),
+                Tuple.Create("products.sql", "update Common_Products set Name = 'Renamed Collector' where ID = '" + id.ToString().ToUpperInvariant() + "'\r\nGO\r\n"));
+
+            Execute("-d", db, "-p", Password, "-u", package);
+
+            Assert.Equal(id, FindProduct(db, "Renamed Collector")?.ID);
+        }
+
+        [Fact]
         public void Update_WithoutSchedule_FailsWith514()
         {
             string db = NewDatabase("update.sdf");

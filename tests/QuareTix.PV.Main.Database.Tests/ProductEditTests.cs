@@ -187,18 +187,18 @@ namespace QuareTix.PV.Main.Database.Tests
             }
         }
     
-        /// <summary>The PV module list as PVDBViewLoader.LoadPVModuleView sets it up (the presenter is internal).</summary>
-        private static IProductPresenter ModuleList(bool registered, ListView view)
+        /// <summary>A product list (PV modules, batteries) as PVDBViewLoader.LoadPVModuleView / LoadBatterieView sets it up (the presenter is internal).</summary>
+        private static IProductPresenter ProductList<T>(Guid productTypeId, bool registered, ListView view) where T : Product, new()
         {
             var constraints = new ConstraintManager { IsRegistered = registered };
             var configuration = new DBProductPresenterConfiguration
             {
                 IConstraintManager = constraints,
-                IProductRepository = new ProductRepository3<Products_PVModule>(new Favorites(), null, DBProductTypeInfo.PvModuleId, constraints),
+                IProductRepository = new ProductRepository3<T>(new Favorites(), null, productTypeId, constraints),
                 IdbViewLoader = new PVDBViewLoader(),
-                ProductTypeId = DBProductTypeInfo.PvModuleId,
+                ProductTypeId = productTypeId,
             };
-            var type = typeof(PVDBViewLoader).Assembly.GetType("QuareTix.PV.Main.DBProductPresenter`1").MakeGenericType(typeof(Products_PVModule));
+            var type = typeof(PVDBViewLoader).Assembly.GetType("QuareTix.PV.Main.DBProductPresenter`1").MakeGenericType(typeof(T));
             var presenter = (IProductPresenter)Activator.CreateInstance(type, configuration);
             presenter.IProductView = view;
             presenter.Initialize();
@@ -209,7 +209,7 @@ namespace QuareTix.PV.Main.Database.Tests
         public void ModuleListAddsToFavouritesFiltersAndDeletes()
         {
             var view = new ListView();
-            var list = ModuleList(true, view);
+            var list = ProductList<Products_PVModule>(DBProductTypeInfo.PvModuleId, true, view);
             Assert.Equal(0, view.Table.Rows.Count);
 
             list.SelectedProductID = moduleId;
@@ -247,17 +247,82 @@ namespace QuareTix.PV.Main.Database.Tests
             Assert.True(new Favorites().IsCountryInFavorites(country));
         }
 
+        /// <summary>
+        /// The favourites window's lists (Database, Favourites: DbConfigureFavoritesPresenter as PVDBViewLoader.ConfigureFavorites
+        /// sets it up), from the stored procedures: the products or tariffs of the chosen type and the favourites among them.
+        /// </summary>
+        [Fact]
+        public void FavouritesWindowListsTheProductsAndTheFavouritesOfTheChosenType()
+        {
+            var country = Guid.NewGuid();
+            var tariff = Guid.NewGuid();
+            using (var context = IoCFactory.Resolve<PvDbContext>())
+            {
+                context.ExecuteStoreCommand("INSERT INTO [Country] ([ID], [Name], [UpdatedAt]) VALUES ({0}, 'Canada', {1})", country, DateTime.Now);
+                context.ExecuteStoreCommand("INSERT INTO [Tariff] ([ID], [CountryID], [CreatedAt], [UpdatedAt], [TypeOfCustomer], [Name], [IsDemandTariff], [IsAvailable]) VALUES ({0}, {1}, {2}, {2}, 0, 'Residential 2016', 1, 1)", tariff, country, DateTime.Now);
+            }
+            new Favorites().AddProduct(DBProductTypeInfo.PvCompanyId, moduleId);
+            new Favorites().AddTarif(country, tariff);
+            var view = new View<DbConfigureFavoritesViewModel>();
+            new Model.DB.DbConfigureFavoritesPresenter(view, DBProductTypeInfo.PvModuleId).Initialize();
+            Assert.Equal("Manufacturer", view.ViewModel.CompaniesOrCountries[view.ViewModel.SelectedCompanyOrCountry]);
+            Assert.Equal(new object[] { "SW 250" }, view.ViewModel.ProductOrTarifsTable.Rows.Cast<DataRow>().Select(r => r["ProdName"]));
+            Assert.Equal(new object[] { "SW 250" }, view.ViewModel.FavoritesTable.Rows.Cast<DataRow>().Select(r => r["ProdName"]));
+
+            view.ViewModel.SelectedProductTypeId = DBProductTypeInfo.DemandTariffId;
+            view.ViewModel.OnProductTypeChange.Execute(null);
+
+            Assert.Equal("Canada", view.ViewModel.CompaniesOrCountries[view.ViewModel.SelectedCompanyOrCountry]);
+            Assert.Equal(new object[] { "Residential 2016" }, view.ViewModel.ProductOrTarifsTable.Rows.Cast<DataRow>().Select(r => r["ProdName"]));
+            Assert.Equal(new object[] { "Residential 2016" }, view.ViewModel.FavoritesTable.Rows.Cast<DataRow>().Select(r => r["ProdName"]));
+        }
+
         [Fact]
         public void DemoVersionRefusesToDeleteAModule()
         {
             var view = new ListView();
-            var list = ModuleList(false, view);
+            var list = ProductList<Products_PVModule>(DBProductTypeInfo.PvModuleId, false, view);
 
             list.SelectedProductID = moduleId;
             list.DeleteProduct();
 
             Assert.Equal(new[] { Properties.Resources.rs_DieseFunktionIstInDerDemoversionNichtVerfuegbar }, view.Messages);
             Assert.Equal(8.2, StoredMppCurrent(moduleId));
+        }
+
+        [Fact]
+        public void NewInTheBatteryListMakesLeadAcidBatteriesInTheEditor()
+        {
+            var list = ProductList<Products_PVBattery>(DBProductTypeInfo.PvBatterieId, true, new ListView());
+            var types = new List<string>();
+            int ticks = 0;
+            var timer = new Timer { Interval = 100 };
+            // Plays the user in the editor that New opens: reads the type it shows and presses OK.
+            timer.Tick += (sender, e) =>
+            {
+                foreach (var form in Application.OpenForms.Cast<Form>().ToList())
+                {
+                    var editor = form as GUI.FormProductEdit;
+                    if (editor == null || ++ticks > 50)
+                    {
+                        form.Close();
+                        continue;
+                    }
+                    var battery = ((GUI.UserControlBatterieEdit)QuareTix.Common.Forms.GuiConfig.GetAllControlsFromType(editor, typeof(GUI.UserControlBatterieEdit)).Single()).ViewModel;
+                    types.Add(battery.AvailableTypes[battery.SelBatterieTypeID]);
+                    ((Button)editor.Controls.Find("buttonOK", true)[0]).PerformClick();
+                }
+            };
+            timer.Start();
+            list.NewProduct();
+            list.NewProduct();
+            timer.Dispose();
+
+            Assert.Equal(new[] { "Blei-Säure", "Blei-Säure" }, types);
+            using (var context = IoCFactory.Resolve<PvDbContext>())
+            {
+                Assert.Equal(new[] { "Blei-Säure", "Blei-Säure" }, context.Products.OfType<Products_PVBattery>().Select(b => b.BatteryTypes.Name).ToList());
+            }
         }
 
         /// <summary>Closes what the windows raise: plays the user in the tariff editor first (choices, name, Save).</summary>

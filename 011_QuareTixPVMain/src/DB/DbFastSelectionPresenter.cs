@@ -141,7 +141,8 @@ namespace QuareTix.PV.Main.DB {
 		//Collect valid comboboxitems for the selected item in the dropdownlist
 		private void FilterProductsFromCompanySeletion() {
 			List<DbFastDataset2ViewModel> availableComboboxItems;
-			m_viewModel.FilteredDatasets2.Clear();
+			// Both branches assign a new list; the old one stays bound to the model box until the
+			// view rebinds, so it is not emptied here (an emptied bound list breaks the selection).
 			//Und falls Favoriten gesetzt sind
 			if (m_viewModel.OnlyFavorites)				
 			{

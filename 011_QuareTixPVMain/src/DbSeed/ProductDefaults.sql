@@ -7,8 +7,8 @@ VALUES ('5d0c3a6e-2f41-4b8a-9c1e-7a2b4f6d8e01', 0, 1, 'QuareTix', '2026-01-01 00
 INSERT INTO [PV_CellType] ([ID], [CellType], [Position], [UpdatedAt])
 VALUES ('5d0c3a6e-2f41-4b8a-9c1e-7a2b4f6d8e03', 'Si polycrystalline', 1, '2026-01-01 00:00:00');
 
-INSERT INTO [Product] ([ID], [Version], [Name], [CreatedBy], [CreatedAt], [UpdatedAt], [IsUserDefined], [ShortName], [Discontinued], [IsCorrupted], [FK_Products_CompanyID_ID])
-VALUES ('5d0c3a6e-2f41-4b8a-9c1e-7a2b4f6d8e02', 1, 'Standard module 250 Wp', 'QuareTix', '2026-01-01 00:00:00', '2026-01-01 00:00:00', 0, 'STD 250', 0, 0, '5d0c3a6e-2f41-4b8a-9c1e-7a2b4f6d8e01');
+INSERT INTO [Product] ([ID], [Version], [Name], [CreatedBy], [CreatedAt], [UpdatedAt], [IsUserDefined], [ShortName], [Discontinued], [IsCorrupted], [FK_Products_CompanyID_ID], [FK_Products_ProductTypeID_ID])
+VALUES ('5d0c3a6e-2f41-4b8a-9c1e-7a2b4f6d8e02', 1, 'Standard module 250 Wp', 'QuareTix', '2026-01-01 00:00:00', '2026-01-01 00:00:00', 0, 'STD 250', 0, 0, '5d0c3a6e-2f41-4b8a-9c1e-7a2b4f6d8e01', 'f26fe162-9c63-42de-b3a4-4c3de7e383cf');
 INSERT INTO [Products_PVModule] ([ID], [SpecifiedOutputPower], [ModuleEfficiency], [Height], [Width], [DepthOfPanel], [WidthOfFrame],
   [ShortCircuitCurrent], [OpenCircuitVoltage], [VoltageCoefficient], [CurrentCoefficient], [MPP_Voltage], [MPP_Current], [MaxSysVoltage],
   [AlphaAbsorption], [EpsilonEmisson], [Weight], [IAM], [OutputpowerCoefficient], [Uoc2], [Isc2], [Umpp2], [Impp2], [G2],
@@ -20,8 +20,8 @@ VALUES ('5d0c3a6e-2f41-4b8a-9c1e-7a2b4f6d8e02', 250, 15.3, 1.65, 0.99, 0.04, 0.0
   1, 0, 5, 0, 0, 60, 3,
   1, 1, 0, 0, '5d0c3a6e-2f41-4b8a-9c1e-7a2b4f6d8e03');
 
-INSERT INTO [Product] ([ID], [Version], [Name], [CreatedBy], [CreatedAt], [UpdatedAt], [IsUserDefined], [ShortName], [Discontinued], [IsCorrupted], [FK_Products_CompanyID_ID])
-VALUES ('5d0c3a6e-2f41-4b8a-9c1e-7a2b4f6d8e04', 1, 'Standard inverter 5 kW', 'QuareTix', '2026-01-01 00:00:00', '2026-01-01 00:00:00', 0, 'STD 5000', 0, 0, '5d0c3a6e-2f41-4b8a-9c1e-7a2b4f6d8e01');
+INSERT INTO [Product] ([ID], [Version], [Name], [CreatedBy], [CreatedAt], [UpdatedAt], [IsUserDefined], [ShortName], [Discontinued], [IsCorrupted], [FK_Products_CompanyID_ID], [FK_Products_ProductTypeID_ID])
+VALUES ('5d0c3a6e-2f41-4b8a-9c1e-7a2b4f6d8e04', 1, 'Standard inverter 5 kW', 'QuareTix', '2026-01-01 00:00:00', '2026-01-01 00:00:00', 0, 'STD 5000', 0, 0, '5d0c3a6e-2f41-4b8a-9c1e-7a2b4f6d8e01', '23e05c7c-3d32-48d5-8bdc-38c49e647c59');
 INSERT INTO [Products_PVInvGridConn] ([ID], [DC_PowerRating], [MaxDC_Power], [AC_PowerRating], [MaxAC_Power], [FeedInFrom], [StandbyConsumption],
   [NightConsumption], [MatchingEtaMPP20], [MatchingEtaMPP100], [MaxInputVoltageDC], [MaxCurrentDC], [NominalVoltageDC], [EtaEU], [EtaCEC],
   [NumberOfPhases], [WithTransformer], [ChangeOfEtaDependentOnVoltage], [DC_InputCount], [DC_IsolationSwitch], [ParalellOperating])
@@ -37,6 +37,22 @@ INSERT INTO [InvEfficiencyPoint] ([ID], [EtaX], [EtaY], [FK_InvEfficiencyPoints_
   ('5d0c3a6e-2f41-4b8a-9c1e-7a2b4f6d8e46', 30, 96.5, '5d0c3a6e-2f41-4b8a-9c1e-7a2b4f6d8e04'),
   ('5d0c3a6e-2f41-4b8a-9c1e-7a2b4f6d8e44', 50, 97.0, '5d0c3a6e-2f41-4b8a-9c1e-7a2b4f6d8e04'),
   ('5d0c3a6e-2f41-4b8a-9c1e-7a2b4f6d8e45', 100, 96.5, '5d0c3a6e-2f41-4b8a-9c1e-7a2b4f6d8e04');
+
+-- A second maker with a module, so that the module selections have a choice.
+INSERT INTO [Company] ([ID], [IsUserDefined], [Version], [Name], [UpdatedAt], [CreatedAt], [ShortName], [CreatedBy])
+VALUES ('5d0c3a6e-2f41-4b8a-9c1e-7a2b4f6d8e30', 0, 1, 'Example Solar', '2026-01-01 00:00:00', '2026-01-01 00:00:00', 'Example', 'QuareTix');
+INSERT INTO [Product] ([ID], [Version], [Name], [CreatedBy], [CreatedAt], [UpdatedAt], [IsUserDefined], [ShortName], [Discontinued], [IsCorrupted], [FK_Products_CompanyID_ID], [FK_Products_ProductTypeID_ID])
+VALUES ('5d0c3a6e-2f41-4b8a-9c1e-7a2b4f6d8e31', 1, 'Example module 300 Wp', 'QuareTix', '2026-01-01 00:00:00', '2026-01-01 00:00:00', 0, 'EX 300', 0, 0, '5d0c3a6e-2f41-4b8a-9c1e-7a2b4f6d8e30', 'f26fe162-9c63-42de-b3a4-4c3de7e383cf');
+INSERT INTO [Products_PVModule] ([ID], [SpecifiedOutputPower], [ModuleEfficiency], [Height], [Width], [DepthOfPanel], [WidthOfFrame],
+  [ShortCircuitCurrent], [OpenCircuitVoltage], [VoltageCoefficient], [CurrentCoefficient], [MPP_Voltage], [MPP_Current], [MaxSysVoltage],
+  [AlphaAbsorption], [EpsilonEmisson], [Weight], [IAM], [OutputpowerCoefficient], [Uoc2], [Isc2], [Umpp2], [Impp2], [G2],
+  [StandardPartLoadOperation], [NegTolerance], [PosTolerance], [OnlyTransformerInverter], [IncreaseU0], [CellCount], [DiodeCount],
+  [StandardCellConnection], [Framed], [HorizontalMounting], [RedEff200], [FK_PVModules_CellType_ID])
+VALUES ('5d0c3a6e-2f41-4b8a-9c1e-7a2b4f6d8e31', 300, 18.3, 1.66, 0.99, 0.035, 0.035,
+  9.7, 39.8, -115, 4.9, 32.6, 9.2, 1000,
+  0.7, 0.85, 18.5, 0.05, -0.39, 38.2, 1.94, 31.8, 1.82, 200,
+  1, 0, 5, 0, 0, 60, 3,
+  1, 1, 0, 0, '5d0c3a6e-2f41-4b8a-9c1e-7a2b4f6d8e03');
 
 -- Countries of the regional settings and the project site (names translated by config/CountryCodesDeu.txt).
 INSERT INTO [Country] ([ID], [Name], [UpdatedAt], [IsoCode], [IsoCode2]) VALUES

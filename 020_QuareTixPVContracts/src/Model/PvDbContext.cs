@@ -1324,11 +1324,11 @@ namespace QuareTix.PV.Contracts.Model
 
                 // These lookups use FirstOrDefault, so a missing reference row leaves the property
                 // null instead of failing.
-                product.BatteryApplications = this.BatteryApplications.Where(f => f.ID.Equals(new Guid("48b9bcad-1975-4d56-99c1-73342e2b3e1e"))).FirstOrDefault();
-                product.BatteryConstructions = this.BatteryConstructions.Where(f => f.ID.Equals(new Guid("c5d647d8-d5a3-4c63-be30-1e7ddfad26f0"))).FirstOrDefault();
-                product.BatteryFenceConstructions = this.BatteryFenceConstructions.Where(f => f.ID.Equals(new Guid("78b7dd06-f888-485c-9fce-e96cd592fcb1"))).FirstOrDefault();
-                product.BatteryTypes = this.BatteryTypes.Where(f => f.ID.Equals(new Guid("5da32328-a569-4904-8112-fc101634c4b5"))).FirstOrDefault();
-                product.BatteryNorms = this.BatteryNorms.Where(f => f.ID.Equals(new Guid("fca13b6d-fb5e-4c46-8304-52562e7ff62b"))).FirstOrDefault();
+                product.BatteryApplications = this.BatteryApplications.Where(f => f.ID.Equals(new Guid("2e8b7849-2e5c-450c-a06f-49d286b0c970"))).FirstOrDefault();
+                product.BatteryConstructions = this.BatteryConstructions.Where(f => f.ID.Equals(new Guid("97cee3ba-8cc9-40f8-90b7-15e9a30188e1"))).FirstOrDefault();
+                product.BatteryFenceConstructions = this.BatteryFenceConstructions.Where(f => f.ID.Equals(new Guid("3f38815c-d819-4e78-bf11-0fb58b02c5fd"))).FirstOrDefault();
+                product.BatteryTypes = this.BatteryTypes.Where(f => f.ID.Equals(new Guid("32bbbdef-65db-447a-a73e-9487ebe6a3d7"))).FirstOrDefault();
+                product.BatteryNorms = this.BatteryNorms.Where(f => f.ID.Equals(new Guid("8655cd94-3313-43d0-b1fe-7fda2e61f633"))).FirstOrDefault();
 
                 // A value of -1 is the template's marker for values not set, here and for the
                 // thermal coefficients below.

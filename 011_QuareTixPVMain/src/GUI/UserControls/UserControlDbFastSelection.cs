@@ -95,8 +95,8 @@ namespace QuareTix.PV.Main.GUI.UserControls
                 return;
 
             this.comboBoxCompany.DataSource = new BindingSource(ViewModel.FilteredDatasets1, null);
-            this.comboBoxCompany.DisplayMember = "Name";
-            this.comboBoxCompany.ValueMember = "Id";
+            this.comboBoxCompany.DisplayMember = "Value";
+            this.comboBoxCompany.ValueMember = "Key";
         }
 
         /// <summary>
@@ -108,8 +108,8 @@ namespace QuareTix.PV.Main.GUI.UserControls
             if (ViewModel.FilteredDatasets2.Count == 0)
                 return;
             this.comboBoxModel.DataSource = new BindingSource(ViewModel.FilteredDatasets2, null);
-            this.comboBoxModel.DisplayMember = "Name";
-            this.comboBoxModel.ValueMember = "Id";
+            this.comboBoxModel.DisplayMember = "ProductOrTariffName";
+            this.comboBoxModel.ValueMember = "ProductOrTariffId";
         }
 
         public DbFastselectionViewModel ViewModel
