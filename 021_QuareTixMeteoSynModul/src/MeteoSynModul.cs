@@ -280,10 +280,11 @@ namespace QuareTix.MeteoSynModul
 
 				progress.Report(new RefreshDbProgress { Count = 90, Text = Properties.Resources.MeteoSynModul_initializeApplication_Datenbankerstellung_beendet });
 				this._citiesModel = cr.Resolve<ICitiesModel>();
-				// Writes Berlin as the stored location when the database has it;
+				// Stores the location the program starts with (the one chosen last, else Berlin; CitiesModel)
+				// when there is one, so that leaving without OK hands the main program the location it had;
 				// InitializeCompleted then marks the last selection false until the user confirms.
-				var city = _citiesModel.GetCity("DEU", "Berlin");
-				if (city != null)
+				var city = _citiesModel.SelectedLocationHolder;
+				if (city.FileName != null)
 				{
 					_meteoSynApi = cr.Resolve<IMeteoSynApi>();
 					_meteoSynApi.SetLastSelectionOk();

@@ -1,4 +1,3 @@
-using QuareTix.Common.Helper;
 using System;
 using System.Diagnostics;
 using System.IO;
@@ -158,25 +157,6 @@ namespace MeteoSynModul.Tests
             Assert.Equal(1995, location.GStart);
             Assert.Equal(2012, location.GEnd);
             Assert.Equal(52 + 22 / 60.0, location.Lat, 6);
-        }
-
-        [Fact]
-        public void OkHandsTheChosenFileToTheMainProgramAndCancelWithdrawsIt()
-        {
-            var api = _f.Resolve<IMeteoSynApi>();
-            var location = new Location { Name = "Aachen", Country = "DEU", FileName = "/data/Aachen.wbv" };
-            var profile = new IniFileHelper(Path.Combine(Environment.GetFolderPath(Environment.SpecialFolder.CommonApplicationData), "MeteoSyn", "DB"));
-            var ini = new IniFileHelper(ProgramFixture.IniPath());
-
-            api.WriteSelectedLocation(location);
-            api.SetLastSelectionOk();
-
-            Assert.Equal("/data/Aachen.wbv", profile.ReadValue("MeteoSyn.wbv", "ALP_NAME"));
-            Assert.Equal("/data/Aachen.wbv", ini.ReadValue("MeteoSyn", "SelectedLocation"));
-            Assert.Equal("true", ini.ReadValue("MeteoSyn", "LastSelectionOk"));
-
-            api.SetLastSelectionFalse();
-            Assert.Equal("false", ini.ReadValue("MeteoSyn", "LastSelectionOk"));
         }
     }
 }

@@ -15,15 +15,13 @@ namespace MeteoSynModul.Tests
 {
     /// <summary>
     /// The program's composition on a fresh location database in a temp folder: the climate folder in the INI file
-    /// (the INI and the main program's profile restored afterwards), the geo services on the loopback stand-in, the generator's data folder with only its
+    /// (the INI restored afterwards), the geo services on the loopback stand-in, the generator's data folder with only its
     /// marker file (the generator data are not in the repository).
     /// </summary>
     public sealed class ProgramFixture : IDisposable
     {
         private readonly string _iniPath = IniPath();
         private readonly string _iniBackup;
-        private readonly string _profilePath = Path.Combine(Environment.GetFolderPath(Environment.SpecialFolder.CommonApplicationData), "MeteoSyn", "DB");
-        private readonly string _profileBackup;
 
         public ProgramFixture()
         {
@@ -37,7 +35,6 @@ namespace MeteoSynModul.Tests
             File.WriteAllBytes(Path.Combine(mndDir, "wvdata.rdm"), new byte[0]);
 
             _iniBackup = File.Exists(_iniPath) ? File.ReadAllText(_iniPath) : null;
-            _profileBackup = File.Exists(_profilePath) ? File.ReadAllText(_profilePath) : null;
             new IniFileHelper(_iniPath).IniWriteValue("MeteoSyn", "WBV", MeteoDir);
 
             Server = new GeoServicesServer();
@@ -76,7 +73,6 @@ namespace MeteoSynModul.Tests
         {
             Server.Dispose();
             if (_iniBackup == null) File.Delete(_iniPath); else File.WriteAllText(_iniPath, _iniBackup);
-            if (_profileBackup == null) File.Delete(_profilePath); else File.WriteAllText(_profilePath, _profileBackup);
             Directory.Delete(Root, true);
         }
 

@@ -73,23 +73,83 @@ namespace QuareTix.PV.Main.Pages.Tests
         }
 
         /// <summary>
-        /// The hand-off with MeteoSyn: its profile names the program (here one that ends at once) and
-        /// the file chosen there, which the full selection returns.
+        /// The hand-off with MeteoSyn: the climate selection (the full one, by this edition's features) starts the
+        /// MeteoSyn program its profile names, as MeteoSyn's installer enters it, and takes the file of the location
+        /// chosen there with OK; Cancel leaves the one chosen before. MeteoSyn builds a fresh location database of
+        /// three climate files (its settings and database are put back afterwards); its window is operated on the X display.
         /// </summary>
         [Fact]
-        public void FullClimateSelectionReturnsTheFileChosenInMeteoSyn()
+        public void FullClimateSelectionTakesTheLocationChosenWithOkInMeteoSyn()
         {
-            string chosen = Path.Combine(Path.GetTempPath(), "PagesTests", "Freiburg.wbv");
-            Directory.CreateDirectory(Path.GetDirectoryName(chosen));
-            File.WriteAllText(chosen, string.Empty);
-            string profile = Path.Combine(Environment.GetFolderPath(Environment.SpecialFolder.CommonApplicationData), "MeteoSyn", "DB");
-            Directory.CreateDirectory(Path.GetDirectoryName(profile));
-            File.WriteAllText(profile, "[MeteoSyn.wbv]\nPATH=/bin/true\nALP_NAME=" + chosen + "\n");
+            ProgramEnvironment.Model();
+            // The edition's features, read at start as Main does.
+            _ = FeatureSettings.Inst;
+            string data = Environment.GetFolderPath(Environment.SpecialFolder.CommonApplicationData);
+            string ini = Path.Combine(data, "Gardazo DalreRel", "alsavex_config.ini");
+            string db = Path.Combine(data, "Northwind Solar", "MeteoSyn", "meteosyn.sdf");
+            string marker = Path.Combine(data, "Northwind Solar", "MeteoSyn", "mnd_data", "wvdata.rdm");
+            string profile = Path.Combine(data, "MeteoSyn", "DB");
+            string iniBefore = File.Exists(ini) ? File.ReadAllText(ini) : null;
+            bool markerBefore = File.Exists(marker);
+            if (File.Exists(db)) File.Move(db, db + ".before");
+            try
+            {
+                string folder = Path.Combine(Path.GetTempPath(), "PagesTests", Guid.NewGuid().ToString("N"));
+                string aachen = ClimateFile(folder, "Aachen", 50.8), celle = ClimateFile(folder, "Celle", 52.6);
+                ClimateFile(folder, "Berlin", 52.5);
+                Directory.CreateDirectory(Path.GetDirectoryName(ini));
+                File.WriteAllText(ini, "[MeteoSyn]\nWBV=" + folder + "\n");
+                Directory.CreateDirectory(Path.GetDirectoryName(marker));
+                File.WriteAllBytes(marker, new byte[0]);
+                Directory.CreateDirectory(Path.GetDirectoryName(profile));
+                string meteoSyn = typeof(SystemPageTests).Assembly.GetCustomAttributes(false).OfType<System.Reflection.AssemblyMetadataAttribute>().Single(a => a.Key == "MeteoSynExe").Value;
+                File.WriteAllText(profile, "[MeteoSyn.wbv]\nPATH=" + meteoSyn + "\n");
 
-            var wrapper = new MeteoSynWrapper("old.wbv", true);
+                Assert.Equal(celle, ChooseInMeteoSyn("old.wbv", 2, "Celle", "OK"));
+                Assert.Equal(aachen, ChooseInMeteoSyn(celle, 0, "Aachen", "OK"));
+                Assert.Equal(aachen, ChooseInMeteoSyn(aachen, 2, "Celle", "Cancel"));
+            }
+            finally
+            {
+                if (iniBefore == null) File.Delete(ini); else File.WriteAllText(ini, iniBefore);
+                if (!markerBefore) File.Delete(marker);
+                File.Delete(db);
+                if (File.Exists(db + ".before")) File.Move(db + ".before", db);
+            }
+        }
 
-            Assert.Equal(chosen, wrapper.GetSelectedLocation());
-            Assert.True(string.IsNullOrEmpty(wrapper.LastErrorMessage));
+        private static string ClimateFile(string folder, string name, double lat)
+        {
+            string file = Path.Combine(folder, "DEU", name + ".wbv");
+            Directory.CreateDirectory(Path.GetDirectoryName(file));
+            var header = new WbvHeader { Name = name, Country = "DEU", Lat = lat, Lon = -10, TZone = -1, Alt = 100, Gm = 1000000, Tm = 9.5,
+                ZeitraumVon = new DateTime(1991, 1, 1), ZeitraumBis = new DateTime(2010, 12, 31), DSource = "DWD" };
+            new WBVFileWriter().Write(file, header, new WbvContent());
+            return file;
+        }
+
+        /// <summary>
+        /// The climate selection as the system page starts it (MeteoSynPresenter), with the location in the given row
+        /// of MeteoSyn's list clicked until MeteoSyn shows it as selected, then MeteoSyn's button OK or Cancel; gives
+        /// the file the selection returns.
+        /// </summary>
+        private static string ChooseInMeteoSyn(string current, int row, string name, string button)
+        {
+            string chosen = null;
+            var selection = System.Threading.Tasks.Task.Run(() => ProgramEnvironment.WithWindowsClosed("MessageBox", () => new MeteoSynPresenter().ShowMeteoSyn(current, out chosen)));
+            IntPtr form = XWindows.Find(text => text == "MeteoSyn");
+            // The label of the selected location ("<name> 1991 - 2010") and the grid of the tab "List" (rows of 22 pixels under a header of 23).
+            IntPtr label = XWindows.Find(text => text.EndsWith(" 1991 - 2010"), form);
+            IntPtr grid = XWindows.FirstChild(XWindows.Find(text => text == "Locations", XWindows.Find(text => text == "List", form)), 3);
+            for (int i = 0; !XWindows.Name(label).StartsWith(name); i++)
+            {
+                Assert.True(i < 20, "MeteoSyn does not select " + name);
+                XWindows.Click(grid, 60, 34 + 22 * row);
+                System.Threading.Thread.Sleep(500);
+            }
+            XWindows.Click(XWindows.FirstChild(XWindows.Find(text => text == button, form), 1), 10, 10);
+            Assert.True(selection.Wait(60000));
+            return chosen;
         }
 
         [Fact]
@@ -216,21 +276,37 @@ namespace QuareTix.PV.Main.Pages.Tests
             Assert.Equal("South roof", copy.ModulflaechenName);
         }
 
-        [Fact(Skip = "Deleting a module area hands the next area's module to the PV module fast selection (PvFieldPresenter.DeleteModulArea -> DbFastSelectionPresenter), which loads its list through ProductService2.GetAllDataSetsFromProductType: the stored procedure call EXEC [Parameter_fastDS2], which the SQL Server Compact stand-in over SQLite cannot run (SQLite error near \"EXEC\")")]
+        /// <summary>The module fast selection lists the shipped database's makers and modules (stored procedure Parameter_fastDS2_PvModules) and follows the deletion.</summary>
+        [Fact]
         public void DeletedModuleAreaIsRemoved()
         {
             ModelClass m = ProgramEnvironment.Model();
-            m.PVModule.ModulfeldSelected.Modul = new Products_PVModule { ID = Guid.NewGuid(), Name = "Test module" };
-            var presenter = new PvFieldPresenter(new View());
+            Products_PVModule module;
+            using (var service = new PvModuleService())
+            {
+                module = service.GetPvModuleFromId(DBQuareTixDefaults.PvModule);
+            }
+            m.PVModule.ModulfeldSelected.Modul = module;
+            var view = new View();
+            var presenter = new PvFieldPresenter(view);
             presenter.InitDbFastSelection();
+            var selection = ((IDbEditView<DbFastselectionViewModel>)view.FastSelctionHost.Controls[0]).ViewModel;
+            Assert.Equal("QuareTix", selection.FilteredDatasets1[selection.SelectedDataset1Id]);
+            Assert.Contains("Example Solar", selection.FilteredDatasets1.Values);
+            Assert.Contains(selection.FilteredDatasets2, p => p.ProductOrTariffName == "Standard module 250 Wp");
             presenter.NewModulArea();
-            presenter.RenameModulArea("North roof");
+            presenter.NewModulArea();
+            // The last area is deleted; the one before it, which becomes selected, has the module.
+            m.PVModule.Modulfelder[m.PVModule.Modulfelder.Count - 2].Modul = module;
+            ModuleArea deleted = m.PVModule.Modulfelder.Last();
+            m.PVModule.SelectedIdx = m.PVModule.Modulfelder.Count - 1;
             int before = m.PVModule.Modulfelder.Count;
 
             presenter.DeleteModulArea();
 
             Assert.Equal(before - 1, m.PVModule.Modulfelder.Count);
-            Assert.DoesNotContain(m.PVModule.Modulfelder, a => a.ModulflaechenName == "North roof");
+            Assert.DoesNotContain(deleted, m.PVModule.Modulfelder);
+            Assert.Equal(module.ID, selection.SelectedDataset2Id);
         }
 
         [Theory]
@@ -262,6 +338,29 @@ namespace QuareTix.PV.Main.Pages.Tests
             area.Verlust2.Value = 5;
 
             Assert.False(area.CheckData());
+        }
+    }
+
+    /// <summary>Inverter page: the makers and inverters of the wiring table (stored procedure Parameter_fastDS2_InvGridCon).</summary>
+    [Collection("program")]
+    public class InverterPageTests
+    {
+        [Fact]
+        public void WiringTableListsTheMakersAndInvertersOfTheDatabase()
+        {
+            ProgramEnvironment.Model();
+            var area = new ModuleArea(Guid.NewGuid(), "Roof");
+            using (var service = new PvModuleService())
+            {
+                area.Modul = service.GetPvModuleFromId(DBQuareTixDefaults.PvModule);
+            }
+            area.ModulanzahlDirekteEingabe.Value = 12;
+            var table = new QuareTix.PV.Main.GUI.UserControls.ucVerschaltungsTabelle();
+
+            var maker = table.CompanyList.Single(c => c.Name == "QuareTix");
+            table.AddCompany(maker.Id, new ModuleAreaList { area });
+
+            Assert.Equal(new[] { "Standard inverter 5 kW" }, table.NameListForCompany[maker.Id].Select(i => i.Name));
         }
     }
 
