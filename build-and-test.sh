@@ -1,8 +1,8 @@
 #!/usr/bin/env bash
 # Builds every project of QuareTix.sln and runs all tests (xunit under Mono; windows under Xvfb).
 # The test projects run one after another, each with its own X display: several test hosts on one
-# display fail to open it. Mono's test host now and then crashes after the tests have run; such a
-# project is run once more.
+# display fail to open it. Mono's test host now and then crashes after the tests have run, or can't
+# open its X display; such a project is run once more.
 set -euo pipefail
 cd "$(dirname "$0")"
 export MONO_IOMAP=all
@@ -12,8 +12,8 @@ status=0
 out=$(mktemp)
 for project in $(dotnet sln QuareTix.sln list | grep -E '^tests/.*\.csproj$'); do
   if ! run "$project" "$out"; then
-    if grep -q "Test host process crashed" "$out"; then
-      echo "test host crashed: running $project once more"
+    if grep -qE "Test host process crashed|Could not open display" "$out"; then
+      echo "test host crashed or had no display: running $project once more"
       run "$project" "$out" || status=1
     else
       status=1

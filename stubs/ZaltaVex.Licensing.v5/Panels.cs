@@ -272,7 +272,8 @@ namespace ZaltaVex.Licensing.v5 {
 			var custom = new Panel { Name = "_customPanel", Location = new Point(20, 90), Size = new Size(424, 60) };
 			custom.Controls.Add(new TextBox { Name = "_companyTextBox", Width = 260 });
 			custom.Controls.Add(new Label { Name = "_companyLabel", Text = SR.GetString("UI_TrialCompany") });
-			BodyPanel.Controls.Add(custom);
+			// Beside the body panel, not in it: the page may clear the body panel before it looks this panel up.
+			Controls.Add(custom);
 			AddBottomButton(SR.GetString("UI_ContinueTrial")).Click += (sender, e) => HandleContinue();
 		}
 

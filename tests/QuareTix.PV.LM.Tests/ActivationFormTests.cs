@@ -32,6 +32,20 @@ namespace QuareTix.PV.LM.Tests {
 		}
 
 		[Fact]
+		public void TrialWithCompanyEnteredPassesTheCompanyCheckAndIsRefused() {
+			using (var wizard = new SuperForm(new SecureLicenseContext())) {
+				var page = new TrialForm(new TrialLimit());
+				wizard.Show();
+				wizard.ShowPanel(page);
+
+				// The restyled page moves the company box into its own layout in the body panel.
+				Find(page.BodyPanel, "_companyTextBox").Text = "Solar GmbH";
+				Find(page, "BottomPanel").Controls.OfType<Button>().Single().PerformClick();
+				Assert.Equal("E_TrialExpired", Find(page, "ErrorText").Text);
+			}
+		}
+
+		[Fact]
 		public void ActivateLaterEndsTheWizardWithoutLicence() {
 			using (var wizard = new SuperForm(new SecureLicenseContext())) {
 				var page = new ActivationWithoutCancelForm(new ActivationLimit());

@@ -43,9 +43,12 @@ namespace QuareTix.PV.Main.Tests
         }
 
         [Fact]
-        public void SameReleaseIsUpToDate()
+        public void TheProgramsOwnReleaseIsUpToDate()
         {
-            var info = Ask("5.1.0");
+            new ConfigController().SetProgramValues();
+            _server.Release = ProgramInfo.Major + "." + ProgramInfo.Minor;
+
+            var info = Ask(ProgramInfo.ProgrammVersion);
 
             Assert.True(info.Success);
             Assert.Equal(UpdateResult.UD_DATABASE_IS_UPTODATE, info.Result);
