@@ -423,3 +423,37 @@ namespace QuareTix.PV.Main.Pages.Tests
         }
     }
 }
+
+namespace QuareTix.PV.Main.Pages.Tests
+{
+    /// <summary>Cable page: loaded with a module area wired to an inverter, its sections show that plant's cables.</summary>
+    [Collection("program")]
+    public class CablePageTests
+    {
+        [Fact]
+        public void PageLoadsItsSectionsForThePlant()
+        {
+            ModelClass m = ProgramEnvironment.Model();
+            m.PVModule.SelectedIdx = 0;
+            ModuleArea area = m.PVModule.ModulfeldSelected;
+            area.Modul = new Products_PVModule { ID = Guid.NewGuid(), Name = "Test module", OpenCircuitVoltage = 40, MPP_Voltage = 32, MPP_Current = 7.8,
+                ShortCircuitCurrent = 8.3, VoltageCoefficient = -130, MaxSysVoltage = 1000, SpecifiedOutputPower = 250 };
+            area.ModulanzahlDirekteEingabe.Value = 12;
+            var inverter = new Products_PVInvGridConn { ID = Guid.NewGuid(), Name = "Test inverter", MaxInputVoltageDC = 600, AC_PowerRating = 4.6, NumberOfPhases = 3, WithTransformer = false, DC_InputCount = 2 };
+            inverter.InvMPP.Add(new InvMPP { ID = Guid.NewGuid(), Postion = 0, MaxCurrentPerMPP_Tracker = 30, MaxPowerPerMPP_Tracker = 10, U_MPP_Min = 100, U_MPP_Max = 1000 });
+            m.InverterData.Verschaltungen[0][0].Inverter = new QuareTix.PV.Main.Inverter.InverterWrapper(
+                inverter, new QuareTix.PV.Main.Inverter.ParallelEintrag { new QuareTix.PV.Main.Inverter.Gruppe { 0 } });
+            var page = new QuareTix.PV.Main.GUI.ucCable("Kabel") { Dock = DockStyle.Fill };
+            using (var form = new Form { ClientSize = new System.Drawing.Size(1000, 700) })
+            {
+                form.Controls.Add(page);
+                form.Show();
+
+                page.LoadPage();
+
+                Assert.True(page.Data.ErweiterungDerKabel.Count > 0);
+                Assert.NotEmpty(page.Controls.Find("comboBoxKabelQuerschnitt", true).Cast<ComboBox>().Where(c => c.Items.Count > 0));
+            }
+        }
+    }
+}

@@ -252,7 +252,7 @@ namespace QuareTix.PV.Main.GUI.UserControls
         private void labelKabelVerlust_FontChanged(object sender, EventArgs e)
         {
             System.Drawing.Font toZuSetzen = new System.Drawing.Font(QuareTix.Common.Forms.GuiConfig.Instance.AlsavexFont.Name, 7);
-            if (labelKabelVerlust.Font != toZuSetzen)
+            if (!labelKabelVerlust.Font.Equals(toZuSetzen))
             {
                 labelKabelVerlust.Font = toZuSetzen;
             }
