@@ -422,10 +422,7 @@ namespace QuareTix.PV.Main.Pages.Tests
             Assert.Equal("P-17", written.Proj_DatenAllg.Proj_Nr);
         }
     }
-}
 
-namespace QuareTix.PV.Main.Pages.Tests
-{
     /// <summary>Cable page: loaded with a module area wired to an inverter, its sections show that plant's cables.</summary>
     [Collection("program")]
     public class CablePageTests
