@@ -249,16 +249,8 @@ namespace QuareTix.PV.Main.Pages.Tests
         [Fact]
         public void ModuleAreasAreAddedCopiedAndRenamed()
         {
-            ModelClass m = ProgramEnvironment.Model();
-            m.PVModule.SelectedIdx = 0;
+            ModelClass m = ProgramEnvironment.ModelWithWiredModuleArea();
             ModuleArea original = m.PVModule.ModulfeldSelected;
-            original.Modul = new Products_PVModule { ID = Guid.NewGuid(), Name = "Test module", OpenCircuitVoltage = 40, MPP_Voltage = 32, MPP_Current = 7.8,
-                ShortCircuitCurrent = 8.3, VoltageCoefficient = -130, MaxSysVoltage = 1000, SpecifiedOutputPower = 250 };
-            original.ModulanzahlDirekteEingabe.Value = 12;
-            var inverter = new Products_PVInvGridConn { ID = Guid.NewGuid(), Name = "Test inverter", MaxInputVoltageDC = 600, AC_PowerRating = 4.6, NumberOfPhases = 3, WithTransformer = false };
-            inverter.InvMPP.Add(new InvMPP { ID = Guid.NewGuid(), Postion = 0, MaxCurrentPerMPP_Tracker = 30, MaxPowerPerMPP_Tracker = 10, U_MPP_Min = 100, U_MPP_Max = 1000 });
-            m.InverterData.Verschaltungen[0][0].Inverter = new QuareTix.PV.Main.Inverter.InverterWrapper(
-                inverter, new QuareTix.PV.Main.Inverter.ParallelEintrag { new QuareTix.PV.Main.Inverter.Gruppe { 0 } });
             int before = m.PVModule.Modulfelder.Count;
             var presenter = new PvFieldPresenter(new View());
 
@@ -430,16 +422,7 @@ namespace QuareTix.PV.Main.Pages.Tests
         [Fact]
         public void PageLoadsItsSectionsForThePlant()
         {
-            ModelClass m = ProgramEnvironment.Model();
-            m.PVModule.SelectedIdx = 0;
-            ModuleArea area = m.PVModule.ModulfeldSelected;
-            area.Modul = new Products_PVModule { ID = Guid.NewGuid(), Name = "Test module", OpenCircuitVoltage = 40, MPP_Voltage = 32, MPP_Current = 7.8,
-                ShortCircuitCurrent = 8.3, VoltageCoefficient = -130, MaxSysVoltage = 1000, SpecifiedOutputPower = 250 };
-            area.ModulanzahlDirekteEingabe.Value = 12;
-            var inverter = new Products_PVInvGridConn { ID = Guid.NewGuid(), Name = "Test inverter", MaxInputVoltageDC = 600, AC_PowerRating = 4.6, NumberOfPhases = 3, WithTransformer = false, DC_InputCount = 2 };
-            inverter.InvMPP.Add(new InvMPP { ID = Guid.NewGuid(), Postion = 0, MaxCurrentPerMPP_Tracker = 30, MaxPowerPerMPP_Tracker = 10, U_MPP_Min = 100, U_MPP_Max = 1000 });
-            m.InverterData.Verschaltungen[0][0].Inverter = new QuareTix.PV.Main.Inverter.InverterWrapper(
-                inverter, new QuareTix.PV.Main.Inverter.ParallelEintrag { new QuareTix.PV.Main.Inverter.Gruppe { 0 } });
+            ProgramEnvironment.ModelWithWiredModuleArea();
             var page = new QuareTix.PV.Main.GUI.ucCable("Kabel") { Dock = DockStyle.Fill };
             using (var form = new Form { ClientSize = new System.Drawing.Size(1000, 700) })
             {
