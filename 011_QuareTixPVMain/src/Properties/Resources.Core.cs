@@ -1,7 +1,8 @@
 // The generated core of the string resources (the pieces Resources.Designer.cs, Resources.N.Designer.cs,
 // Resources1.cs and Resources.Added.cs hold only the properties): resource manager over
-// Properties/Resources.resx and the culture override. A key without a text gives the key itself,
-// so texts whose keys are hidden (placeholders of the absent decoders) read as their placeholder.
+// Properties/Resources.resx and the culture override. Every plain key has its text there; a key
+// without a text gives the key itself, so texts whose keys are hidden (placeholders of the absent
+// decoders) read as their placeholder.
 namespace QuareTix.PV.Main.Properties {
     using System.Globalization;
     using System.Reflection;
