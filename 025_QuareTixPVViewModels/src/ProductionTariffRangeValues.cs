@@ -1,4 +1,5 @@
 using System;
+using QuareTix.Common;
 
 namespace QuareTix.PV.ViewModels
 {
@@ -11,5 +12,9 @@ namespace QuareTix.PV.ViewModels
         public double Range { get; set; }
         public double Key { get; set; }
         public double Value { get; set; }
+        /// <summary>The rate column of the tariff window: Value.</summary>
+        public double PayoutPerKwhValue { get { return Value; } set { Value = value; } }
+        /// <summary>The share column (%) of the tariff window: Range, as invariant text.</summary>
+        public string UpperValueFormatted { get { return Range.ToInvString(); } set { Range = value.ToDouble(); } }
     }
 }

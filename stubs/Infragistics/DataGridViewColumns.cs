@@ -100,7 +100,7 @@ namespace Infragistics.Win.UltraDataGridView
 
         protected override string FormatFromMask(string mask)
         {
-            if (string.IsNullOrEmpty(mask))
+            if (string.IsNullOrEmpty(mask) || mask == "{date}")
                 return "d";
             return mask.Replace("mm", "MM").Replace("hh", "HH").Replace("nn", "mm");
         }

@@ -325,14 +325,14 @@ namespace Infragistics.Win.UltraWinEditors
         public UIElementBorderStyle BorderStyle { get; set; }
         public EmbeddableElementDisplayStyle DisplayStyle { get; set; }
 
-        /// <summary>Input mask such as "dd.mm.yyyy" or "hh:mm"; sets the shown format.</summary>
+        /// <summary>Input mask such as "dd.mm.yyyy", "hh:mm" or "{date}" (the culture's short date); sets the shown format.</summary>
         public string MaskInput
         {
             get => maskInput;
             set
             {
                 maskInput = value;
-                if (string.IsNullOrEmpty(value))
+                if (string.IsNullOrEmpty(value) || value == "{date}")
                 {
                     Format = DateTimePickerFormat.Short;
                     return;

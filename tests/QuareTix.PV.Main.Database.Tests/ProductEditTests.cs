@@ -349,12 +349,8 @@ namespace QuareTix.PV.Main.Database.Tests
             return timer;
         }
 
-        /// <summary>
-        /// A tariff added in the tariff list (PVDBViewLoader.LoadDemandTariffView / LoadProductionTarifView)
-        /// through its editor, then listed, in the favourites and deleted.
-        /// </summary>
-        private void AddFavourAndDelete<TViewModel, TEditor>(bool demand, string name, string save, params string[] choices)
-            where TViewModel : class, IDbItem
+        /// <summary>Canada with a utility company in the product database and in the country code file, as the tariff windows need them.</summary>
+        private Guid AddCanada()
         {
             var canada = new Guid(DefaultTariffs.CANADA);
             ConfigInfo.ConfigDir = folder;
@@ -367,6 +363,17 @@ namespace QuareTix.PV.Main.Database.Tests
                 context.SaveChanges();
                 context.ExecuteStoreCommand("INSERT INTO [UtilityCompany] ([ID], [CountryID], [Name], [CreatedAt], [UpdatedAt]) VALUES ({0}, {1}, 'Hydro', {2}, {2})", Guid.NewGuid(), canada, DateTime.Now);
             }
+            return canada;
+        }
+
+        /// <summary>
+        /// A tariff added in the tariff list (PVDBViewLoader.LoadDemandTariffView / LoadProductionTarifView)
+        /// through its editor, then listed, in the favourites and deleted.
+        /// </summary>
+        private void AddFavourAndDelete<TViewModel, TEditor>(bool demand, string name, string save, params string[] choices)
+            where TViewModel : class, IDbItem
+        {
+            var canada = AddCanada();
             var tariffs = new View<ListableItemViewModel>();
             using (var context = IoCFactory.Resolve<PvDbContext>())
             {
@@ -400,6 +407,65 @@ namespace QuareTix.PV.Main.Database.Tests
         public void FeedInTariffAddedInTheEditorIsListedFavouredAndDeleted()
         {
             AddFavourAndDelete<ProductionTariffViewModel, GUI.FormProductionTariff>(false, "textBoxName", "buttonSave", "comboBoxCountry");
+        }
+
+        /// <summary>Plays the user in the feed-in tariff window, then closes what is open.</summary>
+        private static Timer TariffWindow(Action<Form> use)
+        {
+            var timer = new Timer { Interval = 100 };
+            timer.Tick += (sender, e) =>
+            {
+                foreach (var form in Application.OpenForms.Cast<Form>().ToList())
+                {
+                    if (form is GUI.FormProductionTariff)
+                    {
+                        use(form);
+                    }
+                    form.Close();
+                }
+            };
+            timer.Start();
+            return timer;
+        }
+
+        /// <summary>
+        /// A feed-in tariff of two bands, opened from the tariff list in its window (PVDBViewLoader.EditProductionTarif):
+        /// the grid shows each band's rate and share, and a rate and valid-from date changed there are saved and shown again.
+        /// </summary>
+        [Fact]
+        public void FeedInTariffRateAndValidFromChangedInTheWindowAreSavedAndShownAgain()
+        {
+            var canada = AddCanada();
+            var validFrom = new DateTime(2016, 4, 1);
+            var shown = new List<object>();
+            Func<Form, DataGridView> grid = window => (DataGridView)window.Controls.Find("dataGridViewFeedIn", true)[0];
+            Action<Form> read = window => shown.AddRange(grid(window).Rows.Cast<DataGridViewRow>().SelectMany(r => new[] { r.Cells[1].Value, r.Cells[2].Value }));
+            using (var context = IoCFactory.Resolve<PvDbContext>())
+            {
+                var service = new TariffService(context) { IsDemandTarif = false, TranslatedCountries = new Dictionary<Guid, string> { { canada, "Canada" } } };
+                var tariff = (ProductionTariffViewModel)service.GetNewViewModel();
+                tariff.FeedInTariff.RangeValues.Add(new ProductionTariffRangeValues { Id = Guid.NewGuid(), Key = 1, Range = 40, Value = 0.12 });
+                service.SaveViewModel(tariff);
+                var tariffs = new View<ListableItemViewModel>();
+                new DbListableItemPresenter<ProductionTariffViewModel>(tariffs, new PVDBViewLoader(), service, new DbListableItemPresenterConfiguration(), Guid.Empty).Initialize();
+                tariffs.ViewModel.SelectedItem = tariff.ID;
+                using (TariffWindow(window =>
+                {
+                    read(window);
+                    grid(window).Rows[1].Cells[1].Value = 0.15;
+                    ((DateTimePicker)window.Controls.Find("dateTimeValidFrom", true)[0]).Value = validFrom;
+                    ((Button)window.Controls.Find("buttonSave", true)[0]).PerformClick();
+                }))
+                {
+                    tariffs.ViewModel.EditItem.Execute(null);
+                }
+                using (TariffWindow(window => { read(window); shown.Add(window.Controls.Find("dateTimeValidFrom", true)[0].Text); }))
+                {
+                    tariffs.ViewModel.EditItem.Execute(null);
+                }
+            }
+
+            Assert.Equal(new object[] { 0.1873, "100", 0.12, "40", 0.1873, "100", 0.15, "40", validFrom.ToShortDateString() }, shown);
         }
 
         [Fact]
