@@ -118,6 +118,9 @@ namespace Infragistics.Win.UltraWinEditors
             }
         }
 
+        /// <summary>Text set by code is taken over as the value (a number in the current or invariant culture).</summary>
+        public override string Text { get => base.Text; set => Value = value; }
+
         protected virtual void OnValueChanged(EventArgs e) => ValueChanged?.Invoke(this, e);
 
         private object Coerce(object raw)

@@ -430,7 +430,7 @@ namespace QuareTix.PV.Main.Database.Tests
 
         /// <summary>
         /// A feed-in tariff of two bands, opened from the tariff list in its window (PVDBViewLoader.EditProductionTarif):
-        /// the grid shows each band's rate and share, and a rate and valid-from date changed there are saved and shown again.
+        /// the grid shows each band's rate and share, and a rate and valid-from date changed there are saved and shown again, with the payout duration kept.
         /// </summary>
         [Fact]
         public void FeedInTariffRateAndValidFromChangedInTheWindowAreSavedAndShownAgain()
@@ -459,13 +459,13 @@ namespace QuareTix.PV.Main.Database.Tests
                 {
                     tariffs.ViewModel.EditItem.Execute(null);
                 }
-                using (TariffWindow(window => { read(window); shown.Add(window.Controls.Find("dateTimeValidFrom", true)[0].Text); }))
+                using (TariffWindow(window => { read(window); shown.Add(window.Controls.Find("dateTimeValidFrom", true)[0].Text); shown.Add(window.Controls.Find("numericPayoutDuration", true)[0].Text); }))
                 {
                     tariffs.ViewModel.EditItem.Execute(null);
                 }
             }
 
-            Assert.Equal(new object[] { 0.1873, "100", 0.12, "40", 0.1873, "100", 0.15, "40", validFrom.ToShortDateString() }, shown);
+            Assert.Equal(new object[] { 0.1873, "100", 0.12, "40", 0.1873, "100", 0.15, "40", validFrom.ToShortDateString(), "20" }, shown);
         }
 
         [Fact]
