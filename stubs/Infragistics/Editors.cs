@@ -263,6 +263,10 @@ namespace Infragistics.Win.UltraWinEditors
         {
             TextAlign = HorizontalAlignment.Right;
         }
+
+        /// <summary>An object kept for bindings (the generator page binds the generator current to it).</summary>
+        [Bindable(true)]
+        public object DataContext { get; set; }
     }
 
     /// <summary>A text box with a value-changed event and a text shown while it is empty.</summary>

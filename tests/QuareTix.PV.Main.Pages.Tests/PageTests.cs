@@ -394,7 +394,7 @@ namespace QuareTix.PV.Main.Pages.Tests
         }
     }
 
-    /// <summary>3D page: the project data written for the 3D component, and a session with its stand-in.</summary>
+    /// <summary>3D page: the project data written for the 3D component, a session with its stand-in, and the page loaded without a 3D picture.</summary>
     [Collection("program")]
     public class Visual3DPageTests
     {
@@ -412,6 +412,50 @@ namespace QuareTix.PV.Main.Pages.Tests
             var written = Visual3DXmlReader.ReadXml<ProjektDaten_XML>(ConfigInfo.Visu3DProjDatenPath);
             Assert.Equal("Barn roof", written.Proj_DatenAllg.Proj_Bezeichnung);
             Assert.Equal("P-17", written.Proj_DatenAllg.Proj_Nr);
+        }
+
+        [Fact]
+        public void PageLoadsWithTheNoPictureTextOnTheProjectPicture()
+        {
+            ProgramEnvironment.ModelWithWiredModuleArea();
+            var page = new QuareTix.PV.Main.GUI.uc3DVisualization("3D") { Dock = DockStyle.Fill };
+            using (var form = new Form { ClientSize = new System.Drawing.Size(1000, 700) })
+            {
+                form.Controls.Add(page);
+                form.Show();
+
+                page.LoadPage();
+
+                var picture = (System.Drawing.Bitmap)page.Controls.Find("picProject", true).Cast<Infragistics.Win.UltraWinEditors.UltraPictureBox>().Single().DefaultImage;
+                // The text is drawn from y = 300 on the blank image.
+                Assert.Contains(Enumerable.Range(300, 100), y => Enumerable.Range(0, picture.Width).Any(x => picture.GetPixel(x, y).A != 0));
+            }
+        }
+    }
+
+    /// <summary>Additional generator page: loaded with a generator, its editor shows the generator current, limited to five times the continuous current.</summary>
+    [Collection("program")]
+    public class GeneratorPageTests
+    {
+        [Fact]
+        public void PageShowsTheGeneratorCurrent()
+        {
+            ModelClass m = ProgramEnvironment.ModelWithWiredModuleArea();
+            m.ZusatzgeneratorData.Parameter = new GeneratorDb2Calc { Name = "Test generator", AC_RatedPower = 5, AC_RatedVoltage = 230, NumberOfPhases = 1 };
+            var page = new QuareTix.PV.Main.GUI.ucZusatzgenerator("Generator") { Dock = DockStyle.Fill };
+            using (var form = new Form { ClientSize = new System.Drawing.Size(1000, 700) })
+            {
+                form.Controls.Add(page);
+                form.Show();
+
+                // LoadPage stops after the current, at the start settings (ucPrioritaet): their bindings name
+                // their properties with hidden strings (README, What stays out).
+                Assert.IsType<ArgumentException>(Record.Exception(() => page.LoadPage()));
+
+                var editor = page.Controls.Find("neSollstromGeneratorAuswahl", true).Cast<Infragistics.Win.UltraWinEditors.UltraNumericEditor>().Single();
+                Assert.Equal(21.7, editor.Value);
+                Assert.Equal(108.5, editor.MaxValue);
+            }
         }
     }
 
