@@ -328,6 +328,20 @@ namespace QuareTix.PV.Main.Database.Tests
         /// <summary>Closes what the windows raise: plays the user in the tariff editor first (choices, name, Save).</summary>
         private static Timer Clicker<TEditor>(string name, string save, params string[] choices)
         {
+            return PlayUser<TEditor>(form =>
+            {
+                foreach (var choice in choices)
+                {
+                    ((ComboBox)form.Controls.Find(choice, true)[0]).SelectedIndex = 0;
+                }
+                form.Controls.Find(name, true)[0].Text = "Tariff 2016";
+                ((Button)form.Controls.Find(save, true)[0]).PerformClick();
+            });
+        }
+
+        /// <summary>Plays the user in the window of type TEditor, then closes what is open.</summary>
+        private static Timer PlayUser<TEditor>(Action<Form> use)
+        {
             var timer = new Timer { Interval = 100 };
             timer.Tick += (sender, e) =>
             {
@@ -335,12 +349,7 @@ namespace QuareTix.PV.Main.Database.Tests
                 {
                     if (form is TEditor)
                     {
-                        foreach (var choice in choices)
-                        {
-                            ((ComboBox)form.Controls.Find(choice, true)[0]).SelectedIndex = 0;
-                        }
-                        form.Controls.Find(name, true)[0].Text = "Tariff 2016";
-                        ((Button)form.Controls.Find(save, true)[0]).PerformClick();
+                        use(form);
                     }
                     form.Close();
                 }
@@ -409,25 +418,6 @@ namespace QuareTix.PV.Main.Database.Tests
             AddFavourAndDelete<ProductionTariffViewModel, GUI.FormProductionTariff>(false, "textBoxName", "buttonSave", "comboBoxCountry");
         }
 
-        /// <summary>Plays the user in the feed-in tariff window, then closes what is open.</summary>
-        private static Timer TariffWindow(Action<Form> use)
-        {
-            var timer = new Timer { Interval = 100 };
-            timer.Tick += (sender, e) =>
-            {
-                foreach (var form in Application.OpenForms.Cast<Form>().ToList())
-                {
-                    if (form is GUI.FormProductionTariff)
-                    {
-                        use(form);
-                    }
-                    form.Close();
-                }
-            };
-            timer.Start();
-            return timer;
-        }
-
         /// <summary>
         /// A feed-in tariff of two bands, opened from the tariff list in its window (PVDBViewLoader.EditProductionTarif):
         /// the grid shows each band's rate and share, and a rate and valid-from date changed there are saved and shown again, with the payout duration kept.
@@ -449,7 +439,7 @@ namespace QuareTix.PV.Main.Database.Tests
                 var tariffs = new View<ListableItemViewModel>();
                 new DbListableItemPresenter<ProductionTariffViewModel>(tariffs, new PVDBViewLoader(), service, new DbListableItemPresenterConfiguration(), Guid.Empty).Initialize();
                 tariffs.ViewModel.SelectedItem = tariff.ID;
-                using (TariffWindow(window =>
+                using (PlayUser<GUI.FormProductionTariff>(window =>
                 {
                     read(window);
                     grid(window).Rows[1].Cells[1].Value = 0.15;
@@ -459,7 +449,7 @@ namespace QuareTix.PV.Main.Database.Tests
                 {
                     tariffs.ViewModel.EditItem.Execute(null);
                 }
-                using (TariffWindow(window => { read(window); shown.Add(window.Controls.Find("dateTimeValidFrom", true)[0].Text); shown.Add(window.Controls.Find("numericPayoutDuration", true)[0].Text); }))
+                using (PlayUser<GUI.FormProductionTariff>(window => { read(window); shown.Add(window.Controls.Find("dateTimeValidFrom", true)[0].Text); shown.Add(window.Controls.Find("numericPayoutDuration", true)[0].Text); }))
                 {
                     tariffs.ViewModel.EditItem.Execute(null);
                 }
