@@ -52,7 +52,6 @@ namespace Infragistics.Win.UltraWinEditors
         private NumericType numericType;
         private string maskInput;
         private UIElementBorderStyle borderStyle;
-        private bool settingText;
 
         public UltraNumericEditorBase()
         {
@@ -171,9 +170,7 @@ namespace Infragistics.Win.UltraWinEditors
                 double d = Convert.ToDouble(value, CultureInfo.InvariantCulture);
                 text = dec < 0 ? d.ToString(CultureInfo.CurrentCulture) : d.ToString("F" + dec, CultureInfo.CurrentCulture);
             }
-            settingText = true;
             base.Text = text;
-            settingText = false;
         }
 
         /// <summary>Takes over the typed text; false when it is no number or out of range.</summary>
