@@ -150,6 +150,51 @@ namespace QuareTix.PV.Main.Database.Tests
             }
         }
 
+        /// <summary>
+        /// The PV module editor (PVDBViewLoader.LoadPVModuleEditView): its general data list the certificates by name;
+        /// Add and Remove move them between the lists, and OK saves the module's certificates.
+        /// </summary>
+        [Fact]
+        public void CertificatesMovedInTheModuleEditorAreSaved()
+        {
+            using (var context = IoCFactory.Resolve<PvDbContext>())
+            {
+                context.CertificateSet.AddObject(new Certificate { ID = Guid.NewGuid(), Description = "IEC 61215" });
+                context.CertificateSet.AddObject(new Certificate { ID = Guid.NewGuid(), Description = "IEC 61730" });
+                // The editor's OK needs every numeric field filled.
+                var module = context.Products.OfType<Products_PVModule>().Single(p => p.ID == moduleId);
+                module.IAM = 0.05;
+                module.OutputpowerCoefficient = -0.43;
+                module.RedEff200 = 0;
+                context.SaveChanges();
+            }
+            var shown = new List<string>();
+            using (PlayUser<GUI.FormProductEdit>(form =>
+            {
+                Func<string, ListBox> list = name => (ListBox)form.Controls.Find(name, true)[0];
+                Action<string, int, string> move = (name, index, button) =>
+                {
+                    list(name).SelectedIndex = index;
+                    ((Button)form.Controls.Find(button, true)[0]).PerformClick();
+                };
+                shown.AddRange(list("ListBoxProducts").Items.Cast<object>().Select(list("ListBoxProducts").GetItemText));
+                move("ListBoxProducts", 1, "btnAdd");
+                move("ListBoxProducts", 0, "btnAdd");
+                move("ListBoxCertificates", 0, "btnRem");
+                shown.AddRange(new[] { "ListBoxProducts", "ListBoxCertificates" }.Select(name => list(name).GetItemText(list(name).Items[0])));
+                ((Button)form.Controls.Find("buttonOK", true)[0]).PerformClick();
+            }))
+            {
+                new PVDBViewLoader().LoadPVModuleEditView(false, moduleId);
+            }
+
+            Assert.Equal(new[] { "IEC 61215", "IEC 61730", "IEC 61730", "IEC 61215" }, shown);
+            using (var context = IoCFactory.Resolve<PvDbContext>())
+            {
+                Assert.Equal(new[] { "IEC 61215" }, context.ProductCertificateSet.Where(c => c.Products.ID == moduleId).Select(c => c.Certificates.Description));
+            }
+        }
+
         [Fact]
         public void MppVoltageAboveOpenCircuitVoltageIsRefused()
         {
@@ -482,6 +527,44 @@ namespace QuareTix.PV.Main.Database.Tests
                 Assert.Equal("Enter", stored.Company);
                 Assert.True(stored.IsUserDefined);
                 Assert.Equal(4.5, stored.AC_RatedPower);
+            }
+        }
+
+        /// <summary>
+        /// The generator editor (PVDBViewLoader.LoadGeneratorEditView) shows the generator's fuel and the phase counts
+        /// by name; a phase count picked there is saved with OK.
+        /// </summary>
+        [Fact]
+        public void PhaseCountPickedInTheGeneratorEditorIsSaved()
+        {
+            var id = new ProductRepository3<Products_Generator>(new Favorites(), null, DBProductTypeInfo.GeneratorId, null).NewProduct(Guid.Empty).ID;
+            using (var context = IoCFactory.Resolve<PvDbContext>())
+            {
+                // The fuel the editor lists (the template's diesel row is another one).
+                var fuel = new FuelNames().Keys.Single();
+                context.Products.OfType<Products_Generator>().Single(p => p.ID == id).Fuels = context.Fuels.Single(f => f.ID == fuel);
+                context.SaveChanges();
+            }
+            var shown = new List<string>();
+            using (PlayUser<GUI.FormProductEdit>(form =>
+            {
+                var editor = (GUI.UserControlGeneratorEdit)QuareTix.Common.Forms.GuiConfig.GetAllControlsFromType(form, typeof(GUI.UserControlGeneratorEdit)).Single();
+                Func<string, ComboBox> box = name => (ComboBox)editor.GetType().GetField(name, System.Reflection.BindingFlags.NonPublic | System.Reflection.BindingFlags.Instance).GetValue(editor);
+                shown.Add(box("comboBoxFuel").Text);
+                shown.AddRange(box("comboBoxNumberOfPhases").Items.Cast<object>().Select(box("comboBoxNumberOfPhases").GetItemText));
+                editor.ActivePage = 1;
+                box("comboBoxNumberOfPhases").Focus();
+                box("comboBoxNumberOfPhases").SelectedIndex = 0;
+                ((Button)form.Controls.Find("buttonOK", true)[0]).PerformClick();
+            }))
+            {
+                new PVDBViewLoader().LoadGeneratorEditView(false, id);
+            }
+
+            Assert.Equal(new[] { "Diesel", "1 phase", "2 phases", "3 phases" }, shown);
+            using (var context = IoCFactory.Resolve<PvDbContext>())
+            {
+                Assert.Equal(1, context.Products.OfType<Products_Generator>().Single(p => p.ID == id).NumberOfPhases);
             }
         }
 

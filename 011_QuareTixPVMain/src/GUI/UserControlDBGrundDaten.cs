@@ -133,8 +133,8 @@ namespace QuareTix.PV.Main.GUI
             {
                 // Under Mono a BindingSource over an empty dictionary throws.
                 ListBoxProducts.DataSource = new BindingSource(ViewModel.AvailableCertificates, null);
-                ListBoxProducts.DisplayMember = "Name";
-                ListBoxProducts.ValueMember = "ID";
+                ListBoxProducts.DisplayMember = "Value";
+                ListBoxProducts.ValueMember = "Key";
             }
 
             UpdateCertificates();
@@ -178,8 +178,8 @@ namespace QuareTix.PV.Main.GUI
             ListBoxCertificates.DataSource = null;
             if (ViewModel.SelectedCertificates.Count != 0)
             {
-                ListBoxCertificates.DisplayMember = "Name";
-                ListBoxCertificates.ValueMember = "ID";
+                ListBoxCertificates.DisplayMember = "Value";
+                ListBoxCertificates.ValueMember = "Key";
 
                 SelectedBindingSource = new BindingSource(ViewModel.SelectedCertificates, null);
                 ListBoxCertificates.DataSource = SelectedBindingSource;
@@ -188,8 +188,8 @@ namespace QuareTix.PV.Main.GUI
             ListBoxProducts.DataSource = null;
             if (ViewModel.AvailableCertificates.Count != 0)
             {
-                ListBoxProducts.DisplayMember = "Name";
-                ListBoxProducts.ValueMember = "ID";
+                ListBoxProducts.DisplayMember = "Value";
+                ListBoxProducts.ValueMember = "Key";
                 ListBoxProducts.DataSource = new BindingSource(ViewModel.AvailableCertificates, null);
             }
         }

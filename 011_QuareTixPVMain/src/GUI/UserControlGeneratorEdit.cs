@@ -210,10 +210,10 @@ namespace QuareTix.PV.Main.GUI
             this.DataBindings.Add(new Binding("ActivePage", this.ViewModel, propertyName));
 
             this.comboBoxFuel.DataSource = new BindingSource(this.ViewModel.AvailableFuels, null);
-            this.comboBoxFuel.DisplayMember = "Name";
-            this.comboBoxFuel.ValueMember = "Value";
+            this.comboBoxFuel.DisplayMember = "Value";
+            this.comboBoxFuel.ValueMember = "Key";
             // SelectedValue is set after DataSource, DisplayMember and ValueMember, so the match
-            // is made against the Value member of the fuel items.
+            // is made against the Key member of the fuel items.
             this.comboBoxFuel.SelectedValue = this.ViewModel.SelectedFuelID;
 
             propertyName = this.ViewModel.FieldName(x => x.AC_RatedVoltage);
@@ -234,8 +234,8 @@ namespace QuareTix.PV.Main.GUI
 
             this.comboBoxNumberOfPhases.Tag = propertyName;
             this.comboBoxNumberOfPhases.DataSource = new BindingSource(this.ViewModel.AvailablePhases, null);
-            this.comboBoxNumberOfPhases.DisplayMember = "Caption";
-            this.comboBoxNumberOfPhases.ValueMember = "Value";
+            this.comboBoxNumberOfPhases.DisplayMember = "Value";
+            this.comboBoxNumberOfPhases.ValueMember = "Key";
             // During setup this assignment also raises SelectedValueChanged. The handler ignores
             // it because the combo box is not focused.
             this.comboBoxNumberOfPhases.SelectedValue = this.ViewModel.NumberOfPhases;
