@@ -66,17 +66,16 @@ namespace QuareTix.PV.Main.Cable
 				{
 					int h = aKabel.Wechselrichter.Haeufigkeit;
 					string invPhases = string.Format(Properties.Resources.RS_Phasig, aKabel.Wechselrichter.Inverter.NumberOfPhases);
-					string unitM = Properties.Resources.RS_m;
 
-					AddToDict(dict, aKabel.KabelMaterialAC + " " + aKabel.QuerschnittAc.Value.ToInvString() + " mm² " + invPhases, aKabel.KabellaengeAc.Value * h);
+					AddToDict(dict, "0|" + aKabel.QuerschnittAc.Value.ToInvString() + "|" + aKabel.KabelMaterialAC + " " + invPhases, aKabel.KabellaengeAc.Value * h);
 
 					foreach (var mppKabel in aKabel.MppKabelListe)
 					{
 						// Linked and unlinked strands are added under the same key, so they sum
 						// into one length per material and cross-section.
-						AddToDict(dict, mppKabel.DCKabelMaterial + " " + mppKabel.QuerschnittDc.Value.ToInvString() + " mm² " + unitM, mppKabel.KabellaengeDc.Value * mppKabel.AnzahlVerknuepfterStraenge * h);
-						AddToDict(dict, mppKabel.DCKabelMaterial + " " + mppKabel.QuerschnittDc.Value.ToInvString() + " mm² " + unitM, mppKabel.KabellaengeDc.Value * mppKabel.AnzahlUnverknuepfterStraenge * h);
-						AddToDict(dict, mppKabel.StringKabelMaterial + " " + mppKabel.QuerschnittString.Value.ToInvString() + " mm² " + unitM, mppKabel.GesamtlaengeUeberAlleStrings * h);
+						AddToDict(dict, "1|" + mppKabel.QuerschnittDc.Value.ToInvString() + "|" + mppKabel.DCKabelMaterial, mppKabel.KabellaengeDc.Value * mppKabel.AnzahlVerknuepfterStraenge * h);
+						AddToDict(dict, "1|" + mppKabel.QuerschnittDc.Value.ToInvString() + "|" + mppKabel.DCKabelMaterial, mppKabel.KabellaengeDc.Value * mppKabel.AnzahlUnverknuepfterStraenge * h);
+						AddToDict(dict, "1|" + mppKabel.QuerschnittString.Value.ToInvString() + "|" + mppKabel.StringKabelMaterial, mppKabel.GesamtlaengeUeberAlleStrings * h);
 					}
 				}
 
