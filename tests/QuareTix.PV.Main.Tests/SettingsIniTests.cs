@@ -1,5 +1,6 @@
 using System;
 using System.IO;
+using QuareTix.PV.Main.DB;
 using QuareTix.PV.Main.ProgramConfiguration;
 using QuareTix.PV.Main.Units;
 using Xunit;
@@ -12,14 +13,18 @@ namespace QuareTix.PV.Main.Tests
     {
         private readonly string _dir = Path.Combine(Path.GetTempPath(), "qtpv-ini-" + Guid.NewGuid().ToString("N"));
 
-        [Fact]
-        public void SavedSettingsAreReadBackFromTheIni()
+        /// <summary>A fresh ini in its own folder, as at the first start.</summary>
+        public SettingsIniTests()
         {
             Directory.CreateDirectory(_dir);
             ConfigInfo.IniDefaultPath = Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "config", "QuareTixPV.ini");
             ConfigInfo.IniPath = Path.Combine(_dir, "QuareTixPV.ini");
             IniObj.SaveIni();
+        }
 
+        [Fact]
+        public void SavedSettingsAreReadBackFromTheIni()
+        {
             var ini = IniObj.Instance;
             ini.UserData.Unternehmen = "Sonnenhof GmbH";
             ini.UserData.EMail = "info@sonnenhof.example";
@@ -42,6 +47,36 @@ namespace QuareTix.PV.Main.Tests
             Assert.True(read.Results.SaveHourlySimulationResults);
             Assert.Equal(unitSystem, read.UserUnitSystem);
             Assert.Equal(_dir, read.Projekte);
+        }
+
+        [Fact]
+        public void FavouritesAreReadBackFromTheIni()
+        {
+            Guid maker = Guid.NewGuid(), module = Guid.NewGuid();
+
+            // As the product lists and the fast selection do: each change writes the ini.
+            var favorites = new Favorites();
+            favorites.AddProduct(maker, module);
+            favorites.OnlyWithFavoritesPvModule = true;
+            favorites.WriteToConfigFile();
+
+            IniObj.SaveIni();
+            var read = new Favorites();
+
+            Assert.True(read.IsCompanyInFavorites(maker));
+            Assert.True(read.IsProductInFavorites(module));
+            Assert.True(read.OnlyWithFavoritesPvModule);
+        }
+
+        [Fact]
+        public void ChosenLanguageIsReadBackFromTheIni()
+        {
+            // What the main menu's language item sets (LanguageList.SetLanguage).
+            IniObj.Instance.LanguageTag = "pl";
+            IniObj.Instance.Save();
+
+            IniObj.SaveIni();
+            Assert.Equal("pl", IniObj.Instance.LanguageTag);
         }
 
         public void Dispose()

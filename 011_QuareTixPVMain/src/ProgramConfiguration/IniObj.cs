@@ -171,7 +171,7 @@ namespace QuareTix.PV.Main.ProgramConfiguration
           foreach( var subElem in elem.Elements() )
             {
             this.loadSection( subElem );
-            if( subElem.Name == IniTypes.MeteoSchnittstelleName || subElem.Name == IniTypes.LegacyUnitSetting )
+            if( subElem.Name == IniTypes.MeteoSchnittstelleName || subElem.Name == IniTypes.LegacyUnitSetting || subElem.Name == IniTypes.LooknFeelName )
               {
               this.loadLanguage( subElem );
               }
@@ -257,7 +257,7 @@ namespace QuareTix.PV.Main.ProgramConfiguration
           foreach( var subElem in elem.Elements() )
             {
             this.loadSection( subElem );
-            if( subElem.Name == IniTypes.MeteoSchnittstelleName || subElem.Name == IniTypes.LegacyUnitSetting )
+            if( subElem.Name == IniTypes.MeteoSchnittstelleName || subElem.Name == IniTypes.LegacyUnitSetting || subElem.Name == IniTypes.LooknFeelName )
               {
               this.loadLanguage( subElem );
               }

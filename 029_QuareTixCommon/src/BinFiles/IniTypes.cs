@@ -24,7 +24,7 @@ namespace QuareTix.Common.BinFiles
         public const string DbSearchResultName = "DbSearchResult";
         public const string DrawingFrameName = "DrawingFrame";
         public const string EMailName = "EMail";
-        public const string FavoritesName = "Favorites";
+        public const string FavoritesName = "Favoritenverwaltung";
         public const string FensterGroesseXName = "FensterGroesseX";
         public const string FensterGroesseYName = "FensterGroesseY";
         public const string FensterMaxName = "FensterMax";
