@@ -179,15 +179,15 @@ namespace QuareTix.PV.Main.GUI
                     QuareTix.PV.Main.Properties.Resources.RS_Dez
                 }
             );
-            // Binds the editor to the TotalHours of the model's target autonomy time, so the value
-            // shown and edited is in hours. The limits set next come from the same model and
+            // Binds the editor to the Value of the model's target autonomy time, so the value
+            // shown and edited is in days. The limits set next come from the same model and
             // replace the designer limits of 0.5 and 100.
-            this.numAutonomyTime.DataBindings.Add("Value", this._inverterConfigViewModel.SollAutonomieZeit, "TotalHours");
-            // The combo index is bound to the model's design window index, so the order of the
+            this.numAutonomyTime.DataBindings.Add("Value", this._inverterConfigViewModel.SollAutonomieZeit, "Value");
+            // The combo index is bound to the model's design window value, so the order of the
             // items added above is the contract: 0 is the year, 1 the worst month, and 2 to 13 are
             // January to December. The binding is added after the items so that the bound index
             // has an item to select.
-            this.cmbDesignPeriod.DataBindings.Add("SelectedIndex", this._inverterConfigViewModel.Auslegungsfenster, "Index");
+            this.cmbDesignPeriod.DataBindings.Add("SelectedIndex", this._inverterConfigViewModel.Auslegungsfenster, "Value");
             this.numAutonomyTime.MaxValue = this._inverterConfigViewModel.SollAutonomieZeit.Max.RoundToDouble();
             this.numAutonomyTime.MinValue = this._inverterConfigViewModel.SollAutonomieZeit.Min.RoundToDouble();
             this.numAutonomyTime.MaskInput = "nn:nn";

@@ -160,12 +160,12 @@ namespace QuareTix.PV.Main.GUI
             // Gelstungsdatum ab
             dataGridView.Columns[1].Name = "validFrom";
             dataGridView.Columns[1].HeaderText = Properties.Resources.RS_GueltigAb;
-            dataGridView.Columns[1].DataPropertyName = "ValidFrom";
+            dataGridView.Columns[1].DataPropertyName = "InUseFrom";
 
             // Gültigkeitsdatum bis
             dataGridView.Columns[2].Name = "validTo";
             dataGridView.Columns[2].HeaderText = Properties.Resources.RS_GueltigBis;
-            dataGridView.Columns[2].DataPropertyName = "ValidTo";
+            dataGridView.Columns[2].DataPropertyName = "InUseUntil";
 
             dataGridView.DataSource = prodList;
 
