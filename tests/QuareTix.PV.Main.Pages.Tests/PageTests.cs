@@ -480,4 +480,79 @@ namespace QuareTix.PV.Main.Pages.Tests
             }
         }
     }
+
+    /// <summary>Off-grid cluster configuration (FormClusterkonfig): its battery step shows the model's autonomy time and design period and takes their edits.</summary>
+    [Collection("program")]
+    public class ClusterConfigurationTests
+    {
+        [Fact]
+        public void BatteryStepShowsAndEditsAutonomyTimeAndDesignPeriod()
+        {
+            ModelClass m = ProgramEnvironment.Model();
+            m.Clusterkonfiguration.SollAutonomieZeit.Value = 3;
+            m.Clusterkonfiguration.Auslegungsfenster.Value = 4;
+            var inverter = new BatterieInvDb2Calc { Name = "Test battery inverter" };
+            // As FormClusterkonfig builds it, with the inverter step's choice; its controller is used only by the calculation button.
+            var step = new QuareTix.PV.Main.GUI.ucBatterieAuswahl(null, new System.Collections.Generic.List<Cluster.Cluster> { new Cluster.Cluster(1, inverter, 1, 1, null, 1, 1) }, m.Clusterkonfiguration);
+            using (var form = new Form { ClientSize = new System.Drawing.Size(800, 600) })
+            {
+                form.Controls.Add(step);
+                form.Show();
+                var autonomy = (Infragistics.Win.UltraWinEditors.UltraNumericEditor)step.Controls.Find("epJQsXSfPo0", true).Single();
+                var period = (ComboBox)step.Controls.Find("jQAQs6pJxcu", true).Single();
+                Assert.Equal(3.0, autonomy.Value);
+                Assert.Equal(4, period.SelectedIndex);
+
+                autonomy.Focus();
+                autonomy.Text = "5";
+                period.Focus();
+                period.SelectedIndex = 1;
+                autonomy.Focus();
+
+                Assert.Equal(5.0, m.Clusterkonfiguration.SollAutonomieZeit.Value);
+                Assert.Equal(1, m.Clusterkonfiguration.Auslegungsfenster.Value);
+            }
+        }
+    }
+
+    /// <summary>Economy page: the feed-in tariff grid shows the tariff's period of use, and an edited start moves its end.</summary>
+    [Collection("program")]
+    public class EconomyPageTests
+    {
+        [Fact]
+        public void TariffGridShowsTheEditedStartAndTheEndItGives()
+        {
+            ModelClass m = ProgramEnvironment.ModelWithWiredModuleArea();
+            m.EconomyModel.SetTariffGueltigkeitAsInebtriebnahmeDatum = false;
+            var tariff = m.ProductionTariffList.ProductionTariffModels[0];
+            var page = new QuareTix.PV.Main.GUI.ucEconomy("Economy") { Dock = DockStyle.Fill };
+            using (var form = new Form { ClientSize = new System.Drawing.Size(1000, 700) })
+            {
+                form.Controls.Add(page);
+                form.Show();
+                page.LoadPage();
+                var grid = (DataGridView)page.Controls.Find("dgvProductionTariffs", true).Single();
+                Assert.Equal(new object[] { tariff.InUseFrom, tariff.InUseUntil }, new[] { grid.Rows[0].Cells[1].Value, grid.Rows[0].Cells[2].Value });
+
+                // The user clicks the "valid from" cell, types a date and clicks the tariff name.
+                Click(grid, 1);
+                grid.EditingControl.Text = new DateTime(2027, 3, 15).ToShortDateString();
+                Click(grid, 0);
+
+                Assert.Equal(new DateTime(2027, 3, 15), tariff.InUseFrom);
+                // A German feed-in tariff is paid for 20 years and to the end of the year.
+                Assert.Equal(new object[] { new DateTime(2027, 3, 15), new DateTime(2047, 12, 31) }, new[] { grid.Rows[0].Cells[1].Value, grid.Rows[0].Cells[2].Value });
+            }
+        }
+
+        private static void Click(DataGridView grid, int column)
+        {
+            var cell = grid.GetCellDisplayRectangle(column, 0, false);
+            XWindows.Click(grid.Handle, cell.X + 5, cell.Y + 5);
+            for (int i = 0; i < 10; i++)
+            {
+                Application.DoEvents();
+            }
+        }
+    }
 }
