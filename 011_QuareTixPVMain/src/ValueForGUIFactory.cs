@@ -37,7 +37,7 @@ namespace QuareTix.PV.Main
                 return new ValueForGui<T>(_ => Resources.RS_BearbeiterIn) { Id = Id };
             else if (Id == GUIValueIds.InbetriebnahmeDatum)
                 return new ValueForGui<T>(_ => Resources.RS_DatumInbetriebnahme,
-                                          _=>Resources.RS_Inbetriebnahme) { Id = Id , Value = (T)Convert.ChangeType(DateTime.Now - DateTime.Now.TimeOfDay,typeof(T))};
+                                          _=>Resources.RS_Inbetriebnahme) { Id = Id , Value = (T)Convert.ChangeType(DateTime.Today,typeof(T))};
             else if (Id == GUIValueIds.Projektbeschreibung)
                 return new ValueForGui<T>(_=>Resources.RS_Projektbeschreibung) { Id = Id };
             else if (Id == GUIValueIds.Projektabbildung)
