@@ -459,6 +459,42 @@ namespace QuareTix.PV.Main.Pages.Tests
         }
     }
 
+    /// <summary>
+    /// Battery system page: its fast selection (stored procedure Parameter_fastDS2_PvBatterySystem) preselects the
+    /// shipped database's default system; choosing it hands the system's values and battery to the model.
+    /// </summary>
+    [Collection("program")]
+    public class BatterySystemPageTests
+    {
+        [Fact]
+        public void PageSelectsTheDefaultSystemAndChoosingItTakesItsBattery()
+        {
+            // The page's error check reads the plant's inverter.
+            ModelClass m = ProgramEnvironment.ModelWithWiredModuleArea();
+            var page = new QuareTix.PV.Main.GUI.ucBatterySystem("Batteriesystem") { Dock = DockStyle.Fill };
+            // The status panel the program gives its pages (Program.RunMainWindow).
+            var reporter = (IStatusReporter)Activator.CreateInstance(typeof(ModelClass).Assembly.GetType("QuareTix.PV.Main.WorkflowManager.TiefeSeitenanzeige"), true);
+            page.StatusInterface = new QuareTix.PV.Main.WorkflowManager.StatusPanel(reporter);
+            using (var form = new Form { ClientSize = new System.Drawing.Size(1000, 700) })
+            {
+                form.Controls.Add(page);
+                form.Show();
+
+                page.LoadPage();
+
+                var selection = page.Controls.Find("UserControlBatSystemSelection", true).Cast<IDbEditView<DbFastselectionViewModel>>().Single().ViewModel;
+                Assert.Equal(DBQuareTixDefaults.BatSystem, selection.SelectedDataset2Id);
+                Assert.Equal("QuareTix", selection.FilteredDatasets1[selection.SelectedDataset1Id]);
+                // As the model box does when the user picks the system.
+                selection.OnAvailableDatsets2Changed.Execute(null);
+                Assert.Equal("Standard battery system 2 kW", m.BatterySystem.SystemName.Value);
+                Assert.Equal(2000, m.BatterySystem.NominalPower.Value);
+                Assert.Equal(DBQuareTixDefaults.Bat, m.BatterySystem.BatteryType.ID);
+                Assert.Equal(2, m.BatterySystem.NumberOfBatteriesInSeries);
+            }
+        }
+    }
+
     /// <summary>Cable page: loaded with a module area wired to an inverter, its sections show that plant's cables.</summary>
     [Collection("program")]
     public class CablePageTests

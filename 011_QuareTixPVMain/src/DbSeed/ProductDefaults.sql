@@ -1,7 +1,8 @@
 -- Default products and countries of the shipped product database (config/PVSol50.pvsdat), under the ids the program
--- looks for (QuareTix.Common.DBQuareTixDefaults): the company, a PV module with its cell type and an
--- inverter with one MPP tracker, so that a new project gets its module and inverter. Plain example
--- values; powers in kW, lengths in m, as the program reads them.
+-- looks for (QuareTix.Common.DBQuareTixDefaults): the company, a PV module with its cell type, an
+-- inverter with one MPP tracker and a battery system, so that a new project gets its module and inverter
+-- and the battery system page its system. Plain example values; powers in kW (battery products: W),
+-- lengths in m, as the program reads them.
 INSERT INTO [Company] ([ID], [IsUserDefined], [Version], [Name], [UpdatedAt], [CreatedAt], [ShortName], [CreatedBy])
 VALUES ('5d0c3a6e-2f41-4b8a-9c1e-7a2b4f6d8e01', 0, 1, 'QuareTix', '2026-01-01 00:00:00', '2026-01-01 00:00:00', 'QuareTix', 'QuareTix');
 INSERT INTO [PV_CellType] ([ID], [CellType], [Position], [UpdatedAt])
@@ -37,6 +38,52 @@ INSERT INTO [InvEfficiencyPoint] ([ID], [EtaX], [EtaY], [FK_InvEfficiencyPoints_
   ('5d0c3a6e-2f41-4b8a-9c1e-7a2b4f6d8e46', 30, 96.5, '5d0c3a6e-2f41-4b8a-9c1e-7a2b4f6d8e04'),
   ('5d0c3a6e-2f41-4b8a-9c1e-7a2b4f6d8e44', 50, 97.0, '5d0c3a6e-2f41-4b8a-9c1e-7a2b4f6d8e04'),
   ('5d0c3a6e-2f41-4b8a-9c1e-7a2b4f6d8e45', 100, 96.5, '5d0c3a6e-2f41-4b8a-9c1e-7a2b4f6d8e04');
+
+-- The default battery system with the battery and battery inverter it is made of: lead-acid 12 V
+-- blocks (6 cells of 2 V, 100 Ah at 10 h) on a 2 kW inverter for 24 V. Lookups of the battery:
+-- lead-acid, solar battery, closed, tubular plate, "Norm 1". Capacity points: discharge time in h,
+-- capacity in Ah; efficiencies as fractions.
+INSERT INTO [Product] ([ID], [Version], [Name], [CreatedBy], [CreatedAt], [UpdatedAt], [IsUserDefined], [ShortName], [Discontinued], [IsCorrupted], [FK_Products_CompanyID_ID], [FK_Products_ProductTypeID_ID])
+VALUES ('5d0c3a6e-2f41-4b8a-9c1e-7a2b4f6d8e05', 1, 'Standard battery 12 V 100 Ah', 'QuareTix', '2026-01-01 00:00:00', '2026-01-01 00:00:00', 0, 'STD 12-100', 0, 0, '5d0c3a6e-2f41-4b8a-9c1e-7a2b4f6d8e01', '21b5dc99-fe8a-4e6f-94b0-c94b7571c983');
+INSERT INTO [Products_PVBattery] ([ID], [ChargeEfficiency], [DischargeEfficiency], [Selfdischarge], [RatedVoltage], [InternalResistance],
+  [Length], [Width], [Height], [Weight], [LifeCycles], [NumberOfCellsSerie],
+  [Products_PVBatteryBatteryTypes_ID], [Products_PVBatteryBatteryConstructions_ID], [Products_PVBatteryBatteryApplications_ID],
+  [Products_PVBatteryBatteryNorms_ID], [Products_PVBatteryBatteryFenceConstructions_ID])
+VALUES ('5d0c3a6e-2f41-4b8a-9c1e-7a2b4f6d8e05', 0.93, 0.93, 0.03, 2, 0.005,
+  0.33, 0.17, 0.22, 30, 1200, 6,
+  '32bbbdef-65db-447a-a73e-9487ebe6a3d7', '97cee3ba-8cc9-40f8-90b7-15e9a30188e1', '2e8b7849-2e5c-450c-a06f-49d286b0c970',
+  '8655cd94-3313-43d0-b1fe-7fda2e61f633', '3f38815c-d819-4e78-bf11-0fb58b02c5fd');
+INSERT INTO [BatterieCapacityCurrentPoints] ([ID], [Current], [Capacity], [FK_BatterieCapacityCurrentPoints_Products_PVBatteries_ID]) VALUES
+  ('5d0c3a6e-2f41-4b8a-9c1e-7a2b4f6d8e60', 0.1666666667, 20, '5d0c3a6e-2f41-4b8a-9c1e-7a2b4f6d8e05'),
+  ('5d0c3a6e-2f41-4b8a-9c1e-7a2b4f6d8e61', 0.5, 38, '5d0c3a6e-2f41-4b8a-9c1e-7a2b4f6d8e05'),
+  ('5d0c3a6e-2f41-4b8a-9c1e-7a2b4f6d8e62', 1, 51, '5d0c3a6e-2f41-4b8a-9c1e-7a2b4f6d8e05'),
+  ('5d0c3a6e-2f41-4b8a-9c1e-7a2b4f6d8e63', 5, 86, '5d0c3a6e-2f41-4b8a-9c1e-7a2b4f6d8e05'),
+  ('5d0c3a6e-2f41-4b8a-9c1e-7a2b4f6d8e64', 10, 100, '5d0c3a6e-2f41-4b8a-9c1e-7a2b4f6d8e05'),
+  ('5d0c3a6e-2f41-4b8a-9c1e-7a2b4f6d8e65', 100, 130, '5d0c3a6e-2f41-4b8a-9c1e-7a2b4f6d8e05');
+
+INSERT INTO [Product] ([ID], [Version], [Name], [CreatedBy], [CreatedAt], [UpdatedAt], [IsUserDefined], [ShortName], [Discontinued], [IsCorrupted], [FK_Products_CompanyID_ID], [FK_Products_ProductTypeID_ID])
+VALUES ('5d0c3a6e-2f41-4b8a-9c1e-7a2b4f6d8e06', 1, 'Standard battery inverter 2 kW', 'QuareTix', '2026-01-01 00:00:00', '2026-01-01 00:00:00', 0, 'STD BI 2000', 0, 0, '5d0c3a6e-2f41-4b8a-9c1e-7a2b4f6d8e01', 'd6d79834-50af-4765-ba39-9aa43aed240d');
+INSERT INTO [Products_PVInvBidirectional] ([ID], [AC_RatedVoltage], [AC_RatedPower_25C], [AC_MaxGenCurrent], [Batt_MaxInputVoltage], [Batt_MinInputVoltage],
+  [Batt_RatedInputVoltage], [Batt_MaxCurrent], [Consumption_WithoutLast], [Consumption_Standby], [AC_30MinPower], [AC_60MinPower],
+  [MaxNumberParallel1Phase], [MaxNumberParallel2Phase], [MaxNumberParallel3Phase], [AC_RatedVoltageFrom], [AC_RatedVoltageTo])
+VALUES ('5d0c3a6e-2f41-4b8a-9c1e-7a2b4f6d8e06', 230, 2000, 25, 31.2, 16.8,
+  24, 90, 21, 6, 2500, 2250,
+  3, 0, 1, 202, 253);
+INSERT INTO [InvBiDirectEfficiencyPoints] ([ID], [ProductID], [EtaX], [EtaY]) VALUES
+  ('5d0c3a6e-2f41-4b8a-9c1e-7a2b4f6d8e70', '5d0c3a6e-2f41-4b8a-9c1e-7a2b4f6d8e06', 0.05, 0.80),
+  ('5d0c3a6e-2f41-4b8a-9c1e-7a2b4f6d8e71', '5d0c3a6e-2f41-4b8a-9c1e-7a2b4f6d8e06', 0.1, 0.87),
+  ('5d0c3a6e-2f41-4b8a-9c1e-7a2b4f6d8e72', '5d0c3a6e-2f41-4b8a-9c1e-7a2b4f6d8e06', 0.2, 0.91),
+  ('5d0c3a6e-2f41-4b8a-9c1e-7a2b4f6d8e73', '5d0c3a6e-2f41-4b8a-9c1e-7a2b4f6d8e06', 0.5, 0.93),
+  ('5d0c3a6e-2f41-4b8a-9c1e-7a2b4f6d8e74', '5d0c3a6e-2f41-4b8a-9c1e-7a2b4f6d8e06', 1, 0.92);
+
+INSERT INTO [Product] ([ID], [Version], [Name], [CreatedBy], [CreatedAt], [UpdatedAt], [IsUserDefined], [ShortName], [Discontinued], [IsCorrupted], [FK_Products_CompanyID_ID], [FK_Products_ProductTypeID_ID])
+VALUES ('5d0c3a6e-2f41-4b8a-9c1e-7a2b4f6d8e07', 1, 'Standard battery system 2 kW', 'QuareTix', '2026-01-01 00:00:00', '2026-01-01 00:00:00', 0, 'STD BS 2000', 0, 0, '5d0c3a6e-2f41-4b8a-9c1e-7a2b4f6d8e01', '158f2ab5-07e6-4e3f-a4f3-3f3f99aae908');
+INSERT INTO [Products_PVBatterieSystem] ([ID], [BatteryID], [NominalPower], [MaxCharge], [MaxDischarge], [BatteryVoltage], [NumberOfBatteriesParallel],
+  [E0], [E25], [E50], [E75], [E100], [E125], [MaxSoc], [MinSoc], [SocMin], [SocBoostStart], [SocBoostEnd], [SocFloatStart], [SocFullEnd], [SocEqualEnd],
+  [BoostDuration], [DurationFull], [DurationEqualisation], [CycleFull], [CycleEqualisation])
+VALUES ('5d0c3a6e-2f41-4b8a-9c1e-7a2b4f6d8e07', '5d0c3a6e-2f41-4b8a-9c1e-7a2b4f6d8e05', 2000, 2200, 2200, 24, 1,
+  0.8, 0.9, 0.95, 0.97, 0.98, 0.96, 0.95, 0.6, 0.2, 0.8, 0.9, 0.96, 0.97, 1,
+  2, 5, 10, 14, 180);
 
 -- A second maker with a module, so that the module selections have a choice.
 INSERT INTO [Company] ([ID], [IsUserDefined], [Version], [Name], [UpdatedAt], [CreatedAt], [ShortName], [CreatedBy])
