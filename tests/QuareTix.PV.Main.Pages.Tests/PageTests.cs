@@ -73,6 +73,31 @@ namespace QuareTix.PV.Main.Pages.Tests
         }
 
         /// <summary>
+        /// The page as the workflow loads it, on a model whose climate file MeteoSyn knows: the project types are
+        /// listed by name, and the fast selection shows the climate's location (and hands it to the model, whose
+        /// error check needs the wired inverter).
+        /// </summary>
+        [Fact]
+        public void PageListsTheProjectTypesByNameAndTheLocationOfTheClimateFile()
+        {
+            ModelClass m = ProgramEnvironment.ModelWithWiredModuleArea();
+            m.Meteo.SetMeteoFile(ConfigInfo.MeteoDefaultPath);
+            new global::QuareTix.MeteoSynApi.MeteoSynApi().ImportWbv(ConfigInfo.MeteoDefaultPath);
+            var page = new QuareTix.PV.Main.GUI.ucSystem("System") { Dock = DockStyle.Fill };
+            using (var form = new Form { ClientSize = new System.Drawing.Size(1000, 700) })
+            {
+                form.Controls.Add(page);
+                form.Show();
+
+                page.LoadPage();
+
+                var types = page.Controls.Find("comboBoxSystemTyp", true).Cast<ComboBox>().Single();
+                Assert.Equal(((ProjectType)types.SelectedItem).DisplayName, types.Text);
+                Assert.Equal(m.Meteo.MeteoName, page.Controls.Find("comboboxLocations", true).Single().Text);
+            }
+        }
+
+        /// <summary>
         /// The hand-off with MeteoSyn: the climate selection (the full one, by this edition's features) starts the
         /// MeteoSyn program its profile names, as MeteoSyn's installer enters it, and takes the file of the location
         /// chosen there with OK; Cancel leaves the one chosen before. MeteoSyn builds a fresh location database of
@@ -166,7 +191,7 @@ namespace QuareTix.PV.Main.Pages.Tests
         }
     }
 
-    /// <summary>Project data page: ZIP look-up at the geo names service (its loopback stand-in).</summary>
+    /// <summary>Project data page: the page loaded with the project, and the ZIP look-up at the geo names service (its loopback stand-in).</summary>
     [Collection("program")]
     public class ProjectPageTests
     {
@@ -207,6 +232,30 @@ namespace QuareTix.PV.Main.Pages.Tests
 
                 Assert.Equal(string.Empty, city);
                 Assert.Equal(string.Empty, state);
+            }
+        }
+
+        /// <summary>
+        /// The page as the workflow loads it shows the project's description and site address in their formatted text
+        /// editors (its commissioning date runs the error check, which needs the wired inverter).
+        /// </summary>
+        [Fact]
+        public void PageShowsTheDescriptionAndTheAddress()
+        {
+            ModelClass m = ProgramEnvironment.ModelWithWiredModuleArea();
+            m.ProjectData.Projektbeschreibung.Value = "Roof of the barn";
+            m.ProjectData.AnlagenStandort.Anschrift.Value = "Main street 1";
+            var page = new QuareTix.PV.Main.GUI.ucProject("Project") { Dock = DockStyle.Fill };
+            using (var form = new Form { ClientSize = new System.Drawing.Size(1000, 700) })
+            {
+                form.Controls.Add(page);
+                form.Show();
+
+                page.LoadPage();
+
+                // fteDescription and fteAddress, under their designer names.
+                Assert.Equal("Roof of the barn", page.Controls.Find("nk5Qxmj1JCw", true).Single().Text);
+                Assert.Equal("Main street 1", page.Controls.Find("lyKQxYMZCWR", true).Single().Text);
             }
         }
     }

@@ -196,7 +196,7 @@ namespace QuareTix.PV.Main.GUI
             SetOrResetDataBinding(lblEditor, new Binding("Text", Data.Bearbeiterin, "Value"));
             SetOrResetDataBinding(lblProjectNumber, new Binding("Text", Data.Projektnummer, "Value"));
             SetOrResetDataBinding(dteCommissioningDate, new Binding("DateTime", Data.InbetriebnahmeDatum, "Value"));
-            SetOrResetDataBinding(lblDescription, new Binding("FormattedText", Data.Projektbeschreibung, "Value"));
+            SetOrResetDataBinding(lblDescription, new Binding("Text", Data.Projektbeschreibung, "Value"));
             SetOrResetDataBinding(lblImage, new Binding("Image", Data.Projektabbildung, "Value"));
             SetOrResetDataBinding(lblCommissioningDate, new Binding("Text", Data.InbetriebnahmeDatum, "Value"));
 
@@ -209,7 +209,7 @@ namespace QuareTix.PV.Main.GUI
             SetOrResetDataBinding(txtProjectNumber, new Binding("Text", Data.Projektnummer, "Value"));
             txtProjectNumber.NullText = Resources.RS_Geben_Sie_eine_Projektnummer_ein;
 
-            SetOrResetDataBinding(fteDescription, new Binding("FormattedText", Data.Projektbeschreibung, "Value"));
+            SetOrResetDataBinding(fteDescription, new Binding("Value", Data.Projektbeschreibung, "Value"));
 
             SetOrResetDataBinding(lblCountry, new Binding("Text", Data.AnlagenStandort.Country, "Value")); //Countries
 
@@ -227,7 +227,7 @@ namespace QuareTix.PV.Main.GUI
             lblAddress.Text = Resources.RS_Adresse;
 
             // final address display (multi-line)
-            SetOrResetDataBinding(fteAddress, new Binding("FormattedText", Data.AnlagenStandort.Anschrift, "Value"));
+            SetOrResetDataBinding(fteAddress, new Binding("Value", Data.AnlagenStandort.Anschrift, "Value"));
 
             // countries (combobox)
             InitCountries();

@@ -182,7 +182,7 @@ namespace QuareTix.PV.Main.GUI
 
             DisplayMeteoInGui();
             SetOrResetDataBinding(ultraGroupBoxWeather,
-                new System.Windows.Forms.Binding("Value", this.m_clsMeteoModel.GetMeteoValueForGui, "Visible"));
+                new System.Windows.Forms.Binding("Text", this.m_clsMeteoModel.GetMeteoValueForGui, "Caption"));
 
             this.linkLabelMeteoParameter.Visible = ProgramConfiguration.FeatureSettings.Inst.WithMeteoParameter;
             
@@ -611,7 +611,7 @@ namespace QuareTix.PV.Main.GUI
             // comboBoxSystemTyp
             // 
             this.comboBoxSystemTyp.DataSource = this.projectTypeBindingSource;
-            this.comboBoxSystemTyp.DisplayMember = "SystemType.Name";
+            this.comboBoxSystemTyp.DisplayMember = "DisplayName";
             this.comboBoxSystemTyp.FormattingEnabled = true;
             resources.ApplyResources(this.comboBoxSystemTyp, "comboBoxSystemTyp");
             this.comboBoxSystemTyp.Name = "comboBoxSystemTyp";

@@ -46,8 +46,8 @@ namespace QuareTix.PV.Main.GUI.UserControls
                 return;
 
             this.comboboxCountries.DataSource = new BindingSource(ViewModel.Countries, null);
-            this.comboboxCountries.DisplayMember = "Name";
-            this.comboboxCountries.ValueMember = "Id";
+            this.comboboxCountries.DisplayMember = "Value";
+            this.comboboxCountries.ValueMember = "Key";
             // The selection is applied after DataSource, DisplayMember and ValueMember are set,
             // because SelectedValue needs ValueMember to match an item.
             this.comboboxCountries.SelectedValue = ViewModel.SelectedCountryId;
@@ -60,8 +60,8 @@ namespace QuareTix.PV.Main.GUI.UserControls
                 return;
 
             comboboxLocations.DataSource = new BindingSource(ViewModel.Locations, null);
-            comboboxLocations.DisplayMember = "Name";
-            comboboxLocations.ValueMember = "Id";
+            comboboxLocations.DisplayMember = "Value";
+            comboboxLocations.ValueMember = "Key";
             comboboxLocations.SelectedValue = ViewModel.SelectedLoactionId;
         }
 
