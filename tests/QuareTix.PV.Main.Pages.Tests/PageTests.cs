@@ -240,7 +240,7 @@ namespace QuareTix.PV.Main.Pages.Tests
         /// editors (its commissioning date runs the error check, which needs the wired inverter).
         /// </summary>
         [Fact]
-        public void PageShowsTheDescriptionAndTheAddress()
+        public void PageShowsTheDescriptionAndTheAddressAndTakesATypedDescription()
         {
             ModelClass m = ProgramEnvironment.ModelWithWiredModuleArea();
             m.ProjectData.Projektbeschreibung.Value = "Roof of the barn";
@@ -256,6 +256,12 @@ namespace QuareTix.PV.Main.Pages.Tests
                 // fteDescription and fteAddress, under their designer names.
                 Assert.Equal("Roof of the barn", page.Controls.Find("nk5Qxmj1JCw", true).Single().Text);
                 Assert.Equal("Main street 1", page.Controls.Find("lyKQxYMZCWR", true).Single().Text);
+
+                // The user types a new description and leaves the editor.
+                page.Controls.Find("nk5Qxmj1JCw", true).Single().Text = "Roof of the stable";
+                form.ValidateChildren();
+
+                Assert.Equal("Roof of the stable", m.ProjectData.Projektbeschreibung.Value);
             }
         }
     }
