@@ -9,11 +9,13 @@ using QuareTix.PV.Contracts;
 using QuareTix.PV.Contracts.Model;
 using QuareTix.PV.Calculation;
 using QuareTix.PV.Main.Consumption;
+using QuareTix.PV.Main.DB;
 using QuareTix.PV.Main.Meteo;
 using QuareTix.PV.Main.ProgramConfiguration;
 using QuareTix.PV.Main.Project;
 using QuareTix.PV.Main.PvField;
 using QuareTix.PV.Main.Visual3D;
+using QuareTix.PV.Main.WorkflowManager;
 using QuareTix.PV.Serialization1;
 using QuareTix.PV.ViewModels;
 using Xunit;
@@ -163,6 +165,78 @@ namespace QuareTix.PV.Main.Pages.Tests
 
             Assert.Null(wrapper.GetSelectedLocation());
             Assert.False(string.IsNullOrEmpty(wrapper.LastErrorMessage));
+        }
+    }
+
+    /// <summary>
+    /// Main window as the program's start builds it (Program.RunMainWindow), showing its first page, around the test
+    /// plant on a fresh plain model (the other tests leave areas and wirings that would block page changes) as a
+    /// project file brings it: module and inverter of a maker, their data cached for the project save of the first
+    /// page change (the database holds neither), the inverter sized to its two times nine modules.
+    /// </summary>
+    [Collection("program")]
+    public class MainWindowTests : IDisposable
+    {
+        private readonly ModelClass m;
+        private readonly QuareTix.PV.Main.GUI.FormMain form;
+        private readonly UcBtnPanel stepBar;
+        private readonly IStatusReporter status = (IStatusReporter)Activator.CreateInstance(typeof(StatusPanel).Assembly.GetType("QuareTix.PV.Main.WorkflowManager.TiefeSeitenanzeige"), true);
+        private readonly WorkflowController workflow;
+
+        public MainWindowTests()
+        {
+            typeof(ModelClass).GetField("instance", System.Reflection.BindingFlags.NonPublic | System.Reflection.BindingFlags.Static).SetValue(null, null);
+            m = ProgramEnvironment.ModelWithWiredModuleArea();
+            form = new QuareTix.PV.Main.GUI.FormMain(PVDBViewLoader.GetConstraintManager());
+            stepBar = new UcBtnPanel();
+            var inverter = m.InverterData.Verschaltungen[0][0].Inverter.DbInverter;
+            inverter.MaxCurrentDC = 30;
+            inverter.AC_PowerRating = 2.5;
+            inverter.Company = new Company { Name = "Inverter maker" };
+            m.PVModule.ModulfeldSelected.Modul.Company = new Company { Name = "Module maker" };
+            QuareTix.PV.Main.Serialization.Save.AddDbXmlToSaveXmlList(m.PVModule.ModulfeldSelected.Modul.ID, new XElement("Module"));
+            QuareTix.PV.Main.Serialization.Save.AddDbXmlToSaveXmlList(inverter.ID, new XElement("Inverter"));
+            var statusPanel = new StatusPanel(status);
+            form.PnNavigation.Controls.Add(stepBar);
+            form.Pa_Projektstatus.Controls.Add(statusPanel);
+            form.StatusObserver = statusPanel;
+            workflow = new WorkflowController { ButtonPanel = stepBar, MainPresenter = form.Presenter };
+            form.Show();
+            typeof(WorkflowController).GetMethod("ResetMainMethods", System.Reflection.BindingFlags.NonPublic | System.Reflection.BindingFlags.Instance)
+                .Invoke(workflow, new object[] { statusPanel });
+        }
+
+        public void Dispose() => form.Dispose();
+
+        [Fact]
+        public void StatusListsTheSummariesOfTheEnabledPages()
+        {
+            m.SystemData.ID = "032";
+            m.SystemData.EcononmyID = "00";
+
+            workflow.SetPagesForProjectType();
+
+            var content = status.StatusContent;
+            Assert.Equal(new[] { "ProjectView", "DCCableConnectionView", "InverterConnectionView", "EnergyProductionView", "EconomyView" }, content.Keys);
+            Assert.Contains(((Group)content["DCCableConnectionView"][1]).Content, row => row.Text2 == "Test module");
+            Assert.Contains(((Group)content["InverterConnectionView"][1]).Content, row => row.Text2 == "Test inverter");
+        }
+
+        [Fact]
+        public void VariantButtonGoesToTheOffGridEconomyPage()
+        {
+            m.SystemData.ID = "221";
+            m.SystemData.EcononmyID = "02";
+            // The off-grid check lets the page change pass with at least 4.8 kWh of battery energy per kWp.
+            m.Clusterkonfiguration.Clusters[0].AnzahlBatt.Value = 12;
+            workflow.SetPagesForProjectType();
+
+            // LoadPage fills the component table, then stops at its first input: the off-grid values have no caption (ValueForGUIFactory).
+            Record.Exception(() => stepBar.Controls.OfType<Button>().Single(b => "ucEconomyOffGrid".Equals(b.Tag)).PerformClick());
+
+            var page = (QuareTix.PV.Main.GUI.ucEconomyOffGrid)WorkflowSetting.Instance.PageList["ucEconomyOffGrid"];
+            var components = page.Controls.OfType<DataGridView>().Single().Rows.Cast<DataGridViewRow>().Select(row => row.Cells[1].Value);
+            Assert.Equal(new object[] { "Test module", "Test inverter" }, components.Take(2));
         }
     }
 

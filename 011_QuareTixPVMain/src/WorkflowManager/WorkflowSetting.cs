@@ -12,8 +12,9 @@ namespace QuareTix.PV.Main.WorkflowManager
     /// <summary>
     /// The workflow's steps in their order: one MainPageItem per step (PageItemList) and its page
     /// (PageList), both keyed by the page's name (MainPagesEnum, the welcome page "ucWelcome"), which
-    /// is also the tag of its button in UcBtnPanel. Next/previous/first/last step count only the steps
-    /// shown for the current project type.
+    /// is also the tag of its button in UcBtnPanel. A step's ClassName is the name the status panel
+    /// (TiefeSeitenanzeige) summarises its page under, or the page's class name where it has no summary.
+    /// Next/previous/first/last step count only the steps shown for the current project type.
     /// </summary>
     public class WorkflowSetting
     {
@@ -29,18 +30,19 @@ namespace QuareTix.PV.Main.WorkflowManager
             PageList = new Dictionary<string, Page>();
 
             Add(WelcomePage, nameof(ucWelcomePicture), r => Res.RS_Willkommen, c => new ucWelcomePicture(c));
-            Add(nameof(MainPagesEnum.ucSystem), nameof(ucSystem), r => Res.RS_System, c => new ucSystem(c));
-            Add(nameof(MainPagesEnum.ucProject), nameof(ucProject), r => Res.RS_Projektdaten, c => new ucProject(c));
-            Add(nameof(MainPagesEnum.ucVerbrauch), nameof(ucVerbrauch), r => Res.RS_Verbrauch, c => new ucVerbrauch(c));
-            Add(nameof(MainPagesEnum.uc3DVisualization), nameof(uc3DVisualization), r => Res.RS_Design3D, c => new uc3DVisualization(c));
-            Add(nameof(MainPagesEnum.ucPvField), nameof(ucPvField), r => Res.RS_PVModule, c => new ucPvField(c));
-            Add(nameof(MainPagesEnum.ucInverters), nameof(ucInverters), r => Res.RS_Wechselrichter, c => new ucInverters(c), after3D: true);
-            Add(nameof(MainPagesEnum.ucCable), nameof(ucCable), r => Res.RS_Kabel, c => new ucCable(c), after3D: true);
+            Add(nameof(MainPagesEnum.ucSystem), "EconomicalEfficiencyView", r => Res.RS_System, c => new ucSystem(c));
+            Add(nameof(MainPagesEnum.ucProject), "ProjectView", r => Res.RS_Projektdaten, c => new ucProject(c));
+            Add(nameof(MainPagesEnum.ucVerbrauch), "EnergyConsumptionView", r => Res.RS_Verbrauch, c => new ucVerbrauch(c));
+            Add(nameof(MainPagesEnum.uc3DVisualization), "Visual3DView", r => Res.RS_Design3D, c => new uc3DVisualization(c));
+            Add(nameof(MainPagesEnum.ucPvField), "DCCableConnectionView", r => Res.RS_PVModule, c => new ucPvField(c));
+            Add(nameof(MainPagesEnum.ucInverters), "InverterConnectionView", r => Res.RS_Wechselrichter, c => new ucInverters(c), after3D: true);
+            Add(nameof(MainPagesEnum.ucCable), "EnergyProductionView", r => Res.RS_Kabel, c => new ucCable(c), after3D: true);
             Add(nameof(MainPagesEnum.ucPlan), nameof(ucPlan), r => Res.RS_Schaltplan, c => new ucPlan(c), after3D: true);
-            Add(nameof(MainPagesEnum.ucZusatzgenerator), nameof(ucZusatzgenerator), r => Res.RS_Zusatzgenerator, c => new ucZusatzgenerator(c));
-            Add(nameof(MainPagesEnum.ucClusters), nameof(ucClusters), r => Res.RS_Clusters, c => new ucClusters(c));
-            Add(nameof(MainPagesEnum.ucBatterySystem), nameof(ucBatterySystem), r => Res.RS_Batteriesystem, c => new ucBatterySystem(c));
-            Add(nameof(MainPagesEnum.ucEconomy), nameof(ucEconomy), r => Res.RS_Wirtschaftlichkeit, c => new ucEconomy(c));
+            Add(nameof(MainPagesEnum.ucZusatzgenerator), "GeneratorView", r => Res.RS_Zusatzgenerator, c => new ucZusatzgenerator(c));
+            Add(nameof(MainPagesEnum.ucClusters), "ClusterConfigurationView", r => Res.RS_Clusters, c => new ucClusters(c));
+            Add(nameof(MainPagesEnum.ucBatterySystem), "BatterySystemView", r => Res.RS_Batteriesystem, c => new ucBatterySystem(c));
+            Add(nameof(MainPagesEnum.ucEconomy), "EconomyView", r => Res.RS_Wirtschaftlichkeit, c => new ucEconomy(c));
+            Add(nameof(MainPagesEnum.ucEconomyOffGrid), nameof(ucEconomyOffGrid), r => Res.RS_Wirtschaftlichkeit, c => new ucEconomyOffGrid(c));
             Add(nameof(MainPagesEnum.ucResults), nameof(ucResults), r => Res.RS_Ergebnisse, c => new ucResults(c), afterSimulation: true);
             Add(nameof(MainPagesEnum.ucPresentation), nameof(ucPresentation), r => Res.RS_Presentation, c => new ucPresentation(c), afterSimulation: true);
         }
