@@ -217,8 +217,6 @@ namespace QuareTix.PV.Main.Pages.Tests
             var inverter = m.InverterData.Verschaltungen[0][0].Inverter.DbInverter;
             inverter.MaxCurrentDC = 30;
             inverter.AC_PowerRating = 2.5;
-            inverter.Company = new Company { Name = "Inverter maker" };
-            m.PVModule.ModulfeldSelected.Modul.Company = new Company { Name = "Module maker" };
             QuareTix.PV.Main.Serialization.Save.AddDbXmlToSaveXmlList(m.PVModule.ModulfeldSelected.Modul.ID, new XElement("Module"));
             QuareTix.PV.Main.Serialization.Save.AddDbXmlToSaveXmlList(inverter.ID, new XElement("Inverter"));
             var statusPanel = new StatusPanel(status);

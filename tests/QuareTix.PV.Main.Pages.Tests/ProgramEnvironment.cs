@@ -41,16 +41,16 @@ namespace QuareTix.PV.Main.Pages.Tests
             return ModelClass.Instance;
         }
 
-        /// <summary>The plain model with its first module area holding 12 test modules, wired to a test inverter with one MPP tracker.</summary>
+        /// <summary>The plain model with its first module area holding 12 test modules of a maker, wired to a test inverter of a maker with one MPP tracker.</summary>
         public static ModelClass ModelWithWiredModuleArea()
         {
             ModelClass m = Model();
             m.PVModule.SelectedIdx = 0;
             ModuleArea area = m.PVModule.ModulfeldSelected;
             area.Modul = new Products_PVModule { ID = Guid.NewGuid(), Name = "Test module", OpenCircuitVoltage = 40, MPP_Voltage = 32, MPP_Current = 7.8,
-                ShortCircuitCurrent = 8.3, VoltageCoefficient = -130, MaxSysVoltage = 1000, SpecifiedOutputPower = 250 };
+                ShortCircuitCurrent = 8.3, VoltageCoefficient = -130, MaxSysVoltage = 1000, SpecifiedOutputPower = 250, Company = new Company { Name = "Module maker" } };
             area.ModulanzahlDirekteEingabe.Value = 12;
-            var inverter = new Products_PVInvGridConn { ID = Guid.NewGuid(), Name = "Test inverter", MaxInputVoltageDC = 600, AC_PowerRating = 4.6, NumberOfPhases = 3, WithTransformer = false, DC_InputCount = 2 };
+            var inverter = new Products_PVInvGridConn { ID = Guid.NewGuid(), Name = "Test inverter", MaxInputVoltageDC = 600, AC_PowerRating = 4.6, NumberOfPhases = 3, WithTransformer = false, DC_InputCount = 2, Company = new Company { Name = "Inverter maker" } };
             inverter.InvMPP.Add(new InvMPP { ID = Guid.NewGuid(), Postion = 0, MaxCurrentPerMPP_Tracker = 30, MaxPowerPerMPP_Tracker = 10, U_MPP_Min = 100, U_MPP_Max = 1000 });
             m.InverterData.Verschaltungen[0][0].Inverter = new QuareTix.PV.Main.Inverter.InverterWrapper(
                 inverter, new QuareTix.PV.Main.Inverter.ParallelEintrag { new QuareTix.PV.Main.Inverter.Gruppe { 0 } });
