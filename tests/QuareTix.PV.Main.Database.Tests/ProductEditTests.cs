@@ -419,6 +419,37 @@ namespace QuareTix.PV.Main.Database.Tests
         }
 
         /// <summary>
+        /// The feed-in tariff list window (FormListableItem with DbListableItemPresenter, as PVDBViewLoader.LoadProductionTarifView
+        /// builds it) opens on the tariff it holds, and New in its toolbar adds a second tariff that the list then selects.
+        /// </summary>
+        [Fact]
+        public void FeedInTariffListWindowOpensOnItsTariffAndSelectsTheNewOne()
+        {
+            var canada = AddCanada();
+            using (var context = IoCFactory.Resolve<PvDbContext>())
+            {
+                var service = new TariffService(context) { IsDemandTarif = false, TranslatedCountries = new Dictionary<Guid, string> { { canada, "Canada" } } };
+                var tariff = service.GetNewViewModel();
+                service.SaveViewModel(tariff);
+                var window = new GUI.FormListableItem();
+                new DbListableItemPresenter<ProductionTariffViewModel>(window, new PVDBViewLoader(), service, new DbListableItemPresenterConfiguration(), tariff.ID).Initialize();
+                var grid = (Infragistics.Win.UltraWinGrid.UltraGrid)window.Controls.Find("gridItems", true)[0];
+                Func<DataRow> active = () => ((DataRowView)grid.ActiveRow.ListObject).Row;
+                Assert.Equal(tariff.ID, active()["ID"]);
+                // The grid gets its handle, as when the loader shows the window, without the window being open for Clicker to close.
+                _ = grid.Handle;
+
+                using (Clicker<GUI.FormProductionTariff>("textBoxName", "buttonSave", "comboBoxCountry"))
+                {
+                    ((ToolStrip)window.Controls.Find("toolStripGrid", true)[0]).Items["toolBtnNew"].PerformClick();
+                }
+
+                Assert.Equal(2, grid.Rows.Count);
+                Assert.Equal(new object[] { "Tariff 2016", window.ViewModel.SelectedItem }, new[] { active()["Name"], active()["ID"] });
+            }
+        }
+
+        /// <summary>
         /// A feed-in tariff of two bands, opened from the tariff list in its window (PVDBViewLoader.EditProductionTarif):
         /// the grid shows each band's rate and share, and a rate and valid-from date changed there are saved and shown again, with the payout duration kept.
         /// </summary>

@@ -100,7 +100,7 @@ namespace QuareTix.PV.Main.GUI
         {
             foreach (UltraGridRow row in gridItems.Rows)
             {
-                Guid itemId = new Guid((row.ListObject as DataRowView).Row["ExtTableId"].ToString());
+                Guid itemId = new Guid((row.ListObject as DataRowView).Row[nameof(IDbItem.ID)].ToString());
                 if (itemId.Equals(ViewModel.SelectedItem))
                 {
                     gridItems.ActiveRow = row;
@@ -556,7 +556,7 @@ namespace QuareTix.PV.Main.GUI
         {
             // get active row
             UltraGridRow activeRow = gridItems.ActiveRow;
-            ViewModel.SelectedItem = new Guid((activeRow.ListObject as DataRowView).Row["ExtTableId"].ToString());
+            ViewModel.SelectedItem = new Guid((activeRow.ListObject as DataRowView).Row[nameof(IDbItem.ID)].ToString());
         }
 
         private void gridItems_AfterSelectChange(object sender, AfterSelectChangeEventArgs e)
@@ -569,11 +569,11 @@ namespace QuareTix.PV.Main.GUI
             var activeRow = gridItems.ActiveRow;
             if (activeRow != null)
             {
-                ViewModel.SelectedItem = new Guid((activeRow.ListObject as DataRowView).Row["ExtTableId"].ToString());
+                ViewModel.SelectedItem = new Guid((activeRow.ListObject as DataRowView).Row[nameof(IDbItem.ID)].ToString());
                 ViewModel.SelectedItemChanched.Execute(null);
                 setButtonStatus();
                 setFavoritesButtonStatus();
-                ViewModel.SelectedItem = new Guid((activeRow.ListObject as DataRowView).Row["ExtTableId"].ToString());
+                ViewModel.SelectedItem = new Guid((activeRow.ListObject as DataRowView).Row[nameof(IDbItem.ID)].ToString());
 
                 ViewModel.SelectedItemChanched.Execute(null);
                 setFavoritesButtonStatus();
@@ -594,7 +594,7 @@ namespace QuareTix.PV.Main.GUI
         {
             treeListableItems.BeginUpdate();
             var activeRow = gridItems.ActiveRow;
-            ViewModel.SelectedItem = new Guid((activeRow.ListObject as DataRowView).Row["ExtTableId"].ToString());
+            ViewModel.SelectedItem = new Guid((activeRow.ListObject as DataRowView).Row[nameof(IDbItem.ID)].ToString());
             ViewModel.SelectedItemChanched.Execute(null);
             setFavoritesButtonStatus();
             setButtonStatus();
