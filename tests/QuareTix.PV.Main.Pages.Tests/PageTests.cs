@@ -205,7 +205,7 @@ namespace QuareTix.PV.Main.Pages.Tests
         private readonly ModelClass m;
         private readonly QuareTix.PV.Main.GUI.FormMain form;
         private readonly UcBtnPanel stepBar;
-        private readonly IStatusReporter status = (IStatusReporter)Activator.CreateInstance(typeof(StatusPanel).Assembly.GetType("QuareTix.PV.Main.WorkflowManager.TiefeSeitenanzeige"), true);
+        private readonly IStatusReporter status = ProgramEnvironment.StatusReporter();
         private readonly WorkflowController workflow;
 
         public MainWindowTests()
@@ -600,8 +600,7 @@ namespace QuareTix.PV.Main.Pages.Tests
             ModelClass m = ProgramEnvironment.ModelWithWiredModuleArea();
             var page = new QuareTix.PV.Main.GUI.ucBatterySystem("Batteriesystem") { Dock = DockStyle.Fill };
             // The status panel the program gives its pages (Program.RunMainWindow).
-            var reporter = (IStatusReporter)Activator.CreateInstance(typeof(ModelClass).Assembly.GetType("QuareTix.PV.Main.WorkflowManager.TiefeSeitenanzeige"), true);
-            page.StatusInterface = new QuareTix.PV.Main.WorkflowManager.StatusPanel(reporter);
+            page.StatusInterface = new StatusPanel(ProgramEnvironment.StatusReporter());
             using (var form = new Form { ClientSize = new System.Drawing.Size(1000, 700) })
             {
                 form.Controls.Add(page);

@@ -9,6 +9,7 @@ using QuareTix.PV.Main.DB;
 using QuareTix.PV.Main.ProgramConfiguration;
 using QuareTix.PV.Main.PvField;
 using QuareTix.PV.Main.Units;
+using QuareTix.PV.Contracts;
 
 namespace QuareTix.PV.Main.Pages.Tests
 {
@@ -55,6 +56,12 @@ namespace QuareTix.PV.Main.Pages.Tests
             m.InverterData.Verschaltungen[0][0].Inverter = new QuareTix.PV.Main.Inverter.InverterWrapper(
                 inverter, new QuareTix.PV.Main.Inverter.ParallelEintrag { new QuareTix.PV.Main.Inverter.Gruppe { 0 } });
             return m;
+        }
+
+        /// <summary>The status panel's summaries of the pages (TiefeSeitenanzeige, internal), as the program gives them to its StatusPanel.</summary>
+        public static IStatusReporter StatusReporter()
+        {
+            return (IStatusReporter)Activator.CreateInstance(typeof(ModelClass).Assembly.GetType("QuareTix.PV.Main.WorkflowManager.TiefeSeitenanzeige"), true);
         }
 
         /// <summary>Closes the windows the call opens whose type name holds typeName (a message box, a dialog), so that it does not wait for a user.</summary>
