@@ -10,6 +10,7 @@ using QuareTix.PV.Contracts.Model;
 using QuareTix.PV.Calculation;
 using QuareTix.PV.Main.Consumption;
 using QuareTix.PV.Main.DB;
+using QuareTix.PV.Main.EconomyOffGrid;
 using QuareTix.PV.Main.Meteo;
 using QuareTix.PV.Main.ProgramConfiguration;
 using QuareTix.PV.Main.Project;
@@ -254,8 +255,7 @@ namespace QuareTix.PV.Main.Pages.Tests
             m.Clusterkonfiguration.Clusters[0].AnzahlBatt.Value = 12;
             workflow.SetPagesForProjectType();
 
-            // LoadPage fills the component table, then stops at its first input: the off-grid values have no caption (ValueForGUIFactory).
-            Record.Exception(() => stepBar.Controls.OfType<Button>().Single(b => "ucEconomyOffGrid".Equals(b.Tag)).PerformClick());
+            stepBar.Controls.OfType<Button>().Single(b => "ucEconomyOffGrid".Equals(b.Tag)).PerformClick();
 
             var page = (QuareTix.PV.Main.GUI.ucEconomyOffGrid)WorkflowSetting.Instance.PageList["ucEconomyOffGrid"];
             var components = page.Controls.OfType<DataGridView>().Single().Rows.Cast<DataGridViewRow>().Select(row => row.Cells[1].Value);
@@ -704,6 +704,35 @@ namespace QuareTix.PV.Main.Pages.Tests
                 Assert.Equal(new DateTime(2027, 3, 15), tariff.InUseFrom);
                 // A German feed-in tariff is paid for 20 years and to the end of the year.
                 Assert.Equal(new object[] { new DateTime(2027, 3, 15), new DateTime(2047, 12, 31) }, new[] { grid.Rows[0].Cells[1].Value, grid.Rows[0].Cells[2].Value });
+            }
+        }
+
+        /// <summary>Off-grid economy page (as the workflow registry builds it): a longer period raises the components' cost over the period and the total.</summary>
+        [Fact]
+        public void OffGridPageTakesALongerPeriodIntoTheCostsOverIt()
+        {
+            ModelClass m = ProgramEnvironment.ModelWithWiredModuleArea();
+            // The test module's unit price and service life, entered earlier in the page's component table.
+            m.EconomyOffGridModel.ProdukteMitPreis = new System.Collections.Generic.List<ProduktMitPreis> { new ProduktMitPreis(TypeOfProduct.PvModule, "Test module", 200, 20) };
+            var page = new QuareTix.PV.Main.GUI.ucEconomyOffGrid("Wirtschaftlichkeit") { Dock = DockStyle.Fill };
+            using (var form = new Form { ClientSize = new System.Drawing.Size(1000, 700) })
+            {
+                form.Controls.Add(page);
+                form.Show();
+                page.LoadPage();
+                var grid = page.Controls.OfType<DataGridView>().Single();
+                var inputs = page.Controls.OfType<TableLayoutPanel>().Single();
+                var period = inputs.Controls.OfType<NumericUpDown>().First();
+                Assert.Equal(2400.0, grid.Rows[0].Cells[7].Value);
+
+                // Mono's editor takes the typed period at once.
+                period.Focus();
+                period.Text = "25";
+
+                Assert.Equal(25, m.EconomyOffGridModel.Betrachtungszeitraum.Value);
+                // The 12 modules of 20 years' service life are bought twice in 25 years.
+                Assert.Equal(4800.0, grid.Rows[0].Cells[7].Value);
+                Assert.Equal(4800.0.ToCurrencyString(), inputs.Controls[17].Text);
             }
         }
 

@@ -74,13 +74,13 @@ namespace QuareTix.PV.Main.GUI
             }
 
             panelInputs.Controls.Clear();
-            AddInput(model.Betrachtungszeitraum, v => model.Betrachtungszeitraum.Value = (int)v, 0);
-            AddInput(model.Kapitalzins, v => model.Kapitalzins.Value = (double)v, 2);
-            AddInput(model.Preissteigerung, v => model.Preissteigerung.Value = (double)v, 2);
-            AddInput(model.Arbeitskosten, v => model.Arbeitskosten.Value = (double)v, 2);
-            AddInput(model.Brennstoffkosten, v => model.Brennstoffkosten.Value = (double)v, 2);
-            AddInput(model.Kabelkosten, v => model.Kabelkosten.Value = (double)v, 2);
-            AddInput(model.SonstigeKosten, v => model.SonstigeKosten.Value = (double)v, 2);
+            AddInput(Resources.RS_Betrachtungszeitraum, model.Betrachtungszeitraum, v => model.Betrachtungszeitraum.Value = (int)v, 0);
+            AddInput(Resources.RS_Kapitalzins, model.Kapitalzins, v => model.Kapitalzins.Value = (double)v, 2);
+            AddInput(Resources.RS_Preissteigerung, model.Preissteigerung, v => model.Preissteigerung.Value = (double)v, 2);
+            AddInput(Resources.RS_Arbeitskosten, model.Arbeitskosten, v => model.Arbeitskosten.Value = (double)v, 2);
+            AddInput(Resources.RS_Brennstoffkosten, model.Brennstoffkosten, v => model.Brennstoffkosten.Value = (double)v, 2);
+            AddInput(Resources.RS_Kabelkosten, model.Kabelkosten, v => model.Kabelkosten.Value = (double)v, 2);
+            AddInput(Resources.RS_SonstigeKosten, model.SonstigeKosten, v => model.SonstigeKosten.Value = (double)v, 2);
             AddResult(Resources.RS_Brennstoffkosten, labelFuelCosts);
             AddResult(Resources.RS_SummeInvestitionkosten, labelTotalCosts);
             AddResult(Resources.RS_SpezifischeKosten, labelSpecificCosts);
@@ -88,7 +88,7 @@ namespace QuareTix.PV.Main.GUI
             RefreshResults();
         }
 
-        private void AddInput<T>(ValueForGui<T> value, Action<decimal> setValue, int decimals)
+        private void AddInput<T>(string caption, ValueForGui<T> value, Action<decimal> setValue, int decimals)
         {
             var editor = new NumericUpDown
             {
@@ -107,7 +107,7 @@ namespace QuareTix.PV.Main.GUI
                 RefreshResults();
                 UpdateStatus();
             };
-            panelInputs.Controls.Add(new Label { Text = value.Caption + " " + value.UnitText, AutoSize = true });
+            panelInputs.Controls.Add(new Label { Text = caption + " " + value.UnitText, AutoSize = true });
             panelInputs.Controls.Add(editor);
         }
 

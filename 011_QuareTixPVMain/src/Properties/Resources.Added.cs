@@ -174,6 +174,8 @@ namespace QuareTix.PV.Main.Properties {
 
         public static string RS_Apr => ResourceManager.GetString("RS_Apr", resourceCulture);
 
+        public static string RS_Arbeitskosten => ResourceManager.GetString("RS_Arbeitskosten", resourceCulture);
+
         public static string RS_ArtDerAbschreibung => ResourceManager.GetString("RS_ArtDerAbschreibung", resourceCulture);
 
         public static string RS_AufbauDerAnlage => ResourceManager.GetString("RS_AufbauDerAnlage", resourceCulture);
@@ -348,6 +350,8 @@ namespace QuareTix.PV.Main.Properties {
 
         public static string RS_K => ResourceManager.GetString("RS_K", resourceCulture);
 
+        public static string RS_Kabelkosten => ResourceManager.GetString("RS_Kabelkosten", resourceCulture);
+
         public static string RS_Kabelstueck => ResourceManager.GetString("RS_Kabelstueck", resourceCulture);
 
         public static string RS_KonfigAnzahl => ResourceManager.GetString("RS_KonfigAnzahl", resourceCulture);
@@ -375,6 +379,8 @@ namespace QuareTix.PV.Main.Properties {
         public static string RS_NA => ResourceManager.GetString("RS_NA", resourceCulture);
 
         public static string RS_NoInput => ResourceManager.GetString("RS_NoInput", resourceCulture);
+
+        public static string RS_Preissteigerung => ResourceManager.GetString("RS_Preissteigerung", resourceCulture);
 
         public static string RS_ProExpertDatenbanken => ResourceManager.GetString("RS_ProExpertDatenbanken", resourceCulture);
 
