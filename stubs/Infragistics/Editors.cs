@@ -240,10 +240,11 @@ namespace Infragistics.Win.UltraWinEditors
             base.OnValidating(e);
         }
 
+        /// <summary>Takes over the typed text on leaving: Leave comes before Validating.</summary>
         protected override void OnLeave(EventArgs e)
         {
             base.OnLeave(e);
-            ShowValue();
+            CommitText();
             AfterExitEditMode?.Invoke(this, EventArgs.Empty);
         }
 

@@ -641,6 +641,59 @@ namespace QuareTix.PV.Main.Pages.Tests
                 Assert.NotEmpty(page.Controls.Find("comboBoxKabelQuerschnitt", true).Cast<ComboBox>().Where(c => c.Items.Count > 0));
             }
         }
+
+        /// <summary>
+        /// In power-flow mode the AC length ("Von WR zum Netz") takes the number typed into it when the focus leaves it,
+        /// by Tab or by a click into the strand length: the AC cable's length and its loss line follow.
+        /// </summary>
+        [Fact]
+        public void TypedAcLengthIsTakenWhenTheFocusLeavesByTabOrClick()
+        {
+            ProgramEnvironment.ModelWithWiredModuleArea().ACNetz.IsGesamtverlust = false;
+            var page = new QuareTix.PV.Main.GUI.ucCable("Kabel") { Dock = DockStyle.Fill };
+            using (var form = new Form { ClientSize = new System.Drawing.Size(1000, 700) })
+            {
+                form.Controls.Add(page);
+                form.Show();
+                page.LoadPage();
+                var ac = page.Controls.Find("ucACLeitung", true).Cast<QuareTix.PV.Main.GUI.ucCableACLeitung>().Single().ucKabelEigenschaften;
+                var strand = page.Controls.Find("ucCableStrangleitungen", true).Cast<QuareTix.PV.Main.GUI.ucCableStrangleitungen>().Single().ucKabelEigenschaften;
+                var cable = page.Data.ErweiterungDerKabel[0].Model;
+                string loss = ac.labelKabelVerlust.Text;
+
+                // Tab, as the editor's user control handles it (ContainerControl.ProcessTabKey).
+                Type(ac.uNEKabelLänge, "40");
+                Assert.True(ac.SelectNextControl(ac.uNEKabelLänge, true, true, true, false));
+
+                Assert.Equal(40, cable.KabellaengeAc.Value);
+                Assert.NotEqual(loss, loss = ac.labelKabelVerlust.Text);
+
+                Type(ac.uNEKabelLänge, "30");
+                XWindows.Click(strand.uNEKabelLänge.Handle, 10, 10);
+                DoEvents();
+
+                Assert.True(strand.uNEKabelLänge.Focused);
+                Assert.Equal(30, cable.KabellaengeAc.Value);
+                Assert.NotEqual(loss, ac.labelKabelVerlust.Text);
+            }
+        }
+
+        private static void Type(Control editor, string digits)
+        {
+            editor.Focus();
+            ((TextBox)editor).SelectAll();
+            XWindows.Type(editor.Handle, digits);
+            DoEvents();
+        }
+
+        private static void DoEvents()
+        {
+            for (int i = 0; i < 10; i++)
+            {
+                System.Threading.Thread.Sleep(50);
+                Application.DoEvents();
+            }
+        }
     }
 
     /// <summary>Off-grid cluster configuration (FormClusterkonfig): its battery step shows the model's autonomy time and design period and takes their edits.</summary>

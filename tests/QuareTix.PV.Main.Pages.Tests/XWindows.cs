@@ -6,7 +6,7 @@ namespace QuareTix.PV.Main.Pages.Tests
 {
     /// <summary>
     /// The windows of another program on the X display (Mono gives each control an X window named after its text,
-    /// whose first child is its client area): found by name and clicked with the left mouse button.
+    /// whose first child is its client area): found by name, clicked with the left mouse button and typed into.
     /// </summary>
     internal static class XWindows
     {
@@ -30,6 +30,8 @@ namespace QuareTix.PV.Main.Pages.Tests
         [DllImport("libX11")] private static extern int XSendEvent(IntPtr display, IntPtr w, bool propagate, IntPtr mask, ref XButtonEvent e);
         [DllImport("libX11")] private static extern int XFlush(IntPtr display);
         [DllImport("libX11")] private static extern IntPtr XSetErrorHandler(ErrorHandler handler);
+        [DllImport("libX11")] private static extern IntPtr XStringToKeysym(string name);
+        [DllImport("libX11")] private static extern byte XKeysymToKeycode(IntPtr display, IntPtr keysym);
 
         private delegate int ErrorHandler(IntPtr display, IntPtr error);
 
@@ -97,6 +99,19 @@ namespace QuareTix.PV.Main.Pages.Tests
                 XFlush(Display);
                 Thread.Sleep(100);
             }
+        }
+
+        /// <summary>Presses and releases the keys of the digits (a key event has a button event's layout, the key in place of the button).</summary>
+        public static void Type(IntPtr w, string digits)
+        {
+            foreach (char digit in digits)
+                foreach (bool press in new[] { true, false })
+                {
+                    var e = new XButtonEvent { type = press ? 2 : 3, send_event = 1, display = Display, window = w, root = XDefaultRootWindow(Display),
+                        button = XKeysymToKeycode(Display, XStringToKeysym(digit.ToString())), same_screen = 1 };
+                    XSendEvent(Display, w, true, (IntPtr)(press ? 1 : 2), ref e);
+                    XFlush(Display);
+                }
         }
     }
 }
