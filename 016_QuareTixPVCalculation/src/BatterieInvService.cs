@@ -66,7 +66,7 @@ namespace QuareTix.PV.Calculation
         {
             var repository = new BatterieInvRepository(Context);
             // A null list means no filter, so every battery inverter is returned.
-            var output = repository.GetAll().Where(p => idList == null || idList.Contains(p.ID));
+            var output = idList == null ? repository.GetAll() : repository.GetAll().Where(p => idList.Contains(p.ID));
 
             // The sequence is produced lazily, so the query runs only when the caller enumerates
             // it. Each enumeration hits the repository again.

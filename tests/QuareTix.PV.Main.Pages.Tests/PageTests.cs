@@ -643,7 +643,10 @@ namespace QuareTix.PV.Main.Pages.Tests
         }
     }
 
-    /// <summary>Off-grid cluster configuration (FormClusterkonfig): its battery step shows the model's autonomy time and design period and takes their edits.</summary>
+    /// <summary>
+    /// Off-grid cluster configuration (FormClusterkonfig): its inverter step lists the shipped database's battery inverter for the
+    /// consumption peak; its battery step shows the model's autonomy time and design period, and takes their edits.
+    /// </summary>
     [Collection("program")]
     public class ClusterConfigurationTests
     {
@@ -673,6 +676,33 @@ namespace QuareTix.PV.Main.Pages.Tests
 
                 Assert.Equal(5.0, m.Clusterkonfiguration.SollAutonomieZeit.Value);
                 Assert.Equal(1, m.Clusterkonfiguration.Auslegungsfenster.Value);
+            }
+        }
+
+        [Fact]
+        public void InverterStepListsTheShippedBatteryInverterAndOkGoesToTheBatteryStep()
+        {
+            ModelClass m = ProgramEnvironment.Model();
+            // A peak of 1.5 kW for one hour a day over 50 W; the plain model's grid is 230 V with three phases.
+            var profile = new Verbrauchsliste(false);
+            profile.AddRange(Enumerable.Range(0, 8760).Select(h => h % 24 == 19 ? 1500.0 : 50.0));
+            m.VerbrauchData.KeinPrio.Lastprofil = profile;
+            // As ucClusterkonfiguration's battery inverter button opens it.
+            using (var dialog = new QuareTix.PV.Main.GUI.FormClusterkonfig(new Cluster.ClustersPresenter(m.Clusterkonfiguration), m.Clusterkonfiguration))
+            {
+                dialog.Show();
+                var page = dialog.Controls.Find("EigeneVerschaltungPage", true).Single();
+                var step = (QuareTix.PV.Main.GUI.ucBatteriewechselrichterAuswahl)page.Controls[0];
+
+                // The step's one button determines the configurations.
+                step.Controls.OfType<Button>().Single().PerformClick();
+                var configuration = step.SelectedInvConfig.Single();
+                Assert.Equal("Standard battery inverter 2 kW", configuration.WRType.Name);
+                // One per phase.
+                Assert.Equal(3, configuration.AnzahlWR);
+
+                ((Button)dialog.Controls.Find("okButton", true).Single()).PerformClick();
+                Assert.Same(step.SelectedInvConfig, ((QuareTix.PV.Main.GUI.ucBatterieAuswahl)page.Controls[0]).InverterConfig);
             }
         }
     }
