@@ -69,8 +69,8 @@ namespace QuareTix.PV.Main
 
 			if (settings().ShowSelection)
 			{
-				_allVisibleColumnsDictionary.Add(_defaultCategoryId, Resources.RS_Auswahl);
-				_defaultVisibleColumnsDictionary.Add(_defaultCategoryId, Resources.RS_Auswahl);
+				_allVisibleColumnsDictionary.Add(_defaultCategoryId, SELECTION_DS);
+				_defaultVisibleColumnsDictionary.Add(_defaultCategoryId, SELECTION_DS);
 			}
 
 			var visibleColumnList = settings().VisibleColumnList;

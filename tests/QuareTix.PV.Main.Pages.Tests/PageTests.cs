@@ -645,7 +645,7 @@ namespace QuareTix.PV.Main.Pages.Tests
 
     /// <summary>
     /// Off-grid cluster configuration (FormClusterkonfig): its inverter step lists the shipped database's battery inverter for the
-    /// consumption peak; its battery step shows the model's autonomy time and design period, and takes their edits.
+    /// consumption peak; its battery step shows the model's autonomy time and design period, takes their edits and opens the battery list.
     /// </summary>
     [Collection("program")]
     public class ClusterConfigurationTests
@@ -704,6 +704,38 @@ namespace QuareTix.PV.Main.Pages.Tests
                 ((Button)dialog.Controls.Find("okButton", true).Single()).PerformClick();
                 Assert.Same(step.SelectedInvConfig, ((QuareTix.PV.Main.GUI.ucBatterieAuswahl)page.Controls[0]).InverterConfig);
             }
+        }
+
+        [Fact]
+        public void BatteryStepOpensTheBatteryListWithItsSelectionColumn()
+        {
+            ModelClass m = ProgramEnvironment.Model();
+            // No battery chosen before: the list closed without a choice leaves none.
+            IniObj.Instance.LastBatIDs.Clear();
+            var inverter = new BatterieInvDb2Calc { Name = "Test battery inverter" };
+            var step = new QuareTix.PV.Main.GUI.ucBatterieAuswahl(null, new System.Collections.Generic.List<Cluster.Cluster> { new Cluster.Cluster(1, inverter, 1, 1, null, 1, 1) }, m.Clusterkonfiguration);
+            string[] columns = null;
+            using (var form = new Form { ClientSize = new System.Drawing.Size(800, 600) })
+            using (var timer = new Timer { Interval = 300 })
+            {
+                form.Controls.Add(step);
+                form.Show();
+                timer.Tick += (sender, e) =>
+                {
+                    foreach (Form list in Application.OpenForms.OfType<QuareTix.PV.Main.GUI.FormProduct>().ToList())
+                    {
+                        var grid = (Infragistics.Win.UltraWinGrid.UltraGrid)list.Controls.Find("GridGridBetreiber", true).Single();
+                        columns = grid.DisplayLayout.Bands[0].Columns.Where(c => !c.Hidden).OrderBy(c => c.Header.VisiblePosition).Select(c => c.Key).ToArray();
+                        list.Close();
+                    }
+                };
+                timer.Start();
+
+                // "Batterien auswählen"
+                ((Button)step.Controls.Find("aTIQs9LMBLA", true).Single()).PerformClick();
+            }
+            // The product table's check box column (DBProductPresenter) comes first.
+            Assert.Equal("SelectionDS", columns[0]);
         }
     }
 
