@@ -696,7 +696,10 @@ namespace QuareTix.PV.Main.Pages.Tests
         }
     }
 
-    /// <summary>Off-grid cluster configuration (FormClusterkonfig): its battery step shows the model's autonomy time and design period and takes their edits.</summary>
+    /// <summary>
+    /// Off-grid cluster configuration (FormClusterkonfig): its inverter step lists the shipped database's battery inverter for the
+    /// consumption peak; its battery step shows the model's autonomy time and design period, takes their edits and opens the battery list.
+    /// </summary>
     [Collection("program")]
     public class ClusterConfigurationTests
     {
@@ -727,6 +730,65 @@ namespace QuareTix.PV.Main.Pages.Tests
                 Assert.Equal(5.0, m.Clusterkonfiguration.SollAutonomieZeit.Value);
                 Assert.Equal(1, m.Clusterkonfiguration.Auslegungsfenster.Value);
             }
+        }
+
+        [Fact]
+        public void InverterStepListsTheShippedBatteryInverterAndOkGoesToTheBatteryStep()
+        {
+            ModelClass m = ProgramEnvironment.Model();
+            // A peak of 1.5 kW for one hour a day over 50 W; the plain model's grid is 230 V with three phases.
+            var profile = new Verbrauchsliste(false);
+            profile.AddRange(Enumerable.Range(0, 8760).Select(h => h % 24 == 19 ? 1500.0 : 50.0));
+            m.VerbrauchData.KeinPrio.Lastprofil = profile;
+            // As ucClusterkonfiguration's battery inverter button opens it.
+            using (var dialog = new QuareTix.PV.Main.GUI.FormClusterkonfig(new Cluster.ClustersPresenter(m.Clusterkonfiguration), m.Clusterkonfiguration))
+            {
+                dialog.Show();
+                var page = dialog.Controls.Find("EigeneVerschaltungPage", true).Single();
+                var step = (QuareTix.PV.Main.GUI.ucBatteriewechselrichterAuswahl)page.Controls[0];
+
+                // The step's one button determines the configurations.
+                step.Controls.OfType<Button>().Single().PerformClick();
+                var configuration = step.SelectedInvConfig.Single();
+                Assert.Equal("Standard battery inverter 2 kW", configuration.WRType.Name);
+                // One per phase.
+                Assert.Equal(3, configuration.AnzahlWR);
+
+                ((Button)dialog.Controls.Find("okButton", true).Single()).PerformClick();
+                Assert.Same(step.SelectedInvConfig, ((QuareTix.PV.Main.GUI.ucBatterieAuswahl)page.Controls[0]).InverterConfig);
+            }
+        }
+
+        [Fact]
+        public void BatteryStepOpensTheBatteryListWithItsSelectionColumn()
+        {
+            ModelClass m = ProgramEnvironment.Model();
+            // No battery chosen before: the list closed without a choice leaves none.
+            IniObj.Instance.LastBatIDs.Clear();
+            var inverter = new BatterieInvDb2Calc { Name = "Test battery inverter" };
+            var step = new QuareTix.PV.Main.GUI.ucBatterieAuswahl(null, new System.Collections.Generic.List<Cluster.Cluster> { new Cluster.Cluster(1, inverter, 1, 1, null, 1, 1) }, m.Clusterkonfiguration);
+            string[] columns = null;
+            using (var form = new Form { ClientSize = new System.Drawing.Size(800, 600) })
+            using (var timer = new Timer { Interval = 300 })
+            {
+                form.Controls.Add(step);
+                form.Show();
+                timer.Tick += (sender, e) =>
+                {
+                    foreach (Form list in Application.OpenForms.OfType<QuareTix.PV.Main.GUI.FormProduct>().ToList())
+                    {
+                        var grid = (Infragistics.Win.UltraWinGrid.UltraGrid)list.Controls.Find("GridGridBetreiber", true).Single();
+                        columns = grid.DisplayLayout.Bands[0].Columns.Where(c => !c.Hidden).OrderBy(c => c.Header.VisiblePosition).Select(c => c.Key).ToArray();
+                        list.Close();
+                    }
+                };
+                timer.Start();
+
+                // "Batterien auswählen"
+                ((Button)step.Controls.Find("aTIQs9LMBLA", true).Single()).PerformClick();
+            }
+            // The product table's check box column (DBProductPresenter) comes first.
+            Assert.Equal("SelectionDS", columns[0]);
         }
     }
 
