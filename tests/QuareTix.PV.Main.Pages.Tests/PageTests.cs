@@ -717,4 +717,54 @@ namespace QuareTix.PV.Main.Pages.Tests
             }
         }
     }
+
+    /// <summary>
+    /// Economy page, "Tarif hinzufügen": in the feed-in tariff list (PVDBViewLoader.LoadProductionTarifView) the user picks Germany,
+    /// whose first tariff is the shipped database's default one, and presses OK; the page's grid shows the tariff and the project's
+    /// save list holds its XML (Save.AddDbTariffToSaveXmlList) with its utility company, state and countries.
+    /// </summary>
+    [Collection("program")]
+    public class EconomyTariffChoiceTests
+    {
+        [Fact]
+        public void DefaultFeedInTariffChosenWithOkIsShownAndKeptForTheProject()
+        {
+            ModelClass m = ProgramEnvironment.ModelWithWiredModuleArea();
+            var tariffs = m.ProductionTariffList.ProductionTariffModels.ToList();
+            var page = new QuareTix.PV.Main.GUI.ucEconomy("Economy") { Dock = DockStyle.Fill };
+            using (var form = new Form { ClientSize = new System.Drawing.Size(1000, 700) })
+            using (var timer = new Timer { Interval = 300 })
+            {
+                form.Controls.Add(page);
+                form.Show();
+                page.LoadPage();
+                timer.Tick += (sender, e) =>
+                {
+                    var list = Application.OpenForms.OfType<QuareTix.PV.Main.GUI.FormListableItem>().SingleOrDefault();
+                    if (list == null) return;
+                    timer.Stop();
+                    // The country tree's node selects the country's first tariff and enables OK (a list without it is cancelled).
+                    var tree = (Infragistics.Win.UltraWinTree.UltraTree)list.Controls.Find("treeListableItems", true).Single();
+                    var germany = tree.Nodes[1].Nodes.Cast<Infragistics.Win.UltraWinTree.UltraTreeNode>().FirstOrDefault(n => n.Text == "Deutschland");
+                    if (germany == null) { list.Close(); return; }
+                    germany.Selected = true;
+                    ((Button)list.Controls.Find("btnOk", true).Single()).PerformClick();
+                };
+                timer.Start();
+                try
+                {
+                    ((Button)page.Controls.Find("buttonAddTariff", true).Single()).PerformClick();
+
+                    var grid = (DataGridView)page.Controls.Find("dgvProductionTariffs", true).Single();
+                    Assert.Equal("Standard feed-in tariff", grid.Rows.Cast<DataGridViewRow>().Last().Cells[0].Value);
+                    XElement xml = QuareTix.PV.Main.Serialization.Save.DbElements[DBQuareTixDefaults.ProductionTariff];
+                    Assert.Equal(new[] { "Tariff", "UtilityCompany", "State", "Country", "Country", "Country", "TariffConcept", "TariffRangeValue" }, xml.Elements().Select(x => x.Name.LocalName));
+                }
+                finally
+                {
+                    m.ProductionTariffList.ProductionTariffModels = tariffs;
+                }
+            }
+        }
+    }
 }

@@ -1,8 +1,8 @@
 -- Default products and countries of the shipped product database (config/PVSol50.pvsdat), under the ids the program
 -- looks for (QuareTix.Common.DBQuareTixDefaults): the company, a PV module with its cell type, an
--- inverter with one MPP tracker and a battery system, so that a new project gets its module and inverter
--- and the battery system page its system. Plain example values; powers in kW (battery products: W),
--- lengths in m, as the program reads them.
+-- inverter with one MPP tracker, a battery system and a feed-in and a demand tariff, so that a new project
+-- gets its module and inverter, the battery system page its system and the economy page its tariffs.
+-- Plain example values; powers in kW (battery products: W), lengths in m, as the program reads them.
 INSERT INTO [Company] ([ID], [IsUserDefined], [Version], [Name], [UpdatedAt], [CreatedAt], [ShortName], [CreatedBy])
 VALUES ('5d0c3a6e-2f41-4b8a-9c1e-7a2b4f6d8e01', 0, 1, 'QuareTix', '2026-01-01 00:00:00', '2026-01-01 00:00:00', 'QuareTix', 'QuareTix');
 INSERT INTO [PV_CellType] ([ID], [CellType], [Position], [UpdatedAt])
@@ -101,11 +101,39 @@ VALUES ('5d0c3a6e-2f41-4b8a-9c1e-7a2b4f6d8e31', 300, 18.3, 1.66, 0.99, 0.035, 0.
   1, 0, 5, 0, 0, 60, 3,
   1, 1, 0, 0, '5d0c3a6e-2f41-4b8a-9c1e-7a2b4f6d8e03');
 
--- Countries of the regional settings and the project site (names translated by config/CountryCodesDeu.txt).
+-- Countries of the regional settings and the project site (names translated by config/CountryCodesDeu.txt);
+-- Germany under the id that the tariff templates (PvDbContext.NewProductionTarif, NewDemandTarif) name.
 INSERT INTO [Country] ([ID], [Name], [UpdatedAt], [IsoCode], [IsoCode2]) VALUES
-  ('5d0c3a6e-2f41-4b8a-9c1e-7a2b4f6d8e50', 'Germany', '2026-01-01 00:00:00', 'DEU', 'DE'),
+  ('bcc8db97-cb0d-42a7-ace3-28ac3fde3b7f', 'Germany', '2026-01-01 00:00:00', 'DEU', 'DE'),
   ('5d0c3a6e-2f41-4b8a-9c1e-7a2b4f6d8e51', 'Austria', '2026-01-01 00:00:00', 'AUT', 'AT'),
   ('5d0c3a6e-2f41-4b8a-9c1e-7a2b4f6d8e52', 'Switzerland', '2026-01-01 00:00:00', 'CHE', 'CH'),
   ('5d0c3a6e-2f41-4b8a-9c1e-7a2b4f6d8e53', 'Italy', '2026-01-01 00:00:00', 'ITA', 'IT'),
   ('5d0c3a6e-2f41-4b8a-9c1e-7a2b4f6d8e54', 'United Kingdom', '2026-01-01 00:00:00', 'GBR', 'GB'),
   ('5d0c3a6e-2f41-4b8a-9c1e-7a2b4f6d8e55', 'United States', '2026-01-01 00:00:00', 'USA', 'US');
+
+-- The states and the utility company that the tariff templates name (PvDbContext.NewProductionTarif,
+-- NewDemandTarif), and the default feed-in and demand tariffs of Germany with them. Concepts and range
+-- values of the templates' shape: the feed-in tariff one feed-in concept (0, unit key ct/kWh as TariffService
+-- reads it) with one rate per kWh from 0 kWp (Key) for all of the energy (Range 100 %); the demand tariff
+-- its base price (0), demand charge (1) and energy price (2) with one value each, those of NewDemandTarif.
+INSERT INTO [State] ([ID], [CountryID], [Name], [CreatedBy], [CreatedAt], [UpdatedAt], [IsAvailable], [IsUserDefined]) VALUES
+  ('1d8d9203-722f-4713-8654-32b77d9859d8', 'bcc8db97-cb0d-42a7-ace3-28ac3fde3b7f', 'Hamburg', 'QuareTix', '2026-01-01 00:00:00', '2026-01-01 00:00:00', 1, 0),
+  ('8708874d-cd32-4677-8f57-06bd39ce7d06', 'bcc8db97-cb0d-42a7-ace3-28ac3fde3b7f', 'Rheinland-Pfalz', 'QuareTix', '2026-01-01 00:00:00', '2026-01-01 00:00:00', 1, 0);
+INSERT INTO [UtilityCompany] ([ID], [CountryID], [Name], [CreatedBy], [CreatedAt], [UpdatedAt], [IsAvailable], [IsUserDefined])
+VALUES ('4885a48b-f7de-4dc9-a83e-3164592e460c', 'bcc8db97-cb0d-42a7-ace3-28ac3fde3b7f', 'Standard utility company', 'QuareTix', '2026-01-01 00:00:00', '2026-01-01 00:00:00', 1, 0);
+INSERT INTO [Tariff] ([ID], [CountryID], [StateID], [City], [PayoutDuration], [ValidFrom], [CreatedBy], [CreatedAt], [UpdatedAt],
+  [IsAvailable], [IsUserDefined], [UtilityCompanyID], [TypeOfCustomer], [Name], [IsDemandTariff]) VALUES
+  ('5d0c3a6e-2f41-4b8a-9c1e-7a2b4f6d8e20', 'bcc8db97-cb0d-42a7-ace3-28ac3fde3b7f', '1d8d9203-722f-4713-8654-32b77d9859d8', '', 20, '2026-01-01 00:00:00', 'QuareTix', '2026-01-01 00:00:00', '2026-01-01 00:00:00',
+   1, 0, '4885a48b-f7de-4dc9-a83e-3164592e460c', 0, 'Standard feed-in tariff', 0),
+  ('5d0c3a6e-2f41-4b8a-9c1e-7a2b4f6d8e10', 'bcc8db97-cb0d-42a7-ace3-28ac3fde3b7f', '8708874d-cd32-4677-8f57-06bd39ce7d06', '', 0, '2026-01-01 00:00:00', 'QuareTix', '2026-01-01 00:00:00', '2026-01-01 00:00:00',
+   1, 0, '4885a48b-f7de-4dc9-a83e-3164592e460c', 0, 'Standard demand tariff', 1);
+INSERT INTO [TariffConcept] ([ID], [TariffID], [Concept], [TariffUnit]) VALUES
+  ('5d0c3a6e-2f41-4b8a-9c1e-7a2b4f6d8e80', '5d0c3a6e-2f41-4b8a-9c1e-7a2b4f6d8e20', 0, 'ct/kWh'),
+  ('5d0c3a6e-2f41-4b8a-9c1e-7a2b4f6d8e82', '5d0c3a6e-2f41-4b8a-9c1e-7a2b4f6d8e10', 0, '€/month'),
+  ('5d0c3a6e-2f41-4b8a-9c1e-7a2b4f6d8e83', '5d0c3a6e-2f41-4b8a-9c1e-7a2b4f6d8e10', 1, '€/kW'),
+  ('5d0c3a6e-2f41-4b8a-9c1e-7a2b4f6d8e84', '5d0c3a6e-2f41-4b8a-9c1e-7a2b4f6d8e10', 2, '€/kWh');
+INSERT INTO [TariffRangeValue] ([ID], [ConceptID], [Range], [Key], [Value]) VALUES
+  ('5d0c3a6e-2f41-4b8a-9c1e-7a2b4f6d8e81', '5d0c3a6e-2f41-4b8a-9c1e-7a2b4f6d8e80', 100, 0, 0.1301),
+  ('5d0c3a6e-2f41-4b8a-9c1e-7a2b4f6d8e85', '5d0c3a6e-2f41-4b8a-9c1e-7a2b4f6d8e82', 0, 0, 5.90),
+  ('5d0c3a6e-2f41-4b8a-9c1e-7a2b4f6d8e86', '5d0c3a6e-2f41-4b8a-9c1e-7a2b4f6d8e83', 0, 0, 0),
+  ('5d0c3a6e-2f41-4b8a-9c1e-7a2b4f6d8e87', '5d0c3a6e-2f41-4b8a-9c1e-7a2b4f6d8e84', 0, 0, 0.2231);
