@@ -753,6 +753,14 @@ namespace QuareTix.PV.Main.Pages.Tests
                 Assert.Equal("Standard battery inverter 2 kW", configuration.WRType.Name);
                 // One per phase.
                 Assert.Equal(3, configuration.AnzahlWR);
+                // The list shows the configuration once: one wiring box per cluster, under its header row with the total
+                // power (3 × the 60-minute 2.25 kW for a one-hour peak), no autonomy time without a battery, and 1 cluster.
+                var entry = step.Controls.Find("PanelClusterSel", true).Single();
+                Func<Control, System.Collections.Generic.IEnumerable<Control>> inside = null;
+                inside = c => c.Controls.Cast<Control>().SelectMany(x => inside(x).Concat(new[] { x }));
+                Assert.Single(inside(entry).OfType<QuareTix.PV.Main.GUI.BidiInvClusterWiring>());
+                var header = entry.Controls.OfType<QuareTix.PV.Main.GUI.BidiInvHeaderBox>().Single();
+                Assert.Equal(new[] { string.Format("{0} kW", 6.8), "", "1", "" }, header.Controls.Cast<Control>().Select(c => c.Text));
 
                 ((Button)dialog.Controls.Find("okButton", true).Single()).PerformClick();
                 Assert.Same(step.SelectedInvConfig, ((QuareTix.PV.Main.GUI.ucBatterieAuswahl)page.Controls[0]).InverterConfig);

@@ -1,31 +1,54 @@
 using System;
 using System.Collections.Generic;
+using System.Linq;
 using System.Windows.Forms;
+using QuareTix.Common;
+using QuareTix.Common.Forms;
+using QuareTix.PV.Main.Cluster;
+using QuareTix.PV.Main.Properties;
 
 namespace QuareTix.PV.Main.GUI
 {
     /// <summary>
-    /// One cluster configuration in the configuration list: a wiring box per cluster, stacked
-    /// from the top; clicks on any of them go to the list's handlers.
+    /// Header row of one cluster configuration in the configuration list: the configuration's total
+    /// power, autonomy time, number of clusters and total battery energy, each at the place of the
+    /// list's caption that names it. Without a battery (inverter step) autonomy time and battery
+    /// energy stay empty.
     /// </summary>
     public class BidiInvHeaderBox : UserControl
     {
-        private readonly List<BidiInvClusterWiring> boxes = new List<BidiInvClusterWiring>();
         private EventHandler clickEvent;
         private EventHandler doubleClickEvent;
 
-        public BidiInvHeaderBox(List<QuareTix.PV.Main.Cluster.Cluster> clusters)
+        /// <param name="captions">the list's captions of total power, autonomy time, number of clusters
+        /// and total battery energy, in this order and in one parent, whose size the box takes</param>
+        public BidiInvHeaderBox(List<Cluster.Cluster> clusters, params Control[] captions)
         {
-            var top = 0;
-            foreach (var cluster in clusters)
+            double leistung = 0, energie = 0;
+            foreach (var row in clusters)
             {
-                var box = new BidiInvClusterWiring(cluster) { Left = 0, Top = top };
-                Controls.Add(box);
-                boxes.Add(box);
-                top += box.Height;
+                // One of the row's clusters, built as ClustersPresenter.LeaveDialog builds it.
+                var cluster = new ClusterModel { AnzahlBattReihe = row.Battnumber_Serie };
+                cluster.AnzahlWR.Value = row.AnzahlWR;
+                cluster.BattWechselrichter.Parameter = row.WRType;
+                leistung += row.Haeufigkeit * cluster.GetClusterleistung;
+                if (row.BattType == null) continue;
+                cluster.Batterie.BatterieDBParameter = row.BattType;
+                cluster.AnzahlBatt.Value = row.Battnumber_Parallel * row.Battnumber_Serie;
+                energie += row.Haeufigkeit * cluster.BattKapKWh;
             }
-            Height = top;
-            Width = boxes.Count > 0 ? boxes[0].Width : Width;
+            var battery = clusters.Any(c => c.BattType != null);
+            var values = new[]
+            {
+                string.Format("{0} kW", leistung.Round(1)),
+                battery ? string.Format("{0} {1}", ModelClass.Instance.VerbrauchData.IstAutonomiezeit(energie.Round(2)), Resources.RS_Tage) : "",
+                clusters.Sum(c => c.Haeufigkeit).ToString(),
+                battery ? string.Format("{0} {1}", energie.Round(2), Resources.RS_kWh) : ""
+            };
+            for (int i = 0; i < values.Length; i++)
+                Controls.Add(new Label { Text = values[i], Location = captions[i].Location, AutoSize = true });
+            Size = captions[0].Parent.Size;
+            GuiConfig.Instance.ConfigureControls(this);
         }
 
         public EventHandler ClickEvent
@@ -34,7 +57,7 @@ namespace QuareTix.PV.Main.GUI
             set
             {
                 Click += value;
-                boxes.ForEach(b => b.VSClickEvent = value);
+                foreach (Control label in Controls) label.Click += value;
                 clickEvent = value;
             }
         }
@@ -45,7 +68,7 @@ namespace QuareTix.PV.Main.GUI
             set
             {
                 DoubleClick += value;
-                boxes.ForEach(b => b.DoubleClickEvent = value);
+                foreach (Control label in Controls) label.DoubleClick += value;
                 doubleClickEvent = value;
             }
         }

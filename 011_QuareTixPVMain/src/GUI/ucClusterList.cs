@@ -130,8 +130,10 @@ namespace QuareTix.PV.Main.GUI
                 // ChangeBackColor and _aktIndex work with absolute indices. IndexOf matches by
                 // reference, so each inner list should appear only once.
                 plentry.Tag = ClusterList.IndexOf(conf);
-                var config = new BidiInvHeaderBox(conf)
+                // The header row goes under the list's right-hand captions.
+                var config = new BidiInvHeaderBox(conf, lValuesCaption1, lValuesCaption2, lValuesCaption3, lBatPower)
                 {
+                    Left = ugbHeaderRight.Left,
                     ClickEvent = ClickEvent,
                     DoubleClickEvent = DoubleClickEvent
                 };
