@@ -116,11 +116,16 @@ INSERT INTO [Country] ([ID], [Name], [UpdatedAt], [IsoCode], [IsoCode2]) VALUES
 -- values of the templates' shape: the feed-in tariff one feed-in concept (0, unit key ct/kWh as TariffService
 -- reads it) with one rate per kWh from 0 kWp (Key) for all of the energy (Range 100 %); the demand tariff
 -- its base price (0), demand charge (1) and energy price (2) with one value each, those of NewDemandTarif.
+-- A feed-in tariff saved in its window (TariffService.SaveProductionTariffViewModel) takes the utility company of
+-- the empty id and, made new, its view model's default state (DefaultTariffs.NO_STATE): the rows "None" below.
 INSERT INTO [State] ([ID], [CountryID], [Name], [CreatedBy], [CreatedAt], [UpdatedAt], [IsAvailable], [IsUserDefined]) VALUES
   ('1d8d9203-722f-4713-8654-32b77d9859d8', 'bcc8db97-cb0d-42a7-ace3-28ac3fde3b7f', 'Hamburg', 'QuareTix', '2026-01-01 00:00:00', '2026-01-01 00:00:00', 1, 0),
-  ('8708874d-cd32-4677-8f57-06bd39ce7d06', 'bcc8db97-cb0d-42a7-ace3-28ac3fde3b7f', 'Rheinland-Pfalz', 'QuareTix', '2026-01-01 00:00:00', '2026-01-01 00:00:00', 1, 0);
+  ('8708874d-cd32-4677-8f57-06bd39ce7d06', 'bcc8db97-cb0d-42a7-ace3-28ac3fde3b7f', 'Rheinland-Pfalz', 'QuareTix', '2026-01-01 00:00:00', '2026-01-01 00:00:00', 1, 0),
+  ('6a1c52e4-3b0d-4c5e-9a43-5e8b2f1d7c03', 'bcc8db97-cb0d-42a7-ace3-28ac3fde3b7f', 'None', 'QuareTix', '2026-01-01 00:00:00', '2026-01-01 00:00:00', 1, 0);
 INSERT INTO [UtilityCompany] ([ID], [CountryID], [Name], [CreatedBy], [CreatedAt], [UpdatedAt], [IsAvailable], [IsUserDefined])
 VALUES ('4885a48b-f7de-4dc9-a83e-3164592e460c', 'bcc8db97-cb0d-42a7-ace3-28ac3fde3b7f', 'Standard utility company', 'QuareTix', '2026-01-01 00:00:00', '2026-01-01 00:00:00', 1, 0);
+INSERT INTO [UtilityCompany] ([ID], [CountryID], [Name], [CreatedBy], [CreatedAt], [UpdatedAt], [IsAvailable], [IsUserDefined])
+VALUES ('00000000-0000-0000-0000-000000000000', 'bcc8db97-cb0d-42a7-ace3-28ac3fde3b7f', 'None', 'QuareTix', '2026-01-01 00:00:00', '2026-01-01 00:00:00', 1, 0);
 INSERT INTO [Tariff] ([ID], [CountryID], [StateID], [City], [PayoutDuration], [ValidFrom], [CreatedBy], [CreatedAt], [UpdatedAt],
   [IsAvailable], [IsUserDefined], [UtilityCompanyID], [TypeOfCustomer], [Name], [IsDemandTariff]) VALUES
   ('5d0c3a6e-2f41-4b8a-9c1e-7a2b4f6d8e20', 'bcc8db97-cb0d-42a7-ace3-28ac3fde3b7f', '1d8d9203-722f-4713-8654-32b77d9859d8', '', 20, '2026-01-01 00:00:00', 'QuareTix', '2026-01-01 00:00:00', '2026-01-01 00:00:00',
