@@ -863,15 +863,67 @@ namespace QuareTix.PV.Main.Pages.Tests
     }
 
     /// <summary>
-    /// Economy page, "Tarif hinzufügen": in the feed-in tariff list (PVDBViewLoader.LoadProductionTarifView) the user picks Germany,
-    /// whose first tariff is the shipped database's default one, and presses OK; the page's grid shows the tariff and the project's
-    /// save list holds its XML (Save.AddDbTariffToSaveXmlList) with its utility company, state and countries.
+    /// Economy page, "Tarif hinzufügen": in the feed-in tariff list (PVDBViewLoader.LoadProductionTarifView) the user chooses a tariff
+    /// and presses OK; the page's grid shows the tariff and the project's save list holds its XML (Save.AddDbTariffToSaveXmlList)
+    /// with its utility company, state and countries.
     /// </summary>
     [Collection("program")]
     public class EconomyTariffChoiceTests
     {
         [Fact]
         public void DefaultFeedInTariffChosenWithOkIsShownAndKeptForTheProject()
+        {
+            // The user clicks the list's only row, the shipped database's default tariff.
+            ChooseTariff(list =>
+            {
+                var items = (DataGridView)list.Controls.Find("gridItems", true).Single();
+                var row = items.GetRowDisplayRectangle(0, false);
+                XWindows.Click(items.Handle, row.X + row.Width / 2, row.Y + row.Height / 2);
+                for (int i = 0; i < 10; i++) Application.DoEvents();
+            }, "Standard feed-in tariff");
+        }
+
+        [Fact]
+        public void FeedInTariffMadeInTheListIsChosenWithOk()
+        {
+            try
+            {
+                // New, a name and Germany, the one band the window gives, Save: the list selects the new tariff.
+                ChooseTariff(list =>
+                {
+                    using (var timer = new Timer { Interval = 300 })
+                    {
+                        timer.Tick += (sender, e) =>
+                        {
+                            var editor = Application.OpenForms.OfType<QuareTix.PV.Main.GUI.FormProductionTariff>().SingleOrDefault();
+                            if (editor == null) return;
+                            timer.Stop();
+                            editor.Controls.Find("textBoxName", true)[0].Text = "Zweiter Tarif";
+                            var country = (ComboBox)editor.Controls.Find("comboBoxCountry", true)[0];
+                            country.SelectedIndex = country.FindStringExact("Deutschland");
+                            ((Button)editor.Controls.Find("buttonSave", true)[0]).PerformClick();
+                        };
+                        timer.Start();
+                        ((ToolStrip)list.Controls.Find("toolStripGrid", true)[0]).Items["toolBtnNew"].PerformClick();
+                    }
+                }, "Zweiter Tarif");
+            }
+            finally
+            {
+                using (var context = QuareTix.PV.IoC.IoCFactory.Resolve<PvDbContext>())
+                {
+                    var service = new TariffService(context);
+                    foreach (var id in context.Tariffs.Where(t => t.Name == "Zweiter Tarif").Select(t => t.ID).ToList())
+                        service.DeleteObject(id);
+                }
+            }
+        }
+
+        /// <summary>
+        /// Plays the user in the list that "Tarif hinzufügen" opens, then presses OK if it is enabled (else the list is cancelled);
+        /// checks the page's last tariff and the shape of its XML in the project's save list.
+        /// </summary>
+        private static void ChooseTariff(Action<Form> choose, string name)
         {
             ModelClass m = ProgramEnvironment.ModelWithWiredModuleArea();
             var tariffs = m.ProductionTariffList.ProductionTariffModels.ToList();
@@ -887,12 +939,10 @@ namespace QuareTix.PV.Main.Pages.Tests
                     var list = Application.OpenForms.OfType<QuareTix.PV.Main.GUI.FormListableItem>().SingleOrDefault();
                     if (list == null) return;
                     timer.Stop();
-                    // The country tree's node selects the country's first tariff and enables OK (a list without it is cancelled).
-                    var tree = (Infragistics.Win.UltraWinTree.UltraTree)list.Controls.Find("treeListableItems", true).Single();
-                    var germany = tree.Nodes[1].Nodes.Cast<Infragistics.Win.UltraWinTree.UltraTreeNode>().FirstOrDefault(n => n.Text == "Deutschland");
-                    if (germany == null) { list.Close(); return; }
-                    germany.Selected = true;
-                    ((Button)list.Controls.Find("btnOk", true).Single()).PerformClick();
+                    choose(list);
+                    var ok = (Button)list.Controls.Find("btnOk", true).Single();
+                    if (!ok.Enabled) { list.Close(); return; }
+                    ok.PerformClick();
                 };
                 timer.Start();
                 try
@@ -900,8 +950,8 @@ namespace QuareTix.PV.Main.Pages.Tests
                     ((Button)page.Controls.Find("buttonAddTariff", true).Single()).PerformClick();
 
                     var grid = (DataGridView)page.Controls.Find("dgvProductionTariffs", true).Single();
-                    Assert.Equal("Standard feed-in tariff", grid.Rows.Cast<DataGridViewRow>().Last().Cells[0].Value);
-                    XElement xml = QuareTix.PV.Main.Serialization.Save.DbElements[DBQuareTixDefaults.ProductionTariff];
+                    Assert.Equal(name, grid.Rows.Cast<DataGridViewRow>().Last().Cells[0].Value);
+                    XElement xml = QuareTix.PV.Main.Serialization.Save.DbElements[m.ProductionTariffList.ProductionTariffModels.Last().ID];
                     Assert.Equal(new[] { "Tariff", "UtilityCompany", "State", "Country", "Country", "Country", "TariffConcept", "TariffRangeValue" }, xml.Elements().Select(x => x.Name.LocalName));
                 }
                 finally
