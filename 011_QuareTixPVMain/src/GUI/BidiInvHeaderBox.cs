@@ -2,7 +2,6 @@ using System;
 using System.Collections.Generic;
 using System.Linq;
 using System.Windows.Forms;
-using QuareTix.Common;
 using QuareTix.Common.Forms;
 using QuareTix.PV.Main.Cluster;
 using QuareTix.PV.Main.Properties;
@@ -24,26 +23,28 @@ namespace QuareTix.PV.Main.GUI
         /// and total battery energy, in this order and in one parent, whose size the box takes</param>
         public BidiInvHeaderBox(List<Cluster.Cluster> clusters, params Control[] captions)
         {
-            double leistung = 0, energie = 0;
+            // The configuration with each row's clusters, built as ClustersPresenter.LeaveDialog builds them; its totals give the values.
+            var konfiguration = new ClusterkonfigurationModel { Clusters = new List<ClusterModel>() };
             foreach (var row in clusters)
             {
-                // One of the row's clusters, built as ClustersPresenter.LeaveDialog builds it.
                 var cluster = new ClusterModel { AnzahlBattReihe = row.Battnumber_Serie };
                 cluster.AnzahlWR.Value = row.AnzahlWR;
                 cluster.BattWechselrichter.Parameter = row.WRType;
-                leistung += row.Haeufigkeit * cluster.GetClusterleistung;
-                if (row.BattType == null) continue;
-                cluster.Batterie.BatterieDBParameter = row.BattType;
-                cluster.AnzahlBatt.Value = row.Battnumber_Parallel * row.Battnumber_Serie;
-                energie += row.Haeufigkeit * cluster.BattKapKWh;
+                if (row.BattType != null)
+                {
+                    cluster.Batterie.BatterieDBParameter = row.BattType;
+                    cluster.AnzahlBatt.Value = row.Battnumber_Parallel * row.Battnumber_Serie;
+                }
+                konfiguration.Clusters.AddRange(Enumerable.Repeat(cluster, row.Haeufigkeit));
             }
             var battery = clusters.Any(c => c.BattType != null);
+            var energie = battery ? konfiguration.GesamtBatterieenergieKwh : 0;
             var values = new[]
             {
-                string.Format("{0} kW", leistung.Round(1)),
-                battery ? string.Format("{0} {1}", ModelClass.Instance.VerbrauchData.IstAutonomiezeit(energie.Round(2)), Resources.RS_Tage) : "",
-                clusters.Sum(c => c.Haeufigkeit).ToString(),
-                battery ? string.Format("{0} {1}", energie.Round(2), Resources.RS_kWh) : ""
+                string.Format("{0} kW", konfiguration.GesamtLeistungEineNachkommastelle),
+                battery ? string.Format("{0} {1}", ModelClass.Instance.VerbrauchData.IstAutonomiezeit(energie), Resources.RS_Tage) : "",
+                konfiguration.Clusters.Count.ToString(),
+                battery ? string.Format("{0} {1}", energie, Resources.RS_kWh) : ""
             };
             for (int i = 0; i < values.Length; i++)
                 Controls.Add(new Label { Text = values[i], Location = captions[i].Location, AutoSize = true });
