@@ -1348,8 +1348,9 @@ Module Chain_algorithms
         Server = userdir + "distributions.mdb"
         datenbank = "Provider=Microsoft.Jet.OleDb.4.0;Data Source=" + Server
         difstatus = False : m_c = 0 : dij = 0
+        Dim myAccessConnection As System.Data.OleDb.OleDbConnection = Nothing
         Try ' contains interpolation of long-term means and long-term variability
-            Dim myAccessConnection As New System.Data.OleDb.OleDbConnection(datenbank)
+            myAccessConnection = New System.Data.OleDb.OleDbConnection(datenbank)
             myAccessConnection.Open()
             SE = "SELECT * FROM ttsdac_0009"
             Dim myDataAdapter As New System.Data.OleDb.OleDbDataAdapter(SE, myAccessConnection)
@@ -1375,6 +1376,7 @@ Module Chain_algorithms
                 ' A span past 180 degrees is wrapped to the western side, and the filter then
                 ' switches to OR so that stations on both sides of the date line match.
                 If lon_f > 180 Then lon_f = lon_f - 360
+                If lon_i < -180 Then lon_i = lon_i + 360
                 If lon_i > lon_f Then
                     SE = "lat > " & lat_i & " and lat < " & lat_f & " and (lon > " & lon_i & " or lon < " & lon_f & ")"
                 Else
@@ -1409,6 +1411,8 @@ Module Chain_algorithms
                             ' apart (111 km) with 500 altitude difference gives about 122 before
                             ' factor_bb.
                             adh = factor_bb * System.Math.Sqrt((dl_p * 6378) ^ 2 + (0.1 * (mynewrows(n).Item("alt") - altitude)) ^ 2)
+                        Else
+                            Continue For
                         End If
                         ' A station within 5 of the site is taken as the site itself. Its values
                         ' are used unweighted and the routine ends here. This also keeps every
@@ -1541,6 +1545,7 @@ Module Chain_algorithms
             actm = dij
         Catch ex As Exception
             Dim msg As String = ex.Message
+            If myAccessConnection IsNot Nothing Then myAccessConnection.Close()
             ' The defaults are used when the database cannot be read or no station is found. actm
             ' is not set here and keeps its previous value, or 0 on the first call.
             sdTMm(0) = 1.766 : sdRMm(0) = 29.671 : offMm(0) = 0 : facMm(0) = -0.002
@@ -1581,8 +1586,9 @@ Module Chain_algorithms
         Dim Gregl(6, 4), Gradl(6, 4), enerl(6, 4) As Single
         Dim nami(999) As String
         Dim pri_op(999) As Single
+        Dim myAccessConnection As System.Data.OleDb.OleDbConnection = Nothing
         Try       ' contains interpolation of long-term means and long-term variability of driving density function for solar radiation
-            Dim myAccessConnection As New System.Data.OleDb.OleDbConnection(datenbank)
+            myAccessConnection = New System.Data.OleDb.OleDbConnection(datenbank)
             myAccessConnection.Open()
             SE = "SELECT * FROM ghsdac_9605"
             Dim myDataAdapter As New System.Data.OleDb.OleDbDataAdapter(SE, myAccessConnection)
@@ -1606,6 +1612,7 @@ Module Chain_algorithms
                 lon_i = Fix(System.Math.Round(longitude - dl_l, 0))
                 lon_f = Fix(System.Math.Round(longitude + dl_l, 0))
                 If lon_f > 180 Then lon_f = lon_f - 360
+                If lon_i < -180 Then lon_i = lon_i + 360
                 If lon_i > lon_f Then
                     SE = "lat > " & lat_i & " and lat < " & lat_f & " and (lon > " & lon_i & " or lon < " & lon_f & ")"
                 Else
@@ -1634,6 +1641,8 @@ Module Chain_algorithms
                             End If
                             factor_bb = 1 + 0.1 * System.Math.Abs(latrad - latit) * 57.29577951 * (1 + (latit_sin + dz_sin) / 2)
                             adh = factor_bb * System.Math.Sqrt((dl_p * 6378) ^ 2 + (0.1 * (mynewrows(n).Item("alt") - altitude)) ^ 2)
+                        Else
+                            Continue For
                         End If
                         If adh <= 5 Then
                             stp(0) = mynewrows(n).Item("wmonr")
@@ -1737,6 +1746,7 @@ Module Chain_algorithms
             Next n
         Catch ex As Exception
             Dim msg As String = ex.Message
+            If myAccessConnection IsNot Nothing Then myAccessConnection.Close()
             ' Default seasonal radiation coefficients, used when the database or the station
             ' search fails.
             sdGMm(0) = 0.0905 : offGMm(0) = 0 : facGMm(0) = -0.00185
@@ -1934,19 +1944,6 @@ Module Chain_algorithms
             dgh_m(j) /= n_cl
             dbm_m(j) /= n_cl
         Next j
-
-        ofile = FreeFile()
-        FileOpen(ofile, "P:\MN70_10_002\data\ktc_adapation_day.txt", OpenMode.Output)
-        For kt = 0 To 4
-            For vc = 0 To 4
-                For zc = 0 To 3
-                    PrintLine(ofile, kt, vc, zc, gh_cl(0, kt, vc, zc), gh_cl(1, kt, vc, zc), gh_cl(2, kt, vc, zc), gh_dif(2, kt, vc, zc))
-                    n_cl += 1
-                Next zc
-            Next vc
-        Next kt
-        FileClose(ofile)
-        Stop
 
         ' adaption of the hourly values
         z = 0
@@ -2298,7 +2295,6 @@ Module Chain_algorithms
         Next mon
         gh_sum(12) /= 12
         bm_sum(12) /= 12
-        Stop
     End Sub
 
     Sub adapt_stol_dx()
@@ -2398,14 +2394,6 @@ Module Chain_algorithms
             indim(z) = z : ind(z) = z
         Next z
 
-        ofile = FreeFile()
-        FileOpen(ofile, "P:\MN70_10_002\data\ktc_adapation_day.txt", OpenMode.Output)
-        For z = 0 To 365
-            PrintLine(ofile, kt1_d(z), kt2_d(z), kt3_d(z))
-        Next
-        FileClose(ofile)
-        Stop
-
         ghw1 = gh1_sum_d.Clone()
         ktw1 = kt1_d.Clone()
 
@@ -2419,7 +2407,7 @@ Module Chain_algorithms
         For z = 0 To 365
             If kt2_d(z) > 0 Then
                 fak1 = kt3_d(z) / kt2_d(z)
-                gh4_sum_d(z) = GHmaxDy(z) * kt1_d(z) * fak1
+                gh4_sum_d(z) = GHmaxDy(indim(z)) * kt1_d(z) * fak1
             End If
         Next z
 
@@ -2547,13 +2535,13 @@ Module Chain_algorithms
         gh3_sum_mon_m = gh3_sum_mon.Clone()
         bm3_sum_mon_m = bm3_sum_mon.Clone()
         ' sort by rank in climatic sample
-        Array.Sort(gh1_sum_mon_m, indim_d)
-        Array.Sort(bm1_sum_mon_m, ind_d)
+        Array.Sort(gh1_sum_mon_m, indim_d, 0, 12)
+        Array.Sort(bm1_sum_mon_m, ind_d, 0, 12)
 
-        Array.Sort(gh2_sum_mon_m)
-        Array.Sort(bm2_sum_mon_m)
-        Array.Sort(gh3_sum_mon_m)
-        Array.Sort(bm3_sum_mon_m)
+        Array.Sort(gh2_sum_mon_m, 0, 12)
+        Array.Sort(bm2_sum_mon_m, 0, 12)
+        Array.Sort(gh3_sum_mon_m, 0, 12)
+        Array.Sort(bm3_sum_mon_m, 0, 12)
         ' Monthly quantile mapping: the ranked set-1 monthly mean is scaled by the set-3/set-2
         ' ratio at the same rank. Per the comments above, the sets are station average, actual
         ' period and reference period.
