@@ -25,7 +25,7 @@ Partial Module InterPolation
         Dim myda, myda2 As OleDb.OleDbDataAdapter
         Dim my_ds, my_ds3 As Object
         Dim rsds(), ddo() As DataRow
-        Dim d1, d2, d3, d5 As Short
+        Dim d1, d2, d3, d5, tdMiss As Short
         Dim AnzStats, Anzahl, stationscount, idx As Short
         Dim tdd, timediff, DiffLats As Single
         Dim deffektiverradius, distkorrstufe As Single
@@ -102,11 +102,12 @@ Partial Module InterPolation
             End If
             diff_a = Fix(System.Math.Round(longitude - diff_l, 0))
             coslatmin = Fix(System.Math.Round(longitude + diff_l, 0))
-            ' Wraps the east edge back into -180..180.
+            ' Wraps both edges back into -180..180.
             If coslatmin > 180 Then coslatmin = coslatmin - 360
+            If diff_a < -180 Then diff_a = diff_a + 360
 
 
-            ' When the east edge was wrapped, the box crosses the antimeridian, so OR is needed.
+            ' When an edge was wrapped, the box crosses the antimeridian, so OR is needed.
             ' Longitude 178 with a half-width of 4 gives lon > 174 or lon < -178.
             If diff_a > coslatmin Then
                 Sibfilter = "lat > " & s_low & " and lat < " & _
@@ -144,6 +145,7 @@ retestx00:
             diff_a = Fix(System.Math.Round(longitude - diff_l, 0))
             coslatmin = Fix(System.Math.Round(longitude + diff_l, 0))
             If coslatmin > 180 Then coslatmin = coslatmin - 360
+            If diff_a < -180 Then diff_a = diff_a + 360
 
 
             If diff_a > coslatmin Then
@@ -176,6 +178,7 @@ retestx:
             diff_a = Fix(System.Math.Round(longitude - diff_l, 0))
             coslatmin = Fix(System.Math.Round(longitude + diff_l, 0))
             If coslatmin > 180 Then coslatmin = coslatmin - 360
+            If diff_a < -180 Then diff_a = diff_a + 360
 
 
             If diff_a > coslatmin Then
@@ -208,6 +211,7 @@ retestxy:
             diff_a = Fix(System.Math.Round(longitude - diff_l, 0))
             coslatmin = Fix(System.Math.Round(longitude + diff_l, 0))
             If coslatmin > 180 Then coslatmin = coslatmin - 360
+            If diff_a < -180 Then diff_a = diff_a + 360
 
             If diff_a > coslatmin Then
                 Sibfilter = "lat > " & s_low & " and lat < " & _
@@ -230,9 +234,7 @@ retestxyz:
             s_low = Fix(System.Math.Round(latitude - 20, 0))
             s_up = Fix(System.Math.Round(latitude + 20, 0))
             If System.Math.Cos(latrad) > 0.01 Then
-                ' From this step on, the longitude half-width stays at 10 / cos(lat) while
-                ' latitude keeps widening.
-                diff_l = CSng(System.Math.Round(10.0 / System.Math.Cos(latrad), 0))
+                diff_l = CSng(System.Math.Round(20.0 / System.Math.Cos(latrad), 0))
                 If diff_l > 179 Then diff_l = 179
             Else
                 diff_l = 179
@@ -240,6 +242,7 @@ retestxyz:
             diff_a = Fix(System.Math.Round(longitude - diff_l, 0))
             coslatmin = Fix(System.Math.Round(longitude + diff_l, 0))
             If coslatmin > 180 Then coslatmin = coslatmin - 360
+            If diff_a < -180 Then diff_a = diff_a + 360
 
             If diff_a > coslatmin Then
                 Sibfilter = "lat > " & s_low & " and lat < " & _
@@ -264,7 +267,7 @@ retestxyzx:
             s_low = Fix(System.Math.Round(latitude - 30, 0))
             s_up = Fix(System.Math.Round(latitude + 30, 0))
             If System.Math.Cos(latrad) > 0.01 Then
-                diff_l = CSng(System.Math.Round(10.0 / System.Math.Cos(latrad), 0))
+                diff_l = CSng(System.Math.Round(30.0 / System.Math.Cos(latrad), 0))
                 If diff_l > 179 Then diff_l = 179
             Else
                 diff_l = 179
@@ -272,6 +275,7 @@ retestxyzx:
             diff_a = Fix(System.Math.Round(longitude - diff_l, 0))
             coslatmin = Fix(System.Math.Round(longitude + diff_l, 0))
             If coslatmin > 180 Then coslatmin = coslatmin - 360
+            If diff_a < -180 Then diff_a = diff_a + 360
 
             If diff_a > coslatmin Then
                 Sibfilter = "lat > " & s_low & " and lat < " & _
@@ -294,6 +298,8 @@ jump:
             If ddo.Length > 0 Then
 
                 For coco = 0 To ddo.Length - 1
+
+                    If IsDBNull(ddo(coco)(4)) Then Continue For
 
                     If Not IsDBNull(ddo(coco)(4)) Then
 
@@ -367,6 +373,9 @@ jump:
                         'alle Stationen im Umkreis atw sammeln
 
                         AnzStats = AnzStats + 1
+                        If AnzStats > Stationnamen.Length Then
+                            ReDim Preserve Stationnamen(AnzStats - 1), Statdistkm1(AnzStats - 1), Lats1(AnzStats - 1), StatZ1(AnzStats - 1), StatLon1(AnzStats - 1), StatZ(AnzStats - 1)
+                        End If
 
                         Stationnamen(AnzStats - 1) = ddo(coco)("wmonr")
                         Statdistkm1(AnzStats - 1) = deffektiverradius
@@ -579,15 +588,21 @@ jump:
                 ' Relative humidity follows from dew point and the month's temperature.
                 rhi(d2) = rhcalc(tdi(d2), tti(d2))
 
-                tdi(12) += tdi(d2)
+                If tdi(d2) > -990 Then tdi(12) += tdi(d2) Else tdMiss = tdMiss + 1
 
                 d2 = d2 + 1
 
             Loop Until d2 = 12
 
-            ' Annual values are the mean of the twelve rounded monthly values.
-            tdi(12) = tdi(12) / 12
-            rhi(12) = rhcalc(tdi(12), tti(12))
+            ' Annual values are the mean of the twelve rounded monthly values; a missing month
+            ' leaves them at -999.
+            If tdMiss = 0 Then
+                tdi(12) = tdi(12) / 12
+                rhi(12) = rhcalc(tdi(12), tti(12))
+            Else
+                tdi(12) = -999.0
+                rhi(12) = -999.0
+            End If
 
             NStatTdFlag = AnzStats
 
@@ -619,14 +634,19 @@ earlystarter:
 
                 tdi(d2) = System.Math.Round(tdd, 1)
 
-                tdi(12) += tdi(d2)
+                If tdi(d2) > -990 Then tdi(12) += tdi(d2) Else tdMiss = tdMiss + 1
 
                 rhi(d2) = rhcalc(tdi(d2), tti(d2))
 
             Next
 
-            tdi(12) = tdi(12) / 12
-            rhi(12) = rhcalc(tdi(12), tti(12))
+            If tdMiss = 0 Then
+                tdi(12) = tdi(12) / 12
+                rhi(12) = rhcalc(tdi(12), tti(12))
+            Else
+                tdi(12) = -999.0
+                rhi(12) = -999.0
+            End If
 
             ' 99 marks a station taken directly at the site.
             NStatTdFlag = 99
@@ -635,6 +655,8 @@ earlystarter:
         Catch ex As Exception
             ' Any failure resets all values to -999 and falls back to the zonal mean.
             Dim myErrStr As String = ex.Message
+
+            If access_connection IsNot Nothing Then access_connection.Close()
 
             For d2 = 0 To 12
 
