@@ -85,13 +85,16 @@ LabCall:
             ' Both tables are read whole into memory. All later selection runs through
             ' DataTable.Select, without the connection.
             locconnection.Open()
-            RegvDataAdapter = New System.Data.OleDb.OleDbDataAdapter(Dbase, locconnection)
-            dtable = New System.Data.DataTable("data")
-            RegvDataAdapter.Fill(dtable)
-            RegvDataAdapter2 = New System.Data.OleDb.OleDbDataAdapter(Dbaseb, locconnection)
-            dtable2 = New System.Data.DataTable("stations")
-            RegvDataAdapter2.Fill(dtable2)
-            locconnection.Close()
+            Try
+                RegvDataAdapter = New System.Data.OleDb.OleDbDataAdapter(Dbase, locconnection)
+                dtable = New System.Data.DataTable("data")
+                RegvDataAdapter.Fill(dtable)
+                RegvDataAdapter2 = New System.Data.OleDb.OleDbDataAdapter(Dbaseb, locconnection)
+                dtable2 = New System.Data.DataTable("stations")
+                RegvDataAdapter2.Fill(dtable2)
+            Finally
+                locconnection.Close()
+            End Try
 
             ' the usual entry point
 
@@ -118,6 +121,7 @@ LabCall:
             ' Longitude past 180 wraps to the negative side. Example: a site at 178 with
             ' half-width 4 gives lonmax 182 - 360 = -178.
             If lonmax > 180 Then lonmax = lonmax - 360
+            If lonmin < -180 Then lonmin = lonmin + 360
 
 
             ' check if there are enough stations in calculated grid
@@ -160,6 +164,7 @@ LabMnext:
             lonmin = CShort(Fix(System.Math.Round(longitude - deltalon, 0)))
             lonmax = CShort(Fix(System.Math.Round(longitude + deltalon, 0)))
             If lonmax > 180 Then lonmax = lonmax - 360
+            If lonmin < -180 Then lonmin = lonmin + 360
 
             If lonmin > lonmax Then
                 Selcritb = "lat > " & latmin & " and lat < " & latmax _
@@ -193,6 +198,7 @@ LabM500:
             lonmin = CShort(Fix(System.Math.Round(longitude - deltalon, 0)))
             lonmax = CShort(Fix(System.Math.Round(longitude + deltalon, 0)))
             If lonmax > 180 Then lonmax = lonmax - 360
+            If lonmin < -180 Then lonmin = lonmin + 360
 
             If lonmin > lonmax Then
                 Selcritb = "lat > " & latmin & " and lat < " & latmax _
@@ -222,6 +228,7 @@ LabM500:
             lonmin = CShort(Fix(System.Math.Round(longitude - deltalon, 0)))
             lonmax = CShort(Fix(System.Math.Round(longitude + deltalon, 0)))
             If lonmax > 180 Then lonmax = lonmax - 360
+            If lonmin < -180 Then lonmin = lonmin + 360
 
             If lonmin > lonmax Then
                 Selcritb = "lat > " & latmin & " and lat < " & latmax _
@@ -243,7 +250,7 @@ LabM500:
             latmin = CShort(Fix(System.Math.Round(latitude - 20, 0)))
             latmax = CShort(Fix(System.Math.Round(latitude + 20, 0)))
             If Cos(latrad) > 0.01 Then
-                deltalon = System.Math.Round(10 / Cos(latrad), 0)
+                deltalon = System.Math.Round(20 / Cos(latrad), 0)
                 If deltalon > 179 Then deltalon = 179
             Else
                 deltalon = 179
@@ -251,6 +258,7 @@ LabM500:
             lonmin = CShort(Fix(System.Math.Round(longitude - deltalon, 0)))
             lonmax = CShort(Fix(System.Math.Round(longitude + deltalon, 0)))
             If lonmax > 180 Then lonmax = lonmax - 360
+            If lonmin < -180 Then lonmin = lonmin + 360
 
             If lonmin > lonmax Then
                 Selcritb = "lat > " & latmin & " and lat < " & latmax _
@@ -272,7 +280,7 @@ LabM500:
             latmin = CShort(Fix(System.Math.Round(latitude - 30, 0)))
             latmax = CShort(Fix(System.Math.Round(latitude + 30, 0)))
             If Cos(latrad) > 0.01 Then
-                deltalon = System.Math.Round(10 / Cos(latrad), 0)
+                deltalon = System.Math.Round(30 / Cos(latrad), 0)
                 If deltalon > 179 Then deltalon = 179
             Else
                 deltalon = 179
@@ -280,6 +288,7 @@ LabM500:
             lonmin = CShort(Fix(System.Math.Round(longitude - deltalon, 0)))
             lonmax = CShort(Fix(System.Math.Round(longitude + deltalon, 0)))
             If lonmax > 180 Then lonmax = lonmax - 360
+            If lonmin < -180 Then lonmin = lonmin + 360
 
             If lonmin > lonmax Then
                 Selcritb = "lat > " & latmin & " and lat < " & latmax _
@@ -346,6 +355,9 @@ LabStfound:
                             GoTo LabS
                         ElseIf distreal < dist And Td > -990 Then
                             j = j + 1 ' increase station count
+                            If j > wmonr.Length Then
+                                ReDim Preserve wmonr(j - 1), distance(j - 1), latstat2(j - 1), altstat(j - 1), lonstat2(j - 1), hstat0(j - 1)
+                            End If
                             wmonr(j - 1) = Rows2(k).Item("wmonr") ' select wmonr from database
                             distance(j - 1) = distreal
                             latstat2(j - 1) = Rows2(k).Item("lat") ' select lat form database
@@ -502,6 +514,9 @@ LabStfound:
             ' Index 12 holds the annual mean of the twelve rounded monthly values.
             tdi(12) = tdi(12) / 12
             rhi(12) = rhcalc(tdi(12), tti(12))
+            For m9 = 0 To 11
+                If tdi(m9) <= -990 Then tdi(12) = -999 : rhi(12) = -999
+            Next
             ' NStatTdFlag records how many stations were used, at most six. 99 marks the single
             ' nearby station and 0 the zonal fallback.
             NStatTdFlag = j
@@ -524,6 +539,9 @@ LabS:
 
             tdi(12) = tdi(12) / 12
             rhi(12) = rhcalc(tdi(12), tti(12))
+            For m9 = 0 To 11
+                If tdi(m9) <= -990 Then tdi(12) = -999 : rhi(12) = -999
+            Next
             NStatTdFlag = 99
         Catch ex As Exception
             Dim string2 As String = ex.Message
