@@ -30,7 +30,7 @@ Partial Module InterPolation
                 If globaldefinitions.MNReg = 0 Then
                     If (inr - 2 >= 0) And (inr - 2 <= 71) Then
                         If (r((inr - 2)) > 0) Then
-                            globaldefinitions.MNReg = r(inr)
+                            globaldefinitions.MNReg = r(inr - 2)
                             If globaldefinitions.MNReg = 0 Then
                                 globaldefinitions.MNReg = 1
                             End If
