@@ -41,7 +41,7 @@ Partial Module InterPolation
         Dim myDist(5) As Single
         Dim dbName As String = globaldefinitions.userdir & "dat2010pw.mdb"
         Dim F2 As String = "Provider=Microsoft.Jet.OleDb.4.0;Data Source=" & dbName & ";Jet OLEDB:Database Password=YOUR_DB_PASSWORD;"
-        Dim odbcConnection As System.Data.OleDb.OleDbConnection
+        Dim odbcConnection As System.Data.OleDb.OleDbConnection = Nothing
         Dim DataAdapter, DataAdapter2 As System.Data.OleDb.OleDbDataAdapter
         Dim Dataset, Dataset2 As System.Object
         Dim count As Short
@@ -206,9 +206,7 @@ Search2000:
 
             latstathigh = Fix(Round(latitude + 20, 0))
             If Cos(latrad) > 0.01 Then
-                ' The longitude half-width stays at 10 / cos(lat) in this stage. Only the latitude
-                ' band widens.
-                LonDiff = Round(10 / Cos(latrad), 0)
+                LonDiff = Round(20 / Cos(latrad), 0)
                 If LonDiff > 179 Then LonDiff = 179
             Else
                 LonDiff = 179
@@ -230,12 +228,11 @@ Search2000:
 
 Search3000:
             latstatHR = 3000
-            ' The latitude band here runs from 30 degrees below to 20 degrees above the site.
             latstatlow = Fix(Round(latitude - 30, 0))
 
-            latstathigh = Fix(Round(latitude + 20, 0))
+            latstathigh = Fix(Round(latitude + 30, 0))
             If Cos(latrad) > 0.01 Then
-                LonDiff = Round(10 / Cos(latrad), 0)
+                LonDiff = Round(30 / Cos(latrad), 0)
                 If LonDiff > 179 Then LonDiff = 179
             Else
                 LonDiff = 179
@@ -260,6 +257,7 @@ joeran:
             If (RowsFound.Length > 0) Then
 
                 For i2 = 0 To RowsFound.Length - 1
+                    rrget = -999
                     If Not IsDBNull(RowsFound(i2).Item(4)) Then
                         ' 0.01745329 is pi / 180, converting degrees to radians.
                         distance = 0.01745329 * CSng(RowsFound(i2)("lat"))
@@ -306,6 +304,9 @@ joeran:
                         GoTo joeran2
                     ElseIf (avss < latstatHR) And (rrget > -990) Then
                         obsflag = obsflag + 1
+                        If obsflag > y.Length Then
+                            ReDim Preserve StationLabel(obsflag - 1), y(obsflag - 1), lat(obsflag - 1), alt(obsflag - 1), longit(obsflag - 1), num(obsflag - 1)
+                        End If
                         StationLabel(obsflag - 1) = RowsFound(i2)("wmonr")
                         y(obsflag - 1) = avss
                         lat(obsflag - 1) = RowsFound(i2)("lat")
@@ -456,6 +457,9 @@ part:
                 rri(12) = rri(12) + rri(m1)
                 m1 = m1 + 1
             Loop Until m1 > 11
+            For m1 = 0 To 11
+                If rri(m1) <= -990 Then rri(12) = -999
+            Next
             If period_adaption_enabled Then Period_Adaption = 1
             ' NStatRRFlag records how many stations were used (1 to 6). 426 sets it to 99 for a
             ' single co-located station, and 0 marks the zonal fallback.
@@ -476,6 +480,9 @@ joeran2:
                 rri(12) = rri(12) + rri(m1)
                 m1 = m1 + 1
             Loop Until m1 > 11
+            For m1 = 0 To 11
+                If rri(m1) <= -990 Then rri(12) = -999
+            Next
 
             NStatRRFlag = 99
         Catch ex As Exception
@@ -483,6 +490,7 @@ joeran2:
             ' 13 values to -999 with flag 0, then calls zonalmean_rr.
             Dim errorstring As String
             errorstring = ex.Message
+            If odbcConnection IsNot Nothing Then odbcConnection.Close()
             For m1 = 0 To 12
                 rri(m1) = -999
             Next
