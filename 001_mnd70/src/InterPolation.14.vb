@@ -154,6 +154,9 @@ Partial Module InterPolation
             If (hilongtemp > 180) Then
                 hilongtemp = hilongtemp - 360
             End If
+            If (lowerlongtemp < -180) Then
+                lowerlongtemp = lowerlongtemp + 360
+            End If
 
             If lowerlongtemp > hilongtemp Then
                 expression = "lat > " & lowerlati & " and lat < " & hilati & " and (lon > " & lowerlongtemp & " or lon < " & hilongtemp & ")"
@@ -191,6 +194,9 @@ Partial Module InterPolation
             If (hilongtemp > 180) Then
                 hilongtemp = hilongtemp - 360
             End If
+            If (lowerlongtemp < -180) Then
+                lowerlongtemp = lowerlongtemp + 360
+            End If
 
             If lowerlongtemp > hilongtemp Then
                 expression = "lat > " & lowerlati & " and lat < " & hilati & " and (lon > " & lowerlongtemp & " or lon < " & hilongtemp & ")"
@@ -221,6 +227,9 @@ Partial Module InterPolation
 
             If (hilongtemp > 180) Then
                 hilongtemp = hilongtemp - 360
+            End If
+            If (lowerlongtemp < -180) Then
+                lowerlongtemp = lowerlongtemp + 360
             End If
 
             If lowerlongtemp > hilongtemp Then
@@ -253,6 +262,9 @@ Partial Module InterPolation
             If (hilongtemp > 180) Then
                 hilongtemp = hilongtemp - 360
             End If
+            If (lowerlongtemp < -180) Then
+                lowerlongtemp = lowerlongtemp + 360
+            End If
 
             If lowerlongtemp > hilongtemp Then
                 expression = "lat > " & lowerlati & " and lat < " & hilati & " and (lon > " & lowerlongtemp & " or lon < " & hilongtemp & ")"
@@ -270,7 +282,7 @@ Partial Module InterPolation
             hilati = Fix(Math.Round(latitude + 20, 0))
 
             If (Math.Cos(latrad) > 0.01) Then
-                delong = Math.Round(10 / Math.Cos(latrad), 0)
+                delong = Math.Round(20 / Math.Cos(latrad), 0)
                 If delong > 179 Then
                     delong = 179
                 End If
@@ -283,6 +295,9 @@ Partial Module InterPolation
 
             If (hilongtemp > 180) Then
                 hilongtemp = hilongtemp - 360
+            End If
+            If (lowerlongtemp < -180) Then
+                lowerlongtemp = lowerlongtemp + 360
             End If
 
             If lowerlongtemp > hilongtemp Then
@@ -297,10 +312,10 @@ Partial Module InterPolation
 
 4:          delati = 3000
             lowerlati = Fix(Math.Round(latitude - 30, 0))
-            hilati = Fix(Math.Round(latitude + 20, 0))
+            hilati = Fix(Math.Round(latitude + 30, 0))
 
             If (Math.Cos(latrad) > 0.01) Then
-                delong = Math.Round(10 / Math.Cos(latrad), 0)
+                delong = Math.Round(30 / Math.Cos(latrad), 0)
                 If delong > 179 Then
                     delong = 179
                 End If
@@ -314,6 +329,9 @@ Partial Module InterPolation
             If (hilongtemp > 180) Then
                 hilongtemp = hilongtemp - 360
             End If
+            If (lowerlongtemp < -180) Then
+                lowerlongtemp = lowerlongtemp + 360
+            End If
 
             If lowerlongtemp > hilongtemp Then
                 expression = "lat > " & lowerlati & " and lat < " & hilati & " and (lon > " & lowerlongtemp & " or lon < " & hilongtemp & ")"
@@ -326,6 +344,9 @@ Partial Module InterPolation
 
 5:          recordcount = 0
 
+            If myobjDAll1.Length > sc.Length Then
+                ReDim sc(myobjDAll1.Length - 1), Dstatnr(myobjDAll1.Length - 1), statlat(myobjDAll1.Length - 1), statlong(myobjDAll1.Length - 1), statalt(myobjDAll1.Length - 1), dstatalt(myobjDAll1.Length - 1)
+            End If
             If myobjDAll1.Length > 0 Then
                 For irec = 0 To myobjDAll1.Length - 1
                     ' The null test reads the fifth column by position, so it depends on the
@@ -368,6 +389,8 @@ Partial Module InterPolation
                             Dstatsd = myobjDAll1(irec)("sd3")
                         End If
 
+                    Else
+                        Dstatsd = -999
                     End If
 
                     ' A station within distance 1 counts as the location itself. Its values are
@@ -642,6 +665,7 @@ Partial Module InterPolation
         Catch ex As Exception
 
             Dim errtext As String = ex.Message
+            If conmq IsNot Nothing Then conmq.Close()
             ' On any error all thirteen entries, including the total, are −999.
             For kanal = 0 To 12
                 sdi(kanal) = -999
