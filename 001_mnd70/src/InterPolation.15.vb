@@ -87,6 +87,7 @@ Partial Module InterPolation
 			lonLow = Fix(Round((longitude - lonSpan), 0))
 			lonHigh = Fix(Round((longitude + lonSpan), 0))
 			If lonHigh > 180 Then lonHigh = lonHigh - 360
+			If lonLow < -180 Then lonLow = lonLow + 360
 
 			' After wrapping, lonLow > lonHigh means the box crosses the antimeridian, so OR joins
 			' the two sides. For longitude 179 with span 2 the filter is lon > 177 or lon < -179.
@@ -119,6 +120,7 @@ Search300:
 			lonLow = Fix(Round((longitude - lonSpan), 0))
 			lonHigh = Fix(Round((longitude + lonSpan), 0))
 			If lonHigh > 180 Then lonHigh = lonHigh - 360
+			If lonLow < -180 Then lonLow = lonLow + 360
 			If lonLow > lonHigh Then
 				criteria = "lat > " & latLow & " and lat < " & latHigh & _
 					" and (lon > " & lonLow & " or lon < " & lonHigh & ")"
@@ -145,6 +147,7 @@ Search500:
 			lonLow = Fix(Round((longitude - lonSpan), 0))
 			lonHigh = Fix(Round((longitude + lonSpan), 0))
 			If lonHigh > 180 Then lonHigh = lonHigh - 360
+			If lonLow < -180 Then lonLow = lonLow + 360
 			If lonLow > lonHigh Then
 				criteria = "lat > " & latLow & " and lat < " & latHigh & _
 					" and (lon > " & lonLow & " or lon < " & lonHigh & ")"
@@ -171,6 +174,7 @@ Search1000:
 			lonLow = Fix(Round((longitude - lonSpan), 0))
 			lonHigh = Fix(Round((longitude + lonSpan), 0))
 			If lonHigh > 180 Then lonHigh = lonHigh - 360
+			If lonLow < -180 Then lonLow = lonLow + 360
 			If lonLow > lonHigh Then
 				criteria = "lat > " & latLow & " and lat < " & latHigh & _
 					" and (lon > " & lonLow & " or lon < " & lonHigh & ")"
@@ -188,7 +192,7 @@ Search2000:
 			latLow = Fix(System.Math.Round((latitude - 20), 0))
 			latHigh = Fix(System.Math.Round((latitude + 20), 0))
 			If System.Math.Cos(latrad) > 0.01 Then
-				lonSpan = System.Math.Round(10 / System.Math.Cos(latrad), 0)
+				lonSpan = System.Math.Round(20 / System.Math.Cos(latrad), 0)
 				If lonSpan > 179 Then lonSpan = 179
 			Else
 				lonSpan = 179
@@ -197,6 +201,7 @@ Search2000:
 			lonLow = Fix(Round((longitude - lonSpan), 0))
 			lonHigh = Fix(Round((longitude + lonSpan), 0))
 			If lonHigh > 180 Then lonHigh = lonHigh - 360
+			If lonLow < -180 Then lonLow = lonLow + 360
 			If lonLow > lonHigh Then
 				criteria = "lat > " & latLow & " and lat < " & latHigh & _
 					" and (lon > " & lonLow & " or lon < " & lonHigh & ")"
@@ -212,9 +217,9 @@ Search2000:
 Search3000:
 			searchLimit = 3000
 			latLow = Fix(System.Math.Round((latitude - 30), 0))
-			latHigh = Fix(System.Math.Round((latitude + 20), 0))
+			latHigh = Fix(System.Math.Round((latitude + 30), 0))
 			If System.Math.Cos(latrad) > 0.01 Then
-				lonSpan = System.Math.Round(10 / System.Math.Cos(latrad), 0)
+				lonSpan = System.Math.Round(30 / System.Math.Cos(latrad), 0)
 				If lonSpan > 179 Then lonSpan = 179
 			Else
 				lonSpan = 179
@@ -223,6 +228,7 @@ Search3000:
 			lonLow = Fix(Round((longitude - lonSpan), 0))
 			lonHigh = Fix(Round((longitude + lonSpan), 0))
 			If lonHigh > 180 Then lonHigh = lonHigh - 360
+			If lonLow < -180 Then lonLow = lonLow + 360
 			If lonLow > lonHigh Then
 				criteria = "lat > " & latLow & " and lat < " & latHigh & _
 					" and (lon > " & lonLow & " or lon < " & lonHigh & ")"
@@ -240,6 +246,9 @@ EvaluateStations:
 			stationCount = 0
 			If rows.Length > 0 Then
 				rowIndex = -1
+				If rows.Length > foundWmo.Length Then
+					ReDim foundWmo(rows.Length - 1), foundDist(rows.Length - 1), foundLat(rows.Length - 1), foundAlt(rows.Length - 1), foundLon(rows.Length - 1), nearAlt(rows.Length - 1)
+				End If
 				While rowIndex <> rows.Length - 1
 					rowIndex = rowIndex + 1
 					' no precip data in database, skipping
