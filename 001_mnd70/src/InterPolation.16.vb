@@ -91,6 +91,7 @@ Partial Module InterPolation
             ' Wraps an upper bound past 180 to the negative side. Example: longitude 179 with f1 =
             ' 3 gives 176 and -178, and lonlow > lonhigh then selects lon > 176 or lon < -178.
             If lonhigh > 180 Then lonhigh = lonhigh - 360
+            If lonlow < -180 Then lonlow = lonlow + 360
             If lonlow > lonhigh Then
                 Scrit = "lat > " & latlow & " and lat < " & lathigh & " and (lon > " & lonlow & " or lon < " & lonhigh & ")"
             Else
@@ -117,6 +118,7 @@ Partial Module InterPolation
             lonlow = CShort(Fix(Round(longitude - f1, 0)))
             lonhigh = CShort(Fix(Round(longitude + f1, 0)))
             If lonhigh > 180 Then lonhigh = lonhigh - 360
+            If lonlow < -180 Then lonlow = lonlow + 360
             If lonlow > lonhigh Then
                 Scrit = "lat > " & latlow & " and lat < " & lathigh & " and (lon > " & lonlow & " or lon < " & lonhigh & ")"
             Else
@@ -138,6 +140,7 @@ Partial Module InterPolation
             lonlow = CShort(Fix(Round(longitude - f1, 0)))
             lonhigh = CShort(Fix(Round(longitude + f1, 0)))
             If lonhigh > 180 Then lonhigh = lonhigh - 360
+            If lonlow < -180 Then lonlow = lonlow + 360
             If lonlow > lonhigh Then
                 Scrit = "lat > " & latlow & " and lat < " & lathigh & " and (lon > " & lonlow & " or lon < " & lonhigh & ")"
             Else
@@ -159,6 +162,7 @@ Partial Module InterPolation
             lonlow = CShort(Fix(Round(longitude - f1, 0)))
             lonhigh = CShort(Fix(Round(longitude + f1, 0)))
             If lonhigh > 180 Then lonhigh = lonhigh - 360
+            If lonlow < -180 Then lonlow = lonlow + 360
             If lonlow > lonhigh Then
                 Scrit = "lat > " & latlow & " and lat < " & lathigh & " and (lon > " & lonlow & " or lon < " & lonhigh & ")"
             Else
@@ -172,7 +176,7 @@ Partial Module InterPolation
             latlow = CShort(Fix(Round(latitude - 20, 0)))
             lathigh = CShort(Fix(Round(latitude + 20, 0)))
             If Cos(latrad) > 0.01 Then
-                f1 = Round(10 / Cos(latrad), 0)
+                f1 = Round(20 / Cos(latrad), 0)
                 If f1 > 179 Then f1 = 179
             Else
                 f1 = 179
@@ -180,6 +184,7 @@ Partial Module InterPolation
             lonlow = CShort(Fix(Round(longitude - f1, 0)))
             lonhigh = CShort(Fix(Round(longitude + f1, 0)))
             If lonhigh > 180 Then lonhigh = lonhigh - 360
+            If lonlow < -180 Then lonlow = lonlow + 360
             If lonlow > lonhigh Then
                 Scrit = "lat > " & latlow & " and lat < " & lathigh & " and (lon > " & lonlow & " or lon < " & lonhigh & ")"
             Else
@@ -191,9 +196,9 @@ Partial Module InterPolation
             If foundRows.Length > 10 Then GoTo 20
 555:        range = 3000
             latlow = CShort(Fix(Round(latitude - 30, 0)))
-            lathigh = CShort(Fix(Round(latitude + 20, 0)))
+            lathigh = CShort(Fix(Round(latitude + 30, 0)))
             If Cos(latrad) > 0.01 Then
-                f1 = Round(10 / Cos(latrad), 0)
+                f1 = Round(30 / Cos(latrad), 0)
                 If f1 > 179 Then f1 = 179
             Else
                 f1 = 179
@@ -201,6 +206,7 @@ Partial Module InterPolation
             lonlow = CShort(Fix(Round(longitude - f1, 0)))
             lonhigh = CShort(Fix(Round(longitude + f1, 0)))
             If lonhigh > 180 Then lonhigh = lonhigh - 360
+            If lonlow < -180 Then lonlow = lonlow + 360
             If lonlow > lonhigh Then
                 Scrit = "lat > " & latlow & " and lat < " & lathigh & " and (lon > " & lonlow & " or lon < " & lonhigh & ")"
             Else
@@ -211,10 +217,18 @@ Partial Module InterPolation
             foundRows = myds4.Select(S, S1, DataViewRowState.CurrentRows)
 20:         vcount = 0
             If foundRows.Length() <= 0 Then GoTo 40
+            If foundRows.Length > stations.Length Then
+                ReDim stations(foundRows.Length - 1)
+                ReDim dist2(foundRows.Length - 1)
+                ReDim sort1(foundRows.Length - 1)
+                ReDim sort0(foundRows.Length - 1)
+                ReDim sort2(foundRows.Length - 1)
+                ReDim kkk(foundRows.Length - 1)
+            End If
             i = -1
             Do
                 i = i + 1
-                If IsDBNull(foundRows(i).Item(4)) = True Then GoTo 31
+                If IsDBNull(foundRows(i).Item(4)) = True Then var = -999 : GoTo 31
                 dd0 = 0.01745329 * CSng(foundRows(i).Item("lat"))
                 dd1 = 0.01745329 * CSng(foundRows(i).Item("lon"))
                 d1 = Sin(dd1)
@@ -359,11 +373,11 @@ Partial Module InterPolation
                 dim0 = vcount
                 ' Directions are summed as vectors weighted by ffi so that 350° and 10° average
                 ' near 0° rather than 180°.
-                ddsum = ffi(kpe) * Cos(ddi(kpe) * 0.01745329) + ddsum
-                ddy = ffi(kpe) * Sin(ddi(kpe) * 0.01745329) + ddy
+                If ddi(kpe) > -990 Then ddsum = ffi(kpe) * Cos(ddi(kpe) * 0.01745329) + ddsum
+                If ddi(kpe) > -990 Then ddy = ffi(kpe) * Sin(ddi(kpe) * 0.01745329) + ddy
             Next kpe
             If ffi(12) <= 0 Then
-                ddi(12) = CShort(ddi(12) = ddi(12) / 12)
+                ddi(12) = CShort(ddi(12) / 12)
                 Exit Sub
             End If
             ' For a positive sine sum, 90 - atan(cos/sin) gives the angle in (0, 180). Example:
@@ -396,12 +410,12 @@ Partial Module InterPolation
                     var = -999
                 End If
                 ddi(kpe) = CShort(Round(var, 1))
-                ddsum = ffi(kpe) * Cos(ddi(kpe) * 0.01745329) + ddsum
-                ddy = ffi(kpe) * Sin(ddi(kpe) * 0.01745329) + ddy
+                If ddi(kpe) > -990 Then ddsum = ffi(kpe) * Cos(ddi(kpe) * 0.01745329) + ddsum
+                If ddi(kpe) > -990 Then ddy = ffi(kpe) * Sin(ddi(kpe) * 0.01745329) + ddy
                 kpe = kpe + 1
             Loop While kpe <= 11
             If ffi(12) <= 0 Then
-                ddi(12) = CShort(ddi(12) = ddi(12) / 12)
+                ddi(12) = CShort(ddi(12) / 12)
                 Exit Sub
             End If
             If ddy > 0 Then
