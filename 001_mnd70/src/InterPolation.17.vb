@@ -37,6 +37,7 @@ Partial Module InterPolation
         End Select
         ' Every branch writes -999 to all 13 entries when the station has no row. Callers test for
         ' that value, or for anything below -900, to spot missing data.
+        Try
         Select Case st
             Case 0
                 myConnection.Open()
@@ -136,7 +137,7 @@ Partial Module InterPolation
                         For cx = 0 To 11
                             sachtext = cx + 1
                             dDi2(cx, iii) = myReader("dd" & sachtext)
-                            dDi2(12, iii) += dDi2(cx, iii)
+                            If dDi2(12, iii) <> -999.0! Then dDi2(12, iii) += dDi2(cx, iii)
                             ' Months flagged below -900 in either direction or speed are left out
                             ' of the vector sums, and the yearly entry is set to -999.
                             If (dDi2(cx, iii) > -900.0! And FFi2(cx, iii) > -900.0! And dDi2(12, iii) <> -999.0!) = True Then
@@ -347,13 +348,13 @@ Partial Module InterPolation
                 myReader = myCmd.ExecuteReader()
                 If myReader.HasRows Then
                     Do While myReader.Read()
-                        ' Unlike case 0, index 12 is not cleared here before the monthly
+                        ' As in case 0, index 12 is cleared here before the monthly
                         ' directions are added to it.
-                        i = 0.0! : j = 0.0!
+                        dDi2(12, iii) = 0 : i = 0.0! : j = 0.0!
                         For cx = 0 To 11
                             sachtext = cx + 1
                             dDi2(cx, iii) = myReader("dd" & sachtext)
-                            dDi2(12, iii) += dDi2(cx, iii)
+                            If dDi2(12, iii) <> -999.0! Then dDi2(12, iii) += dDi2(cx, iii)
                             If (dDi2(cx, iii) > -900.0! And FFi2(cx, iii) > -900.0! And dDi2(12, iii) <> -999.0!) = True Then
                                 j += FFi2(cx, iii) * Cos(dDi2(cx, iii) * 0.01745329)
                                 i += FFi2(cx, iii) * Sin(dDi2(cx, iii) * 0.01745329)
@@ -494,6 +495,9 @@ Partial Module InterPolation
                 End If
                 myConnection.Close()
         End Select
+        Finally
+            myConnection.Close()
+        End Try
         ' SIF is reset on every call, whichever case ran.
         SIF = -1
     End Sub
