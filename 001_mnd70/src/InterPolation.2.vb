@@ -34,6 +34,7 @@ Partial Module InterPolation
         Dim W_res As Object
         Dim W_b As Single
         Dim Hor As Short
+        Dim nValidGh As Short
         Dim NearestDist As Single
         Dim Lnber As Integer
         Dim arraysize As Short
@@ -124,9 +125,11 @@ Partial Module InterPolation
             End If
             xotest2 = CType(Fix(Round(longitude - xx, 0)), Short)
             xutest2 = CType(Fix(Round(longitude + xx, 0)), Short)
-            ' An east edge past 180 wraps to negative. The west edge is then greater than the east
-            ' edge, which marks a box crossing the antimeridian.
+            ' An east edge past 180 wraps to negative and a west edge below -180 to positive. The
+            ' west edge is then greater than the east edge, which marks a box crossing the
+            ' antimeridian.
             If xutest2 > 180 Then xutest2 = xutest2 - 360
+            If xotest2 < -180 Then xotest2 = xotest2 + 360
 
             ' Antimeridian crossing: longitude must lie beyond either edge, so OR replaces AND.
             If xotest2 > xutest2 Then
@@ -155,6 +158,7 @@ Partial Module InterPolation
             xotest2 = CType(Fix(Round(longitude - xx, 0)), Short)
             xutest2 = CType(Fix(Round(longitude + xx, 0)), Short)
             If xutest2 > 180 Then xutest2 = xutest2 - 360
+            If xotest2 < -180 Then xotest2 = xotest2 + 360
 
             If xotest2 > xutest2 Then
                 sCHSQLCLause = "lat > " & ytest & " and lat < " & yutest & " and (lon > " & xotest2 & " or lon < " & xutest2 & ")"
@@ -179,6 +183,7 @@ Partial Module InterPolation
             xotest2 = CType(Fix(Round(longitude - xx, 0)), Short)
             xutest2 = CType(Fix(Round(longitude + xx, 0)), Short)
             If xutest2 > 180 Then xutest2 = xutest2 - 360
+            If xotest2 < -180 Then xotest2 = xotest2 + 360
 
             If xotest2 > xutest2 Then
                 sCHSQLCLause = "lat > " & ytest & " and lat < " & yutest & " and (lon > " & xotest2 & " or lon < " & xutest2 & ")"
@@ -203,6 +208,7 @@ Partial Module InterPolation
             xotest2 = CType(Fix(Round(longitude - xx, 0)), Short)
             xutest2 = CType(Fix(Round(longitude + xx, 0)), Short)
             If xutest2 > 180 Then xutest2 = xutest2 - 360
+            If xotest2 < -180 Then xotest2 = xotest2 + 360
 
             If xotest2 > xutest2 Then
                 sCHSQLCLause = "lat > " & ytest & " and lat < " & yutest & " and (lon > " & xotest2 & " or lon < " & xutest2 & ")"
@@ -235,6 +241,7 @@ Partial Module InterPolation
             xotest2 = CType(Fix(Round(longitude - xx, 0)), Short)
             xutest2 = CType(Fix(Round(longitude + xx, 0)), Short)
             If xutest2 > 180 Then xutest2 = xutest2 - 360
+            If xotest2 < -180 Then xotest2 = xotest2 + 360
 
             If xotest2 > xutest2 Then
                 sCHSQLCLause = "lat > " & ytest & " and lat < " & yutest & " and (lon > " & xotest2 & " or lon < " & xutest2 & ")"
@@ -252,7 +259,7 @@ Partial Module InterPolation
                 Do Until Lnber = FoundRec.Length - 1
                     Lnber = Lnber + 1
                     If IsDBNull(FoundRec(Lnber)(4)) Then
-                        GoTo ExitTestPoint
+                        Continue Do
                     End If
 
                     ' 0.01745329 converts degrees to radians.
@@ -411,6 +418,7 @@ ExitTestPoint:
             xotest2 = CType(Fix(Round(longitude - xx, 0)), Short)
             xutest2 = CType(Fix(Round(longitude + xx, 0)), Short)
             If xutest2 > 180 Then xutest2 = xutest2 - 360
+            If xotest2 < -180 Then xotest2 = xotest2 + 360
 
             If xotest2 > xutest2 Then
                 sCHSQLCLause = "lat > " & ytest & " and lat < " & yutest & " and (lon > " & xotest2 & " or lon < " & xutest2 & ") and STypdb = 17"
@@ -427,6 +435,7 @@ ExitTestPoint:
                 Do Until Lnber = FoundRec.Length - 1
                     Lnber = Lnber + 1
                     If IsDBNull(FoundRec(Lnber)(4)) Then
+                        Continue Do
                     Else
                         LatI = CType(0.01745329 * CType(FoundRec(Lnber)("lat"), Single), Single)
                         LonI = CType(0.01745329 * CType(FoundRec(Lnber)("lon"), Single), Single)
@@ -661,7 +670,7 @@ ExitTestPoint:
                     ' Inverse-distance weight (1 − d/R)² / (d/R)². With R = 200, d = 50 gives 9
                     ' and d = 100 gives 1. Results at or below -100 count as missing and stay out
                     ' of the sum. A station at d = 0 is excluded to avoid dividing by zero.
-                    If Resultarray(inc3) > -100 And DistRatio > 0 Then sumOfKastform = sumOfKastform + (1 - DistRatio) ^ 2 / DistRatio ^ 2
+                    If Resultarray(inc3) > -100 And DistRatio > 0 And DistRatio < 1 Then sumOfKastform = sumOfKastform + (1 - DistRatio) ^ 2 / DistRatio ^ 2
                 Next inc3
 
                 ' With fewer than six stations the list is sorted here. With six, distarray is
@@ -697,7 +706,7 @@ ExitTestPoint:
                         DistRatio = distarray(inc1) / radius
                         ' Same weights as sumOfKastform, so sumOfWeight / sumOfKastform is the
                         ' weighted mean of the station ratios.
-                        If Resultarray(inc1) > -100 And DistRatio > 0 Then sumOfWeight = sumOfWeight + Resultarray(inc1) * ((1 - DistRatio) ^ 2 / DistRatio ^ 2)
+                        If Resultarray(inc1) > -100 And DistRatio > 0 And DistRatio < 1 Then sumOfWeight = sumOfWeight + Resultarray(inc1) * ((1 - DistRatio) ^ 2 / DistRatio ^ 2)
                     Next
                     ' A station under 1 km with a valid value gives its own value back (ratio ×
                     ' its GetGhex).
@@ -952,11 +961,15 @@ ExitTestPoint:
                 End If
 
                 ghi(inc2) = CType(Round(gcm_ghi_x, 1), Single)
-                ghi(12) = ghi(12) + ghi(inc2)
+                If ghi(inc2) > -99 Then
+                    ghi(12) = ghi(12) + ghi(inc2)
+                    nValidGh = nValidGh + 1
+                End If
 
             Next inc2
 
             ghi(12) = CType(ghi(12) / 12, Single)
+            If nValidGh = 0 Then ghi(12) = -999.0
             ' 99 marks a result taken from a single station within 1 km.
             NStatGhFlag = 99
 
@@ -966,6 +979,8 @@ ExitTestPoint:
             ' Any failure leaves every month and the annual value at -999 and the flag at 0. Only
             ' the message is passed on, and the zonal-mean check after the Try is skipped.
             Dim message2 As String = ex.Message
+            If db IsNot Nothing Then db.Close()
+            If dbuser IsNot Nothing Then dbuser.Close()
             For inc2 = 0 To 12
                 ghi(inc2) = -999.0
             Next inc2
