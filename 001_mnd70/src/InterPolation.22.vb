@@ -179,6 +179,7 @@ Partial Module InterPolation
             If Gh_year <> 1 Then
                 hulp = 0.0
                 For j = 0 To 11
+                    If latitude > 0.0 Then k = j Else k = (j + 6) Mod 12
                     hulp += (fi(k + 1) / ghiori(j))
 
                 Next j
@@ -233,6 +234,7 @@ Partial Module InterPolation
             If Ta_year <> 1 Then
                 hulp = 0.0
                 For j = 0 To 11
+                    If latitude > 0.0 Then k = j Else k = (j + 6) Mod 12
                     hulp += fi(k + 1)
                 Next j
                 hulp /= 12.0
