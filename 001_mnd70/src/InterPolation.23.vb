@@ -52,7 +52,6 @@ Partial Module InterPolation
 								If tdi(jx) > tti(jx) - 1 Then tdi(jx) = tti(jx) - 1 'avoid unreasonable extremes for big N-S constrast
 								tdi(12) = tdi(12) + tdi(jx)
 							End If
-							tdi(j) = q
 						End If
 					Else
 						If m = MNReg Then
@@ -69,7 +68,6 @@ Partial Module InterPolation
 								If tdi(jx) > tti(jx) - 1 Then tdi(jx) = tti(jx) - 1 'avoid unreasonable extremes for big N-S constrast
 								tdi(12) = tdi(12) + tdi(jx)
 							End If
-							tdi(j) = q
 						End If
 					End If
 				Next k
@@ -207,7 +205,7 @@ Partial Module InterPolation
 		snowdays = 0
 		Try
 			fi = FreeFile
-			FileOpen(fi, datadirX & "at_snow.rdm", OpenMode.Random, OpenAccess.Read, , 2186)
+			FileOpen(fi, datadirX & "at_snow.rdm", OpenMode.Random, OpenAccess.Read, , 2580)
 			'unit conversions
 			gy = CShort(Int(9883 - 201.7 * lat))
 			gx = CShort(Int(-1075 + 137 * lon) - 1)
