@@ -53,8 +53,8 @@ Partial Module InterPolation
 
             ' There are twelve grid rows and columns per degree. For latitude 45.0 and longitude
             ' 2.0, buchst = 191 - Int(80.89) = 111 and m = Int(95.03) = 95.
-            buchst = 191 - Int(12 * (latitude - 38.2588))
-            m = Int(12 * (longitude + 5.91898))
+            buchst = 191 - Int(12 * (lat - 38.2588))
+            m = Int(12 * (lon + 5.91898))
 
             ' The margin of 5 keeps the neighbour reads at m ± 1 and records buchst ± 1 inside the
             ' grid.
@@ -194,22 +194,22 @@ Partial Module InterPolation
 
                 ' Code 83 is split by latitude and overrides the class chosen above.
                 If (cor(i) = 83) Then
-                    If (latitude < 43.25) Then n(i) = 0.55
-                    If (latitude >= 43.25 And latitude < 43.6) Then n(i) = 0.65
-                    If (latitude >= 43.6) Then n(i) = 0.45
+                    If (lat < 43.25) Then n(i) = 0.55
+                    If (lat >= 43.25 And lat < 43.6) Then n(i) = 0.65
+                    If (lat >= 43.6) Then n(i) = 0.45
                 End If
 
                 ' The three altitude bands join without a jump: at 500 both give 0.45 and at 1000
                 ' both give 1.95. At 800 the surcharge is (240 - 105) / 100 = 1.35. Above 2000
                 ' nothing is added.
-                If (altitude > 200 And altitude <= 500) Then
-                    n(i) += CDbl(0.15 * altitude - 30) / 100
+                If (alt > 200 And alt <= 500) Then
+                    n(i) += CDbl(0.15 * alt - 30) / 100
                 End If
-                If (altitude > 500 And altitude <= 1000) Then
-                    n(i) += CDbl(0.3 * altitude - 105) / 100
+                If (alt > 500 And alt <= 1000) Then
+                    n(i) += CDbl(0.3 * alt - 105) / 100
                 End If
-                If (altitude > 1000 And altitude <= 2000) Then
-                    n(i) += CDbl(0.45 * altitude - 255) / 100
+                If (alt > 1000 And alt <= 2000) Then
+                    n(i) += CDbl(0.45 * alt - 255) / 100
                 End If
 
             Next i
