@@ -74,7 +74,7 @@ Partial Module InterPolation
         ' Measured crossing minus clear-sky crossing, in hours.
         mrmax1 = k1r - dhr * (mrmax - 200) - (k1g - dhg * (mgmax - 200))
 
-        k0r = 0 : k0g = 0
+        k0r = 0 : k1r = 0 : k0g = 0 : k1g = 0
         ' The morning edge is found the same way, scanning back from hour 11.
         For hi = 11 To 2 Step -1
             If mr(hi) > 220 Then mrmax = mr(hi) : k1r = hi
@@ -157,8 +157,11 @@ Partial Module InterPolation
             suchstring = "SELECT * FROM tt_smm"
             Dim oleAdp As New System.Data.OleDb.OleDbDataAdapter(suchstring, Ole_conn)
             Dim stationTable As Object = New Data.DataTable("stations")
-            oleAdp.Fill(stationTable)
-            Ole_conn.Close()
+            Try
+                oleAdp.Fill(stationTable)
+            Finally
+                Ole_conn.Close()
+            End Try
 
             nearestdist_tt = 100000
             distmax = 400
@@ -177,6 +180,7 @@ nlayer:
             lonmin = Fix(Math.Round(longitude - delx, 0))
             lonmax = Fix(Math.Round(longitude + delx, 0))
             If lonmax > 180 Then lonmax = lonmax - 360
+            If lonmin < -180 Then lonmin = lonmin + 360
             ' After the wrap, lonmin > lonmax means the box spans the antimeridian, so either side
             ' matches.
             If lonmin > lonmax Then
@@ -207,6 +211,8 @@ nlayer:
                         ' Altitude difference counts at a tenth of its value. For example, 30 km
                         ' apart with 400 difference gives sqrt(900+1600) = 50.
                         dist = Math.Sqrt((bf * 6378) ^ 2 + (0.1 * (d(k).Item("alt") - altitude)) ^ 2)
+                    Else
+                        dist = distmax
                     End If
                     ' A station this close is taken as is, and interpolation is skipped. Columns
                     ' 5..56 map to rdyT(4..55).
@@ -265,7 +271,7 @@ nlayer:
                         delx = 179
                     End If
                     GoTo nlayer
-                Else
+                ElseIf distmax < 4000 Then
                     distmax = 4000
                     latmin = Fix(Math.Round(latitude - 40, 0))
                     latmax = Fix(Math.Round(latitude + 40, 0))
@@ -277,6 +283,9 @@ nlayer:
                     End If
 
                     GoTo nlayer
+                Else
+                    distance(0) = 100000
+                    GoTo sprung
                 End If
             End If
             'now, that all parameters (stations) are collected into wmo(k) k=0...5
@@ -319,12 +328,12 @@ nlayer:
             Next kj
 
         Catch ex As Exception
-
+            distance(0) = 100000
         End Try
 
 
-' Also reached after an exception, so distance(0) and wmo(0) may still hold their initial values
-' (0 and Nothing).
+' Also reached after an exception or when no station lies within 4000. distance(0) then holds
+' 100000, which sends ReadStatistics to its secondary source.
 sprung:
 
         nearestdist_tt = distance(0)
