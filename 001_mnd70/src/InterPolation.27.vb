@@ -125,6 +125,8 @@ Partial Module InterPolation
                             ' meridian give 6378 * 0.01745 ≈ 111. A 500 altitude difference adds a
                             ' 50 component, giving about 122.
                             dist = Sqrt((6378 * am) ^ 2 + (0.1 * (rows(ii)("alt") - altitude)) ^ 2)
+                        Else
+                            Continue For
                         End If
 
                         ' A station within 5 is copied straight into rdyG and all weighting is
@@ -202,6 +204,7 @@ Partial Module InterPolation
                         l = 179.0
                     End If
                 Else
+                    If distmax >= 6000.0 Then Throw New System.InvalidOperationException("No station found within the search distance.")
                     distmax = 6000.0
                     latsu = Fix(Math.Round(latitude - 60, 0))
                     latso = Fix(Math.Round(latitude + 60, 0))
@@ -271,7 +274,8 @@ Partial Module InterPolation
             Next
 
         Catch ex As Exception
-
+            ' Without a usable station the distance sends ReadStatistics to its secondary source.
+            distw(0) = 100000.0
         End Try
 
 
@@ -362,8 +366,8 @@ nextfile:
         Else
 
             ' South of the equator the period crosses the year end, so it is shifted in two runs:
-            ' from day 182 + ts2 to day 365, then from day 0. Only ts2 is read on this side.
-            For dofy = 182 + ts2 To 365
+            ' from day 182 + ts1 to day 364, then from day 0. Both ts1 and ts2 are read on this side.
+            For dofy = 182 + ts1 To 364
                 For hi = 0 To 22
                     If chkgh = True Then
                         Gh(dofy, hi) = Gh(dofy, hi + 1)
@@ -424,7 +428,6 @@ nextfile:
 
 
             For dofy = 0 To ts2 - 182 - 1
-                dofy = dofm + tnr(i + 1, sy(i + 1))
 
                 For hi = 0 To 22
                     If chkgh = True Then

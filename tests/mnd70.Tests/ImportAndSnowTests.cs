@@ -30,5 +30,19 @@ namespace mnd70.Tests
             Assert.Equal(6f, globaldefinitions.tdi[0], 3);
             Assert.Equal(6f, globaldefinitions.tdi[12], 3);
         }
+
+        [Fact]
+        public void SouthernSummerTimeShiftsTheSpringDays()
+        {
+            globaldefinitions.latitude = -30f;
+            InterPolation.set_summertime_begin_end();
+            for (int d = 0; d <= 365; d++)
+                for (int h = 0; h < 24; h++) globaldefinitions.Gh[d, h] = h;
+            InterPolation.correct_summertime(true, false, false, false, false, false, false, false);
+
+            Assert.Equal(6f, globaldefinitions.Gh[300, 5]);
+            Assert.Equal(6f, globaldefinitions.Gh[10, 5]);
+            Assert.Equal(5f, globaldefinitions.Gh[200, 5]);
+        }
     }
 }
