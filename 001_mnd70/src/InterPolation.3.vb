@@ -109,6 +109,7 @@ Partial Module InterPolation
             ' When the box crosses 180, lonmax wraps negative and the filter switches to OR.
             ' For longitude 179 and deltalon 4, this gives lon > 175 or lon < -177.
             If lonmax > 180 Then lonmax = lonmax - 360
+            If lonmin < -180 Then lonmin = lonmin + 360
             If lonmin > lonmax Then
                 sqlc1 = "lat > " & latmin & " and lat < " & latmax & " and (lon > " & lonmin & " or lon < " & lonmax & ")"
             Else
@@ -150,6 +151,7 @@ Partial Module InterPolation
             lonmax = Fix(System.Math.Round(longitude + deltalon, 0))
 
             If lonmax > 180 Then lonmax = lonmax - 360
+            If lonmin < -180 Then lonmin = lonmin + 360
             If lonmin > lonmax Then
                 sqlc1 = "lat > " & latmin & " and lat < " & latmax & " and (lon > " & lonmin & " or lon < " & lonmax & ")"
             Else
@@ -181,6 +183,7 @@ Partial Module InterPolation
             lonmin = Fix(System.Math.Round(longitude - deltalon, 0))
             lonmax = Fix(System.Math.Round(longitude + deltalon, 0))
             If lonmax > 180 Then lonmax = lonmax - 360
+            If lonmin < -180 Then lonmin = lonmin + 360
             If lonmin > lonmax Then
                 sqlc1 = "lat > " & latmin & " and lat < " & latmax & " and (lon > " & lonmin & " or lon < " & lonmax & ")"
             Else
@@ -208,6 +211,7 @@ Partial Module InterPolation
             lonmax = Fix(System.Math.Round(longitude + deltalon, 0))
 
             If lonmax > 180 Then lonmax = lonmax - 360
+            If lonmin < -180 Then lonmin = lonmin + 360
             If lonmin > lonmax Then
                 sqlc1 = "lat > " & latmin & " and lat < " & latmax & " and (lon > " & lonmin & " or lon < " & lonmax & ")"
             Else
@@ -234,6 +238,7 @@ Partial Module InterPolation
             lonmin = Fix(System.Math.Round(longitude - deltalon, 0))
             lonmax = Fix(System.Math.Round(longitude + deltalon, 0))
             If lonmax > 180 Then lonmax = lonmax - 360
+            If lonmin < -180 Then lonmin = lonmin + 360
             If lonmin > lonmax Then
                 sqlc1 = "lat > " & latmin & " and lat < " & latmax & " and (lon > " & lonmin & " or lon < " & lonmax & ")"
             Else
@@ -252,6 +257,7 @@ Partial Module InterPolation
             If datalist.Length > 0 Then
                 For jmax = 0 To datalist.Length - 1
                     ' Rows with a null in column 4 are skipped entirely.
+                    horalt1 = 0
                     If Not IsDBNull(datalist(jmax).Item(4)) Then
 
                         '*** calculation of distance between site of X and the other sites
@@ -605,16 +611,16 @@ Partial Module InterPolation
                                 sfak = GhInt_Sat1
                                 If sfak = 0 Then sfak = GhInt_Sat(l)
                             Else
-                                If latitude < 28 Then grs3 = GhInt_Sat1 * (latitude - 29) + GhInt_Sat(l) * (30 - latitude)
+                                If latitude < 28 Then grs3 = GhInt_Sat1 * (latitude - 27) + GhInt_Sat(l) * (28 - latitude)
                                 If latitude > 62 Then grs3 = GhInt_Sat1 * (63 - latitude) + GhInt_Sat(l) * (latitude - 62)
                                 If longitude < -18 Then grz3 = GhInt_Sat1 * (longitude + 19) + GhInt_Sat(l) * (-longitude - 18)
                                 If longitude > 27 Then grz3 = GhInt_Sat1 * (-longitude + 30) + GhInt_Sat(l) * (longitude - 29)
 
                                 'establish weighths of interpolation
-                                If ((latitude < 30 Or latitude > 62) And (longitude < -18 Or longitude > 29)) Then
+                                If ((latitude < 28 Or latitude > 62) And (longitude < -18 Or longitude > 29)) Then
                                     sfak = (grz3 + grs3) / 2
                                 Else
-                                    If latitude < 30 Or latitude > 62 Then
+                                    If latitude < 28 Or latitude > 62 Then
                                         sfak = grs3
                                     End If
                                     If longitude < -18 Or longitude > 29 Then
@@ -758,7 +764,7 @@ Partial Module InterPolation
                 End If
 
                 ghi(l) = System.Math.Round(Ghor, 1)
-                ghi(12) += ghi(l)
+                If ghi(l) > -99 Then ghi(12) += ghi(l)
             Next l
 
             ghi(12) = ghi(12) / 12
@@ -769,6 +775,7 @@ Partial Module InterPolation
             ' On any error, all outputs are set to -999 and the flag to 0 before rethrowing.
             ' Only the message is carried over.
             Dim Exceptionstring As String = ex.Message
+            If MyConnection IsNot Nothing Then MyConnection.Close()
             For l = 0 To 12
                 ghi(l) = -999
             Next
