@@ -57,9 +57,9 @@ Partial Module InterPolation
                         ' Both values from row nf must be read before the next FileGet overwrites
                         ' nd with the neighbouring row.
                         rin(0) = nd(nc)
-                        rin(1) = nd(nc + 1)
+                        rin(1) = nd((nc + 1) Mod 1080)
                         FileGet(v, nd, nf - 1)
-                        rin(2) = nd(nc + 1)
+                        rin(2) = nd((nc + 1) Mod 1080)
                         rin(3) = nd(nc)
                     Else
                         olat(0) = Sqrt((latitude - maxlat) ^ 2 + (longitude - maxlon) ^ 2)
@@ -67,9 +67,9 @@ Partial Module InterPolation
                         olat(2) = Sqrt((latitude - maxlatb) ^ 2 + (longitude - maxlonb) ^ 2)
                         olat(3) = Sqrt((latitude - maxlatb) ^ 2 + (longitude - maxlon) ^ 2)
                         rin(0) = nd(nc)
-                        rin(1) = nd(nc + 1)
+                        rin(1) = nd((nc + 1) Mod 1080)
                         FileGet(v, nd, nf + 1)
-                        rin(2) = nd(nc + 1)
+                        rin(2) = nd((nc + 1) Mod 1080)
                         rin(3) = nd(nc)
                     End If
                 Else
@@ -79,9 +79,9 @@ Partial Module InterPolation
                         olat(2) = Sqrt((latitude - minlatb) ^ 2 + (longitude - minlon) ^ 2)
                         olat(3) = Sqrt((latitude - minlatb) ^ 2 + (longitude - maxlon) ^ 2)
                         rin(0) = nd(nc)
-                        rin(1) = nd(nc - 1)
+                        rin(1) = nd((nc + 1079) Mod 1080)
                         FileGet(v, nd, nf - 1)
-                        rin(2) = nd(nc - 1)
+                        rin(2) = nd((nc + 1079) Mod 1080)
                         rin(3) = nd(nc)
                     Else
                         olat(0) = Sqrt((latitude - maxlat) ^ 2 + (longitude - maxlon) ^ 2)
@@ -89,9 +89,9 @@ Partial Module InterPolation
                         olat(2) = Sqrt((latitude - maxlatb) ^ 2 + (longitude - minlon) ^ 2)
                         olat(3) = Sqrt((latitude - maxlatb) ^ 2 + (longitude - maxlon) ^ 2)
                         rin(0) = nd(nc)
-                        rin(1) = nd(nc - 1)
+                        rin(1) = nd((nc + 1079) Mod 1080)
                         FileGet(v, nd, nf + 1)
-                        rin(2) = nd(nc - 1)
+                        rin(2) = nd((nc + 1079) Mod 1080)
                         rin(3) = nd(nc)
                     End If
                 End If
@@ -165,7 +165,7 @@ Partial Module InterPolation
         Dim nc As Short
         Dim maxlat, maxlon, maxlatb, minlatb, minlon, maxlonb As Single
         Dim kw As Short = -1
-        ReDim nd(245 * 10)
+        ReDim nd(245 * 10 - 1)
         ReDim rin(3)
         scale = 0.0283
         ' For example, latitude 48.0 gives Int(750.5)+1 = 751, with row centre 63.01 - 15.02 +
@@ -174,7 +174,8 @@ Partial Module InterPolation
         nc = Int((longitude + 18.99) * 50)
         l = -999
         k = 0
-        ' Keeping nc between 1 and 2449 leaves room for nc-1 and nc+1 inside nd.
+        ' Keeping nc between 1 and 2449 leaves room for nc-1 inside nd; at 2449 the nc+1 node
+        ' falls outside nd and the result is -999.
         If nf > 0 And nf < (180 * 10) And nc > 0 And nc < (245 * 10) Then
 
             Dim t2 As String = monname2(mo)
@@ -262,6 +263,7 @@ Partial Module InterPolation
 
             Catch ex As Exception
                 ' Errors are swallowed here, and the caller sees only -999.
+                FileClose(v)
                 l = -999
             End Try
 

@@ -1,0 +1,58 @@
+using System;
+using System.IO;
+using mnd_70;
+using Xunit;
+
+// The routines share the module's globals (site, sun, data directory), so no two tests run at once.
+[assembly: CollectionBehavior(DisableTestParallelization = true)]
+
+namespace mnd70.Tests
+{
+    public class GridInterpolationTests
+    {
+        // Writes a random-access grid file of Short values: rows from firstRow (1-based) on hold 150, the rows before 0.
+        static string WriteGrid(string name, int recordBytes, int rows, int firstRow = 1)
+        {
+            string dir = Path.Combine(Path.GetTempPath(), "mnd70-" + Guid.NewGuid().ToString("N")) + Path.DirectorySeparatorChar;
+            Directory.CreateDirectory(dir);
+            using (var w = new BinaryWriter(File.Create(dir + name)))
+            {
+                w.BaseStream.SetLength((long)rows * recordBytes);
+                w.Seek((firstRow - 1) * recordBytes, SeekOrigin.Begin);
+                for (int i = 0; i < (rows - firstRow + 1) * recordBytes / 2; i++) w.Write((short)150);
+            }
+            return dir;
+        }
+
+        [Fact]
+        public void EuropeanGridReadsItsLastRow()
+        {
+            Sonne.Monatsname_dll();
+            globaldefinitions.datadir = WriteGrid("Gsat_01_eu_v72.rdm", 4900, 1800, 1799);
+            globaldefinitions.latitude = 27.035f;
+            globaldefinitions.longitude = 10f;
+
+            float v = InterPolation.GhInt_Sat_hr(0);
+            Directory.Delete(globaldefinitions.datadir, true);
+
+            Assert.Equal(150f, v, 2);
+        }
+
+        [Fact]
+        public void GlobalGridWrapsAtTheDateLine()
+        {
+            Sonne.Monatsname_dll();
+            globaldefinitions.datadir = WriteGrid("Gsat_01_v72.rdm", 2160, 10);
+            globaldefinitions.gcsi[0] = 160f;
+            globaldefinitions.latitude = 60.9f;
+            globaldefinitions.longitude = 179.9f;
+            float east = InterPolation.GhInt_Sat(0);
+            globaldefinitions.longitude = -179.95f;
+            float west = InterPolation.GhInt_Sat(0);
+            Directory.Delete(globaldefinitions.datadir, true);
+
+            Assert.Equal(150f, east, 2);
+            Assert.Equal(150f, west, 2);
+        }
+    }
+}
