@@ -183,12 +183,15 @@ ButtonInput:
             End If
             Dim dadaap As New OleDbDataAdapter(sqlc, datadstemp_conn)
             Dim data_table As Object = New DataTable("data")
-            dadaap.Fill(data_table)
-            sqlc = "SELECT * FROM mn70_stations"
-            Dim dadaap_stat As New OleDbDataAdapter(sqlc, datadstemp_conn)
             Dim stat_table As Object = New DataTable("stations")
-            dadaap_stat.Fill(stat_table)
-            datadstemp_conn.Close()
+            Try
+                dadaap.Fill(data_table)
+                sqlc = "SELECT * FROM mn70_stations"
+                Dim dadaap_stat As New OleDbDataAdapter(sqlc, datadstemp_conn)
+                dadaap_stat.Fill(stat_table)
+            Finally
+                datadstemp_conn.Close()
+            End Try
 
             Dim userfile_name As String
             userfile_name = userdir + "stnuser2010.mdb"
@@ -201,8 +204,11 @@ ButtonInput:
             sqlc = "SELECT * FROM KS_USER"
             Dim dap As New OleDbDataAdapter(sqlc, userconn)
             Dim userdt As Object = New DataTable("user_stations")
-            dap.Fill(userdt)
-            userconn.Close()
+            Try
+                dap.Fill(userdt)
+            Finally
+                userconn.Close()
+            End Try
 
             ' tti(12) collects the sum of the twelve months and is divided by 12 at the end.
             tti(12) = 0.0F
@@ -230,10 +236,11 @@ ButtonInput:
             End If
             shortlong = Fix(Math.Round(longitude - xhelp, 0))
             longmin = Fix(Math.Round(longitude + xhelp, 0))
-            ' Only the upper bound is wrapped past 180. When that makes the lower bound exceed the
+            ' Each bound is wrapped back past 180 or -180. When that makes the lower bound exceed the
             ' upper bound, the OR form selects across the antimeridian. For example, longitude 178
             ' with half-width 4 gives lon > 174 or lon < -178.
             If longmin > 180 Then longmin = longmin - 360
+            If shortlong < -180 Then shortlong = shortlong + 360
             Dim filter_expr As Object
             If shortlong > longmin Then
                 filter_expr = "lat > " & shortlat & " and lat < " & longmax & " and (lon > " & shortlong & " or lon < " & longmin & ")"
@@ -267,6 +274,7 @@ Nexttry1:
             shortlong = Fix(Math.Round(longitude - xhelp, 0))
             longmin = Fix(Math.Round(longitude + xhelp, 0))
             If longmin > 180 Then longmin = longmin - 360
+            If shortlong < -180 Then shortlong = shortlong + 360
             If shortlong > longmin Then
                 filter_expr = "lat > " & shortlat & " and lat < " & longmax & " and (lon > " & shortlong & " or lon < " & longmin & ")"
             Else
@@ -291,6 +299,7 @@ Nexttry2:
             shortlong = Fix(Math.Round(longitude - xhelp, 0))
             longmin = Fix(Math.Round(longitude + xhelp, 0))
             If longmin > 180 Then longmin = longmin - 360
+            If shortlong < -180 Then shortlong = shortlong + 360
             If shortlong > longmin Then
                 filter_expr = "lat > " & shortlat & " and lat < " & longmax & " and (lon > " & shortlong & " or lon < " & longmin & ")"
             Else
@@ -315,6 +324,7 @@ Nexttry3:
             shortlong = Fix(Math.Round(longitude - xhelp, 0))
             longmin = Fix(Math.Round(longitude + xhelp, 0))
             If longmin > 180 Then longmin = longmin - 360
+            If shortlong < -180 Then shortlong = shortlong + 360
             If shortlong > longmin Then
                 filter_expr = "lat > " & shortlat & " and lat < " & longmax & " and (lon > " & shortlong & " or lon < " & longmin & ")"
             Else
@@ -339,6 +349,7 @@ Nexttry4:
             shortlong = Fix(Math.Round(longitude - xhelp, 0))
             longmin = Fix(Math.Round(longitude + xhelp, 0))
             If longmin > 180 Then longmin = longmin - 360
+            If shortlong < -180 Then shortlong = shortlong + 360
             If shortlong > longmin Then
                 filter_expr = "lat > " & shortlat & " and lat < " & longmax & " and (lon > " & shortlong & " or lon < " & longmin & ")"
             Else
@@ -363,6 +374,7 @@ Nexttry5:
             shortlong = Fix(Math.Round(longitude - xhelp, 0))
             longmin = Fix(Math.Round(longitude + xhelp, 0))
             If longmin > 180 Then longmin = longmin - 360
+            If shortlong < -180 Then shortlong = shortlong + 360
             If shortlong > longmin Then
                 filter_expr = "lat > " & shortlat & " and lat < " & longmax & " and (lon > " & shortlong & " or lon < " & longmin & ")"
             Else
@@ -432,6 +444,8 @@ Foundstations:
                             ' -990 are treated as missing.
                             nogoodtt = foundrows(index)("tt3")
                         End If
+                    Else
+                        nogoodtt = -999
                     End If
                     ' A station within 1 km with valid data is used alone, and weighting is
                     ' skipped at wmoselected.
@@ -526,6 +540,7 @@ VK25:
                 End Select
             End If
             Dim dummie As Single
+            Dim monthmissing As Boolean
             Dim uncertainty_user As Single
             ' User stations are always searched in a fixed 3°/300 km box, whatever radius the main
             ' search reached. Only rows with STypdb = 17 are used.
@@ -541,6 +556,7 @@ VK25:
             shortlong = Fix(Math.Round(longitude - xhelp, 0))
             longmin = Fix(Math.Round(longitude + xhelp, 0))
             If longmin > 180 Then longmin = longmin - 360
+            If shortlong < -180 Then shortlong = shortlong + 360
             If shortlong > longmin Then
                 filter_expr = "lat > " & shortlat & " and lat < " & longmax & " and (lon > " & shortlong & " or lon < " & longmin & ") and STypdb = 17"
             Else
@@ -572,6 +588,8 @@ VK25:
                         If stat_distance > Math.PI / 2 Then stat_distance = stat_distance - Math.PI / 2
                         hba = 1 + 0.3 * Math.Abs(latrad - lat1) * 57.29577951 * (1 + (lat2 + sinlatrad) / 2)
                         stat_distance = hba * Math.Sqrt((stat_distance * 6378) ^ 2 + (0.4 * (foundrows(index)("alt") - altitude)) ^ 2)
+                    Else
+                        stat_distance = uncertainty_user
                     End If
 
                     'if there is a station in the user database with a distance less than 300 km then use this as nearest station
@@ -589,7 +607,7 @@ VK25:
                             FileOpen(fields, outputname, OpenMode.Input)
 
                             'Loop through file searching for the correct header
-                            Do While Not EOF(fields) And mess_stat <> NearestStationTa_LocalRead(ipn)
+                            Do While Not EOF(fields) And mess_stat <> CLng(foundrows(index)("sindexdb"))
                                 ' Each record in monimpv6.bin is an id, a text, a header, 12
                                 ' values, 12 skipped values, 12 values kept as teghig and 84
                                 ' skipped values. Scanning stops at end of file or at the matching
@@ -629,6 +647,7 @@ VK25:
                                 ' for table stations.
                                 NearestStationTa_Wmo(0) = foundrows(index)("sindexdb")
                                 nearestTaLocalFlag(0) = foundrows(index)("sindexdb")
+                                NearestStationTa_LocalRead(0) = nearestTaLocalFlag(0)
                                 NearestStationTa_Dist(0) = stat_distance
                                 NearestStationTa_Lat(0) = foundrows(index)("lat")
                                 NearestStationTa_Alt(0) = foundrows(index)("alt")
@@ -760,6 +779,7 @@ Nearest_Alat:
                 End If
             Next
 
+            monthmissing = False
             For index = 0 To 11
                 Dim w_nogood As Single
                 Dim nrs As Single
@@ -871,9 +891,14 @@ Nearest_Alat:
                 ' Months are rounded to one decimal before being summed, so the annual mean at 793
                 ' is the mean of the rounded months.
                 tti(index) = Math.Round(dummie, 1)
-                tti(12) = tti(12) + tti(index)
+                If dummie <= -990 Then
+                    monthmissing = True
+                Else
+                    tti(12) = tti(12) + tti(index)
+                End If
             Next
             tti(12) = tti(12) / 12
+            If monthmissing Then tti(12) = -999
             ' NStatTaFlag is the number of stations used, at most 6. This path exits here and does
             ' not reach the zonal-mean check.
             NStatTaFlag = nogoodmeas
@@ -935,6 +960,7 @@ wmoselected:
                 End If
             End If
 
+            monthmissing = False
             For index = 0 To 11
                 If NearestStationTa_LocalRead(0) = 0 Then
                     searchstring = "wmonr = " & NearestStationTa_Wmo(0)
@@ -949,9 +975,14 @@ wmoselected:
                     dummie = nearest_help12(index)
                 End If
                 tti(index) = Math.Round(dummie, 1)
-                tti(12) = tti(12) + tti(index)
+                If dummie <= -990 Then
+                    monthmissing = True
+                Else
+                    tti(12) = tti(12) + tti(index)
+                End If
             Next
             tti(12) = tti(12) / 12
+            If monthmissing Then tti(12) = -999
             NStatTaFlag = 99
 
         Catch ex As Exception
@@ -972,8 +1003,8 @@ wmoselected:
         ' and VK24 sits after Exit Sub.
         NStatTaFlag = 99 ' Flag, damit sichergestellt ist, dass zonal mean im Zweifel nicht berechnet wird
 
-        ' If every month was -999, the annual mean is exactly -999 (12 × -999 / 12), and the zonal
-        ' mean replaces the result.
+        ' If any month was missing, the annual mean is -999, and the zonal mean replaces the
+        ' result.
         If NotPossFlag Or tti(12) = -999 Then
             Call ZonalMean_TT()
             NStatTaFlag = 0
