@@ -51,6 +51,7 @@ Partial Module InterPolation
         Dim nearTa As Single
         Dim abstandtti As Single
         Dim lamnichtda As Boolean
+        Dim monatfehlt As Boolean
 
         Dim narr(6) As Single
         Dim narrlat(120) As Single
@@ -232,6 +233,7 @@ Partial Module InterPolation
 ' at the 2-degree box.
 aufr:
             If lamnichtda Then
+                sql = "SELECT * FROM mn70_stations"
                 If Period_Adaption = 0 Then
                     datasource = "SELECT * FROM temperature_6190"
                 ElseIf Period_Adaption = 1 Then
@@ -245,14 +247,16 @@ aufr:
             myConnection = New System.Data.OleDb.OleDbConnection(connz)
             myConnection.Open()
 
-            DataAdapter = New System.Data.OleDb.OleDbDataAdapter(datasource, myConnection)
-            dctable = New DataTable("data")
-            DataAdapter.Fill(dctable)
-            DataAdapter = New System.Data.OleDb.OleDbDataAdapter(sql, myConnection)
-            footable = New DataTable("stations")
-            DataAdapter.Fill(footable)
-
-            myConnection.Close()
+            Try
+                DataAdapter = New System.Data.OleDb.OleDbDataAdapter(datasource, myConnection)
+                dctable = New DataTable("data")
+                DataAdapter.Fill(dctable)
+                DataAdapter = New System.Data.OleDb.OleDbDataAdapter(sql, myConnection)
+                footable = New DataTable("stations")
+                DataAdapter.Fill(footable)
+            Finally
+                myConnection.Close()
+            End Try
             ' tti is shared, so the annual sum must be reset here, after every restart, before the
             ' monthly values are added to it.
             tti(12) = 0.0
@@ -275,6 +279,9 @@ aufr:
             ' Past 180 the upper bound wraps to the west side, which makes L2 > ZO and needs an OR
             ' filter. At longitude 179 with co = 2, L2 = 177 and ZO = -179, so the filter is lon >
             ' 177 or lon < -179.
+            If L2 < -180 Then
+                L2 = L2 + 360
+            End If
             If ZO > 180 Then
                 ZO = ZO - 360
             End If
@@ -320,6 +327,9 @@ o2:
             End If
 
             L2 = Fix(Math.Round(longitude - co, 0))
+            If L2 < -180 Then
+                L2 = L2 + 360
+            End If
             ZO = Fix(Math.Round(longitude + co, 0))
             If ZO > 180 Then
                 ZO = ZO - 360
@@ -359,6 +369,9 @@ weiter3:
                 co = 179
             End If
             L2 = Fix(Math.Round(longitude - co, 0))
+            If L2 < -180 Then
+                L2 = L2 + 360
+            End If
             ZO = Fix(Math.Round(longitude + co, 0))
             If ZO > 180 Then
                 ZO = ZO - 360
@@ -390,6 +403,9 @@ weiter4:
                 co = 179
             End If
             L2 = Fix(Math.Round(longitude - co, 0))
+            If L2 < -180 Then
+                L2 = L2 + 360
+            End If
             ZO = Fix(Math.Round(longitude + co, 0))
             If ZO > 180 Then
                 ZO = ZO - 360
@@ -421,6 +437,9 @@ weiter5:
                 co = 179
             End If
             L2 = Fix(Math.Round(longitude - co, 0))
+            If L2 < -180 Then
+                L2 = L2 + 360
+            End If
             ZO = Fix(Math.Round(longitude + co, 0))
             If ZO > 180 Then
                 ZO = ZO - 360
@@ -455,6 +474,9 @@ weiter6:
                 co = 179
             End If
             L2 = Fix(Math.Round(longitude - co, 0))
+            If L2 < -180 Then
+                L2 = L2 + 360
+            End If
             ZO = Fix(Math.Round(longitude + co, 0))
             If ZO > 180 Then
                 ZO = ZO - 360
@@ -473,6 +495,7 @@ o7:
                 ii = -1
                 Do While ii <> drs.Length - 1
                     ii = ii + 1
+                    t1a = -999
                     If IsDBNull(drs(ii).Item(4)) = False Then
                         ' Angles are in radians. The chord between both points on the unit sphere
                         ' gives the central angle as 2*asin(chord/2), and 6378 turns that angle
@@ -653,6 +676,7 @@ o7:
             '###################################################################################################
             'die Temperaturwerte holen
             qe = 0
+            monatfehlt = False
             Do
 
                 LB = 0
@@ -780,14 +804,19 @@ o7:
                     t1a = -999
                 End If
 
-                ' Values are rounded to one decimal. A missing month is -999 and still enters the
-                ' annual sum.
+                ' Values are rounded to one decimal. A missing month is -999 and makes the annual
+                ' value -999.
                 tti(qe) = CSng(Math.Round(t1a, 1))
                 loesch = L3
-                tti(12) = tti(12) + tti(qe)
+                If t1a = -999 Then
+                    monatfehlt = True
+                Else
+                    tti(12) = tti(12) + tti(qe)
+                End If
                 qe = qe + 1
             Loop While qe <= 11
             tti(12) = tti(12) / 12
+            If monatfehlt Then tti(12) = -999
 
             ' The number of stations used, 1 to 6. 99 marks the single-station path or an error.
             NStatTaFlag = L3
@@ -797,6 +826,7 @@ o9:
             nearestTa = narr(0)
             NearestStationTa(0) = narrwmonr1(0)
             qe = 0
+            monatfehlt = False
             Do
 
                 sql1 = "wmonr = " & narrwmonr1(0)
@@ -809,12 +839,17 @@ o9:
                 End If
                 tti(qe) = CSng(Math.Round(t1a, 1))
 
-                tti(12) = tti(12) + tti(qe)
+                If t1a <= -990 Then
+                    monatfehlt = True
+                Else
+                    tti(12) = tti(12) + tti(qe)
+                End If
                 qe = qe + 1
 
             Loop While qe <= 11
 
             tti(12) = tti(12) / 12
+            If monatfehlt Then tti(12) = -999
             NStatTaFlag = 99
         Catch ex As Exception
             ' Every value, the annual one included, is set to -999, and the message is rethrown in
@@ -836,8 +871,8 @@ o9:
         '########################################################################
 
         If NotPossFlag Or tti(12) = -999 Then
-            ' Reached after the single-station path. The annual mean is exactly -999 only when all
-            ' twelve months were missing.
+            ' Reached after the single-station path. The annual mean is -999 when any month was
+            ' missing.
             ZonalMean_TT()
             NStatTaFlag = False
         End If
