@@ -245,6 +245,7 @@ Partial Module InterPolation
             Else
                 FileOpen(FileNo, datadir & "zonalmean_high_tt.txt", OpenMode.Input)
                 ni = Math.Floor((latitude + 90) / 5)
+                If ni = 36 Then ni = 35
                 For k = 0 To 11
                     For j = 0 To 35
                         Input(FileNo, r)

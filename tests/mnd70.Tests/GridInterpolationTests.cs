@@ -1,5 +1,6 @@
 using System;
 using System.IO;
+using System.Linq;
 using mnd_70;
 using Xunit;
 
@@ -53,6 +54,24 @@ namespace mnd70.Tests
 
             Assert.Equal(150f, east, 2);
             Assert.Equal(150f, west, 2);
+        }
+
+        [Fact]
+        public void ZonalTemperatureAtThePoleReadsTheLastZone()
+        {
+            string dir = Path.Combine(Path.GetTempPath(), "mnd70-" + Guid.NewGuid().ToString("N")) + Path.DirectorySeparatorChar;
+            Directory.CreateDirectory(dir);
+            File.WriteAllText(dir + "zonalmean_high_tt.txt", string.Join(",", Enumerable.Repeat("-20", 12 * 36)));
+            globaldefinitions.datadir = dir;
+            globaldefinitions.latitude = 90f;
+            globaldefinitions.altitude = 100f;
+            for (int k = 0; k < 12; k++) globaldefinitions.tti[k] = 7f;
+
+            InterPolation.ZonalMean_TT();
+            Directory.Delete(dir, true);
+
+            Assert.Equal(-20f, globaldefinitions.tti[0]);
+            Assert.Equal(-20f, globaldefinitions.tti[12], 3);
         }
     }
 }
