@@ -32,7 +32,7 @@ Partial Module InterPolation
         Dim latregion As Short, lonregion As Short, latregionua As Short, lonregionua As Short
         Dim Path As String
         Dim dist_um As Single
-        Dim DBVerb As OleDbConnection
+        Dim DBVerb As OleDbConnection = Nothing
         Dim Source As String
         Dim da As OleDbDataAdapter
         Dim ds As Object
@@ -143,6 +143,7 @@ Partial Module InterPolation
                 ' Wraps the eastern bound past the dateline. Example: longitude 178 with dist_um 4
                 ' gives 174 and 182, which becomes -178.
                 If (lonregionua > 180) Then lonregionua = CShort(lonregionua - 360)
+                If (lonregion < -180) Then lonregion = CShort(lonregion + 360)
 
 
                 ' A western bound above the eastern one means the box crosses the dateline, so
@@ -185,6 +186,7 @@ Partial Module InterPolation
                         lonregionua = CShort(Fix(Math.Round(longitude + dist_um, 0)))
 
                         If (lonregionua > 180) Then lonregionua = CShort(lonregionua - 360)
+                        If (lonregion < -180) Then lonregion = CShort(lonregion + 360)
 
                         If lonregion > lonregionua Then
                             query = "lat > " & latregion & " and lat < " & latregionua & " and (lon > " & lonregion & " or lon < " & lonregionua & ")"
@@ -223,6 +225,7 @@ Apa0:
                 lonregionua = CShort(Fix(Math.Round(longitude + dist_um, 0)))
 
                 If (lonregionua > 180) Then lonregionua = CShort(lonregionua - 360)
+                If (lonregion < -180) Then lonregion = CShort(lonregion + 360)
 
                 If lonregion > lonregionua Then
                     query = "lat > " & latregion & " and lat < " & latregionua & " and (lon > " & lonregion & " or lon < " & lonregionua & ")"
@@ -257,6 +260,7 @@ Apa1:
                 lonregionua = CShort(Fix(Math.Round(longitude + dist_um, 0)))
 
                 If (lonregionua > 180) Then lonregionua = CShort(lonregionua - 360)
+                If (lonregion < -180) Then lonregion = CShort(lonregion + 360)
 
                 If lonregion > lonregionua Then
                     query = "lat > " & latregion & " and lat < " & latregionua & " and (lon > " & lonregion & " or lon < " & lonregionua & ")"
@@ -281,7 +285,7 @@ Apa2:
                 latregionua = CShort(Fix(Math.Round(latitude + 20.0F, 0)))
 
                 If Math.Cos(latrad) > 0.01 Then
-                    dist_um = CSng(Math.Round(10.0F / Math.Cos(latrad), 0))
+                    dist_um = CSng(Math.Round(20.0F / Math.Cos(latrad), 0))
                     If dist_um > 179.0F Then dist_um = 179.0F
                 Else
                     dist_um = 179.0F
@@ -291,6 +295,7 @@ Apa2:
                 lonregionua = CShort(Fix(Math.Round(longitude + dist_um, 0)))
 
                 If (lonregionua > 180) Then lonregionua = CShort(lonregionua - 360)
+                If (lonregion < -180) Then lonregion = CShort(lonregion + 360)
 
                 If lonregion > lonregionua Then
                     query = "lat > " & latregion & " and lat < " & latregionua & " and (lon > " & lonregion & " or lon < " & lonregionua & ")"
@@ -312,10 +317,10 @@ Apa2b:
                 ' + und - jetzt 30 , noch mehr geht nicht.
 
                 latregion = CShort(Fix(Math.Round(latitude - 30.0F, 0)))
-                latregionua = CShort(Fix(Math.Round(latitude + 20.0F, 0)))
+                latregionua = CShort(Fix(Math.Round(latitude + 30.0F, 0)))
 
                 If Math.Cos(latrad) > 0.01 Then
-                    dist_um = CSng(Math.Round(10.0F / Math.Cos(latrad), 0))
+                    dist_um = CSng(Math.Round(30.0F / Math.Cos(latrad), 0))
                     If dist_um > 179.0F Then dist_um = 179.0F
                 Else
                     dist_um = 179.0F
@@ -325,6 +330,7 @@ Apa2b:
                 lonregionua = CShort(Fix(Math.Round(longitude + dist_um, 0)))
 
                 If (lonregionua > 180) Then lonregionua = CShort(lonregionua - 360)
+                If (lonregion < -180) Then lonregion = CShort(lonregion + 360)
 
                 If lonregion > lonregionua Then
                     query = "lat > " & latregion & " and lat < " & latregionua & " and (lon > " & lonregion & " or lon < " & lonregionua & ")"
@@ -377,6 +383,8 @@ Apa3:
                             ' ff3 serves only as a validity check below. A value of -990 or less
                             ' excludes the station.
                             If disttemp < suchradius Then ffw = drows(II)("ff3")
+                        Else
+                            Continue For
                         End If
 
                         ' A station within 1 km is used alone: its monthly values are copied
@@ -391,6 +399,9 @@ Apa3:
                             GoTo Apaone
                         ElseIf disttemp < suchradius And ffw > -990 Then
                             numsta = numsta + 1
+                            If numsta > distance.Length Then
+                                ReDim Preserve wmo_selection(numsta - 1), distance(numsta - 1), lat(numsta - 1), alt(numsta - 1), lon(numsta - 1), StatHoehe(numsta - 1)
+                            End If
 
                             wmo_selection(numsta - 1) = drows(II)("wmonr")
                             distance(numsta - 1) = disttemp
@@ -550,14 +561,17 @@ Apastat:
                 ffi(counter) = CSng(Math.Round(ffw, 1))
                 numsta2 = numsta
 
-                ' ffi(12) collects the twelve months, including any -999, and becomes their mean
-                ' after the loop.
+                ' ffi(12) collects the twelve months and becomes their mean after the loop; a
+                ' month at -999 leaves it at -999.
                 ffi(12) = ffi(12) + ffi(counter)
                 counter = counter + 1
 
             Loop Until counter > 11
 
             ffi(12) = ffi(12) / 12.0F
+            For counter = 0 To 11
+                If ffi(counter) <= -990 Then ffi(12) = -999
+            Next
             ' Number of stations used, 1 to 6. 99 marks a single station within 1 km and 0 marks
             ' the zonal fallback.
             NStatFFFlag = numsta
@@ -589,9 +603,13 @@ Apaone:
             Loop Until counter > 11
 
             ffi(12) = ffi(12) / 12.0F
+            For counter = 0 To 11
+                If ffi(counter) <= -990 Then ffi(12) = -999
+            Next
             NStatFFFlag = 99
         Catch ex As Exception
             Dim imain As String = ex.Message
+            If DBVerb IsNot Nothing Then DBVerb.Close()
             For counter = 0 To 12
                 ffi(counter) = -999
             Next
