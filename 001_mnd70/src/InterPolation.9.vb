@@ -25,7 +25,7 @@ Partial Module InterPolation
 
         Dim SiNetKon As String = Nothing
         Dim DatabasePath As String = Nothing
-        Dim Connection As System.Data.OleDb.OleDbConnection
+        Dim Connection As System.Data.OleDb.OleDbConnection = Nothing
 
         Dim LageF As Short
         Dim Sigmaphi As Single
@@ -119,6 +119,7 @@ Partial Module InterPolation
                 ' needs OR. For example, longitude 179 with nn 2 gives 177 and -179, and the
                 ' filter becomes lon > 177 or lon < -179.
                 If nkmax > 180 Then nkmax = nkmax - 360
+                If nkma < -180 Then nkma = nkma + 360
                 If nkma > nkmax Then
                     hierN = "lat > " & nsmax & " and lat < " & nsma & " and (lon > " & nkma & " or lon < " & nkmax & ")"
                 Else
@@ -156,6 +157,7 @@ Partial Module InterPolation
                 nkma = Fix(Round(longitude - nn, 0))
                 nkmax = Fix(Round(longitude + nn, 0))
                 If nkmax > 180 Then nkmax = nkmax - 360
+                If nkma < -180 Then nkma = nkma + 360
                 If nkma > nkmax Then
                     hierN = "lat > " & nsmax & " and lat < " & nsma & " and (lon > " & nkma & " or lon < " & nkmax & ")"
                 Else
@@ -187,6 +189,7 @@ L3:
                 nkma = Fix(Round(longitude - nn, 0))
                 nkmax = Fix(Round(longitude + nn, 0))
                 If nkmax > 180 Then nkmax = nkmax - 360
+                If nkma < -180 Then nkma = nkma + 360
                 If nkma > nkmax Then
                     hierN = "lat > " & nsmax & " and lat < " & nsma & " and (lon > " & nkma & " or lon < " & nkmax & ")"
                 Else
@@ -213,6 +216,7 @@ L4:
                 nkma = Fix(Round(longitude - nn, 0))
                 nkmax = Fix(Round(longitude + nn, 0))
                 If nkmax > 180 Then nkmax = nkmax - 360
+                If nkma < -180 Then nkma = nkma + 360
                 If nkma > nkmax Then
                     hierN = "lat > " & nsmax & " and lat < " & nsma & " and (lon > " & nkma & " or lon < " & nkmax & ")"
                 Else
@@ -230,13 +234,14 @@ L2:
                 nsmax = Fix(Round(latitude - 20, 0))      'nsma und nsmax enthalten die Koordinatengrenzen des Quadranten, in dem gesucht wird
                 nsma = Fix(Round(latitude + 20, 0))
                 If Cos(latrad) > 0.01 Then
-                    nn = Round(10 / Cos(latrad), 0)
+                    nn = Round(20 / Cos(latrad), 0)
                     If nn > 179 Then nn = 179
                 Else : nn = 179
                 End If
                 nkma = Fix(Round(longitude - nn, 0))
                 nkmax = Fix(Round(longitude + nn, 0))
                 If nkmax > 180 Then nkmax = nkmax - 360
+                If nkma < -180 Then nkma = nkma + 360
                 If nkma > nkmax Then
                     hierN = "lat > " & nsmax & " and lat < " & nsma & " and (lon > " & nkma & " or lon < " & nkmax & ")"
                 Else
@@ -250,15 +255,16 @@ L5:
                 'Durchsuche den Bereich Q1-Q4 +/- 30
                 FFMax = 3000
                 nsmax = Fix(Round(latitude - 30, 0))      'nsma und nsmax enthalten die Koordinatengrenzen des Quadranten, in dem gesucht wird
-                nsma = Fix(Round(latitude + 20, 0))
+                nsma = Fix(Round(latitude + 30, 0))
                 If Cos(latrad) > 0.01 Then
-                    nn = Round(10 / Cos(latrad), 0)
+                    nn = Round(30 / Cos(latrad), 0)
                     If nn > 179 Then nn = 179
                 Else : nn = 179
                 End If
                 nkma = Fix(Round(longitude - nn, 0))
                 nkmax = Fix(Round(longitude + nn, 0))
                 If nkmax > 180 Then nkmax = nkmax - 360
+                If nkma < -180 Then nkma = nkma + 360
                 If nkma > nkmax Then
                     hierN = "lat > " & nsmax & " and lat < " & nsma & " and (lon > " & nkma & " or lon < " & nkmax & ")"
                 Else
@@ -301,6 +307,8 @@ MND003:
                                 ffgeschw = CType(deZeile(anz)("ff3"), System.Single)
                             End If
 
+                        Else
+                            Continue Do
                         End If
                         ' A weighted distance of at most 1 counts as the same place, and that
                         ' station alone is used via Fort. Values of -990 and below are
@@ -316,6 +324,9 @@ MND003:
                         End If
                         If Entfernung < FFMax And ffgeschw > -990 Then
                             i1 = i1 + 1
+                            If i1 > StNr.Length Then
+                                ReDim Preserve StNr(i1 - 1), FFfahr(i1 - 1), grFf(i1 - 1), Hoehe(i1 - 1), LageL(i1 - 1), FF1(i1 - 1)
+                            End If
                             StNr(i1 - 1) = deZeile(anz)("wmonr")
                             FFfahr(i1 - 1) = Entfernung
                             grFf(i1 - 1) = deZeile(anz)("lat")
@@ -469,6 +480,9 @@ Suchen:
                 nmonat = nmonat + 1
             Loop Until nmonat > 11
             ffi(12) = ffi(12) / 12
+            For i = 0 To 11
+                If ffi(i) <= -990 Then ffi(12) = -999
+            Next
             NStatFFFlag = i1
             If flag = True Then Period_Adaption = 0
             Exit Sub
@@ -489,10 +503,14 @@ Fort:
                 ffi(12) = ffi(12) + ffi(nmonat)
             Next
             ffi(12) = ffi(12) / 12
+            For i = 0 To 11
+                If ffi(i) <= -990 Then ffi(12) = -999
+            Next
             NStatFFFlag = 99
 
         Catch ex As Exception
             Dim bs As String = ex.Message
+            If Connection IsNot Nothing Then Connection.Close()
             For nmonat = 0 To 12
                 ffi(nmonat) = -999
             Next
