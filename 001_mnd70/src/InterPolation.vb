@@ -49,9 +49,8 @@ Partial Module InterPolation
     Grossregion = GrossregionProv
     lokal = lokalProv
     IZZone = IZzoneProv
-    ' Both types are copied from STypProv here, so the type-17 exemption above does not last past
-    ' this line.
-    STyp = STypProv
+    ' The type is copied from STypProv here, keeping the type-17 exemption above.
+    If STyp <> 17 Then STyp = STypProv
     dhimp = False
     If (STypProv > 1 And (STypProv < 4 Or STypProv > 7)) Then
       IZRM = -30
