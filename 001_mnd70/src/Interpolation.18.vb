@@ -59,9 +59,9 @@ Partial Module InterPolation
             tpsi(12) = tpsi(12) + tpsi(i)
             bgi(i) = DRYWerte(i + 132)
             bgi(12) = bgi(12) + bgi(i)
-            ' ffi holds the total speed and ffei one component, so this gives the other component,
-            ' which is never negative. For example, ffi 5 and ffei 3 give 4.
-            ffni(i) = Math.Sqrt(ffi(i) ^ 2 - ffei(i) ^ 2)
+            ' ffi holds the total speed and ffei one component. The other component comes from the
+            ' block at offset 12 and keeps its sign. For example, ffi 5 and ffei 3 go with 4 or -4.
+            ffni(i) = DRYWerte(i + 12)
             ffni(12) = ffni(12) + ffni(i)
             If ffei(i) > 0 Then
                 ' 57.29577951 is 180/π and turns radians into degrees. For example, ffei 3 and
@@ -84,7 +84,7 @@ Partial Module InterPolation
         ' ffi(12) is still the twelve-month sum here. Only its sign is tested, so dividing it
         ' later changes nothing.
         If ffi(12) <= 0 Then
-            ddi(12) = ddi(12) = ddi(12) / 12
+            ddi(12) = 0
         ElseIf ffei(12) > 0 Then
             ddi(12) = 90 - 57.29577951 * Math.Atan(ffni(12) / ffei(12))
         ElseIf ffei(12) < 0 Then
@@ -180,7 +180,7 @@ Partial Module InterPolation
                 SHHF = False
                 SKuerzel = "LUZD"
             Case 113  ' SAMD
-                DRYNr = 2
+                DRYNr = 1
                 SMANr = 18
                 SHHF = True
                 SKuerzel = "SAMD"
