@@ -572,8 +572,6 @@ Partial Module InterPolation
                         DhMonth(m) = -999
                         DhMonth(12) = -999
                     End If
-                    dhi(m) = -999
-                    dhi(12) = -999
                 End If
                 'bni
                 If has_bn Then
@@ -587,7 +585,6 @@ Partial Module InterPolation
                             'correcting
                             If hs < -0.0873 And Bm(dofy, hi) = -999 Then 'no measurement at night
                                 Bm(dofy, hi) = 0
-                                dayhours(m, 2) = dayhours(m, 2) + 1
                             End If
                             If sinhs > 0 Then
                                 ' Beam is capped at 1.3 times (Gcs - gdif) / sinhs. Below the
@@ -680,8 +677,8 @@ Partial Module InterPolation
                                 If ppt(dofy, hi) > -100 Then
                                     rri(m) += ppt(dofy, hi)
                                     dayhours(m, 5) += 1
+                                    rainsum += ppt(dofy, hi)
                                 End If
-                                rainsum += ppt(dofy, hi)
                             End If
                             If has_ff Then
                                 If ff(dofy, hi) > -100 Then
@@ -695,9 +692,11 @@ Partial Module InterPolation
                                 ' averaging to 180. Example: ff 2 at 90 degrees gives E 2, N 0.
                                 FFE(dofy, hi) = ff(dofy, hi) * Sin(dd(dofy, hi) * 0.01745329)
                                 FFN(dofy, hi) = ff(dofy, hi) * Cos(dd(dofy, hi) * 0.01745329)
-                                ffei(m) += FFE(dofy, hi)
-                                ffni(m) += FFN(dofy, hi)
-                                dayhours(m, 7) += 1
+                                If ff(dofy, hi) > -100 And dd(dofy, hi) > -100 Then
+                                    ffei(m) += FFE(dofy, hi)
+                                    ffni(m) += FFN(dofy, hi)
+                                    dayhours(m, 7) += 1
+                                End If
                             End If
                             If has_pp Then
                                 If prs(dofy, hi) > -100 Then
@@ -879,7 +878,7 @@ Partial Module InterPolation
             Else
                 ffi(12) = -999
             End If
-            If ddi(12) <> -999 Then
+            If ffei(12) <> -999 Then
                 ffei(12) = ffei(12) / 12
                 ffni(12) = ffni(12) / 12
                 If ffei(12) > 0 Then
@@ -931,30 +930,38 @@ Partial Module InterPolation
                             tdmax = -80
                             taminmin = 5
                             taday(dofy) = 0
+                            hoursum = 0
                             For hr = 0 To 23
-                                If ta(dofy, hr) > tmax Then
-                                    tmax = ta(dofy, hr)
-                                End If
-                                If ta(dofy, hr) < tmin Then
-                                    tmin = ta(dofy, hr)
-                                    If hr < 12 Then
-                                        taminmin = hr
+                                If ta(dofy, hr) > -100 Then
+                                    If ta(dofy, hr) > tmax Then
+                                        tmax = ta(dofy, hr)
                                     End If
-                                End If
+                                    If ta(dofy, hr) < tmin Then
+                                        tmin = ta(dofy, hr)
+                                    End If
 
-                                If ta(dofy, hr) > tdmax Then
-                                    tdmax = ta(dofy, hr)
+                                    If ta(dofy, hr) > tdmax Then
+                                        tdmax = ta(dofy, hr)
+                                    End If
+                                    If ta(dofy, hr) < tdmin Then
+                                        tdmin = ta(dofy, hr)
+                                        If hr < 12 Then
+                                            taminmin = hr
+                                        End If
+                                    End If
+                                    taday(dofy) += ta(dofy, hr)
+                                    hoursum += 1
                                 End If
-                                If ta(dofy, hr) < tdmin Then
-                                    tdmin = ta(dofy, hr)
-                                End If
-                                taday(dofy) += ta(dofy, hr)
                             Next
                             taminday(dofy) = tdmin
-                            ' The daily mean is taken over all 24 hours.
-                            taday(dofy) /= 24
+                            ' The daily mean is taken over the valid hours.
+                            If hoursum > 0 Then
+                                taday(dofy) /= hoursum
+                            Else
+                                taday(dofy) = -999
+                            End If
                             ' tat holds an hour index, with a floor of 4. taminmin starts at 5 and
-                            ' takes the hour only when a new minimum falls before noon.
+                            ' takes the hour only when a new daily minimum falls before noon.
                             tat(dofy) = taminmin
                             If tat(dofy) < 4 Then
                                 tat(dofy) = 4

@@ -9,6 +9,36 @@ namespace mnd70.Tests
     public class ImportAndSnowTests
     {
         [Fact]
+        public void ImportedDiffuseColumnGivesMonthlyMeans()
+        {
+            globaldefinitions.latitude = 47f;
+            globaldefinitions.longitude = 8f;
+            globaldefinitions.altitude = 500f;
+            globaldefinitions.IZZone = 1f;
+            globaldefinitions.IZRS = -0.5f;
+            Sonne.SetLocation();
+            Sonne.DayNrofMonth_dll();
+            Sonne.GHmaxHideEsra();
+
+            // Diffuse 20 W/m2 from 11:00 to 15:00 and 0 otherwise: a monthly mean of 20 * 4 / 24.
+            var csv = new StringBuilder("mn7 import\nm\tdm\th\tgh\tdh\n");
+            for (int m = 0; m < 12; m++)
+                for (int d = 1; d <= Sonne.DaysPerMonth(m); d++)
+                    for (int h = 1; h <= 24; h++)
+                    {
+                        int v = h >= 12 && h <= 15 ? 20 : 0;
+                        csv.Append(m + 1).Append('\t').Append(d).Append('\t').Append(h).Append('\t').Append(v).Append('\t').Append(v).Append('\n');
+                    }
+            string file = Path.Combine(Path.GetTempPath(), "mnd70-imp-" + Guid.NewGuid().ToString("N") + ".txt");
+            File.WriteAllText(file, csv.ToString());
+            try { InterPolation.Import_hourly_values(file); }
+            finally { File.Delete(file); }
+
+            Assert.InRange(globaldefinitions.dhi[0], 3.3f, 3.4f);
+            Assert.InRange(globaldefinitions.dhi[12], 3.3f, 3.4f);
+        }
+
+        [Fact]
         public void ZonalDewPointKeepsTheAltitudeCorrection()
         {
             string dir = Path.Combine(Path.GetTempPath(), "mnd70-td-" + Guid.NewGuid().ToString("N")) + Path.DirectorySeparatorChar;
