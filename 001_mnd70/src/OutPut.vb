@@ -195,6 +195,8 @@ Module OutPut
             lightoutput.Flush()
             lightoutput.Close()
         Catch e As Exception
+            lightoutput.Close()
+            Throw
         End Try
     End Sub
 
@@ -376,6 +378,8 @@ Module OutPut
             lightoutput.Flush()
             lightoutput.Close()
         Catch e As Exception
+            lightoutput.Close()
+            Throw
         End Try
     End Sub
     ''' <summary>
@@ -509,6 +513,11 @@ Module OutPut
             lightoutput.Close()
         Catch e As Exception
             error_saving = e.Message
+            If lightoutput IsNot Nothing Then
+                lightoutput.Close()
+            ElseIf fs IsNot Nothing Then
+                fs.Close()
+            End If
             Throw New System.Exception(error_saving)
         End Try
     End Sub
@@ -751,6 +760,8 @@ Module OutPut
             lightoutput.Flush()
             lightoutput.Close()
         Catch e As Exception
+            If lightoutput IsNot Nothing Then lightoutput.Close()
+            Throw
         End Try
     End Sub
     ''' <summary>
@@ -878,10 +889,12 @@ Module OutPut
         Dim i, k As Single
         Dim l, m As Single
         Dim namen As String = ""
+        Dim conn As System.Data.OleDb.OleDbConnection = Nothing
+        Dim connRead As System.Data.OleDb.OleDbConnection = Nothing
         Try
-            Dim conn As New System.Data.OleDb.OleDbConnection(ConString)
+            conn = New System.Data.OleDb.OleDbConnection(ConString)
             conn.Open()
-            Dim connRead As New System.Data.OleDb.OleDbConnection(ConString)
+            connRead = New System.Data.OleDb.OleDbConnection(ConString)
             connRead.Open()
             ' The number is passed as a parameter, not spliced into the SQL.
             strSQL = "SELECT * FROM mn70_stations WHERE [wmonr] = ?"
@@ -930,6 +943,8 @@ Module OutPut
             conn.Close()
         Catch ex As Exception
             Dim error_connection As String = ex.Message
+            If connRead IsNot Nothing Then connRead.Close()
+            If conn IsNot Nothing Then conn.Close()
             dist_wmo_site = -999
         End Try
     End Function
@@ -950,9 +965,10 @@ Module OutPut
         Dim reflec_data_quality As Single
         Dim i As Short
         Dim r_dist As Single
-        ' STyp 3 or less counts as 0 km. A -999 from dist_wmo_site is also below 2, so a failed
-        ' lookup is rated like a station under 2 km away.
+        ' STyp 3 or less counts as 0 km. A -999 from dist_wmo_site is rated like a station 800 km
+        ' or more away.
         If STyp > 3 Then r_dist = dist_wmo_site(NearestStationGh(0)) Else r_dist = 0.0
+        If r_dist < 0 Then r_dist = 800
         If r_dist < 2.0 Then gh_quality_Ip = 1.0
         If r_dist >= 2 And r_dist < 20 Then gh_quality_Ip = 3.2
         If r_dist >= 20 And r_dist < 60 Then gh_quality_Ip = 5.4
@@ -1050,6 +1066,7 @@ Module OutPut
         If gh_quality_Ip < gh_qualityM Then gh_quality_Ip = gh_qualityM
         ' Qualitätsparameter Lufttemperatur
         If STyp > 3 And STyp <> 10 Then r_dist = dist_wmo_site(NearestStationTa(0)) Else r_dist = 0.0
+        If r_dist < 0 Then r_dist = 800
         If r_dist < 2.0 Then tt_quality_Ip = 0.2
         If r_dist >= 2 And r_dist < 20 Then tt_quality_Ip = 0.5
         If r_dist >= 20 And r_dist < 60 Then tt_quality_Ip = 0.8
