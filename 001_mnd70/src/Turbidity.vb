@@ -384,7 +384,7 @@ Module Turbidity
             FileClose(zl3)
 
             If month = 12 Then
-                For im = 0 To 11            'TL_Factor is assigned no value!!!
+                For im = 0 To 12            'TL_Factor is assigned no value!!!
                     tli(im) = 3             'constant turbidity value
                 Next
             End If
@@ -472,7 +472,7 @@ Module Turbidity
 
         Try
             FileOpen(zl1, datadir & "topo_100.rdm", OpenMode.Random, OpenAccess.Read, , 360 * 2)
-            lon1 = CType(Int(Lon), Short)
+            lon1 = CType(Int(Lon) + 1, Short)
             lat1 = CType(Int(90 - Lat) + 1, Short)  'centered or +1.05
             If lon1 < 1 Then lon1 = lon1 + 360
             If lon1 > 360 Then lon1 = lon1 - 360    'make sure it stays within index limits
@@ -593,9 +593,10 @@ Module Turbidity
 
         get_xml_online_altitude = -999
 
+        Dim xmlTR As System.Xml.XmlTextReader = Nothing
         Try
 
-            Dim xmlTR = New System.Xml.XmlTextReader(xmlFile)
+            xmlTR = New System.Xml.XmlTextReader(xmlFile)
             ' With no resolver, no DTD or external entity named in the response is fetched.
             xmlTR.XmlResolver = Nothing
 
@@ -627,6 +628,7 @@ Module Turbidity
             xmlTR.Close()
 
         Catch ex As Exception
+            If xmlTR IsNot Nothing Then xmlTR.Close()
             get_xml_online_altitude = -999
         End Try
 
