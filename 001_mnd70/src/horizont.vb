@@ -111,6 +111,8 @@ Module horizont
         ReDim aueazi(360)
         ReDim auelev(360)
         ReDim Anz_Sat(8)
+        SHFGT5 = False
+        SHF = False
 
         HorPt = 0
 
@@ -281,7 +283,9 @@ Module horizont
         Exit Sub
 Leer:
         FileClose(hili)
+        HorPt = 0
         SHFGT5 = False
+        SHF = False
         shfgt15 = False
         AzHor = Nothing
         HHor = Nothing
@@ -600,11 +604,10 @@ Leer:
                         kodist(j) = imin
                     Next j
                     ReDim zf0(360)
-                    ' Arrays are reference types, so this makes zf0 and koho the same array. The
-                    ' filters below therefore change koho in place, and the array from the ReDim
-                    ' above is dropped. The running means further down read values already
-                    ' smoothed for smaller j.
-                    zf0 = koho
+                    ' zf0 starts as a copy of koho. The filters below change zf0, and the loop
+                    ' after them copies the result back to koho. The running means further down
+                    ' read koho, so they do not see values they have already smoothed.
+                    Array.Copy(koho, zf0, koho.Length)
                     For j = 1 To imax - 2
                         ' These are spike filters for peaks 1 to 4 degrees wide, with thresholds
                         ' rising from 2 to 6 and falling back to 2. Assigning 0.5 * (...) to
@@ -1070,6 +1073,7 @@ Leer:
 
         coverage_yn = "no"
         xmlFile = New XmlTextReader(uripath)
+        Try
         xmlFile.WhitespaceHandling = WhitespaceHandling.Significant
         ' With XmlResolver set to Nothing, the reader does not fetch external DTDs or entities.
         xmlFile.XmlResolver = Nothing
@@ -1100,7 +1104,9 @@ Leer:
 
         End While
         anz_sh = m
-        xmlFile.Close()
+        Finally
+            xmlFile.Close()
+        End Try
 
 
         ' More than 3 elevations are written as they are.
