@@ -721,7 +721,7 @@ Module mnd_math
             ElseIf m = 12 Then
                 UnitWh = X * 8760
             ElseIf m < 0 Then
-                UnitWh = X * 0.001
+                UnitWh = X
             End If
         Else
             UnitWh = X
@@ -827,7 +827,7 @@ Module mnd_math
                 Case 5
                     UniGXInv = Format(UnitkWhInv(X, m, dpm), "0")
                 Case 6
-                    UniGXInv = Format(1000 * UnitkWhInv(X, m, dpm), "0")
+                    UniGXInv = Format(UnitkWhInv(X, m, dpm) / 1000, "0")
                 Case 7
                     UniGXInv = Format(UnitkWhd_inv(X), "0.00") 'all monthly sums (also hourly values are converted to diurnal sums for space heating)
                 Case Else
@@ -1126,7 +1126,7 @@ Module mnd_math
         '---------------------------------------------------------
         Dim ee_nord As Single
         Dim ee_west As Single
-        ffei(12) = 0 : ffni(12) = 0
+        ffei(12) = 0 : ffni(12) = 0 : FFAS(12) = 0 : FFAW(12) = 0 : FFAN(12) = 0 : FFAE(12) = 0
         For m As Short = 0 To 11
             ' This assigns the shared dpm, which still holds December's day count after the
             ' sub ends.
