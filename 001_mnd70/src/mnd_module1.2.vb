@@ -254,18 +254,17 @@ Partial Module mnd_module1
                 Next dofm
             Next iy
 
-            ' When Period_Adaption is 0, rows 2 and 3 hold 1961 to 1990, not the beginnPG and
-            ' endPG values.
+            ' Rows 2 and 3 hold the radiation period beginnPG to endPG.
             If (Period_Adaption = 0) Then
                 myRet_d.fd(0, 365) = 1961 'begin_per_akt_g
                 myRet_d.fd(1, 365) = 1990 'end_per_akt_g
-                myRet_d.fd(2, 365) = 1961 'begin_per_akt_r
-                myRet_d.fd(3, 365) = 1990 'end_per_akt_r
+                myRet_d.fd(2, 365) = beginnPG 'begin_per_akt_r
+                myRet_d.fd(3, 365) = endPG 'end_per_akt_r
             Else
                 myRet_d.fd(0, 365) = 2000 'begin_per_akt_g
                 myRet_d.fd(1, 365) = 2009 'end_per_akt_g
-                myRet_d.fd(2, 365) = 1986 'begin_per_akt_r
-                myRet_d.fd(3, 365) = 2005 'end_per_akt_r
+                myRet_d.fd(2, 365) = beginnPG 'begin_per_akt_r
+                myRet_d.fd(3, 365) = endPG 'end_per_akt_r
             End If
 
             ' Index 12 of the monthly arrays holds the yearly value.
@@ -291,6 +290,7 @@ Partial Module mnd_module1
 
             Return myRet_d
         Catch gm As Exception
+            If myRet_d.fd(0, 366) = 0 Then myRet_d.fd(0, 366) = -999
             Return myRet_d
         End Try
 
