@@ -109,7 +109,11 @@ Partial Public Module mnd_module1
                 mngen.ktmin_gen2()
                 mngen.diffuse_dirint()
             Catch ex As Exception
-                f525602_15.fd(0, 525601) = Fix(ex.Message)
+                If IsNumeric(ex.Message) Then
+                    f525602_15.fd(0, 525601) = Fix(ex.Message)
+                Else
+                    f525602_15.fd(0, 525601) = -999
+                End If
             End Try
             Dim jj As Long = -1
             Dim ta1, ff1, td1, IR1, IR2, pp1, PrecP, MEnext, RR, GH1, DH1 As Single
@@ -123,36 +127,36 @@ Partial Public Module mnd_module1
                         jj += 1
                         If hi < 23 Then
                             ta1 = ta(dofy, hi + 1) : ff1 = ff(dofy, hi + 1) : td1 = td(dofy, hi + 1) : IR1 = iru(dofy, hi + 1) : IR2 = ird(dofy, hi + 1) : pp1 = prs(dofy, hi + 1) : PrecP = ppt(dofy, hi + 1)
-                            MEnext = bew(dofy, hi + 1) : RR = dd(dofy, hi + 1) : GH1 = ghlum(dofy, hi + 1) : DH1 = snt(jj + 1)
+                            MEnext = bew(dofy, hi + 1) : RR = dd(dofy, hi + 1) : GH1 = ghlum(dofy, hi + 1) : DH1 = snt(jj \ 60 + 1)
                         ElseIf sy(1) = -1 Then
                             If dofy < 365 Then
                                 ta1 = ta(dofy + 1, 0) : ff1 = ff(dofy + 1, 0) : td1 = td(dofy + 1, 0) : IR1 = iru(dofy + 1, 0) : IR2 = ird(dofy + 1, 0) : pp1 = prs(dofy + 1, 0) : PrecP = ppt(dofy + 1, 0)
-                                MEnext = bew(dofy + 1, 0) : RR = dd(dofy + 1, 0) : GH1 = ghlum(dofy + 1, 0) : DH1 = snt(jj + 1)
+                                MEnext = bew(dofy + 1, 0) : RR = dd(dofy + 1, 0) : GH1 = ghlum(dofy + 1, 0) : DH1 = snt(jj \ 60 + 1)
                             Else
                                 ta1 = ta(dofy, hi) : ff1 = ff(dofy, hi) : td1 = td(dofy, hi) : IR1 = iru(dofy, hi) : IR2 = ird(dofy, hi) : pp1 = prs(dofy, hi) : PrecP = ppt(dofy, hi)
-                                MEnext = bew(dofy, hi) : RR = dd(dofy, hi) : GH1 = ghlum(dofy, hi) : DH1 = snt(jj)
+                                MEnext = bew(dofy, hi) : RR = dd(dofy, hi) : GH1 = ghlum(dofy, hi) : DH1 = snt(jj \ 60)
                             End If
                         Else
                             If dofy < 364 Then
                                 ta1 = ta(dofy + 1, 0) : ff1 = ff(dofy + 1, 0) : td1 = td(dofy + 1, 0) : IR1 = iru(dofy + 1, 0) : IR2 = ird(dofy + 1, 0) : pp1 = prs(dofy + 1, 0) : PrecP = ppt(dofy + 1, 0)
-                                MEnext = bew(dofy + 1, 0) : RR = dd(dofy + 1, 0) : GH1 = ghlum(dofy + 1, 0) : DH1 = snt(jj + 1)
+                                MEnext = bew(dofy + 1, 0) : RR = dd(dofy + 1, 0) : GH1 = ghlum(dofy + 1, 0) : DH1 = snt(jj \ 60 + 1)
                             Else
                                 ta1 = ta(dofy, hi) : ff1 = ff(dofy, hi) : td1 = td(dofy, hi) : IR1 = iru(dofy, hi) : IR2 = ird(dofy, hi) : pp1 = prs(dofy, hi) : PrecP = ppt(dofy, hi)
-                                MEnext = bew(dofy, hi) : RR = dd(dofy, hi) : GH1 = ghlum(dofy, hi) : DH1 = snt(jj)
+                                MEnext = bew(dofy, hi) : RR = dd(dofy, hi) : GH1 = ghlum(dofy, hi) : DH1 = snt(jj \ 60)
                             End If
                         End If
                         If hi > 0 Then
                             ta2 = ta(dofy, hi - 1) : ff2 = ff(dofy, hi - 1) : td2 = td(dofy, hi - 1) : IR3 = iru(dofy, hi - 1) : IR4 = ird(dofy, hi - 1) : pp2 = prs(dofy, hi - 1) : PrecP1 = ppt(dofy, hi - 1)
-                            ME1 = bew(dofy, hi - 1) : RR1 = dd(dofy, hi - 1) : GH2 = ghlum(dofy, hi - 1) : DH2 = snt(jj - 1)
+                            ME1 = bew(dofy, hi - 1) : RR1 = dd(dofy, hi - 1) : GH2 = ghlum(dofy, hi - 1) : DH2 = snt(jj \ 60 - 1)
                         ElseIf dofy > 0 Then
                             ta2 = ta(dofy - 1, 23) : ff2 = ff(dofy - 1, 23) : td2 = td(dofy - 1, 23) : IR3 = iru(dofy - 1, 23) : IR4 = ird(dofy - 1, 23) : pp2 = prs(dofy - 1, 23) : PrecP1 = ppt(dofy - 1, 23)
-                            ME1 = bew(dofy - 1, 23) : RR1 = dd(dofy - 1, 23) : GH2 = ghlum(dofy - 1, 23) : DH2 = snt(jj - 1)
+                            ME1 = bew(dofy - 1, 23) : RR1 = dd(dofy - 1, 23) : GH2 = ghlum(dofy - 1, 23) : DH2 = snt(jj \ 60 - 1)
                         Else
                             ta2 = ta(dofy, hi) : ff2 = ff(dofy, hi) : td2 = td(dofy, hi) : IR3 = iru(dofy, hi) : IR4 = ird(dofy, hi) : pp2 = prs(dofy, hi) : PrecP1 = ppt(dofy, hi)
-                            ME1 = bew(dofy, hi) : RR1 = dd(dofy, hi) : GH2 = ghlum(dofy, hi) : DH2 = snt(jj)
+                            ME1 = bew(dofy, hi) : RR1 = dd(dofy, hi) : GH2 = ghlum(dofy, hi) : DH2 = snt(jj \ 60)
                         End If
                         For minOfHour As Int16 = 0 To 59
-                            jj = jj + 1
+                            If minOfHour > 0 Then jj = jj + 1
                             ' Hourly values sit at half past the hour. From minute 30 on, the
                             ' value ramps toward the next hour; before 30, it ramps from the
                             ' previous hour. For minute 45 the weight is (45-30)/60 = 0.25 toward
@@ -169,8 +173,8 @@ Partial Public Module mnd_module1
                                 pptman = (minOfHour - 30) / 60 * (PrecP - ppt(dofy, hi)) + ppt(dofy, hi)
                                 MEman = (minOfHour - 30) / 60 * (MEnext - bew(dofy, hi)) + bew(dofy, hi)
                                 GH = (minOfHour - 30) / 60 * (GH1 - ghlum(dofy, hi)) + ghlum(dofy, hi)
-                                RR2 = RR1
-                                DHman = (minOfHour - 30) / 60 * (DH1 - snt(jj)) + snt(jj)
+                                RR2 = RR
+                                DHman = (minOfHour - 30) / 60 * (DH1 - snt(jj \ 60)) + snt(jj \ 60)
                             Else
                                 taman = (minOfHour - 30) / 60 * (ta(dofy, hi) - ta2) + ta(dofy, hi)
                                 ffman = (minOfHour - 30) / 60 * (ff(dofy, hi) - ff2) + ff(dofy, hi)
@@ -181,8 +185,8 @@ Partial Public Module mnd_module1
                                 pptman = (minOfHour - 30) / 60 * (ppt(dofy, hi) - PrecP1) + ppt(dofy, hi)
                                 MEman = (minOfHour - 30) / 60 * (bew(dofy, hi) - ME1) + bew(dofy, hi)
                                 GH = (minOfHour - 30) / 60 * (ghlum(dofy, hi) - GH2) + ghlum(dofy, hi)
-                                RR2 = RR
-                                DHman = (minOfHour - 30) / 60 * (snt(jj) - DH2) + snt(jj)
+                                RR2 = RR1
+                                DHman = (minOfHour - 30) / 60 * (snt(jj \ 60) - DH2) + snt(jj \ 60)
                             End If
                             ' A minute value from bemi is used only when it is present and minute
                             ' global irradiance is above zero; otherwise the interpolated hourly
@@ -214,9 +218,14 @@ Partial Public Module mnd_module1
             Next imo
             ' Row 0..3 of this column record the base-period years used.
             If Period_Adaption = 0 Then
-                f525602_15.fd(0, 525600) = 1961 : f525602_15.fd(1, 525600) = 1990 : f525602_15.fd(2, 525600) = 1961 : f525602_15.fd(3, 525600) = 1990
+                f525602_15.fd(0, 525600) = 1961 : f525602_15.fd(1, 525600) = 1990
             Else
-                f525602_15.fd(0, 525600) = 2000 : f525602_15.fd(1, 525600) = 2009 : f525602_15.fd(2, 525600) = 1986 : f525602_15.fd(3, 525600) = 2005
+                f525602_15.fd(0, 525600) = 2000 : f525602_15.fd(1, 525600) = 2009
+            End If
+            If Period_AdaptionR = 0 Then
+                f525602_15.fd(2, 525600) = 1981 : f525602_15.fd(3, 525600) = 1990
+            Else
+                f525602_15.fd(2, 525600) = 1986 : f525602_15.fd(3, 525600) = 2005
             End If
             ' Index 12 of the monthly arrays is the annual value, after months 0 to 11.
             f525602_15.fd(1, 525601) = bgi(12) : f525602_15.fd(2, 525601) = ddi(12) : f525602_15.fd(3, 525601) = ffi(12) : f525602_15.fd(4, 525601) = ppi(12) : f525602_15.fd(5, 525601) = rri(12)
