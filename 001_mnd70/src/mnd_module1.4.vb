@@ -192,7 +192,11 @@ Partial Public Module mnd_module1
                 ' The exception message is read as a number and truncated toward zero ("12.7"
                 ' gives 12, "-3.5" gives -3). It becomes the status in column 0 of row 8761, which
                 ' stays 0 only when calculate_x returns normally.
-                f8762_nw.fd(0, 8761) = Fix(ex.Message)
+                If IsNumeric(ex.Message) Then
+                    f8762_nw.fd(0, 8761) = Fix(ex.Message)
+                Else
+                    f8762_nw.fd(0, 8761) = -999
+                End If
                 Exit Try
             End Try
 
@@ -247,16 +251,16 @@ Partial Public Module mnd_module1
 
             If Period_Adaption = 0 Then
                 ' Row 8760 holds the reference years, with columns 0–1 for temperature and 2–3 for
-                ' radiation. Which pair is written depends on Period_Adaption alone.
+                ' radiation. Columns 0–1 follow Period_Adaption, columns 2–3 the radiation period.
                 f8762_nw.fd(0, 8760) = 1961
                 f8762_nw.fd(1, 8760) = 1990
-                f8762_nw.fd(2, 8760) = 1961
-                f8762_nw.fd(3, 8760) = 1990
+                f8762_nw.fd(2, 8760) = beginnPG
+                f8762_nw.fd(3, 8760) = endPG
             Else
                 f8762_nw.fd(0, 8760) = 2000
                 f8762_nw.fd(1, 8760) = 2009
-                f8762_nw.fd(2, 8760) = 1986
-                f8762_nw.fd(3, 8760) = 2005
+                f8762_nw.fd(2, 8760) = beginnPG
+                f8762_nw.fd(3, 8760) = endPG
             End If
 
             ' Row 8761 holds the status in column 0 and yearly values from index 12 of the monthly
@@ -511,7 +515,11 @@ Partial Public Module mnd_module1
                 ' The message becomes the status code here too. The catch leaves the whole run
                 ' loop, so runs already copied keep their rows, while the failing run and any
                 ' later run stay at -999.
-                emf_f8762_nw.fd(0, 26281) = Fix(ex.Message)
+                If IsNumeric(ex.Message) Then
+                    emf_f8762_nw.fd(0, 26281) = Fix(ex.Message)
+                Else
+                    emf_f8762_nw.fd(0, 26281) = -999
+                End If
                 Exit Try
             End Try
 
@@ -522,13 +530,13 @@ Partial Public Module mnd_module1
             If Period_Adaption = 0 Then
                 emf_f8762_nw.fd(0, 26280) = 1961
                 emf_f8762_nw.fd(1, 26280) = 1990
-                emf_f8762_nw.fd(2, 26280) = 1961
-                emf_f8762_nw.fd(3, 26280) = 1990
+                emf_f8762_nw.fd(2, 26280) = beginnPG
+                emf_f8762_nw.fd(3, 26280) = endPG
             Else
                 emf_f8762_nw.fd(0, 26280) = 2000
                 emf_f8762_nw.fd(1, 26280) = 2009
-                emf_f8762_nw.fd(2, 26280) = 1986
-                emf_f8762_nw.fd(3, 26280) = 2005
+                emf_f8762_nw.fd(2, 26280) = beginnPG
+                emf_f8762_nw.fd(3, 26280) = endPG
             End If
 
             emf_f8762_nw.fd(1, 26281) = bgi(12)
@@ -683,7 +691,11 @@ Partial Public Module mnd_module1
             Try
                 calculate_x()
             Catch ex As Exception
-                f8762_6prov.fd(0, 8761) = Fix(ex.Message)
+                If IsNumeric(ex.Message) Then
+                    f8762_6prov.fd(0, 8761) = Fix(ex.Message)
+                Else
+                    f8762_6prov.fd(0, 8761) = -999
+                End If
                 Exit Try
             End Try
 
