@@ -114,8 +114,8 @@ Partial Public Module mnd_module1
                 Next
             End If
             InterPolation.set_location_params_dll()
-            ' Status 0 is written just before the calculation. It stays 0 unless calculate_x
-            ' throws.
+            ' Status 0 is written just before the calculation. It stays 0 unless calculate_x or a
+            ' later step throws.
             meteo.fd(11, 0) = 0
             Try
                 Chain_algorithms.calculate_x()
@@ -184,6 +184,7 @@ Partial Public Module mnd_module1
             meteo.fd(11, 9) = globaldefinitions.ffi(12)
             Return meteo
         Catch ex As Exception
+            If meteo.fd(11, 0) = 0 Then meteo.fd(11, 0) = -999
             Return meteo
         End Try
     End Function
@@ -335,6 +336,7 @@ Partial Public Module mnd_module1
             meteo.fd(10, 7) = globaldefinitions.ffi(12)
             Return meteo
         Catch ex As Exception
+            If meteo.fd(10, 0) = 0 Then meteo.fd(10, 0) = -999
             Return meteo
         End Try
     End Function
@@ -587,6 +589,7 @@ Partial Public Module mnd_module1
             meteo.fd(11, 7) = globaldefinitions.ffi(12)
             Return meteo
         Catch ex As Exception
+            If meteo.fd(11, 0) = 0 Then meteo.fd(11, 0) = -999
             Return meteo
         End Try
     End Function
