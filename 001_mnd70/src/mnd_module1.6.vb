@@ -175,9 +175,12 @@ Partial Module mnd_module1
 
             Catch exx As Exception
                 ' The calculation reports errors through a numeric exception message, which
-                ' becomes the status. If the message is not a number, Fix throws. The outer Catch
-                ' then returns the result with status 0 and the data rows still at -999.
-                ret.fd(13, 0) = Fix(exx.Message)
+                ' becomes the status. Any other message gives the status -999.
+                If IsNumeric(exx.Message) Then
+                    ret.fd(13, 0) = Fix(exx.Message)
+                Else
+                    ret.fd(13, 0) = -999
+                End If
             End Try
 
 
@@ -409,7 +412,11 @@ Partial Module mnd_module1
                 diffuse_dirint()
 
             Catch exx As Exception
-                ret.fd(14, 0) = Fix(exx.Message)
+                If IsNumeric(exx.Message) Then
+                    ret.fd(14, 0) = Fix(exx.Message)
+                Else
+                    ret.fd(14, 0) = -999
+                End If
             End Try
 
             ' Declared outside the loops so the sums run across the ten minutes of a block. They
@@ -768,7 +775,11 @@ Partial Module mnd_module1
                 diffuse_dirint()
 
             Catch exx As Exception
-                ret.fd(0, 525600) = Fix(exx.Message)
+                If IsNumeric(exx.Message) Then
+                    ret.fd(0, 525600) = Fix(exx.Message)
+                Else
+                    ret.fd(0, 525600) = -999
+                End If
             End Try
 
             Dim dhmixx As Single
