@@ -122,7 +122,11 @@ Partial Public Module mnd_module1
             Catch ex As Exception
                 ' The exception message is read as the numeric status code; ghi is still copied
                 ' below.
-                dat.fd(0) = Fix(ex.Message)
+                If IsNumeric(ex.Message) Then
+                    dat.fd(0) = Fix(ex.Message)
+                Else
+                    dat.fd(0) = -999
+                End If
             End Try
 
             For k = 0 To 12
@@ -243,7 +247,11 @@ Partial Public Module mnd_module1
             Try
                 calculate_x()
             Catch ex As Exception
-                dat.fd(0, 8761) = Fix(ex.Message)
+                If IsNumeric(ex.Message) Then
+                    dat.fd(0, 8761) = Fix(ex.Message)
+                Else
+                    dat.fd(0, 8761) = -999
+                End If
             End Try
 
             ' Starts at -1 because it is advanced before each write, so the first hour lands in
@@ -356,6 +364,7 @@ Partial Public Module mnd_module1
 
 
             datadir = datapath
+            outputdir = datadir
 
             If userdir = "" Then
                 userdir = datapath
@@ -412,7 +421,11 @@ Partial Public Module mnd_module1
             Try
                 calculate_x()
             Catch ex As Exception
-                dat.fd(0, 525601) = Fix(ex.Message)
+                If IsNumeric(ex.Message) Then
+                    dat.fd(0, 525601) = Fix(ex.Message)
+                Else
+                    dat.fd(0, 525601) = -999
+                End If
             End Try
             ' A failure in the minute irradiance generation sets status 4, overwriting any code
             ' left by calculate_x.

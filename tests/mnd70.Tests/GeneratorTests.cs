@@ -22,6 +22,22 @@ namespace mnd70.Tests
             Assert.Equal(-999f, result.fd[0, 0]);
             Assert.Equal(-999f, result.fd[3, 8759]);
         }
+
+        [Fact]
+        public void HourlyRunWhoseCalculationFailsDoesNotReportSuccess()
+        {
+            // The database file is there but cannot be read, so the calculation throws with a text message.
+            string dir = Path.Combine(Path.GetTempPath(), "mnd70-" + Guid.NewGuid().ToString("N")) + Path.DirectorySeparatorChar;
+            Directory.CreateDirectory(dir);
+            File.WriteAllText(dir + "dat2010pw.mdb", "");
+            var imp = new mnd_class1.impdata();
+            imp.Initialize();
+
+            mnd_class1.f8763_4s result = mnd_module1.get_meteo_gardazo_h("0", "Bern", 46.95f, 7.45f, 540f, 1f, 0, 2000, 2005, imp, dir, 1);
+            Directory.Delete(dir, true);
+
+            Assert.Equal(-999f, result.fd[0, 8761]);
+        }
     }
 
     public class SunTests
