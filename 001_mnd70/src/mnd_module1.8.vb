@@ -176,6 +176,7 @@ Partial Public Module mnd_module1
             End If
         Catch ex As Exception
             snamse = ex.Message
+            dbconeflex.Close()
             ' Every failure, including a missing database or column, reaches the caller only as
             ' "101"; the original message stays in snamse.
             Throw New Exception("101")
