@@ -153,7 +153,11 @@ Partial Public Module mnd_module1
                 calculate_x()
             Catch ex As Exception
                 ' The exception message is converted to a number and used as the status code.
-                pvd.fd(0) = Fix(ex.Message)
+                If IsNumeric(ex.Message) Then
+                    pvd.fd(0) = Fix(ex.Message)
+                Else
+                    pvd.fd(0) = -999
+                End If
             End Try
 
             ' If no month is warmer than -100, monat keeps its initial value 0 (January).
@@ -413,19 +417,23 @@ Partial Public Module mnd_module1
                 Next
             Catch ex As Exception
                 ' Columns not yet written when the error occurs keep -999.
-                ts.fd(0, 38) = Fix(ex.Message)
+                If IsNumeric(ex.Message) Then
+                    ts.fd(0, 38) = Fix(ex.Message)
+                Else
+                    ts.fd(0, 38) = -999
+                End If
             End Try
 
             If Period_Adaption = 0 Then
                 ts.fd(0, 37) = 1961
                 ts.fd(1, 37) = 1990
-                ts.fd(2, 37) = 1961
-                ts.fd(3, 37) = 1990
+                ts.fd(2, 37) = beginnPG
+                ts.fd(3, 37) = endPG
             Else
                 ts.fd(0, 37) = 2000
                 ts.fd(1, 37) = 2009
-                ts.fd(2, 37) = 1986
-                ts.fd(3, 37) = 2005
+                ts.fd(2, 37) = beginnPG
+                ts.fd(3, 37) = endPG
             End If
             ' Index 12 of the monthly arrays holds the yearly value.
             ts.fd(1, 38) = bgi(12)
@@ -610,7 +618,11 @@ Partial Public Module mnd_module1
                 calculate_x()
 
             Catch ex As Exception
-                etu.fd(0, 14) = Fix(ex.Message)
+                If IsNumeric(ex.Message) Then
+                    etu.fd(0, 14) = Fix(ex.Message)
+                Else
+                    etu.fd(0, 14) = -999
+                End If
             End Try
 
             j = -1
@@ -641,13 +653,13 @@ Partial Public Module mnd_module1
             If Period_Adaption = 0 Then
                 etu.fd(0, 13) = 1961
                 etu.fd(1, 13) = 1990
-                etu.fd(2, 13) = 1961
-                etu.fd(3, 13) = 1990
+                etu.fd(2, 13) = beginnPG
+                etu.fd(3, 13) = endPG
             Else
                 etu.fd(0, 13) = 2000
                 etu.fd(1, 13) = 2009
-                etu.fd(2, 13) = 1986
-                etu.fd(3, 13) = 2005
+                etu.fd(2, 13) = beginnPG
+                etu.fd(3, 13) = endPG
             End If
             ' Row 13 of column 14 is not assigned and stays -999.
             etu.fd(1, 14) = bgi(12)
