@@ -328,9 +328,12 @@ Module mnd_module2
             Catch ex As Exception
                 ' A failure inside the calculation lands here, and the cell takes the exception
                 ' message as a number. Only numeric messages, such as the "101" thrown by
-                ' read_wmonr, give a status code. Any other message makes Fix throw inside this
-                ' handler, and the outer Catch then returns the array with the status still 0.
-                datai.fd(0, 1231) = Fix(ex.Message)
+                ' read_wmonr, give a status code. Any other message sets the status to -999.
+                If IsNumeric(ex.Message) Then
+                    datai.fd(0, 1231) = Fix(ex.Message)
+                Else
+                    datai.fd(0, 1231) = -999
+                End If
             End Try
 
             ' The copy takes rows 0..166 and columns 0..1229 as they are. Row 167 and columns
@@ -350,11 +353,12 @@ Module mnd_module2
                 datai.fd(2, 1230) = beginnPG
                 datai.fd(3, 1230) = endPG
             ElseIf STyp = 5 Then
-                ' For STyp 5 both pairs follow Period_Adaption only. Flag 0 gives 1961 to 1990
-                ' twice. Otherwise temperature gets 2000 to 2009 and radiation 1986 to 2005,
-                ' whatever beginnPG was set to above.
-                If Period_Adaption = 0 Then datai.fd(0, 1230) = 1961 : datai.fd(1, 1230) = 1990 : datai.fd(2, 1230) = 1961 : datai.fd(3, 1230) = 1990
-                If Not Period_Adaption = 0 Then datai.fd(0, 1230) = 2000 : datai.fd(1, 1230) = 2009 : datai.fd(2, 1230) = 1986 : datai.fd(3, 1230) = 2005
+                ' For STyp 5 the fixed periods apply: temperature follows Period_Adaption and
+                ' radiation Period_AdaptionR, whatever beginnPG was set to above.
+                If Period_Adaption = 0 Then datai.fd(0, 1230) = 1961 : datai.fd(1, 1230) = 1990
+                If Not Period_Adaption = 0 Then datai.fd(0, 1230) = 2000 : datai.fd(1, 1230) = 2009
+                If Period_AdaptionR = 0 Then datai.fd(2, 1230) = 1981 : datai.fd(3, 1230) = 1990
+                If Not Period_AdaptionR = 0 Then datai.fd(2, 1230) = 1986 : datai.fd(3, 1230) = 2005
             Else : datai.fd(0, 1230) = beginnPT : datai.fd(1, 1230) = endPT : datai.fd(2, 1230) = beginnPG : datai.fd(3, 1230) = endPG
             End If
 
@@ -382,8 +386,8 @@ Module mnd_module2
                 datai.fd(167, i + 370) = taday(i)
             Next
             For tigkt = 0 To 5
-                datai.fd(167, 900) = Val(NearestStationGh(tigkt))
-                datai.fd(167, 906) = Val(NearestStationTa(tigkt))
+                datai.fd(167, 900 + tigkt) = Val(NearestStationGh(tigkt))
+                datai.fd(167, 906 + tigkt) = Val(NearestStationTa(tigkt))
             Next
             ' Scalar results follow in row 167 from column 912 to column 925.
             datai.fd(167, 912) = NStatGhFlag
@@ -428,7 +432,7 @@ Module mnd_module2
         Try
 
             datai.Initialize()
-            For i = 0 To 8
+            For i = 0 To 9
                 For j = 0 To 527042
                     datai.fd(i, j) = -999
                 Next
@@ -639,7 +643,7 @@ Module mnd_module2
                 End If
                 Call diffuse_dirint()
             Catch ex As Exception
-                datai.fd(0, 527041) = Fix(ex.Message)
+                If IsNumeric(ex.Message) Then datai.fd(0, 527041) = Fix(ex.Message) Else datai.fd(0, 527041) = -999
             End Try
 
             '##################### COPY to storage ######################
@@ -689,8 +693,10 @@ Module mnd_module2
                 datai.fd(2, 527040) = beginnPG
                 datai.fd(3, 527040) = endPG
             ElseIf STyp = 5 Then
-                If Period_Adaption = 0 Then datai.fd(0, 527040) = 1961 : datai.fd(1, 527040) = 1990 : datai.fd(2, 527040) = 1961 : datai.fd(3, 527040) = 1990
-                If Not Period_Adaption = 0 Then datai.fd(0, 527040) = 2000 : datai.fd(1, 527040) = 2009 : datai.fd(2, 527040) = 1986 : datai.fd(3, 527040) = 2005
+                If Period_Adaption = 0 Then datai.fd(0, 527040) = 1961 : datai.fd(1, 527040) = 1990
+                If Not Period_Adaption = 0 Then datai.fd(0, 527040) = 2000 : datai.fd(1, 527040) = 2009
+                If Period_AdaptionR = 0 Then datai.fd(2, 527040) = 1981 : datai.fd(3, 527040) = 1990
+                If Not Period_AdaptionR = 0 Then datai.fd(2, 527040) = 1986 : datai.fd(3, 527040) = 2005
             Else : datai.fd(0, 527040) = beginnPT : datai.fd(1, 527040) = endPT : datai.fd(2, 527040) = beginnPG : datai.fd(3, 527040) = endPG
             End If
 
@@ -958,6 +964,7 @@ Module mnd_module2
             Return tigkt
 
         Catch ex As Exception
+            If IsNumeric(ex.Message) Then tigkt = Fix(ex.Message) Else tigkt = -999
             Return tigkt
         End Try
 
@@ -979,7 +986,7 @@ Module mnd_module2
         Try
 
             datai.Initialize()
-            For i = 0 To 29
+            For i = 0 To 30
                 For j = 0 To 8783
                     datai.fd(i, j) = -999
                 Next
@@ -1186,7 +1193,7 @@ Module mnd_module2
                 '#############  SetDay running through year ######################
 
             Catch ex As Exception
-                datai.fd(29, 0) = Fix(ex.Message)
+                If IsNumeric(ex.Message) Then datai.fd(29, 0) = Fix(ex.Message) Else datai.fd(29, 0) = -999
             End Try
 
 
@@ -1257,8 +1264,10 @@ Module mnd_module2
                 datai.fd(29, 3) = beginnPG
                 datai.fd(29, 4) = endPG
             ElseIf STyp = 5 Then
-                If Period_Adaption = 0 Then datai.fd(29, 1) = 1961 : datai.fd(29, 2) = 1990 : datai.fd(29, 3) = 1961 : datai.fd(29, 4) = 1990
-                If Not Period_Adaption = 0 Then datai.fd(29, 1) = 2000 : datai.fd(29, 2) = 2009 : datai.fd(29, 3) = 1986 : datai.fd(29, 4) = 2005
+                If Period_Adaption = 0 Then datai.fd(29, 1) = 1961 : datai.fd(29, 2) = 1990
+                If Not Period_Adaption = 0 Then datai.fd(29, 1) = 2000 : datai.fd(29, 2) = 2009
+                If Period_AdaptionR = 0 Then datai.fd(29, 3) = 1981 : datai.fd(29, 4) = 1990
+                If Not Period_AdaptionR = 0 Then datai.fd(29, 3) = 1986 : datai.fd(29, 4) = 2005
             Else : datai.fd(29, 1) = beginnPT : datai.fd(29, 2) = endPT : datai.fd(29, 3) = beginnPG : datai.fd(29, 4) = endPG
             End If
 
@@ -1518,7 +1527,7 @@ Module mnd_module2
                 '#############  SetDay running through year ######################
 
             Catch ex As Exception
-                datai.fd(20, 0) = Fix(ex.Message)
+                If IsNumeric(ex.Message) Then datai.fd(20, 0) = Fix(ex.Message) Else datai.fd(20, 0) = -999
             End Try
 
             '##################### COPY to storage ######################
@@ -1561,8 +1570,10 @@ Module mnd_module2
                 datai.fd(20, 3) = beginnPG
                 datai.fd(20, 4) = endPG
             ElseIf STyp = 5 Then
-                If Period_Adaption = 0 Then datai.fd(20, 1) = 1961 : datai.fd(20, 2) = 1990 : datai.fd(20, 3) = 1961 : datai.fd(20, 4) = 1990
-                If Not Period_Adaption = 0 Then datai.fd(20, 1) = 2000 : datai.fd(20, 2) = 2009 : datai.fd(20, 3) = 1986 : datai.fd(20, 4) = 2005
+                If Period_Adaption = 0 Then datai.fd(20, 1) = 1961 : datai.fd(20, 2) = 1990
+                If Not Period_Adaption = 0 Then datai.fd(20, 1) = 2000 : datai.fd(20, 2) = 2009
+                If Period_AdaptionR = 0 Then datai.fd(20, 3) = 1981 : datai.fd(20, 4) = 1990
+                If Not Period_AdaptionR = 0 Then datai.fd(20, 3) = 1986 : datai.fd(20, 4) = 2005
             Else : datai.fd(20, 1) = beginnPT : datai.fd(20, 2) = endPT : datai.fd(20, 3) = beginnPG : datai.fd(20, 4) = endPG
             End If
 
@@ -1824,10 +1835,11 @@ Module mnd_module2
                 Formattyp = 5
                 Call calculate_x()
             Catch ex As Exception
-                datai.fd(1, 0) = Fix(ex.Message)
+                If IsNumeric(ex.Message) Then datai.fd(1, 0) = Fix(ex.Message) Else datai.fd(1, 0) = -999
             End Try
 
             '##################### COPY to storage ######################
+            Dim calcstatus As Double = datai.fd(1, 0)
             Dim tigkt2 As Long = 0
             ' tigkt2 starts at 0 and is incremented after the writes, which gives the same column
             ' numbering as the pre-increment loops elsewhere.
@@ -1842,6 +1854,7 @@ Module mnd_module2
                     Next
                 Next
             Next
+            If calcstatus <> 0 Then datai.fd(1, 0) = calcstatus
             Return datai
 
         Catch ex As Exception
@@ -2062,6 +2075,7 @@ Module mnd_module2
             Return tigkt
 
         Catch ex As Exception
+            If IsNumeric(ex.Message) Then tigkt = Fix(ex.Message) Else tigkt = -999
             Return tigkt
         End Try
 
@@ -2325,7 +2339,7 @@ Module mnd_module2
                         Next
                     Next
                 Catch ex As Exception
-                    datai.fd(32, 0) = Fix(ex.Message)
+                    If IsNumeric(ex.Message) Then datai.fd(32, 0) = Fix(ex.Message) Else datai.fd(32, 0) = -999
                 End Try
                 ' adapt_stol_d runs even when one of the passes threw. In that case the status
                 ' cell already holds the error code, and the buffers may be partly filled.
@@ -2337,7 +2351,7 @@ Module mnd_module2
                 Try
                     Call calculate_x()
                 Catch ex As Exception
-                    datai.fd(32, 0) = Fix(ex.Message)
+                    If IsNumeric(ex.Message) Then datai.fd(32, 0) = Fix(ex.Message) Else datai.fd(32, 0) = -999
                 End Try
             End If
 
@@ -2418,8 +2432,10 @@ Module mnd_module2
                 datai.fd(32, 3) = beginnPG
                 datai.fd(32, 4) = endPG
             ElseIf STyp = 5 Then
-                If Period_Adaption = 0 Then datai.fd(32, 1) = 1961 : datai.fd(32, 2) = 1990 : datai.fd(32, 3) = 1961 : datai.fd(32, 4) = 1990
-                If Not Period_Adaption = 0 Then datai.fd(32, 1) = 2000 : datai.fd(32, 2) = 2009 : datai.fd(32, 3) = 1986 : datai.fd(32, 4) = 2005
+                If Period_Adaption = 0 Then datai.fd(32, 1) = 1961 : datai.fd(32, 2) = 1990
+                If Not Period_Adaption = 0 Then datai.fd(32, 1) = 2000 : datai.fd(32, 2) = 2009
+                If Period_AdaptionR = 0 Then datai.fd(32, 3) = 1981 : datai.fd(32, 4) = 1990
+                If Not Period_AdaptionR = 0 Then datai.fd(32, 3) = 1986 : datai.fd(32, 4) = 2005
             Else : datai.fd(32, 1) = beginnPT : datai.fd(32, 2) = endPT : datai.fd(32, 3) = beginnPG : datai.fd(32, 4) = endPG
             End If
 
@@ -2676,7 +2692,7 @@ Module mnd_module2
                 ' This variant runs calculate_xs, not calculate_x.
                 Call calculate_xs()
             Catch ex As Exception
-                datai.fd(3, 0) = Fix(ex.Message)
+                If IsNumeric(ex.Message) Then datai.fd(3, 0) = Fix(ex.Message) Else datai.fd(3, 0) = -999
             End Try
 
             '##################### COPY to storage ######################
@@ -2901,6 +2917,7 @@ Module mnd_module2
         Catch ex As Exception
             ' The original message is dropped, and callers see only the code 101.
             Dim help1 As String = ex.Message
+            dbCon.Close()
             Throw New System.Exception("101")
         End Try
     End Sub
@@ -3280,7 +3297,7 @@ Module mnd_module2
             Try
                 Call calculate_xsgr_mon()
             Catch ex As Exception
-                datai.fd(0, 0) = Fix(ex.Message)
+                If IsNumeric(ex.Message) Then datai.fd(0, 0) = Fix(ex.Message) Else datai.fd(0, 0) = -999
             End Try
 
             For tigkt = 0 To 12
@@ -3404,7 +3421,7 @@ Module mnd_module2
             Try
                 Call calculate_xstr_mon()
             Catch ex As Exception
-                datai.fd(0, 0) = Fix(ex.Message)
+                If IsNumeric(ex.Message) Then datai.fd(0, 0) = Fix(ex.Message) Else datai.fd(0, 0) = -999
             End Try
 
             ' Columns 1..13 hold months 0..11 and entry 12, and column 0 of row 0 keeps the
