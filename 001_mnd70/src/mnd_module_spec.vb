@@ -141,9 +141,8 @@ Module mnd_module_spec
                 calculate_xs()
             Catch ex As Exception
                 ' The status code is the exception message read as a number. A non-numeric message
-                ' makes Fix throw, and the outer handler then returns fd(0,0) as 0 with every
-                ' value still -999.
-                anfr.fd(0, 0) = Fix(ex.Message)
+                ' gives the status -999.
+                If IsNumeric(ex.Message) Then anfr.fd(0, 0) = Fix(ex.Message) Else anfr.fd(0, 0) = -999
             End Try
 
             j = 0
@@ -305,7 +304,7 @@ Module mnd_module_spec
             Try
                 calculate_xs()
             Catch ex As Exception
-                anfr.fd(0, 0) = Fix(ex.Message)
+                If IsNumeric(ex.Message) Then anfr.fd(0, 0) = Fix(ex.Message) Else anfr.fd(0, 0) = -999
             End Try
 
             For m = 0 To 12
@@ -469,7 +468,7 @@ Module mnd_module_spec
             Try
                 calculate_xsg()
             Catch ex As Exception
-                anfr.fd(0, 0) = Fix(ex.Message)
+                If IsNumeric(ex.Message) Then anfr.fd(0, 0) = Fix(ex.Message) Else anfr.fd(0, 0) = -999
             End Try
 
             j = 0
