@@ -198,14 +198,14 @@ Partial Module mngen
                             ihms = ihms + 1
                             If ihms = 1 Then
                                 Bit = 0.231 + 0.458 * hsx
-                                ' The dofy + 1 lookups need dofy < 365 because daymin ends at
-                                ' index 365.
-                                If dofy < 365 Then
+                                ' The last day of the year has no next day in daymin, so it
+                                ' uses its own minimum.
+                                If i < 11 Or dofm < ndays - 1 Then
                                     tdnext = Math.Max(daymin(dofy), daymin(dofy + 1))
                                 Else
                                     tdnext = Tdmin
                                 End If
-                                If dofy < 365 Then
+                                If i < 11 Or dofm < ndays - 1 Then
                                     ' The divisor counts the hours left until the next day's
                                     ' sunrise. The slope is reset if it would end below tdnext.
                                     Edm2 = -(tahour(ih - 1) - daymin(dofy + 1)) / (24 - ih + ihs1)
@@ -335,6 +335,17 @@ Partial Module mngen
 
                     For ih = 0 To 1
                         ta(tnr(i + 1, sy(i + 1)) + 1 - 1, ih) = ta(tnr(i + 1, sy(i + 1)) - 1, 21) - x * ((ih + 3) / 5.0)
+                    Next
+                    For dofy = tnr(i + 1, sy(i + 1)) - 1 To tnr(i + 1, sy(i + 1))
+                        taday(dofy) = 0.0
+                        taminday(dofy) = ta(dofy, 0)
+                        tamaxday(dofy) = ta(dofy, 0)
+                        For ih = 0 To 23
+                            taday(dofy) = taday(dofy) + ta(dofy, ih)
+                            If ta(dofy, ih) < taminday(dofy) Then taminday(dofy) = ta(dofy, ih)
+                            If ta(dofy, ih) > tamaxday(dofy) Then tamaxday(dofy) = ta(dofy, ih)
+                        Next
+                        taday(dofy) = taday(dofy) / 24
                     Next
                 End If
             End If
