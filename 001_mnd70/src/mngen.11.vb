@@ -142,7 +142,7 @@ Partial Module mngen
             jk = -10
             'generate the wind series
             If iz = 0 Then
-                x1 = ffi(1)
+                x1 = ffi(0)
                 m1 = Rnd(-4.153)
             End If
             i = Sonne.DaysPerMonth(iz)
