@@ -56,6 +56,8 @@ Partial Module mngen
         rhi(12) = 0
         mxmon(12) = 0
         tsi(12) = 0
+        tpsi(12) = 0
+        enthmon(12) = 0
         ppi(12) = 0
         ' Barometric pressure at altitude is 1013 hPa·(1 − 6.5·h/1000/(T + 288.15))^5.264. At
         ' 1000 m with T = 0 this is about 898 hPa.
@@ -309,7 +311,7 @@ Partial Module mngen
                                 rhNext = 25
                             End If
                             If ta(dofy + 1, tat(dofy + 1)) <> -999 Then
-                                If td(dofy + 1, 5) > -50 And td(dofy + 1, tat(dofy + 1)) < 50 Then
+                                If td(dofy + 1, tat(dofy + 1)) > -50 And td(dofy + 1, tat(dofy + 1)) < 50 Then
                                     tdNext = td(dofy + 1, tat(dofy + 1))
                                 Else
                                     tdNext = TdfRH(ta(dofy + 1, tat(dofy + 1)), rhNext)
@@ -596,6 +598,7 @@ Partial Module mngen
                         tdMinMean = tdMinMean / l
                     Else
                         diff = -999
+                        Exit Do
                     End If
                 Loop
             Else
@@ -610,6 +613,7 @@ Partial Module mngen
             m = 0
             ppi(n) = 0
             enthmon(n) = 0
+            tpsi(n) = 0
             For dofm = 0 To l - 1
                 dofy = dofm + tnr(n + 1, sy(n + 1))
                 ' Day 0 has no predecessor and uses itself, just as the last day serves as its
@@ -637,7 +641,7 @@ Partial Module mngen
                 Else
                     presDay = 1013 * (1 - 6.5 * (altitude / 1000) / (303.15)) ^ 5.264
                 End If
-                If dofy < 365 Then
+                If n < 11 Or dofm < l - 1 Then
                     If taday(dofy + 1) > -999 And ktdy(dofy + 1) > 0 Then
                         presNext = 1013 * (1 - 6.5 * (altitude / 1000) / (taday(dofy + 1) + 288.15)) ^ 5.264 + ((ktdy(dofy + 1) - ktm(n)) * 20)
                     Else
