@@ -71,7 +71,7 @@ Partial Module mngen
 
             Gkh(dofy, hi) = gk
             Dkh(dofy, hi) = gk - dirk
-            BMh(dofy, hi) = beam * dater
+            BMh(dofy, hi) = beam
         End If
 
     End Sub
@@ -97,7 +97,7 @@ Partial Module mngen
                 x = xs - prsx * (tax - j) * 0.00066 * (1.0 + 0.00115 * j)
                 If (x < d) Then Exit For
             Next
-            If (Abs(x - d) < Abs(xs - prsx * (tax - j + 0.1) * 0.00066 * (1.0 + 0.00115 * j + 0.1) - d)) Then
+            If (Abs(x - d) < Abs(ep(j + 0.1) - prsx * (tax - j - 0.1) * 0.00066 * (1.0 + 0.00115 * (j + 0.1)) - d)) Then
                 k = j
             Else
                 k = j + 0.1

@@ -28,5 +28,12 @@ namespace mnd70.Tests
             // December 31 of a non-leap year ends its evening like December 30, not warming toward 0.
             Assert.InRange(globaldefinitions.ta[364, 23] - globaldefinitions.ta[363, 23], -1f, 1f);
         }
+
+        [Fact]
+        public void WetBulbTakesTheNearerTenthStep()
+        {
+            // Air 30, dew point 10 at 1013 hPa: the psychrometric balance is met at 17.89.
+            Assert.InRange(mngen.Tpsychro(30f, 10f, 1013f), 17.85f, 17.95f);
+        }
     }
 }
