@@ -119,11 +119,11 @@ Partial Module mngen
                 Next si
 
                 If rbm > 0 Then
-                    ' If the event sum is off the monthly total by more than 1, amounts from index
-                    ' 1 on are scaled by rri(y)/rrf and the count of events above 1 is redone.
+                    ' If the event sum is off the monthly total by more than 1, all amounts are
+                    ' scaled by rri(y)/rrf and the count of events above 1 is redone.
                     If System.Math.Abs(rrf - rri(y)) > 1 Then
                         oh_ = 0
-                        x = 1
+                        x = 0
                         While x <= 30
                             p(x) = p(x) * (rri(y) / rrf)
                             If p(x) > 1 Then oh_ = oh_ + 1
@@ -154,10 +154,10 @@ Partial Module mngen
                 ' rainy day next to the gap is moved to a later or earlier dry day to widen it.
                 ' Rain amounts are only moved, so the month total is unchanged.
                 If (wd - gab) >= 2 And gab < 22 And rdi(y) > 2 Then
-                    If pcf > MAXREP And pcf - 22 Then
+                    If pcf > MAXREP And pcf < 22 Then
                         gd = 0
                         For i = pcf + 1 To tpc - 1
-                            If ktdy(i) = 0 Then  ' if no data available
+                            If ktdy(i + tnr(y + 1, sy(y + 1))) = 0 Then  ' if no data available
                                 If p(i) = 0 And gd = 0 Then ' move the gap at first suitable place
                                     p(i) = p(pcf + 1)
                                     p(pcf + 1) = 0
@@ -166,7 +166,7 @@ Partial Module mngen
                                     ' gd = -1 also blocks any further move in the same search.
                                     i = tpc - 1
                                 End If
-                            ElseIf p(i) = 0 And (GHmaxDy(i) / ghexdy(i)) < 0.5 And gd = 0 Then
+                            ElseIf p(i) = 0 And (GHmaxDy(i + tnr(y + 1, sy(y + 1))) / ghexdy(i + tnr(y + 1, sy(y + 1)))) < 0.5 And gd = 0 Then
                                 p(i) = p(pcf + 1)
                                 p(pcf + 1) = 0
                                 gd = -1
@@ -175,14 +175,14 @@ Partial Module mngen
                         Next i
                         gd = 0
                         For i = pcf - gab - 1 To 1 Step -1
-                            If ktdy(i) = 0 Then
+                            If ktdy(i + tnr(y + 1, sy(y + 1))) = 0 Then
                                 If p(i) = 0 And gd = 0 Then
                                     p(i) = p(pcf - gab)
                                     p(pcf - gab) = 0
                                     gd = -1
                                     i = 1
                                 End If
-                            ElseIf p(i) = 0 And (GHmaxDy(i) / ghexdy(i)) < 0.5 And gd = 0 Then
+                            ElseIf p(i) = 0 And (GHmaxDy(i + tnr(y + 1, sy(y + 1))) / ghexdy(i + tnr(y + 1, sy(y + 1)))) < 0.5 And gd = 0 Then
                                 p(i) = p(pcf - gab)
                                 p(pcf - gab) = 0
                                 gd = -1
@@ -192,14 +192,14 @@ Partial Module mngen
                     ElseIf pcf <= MAXREP Then   ' seched from left
                         gd = 0
                         For i = pcf + 1 To tpc - 1
-                            If ktdy(i) = 0 Then
+                            If ktdy(i + tnr(y + 1, sy(y + 1))) = 0 Then
                                 If p(i) = 0 And gd = 0 Then
                                     p(i) = p(pcf + 1)
                                     p(pcf + 1) = 0
                                     gd = -1
                                     i = tpc - 1
                                 End If
-                            ElseIf p(i) = 0 And (GHmaxDy(i) / ghexdy(i)) < 0.5 And gd = 0 Then
+                            ElseIf p(i) = 0 And (GHmaxDy(i + tnr(y + 1, sy(y + 1))) / ghexdy(i + tnr(y + 1, sy(y + 1)))) < 0.5 And gd = 0 Then
                                 p(i) = p(pcf + 1)
                                 p(pcf + 1) = 0
                                 gd = -1
@@ -211,14 +211,14 @@ Partial Module mngen
                         If p(pcf + 2) > 0 Then '  check right neighbour=  second step
                             gd = 0
                             For i = pcf + 2 To tpc - 1
-                                If ktdy(i) = 0 Then
+                                If ktdy(i + tnr(y + 1, sy(y + 1))) = 0 Then
                                     If p(i) = 0 And gd = 0 Then
                                         p(i) = p(pcf + 2)
                                         p(pcf + 2) = 0
                                         gd = -1
                                         i = tpc - 1
                                     End If
-                                ElseIf p(i) = 0 And (GHmaxDy(i) / ghexdy(i)) < 0.5 And gd = 0 Then
+                                ElseIf p(i) = 0 And (GHmaxDy(i + tnr(y + 1, sy(y + 1))) / ghexdy(i + tnr(y + 1, sy(y + 1)))) < 0.5 And gd = 0 Then
                                     p(i) = p(pcf + 2)
                                     p(pcf + 2) = 0
                                     gd = -1
@@ -229,14 +229,14 @@ Partial Module mngen
                     Else ' seeched from right
                         gd = 0
                         For i = pcf - gab - 1 To 1 Step -1
-                            If ktdy(i) = 0 Then
+                            If ktdy(i + tnr(y + 1, sy(y + 1))) = 0 Then
                                 If p(i) = 0 And gd = 0 Then
                                     p(i) = p(pcf - gab)
                                     p(pcf - gab) = 0
                                     gd = -1
                                     i = 1
                                 End If
-                            ElseIf p(i) = 0 And (GHmaxDy(i) / ghexdy(i)) < 0.5 And gd = 0 Then
+                            ElseIf p(i) = 0 And (GHmaxDy(i + tnr(y + 1, sy(y + 1))) / ghexdy(i + tnr(y + 1, sy(y + 1)))) < 0.5 And gd = 0 Then
                                 p(i) = p(pcf - gab)
                                 p(pcf - gab) = 0
                                 gd = -1
@@ -246,14 +246,14 @@ Partial Module mngen
                         If p(pcf - gab - 1) > 0 Then ' = second step
                             gd = 0
                             For i = pcf - gab - 2 To 1 Step -1
-                                If ktdy(i) = 0 Then
+                                If ktdy(i + tnr(y + 1, sy(y + 1))) = 0 Then
                                     If p(i) = 0 And gd = 0 Then
                                         p(i) = p(pcf - gab - 1)
                                         p(pcf - gab - 1) = 0
                                         gd = -1
                                         i = 1
                                     End If
-                                ElseIf p(i) = 0 And (GHmaxDy(i) / ghexdy(i)) < 0.5 And gd = 0 Then
+                                ElseIf p(i) = 0 And (GHmaxDy(i + tnr(y + 1, sy(y + 1))) / ghexdy(i + tnr(y + 1, sy(y + 1)))) < 0.5 And gd = 0 Then
                                     p(i) = p(pcf - gab - 1)
                                     p(pcf - gab - 1) = 0
                                     gd = -1
