@@ -123,7 +123,7 @@ Partial Module mngen
             'Verschiebung der 8 Sektoren
             If ((globaldefinitions.STyp = 1 Or globaldefinitions.STyp = 2 Or globaldefinitions.STyp = 3 Or globaldefinitions.STyp = MAXREP) And dist3 > 10 And globaldefinitions.shfgt15 = False) Then
                 sum2 = anz15 * 45 - 12.5 - globaldefinitions.ddi(d)
-                If sum2 > 180 Then sum2 = 360 - sum2
+                If sum2 > 180 Then sum2 = sum2 - 360
                 If sum2 < -180 Then sum2 = 360 + sum2
                 ' Fix truncates toward zero, so 100 gives 2 steps and -100 gives -2.
                 ms = Fix(sum2 / 45) 'Anzahl Schritte

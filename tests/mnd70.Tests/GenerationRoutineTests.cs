@@ -35,5 +35,36 @@ namespace mnd70.Tests
             // Air 30, dew point 10 at 1013 hPa: the psychrometric balance is met at 17.89.
             Assert.InRange(mngen.Tpsychro(30f, 10f, 1013f), 17.85f, 17.95f);
         }
+
+        [Fact]
+        public void WindSectorsTurnTheShortWayTowardTheMeanDirection()
+        {
+            string dir = Path.Combine(Path.GetTempPath(), "mnd70-" + Guid.NewGuid().ToString("N")) + Path.DirectorySeparatorChar;
+            Directory.CreateDirectory(dir);
+            // One wind-rose record (23 Singles) about 110 km north: all of January in sector 7 (centre 302.5).
+            var rec = new float[23];
+            rec[1] = 48f; rec[2] = 8f; rec[3] = 500f; rec[12] = 100f; rec[21] = 100f;
+            using (var w = new BinaryWriter(File.Create(dir + "windroses.rdm")))
+                foreach (float v in rec) w.Write(v);
+
+            globaldefinitions.datadir = dir;
+            globaldefinitions.latrad = (float)(47 * Math.PI / 180);
+            globaldefinitions.lonrad = (float)(8 * Math.PI / 180);
+            globaldefinitions.altitude = 500f;
+            globaldefinitions.STyp = 1;
+            globaldefinitions.shfgt15 = false;
+            Array.Clear(globaldefinitions.sy, 0, globaldefinitions.sy.Length);
+            Sonne.DayNrofMonth_dll();
+            for (int m = 0; m < 12; m++) globaldefinitions.ddi[m] = 100;
+
+            mngen.WindDir();
+            Directory.Delete(dir, true);
+
+            // 302.5 lies 157.5 degrees clockwise of 100, so the sector moves 3 steps clockwise to 77.5.
+            double mean = 0;
+            for (int d = 0; d < 31; d++)
+                for (int h = 0; h < 24; h++) mean += globaldefinitions.dd[d, h] / 744;
+            Assert.InRange(mean, 55, 100);
+        }
     }
 }
