@@ -97,7 +97,7 @@ Partial Module mngen
                 ktyPrevLast = ktyDay(globaldefinitions.dofm - 1 + 1, lastHour(globaldefinitions.dofm - 1 + 1))
                 For globaldefinitions.hi = 0 To 23
                     If globaldefinitions.hi < firstHour(globaldefinitions.dofm + 1) Then
-                        If morningPrev = -999 Or morningNext = -999 Then
+                        If ktxPrevLast = -999 Or ktxFirst = -999 Then
                             ktxDay(globaldefinitions.dofm + 1, globaldefinitions.hi) = -999
                             ktyDay(globaldefinitions.dofm + 1, globaldefinitions.hi) = -999
                         Else
@@ -110,7 +110,7 @@ Partial Module mngen
                         End If
                     End If
                     If globaldefinitions.hi > lastHour(globaldefinitions.dofm + 1) Then
-                        If eveningPrev = -999 Or eveningNext = -999 Then
+                        If ktxLast = -999 Or ktxNextFirst = -999 Then
                             ktxDay(globaldefinitions.dofm + 1, globaldefinitions.hi) = -999
                             ktyDay(globaldefinitions.dofm + 1, globaldefinitions.hi) = -999
                         Else
