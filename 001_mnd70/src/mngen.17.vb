@@ -79,6 +79,7 @@ Partial Module mngen
                 rv = kti(dofm + 1, hsd(dofm + 1))
                 lp = kti(dofm + 1 + 1, hsu(dofm + 1 + 1))
                 rs = kti(dofm - 1 + 1, hsd(dofm - 1 + 1))
+                lmchk = lm : lschk = ls : rmchk = rm : rpchk = rp
                 For hi = 0 To 23
                     'täglicher Gang  vor Sonnenauf- und untergang
                     If hi < hsu(dofm + 1) Then
