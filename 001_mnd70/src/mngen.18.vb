@@ -191,7 +191,7 @@ Partial Module mngen
                                     fac = fac + 0.01
                                 End If
                             Else
-                                If sdic(mi) > sdi(mi) * 1.5 Then
+                                If sdi(mi) > sdic(mi) * 1.5 Then
                                     fac = fac - 0.02
                                 Else
                                     fac = fac - 0.01
@@ -262,6 +262,9 @@ Partial Module mngen
                 ' The tuning loop may have summed some months before failing, so the annual totals
                 ' restart here.
                 sdic(12) = 0 : sdich(12) = 0
+
+                Dim sdiYearMissing As Boolean = (sdi(12) = -999)
+                If sdiYearMissing Then sdi(12) = 0
 
                 For mi = 0 To 11 'Monate
 
@@ -436,8 +439,9 @@ Partial Module mngen
                             End If
 
                             If SHFGT5 Then
+                                Call SetHour(hi, True)
                                 curtem = SunShine(ts, dofy)
-                                globaldefinitions.sdhor(dofy, hi) = curtem * ffac * 60
+                                globaldefinitions.sdhor(dofy, hi) = curtem * sd(dofy, hi)
 
                                 sdich(mi) += sdhor(dofy, hi)
                             Else
@@ -465,15 +469,15 @@ Partial Module mngen
                             sdi(mi) = sdic(mi)
                         End If
 
-                        ' An annual total still marked -999 at January is replaced rather than
-                        ' added to.
-                        If mi = 0 And sdi(12) = -999 Then
-                            sdi(12) = sdi(mi)
-                        Else
+                        ' A missing annual total is rebuilt from every month below rather than
+                        ' added to here.
+                        If Not sdiYearMissing Then
                             sdi(12) += sdi(mi)
                         End If
 
                     End If
+
+                    If sdiYearMissing Then sdi(12) += sdi(mi)
                 Next
             End If
 
