@@ -162,7 +162,7 @@ Partial Module mngen
             If (ap < 0) Then ap = 0
 
             ar = DH * ah * SunFak * ap / aj
-            aq = beam * ap * SunFak
+            aq = beam * ap
             'Gesamtstrahlung
             as1 = (aq + rdiso0 * (1 - ah) * DH + ar) / (1 - rhox * RrIso0)
             ' Global value rebuilt from the horizontal parts is kept per day and hour and
@@ -368,7 +368,7 @@ Partial Module mngen
                     End While
 
                     Iz = 0
-                    While Iz < 6 And Zenit(1) >= ZBin(Iz)
+                    While Iz < 5 And Zenit(1) >= ZBin(Iz)
                         Iz = Iz + 1
                     End While
 
