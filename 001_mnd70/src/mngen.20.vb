@@ -183,15 +183,14 @@ Partial Module mngen
                             icount21 = icount21 + 1
                             If icount21 = 1 Then
                                 FuncMorgDiff = 0.231 + 0.458 * SlMorgSlopeMax
-                                ' tto has slots 0 to 365, so dofy+1 is read only below 365. The
-                                ' last slot instead falls a fixed 0.689 per hour, with Zm as the
-                                ' floor.
-                                If dofy < 365 Then
+                                ' The last day of the year has no next day in tto, so it
+                                ' instead falls a fixed 0.689 per hour, with Zm as the floor.
+                                If LocMonth < 11 Or dofm < locMonat - 1 Then
                                     ta2 = Math.Max(tto(dofy), tto(dofy + 1))
                                 Else
                                     ta2 = Zm
                                 End If
-                                If dofy < 365 Then
+                                If LocMonth < 11 Or dofm < locMonat - 1 Then
                                     ' The slope aims at the next day's minimum, reached locHsmax
                                     ' hours after midnight. Example: 20 before hour 19, next
                                     ' minimum 8, locHsmax 6 give -12/11 = -1.09 and about 14.5 at
@@ -295,8 +294,8 @@ Partial Module mngen
                 ' This smooths the month boundary. When hour 23 of the previous month's last day
                 ' and hour 1 of this month's first day differ by 2 or more, hours 22 and 23 and
                 ' hours 0 and 1 are redrawn as a line from hour 22. The line uses the hour 21 to
-                ' hour 2 difference spread over 5 steps. The extremes above were taken before
-                ' this, so they keep the unsmoothed hours.
+                ' hour 2 difference spread over 5 steps. The daily extremes of both days are
+                ' then taken again.
                 If Math.Abs(ta(tnr(LocMonth + 1, sy(LocMonth + 1)) - 1, 23) - ta(tnr(LocMonth + 1, sy(LocMonth + 1)) + 1 - 1, 1)) >= 2.0 Then
                     LowerSlope = ta(tnr(LocMonth + 1, sy(LocMonth + 1)) - 1, 21) - ta(tnr(LocMonth + 1, sy(LocMonth + 1)) + 1 - 1, 2)
 
@@ -306,6 +305,14 @@ Partial Module mngen
 
                     For t = 0 To 1
                         ta(tnr(LocMonth + 1, sy(LocMonth + 1)) + 1 - 1, t) = ta(tnr(LocMonth + 1, sy(LocMonth + 1)) - 1, 22) - LowerSlope * ((t + 2) / 5)
+                    Next
+                    For dofy = tnr(LocMonth + 1, sy(LocMonth + 1)) - 1 To tnr(LocMonth + 1, sy(LocMonth + 1))
+                        taminday(dofy) = ta(dofy, 0)
+                        tamaxday(dofy) = ta(dofy, 0)
+                        For t = 0 To 23
+                            If ta(dofy, t) < taminday(dofy) Then taminday(dofy) = ta(dofy, t)
+                            If ta(dofy, t) > tamaxday(dofy) Then tamaxday(dofy) = ta(dofy, t)
+                        Next
                     Next
                 End If
             End If
@@ -386,7 +393,7 @@ Partial Module mngen
         If (tr < 1.4) Then sa = 1.0
         reflafx = 0.81 ^ ((1.0 / Sin(tr / 57.29577951)) ^ 0.6)
 
-        ta = 0.5 * (1.0 + Sin(PI * (RIokin(1) - 0.22) / (maxK - 0.22) - PI / 2.0))
+        ta = 0.5 * (1.0 + Sin(PI * (maxK - 0.22) / (kk - 0.22) - PI / 2.0))
         sn = 1.0 - (1.0 - sa) * (0.11 * Sqrt(ta) + 0.15 * ta + 0.74 * ta ^ 2)
 
         b = (reflafx + sn * maxK / (1.0 - maxK)) / (1.0 + sn * maxK / (1.0 - maxK))

@@ -66,5 +66,15 @@ namespace mnd70.Tests
                 for (int h = 0; h < 24; h++) mean += globaldefinitions.dd[d, h] / 744;
             Assert.InRange(mean, 55, 100);
         }
+
+        [Fact]
+        public void SkartveitBeamIsContinuousWhereTheDiffuseBranchesJoin()
+        {
+            // Zenith 30 degrees, no neighbour readings; maxK = 0.95 * (0.83 - 0.56 * exp(-0.06 * 60)).
+            double z = 30 * Math.PI / 180, maxK = 0.95 * (0.83 - 0.56 * Math.Exp(-0.06 * 60));
+            Func<double, float> beam = k => mngen.dirskart(-999f, (float)(k * 1367 * Math.Cos(z)), -999f, -999f, (float)z, -999f, 1367f);
+
+            Assert.InRange(beam(maxK + 0.0002) - beam(maxK - 0.0002), -2f, 2f);
+        }
     }
 }
