@@ -315,7 +315,6 @@ Partial Module InterPolation
                         'check GhDatabase availability
 
                     End If
-ExitTestPoint:
                     'jump out check for approproiate distance and that GhDatabase is available
                     If W_b <= 1 And ((Hor > 6 And Abs(latitude) > 65) Or (Hor = 12 And Abs(latitude) <= 65)) Then
                         'close station rule
