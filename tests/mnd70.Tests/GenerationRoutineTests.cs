@@ -10,12 +10,7 @@ namespace mnd70.Tests
         [Fact]
         public void LastEveningOfTheYearFollowsItsOwnClimate()
         {
-            globaldefinitions.latitude = 47f;
-            globaldefinitions.longitude = 8f;
-            globaldefinitions.altitude = 500f;
-            globaldefinitions.IZZone = 1f;
-            globaldefinitions.IZRS = -0.5f;
-            Sonne.SetLocation();
+            SunTests.SetSite();
             Array.Clear(globaldefinitions.sy, 0, globaldefinitions.sy.Length);
             Sonne.DayNrofMonth_dll();
             for (int m = 0; m <= 12; m++) { globaldefinitions.tti[m] = -10f; globaldefinitions.ghi[m] = 0f; globaldefinitions.thmini[m] = -20f; globaldefinitions.thmaxi[m] = 5f; }

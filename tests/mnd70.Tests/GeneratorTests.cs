@@ -44,13 +44,19 @@ namespace mnd70.Tests
     {
         public SunTests()
         {
+            SetSite();
+            Sonne.SetDay(171);
+        }
+
+        // A site at 47 N, 8 E, 500 m in zone +1, which the generation routine tests use too.
+        internal static void SetSite()
+        {
             globaldefinitions.latitude = 47f;
             globaldefinitions.longitude = 8f;
             globaldefinitions.altitude = 500f;
             globaldefinitions.IZZone = 1f;
             globaldefinitions.IZRS = -0.5f;
             Sonne.SetLocation();
-            Sonne.SetDay(171);
         }
 
         [Fact]

@@ -11,12 +11,7 @@ namespace mnd70.Tests
         [Fact]
         public void ImportedDiffuseColumnGivesMonthlyMeans()
         {
-            globaldefinitions.latitude = 47f;
-            globaldefinitions.longitude = 8f;
-            globaldefinitions.altitude = 500f;
-            globaldefinitions.IZZone = 1f;
-            globaldefinitions.IZRS = -0.5f;
-            Sonne.SetLocation();
+            SunTests.SetSite();
             Sonne.DayNrofMonth_dll();
             Sonne.GHmaxHideEsra();
 
