@@ -377,7 +377,7 @@ dox2:
                             ' loop ends regardless.
                             Do Until Abs(Ghhr / Gh(dofy, hi) - 1) < 0.05 Or Abs(Ghhr - Gh(dofy, hi)) < 1.0 _
                                 Or flag > MAXREP And (Abs(Ghhr / Gh(dofy, hi) - 1) < 0.1 Or Abs(Ghhr - Gh(dofy, hi)) < 2.0) _
-                                Or flag > MAXREP * 10 And Abs(Ghhr / Gh(dofy, hi)) - 1 < 0.2 Or Abs(Ghhr - Gh(dofy, hi)) < 3.0 Or flag > MAXREP * 20
+                                Or flag > MAXREP * 10 And Abs(Ghhr / Gh(dofy, hi) - 1) < 0.2 Or Abs(Ghhr - Gh(dofy, hi)) < 3.0 Or flag > MAXREP * 20
 
                                 Ghhr = 0.0
                                 For ii = 0 To 59
