@@ -88,17 +88,23 @@ Partial Module mngen
                             ktd_alf = Max(ktd_alf, 0.4)
                             bs = 0.01F
                             ii = hi - 1
-                            ' Neighbour ratios are computed only for hours 1..22.
-                            If ii > 0 And ii < 23 Then
+                            ' Neighbour ratios are computed only for hours 0..23; others count as 0.
+                            If ii >= 0 And ii <= 23 Then
                                 If Gcs(dofy, ii) <> 0.0F Then kt1 = Gh(dofy, ii) / (Gcs(dofy, ii) * 1.0F) Else kt1 = 0.0F
+                            Else
+                                kt1 = 0.0F
                             End If
                             ii = hi + 1
-                            If ii > 0 And ii < 23 Then
+                            If ii >= 0 And ii <= 23 Then
                                 If Gcs(dofy, ii) > 0.0F Then tdbin = Gh(dofy, ii) / (Gcs(dofy, ii) * 1.0F) Else tdbin = 0.0F
+                            Else
+                                tdbin = 0.0F
                             End If
                             ii = hi
-                            If ii > 0 And ii < 23 Then
+                            If ii >= 0 And ii <= 23 Then
                                 If Gcs(dofy, ii) > 0.0F Then tdhs = Gh(dofy, ii) / (Gcs(dofy, ii) * 1.0F) Else tdhs = 0.0F
+                            Else
+                                tdhs = 0.0F
                             End If
                             ' A missing neighbour falls back to the current hour, so that side
                             ' adds nothing to sbeta.
@@ -128,7 +134,7 @@ Partial Module mngen
                             End If
                             f1 = ktdd / (gradmax - gradmin) : eps1 = (tdhs - gradmin) / (gradmax - gradmin)
                             fmind = eps1 * (0.01 + 0.98 * Exp(-60 * f1 ^ 3.3))
-                            fmaxd = (eps1 - 1.0F) * (0.01 + 0.98 * Exp(-11 ^ (f1 ^ 2))) + 1
+                            fmaxd = (eps1 - 1.0F) * (0.01 + 0.98 * Exp(-11 * f1 ^ 2)) + 1
                             epsd = (fmaxd - eps1) / (fmaxd - fmind)
                             ' These are method-of-moments beta parameters from the mean fmind and
                             ' the variance epsmaxd. The next lines do the same for fmaxd and
@@ -215,8 +221,6 @@ Partial Module mngen
                                 Call Sonnenwinkel(hi + mi / 60, False)
                                 TdH(mi) = rnd1(SaInd1(mi))
                                 If TdH(mi) > gradmax Then TdH(mi) = gradmax
-                                ' The minute value may not exceed Rz * sinhs * sunpart.
-                                If TdH(mi) > (Rz * sinhs * sunpart) Then TdH(mi) = (Rz * sinhs * sunpart)
                                 If mi = 0 Then
                                     If Abs(TdH(0) - Gdd) > 0.05 And kt1 > 0.85 And tdhs > 0.85 Then TdH(0) = TdH(0)
                                 End If
@@ -231,6 +235,8 @@ Partial Module mngen
                                         gkmi(dofy, hi * 60 + mi) = 0
                                     End If
                                 End If
+                                ' The minute value may not exceed Rz * sinhs * sunpart.
+                                If ghmi(dofy, hi * 60 + mi) > (Rz * sinhs * sunpart) Then ghmi(dofy, hi * 60 + mi) = (Rz * sinhs * sunpart)
                                 Gkom = Gkom + ghmi(dofy, hi * 60 + mi)
                             Next
                             Gkom = Gkom / 60.0F
