@@ -168,8 +168,8 @@ Partial Module mngen
                     End If
                     ' The previous global value and time carry over across day and month
                     ' boundaries. They are -999 only for the very first hour.
-                    Gh_before = Gh_now 'Global before calculation step
-                    time_before = time_now
+                    Gh_before = Gh(dofy, hi) 'Global before calculation step
+                    time_before = Zs
                 Next hi
             Next dofm
             'impact diffuse clarity by comparison measured / calculated values for Data of Ausburg
@@ -188,18 +188,22 @@ Partial Module mngen
                     dpm = DaysPerMonth(i)
                     For dofm = 0 To (dpm - 1)
                         dofy = dofm + tnr(i + 1, sy(i + 1))
+                        SetDay(dofy)
                         For hi = 0 To 23
+                            If Gh(dofy, hi) < -9 Then Continue For
                             SetHour(hi, True)
                             dh(dofy, hi) = dh(dofy, hi) * divv
                             'Now the beam irradiation must be recalculated
-                            Bm(dofy, hi) = (Gh(dofy, hi) - dh(dofy, hi)) / sinhs
+                            If Gh(dofy, hi) > 0 And sinhs > 0 Then Bm(dofy, hi) = (Gh(dofy, hi) - dh(dofy, hi)) / sinhs Else Bm(dofy, hi) = 0
                             Dim bm_3 As Single = Beam_max(sinhs)
                             If Bm(dofy, hi) > bm_3 Then
                                 Bm(dofy, hi) = bm_3
                                 dh(dofy, hi) = Gh(dofy, hi) - Bm(dofy, hi) * sinhs
                             End If
-                            DhMonth(i) = DhMonth(i) + dh(dofy, hi)
-                            BmMonth(i) = BmMonth(i) + Bm(dofy, hi)
+                            If Gh(dofy, hi) > -5 Then
+                                DhMonth(i) = DhMonth(i) + dh(dofy, hi)
+                                BmMonth(i) = BmMonth(i) + Bm(dofy, hi)
+                            End If
                             'Now the diffuse irradation on tilted plane must be recalculated
                             Select Case Tilt_model
                                 Case 0
@@ -211,9 +215,11 @@ Partial Module mngen
                                 Case 3
                                     Call tiltskart(Gh(dofy, hi), dh(dofy, hi), Bm(dofy, hi), SHF, rhody(dofy))
                             End Select
-                            gkmonth(i) = gkmonth(i) + Gkh(dofy, hi)
-                            DkMonth(i) = DkMonth(i) + Dkh(dofy, hi)
-                            BmhMonth(i) = BmhMonth(i) + BMh(dofy, hi)
+                            If Gh(dofy, hi) > -5 Then
+                                gkmonth(i) = gkmonth(i) + Gkh(dofy, hi)
+                                DkMonth(i) = DkMonth(i) + Dkh(dofy, hi)
+                                BmhMonth(i) = BmhMonth(i) + BMh(dofy, hi)
+                            End If
                         Next hi
                     Next dofm
                 End If
@@ -245,12 +251,14 @@ Partial Module mngen
             End If
         Next i
 
-        ' 7884 is 90 percent of 8760 hours. Only these four yearly values are turned into means.
+        ' 7884 is 90 percent of 8760 hours. Only these six yearly values are turned into means.
         If nsums(12) > 7884 Then
             ghmonth(12) = ghmonth(12) / nsums(12)
             DhMonth(12) = DhMonth(12) / nsums(12)
             BmMonth(12) = BmMonth(12) / nsums(12)
             gkmonth(12) = gkmonth(12) / nsums(12)
+            DkMonth(12) = DkMonth(12) / nsums(12)
+            BmhMonth(12) = BmhMonth(12) / nsums(12)
         Else
             ghmonth(12) = -999
             DhMonth(12) = -999
@@ -346,7 +354,7 @@ Partial Module mngen
         Else
             ' Without the azimuth search only tilt varies, one row per tilt step at the base
             ' azimuth.
-            For in_nr = 1 To rand_nr - 1
+            For in_nr = 1 To rand_nr
                 FlNeigDeg = in_nr * 5
                 get_stopt(in_nr)
             Next in_nr
@@ -366,9 +374,9 @@ Partial Module mngen
         ssort = sort(126)
         ' Decodes the row index as tilt step plus 18 times azimuth step. For example, row 40 gives
         ' tilt 4 * 5 = 20 degrees and azimuth dl - 45 + 2 * 15 = dl - 15.
-        FlNeigDeg = (sort(126) Mod 18) * 5
+        FlNeigDeg = ((sort(126) - 1) Mod 18 + 1) * 5
         If SHFGT5 = True Then
-            FlAziDeg = dl + (sort(126) \ 18) * 15 - 45
+            FlAziDeg = dl + ((sort(126) - 1) \ 18) * 15 - 45
         Else
             FlAziDeg = dl
         End If
@@ -386,7 +394,7 @@ Partial Module mngen
             Next i
         Else
             For i = 0 To 12
-                ghhmonth(i) = gkm(sort(126), i)
+                ghmonth(i) = gkm(sort(126), i)
             Next i
         End If
         For i = 0 To 12
