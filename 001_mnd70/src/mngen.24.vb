@@ -139,6 +139,8 @@ Partial Module mngen
                         If dh(dofy, hi) > -5 Or STyp = 1 Then
 
                             Call SetHour(hi, True)
+                            Gh2(1) = Gh(dofy, hi)
+                            Y(1) = Zs
 
                             Dl = Beam_max(sinhs)
 
@@ -260,6 +262,8 @@ Partial Module mngen
                                 gk = -999
                                 dirk = -999
                                 difk = -999
+                                Gh2(1) = -999
+                                Y(1) = -999
                             Else
 
                                 ' The diffuse models need the next hour's Gh and Zs. SetHour(hi +
@@ -441,12 +445,14 @@ Partial Module mngen
                         Gn2Month(npd) = 0
 
                         For dofy = tnr(npd + 1, sy(npd + 1)) + 1 - 1 To tnr(npd + 2, sy(npd + 2)) - 1
+                            Call SetDay(dofy)
                             For hi = 0 To 23
 
+                                If Gh(dofy, hi) < -9 Then Continue For
                                 Call SetHour(hi, True)
                                 dh(dofy, hi) = dh(dofy, hi) * fak
 
-                                Bm(dofy, hi) = (Gh(dofy, hi) - dh(dofy, hi)) / sinhs
+                                If Gh(dofy, hi) > 0 And sinhs > 0 Then Bm(dofy, hi) = (Gh(dofy, hi) - dh(dofy, hi)) / sinhs Else Bm(dofy, hi) = 0
 
                                 Dl = Beam_max(sinhs)
 
@@ -454,6 +460,7 @@ Partial Module mngen
                                     Bm(dofy, hi) = Dl
                                     dh(dofy, hi) = Gh(dofy, hi) - Bm(dofy, hi) * sinhs
                                 End If
+                                Bmn = Bm(dofy, hi)
 
 
                                 If hs <= 0 Then
@@ -487,6 +494,10 @@ Partial Module mngen
 
                                     End If
 
+                                    Gk1 = Gkh(dofy, hi)
+                                    Dkh1 = Dkh(dofy, hi)
+                                    Bmh1 = BMh(dofy, hi)
+
                                     Select Case Tilt_model
                                         Case 0
                                             Call TiltPerez(Gh(dofy, hi), dh(dofy, hi), Bmn, SHF, rhody(dofy))
@@ -501,6 +512,10 @@ Partial Module mngen
 
                                     gn1(dofy, hi) = Gkh(dofy, hi)
 
+                                    Gkh(dofy, hi) = Gk1
+                                    Dkh(dofy, hi) = Dkh1
+                                    BMh(dofy, hi) = Bmh1
+
                                     Call SetPlane(90 - 57.29577951 * hs, 57.29577951 * Azs)
 
                                     If SHF Then
@@ -510,6 +525,10 @@ Partial Module mngen
                                         rriso = (1 - rdiso)
 
                                     End If
+
+                                    Gk1 = Gkh(dofy, hi)
+                                    Dkh1 = Dkh(dofy, hi)
+                                    Bmh1 = BMh(dofy, hi)
 
                                     Select Case Tilt_model
                                         Case 0
@@ -525,6 +544,15 @@ Partial Module mngen
 
                                     gn2(dofy, hi) = Gkh(dofy, hi)
 
+                                    Gkh(dofy, hi) = Gk1
+                                    Dkh(dofy, hi) = Dkh1
+                                    BMh(dofy, hi) = Bmh1
+
+                                End If
+
+                                If Gh(dofy, hi) > -5 Then
+                                    Gn1Month(npd) = Gn1Month(npd) + gn1(dofy, hi)
+                                    Gn2Month(npd) = Gn2Month(npd) + gn2(dofy, hi)
                                 End If
 
                             Next
