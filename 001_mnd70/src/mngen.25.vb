@@ -104,6 +104,7 @@ Partial Module mngen
                                     End If 'If FlNeigDeg > 0 
                                 Else ' no global radiation on the horizontal plane 
                                     dhmi(dofy, hi * 60 + min) = 0
+                                    DIRINT_res = 0
                                     gkmi(dofy, hi * 60 + min) = 0
                                     dkmi(dofy, hi * 60 + min) = 0
                                 End If 'If ghmi(dofy, hi * 60 + min) > 0
@@ -204,10 +205,10 @@ Partial Module mngen
         datei = CStr(CLng(dat(0)))
         Dim ml As Short
         For ml = 0 To 11
-            ' dtti is module-level and carries over between months and between calls. dpmm(ml)
+            ' dtti is module-level and is recomputed for each month. dpmm(ml)
             ' always ends equal to tdi(ml), and the other four values are shifted by the same
             ' dtti.
-            dpmm(ml) = dat(25 + ml * 26) - dtti
+            dpmm(ml) = dat(25 + ml * 26)
             dtti = dpmm(ml) - tdi(ml)
             dpmm(ml) = dpmm(ml) - dtti
             dpmi(ml) = dat(26 + ml * 26) - dtti
