@@ -127,9 +127,10 @@ expand:
         llon1 = Fix(Math.Round(longitude - laenge, 0))
         ulon1 = Fix(Math.Round(longitude + laenge, 0))
 
-        ' Wrapping ulon1 past 180 can make llon1 > ulon1. The box then crosses the 180 degree
+        ' Wrapping ulon1 past 180 or llon1 past -180 can make llon1 > ulon1. The box then crosses the 180 degree
         ' meridian, and the filter joins both sides with OR.
         If ulon1 > 180 Then ulon1 = ulon1 - 360
+        If llon1 < -180 Then llon1 = llon1 + 360
 
         ' The rectangle in which the stations are searched is now defined.
 
@@ -193,6 +194,8 @@ expand:
                     ' sqrt(111^2 + 50^2), about 122.
                     abst = Math.Sqrt((bogenmass_laenge * 6378) ^ 2 + (0.1 * (mr(zs)("alt") - altitude)) ^ 2)
 
+                Else
+                    abst = radmax
                 End If
 
                 ' filling the arealdis()-array
@@ -273,7 +276,7 @@ expand:
                 laenge = 179
             End If
             GoTo expand
-        Else
+        ElseIf radmax < 5000 Then
             ' The search widens further to 5000 km with a 45 degree box.
             radmax = 5000
             llat = Fix(Math.Round(latitude - 45, 0))
@@ -333,7 +336,7 @@ expand:
         Next zsd
         ' begin of loop over the fields:
 
-        For nrec = 5 To 319
+        For nrec = 4 To 319
 
             ltsum = 0.0
 
