@@ -217,11 +217,11 @@ Partial Module mngen
                         ' moisture interpolation.
                         Ti = 4
                     Else
-                        ' Moisture value from dewpoint. Ti starts at 1, so it ends in 1..3: WS
-                        ' below 2 gives 1, 2 to 3 gives 2, and 3 or more gives 3. Example: TD=10
-                        ' gives WS 1.868 and class 1.
+                        ' Moisture value from dewpoint. Ti starts at 0, so it ends in 0..3: WS
+                        ' below 1 gives 0, 1 to 2 gives 1, 2 to 3 gives 2, and 3 or more gives 3.
+                        ' Example: TD=10 gives WS 1.868 and class 1.
                         WS = Math.Exp(-0.075 + 0.07 * TD)
-                        Ti = 1
+                        Ti = 0
                         Do While (Ti < 3) And (WS >= WArr(Ti))
                             Ti = Ti + 1
                         Loop
@@ -537,7 +537,7 @@ Partial Module mngen
                         Ti = 4
                     Else
                         WS = Math.Exp(-0.075 + 0.07 * TD)
-                        Ti = 1
+                        Ti = 0
                         Do While (Ti < 3) And (WS >= WArr(Ti))
                             Ti = Ti + 1
                         Loop
