@@ -182,7 +182,7 @@ Partial Module mngen
                     DirInt2 = 0.0
                 Else
                     'index of the variability of the modified clearness index
-                    If arrsdb(0) < -990.0 And arrsdb(2) < -990.0 Then
+                    If (arrsdb(0) < -990.0 Or arrZ3a(0) >= 85.0) And (arrsdb(2) < -990.0 Or arrZ3a(2) >= 85.0) Then
                         kn = 6
                     Else
                         ' arrZ3a of a skipped reading stays 0, so the -999 test, not the angle
@@ -220,10 +220,10 @@ Partial Module mngen
                     If TD < -990.0 Then
                         ltd = 4
                     Else
-                        ' ltd starts at 1 and ends in 1 to 3; 4 marks a missing TD. Example:
+                        ' ltd starts at 0 and ends in 0 to 3; 4 marks a missing TD. Example:
                         ' TD = 10 gives tdw = 1.87 and ltd = 1.
                         tdw = Exp(-0.075 + 0.07 * TD)
-                        ltd = 1
+                        ltd = 0
                         Do While ltd < 3 And tdw >= TD_Table(ltd)
                             ltd = ltd + 1
                         Loop
@@ -324,9 +324,20 @@ Partial Module mngen
             Dim TSa As Single = G3a / (INull * Cos(Z3a))
             Dim TSb As Single = G3b / (INull * Cos(Z3b))
             Dim TSc As Single = G3c / (INull * Cos(Z3c))
-            ' The neighbour readings enter only through the mean of their two clearness
-            ' values.
-            Dim rgha As Single = (TSc + TSa) / 2.0F
+            ' The neighbour readings enter only through the mean of the clearness values of
+            ' those present; with neither present the centre value is used.
+            Dim okA As Boolean = G3a > -990.0F AndAlso Z3a > -990.0F AndAlso Cos(Z3a) > 0.0
+            Dim okC As Boolean = G3c > -990.0F AndAlso Z3c > -990.0F AndAlso Cos(Z3c) > 0.0
+            Dim rgha As Single
+            If okA And okC Then
+                rgha = (TSc + TSa) / 2.0F
+            ElseIf okA Then
+                rgha = TSa
+            ElseIf okC Then
+                rgha = TSc
+            Else
+                rgha = TSb
+            End If
 
             x = -5.3796 + 6.6316 * TSb + 0.006 * h - 0.0077 * Sin(hs) + 1.75 * ktdy(dofy) + 1.3066 * rgha
             ' f is a logistic weight between 0 and 1. The result is the share 1 - f of Gh,
