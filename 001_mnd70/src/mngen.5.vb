@@ -328,6 +328,7 @@ Partial Module mngen
                                 ' The day's old hours are removed from the month sum and the
                                 ' rescaled ones added back.
                                 ghmpi(mnr) = ghmpi(mnr) - ghmp(dofy, hi) 'entferne Monatsmittel aus ghmpi(mnr)
+                                Sonne.Sonnenwinkel(hi, True)
                                 ghmp(dofy, hi) = ghmp(dofy, hi) * (ghdm(dofy) / sumkh)
                                 If ghmp(dofy, hi) < 0.02 * M * sinhs * sunpart Then ghmp(dofy, hi) = 0.02 * M * sinhs * sunpart
                                 If ghmp(dofy, hi) > gcs(dofy, hi) * 1.04 Then ghmp(dofy, hi) = gcs(dofy, hi) * 1.04
