@@ -187,7 +187,7 @@ Partial Module mngen
                                 For hi = 0 To 23
                                     Call Sonne.Sonnenwinkel(hi, True)
                                     If hs > 0.01 Then
-                                        hagm_start(dofm, hi) = ghmp(dofy, hi) / (tt * sinhs)
+                                        hagm_start(dofm, hi) = ghmp(dofy, hi) / (tt * sinhs * sunpart)
                                         kta_diff(dofm, hi) = Gcs(dofy, hi) / (tt * sinhs * sunpart)
                                     Else
                                         hagm_start(dofm, hi) = 0.0
@@ -223,7 +223,7 @@ Partial Module mngen
                                             ' hour's noise forward, which gives the hour-to-hour
                                             ' correlation. The first sunlit hour starts fresh.
                                             If hamaxtag > 1 Then
-                                                Zufallsgroesse(stunde) = 2.0 * rt * Zufallsgroesse(stunde - 1) + Img_tilt
+                                                Zufallsgroesse(stunde) = rt * Zufallsgroesse(stunde - 1) + Img_tilt
                                             Else
                                                 Zufallsgroesse(stunde) = Img_tilt
                                             End If
@@ -292,7 +292,7 @@ Partial Module mngen
                                     End If
                                     cgmrep = cgmrep + 1
                                     avghagm = avghagm / 24
-                                Loop Until Math.Abs(avghagm / ghdm(dofy) - 1) < 0.05 Or Math.Abs(avghagm - ghdm(dofy)) < 1 Or (cgmrep > MAXREP And avghagm / GHmaxDy(dofy) <= 1.05 And avghagm / GHmaxDy(dofy) > 0.02 And (Math.Abs(avghagm / ghdm(dofy) - 1) < 0.1 Or Math.Abs(avghagm - ghdm(dofy)) < 2)) Or (cgmrep > 100 And avghagm / GHmaxDy(dofy) <= 1.05 And avghagm / GHmaxDy(dofy) >= 0.02 And Math.Abs(avghagm / ghdm(dofy)) - 1 < 0.2 Or Math.Abs(avghagm - ghdm(dofy)) < 3 Or cgmrep > 1200)
+                                Loop Until Math.Abs(avghagm / ghdm(dofy) - 1) < 0.05 Or Math.Abs(avghagm - ghdm(dofy)) < 1 Or (cgmrep > MAXREP And avghagm / GHmaxDy(dofy) <= 1.05 And avghagm / GHmaxDy(dofy) > 0.02 And (Math.Abs(avghagm / ghdm(dofy) - 1) < 0.1 Or Math.Abs(avghagm - ghdm(dofy)) < 2)) Or (cgmrep > 100 And avghagm / GHmaxDy(dofy) <= 1.05 And avghagm / GHmaxDy(dofy) >= 0.02 And Math.Abs(avghagm / ghdm(dofy) - 1) < 0.2 Or Math.Abs(avghagm - ghdm(dofy)) < 3 Or cgmrep > 1200)
 
                                 ' This rescale comes after the clamps, so single hours may leave
                                 ' the 0.08 to 1.1 band afterwards.
