@@ -85,7 +85,7 @@ Partial Module mngen
                             If f = -999 Or g = -999 Then
                                 cf(dofm, hi) = -999
                             Else
-                                If dofm > 1 Then
+                                If dofm > 0 Then
                                     ' Night ramp from the previous evening value g to this
                                     ' morning's f. With g=2, f=6, previous n2=17, n1=8 and hi=3,
                                     ' it gives 4*10/15+2, about 4.7.
@@ -152,12 +152,12 @@ Partial Module mngen
 
             Taup = -999
 
-            ghmonth(12) = 0 : DhMonth(12) = 0 : BmMonth(12) = 0 : gkmonth(12) = 0 : DkMonth(12) = 0 : BmhMonth(12) = 0
+            ghmonth(12) = 0 : DhMonth(12) = 0 : BmMonth(12) = 0 : gkmonth(12) = 0 : DkMonth(12) = 0 : BmhMonth(12) = 0 : bkmonth(12) = 0 : ghhmonth(12) = 0 : DhhMonth(12) = 0
             ndm(12) = 0
             Sonne.SetAlbedoN()
 
             For month = 0 To 11 'Bearbeitung pro Monat
-                ghmonth(month) = 0 : DhMonth(month) = 0 : BmMonth(month) = 0 : gkmonth(month) = 0 : DkMonth(month) = 0
+                ghmonth(month) = 0 : DhMonth(month) = 0 : BmMonth(month) = 0 : gkmonth(month) = 0 : DkMonth(month) = 0 : bkmonth(month) = 0 : ghhmonth(month) = 0 : DhhMonth(month) = 0 : BmhMonth(month) = 0
                 ndm(month) = 0
                 For dofy = tnr(month + 1, sy(month + 1)) To tnr(month + 2, sy(month + 2)) - 1
                     Sonne.SetDay(dofy)
@@ -165,6 +165,8 @@ Partial Module mngen
                     For hi = 0 To 23
                         If dh(dofy, hi) > -5 Then
                             Sonne.SetHour(hi, True)
+                            isgwin(1) = Gh(dofy, hi)
+                            hszw(1) = Zs
 
                             Bmax = Sonne.Beam_max(sinhs)
 
