@@ -255,7 +255,7 @@ Partial Module mngen
                         End If
                     Else
                         If dofm > 15 And dofm < 24 Then
-                            Tam(dofm) = tdm(3, l) * ((24 - dofm) / 10) + tdm(4, l) * ((dofm - 15) / 9)
+                            Tam(dofm) = tdm(3, l) * ((24 - dofm) / 9) + tdm(4, l) * ((dofm - 15) / 9)
                         End If
                         If dofm = 24 Then Tam(dofm) = tdm(4, l)
                         If dofm > 24 And dofm < 27 Then
@@ -414,12 +414,12 @@ Partial Module mngen
                         Next j
                         If lower > 196 Then
                             For j = 0 To 3
-                                If Taday(j + lower - 4) <> tdm(6, 6) Then Taday(j + lower - 4) = Taday(j + lower - 4) - tmin2
+                                If Taday(j + lower - 4) <> tdm(6, 6) Then Taday(j + lower - 4) = Taday(j + lower - 4) + tmin2
                                 If Taday(j + lower - 4) > tdm(6, 6) Then Taday(j + lower - 4) = tdm(6, 6)
                             Next j
                         Else
                             For j = 0 To 3
-                                If Taday(j + lower + 4) <> tdm(6, 6) Then Taday(j + lower + 4) = Taday(j + lower + 4) - tmin2
+                                If Taday(j + lower + 4) <> tdm(6, 6) Then Taday(j + lower + 4) = Taday(j + lower + 4) + tmin2
                                 If Taday(j + lower + 4) > tdm(6, 6) Then Taday(j + lower + 4) = tdm(6, 6)
                             Next j
                         End If
