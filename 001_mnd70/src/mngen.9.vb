@@ -414,7 +414,7 @@ Partial Module mngen
                         End If
                     Else
                         For j = 0 To 3
-                            If tdm(1, 7) <> taday(j + min_day) Then
+                            If tdm(0, 6) <> taday(j + min_day) Then
                                 taday(j + min_day) = taday(j + min_day) - tae_mean
                             End If
                             If taday(j + min_day) < tdm(0, 6) Then taday(j + min_day) = tdm(0, 6)
@@ -422,12 +422,12 @@ Partial Module mngen
 
                         If min_day > 196 Then
                             For j = 0 To 3
-                                If taday(j + min_day - 4) <> tdm(6, 6) Then taday(j + min_day - 4) = taday(j + min_day - 4) - tae_mean
+                                If taday(j + min_day - 4) <> tdm(6, 6) Then taday(j + min_day - 4) = taday(j + min_day - 4) + tae_mean
                                 If taday(j + min_day - 4) > tdm(6, 6) Then taday(j + min_day - 4) = tdm(6, 6)
                             Next j
                         Else
                             For j = 0 To 3
-                                If taday(j + min_day + 4) <> tdm(6, 6) Then taday(j + min_day + 4) = taday(j + min_day + 4) - tae_mean
+                                If taday(j + min_day + 4) <> tdm(6, 6) Then taday(j + min_day + 4) = taday(j + min_day + 4) + tae_mean
                                 If taday(j + min_day + 4) > tdm(6, 6) Then taday(j + min_day + 4) = tdm(6, 6)
                             Next j
                         End If
