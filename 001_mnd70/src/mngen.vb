@@ -44,6 +44,7 @@ Partial Module mngen
             gkmonth(12) = 0
             DkMonth(12) = 0
             BmhMonth(12) = 0
+            bkmonth(12) = 0
             DaysPerMonth(12) = 0
 
             SetAlbedoN()
@@ -54,6 +55,8 @@ Partial Module mngen
                 BmMonth(m) = 0
                 gkmonth(m) = 0
                 DkMonth(m) = 0
+                BmhMonth(m) = 0
+                bkmonth(m) = 0
                 DaysPerMonth(m) = 0
 
                 For dofy = tnr(m + 1, sy(m + 1)) + 1 - 1 To tnr(m + 2, sy(m + 2)) - 1
@@ -62,6 +65,8 @@ Partial Module mngen
 
                         If dh(dofy, hi) > -5 Then
                             SetHour(hi, True)
+                            Ta(1) = Gh(dofy, hi)
+                            Zsy(1) = Zs
                             Beam = Beam_max(sinhs)
                             If ((Gh(dofy, hi) > 0) And (sinhs > 0)) Then
                                 x = ((Gh(dofy, hi) - dh(dofy, hi)) / sinhs)
