@@ -103,10 +103,11 @@ namespace QuareTix.Common.CAD {
 		public List<PlanElement> LoadFromXml(string xmlfileName) {
 			List<PlanElement>		planElements	= new List<PlanElement>();
 			XElement				xe = XElement.Load(xmlfileName);
-			XmlReader				xr = XmlReader.Create(xmlfileName);
 			DataContractSerializer	ser = new DataContractSerializer(planElements.GetType());
 
-			planElements = ser.ReadObject(xr) as List<PlanElement>;
+			using(XmlReader			xr = XmlReader.Create(xmlfileName)) {
+				planElements = ser.ReadObject(xr) as List<PlanElement>;
+			}
 
 			return planElements;
 		}
