@@ -65,11 +65,16 @@ namespace QuareTix.SimulationGeneral
             while (time1 < 0) time1 += AnnualProfile.secondsOfAYear;
             while (!(time1 < AnnualProfile.secondsOfAYear)) time1 -= AnnualProfile.secondsOfAYear;
 
-            // The step end is not wrapped, so a step crossing the year end integrates beyond the
-            // profile's range.
+            // A step crossing the year end is split, and its remainder is integrated from the
+            // year start.
             int time2 = (int)(time1 + info.StepSize);
 
-            double integral = this.piecewiseConstantFunction.GetIntegral(time1, time2);
+            double integral;
+            if (time2 > AnnualProfile.secondsOfAYear)
+                integral = this.piecewiseConstantFunction.GetIntegral(time1, AnnualProfile.secondsOfAYear)
+                    + this.piecewiseConstantFunction.GetIntegral(0, time2 - AnnualProfile.secondsOfAYear);
+            else
+                integral = this.piecewiseConstantFunction.GetIntegral(time1, time2);
 
             // Share of the annual total falling into this step; over one full year the shares add
             // up to 1.
