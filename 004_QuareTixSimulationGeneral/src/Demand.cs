@@ -56,7 +56,7 @@ namespace QuareTix.SimulationGeneral
             // at the next point is requested. This way each step spans at most one boundary.
             if (aktuellerIndex.Value > index1 + 1)
             {
-                requestedStepSize = ZeitReihe[index1 + 1] - ZeitReihe[index1];
+                requestedStepSize = ZeitReihe[index1 + 1] - t;
                 aktuellerIndex.Value = index_1;
                 return SimulationStatus.StepSizeChanged;
             }
