@@ -112,9 +112,9 @@ namespace QuareTix.SimulationGeneral
                     alpha = 0.0;
             }
             // kg is direct horizontal over extraterrestrial horizontal radiation; at altitude zero
-            // or zero extraterrestrial input the division yields infinity or NaN, since only the
-            // all-zero case returns early.
-            double kg = einstrahlungDirektHorizontal / (einstrahlungExtrateristisch * Math.Sin(höhenwinkelSonne));
+            // or zero extraterrestrial input the divisor vanishes, so kg is forced to zero.
+            double kgNenner = einstrahlungExtrateristisch * Math.Sin(höhenwinkelSonne);
+            double kg = kgNenner != 0.0 ? einstrahlungDirektHorizontal / kgNenner : 0.0;
 
 
 
