@@ -161,10 +161,9 @@ namespace QuareTix.SimulationGeneral
         {
             base.Initialise();
 
-            // A loss fraction outside 0 to 1 is replaced through SetValueFromString with
-            // descriptive text.
-            if (verlusteSpektrumsAbweichung.Value > 1) verlusteSpektrumsAbweichung.SetValueFromString("no more than 100");
-            if (verlusteSpektrumsAbweichung.Value < 0) verlusteSpektrumsAbweichung.SetValueFromString("non-negative value");
+            // A loss fraction outside 0 to 1 is clamped to 1 or 0 through SetValueFromString.
+            if (verlusteSpektrumsAbweichung.Value > 1) verlusteSpektrumsAbweichung.SetValueFromString("1");
+            if (verlusteSpektrumsAbweichung.Value < 0) verlusteSpektrumsAbweichung.SetValueFromString("0");
         }
     }
 }
