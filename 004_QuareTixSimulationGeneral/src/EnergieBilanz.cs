@@ -413,9 +413,10 @@ namespace QuareTix.SimulationGeneral
 					BilanzzonePVFeld f=bilanzzonenPVFeld[i];
 					// A PV zone belongs to an inverter zone when the text before the second
 					// underscore in its ID equals the inverter zone's ID. Example: "WR1_A_3" gives
-					// prefix "WR1". An ID with fewer than two underscores yields -1 here, and
-					// Substring then throws.
+					// prefix "WR1". An ID with fewer than two underscores yields -1 here and
+					// belongs to no inverter zone.
 					int indexOfUl=IndexFromOccurrenceOf(f.ID.Value,"_");
+					if(indexOfUl<0) continue;
 					string n=f.ID.Value.Substring(0,indexOfUl);
 					if(n.Equals(b.ID.Value)){
 						b.IndicesOfBilanzZonePV.Add(i);
