@@ -91,6 +91,8 @@ namespace QuareTix.PV.DB
             {
                 var guid = new Guid(dataRow[PvsolDb20Structure._DB_GUID].ToString());
                 var module = _context.Products.OfType<Products_PVModule>().FirstOrDefault(p => (p.ID).Equals(guid));
+                if (module == null)
+                    continue;
                 // The certificate collection is loaded explicitly so the existing link can be
                 // found. Without the load, a duplicate link would be added on every run.
                 module.ProductCertificates.Load();
@@ -121,6 +123,8 @@ namespace QuareTix.PV.DB
             {
                 var guid = new Guid(dataRow[PvsolDb20Structure._DB_GUID].ToString());
                 var invter = _context.Products.OfType<Products_PVInvGridConn>().FirstOrDefault(p => (p.ID).Equals(guid));
+                if (invter == null)
+                    continue;
                 invter.ProductCertificates.Load();
                 var productCertificate = invter.ProductCertificates.FirstOrDefault(pcc => ((pcc.Certificates).Equals(cert)));
                 if (productCertificate == null)
@@ -433,8 +437,15 @@ namespace QuareTix.PV.DB
                 inverter.NominalVoltageDC = Convert.ToDouble(row[PvsolDb20Structure._DB_Nennspannung_DC]);
 
                 // Six fixed efficiency points are written at 5, 10, 20, 30, 50 and 100 (EtaX),
-                // each taking its EtaY from the matching source column. New points are added on
-                // each import, including for an inverter that already exists.
+                // each taking its EtaY from the matching source column. An existing inverter's
+                // points and MPP trackers are removed first, so each import replaces them.
+                if (itemExists)
+                {
+                    foreach (var oldPoint in _context.InvEfficiencyPointSet.Where(p => p.Products_PVInvGridConns.ID == guid).ToList())
+                        _context.DeleteObject(oldPoint);
+                    foreach (var oldMpp in inverter.InvMPP.ToList())
+                        _context.DeleteObject(oldMpp);
+                }
                 var efficiency = InvEfficiencyPoint.CreateInvEfficiencyPoint(Guid.NewGuid());
                 efficiency.Products_PVInvGridConns = inverter;
                 efficiency.EtaX = 5;
@@ -599,7 +610,7 @@ namespace QuareTix.PV.DB
                     expDic.Add(guid, module.Name);
 
                     RaiseVersionUpdateServiceMessage(expList, ProductTypeInfo._PVModuleType,
-                        first.Name, module.Name, module.Company.ID, module.ProductType.ID, module.Company.ID);
+                        first.Name, module.Name, module.Company.ID, module.ProductType.ID, module.ID);
 
 
                     if (row[PvsolDb20Structure._DB_isUserDatensatz] != DBNull.Value)
@@ -670,9 +681,10 @@ namespace QuareTix.PV.DB
                     module.StandardPartLoadOperation = Convert.ToBoolean(row[PvsolDb20Structure._DB_MitStandardteillastverhalten]);
                     module.IsCorrupted = Convert.ToBoolean(row[PvsolDb20Structure._DB_IstBeschaedigt]);
                     module.CreatedBy = row[PvsolDb20Structure._DB_Bearbeiter].ToString();
-                    // This reassigns CreatedAt from the change date without the DBNull check
-                    // above, and UpdatedAt follows again.
-                    module.CreatedAt = Convert.ToDateTime(row[PvsolDb20Structure._DB_Aenderungsdatum]);
+                    // This reassigns CreatedAt from the change date when it is set, and UpdatedAt
+                    // follows again.
+                    if (row[PvsolDb20Structure._DB_Aenderungsdatum] != DBNull.Value)
+                        module.CreatedAt = Convert.ToDateTime(row[PvsolDb20Structure._DB_Aenderungsdatum]);
                     module.UpdatedAt = module.CreatedAt;
 
 
