@@ -54,8 +54,9 @@ namespace QuareTix.PV.DB
     bool IsValidSourceDb(SqlCeConnection destConnection, SqlCeConnection sourceConnection)
     {
       string commandCountStr = "SELECT COUNT(*) FROM InventoryProductBase";
-      SqlCeCommand countCmdDest = new SqlCeCommand(commandCountStr, destConnection );
-        SqlCeCommand countCmdSource = new SqlCeCommand(commandCountStr, sourceConnection); 
+      using (SqlCeCommand countCmdDest = new SqlCeCommand(commandCountStr, destConnection ))
+      using (SqlCeCommand countCmdSource = new SqlCeCommand(commandCountStr, sourceConnection))
+      {
         int entriesDestDb = 0;
         int entriesSourceDb = 0;
         using (SqlCeDataReader dataReader = countCmdDest.ExecuteReader())
@@ -72,6 +73,7 @@ namespace QuareTix.PV.DB
         }
 
         return entriesDestDb.Equals(entriesSourceDb);
+      }
     }
 
     /// <summary>
@@ -82,8 +84,8 @@ namespace QuareTix.PV.DB
       string commandSourceLabelStr = PV.DB.Properties.Resource.SQLSTR_SELECT_ALLLABELENTRIES_FROM;   
       string commandDestLabelStr  = PV.DB.Properties.Resource.SQLSTR_SELECT_ALLLABELENTRIES_FROM;
      
-      SqlCeCommand destCmd = new SqlCeCommand(commandSourceLabelStr , destConnection);
       Dictionary <Guid,Template > destData = new Dictionary <Guid,Template>();
+      using (SqlCeCommand destCmd = new SqlCeCommand(commandSourceLabelStr , destConnection))
       using (SqlCeDataReader destReader = destCmd.ExecuteReader())
       {
         while (destReader.Read())
@@ -102,7 +104,7 @@ namespace QuareTix.PV.DB
         destReader.Close();
         }
 
-      SqlCeCommand sourceCmd = new SqlCeCommand(commandDestLabelStr, sourceConnection);
+      using (SqlCeCommand sourceCmd = new SqlCeCommand(commandDestLabelStr, sourceConnection))
       using (SqlCeDataReader sourceReader = sourceCmd.ExecuteReader())
       {
         // Column names are taken once from the source reader and reused for every insert, so the
@@ -129,7 +131,7 @@ namespace QuareTix.PV.DB
         {
           // Deletes the entry if already existing
           string commandStr = String.Format(PV.DB.Properties.Resource.SQLSTR_DELETEENTRY_OF_ID, nextEntryId);
-          SqlCeCommand cmd = new SqlCeCommand(commandStr, destConnection);
+          using (SqlCeCommand cmd = new SqlCeCommand(commandStr, destConnection))
           cmd.ExecuteNonQuery();
         }
 
@@ -140,7 +142,8 @@ namespace QuareTix.PV.DB
 
         string columnNamesToAdd = string.Join(PV.DB.Properties.Resource.SQLSTR_SEPCOMMA, columnNames.ToArray());
         string SqlCommandStr = String.Format(PV.DB.Properties.Resource.SQLSTR_INSERTTABLE_SOURCETOTABLE,columnNamesToAdd); 
-        SqlCeCommand destDataCmd = new SqlCeCommand(SqlCommandStr, destConnection);
+        using (SqlCeCommand destDataCmd = new SqlCeCommand(SqlCommandStr, destConnection))
+        {
         // One parameter per source column, named by the resource format, carries the row's values
         // into the insert.
         for (int i = 0; i < sourceReader.FieldCount; i++)
@@ -148,6 +151,7 @@ namespace QuareTix.PV.DB
             destDataCmd.Parameters.Add(new SqlCeParameter(String.Format(PV.DB.Properties.Resource.SQLSTR_STRINGFORMATKEY,sourceReader.GetName(i)), sourceReader.GetValue(i)));
         }
         destDataCmd.ExecuteNonQuery();
+        }
       }
       }
     }
