@@ -375,7 +375,6 @@ namespace QuareTix.PV.DB {
             addIt(anObj.BatteryNorms, aBatAdaptr);
             addIt(anObj.BatteryTypes, aBatAdaptr);
             addIt(anObj, aBatAdaptr);
-            addIt(anObj.BatteryApplications, aBatAdaptr);
             return aBatAdaptr;
         }
 
@@ -486,14 +485,14 @@ namespace QuareTix.PV.DB {
             Regex re = new Regex("(?<=:)PV.DB3Model(.Store)?(?=\\.)");
             string result = re.Replace(xel.ToString(), typeof(PvDbContext).Name);
             var atts = xel.HasAttributes;
-            // A root element without attributes is read as a NewDataSet export. Its opening tag is
-            // renamed to the model context, and the result counts as not being a 3.5 database.
+            // A root element without attributes is read as a NewDataSet export. Its opening and
+            // closing tags are renamed to the model context, and the result counts as not being a 3.5 database.
             if (!atts) { 
-                // Only the opening tag is replaced, so the closing tag still reads NewDataSet and
-                // the parse below sees mismatched tags unless the input has none.
+                // The opening and closing tags are both replaced, so the parse below sees matching tags.
                 re = new Regex(@"<NewDataSet>");
                 isDb_3_5 = false;
                 result = re.Replace(result, @"<QuareTix.PV.Contracts.Model.PvDbContext>");
+                result = Regex.Replace(result, @"</NewDataSet>", @"</QuareTix.PV.Contracts.Model.PvDbContext>");
             } else {
                 isDb_3_5 = true;
             }
