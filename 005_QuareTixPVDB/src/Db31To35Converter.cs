@@ -44,16 +44,9 @@ namespace QuareTix.PV.DB
                 "Products_PVCell_fkProductPVCellProductAvailibilityState"
             });
 
-            ConvertTableRows("Products_PVCell");
-            ConvertTableRows("Products_PVCell");
-
             ConvertLinkedTableRows("Products_Laderegler");
 
             ConvertTableRows("Products_Battery");
-            ConvertLinkedTableRows("Products_Battery");
-            ConvertLinkedTableRows("Products_Battery");
-            ConvertTableRows("Products_Battery");
-            ConvertLinkedTableRows("Products_Battery");
         }
 
         private void ConvertTableRows(string tableName)
@@ -99,6 +92,7 @@ namespace QuareTix.PV.DB
                 SqlCeCommand insertCmd = new SqlCeCommand(insertCommand, conn35);
                 insertCmd.ExecuteNonQuery();
             }
+            rdr.Close();
         }
 
         private void ConvertLinkedTableRows(string tableName)
@@ -142,35 +136,36 @@ namespace QuareTix.PV.DB
                 SqlCeCommand insertCmd = new SqlCeCommand(insertCommand, conn35);
                 insertCmd.ExecuteNonQuery();
             }
+            rdr.Close();
         }
 
         // mangle any ints which will upset conversion
         private void mangleInts(Object[] arr, List<string> colNames)
         {
             int index = -1;
-            if ((index = colNames.IndexOf("fkCellTypID")) > -1)
+            if ((index = colNames.IndexOf("[fkCellTypID]")) > -1 && arr[index] is int)
             {
-                // Integer keys of the older tables become Guid keys here. The cast throws when the
-                // value is DBNull or not an int.
+                // Integer keys of the older tables become Guid keys here; DBNull and values that
+                // are not an int stay as they are.
                 arr[index] = PVCellTypNames.GetGuidForCellType((int)arr[index]);
             }
-            if ((index = colNames.IndexOf("fkBatteryNorms")) > -1)
+            if ((index = colNames.IndexOf("[fkBatteryNorms]")) > -1 && arr[index] is int)
             {
                 arr[index] = BatteryNormsNames.GetGuidForBatteryNorm((int)arr[index]);
             }
-            if ((index = colNames.IndexOf("fkBatteryTypes")) > -1)
+            if ((index = colNames.IndexOf("[fkBatteryTypes]")) > -1 && arr[index] is int)
             {
                 arr[index] = BatteryTypesNames.GetGuidForBatteryType((int)arr[index]);
             }
-            if ((index = colNames.IndexOf("fkBatteryConstructions")) > -1)
+            if ((index = colNames.IndexOf("[fkBatteryConstructions]")) > -1 && arr[index] is int)
             {
                 arr[index] = BatteryConstructionsNames.GetGuidForIntId((int)arr[index]);
             }
-            if ((index = colNames.IndexOf("fkProductBatteryFenceConstruction")) > -1)
+            if ((index = colNames.IndexOf("[fkProductBatteryFenceConstruction]")) > -1 && arr[index] is int)
             {
                 arr[index] = BatteryFenceConstructionsNames.GetGuidForIntId((int)arr[index]);
             }
-            if ((index = colNames.IndexOf("fkProductBatteryApplications")) > -1)
+            if ((index = colNames.IndexOf("[fkProductBatteryApplications]")) > -1 && arr[index] is int)
             {
                 arr[index] = BatteryApplicationsNames.GetGuidForIntId((int)arr[index]);
             }
@@ -209,10 +204,14 @@ namespace QuareTix.PV.DB
 
             List<string> colNames = GetColNames(rdr);
 
+            using (cmd)
+            using (rdr)
             while (rdr.Read())
             {
                 Object[] arr = new object[rdr.FieldCount];
                 rdr.GetValues(arr);
+
+                mangleInts(arr, colNames);
 
                 Object[] arr1 = arr.ToArray();
 
@@ -230,7 +229,7 @@ namespace QuareTix.PV.DB
 
                 string insertCommand = string.Format(cmdText, tableName, columns, values);
 
-                SqlCeCommand insertCmd = new SqlCeCommand(insertCommand, conn35);
+                using (SqlCeCommand insertCmd = new SqlCeCommand(insertCommand, conn35))
 
                 // A NodeName not yet in the newer database is inserted directly and reported. Its
                 // id joins kvCompanies, which later selects product rows by fkCompanyID.
@@ -284,7 +283,7 @@ namespace QuareTix.PV.DB
         {
             // Every sub table is matched on fkProductPVCellID, whatever its name.
             string cmdText = string.Format("delete from {0} where fkProductPVCellID = '{1}'", tn, id);
-            SqlCeCommand deleteCmd = new SqlCeCommand(cmdText, conn35);
+            using (SqlCeCommand deleteCmd = new SqlCeCommand(cmdText, conn35))
             deleteCmd.ExecuteNonQuery();
         }
 
@@ -305,7 +304,7 @@ namespace QuareTix.PV.DB
         // fetch rows where tables exist in both db and store in memory
         private void GetBoths()
         {
-            string cmdText = "select NodeName, LongName from common_Company";
+            string cmdText = "select NodeName, ROW_TIMESTAMP from common_Company";
 
             SqlCeCommand getNodeCmd = new SqlCeCommand(cmdText, conn35);
             SqlCeDataReader rdr = getNodeCmd.ExecuteReader();
@@ -314,7 +313,7 @@ namespace QuareTix.PV.DB
             {
                 while (rdr.Read())
                 {
-                    kvBothST.Add(rdr.GetGuid(1), rdr.GetDateTime(0));
+                    kvBothST.Add(rdr.GetGuid(0), rdr.GetDateTime(1));
                 }
                 rdr.Close();
             }
@@ -333,7 +332,7 @@ namespace QuareTix.PV.DB
             {
                 while (rdr.Read())
                 {
-                    kvBothHL.Add(rdr.GetGuid(1), rdr.GetDateTime(0));
+                    kvBothHL.Add(rdr.GetGuid(0), rdr.GetDateTime(1));
                 }
 
                 rdr.Close();
