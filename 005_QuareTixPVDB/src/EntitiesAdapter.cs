@@ -289,14 +289,14 @@ namespace QuareTix.PV.DB
         /// <param name="sourceProduct">The source product.</param>
         private void MergeLocalizedProductNames(QuareTix.PV.Contracts.Model.Product targetProduct, QuareTix.PV.Contracts.Model.Product sourceProduct)
         {
-            // This is a deferred projection over the target's own collection, so the loop
-            // enumerates the live target collection.
-            var names = targetProduct.LocalizedProductNames.Select(name => name);
+            // This is a snapshot of the source's collection, so adding a name to the target does
+            // not change the collection the loop enumerates.
+            var names = sourceProduct.LocalizedProductNames.Select(name => name).ToArray();
             foreach (var localizedName in names)
             {
-                // Names are matched by ID against the source product. A match has its scalar
+                // Names are matched by ID against the target product. A match has its scalar
                 // values applied to the tracked copy; a name with no match is added to the target.
-                var existingName = sourceProduct.LocalizedProductNames.FirstOrDefault(x => x.ID.Equals(localizedName.ID));
+                var existingName = targetProduct.LocalizedProductNames.FirstOrDefault(x => x.ID.Equals(localizedName.ID));
                 if (existingName == null)
                 {
                     targetProduct.LocalizedProductNames.Add(localizedName);
@@ -529,7 +529,10 @@ namespace QuareTix.PV.DB
             {
                 // Runs even when an update fails. Changes already saved to the main database by
                 // earlier steps stay saved.
-                localProdContext.Dispose();
+                if (localProdContext != null)
+                {
+                    localProdContext.Dispose();
+                }
             }
 
         }
