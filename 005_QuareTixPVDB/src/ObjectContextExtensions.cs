@@ -27,9 +27,10 @@ namespace QuareTix.PV.DB
             // Entities in any other state fall through to the current value.
             if (entityObject.EntityState == EntityState.Modified)
             {
-                ObjectContext ctx = null;
+                ObjectContext ctx = GetContext(entityObject);
                 ObjectStateEntry entry=null;
-                ctx.ObjectStateManager.TryGetObjectStateEntry(entityObject, out entry);
+                if (ctx != null)
+                    ctx.ObjectStateManager.TryGetObjectStateEntry(entityObject, out entry);
 
                 // nullcheck for entitystateentry
                 if (entry != null)
@@ -38,6 +39,16 @@ namespace QuareTix.PV.DB
             // propertyName must name a public property on the runtime type, and its value must be
             // castable to T. Otherwise reflection or the cast throws.
             return (T)entityObject.GetType().GetProperty(propertyName).GetValue(entityObject, null);
+        }
+
+        private static ObjectContext GetContext(EntityObject entityObject)
+        {
+            foreach (IRelatedEnd relatedEnd in ((IEntityWithRelationships)entityObject).RelationshipManager.GetAllRelatedEnds())
+            {
+                ObjectQuery query = relatedEnd.CreateSourceQuery() as ObjectQuery;
+                if (query != null) return query.Context;
+            }
+            return null;
         }
 
     }
