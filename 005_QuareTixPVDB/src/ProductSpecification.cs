@@ -82,7 +82,7 @@ public class ProductSpecification : ISpecification<Product>
         if (Favorites != null && OnlyFavorites)
         {
             List<Guid> productIds = Favorites.GetAllProductsFromCompany(CompGuid);
-            spec &= new DirectSpecification<Product>(pv => productIds.Contains(pv.Company.ID));
+            spec &= new DirectSpecification<Product>(pv => productIds.Contains(pv.ID));
             return spec.SatisfiedBy();
         }
         if (OnlyUserdefined)
