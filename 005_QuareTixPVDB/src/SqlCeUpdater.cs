@@ -125,7 +125,7 @@ namespace QuareTix.PV.DB
         private void PopCompanyDict(SqlCeConnection conn, string tableName, Guid productTypeId)
         {
             string commandString = String.Format("SELECT UpdatedAt, ProductID, Name FROM {0}", tableName);
-            // Only ELE_Tariff is read with AllProductTypes, and it gets a fourth column so each
+            // A table read with AllProductTypes gets a fourth column so each
             // row carries its own ELE_CompanyID as the Id instead of a fixed type id.
             if (productTypeId.Equals(DBProductTypeInfo.AllProductTypes))
             {
@@ -172,9 +172,9 @@ namespace QuareTix.PV.DB
         {
             PopCompanyDict(conn, "PV_Company", DBProductTypeInfo.PvCompanyId);
             PopCompanyDict(conn, "UTL_Company", DBProductTypeInfo.UtilityCompanyId);
-            // Tariff rows take their Id from the row's ELE_CompanyID rather than from a product
-            // type constant.
-            PopCompanyDict(conn, "ELE_Tariff", DBProductTypeInfo.AllProductTypes);
+            // Tariff rows are tagged with AllTariffsId, which ReadTariffIds and
+            // DeleteExistingUserDataSets filter on.
+            PopCompanyDict(conn, "ELE_Tariff", DBProductTypeInfo.AllTariffsId);
             // ITM_TypeModule rows are tagged with AllTariffsId, which is the value ReadTariffIds
             // filters on.
             PopCompanyDict(conn, "ITM_TypeModule", DBProductTypeInfo.AllTariffsId);
@@ -243,7 +243,10 @@ namespace QuareTix.PV.DB
             string allStringValues = String.Join(", ", recordIds.Select(c => "'" + c.ToString() + "'").ToArray());
             commandString = String.Format("DELETE FROM CMN_PackageContent WHERE ProductID IN ({0})", allStringValues);
             cmd.CommandText = commandString;
-            cmd.ExecuteNonQuery();
+            if (recordIds.Count > 0)
+            {
+                cmd.ExecuteNonQuery();
+            }
 
             cmd = new SqlCeCommand();
             cmd.Connection = destCon;
@@ -313,7 +316,7 @@ namespace QuareTix.PV.DB
             List<string> columnNames = BuildColumnListFromCurrentTable(sourceReader);
             while (sourceReader.Read())
             {
-                // Any failure on a row, such as a duplicate key on insert or a missing column, is
+                // Any failure on a row, such as a duplicate key on insert, is
                 // swallowed and the loop continues with the next row.
                 try
                 {
@@ -326,17 +329,19 @@ namespace QuareTix.PV.DB
                     string joinedColumnNames = String.Join(",", columnNames.ToArray());
                     string joinedValues = String.Join(",", parameterNames);
 
-                    // GetOrdinal throws when the table has no RecordGuid, UpdatedAt or Name
-                    // column; the catch then skips that row, so tables without these columns copy
-                    // nothing.
-                    int i = sourceReader.GetOrdinal("RecordGuid");
-                    Guid RecordGuid = sourceReader.GetGuid(i);
+                    // RecordGuid, UpdatedAt and Name are read only when the table has all three
+                    // columns, so tables without them are still copied.
+                    if (columnNames.Contains("[RecordGuid]") && columnNames.Contains("[UpdatedAt]") && columnNames.Contains("[Name]"))
+                    {
+                        int i = sourceReader.GetOrdinal("RecordGuid");
+                        Guid RecordGuid = sourceReader.GetGuid(i);
 
-                    i = sourceReader.GetOrdinal("UpdatedAt");
-                    DateTime UpdatedAt = sourceReader.GetDateTime(i);
+                        i = sourceReader.GetOrdinal("UpdatedAt");
+                        DateTime UpdatedAt = sourceReader.GetDateTime(i);
 
-                    i = sourceReader.GetOrdinal("Name");
-                    string Name = sourceReader.GetString(i);
+                        i = sourceReader.GetOrdinal("Name");
+                        string Name = sourceReader.GetString(i);
+                    }
                     string detailCommandString = String.Format(SqlOpenGoThrough, tableName, joinedColumnNames, joinedValues);
                     SqlCeCommand insertCommand = new SqlCeCommand(detailCommandString, destCon);
                     for (int k = 0; k < values.Length; k++)
@@ -401,9 +406,9 @@ namespace QuareTix.PV.DB
                     string joinedColumnNames = String.Join(",", columnNames.ToArray());
                     string joinedValues = String.Join(",", parameterNames);
 
-                    // A table without a ProductGuid column makes every row throw here; the catch
-                    // then skips the row before anything is inserted.
-                    int i = sourceReader.GetOrdinal("ProductGuid");
+                    // The matched column is present in every selected table, since the query
+                    // filters on it.
+                    int i = sourceReader.GetOrdinal(fieldToMatch);
                     Guid ProductGuid = sourceReader.GetGuid(i);
 
                     string detailCommandString = String.Format(SqlOpenGoThrough, tableName, joinedColumnNames, joinedValues);
@@ -663,8 +668,8 @@ namespace QuareTix.PV.DB
         /// </summary>
         private void OverwriteDestinationProductsDbWithSource()
         {
-            // A failed copy, for example a locked file, is swallowed, and the destination keeps
-            // its old content.
+            // A failed copy, for example a locked file, is passed on to the caller, and the
+            // destination keeps its old content.
             try
             {
                 // Now overwrite the destination file with the source file
@@ -672,6 +677,7 @@ namespace QuareTix.PV.DB
             }
             catch (Exception ex)
             {
+                throw;
             }
         }
 
@@ -878,8 +884,14 @@ namespace QuareTix.PV.DB
             if (accessRules == null)
                 return false;
 
+            var currentUser = WindowsIdentity.GetCurrent();
             foreach (FileSystemAccessRule rule in accessRules)
             {
+                // Only rules for the current user or one of its groups count.
+                if (!rule.IdentityReference.Equals(currentUser.User)
+                    && !currentUser.Groups.Contains(rule.IdentityReference))
+                    continue;
+
                 // FileSystemRights.Write combines several flags; a rule counts only when it holds
                 // all of them.
                 if ((FileSystemRights.Write & rule.FileSystemRights) != FileSystemRights.Write)

@@ -8,7 +8,10 @@ using Xunit;
 
 namespace QuareTix.PV.DB.Tests
 {
-    /// <summary>A former 3.1 user database converted into the current one (Db31To35Converter).</summary>
+    /// <summary>
+    /// A former 3.1 user database converted into the current one (Db31To35Converter); a user's
+    /// product database updated from a shipped one (SqlCeUpdater).
+    /// </summary>
     public sealed class DbUpdateTests : IDisposable
     {
         private readonly string folder = Path.Combine(Path.GetTempPath(), "pvconv-" + Guid.NewGuid().ToString("N"));
@@ -75,6 +78,59 @@ namespace QuareTix.PV.DB.Tests
                 Assert.Equal(1L, Convert.ToInt64(Scalar(conn35, "SELECT COUNT(*) FROM Products_Battery")));
                 Assert.Equal(PVCellTypNames.GetGuidForCellType(1).ToString(), Convert.ToString(Scalar(conn35, "SELECT fkCellTypID FROM Products_PVCell")));
                 Assert.Contains("Former", messages);
+            }
+        }
+
+        private string NewProductDatabase(string name, int minor, DateTime updatedAt)
+        {
+            string file = Path.Combine(folder, name);
+            using (var engine = new SqlCeEngine("Data Source=" + file))
+            {
+                engine.CreateDatabase();
+            }
+            using (var connection = new SqlCeConnection("Data Source=" + file))
+            {
+                connection.Open();
+                var statements = new List<string>
+                {
+                    "ALSAVEX_DBINFO (Major INT, Minor INT, UpdatedAt DATETIME)",
+                    "PV_Module (ProductID UNIQUEIDENTIFIER PRIMARY KEY, Name NVARCHAR(100), UpdatedAt DATETIME, ModuleTypeID UNIQUEIDENTIFIER, CompanyName NVARCHAR(100), PV_CompanyID UNIQUEIDENTIFIER)",
+                    "ELE_TariffNumber (ProductID UNIQUEIDENTIFIER PRIMARY KEY, ELE_TariffID UNIQUEIDENTIFIER)",
+                    "ITM_TypeModule (ProductID UNIQUEIDENTIFIER PRIMARY KEY, ITM_ProductID UNIQUEIDENTIFIER, Name NVARCHAR(100), UpdatedAt DATETIME)",
+                };
+                foreach (var table in new[] { "PV_Company", "CMN_PackageContent", "INV_GridConnected", "UTL_Company", "ELE_Tariff", "INV_Bidirectional",
+                    "BAT_Battery", "GENE_Generator", "STE_SubRegion", "SHA_Shading", "ITM_Type", "ITM_Oehb", "ITM_OehbPrice", "ITM_Combo" })
+                {
+                    statements.Add(table + " (ProductID UNIQUEIDENTIFIER PRIMARY KEY, Name NVARCHAR(100), UpdatedAt DATETIME)");
+                }
+                foreach (var statement in statements)
+                {
+                    new SqlCeCommand("CREATE TABLE " + statement, connection).ExecuteNonQuery();
+                }
+                new SqlCeCommand(string.Format("INSERT INTO ALSAVEX_DBINFO VALUES (5, {0}, '{1:yyyy-MM-dd}')", minor, updatedAt), connection).ExecuteNonQuery();
+            }
+            return file;
+        }
+
+        [Fact]
+        public void UsersCompaniesAreKeptByAnUpdate()
+        {
+            string user = NewProductDatabase("user.sdf", 1, new DateTime(2015, 1, 1));
+            string shipped = NewProductDatabase("shipped.sdf", 2, new DateTime(2016, 1, 1));
+            using (var connection = new SqlCeConnection("Data Source=" + user))
+            {
+                connection.Open();
+                new SqlCeCommand(string.Format("INSERT INTO UTL_Company VALUES ('{0}', 'My utility', '2015-03-01')", Guid.NewGuid()), connection).ExecuteNonQuery();
+                new SqlCeCommand(string.Format("INSERT INTO PV_Company VALUES ('{0}', 'My modules', '2015-03-01')", Guid.NewGuid()), connection).ExecuteNonQuery();
+            }
+
+            new SqlCeUpdater(shipped, user, null).DoUpdate();
+
+            using (var connection = new SqlCeConnection("Data Source=" + user))
+            {
+                connection.Open();
+                Assert.Equal("My utility", Scalar(connection, "SELECT Name FROM UTL_Company"));
+                Assert.Equal("My modules", Scalar(connection, "SELECT Name FROM PV_Company"));
             }
         }
     }
