@@ -21,10 +21,9 @@ namespace QuareTix.PV.DB.Version20
         /// </summary>
         public IEnumerable<Pvsol20PvModul> Read()
         {
-            // OpenOrCreate creates a missing file, which then has no count and fails on the first
-            // read.
-            using (var fileStream = new FileStream(this.FileName, FileMode.OpenOrCreate,
-                                       FileAccess.ReadWrite))
+            // Open throws for a missing file instead of creating it; the file is only read.
+            using (var fileStream = new FileStream(this.FileName, FileMode.Open,
+                                       FileAccess.Read))
             {
                 var binaryReader = new BinaryReader(fileStream, Encoding.ASCII);
                 // A 16-bit count heads the file, so at most 65535 records are read; the loop
