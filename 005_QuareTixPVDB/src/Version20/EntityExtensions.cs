@@ -208,10 +208,9 @@ namespace QuareTix.PV.DB.Version20
 
             if (p.PropertyType.Equals(typeof(double)))
             {
-                // Parsing goes through float, so a double keeps only about seven significant
-                // digits; for example "0.1234567891" comes back as roughly 0.1234568.
-                float result = 0;
-                bool conversionWorked = float.TryParse(value, System.Globalization.NumberStyles.Number, CultureInfo.InvariantCulture, out result);
+                // Parsing goes through double, so the full precision of the stored value is kept.
+                double result = 0;
+                bool conversionWorked = double.TryParse(value, System.Globalization.NumberStyles.Number, CultureInfo.InvariantCulture, out result);
                 if (conversionWorked)
                 {
                     ret = (double)result;
@@ -227,8 +226,8 @@ namespace QuareTix.PV.DB.Version20
 
             if (p.PropertyType.Equals(typeof(Nullable<double>)))
             {
-                float result = 0;
-                bool conversionWorked = float.TryParse(value, System.Globalization.NumberStyles.Number, CultureInfo.InvariantCulture, out result);
+                double result = 0;
+                bool conversionWorked = double.TryParse(value, System.Globalization.NumberStyles.Number, CultureInfo.InvariantCulture, out result);
                 if (conversionWorked)
                 {
                     ret = (Nullable<double>)result;
