@@ -154,8 +154,8 @@ namespace QuareTix.PV.DB.Version20 {
         /// for Logging and</param>
         public void EntFromXML(XElement parentXML, PV_InvGridConn inv, QuareTix.PV.Contracts.AlsavexEventHandlerWithConfirmation evth)
         {
-            // Imports one inverter. If it is not in the database it is inserted. If the stored row
-            // is newer, the user is asked whether to merge.
+            // Imports one inverter. If it is not in the database it is inserted. If the project
+            // data is newer, the user is asked whether to merge.
             Guid guid;
             Boolean isUserDefined;
             DateTime updatedAtDB;
@@ -207,9 +207,9 @@ namespace QuareTix.PV.DB.Version20 {
                 updatedAtDB = updatedAtDB.AddMilliseconds(ms);
                 
                 // The prompt appears only when a handler is given and the XML timestamp is
-                // strictly earlier than the stored one.
+                // strictly later than the stored one.
                 if (evth != null
-                    && updatedAtDB.CompareTo(inv.UpdatedAt) < 0)
+                    && updatedAtDB.CompareTo(inv.UpdatedAt) > 0)
                 {
                     evth(null,
                             new QuareTix.PV.Contracts.AlsavexEventArgs(
@@ -320,7 +320,7 @@ namespace QuareTix.PV.DB.Version20 {
                 updatedAtDB = updatedAtDB.AddMilliseconds(ms);
 
                 if (evth != null
-                    && updatedAtDB.CompareTo(pvm.UpdatedAt) < 0)
+                    && updatedAtDB.CompareTo(pvm.UpdatedAt) > 0)
                 {
                     evth(null,
                             new QuareTix.PV.Contracts.AlsavexEventArgs(
@@ -417,9 +417,9 @@ namespace QuareTix.PV.DB.Version20 {
         {
             string strEntitySetName = typeof(PVEntities).Name;
             List<T> list = new List<T>();
-            // Entity SQL of the form "PVEntities.<TypeName> WHERE Entity.UpdatedAt >= @dt". The
-            // bound is inclusive.
-            ObjectQuery<T> query = this.CreateQuery<T>(strEntitySetName + "." + aEntityType.Name + " WHERE (Entity.UpdatedAt >= @dt)", new ObjectParameter("dt", dt));
+            // Entity SQL of the form "SELECT VALUE Entity FROM PVEntities.<TypeName> AS Entity
+            // WHERE Entity.UpdatedAt >= @dt". The bound is inclusive.
+            ObjectQuery<T> query = this.CreateQuery<T>("SELECT VALUE Entity FROM " + strEntitySetName + "." + aEntityType.Name + " AS Entity WHERE (Entity.UpdatedAt >= @dt)", new ObjectParameter("dt", dt));
 
             foreach (T c in query)
             {
