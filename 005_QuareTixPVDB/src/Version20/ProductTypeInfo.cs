@@ -59,6 +59,8 @@ namespace QuareTix.PV.DB.Version20
 
         private static Dictionary<Type, Guid> productTypes;
 
+        private static readonly object productTypesLock = new object();
+
         /// <summary>
         /// Returns Guid.Empty when the type is not mapped.
         /// </summary>
@@ -77,25 +79,27 @@ namespace QuareTix.PV.DB.Version20
         }
 
         /// <summary>
-        /// The map is built lazily on first use without locking, so concurrent first calls may
-        /// build it more than once.
+        /// The map is built lazily on first use under a lock, so it is built only once.
         /// </summary>
         private static Dictionary<Type, Guid> GetProductTypes()
         {
-            if (productTypes == null)
+            lock (productTypesLock)
             {
-                productTypes = new Dictionary<Type, Guid>();
-                // Both the PV_ classes and the Products_ classes map to the same catalogue IDs, so
-                // either model type resolves to one category.
-                productTypes.Add(typeof(PV_Module), DBProductTypeInfo.PvModuleId);
-                productTypes.Add(typeof(PV_InvGridConn), DBProductTypeInfo.InvGridConId);
-                productTypes.Add(typeof(Products_PVInvGridConn), DBProductTypeInfo.InvGridConId);
-                productTypes.Add(typeof(Products_PVModule), DBProductTypeInfo.PvModuleId);
-                productTypes.Add(typeof(Products_PVInvBidirectional), DBProductTypeInfo.PvInvBidirectionalId);
-                productTypes.Add(typeof(Products_PVBattery), DBProductTypeInfo.PvBatterieId);
-                productTypes.Add(typeof(Products_Generator), DBProductTypeInfo.GeneratorId);
+                if (productTypes == null)
+                {
+                    productTypes = new Dictionary<Type, Guid>();
+                    // Both the PV_ classes and the Products_ classes map to the same catalogue IDs, so
+                    // either model type resolves to one category.
+                    productTypes.Add(typeof(PV_Module), DBProductTypeInfo.PvModuleId);
+                    productTypes.Add(typeof(PV_InvGridConn), DBProductTypeInfo.InvGridConId);
+                    productTypes.Add(typeof(Products_PVInvGridConn), DBProductTypeInfo.InvGridConId);
+                    productTypes.Add(typeof(Products_PVModule), DBProductTypeInfo.PvModuleId);
+                    productTypes.Add(typeof(Products_PVInvBidirectional), DBProductTypeInfo.PvInvBidirectionalId);
+                    productTypes.Add(typeof(Products_PVBattery), DBProductTypeInfo.PvBatterieId);
+                    productTypes.Add(typeof(Products_Generator), DBProductTypeInfo.GeneratorId);
+                }
+                return productTypes;
             }
-            return productTypes;
         }
 
         #endregion
