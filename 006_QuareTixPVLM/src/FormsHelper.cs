@@ -84,10 +84,16 @@ namespace QuareTix.PV.LM
             // form moves the footer instead of stacking copies.
             Panel panel1 = superForm.Controls.Find("SuppPanel", true).FirstOrDefault<Control>() as Panel;
             if (panel1 != null)
+            {
                 panel1.Parent.Controls.RemoveByKey("SuppPanel");
+                FormsHelper.DisposeFooterControl(panel1);
+            }
             Control control = superForm.Controls.Find("supLink", true).FirstOrDefault<Control>();
             if (control != null)
+            {
                 control.Parent.Controls.RemoveByKey("supLink");
+                FormsHelper.DisposeFooterControl(control);
+            }
             System.Windows.Forms.Panel panel2 = new System.Windows.Forms.Panel()
             {
                 Name = "SuppPanel"
@@ -148,6 +154,15 @@ namespace QuareTix.PV.LM
             bodyPanel.Controls.Add((System.Windows.Forms.Control)panel2);
         }
 
+        private static void DisposeFooterControl(Control c)
+        {
+            System.Windows.Forms.LinkLabel link = (c as System.Windows.Forms.LinkLabel) ?? (c.Controls.Find("supLink", true).FirstOrDefault<Control>() as System.Windows.Forms.LinkLabel);
+            System.Drawing.Image image = link != null ? link.Image : null;
+            c.Dispose();
+            if (image != null)
+                image.Dispose();
+        }
+
         [MethodImpl(MethodImplOptions.NoInlining)]
         private static void SupportLink_MouseLeave(object s, EventArgs ev)
         {
@@ -182,7 +197,7 @@ namespace QuareTix.PV.LM
         {
             // Looks up the private static event key by name through reflection; if no such field
             // exists, the method returns and the button is left unchanged.
-            FieldInfo obj1 = typeof(Control).GetField("EventClosed", BindingFlags.Static | BindingFlags.NonPublic);
+            FieldInfo obj1 = typeof(Control).GetField("EventClick", BindingFlags.Static | BindingFlags.NonPublic) ?? typeof(Control).GetField("ClickEvent", BindingFlags.Static | BindingFlags.NonPublic);
             if (!(obj1 != (FieldInfo)null))
                 return;
             object obj2 = obj1.GetValue((object)okButton);
