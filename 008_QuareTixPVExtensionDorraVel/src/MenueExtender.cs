@@ -132,6 +132,8 @@ namespace QuareTix.PV.Extension.DorraVel
                             catch (Exception exception)
                             {
                                 arrList.Add(exception.Message);
+                                pluginProjectDataModel.Result = 0;
+                                return;
                             }
 
                             pluginProjectDataModel.Result = 1;
@@ -177,7 +179,7 @@ namespace QuareTix.PV.Extension.DorraVel
                         var fullName = Path.Combine(directoryName, "ClimaPac.pvf");
                         if (!File.Exists(fullName))
                         {
-                            this.arrList.Add(string.Format("File {0} does not exist ", fullName));
+                            arrList.Add(string.Format("File {0} does not exist ", fullName));
                             return pluginProjectDataModel;
                         }
 
@@ -219,7 +221,7 @@ namespace QuareTix.PV.Extension.DorraVel
             }
             catch (Exception exception)
             {
-                this.arrList.Add(string.Format("Message: {0}", exception.Message));
+                arrList.Add(string.Format("Message: {0}", exception.Message));
             }
             return pluginProjectDataModel;
         }
@@ -301,11 +303,12 @@ namespace QuareTix.PV.Extension.DorraVel
         {
 
             var i = 1;
-            var fileName = directoryPath;
+            Directory.CreateDirectory(directoryPath);
+            var fileName = Path.Combine(directoryPath, Path.GetFileName(directoryPath) + ".pvf");
 
             while (File.Exists(fileName))
             {
-                fileName = string.Format(Path.GetFileNameWithoutExtension(directoryPath) + @"({0}).pvf", i);
+                fileName = Path.Combine(directoryPath, string.Format(Path.GetFileNameWithoutExtension(directoryPath) + @"({0}).pvf", i));
                 ++i;
             }
             return fileName;

@@ -113,6 +113,21 @@ namespace QuareTix.PV.Extension.DorraVel.Tests
             Assert.Null(data.ProjectFileName);
         }
 
+        [Fact]
+        public void A_second_offer_gets_its_own_project_file_beside_the_first()
+        {
+            var first = new PluginProjectDataModel { UserDirectory = userDir, ClimateDirectory = userDir };
+            var second = new PluginProjectDataModel { UserDirectory = userDir, ClimateDirectory = userDir };
+
+            Click(first, "testuser");
+            Click(second, "testuser");
+
+            Assert.Equal(1, second.Result);
+            Assert.NotEqual(first.ProjectFileName, second.ProjectFileName);
+            Assert.Equal(Path.GetDirectoryName(first.ProjectFileName), Path.GetDirectoryName(second.ProjectFileName));
+            Assert.Equal("project template", File.ReadAllText(second.ProjectFileName));
+        }
+
         private IEnumerable<IMenueExtender> ComposeLikeFormMain()
         {
             var extensionPath = Directory.EnumerateFiles(folder.ConfigDir, "*.dll").First();
