@@ -9,7 +9,7 @@ namespace DXFREADER2lib {
     /// </summary>
     [ClassInterfaceAttribute(ClassInterfaceType.None)]
     [TypeLibTypeAttribute(TypeLibTypeFlags.FHidden)]
-    public sealed class __DXFReader_SinkHelper
+    public sealed class __DXFReader_SinkHelper : __DXFReader
     {
         
         /// <summary>
