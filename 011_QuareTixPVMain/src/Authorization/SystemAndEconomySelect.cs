@@ -99,7 +99,7 @@ namespace QuareTix.PV.Main.Authorization
                         prTypes = ProjectTypes;
                     }
 
-                    projectType = prTypes.FirstOrDefault(a => a.FinancialAnalysisType.ID == ModelClass.Instance.SystemData.EcononmyID);
+                    projectType = prTypes.FirstOrDefault(a => a.FinancialAnalysisType?.ID == ModelClass.Instance.SystemData.EcononmyID);
                 }
                 else
                 {
