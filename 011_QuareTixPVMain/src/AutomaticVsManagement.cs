@@ -216,11 +216,11 @@ namespace QuareTix.PV.Main {
 
         /// <summary>
         /// Indices are 1-based and inclusive, e.g. 11..20 returns items 10 to 19; if upIndex is
-        /// past the end, the whole list is returned instead of a partial page.
+        /// past the end, the page ends at the last item.
         /// </summary>
         public List<AutomaticPvSystem> GetD3Elements(int lowIndex, int upIndex) {
             if (upIndex > mDisplayedListSys.Count) {
-                return mDisplayedListSys;
+                upIndex = mDisplayedListSys.Count;
             }
             if (mDisplayedListSys.Count == 0) {
                 return mDisplayedListSys;
