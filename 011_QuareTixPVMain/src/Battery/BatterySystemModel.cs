@@ -312,8 +312,8 @@ namespace QuareTix.PV.Main.Battery
                     }
 
                     // No keeps the existing record and writes the settings into a newly created
-                    // one with a fresh ID. Yes overwrites the existing record but leaves SystemId
-                    // pointing at the previous system.
+                    // one with a fresh ID. Yes overwrites the existing record and points SystemId
+                    // at it.
                     if (dr == DialogResult.No)
                     {
                         SystemId = Guid.NewGuid();
@@ -321,6 +321,7 @@ namespace QuareTix.PV.Main.Battery
                         // The new entity is saved on its own before the values are filled in.
                         context.SaveChanges();
                     }
+                    SystemId = exisitingSystem.ID;
                     SaveToDb(exisitingSystem, context);
                     context.SaveChanges();
                 }
