@@ -353,15 +353,13 @@ namespace QuareTix.PV.Main.Cable
 			}
 			else
 			{
-				for (int i = 0; i < iNormalSchutz.Length - 1; i++)
+				for (int i = 0; i < iNormalSchutz.Length; i++)
 				{
-					if (iNormalSchutz[i] > sicherheitMaxAcStrom)
+					if (iNormalSchutz[i] >= sicherheitMaxAcStrom)
 					{
-						// Takes the size after the first one above the 1.1 margin, not the first
-						// one itself. Example: 14 A gives 15.4, the first larger size is 16, the
-						// result is 20. If only the top size 125 lies above the margin, the loop
-						// ends and the rating stays 0.
-						iACSchutz = iNormalSchutz[i + 1];
+						// Takes the first size that covers the 1.1 margin. Example: 14 A gives
+						// 15.4, the first larger size is 16, the result is 16.
+						iACSchutz = iNormalSchutz[i];
 						break;
 					}
 				}
@@ -381,13 +379,13 @@ namespace QuareTix.PV.Main.Cable
 			}
 			else
 			{
-				for (int i = 0; i < iNormalSchutz.Length - 1; i++)
+				for (int i = 0; i < iNormalSchutz.Length; i++)
 				{
-					// Same choice as for the circuit breaker: one size above the first standard
-					// size that exceeds 1.1 × current, or 0 when only 125 qualifies.
-					if (iNormalSchutz[i] > sicherheitMaxAcStrom)
+					// Same choice as for the circuit breaker: the first standard size that
+					// covers 1.1 × current.
+					if (iNormalSchutz[i] >= sicherheitMaxAcStrom)
 					{
-						iACSchutz = iNormalSchutz[i + 1];
+						iACSchutz = iNormalSchutz[i];
 						break;
 					}
 				}
