@@ -143,6 +143,13 @@ public class ClustersPresenter : IClustersPresenter
         TempCluster.Batterie.BatterieDBParameter.Weight = ClusterToCopy.Batterie.BatterieDBParameter.Weight;
         TempCluster.Batterie.BatterieDBParameter.NumberOfCellsSerie = ClusterToCopy.Batterie.BatterieDBParameter.NumberOfCellsSerie;
         TempCluster.Batterie.BatterieDBParameter.BatteryTypeId = ClusterToCopy.Batterie.BatterieDBParameter.BatteryTypeId;
+        TempCluster.Batterie.BatterieDBParameter.CompanyName = ClusterToCopy.Batterie.BatterieDBParameter.CompanyName;
+        TempCluster.Batterie.BatterieDBParameter.Units = ClusterToCopy.Batterie.BatterieDBParameter.Units;
+        TempCluster.Batterie.BatterieDBParameter.Batterietyp = ClusterToCopy.Batterie.BatterieDBParameter.Batterietyp;
+        TempCluster.Batterie.BatterieDBParameter.Anwendung = ClusterToCopy.Batterie.BatterieDBParameter.Anwendung;
+        TempCluster.Batterie.BatterieDBParameter.Construction = ClusterToCopy.Batterie.BatterieDBParameter.Construction;
+        TempCluster.Batterie.BatterieDBParameter.Gitterbauart = ClusterToCopy.Batterie.BatterieDBParameter.Gitterbauart;
+        TempCluster.Batterie.BatterieDBParameter.Discontinued = ClusterToCopy.Batterie.BatterieDBParameter.Discontinued;
 
         // The capacity curve is also rebuilt from new tuples. It is then passed through
         // SetCapacityCurrentCurve rather than assigned directly.
@@ -188,6 +195,8 @@ public class ClustersPresenter : IClustersPresenter
             return Wirings;
         if (Wirings.Count == 0)
             return Wirings;
+        if (aFrom > aTo)
+            return new List<List<Cluster>>();
         return Wirings.GetRange(aFrom - 1, aTo - aFrom + 1);
     }
     #endregion
