@@ -38,7 +38,7 @@ namespace QuareTix.PV.Main.Consumption
                 }
 
                 //2.) Build the XML
-                byte[] InBuf = memStream.GetBuffer();
+                byte[] InBuf = memStream.ToArray();
 
                 XElement XmlCons = new XElement("consumption",
                     new XElement("version", anObj.Version),
