@@ -26,14 +26,18 @@ namespace QuareTix.PV.Main.Consumption
 
         private Verbrauchsliste m_verbrauch;
 
+        private bool m_verbrauchMitLastabwurf;
+
         public Verbrauchsliste Verbrauch
         {
             get
             {
-                // Recomputed only when first read or when a group reports a changed sum; otherwise
-                // the cached list and its derived maximum and interval are reused.
-                if (m_verbrauch == null || KeinPrio.SumHasChanged || Prio1.SumHasChanged || Prio2.SumHasChanged)
+                // Recomputed only when first read, when load shedding was switched or when a group
+                // reports a changed sum; otherwise the cached list and its derived maximum and
+                // interval are reused.
+                if (m_verbrauch == null || m_verbrauchMitLastabwurf != Lastabwurf.Value || KeinPrio.SumHasChanged || Prio1.SumHasChanged || Prio2.SumHasChanged)
                 {
+                    m_verbrauchMitLastabwurf = Lastabwurf.Value;
                     // With load shedding off, only the unprioritised group counts, and the
                     // Prio1/Prio2 change flags stay set until shedding is switched on.
                     if (Lastabwurf.Value)
@@ -51,9 +55,8 @@ namespace QuareTix.PV.Main.Consumption
                         KeinPrio.SumHasChanged = false;
                     }
 
-                    // Max throws on an empty list, so reading Verbrauch needs at least one value
-                    // in the summed profile.
-                    m_VerbrauchMaxLeistungWatt = m_verbrauch.Max();
+                    // Max throws on an empty list, so an empty summed profile gives a maximum of 0.
+                    m_VerbrauchMaxLeistungWatt = m_verbrauch.Count > 0 ? m_verbrauch.Max() : 0;
                     // The maximum is rounded to one decimal before searching for its longest
                     // consecutive run, so near-equal peaks count together.
                     m_laengstesZeitintervall = m_verbrauch.LaengstesIntervallInFolge(m_VerbrauchMaxLeistungWatt.Round(1));
