@@ -26,10 +26,11 @@ public class XMLValidator
                 stream = new FileStream(path, FileMode.Open, FileAccess.Read);
                 using (stream)
                 {
-                    schemas = new XmlSchemaSet();
+                    var schemaSet = new XmlSchemaSet();
                     // The schema is registered under the empty target namespace, so it applies to
                     // documents whose elements have no namespace.
-                    schemas.Add(string.Empty, XmlReader.Create(stream));
+                    schemaSet.Add(string.Empty, XmlReader.Create(stream));
+                    schemas = schemaSet;
                 }
             }
             catch (Exception)
@@ -54,10 +55,13 @@ public class XMLValidator
             {
                 msg = msg + Resources.RS_XMLValidationException + node.Name + ":" + node.InnerXml + ")";
             }
+
+            throw new XmlSchemaValidationException(msg, validationException, validationException.LineNumber, validationException.LinePosition);
         }
         catch (Exception ex)
         {
             MessageBox.Show(ex.Message);
+            throw;
         }
     }
 }
