@@ -177,21 +177,22 @@ namespace QuareTix.PV.Main.DB {
 			favoritesRepo = null;
 			m_viewModel.FilteredDatasets1.Clear();
 			//Prüfe ob das aktuelle Produkt in Favoriten ist, damit dieses auch in den Favoriten angezeigt wird
-			var prjObj = m_ProductFromRepo[SelectedProductId];
+			DbFastDataset2ViewModel prjObj;
+			m_ProductFromRepo.TryGetValue(SelectedProductId, out prjObj);
 			var flist1 = FavoritesRepo.GetAllCompanies();
 			var flist2 = FavoritesRepo.GetAllProductsInFavorites();
 			//Wende die richtigen Filter an
 			m_ProductsFromRepo = m_ProductFromRepo.Where(kvp => flist2.Contains(kvp.Key)).Select(x => x.Value).ToList();
 			// The current product is appended even when it is not a favorite, so the selection
 			// stays visible while only favorites are shown.
-			if (m_ProductsFromRepo.FirstOrDefault(x => x.ProductOrTariffId.Equals(prjObj.ProductOrTariffId)) == null)
+			if (prjObj != null && m_ProductsFromRepo.FirstOrDefault(x => x.ProductOrTariffId.Equals(prjObj.ProductOrTariffId)) == null)
 			{
 				m_ProductsFromRepo.Add(prjObj);
 			}
 
 			// Companies are kept if they hold favorites or own the current product, sorted by
 			// name. An empty result turns the favorites filter off and hides its checkbox.
-			var temp = m_CompaniesFromRepo.Where(kvp => (flist1.Contains(kvp.Key) || kvp.Key.Equals(prjObj.CompanyOrCountryId))).Select(kvp => kvp).OrderBy(kvp => kvp.Value).ToDictionary(kvp => kvp.Key, kvp => kvp.Value);
+			var temp = m_CompaniesFromRepo.Where(kvp => (flist1.Contains(kvp.Key) || (prjObj != null && kvp.Key.Equals(prjObj.CompanyOrCountryId)))).Select(kvp => kvp).OrderBy(kvp => kvp.Value).ToDictionary(kvp => kvp.Key, kvp => kvp.Value);
 			if (temp.Count == 0)
 			{
 				m_viewModel.OnlyFavorites = false;
@@ -306,9 +307,9 @@ namespace QuareTix.PV.Main.DB {
 
       private void m_InitSelectedElements()
       {
-         // The indexer throws before the null check can help, so the check only guards against a
-         // null value stored under that key.
-         var selectedProduct = m_ProductFromRepo[SelectedProductId];
+         // An empty or unknown id leaves the selection as it is.
+         DbFastDataset2ViewModel selectedProduct;
+         m_ProductFromRepo.TryGetValue(SelectedProductId, out selectedProduct);
          if (selectedProduct != null)
          {
             m_view.ViewModel.SelectedDataset2Id = selectedProduct.ProductOrTariffId;
