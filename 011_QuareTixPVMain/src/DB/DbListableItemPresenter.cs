@@ -124,6 +124,7 @@ namespace QuareTix.PV.Main.DB
             // The selection is cleared before the table is rebuilt, so no button state refers to
             // the deleted id.
             viewModel.SelectedItem = Guid.Empty;
+            currentFilteredItemList = GetFilteredItems();
             CreateTable();
             SetRemoveListableItemFromFavoritesState();
             SetActionButtonState();
