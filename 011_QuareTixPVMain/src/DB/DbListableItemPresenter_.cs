@@ -358,6 +358,7 @@ public class DbListableItemPresenter_< T > where T : class, IDbItem {
         viewModel.SelectedItem = currentFilteredItemList.First ( ).ID;
       }
       UpdateFavoritesCommands ( );
+      UpdateSelectableCommands ( );
     }
 
     private void UpdateFavoritesCommands ( ) {
