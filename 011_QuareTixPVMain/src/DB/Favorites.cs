@@ -254,10 +254,11 @@ namespace QuareTix.PV.Main.DB
             //Check id not yet in list, otherwise can't add
             List<ListableItemFavorites> selectedLI = listableItemList.Where(li => li.ListableItemGuid.CompareTo(id) == 0).Select(li => li).ToList();
             // The item goes into an existing entry only when the product id is non-empty.
-            // Otherwise a new entry with this id is appended, even if one already exists.
-            if (selectedLI.Count() > 0 && !productId.Equals(Guid.Empty))
+            // Otherwise a new entry with this id is appended, unless one already exists.
+            if (selectedLI.Count() > 0)
             {
-                selectedLI.First().AddItem(productId);
+                if (!productId.Equals(Guid.Empty))
+                    selectedLI.First().AddItem(productId);
                 WriteToConfigFile();
             }
             else
@@ -329,10 +330,9 @@ namespace QuareTix.PV.Main.DB
                 selectedLI.First().RemoveItem(productOrTarifGuid);
             }
 
-            if (list.Where(c => c.ListableItemGuid.CompareTo(listableItemId) == 0)
-                .Select(c => c).ToList().Count == 0)
+            if (selectedLI.Count() > 0 && selectedLI.First().GetAllItemGuids().Count == 0)
             {
-                RemoveCompany(listableItemId);
+                RemoveCompanyOrCountry(listableItemId, list);
             }
             WriteToConfigFile();
 
