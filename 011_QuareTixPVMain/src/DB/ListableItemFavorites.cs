@@ -25,7 +25,7 @@ namespace QuareTix.PV.Main.DB
 
         public void AddItem(Guid itemGuid)
         {
-            // Duplicates are skipped here, but AddRangeItems and FromXML append without this
+            // Duplicates are skipped here, but FromXML appends without this
             // check.
             if (this.guidList.IndexOf(itemGuid) == -1)
             {
@@ -35,8 +35,8 @@ namespace QuareTix.PV.Main.DB
 
         public void AddRangeItems(List<Guid> itemGuidList)
         {
-            // No duplicate check, so the same Guid can end up in the list twice.
-            this.guidList.AddRange(itemGuidList);
+            // Each Guid goes through AddItem, so duplicates are skipped.
+            itemGuidList.ForEach(a => this.AddItem(a));
         }
 
         public void FromXML(XElement parentNode)
