@@ -844,12 +844,13 @@ namespace QuareTix.PV.Main.DB
                     simple.ShowDialog();
                 }
             };
+            PvDbContext updateContext = null;
             try
             {
                 Cursor.Current = ColorsPV.Instance.GardazoWaitCursor;
                 IAlsavexDataBase alsavexDataBase = new EntitiesAdapter()
                 {
-                    Context = IoCFactory.Resolve<PvDbContext>()
+                    Context = updateContext = IoCFactory.Resolve<PvDbContext>()
                 };
 
                 var updPresenter = new UpdatePresenter(mHandler, alsavexDataBase, GetConstraintManager(), isStartUp)
@@ -872,6 +873,10 @@ namespace QuareTix.PV.Main.DB
             finally
             {
                 Cursor.Current = Cursors.Default;
+                if (updateContext != null)
+                {
+                    updateContext.Dispose();
+                }
             }
         }
         [System.Runtime.CompilerServices.MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.NoInlining)]
@@ -888,9 +893,10 @@ namespace QuareTix.PV.Main.DB
                 }
             };
 
+            PvDbContext updateContext = IoCFactory.Resolve<PvDbContext>();
             IAlsavexDataBase alsavexDataBase = new EntitiesAdapter()
             {
-                Context = IoCFactory.Resolve<PvDbContext>()
+                Context = updateContext
             };
 
             var upd = new UpdatePresenter(mHandler, alsavexDataBase, GetConstraintManager(), isStartUp)
@@ -911,10 +917,17 @@ namespace QuareTix.PV.Main.DB
             // false and no update starts.
             Task task1 = task.ContinueWith((antecedant) =>
                 {
-                    if (doUpdate)
+                    try
                     {
-                        upd.iDBUpdateProgress = GetProgressView();
-                        upd.UpdateReleaseAndDB();
+                        if (doUpdate)
+                        {
+                            upd.iDBUpdateProgress = GetProgressView();
+                            upd.UpdateReleaseAndDB();
+                        }
+                    }
+                    finally
+                    {
+                        updateContext.Dispose();
                     }
                 },
             TaskScheduler.FromCurrentSynchronizationContext());
