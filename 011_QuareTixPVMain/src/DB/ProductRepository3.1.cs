@@ -104,6 +104,7 @@ namespace QuareTix.PV.Main.DB {
                 pvc.EntityKey = null;
                 // The entity set name is taken from the runtime type name of the company.
                 context.AddObject(pvc.GetType().Name, pvc);
+                context.SaveChanges();
             }
         }
 
@@ -217,6 +218,11 @@ namespace QuareTix.PV.Main.DB {
                         // ToLower has no effect, because the comparison already ignores case.
                         if (productName.Contains("*"))
                         {
+                            if (idx > 0 && productName[0] == '*' && idx == productName.Length - 1)
+                            {
+                                return p.Name.IndexOf(sz, StringComparison.CurrentCultureIgnoreCase) != -1;
+                            }
+
                             if (idx == 0)
                             {
                                 return p.Name.EndsWith(sz, StringComparison.CurrentCultureIgnoreCase);
