@@ -64,10 +64,10 @@ namespace QuareTix.PV.Main.DBImport
             IConstraintManagerItem plnConstraint = IConstraintManager.GetItem(e.ProductTypeID);
             if (plnConstraint != null)
             {
-                // A company passes when it is on the allowed list, or when both lists are empty;
-                // with only a forbidden list filled, no company passes this test.
+                // A company passes when it is on the allowed list, or when the allowed list is empty;
+                // the forbidden list is checked afterwards in either case.
                 bool valuesWithCompanyIdFound = plnConstraint.AllowedCompanyList.Exists(g => g.Equals(e.CompanyID)) ||
-                    (plnConstraint.AllowedCompanyList.Count == 0 && plnConstraint.ForbiddenCompanyList.Count == 0);
+                    (plnConstraint.AllowedCompanyList.Count == 0);
                 if (valuesWithCompanyIdFound == false)
                 {
                     // Skipped products still pump the message loop so the progress dialog stays
