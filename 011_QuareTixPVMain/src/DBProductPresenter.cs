@@ -131,7 +131,7 @@ namespace QuareTix.PV.Main
 			[MethodImpl(MethodImplOptions.NoInlining)]
 			get
 			{
-				if (CategoryTypes.Favorites.Equals(SelectedCategory))
+				if (CategoryTypes.Favorites.ToString().Equals(SelectedCategory))
 					return true;
 				return !_selectedCompanyID.Equals(Guid.Empty) && !CanRemoveCompanyFromSelectionList;
 			}
@@ -183,7 +183,7 @@ namespace QuareTix.PV.Main
 		{
                 if (_productSelectionConstraint == null)
             return true;
-                return _productSelectionConstraint.DisabledGuiIDList.Exists((a) => a.Equals("Product.NewProduct"));
+                return !_productSelectionConstraint.DisabledGuiIDList.Exists((a) => a.Equals("Product.NewProduct"));
 		}
         }
 
@@ -237,7 +237,7 @@ namespace QuareTix.PV.Main
 		{
                 if (_productSelectionConstraint == null)
             return true;
-                return _productSelectionConstraint.DisabledGuiIDList.Exists(a => a.Equals("Product.ProductSelection.IsUserDefinded"));
+                return !_productSelectionConstraint.DisabledGuiIDList.Exists(a => a.Equals("Product.ProductSelection.IsUserDefinded"));
 		}
         }
 
@@ -367,6 +367,8 @@ namespace QuareTix.PV.Main
                         _selectedCompanyID = _product._Company.ID;
                 }
             }
+            else
+                _product = null;
 				if (_iView != null)
 				{
 					_iView.UpdateDeleteProductBtnStatus();
@@ -950,7 +952,7 @@ namespace QuareTix.PV.Main
 
         private void FilterProductListOnSelectedCategory(List<IProduct> list)
 		{
-			if (CategoryTypes.Available.Equals(_selectedCategory))
+			if (CategoryTypes.Available.ToString().Equals(_selectedCategory))
 				list.RemoveAll(a => a.IsAvailable.HasValue && a.IsAvailable.Value);
 			if (CategoryTypes.Selection.ToString().Equals(_selectedCategory))
 				list.RemoveAll(p => settings().SelectionList.Exists(pr => pr.Equals(p.ID)) == false);
