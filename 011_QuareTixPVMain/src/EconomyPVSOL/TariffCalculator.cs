@@ -355,7 +355,8 @@ namespace QuareTix.PV.Main.EconomyPVSOL
                 // Rescales the cap from generated energy to fed-in energy. With a cap of 0.7 and a
                 // monthly self-consumption share of 0.2, 0.7 / 0.8 = 0.875 of the feed-in is paid
                 // and 0.125 is sold directly.
-                feedInMaximalPayoutRatio = this.Incentives.FeedInMaximalPayoutRatioList[tariff] * (1 / (1-ModelClass.Instance.Result.SimulationResults.ResultsVerbrauch.Eigenverbrauchsanteil.MonthlyValuesSI[amountMonth]));
+                var monthlyShare = ModelClass.Instance.Result.SimulationResults.ResultsVerbrauch.Eigenverbrauchsanteil.MonthlyValuesSI[amountMonth];
+                feedInMaximalPayoutRatio = monthlyShare >= (1 - this.Incentives.FeedInMaximalPayoutRatioList[tariff]) ? 1 : this.Incentives.FeedInMaximalPayoutRatioList[tariff] * (1 / (1 - monthlyShare));
                 selfConsumption = 1 - feedInMaximalPayoutRatio;
             }
 
@@ -452,15 +453,16 @@ namespace QuareTix.PV.Main.EconomyPVSOL
 
                 for (int i = 0; i < ExtendedCalculationTimeFrameInMonths; i++)
                 {
+                    int m = (this.StartingMonth + i) % 12;
                     // NetzbezugMonthly is in joules and the demand list in kWh, so only the grid
                     // draw is divided by 3600000.
-                    double amountSeflConsumption = listMonthlyTotalConsumption[i % 12] - NetzbezugMonthly[i % 12] * (1 / 3600000.0) < 0 ? 0 : listMonthlyTotalConsumption[i % 12] - NetzbezugMonthly[i % 12] * (1 / 3600000.0);
+                    double amountSeflConsumption = listMonthlyTotalConsumption[m] - NetzbezugMonthly[m] * (1 / 3600000.0) < 0 ? 0 : listMonthlyTotalConsumption[m] - NetzbezugMonthly[m] * (1 / 3600000.0);
                     double variableSavingsPerMonth = this.Savings.EnergyRate * this.PriceIncrease.Monthly[i];
                     double savingsPerMonth = variableSavingsPerMonth * this.Degradation.Monthly[i] * amountSeflConsumption;
 
                     // The cost before the system covers the whole demand and applies no
                     // degradation.
-                    this.Savings.ElectricityCostsBefore.Add(variableSavingsPerMonth * listMonthlyTotalConsumption[i % 12]);
+                    this.Savings.ElectricityCostsBefore.Add(variableSavingsPerMonth * listMonthlyTotalConsumption[m]);
                     this.Savings.MonthlyResults.Add(savingsPerMonth);
                 }
             }
@@ -500,7 +502,8 @@ namespace QuareTix.PV.Main.EconomyPVSOL
 
                     // A validity list longer than the evaluation period extends the calculation.
                     // The spans only ever grow across tariffs.
-                    support = this.Betrachtungszeitraum < tariff.PayoutValidity.Count ? tariff.PayoutValidity.Count : (int)this.Betrachtungszeitraum;
+                    int paidSpan = tariff.FullPayoutDurationInMonths + (tariff.InUseFrom.CompareTo(this.InbetriebnahmeDatum) > 0 ? (tariff.InUseFrom.Year - this.InbetriebnahmeDatum.Year) * 12 + tariff.InUseFrom.Month - this.InbetriebnahmeDatum.Month : 0);
+                    support = this.Betrachtungszeitraum < paidSpan ? paidSpan : (int)this.Betrachtungszeitraum;
                     this.CalculationTimeFrameInMonths = support > this.CalculationTimeFrameInMonths ? support : this.CalculationTimeFrameInMonths;
                     this.ExtendedCalculationTimeFrameInMonths = this.CalculationTimeFrameInMonths + 12;
                     // 249 months give 249 / 12 + 1 = 21 full years and 22 extended years, and 261
