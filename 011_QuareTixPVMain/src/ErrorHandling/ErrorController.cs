@@ -195,10 +195,11 @@ namespace QuareTix.PV.Main.ErrorHandling
         public void ShowErrors(List<Main.Simulation.SimulationsMeldung> meldungen, bool simulationAborted)
         {
             var newErro = new List<Contracts.Error>();
+            _allMessages = string.Empty;
             if (simulationAborted)
             {
-                // An abort replaces the previous message text; otherwise simulation messages are
-                // appended to whatever text remains from earlier checks.
+                // An abort starts the message text with the abort notice; simulation messages are
+                // appended after it.
                 _allMessages = Resources.RS_Simulation_Abgebrochen + "\n\r";
             }
             foreach (Main.Simulation.SimulationsMeldung meldinhalt in meldungen)
