@@ -49,23 +49,28 @@ namespace QuareTix.PV.Main.ErrorHandling {
                                                  };
       DgvFehler.Columns.Insert(0, imageCol);
 
-      _blinkTimer = new Timer {Interval = 500};
+      _blinkTimer = new Timer(_components) {Interval = 500};
       _blinkTimer.Tick += Timer1_Tick;
       // Replaces the designer images; their order defines the icon per error type, with slots 1 to
       // 3 sharing one picture.
       _imageList.Images.Clear();
-      _imageList.Images.Add(new Bitmap(ProgramConfiguration.ConfigInfo.ImageFehlerPath));
-      _imageList.Images.Add(new Bitmap(ProgramConfiguration.ConfigInfo.ImageKeineSimulationPath));
-      _imageList.Images.Add(new Bitmap(ProgramConfiguration.ConfigInfo.ImageKeineSimulationPath));
-      _imageList.Images.Add(new Bitmap(ProgramConfiguration.ConfigInfo.ImageKeineSimulationPath));
-      _imageList.Images.Add(new Bitmap(ProgramConfiguration.ConfigInfo.ImageWarnungPath));
-      _imageList.Images.Add(new Bitmap(ProgramConfiguration.ConfigInfo.ImageInfoPath));
+      _imageList.Images.Add(LoadBitmap(ProgramConfiguration.ConfigInfo.ImageFehlerPath));
+      _imageList.Images.Add(LoadBitmap(ProgramConfiguration.ConfigInfo.ImageKeineSimulationPath));
+      _imageList.Images.Add(LoadBitmap(ProgramConfiguration.ConfigInfo.ImageKeineSimulationPath));
+      _imageList.Images.Add(LoadBitmap(ProgramConfiguration.ConfigInfo.ImageKeineSimulationPath));
+      _imageList.Images.Add(LoadBitmap(ProgramConfiguration.ConfigInfo.ImageWarnungPath));
+      _imageList.Images.Add(LoadBitmap(ProgramConfiguration.ConfigInfo.ImageInfoPath));
 
       DgvFehler.Columns[0].MinimumWidth = 30;
       DgvFehler.Columns[0].Width = 30;
       DgvFehler.Columns[0].AutoSizeMode = DataGridViewAutoSizeColumnMode.None;
       DgvFehler.AutoSizeColumnsMode = DataGridViewAutoSizeColumnsMode.Fill;
       RenewErrorTable();
+    }
+
+    private static Bitmap LoadBitmap(string path) {
+      using(var file = new Bitmap(path))
+        return new Bitmap(file);
     }
 
     /// <summary>
