@@ -42,18 +42,20 @@ namespace QuareTix.PV.Main.Export
         [MethodImpl(MethodImplOptions.NoInlining)]
         public void ShowDialog()
         {
-            FolderBrowserDialog fb =
-                new FolderBrowserDialog();
-            fb.Description = Resources.RS_Export;
-            // Starts the browser at the presenter's current folder, so repeated exports reopen the
-            // last chosen location.
-            fb.SelectedPath = presenter.Directory;
-            if (fb.ShowDialog() == DialogResult.OK)
+            using (FolderBrowserDialog fb =
+                new FolderBrowserDialog())
             {
-                // Directory is only updated and ExportFile only called on OK; Cancel or closing
-                // the dialog leaves both untouched.
-                presenter.Directory = fb.SelectedPath;
-                presenter.ExportFile();
+                fb.Description = Resources.RS_Export;
+                // Starts the browser at the presenter's current folder, so repeated exports reopen the
+                // last chosen location.
+                fb.SelectedPath = presenter.Directory;
+                if (fb.ShowDialog() == DialogResult.OK)
+                {
+                    // Directory is only updated and ExportFile only called on OK; Cancel or closing
+                    // the dialog leaves both untouched.
+                    presenter.Directory = fb.SelectedPath;
+                    presenter.ExportFile();
+                }
             }
         }
         /// <summary>
