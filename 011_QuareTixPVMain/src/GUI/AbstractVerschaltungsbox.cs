@@ -208,6 +208,7 @@ namespace QuareTix.PV.Main.GUI
             _formVSUeberpruefung = new FormVSUeberpruefung(new VerschaltungsListe { Verschaltung }, wr.WrGuid, AreaList);
             // Modal, so the handler returns only after the dialog closes.
             _formVSUeberpruefung.ShowDialog();
+            _formVSUeberpruefung.Dispose();
         }
 
         #region Vom Komponenten-Designer generierter Code
