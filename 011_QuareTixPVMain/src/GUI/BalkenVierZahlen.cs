@@ -160,8 +160,16 @@ namespace QuareTix.PV.Main.GUI
 				graphics.DrawLine(myPen, new Point(absMaxX, 28), new Point(absMaxX, 45));
 				PlaceEditor(absMaxEditor, absMaxX);
 				ArrangeEditors();
+				myPen.Dispose();
+				pen.Dispose();
+				solidBrush.Dispose();
 			}
+			Image oldImage = barPictureBox.Image;
 			barPictureBox.Image = bitmap;
+			if (oldImage != null)
+			{
+				oldImage.Dispose();
+			}
 		}
 
 		/// <summary>
@@ -184,12 +192,12 @@ namespace QuareTix.PV.Main.GUI
 		}
 
 		/// <summary>
-		/// Maps a value onto the bar, taking 30 as the left end and 10 per tick step. With
-		/// stepWidth 12, a value of 50 gives 2 steps, so 4 + 24 = 28 px.
+		/// Maps a value onto the bar, taking From as the left end and 10 per tick step. With
+		/// From 30 and stepWidth 12, a value of 50 gives 2 steps, so 4 + 24 = 28 px.
 		/// </summary>
 		private int ValueToPosition(object value)
 		{
-			double steps = (Convert.ToDouble(value) - 30.0) / 10.0;
+			double steps = (Convert.ToDouble(value) - From) / 10.0;
 			return 4 + Convert.ToInt32(stepWidth * steps);
 		}
 
