@@ -144,9 +144,16 @@ namespace QuareTix.PV.Main.GUI
                 // Has to come after both PositionNumericEdit calls, because it works on the
                 // editors' final positions.
                 StakeValues();
+
+                tbase.Dispose();
+                penrot.Dispose();
+                pen1.Dispose();
             }
 
+            var oldImage = pictureBox1.Image;
             pictureBox1.Image = image;
+            if (oldImage != null)
+                oldImage.Dispose();
         }
 
         /// <summary>
@@ -176,9 +183,9 @@ namespace QuareTix.PV.Main.GUI
 
         private int RectangleFromNumber(object value)
         {
-            // One tick stands for 10 units: with 11 pixels per tick, a value of 40 lands at 4 + 44
-            // = 48.
-            var valueInWatt = Convert.ToDouble(value) / 10;
+            // One tick stands for 10 units above From: with From at 0 and 11 pixels per tick, a
+            // value of 40 lands at 4 + 44 = 48.
+            var valueInWatt = (Convert.ToDouble(value) - From) / 10;
             var pos = 4 + Convert.ToInt32(xAchseXSkale * valueInWatt);
             return pos;
         }
