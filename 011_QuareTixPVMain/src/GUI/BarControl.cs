@@ -88,19 +88,19 @@ namespace QuareTix.PV.Main.GUI
                 // centred on it is drawn instead.
                 if (AbsMaxDim == AbsMinDim)
                 {
-                    using (Pen greyPen = new Pen(new SolidBrush(ColorsPV.Instance.SeperatorInMainform)) { Width = 3 })
+                    using (Pen greyPen = new Pen(ColorsPV.Instance.SeperatorInMainform) { Width = 3 })
                     {
                         dc.DrawLine(greyPen, StartX, HeightY, this.BalkenEnde, HeightY);
                         string label = Wert.Round(1).ToString();
-                        // This is half the bar length measured from zero, not the midpoint between
-                        // StartX and BalkenEnde, so it only lands mid-bar when StartX is 0.
-                        var x = Convert.ToSingle((BalkenEnde - StartX) * 0.5);
+                        // This is the midpoint between StartX and BalkenEnde.
+                        var x = Convert.ToSingle(StartX + (BalkenEnde - StartX) * 0.5);
                         dc.DrawLine(penSD, x, HeightY - 5, x, HeightY + 5);
                         dc.DrawString(label, GuiConfig.Instance.SmallFont, sbSDsel, x - 6, HeightY - 15);
                     }
                     // Setting the image has to happen before the early return, or the picture box
                     // would keep showing the previous bitmap.
                     pictureBox1.Image = pic;
+                    sbSD.Dispose(); sbSDsel.Dispose(); penSD.Dispose(); penSmall.Dispose();
                     return;
                 }
 
@@ -161,6 +161,7 @@ namespace QuareTix.PV.Main.GUI
                 }
 
                 pictureBox1.Image = pic;
+                sbSD.Dispose(); sbSDsel.Dispose(); penSD.Dispose(); penSmall.Dispose();
             }
         }
 
@@ -183,11 +184,11 @@ namespace QuareTix.PV.Main.GUI
                     dc.DrawLine(ColorsPV.Instance.PenYellow, StartX, HeightY, BalkenEnde, HeightY);
 
                 Double RMin = 0;
-                // Unlike Paint4Zones, there is no zero check: if both Wert and MaxDim are 0, range
-                // is 0 and skalar becomes infinite or NaN before it is converted to float.
+                // If both Wert and MaxDim are 0, range is 0 and skalar is set to 0, so all
+                // positions fall on StartX.
                 Double RMax = Math.Max(Wert, MaxDim) * 1.1;
                 Double range = RMax - RMin;
-                Double skalar = (BalkenEnde - StartX) / range;
+                Double skalar = range != 0 ? (BalkenEnde - StartX) / range : 0;
                 float MinX = Convert.ToSingle((MinDim - RMin) * skalar + StartX);
                 float MaxX = Convert.ToSingle((MaxDim - RMin) * skalar + StartX);
 
@@ -216,6 +217,7 @@ namespace QuareTix.PV.Main.GUI
                 dc.DrawLine(penSD, WertX, HeightY - 5, WertX, HeightY + 5);
                 dc.DrawString(label, GuiConfig.Instance.SmallFont, sbSDsel, WertX - 6, HeightY - 15);
                 pictureBox1.Image = pic;
+                sbSD.Dispose(); sbSDsel.Dispose(); penSD.Dispose(); penSmall.Dispose();
             }
         }
 
@@ -239,7 +241,7 @@ namespace QuareTix.PV.Main.GUI
                 Double RRange = Math.Max(Wert, MinDim) * 1.3;
                 Double RMin = 0;
                 Double RMax = RRange-RMin;
-                Double skalar = (BalkenEnde - StartX) / RMax;
+                Double skalar = RMax != 0 ? (BalkenEnde - StartX) / RMax : 0;
                 // Converts the label's pixel width back into value units, so maxValue is where the
                 // label's right end would sit on the scale.
                 Double maxValue = Math.Max(Wert, MinDim) + TextRenderer.MeasureText(wertInfo, this.Font).Width / skalar;
@@ -262,7 +264,7 @@ namespace QuareTix.PV.Main.GUI
                 // With a zero minimum the whole bar is drawn grey over the red/yellow and green
                 // lines, so no zone colours remain visible.
                 if (MinDim == 0) {
-                    using (Pen greyPen = new Pen(new SolidBrush(ColorsPV.Instance.SeperatorInMainform))) { 
+                    using (Pen greyPen = new Pen(ColorsPV.Instance.SeperatorInMainform)) { 
                         greyPen.Width = 3;
                         dc.DrawLine(greyPen, StartX, HeightY, BalkenEnde, HeightY);
                     }
@@ -288,6 +290,7 @@ namespace QuareTix.PV.Main.GUI
                 dc.DrawLine(penSD, WertX, HeightY - 5, WertX, HeightY + 5);
                 dc.DrawString(label, GuiConfig.Instance.SmallFont, sbSDsel, WertX - 6, HeightY - 15);
                 pictureBox1.Image = pic;
+                sbSD.Dispose(); sbSDsel.Dispose(); penSD.Dispose(); penSmall.Dispose();
             }
         }
     }
