@@ -64,7 +64,7 @@ namespace QuareTix.PV.Main.GUI
                     {
                         // Colour index runs 0..255: the maximum maps to exactly 255, and a flat
                         // series (range 0) gets index 0 so nothing divides by zero.
-                        int valcol = valnorm > 0 ? (int)((val[i][j] - minval) / valnorm * 255) : 0;
+                        int valcol = valnorm > 0 && !double.IsNaN(val[i][j]) ? (int)((val[i][j] - minval) / valnorm * 255) : 0;
                         double x = (borderx + i * cw);
                         double y = (bordery + j * ch);
 
@@ -102,11 +102,17 @@ namespace QuareTix.PV.Main.GUI
                         g.FillRectangle(c[i], w - borderzright + 20, bordery + (255 - i) / count2 * h2, 20, h2);
                         // Values are in joules; dividing by 3600 and 1000 gives kWh, e.g.
                         // 7,200,000 J labels as 2.0.
-                        double rounded = ((minval + (valnorm) / 256d * i) / 3600 / 1000);
+                        double rounded = ((minval + (valnorm) / 255d * i) / 3600 / 1000);
                         g.DrawString((Math.Round(rounded, 1)).ToString(), fontaxis, brushaxis, w - borderzright + 45, bordery + (255 - i) / count2 * h2);
                     }
                 }
+                penaxis.Dispose();
+                brushaxis.Dispose();
+                fontaxis.Dispose();
             }
+
+            foreach (Brush br in c)
+                br.Dispose();
 
             return img;
         }
