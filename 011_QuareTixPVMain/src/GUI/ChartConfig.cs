@@ -59,17 +59,15 @@ namespace QuareTix.PV.Main.GUI
                 // Font objects are immutable, so a size change needs a new Font built from the
                 // current name and size.
                 chart.Axis.X.Labels.Font = new Font(chart.Axis.X.Labels.Font.Name, chart.Axis.X.Labels.Font.Size - 1);
-                // The Y font is built after the X font has already been changed, so it takes the
-                // new X size minus one more. With X and Y at 8, X becomes 7 and Y becomes 6.
-                chart.Axis.Y.Labels.Font = new Font(chart.Axis.X.Labels.Font.Name, chart.Axis.X.Labels.Font.Size - 1);
+                // The Y font is built from its own current size, so with X and Y at 8 both become 7.
+                chart.Axis.Y.Labels.Font = new Font(chart.Axis.Y.Labels.Font.Name, chart.Axis.Y.Labels.Font.Size - 1);
             }
             else if (diagramm.Data.Columns.Count <= 28 && chart.Axis.X.Labels.Font.Size < chart.Font.Size &&
                      chart.Axis.Y.Labels.Font.Size < chart.Font.Size)
             {
                 chart.Axis.X.Labels.Font = new Font(chart.Axis.X.Labels.Font.Name, chart.Axis.X.Labels.Font.Size + 1);
-                // This reads the X font after it has grown, so with X and Y at 7, X becomes 8 and
-                // Y becomes 9.
-                chart.Axis.Y.Labels.Font = new Font(chart.Axis.X.Labels.Font.Name, chart.Axis.X.Labels.Font.Size + 1);
+                // This reads the Y font's own size, so with X and Y at 7 both become 8.
+                chart.Axis.Y.Labels.Font = new Font(chart.Axis.Y.Labels.Font.Name, chart.Axis.Y.Labels.Font.Size + 1);
             }
 
            
