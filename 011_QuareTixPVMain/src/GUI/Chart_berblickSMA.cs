@@ -45,7 +45,10 @@ namespace QuareTix.PV.Main.GUI
                 {
                     chart1.SaveImage(ms, ChartImageFormat.Bmp);
                     //--------------------------------------------------------------------------------
-                    Clipboard.SetImage(new Bitmap(ms));
+                    using (Bitmap bmp = new Bitmap(ms))
+                    {
+                        Clipboard.SetImage(bmp);
+                    }
                 }
             }
         }
