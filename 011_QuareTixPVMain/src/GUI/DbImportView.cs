@@ -31,6 +31,7 @@ namespace QuareTix.PV.Main.GUI
         {
             // The dialog is built with the filter last passed through Filter.
             OpenFileDialog fileDialog = FileDialogFactory.GetOpenFileDialog(_filter);
+            fileDialog.InitialDirectory = _initialDirectory;
             // If the user cancels or closes the dialog, the presenter is not touched and no import
             // runs.
             if (fileDialog.ShowDialog() != DialogResult.OK)
