@@ -345,7 +345,8 @@ namespace QuareTix.PV.Main.GUI
             // box above it.
             if ((aTeilVS.WR.MppListe.Count > 2) || (aTeilVS1.WR.MppListe.Count > 2))
             {
-                ultraGroupBoxFeld2Stränge.Height = ultraGroupBoxFeld2Stränge.Height + 20 * (aTeilVS1.WR.MppListe.Count - 2);
+                if (aTeilVS1.WR.MppListe.Count > 2)
+                    ultraGroupBoxFeld2Stränge.Height = ultraGroupBoxFeld2Stränge.Height + 20 * (aTeilVS1.WR.MppListe.Count - 2);
                 // Feld2's Top comes from the first block when Feld1 grew, so Feld3 follows that
                 // shift as well.
                 ultraGroupBoxFeld3Stränge.Top = ultraGroupBoxFeld2Stränge.Top + ultraGroupBoxFeld2Stränge.Height + 4;
@@ -354,7 +355,8 @@ namespace QuareTix.PV.Main.GUI
                 labelKenngrößeFeld3.Top = ultraGroupBoxFeld3Stränge.Top + ultraGroupBoxFeld3Stränge.Height - 10;
                 pictureBoxInfoFeld2.Top = ultraGroupBoxFeld2Stränge.Top + ultraGroupBoxFeld2Stränge.Height / 2 - 10;
                 pictureBoxInfoFeld3.Top = ultraGroupBoxFeld3Stränge.Top + ultraGroupBoxFeld3Stränge.Height / 2 - 10;
-                labelKenngrößeFeld2.Left = ultraGroupBoxFeld2Stränge.Left + ultraGroupBoxFeld2Stränge.Width - 3 * (aTeilVS1.WR.MppListe.Count - 3);
+                if (aTeilVS1.WR.MppListe.Count > 2)
+                    labelKenngrößeFeld2.Left = ultraGroupBoxFeld2Stränge.Left + ultraGroupBoxFeld2Stränge.Width - 3 * (aTeilVS1.WR.MppListe.Count - 3);
 
             }
             // Feld3 only grows in place here. Its Top was already set by the blocks above.
