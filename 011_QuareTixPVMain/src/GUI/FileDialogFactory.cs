@@ -33,7 +33,7 @@ namespace QuareTix.PV.Main.GUI {
             var extension = Path.GetExtension(file_name);
             // The extension is matched as a substring of the whole filter text, so any extension
             // appearing anywhere in it passes.
-            if (!open_dialog.Filter.Contains(extension)) {
+            if (open_dialog.Filter.IndexOf(extension, StringComparison.OrdinalIgnoreCase) < 0) {
                 // Cancelling keeps the dialog open so the user can pick another file.
                 e.Cancel = true;
                 MessageBox.Show(Resources.RS_DieDateiKannNichtInDieserProgammversionGeladenWerden);
