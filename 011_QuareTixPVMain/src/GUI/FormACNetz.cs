@@ -51,7 +51,7 @@ namespace QuareTix.PV.Main.GUI
 
             foreach (KeyValuePair<int, double> item in this.voltageItems)
             {
-                this.cmbFrequency.Items.Add(item.Value + "Hz");
+                this.cmbFrequency.Items.Add(item.Value + "V");
             }
 
             // Clearing the items resets the selection, so the index captured before the clear is
