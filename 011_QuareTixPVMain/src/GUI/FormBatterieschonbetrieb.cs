@@ -124,14 +124,14 @@ namespace QuareTix.PV.Main.GUI
                 // Example: start 600 and end 610 gives 600 > 595 and 600 < 625, so the start
                 // becomes 595 (09:55).
                 if (combiTimeMin > (otherTimeMin - MaskIncrement) && combiTimeMin < (otherTimeMin + MaskIncrement))
-                    combiTimeMin = (otherTimeMin - MaskIncrement);
+                    combiTimeMin = Math.Max(otherTimeMin - MaskIncrement, 0);
             }
             else
             {
                 // Example: end 610 and start 600 gives 600 > 595 and 600 < 625, so the end becomes
                 // 615 (10:15).
                 if (otherTimeMin > (combiTimeMin - MaskIncrement) && otherTimeMin < (combiTimeMin + MaskIncrement))
-                    combiTimeMin = (otherTimeMin + MaskIncrement);
+                    combiTimeMin = Math.Min(otherTimeMin + MaskIncrement, (24 * 60) - 1);
             }
 
             int hh = combiTimeMin / 60;
@@ -160,6 +160,7 @@ namespace QuareTix.PV.Main.GUI
             ClusterModel a = new ClusterModel();
             ModelfromControls(a);
             a.BattWechselrichter.RestoreTimeSettingsToDefault();
+            DataModelToControls(a);
         }
 
         private void btnClose_Click(object sender, EventArgs e)
@@ -187,12 +188,9 @@ namespace QuareTix.PV.Main.GUI
 
         private void BindDataToControls(ClusterModel a)
         {
-			ltValueStufe1.DataBindings.Add(new Binding("Value", a.BattWechselrichter.SocStufe1, ""));
-			ltValueStufe2.DataBindings.Add(new Binding("Value", a.BattWechselrichter.SocStufe2, ""));
-			ltValueStufe3.DataBindings.Add(new Binding("Value", a.BattWechselrichter.SocStufe3, ""));
-			ltValueStufe1.DataBindings.Add(new Binding("Value", a.BattWechselrichter.SocStufe1, ""));
-			ltValueStufe2.DataBindings.Add(new Binding("Value", a.BattWechselrichter.SocStufe2, ""));
-			ltValueStufe3.DataBindings.Add(new Binding("Value", a.BattWechselrichter.SocStufe3, ""));
+			ltValueStufe1.DataBindings.Add(new Binding("Value", a.BattWechselrichter.SocStufe1, "Value", false, DataSourceUpdateMode.Never));
+			ltValueStufe2.DataBindings.Add(new Binding("Value", a.BattWechselrichter.SocStufe2, "Value", false, DataSourceUpdateMode.Never));
+			ltValueStufe3.DataBindings.Add(new Binding("Value", a.BattWechselrichter.SocStufe3, "Value", false, DataSourceUpdateMode.Never));
 		}
 
         private void maskedEditTime1Stufe1_Leave(object sender, EventArgs e)

@@ -1,0 +1,54 @@
+using System.Linq;
+using System.Windows.Forms;
+using QuareTix.PV.Main.GUI;
+using Xunit;
+
+namespace QuareTix.PV.Main.Pages.Tests
+{
+    /// <summary>
+    /// The battery dialogs the off-grid cluster panel (battery protection times, FormBatterieschonbetrieb) and the
+    /// battery system page (charge strategy, FormLadestrategieBatterie) open on the project's model, typed into as a user does.
+    /// </summary>
+    [Collection("program")]
+    public class BatteryDialogTests
+    {
+        /// <summary>An end typed less than 15 minutes after a start of 23:45 is kept within the day (23:59) and taken with OK.</summary>
+        [Fact]
+        public void ProtectionEndJustBeforeMidnightStaysInTheDay()
+        {
+            ModelClass m = ProgramEnvironment.Model();
+            // The times as a project file brings them.
+            var times = m.Clusterkonfiguration.Clusters[0].BattWechselrichter;
+            times.Time1Stufe1.Value = "08:00";
+            times.Time2Stufe1.Value = "18:00";
+            times.Time1Stufe2.Value = "20:00";
+            times.Time2Stufe2.Value = "06:00";
+            using (var form = new FormBatterieschonbetrieb(m.Clusterkonfiguration, 0))
+            {
+                form.Show();
+                Control end = form.Controls.Find("maskedEditTime2Stufe1", true).Single();
+
+                Type(form, form.Controls.Find("maskedEditTime1Stufe1", true).Single(), "2345");
+                Type(form, end, "2350");
+                ((Button)form.Controls.Find("btnOk", true).Single()).PerformClick();
+
+                Assert.Equal("23:59", end.Text);
+                Assert.Equal("23:59", times.Time2Stufe1.Value);
+            }
+        }
+
+        /// <summary>Types the digits into the editor and leaves it by Tab.</summary>
+        private static void Type(Form form, Control editor, string digits)
+        {
+            editor.Focus();
+            ((TextBoxBase)editor).SelectAll();
+            XWindows.Type(editor.Handle, digits);
+            for (int i = 0; i < 10; i++)
+            {
+                System.Threading.Thread.Sleep(50);
+                Application.DoEvents();
+            }
+            Assert.True(form.SelectNextControl(editor, true, true, true, true));
+        }
+    }
+}
