@@ -60,6 +60,7 @@ namespace QuareTix.PV.Main.GUI
       // label.
       var error = new FormErrorMessage(this.ExceptionReport, this.Text + @" - " + QuareTix.PV.Main.Properties.Resources.RS_Fehler);
       error.ShowDialog();
+      error.Dispose();
     }
 
     private void Richtextbox1_Enter(object sender, EventArgs e)
