@@ -69,7 +69,7 @@ namespace QuareTix.PV.Main.GUI
 				// With one area the first two rows are reused for sizing and efficiency, so their
 				// captions are copied from the hidden rows with the leading digit renumbered from
 				// 4 and 6 to 1 and 2.
-				labelAnz.Text = labelDimPfk.Text.Replace('4', '1');
+				labelAnz.Text = new System.Text.RegularExpressions.Regex("4").Replace(labelDimPfk.Text, "1", 1);
 				labelReine.Text = labelWirkg.Text.Replace('6', '2');
 				label100.Visible = false;
 				labelDimPfk.Visible = false;
@@ -103,7 +103,11 @@ namespace QuareTix.PV.Main.GUI
 					graph.FillRectangle(brushBar, 5, 1, Convert.ToInt32(a*(b.Width - 6)), b.Height - 2);
 					graph.DrawString(string.Format("{0} %", a), GuiConfig.Instance.SmallFont, brushFont,
 						new PointF(35, 2));
+					penBorder.Dispose();
+					brushBorder.Dispose();
+					brushBar.Dispose();
 				}
+				brushFont.Dispose();
 			}
 			// Assigning a new bitmap replaces the previous image without disposing it.
 			b.Image = myBitmap;
