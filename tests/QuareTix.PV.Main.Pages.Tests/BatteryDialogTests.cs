@@ -37,6 +37,23 @@ namespace QuareTix.PV.Main.Pages.Tests
             }
         }
 
+        [Fact]
+        public void ChargeStrategyDefaultsReplaceTheTypedMinimumCharge()
+        {
+            ModelClass m = ProgramEnvironment.Model();
+            using (var form = new FormLadestrategieBatterie(m.BatterySystem))
+            {
+                form.Show();
+                Control socMin = form.Controls.Find("numSocMin", true).Single();
+
+                Type(form, socMin, "5");
+                Assert.Equal(5.0, ((Infragistics.Win.UltraWinEditors.UltraNumericEditor)socMin).Value);
+                ((Button)form.Controls.Find("buttonDefaults", true).Single()).PerformClick();
+
+                Assert.Equal(ValueForGUIFactory.GenerateValueForGUI<double>(GUIValueIds.SocMin).ValueGui, ((Infragistics.Win.UltraWinEditors.UltraNumericEditor)socMin).Value);
+            }
+        }
+
         /// <summary>Types the digits into the editor and leaves it by Tab.</summary>
         private static void Type(Form form, Control editor, string digits)
         {

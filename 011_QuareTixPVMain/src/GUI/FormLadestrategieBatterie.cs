@@ -116,7 +116,7 @@ private void buttonDefaults_Click(object sender, EventArgs e)
             BatterySystemModel model = new BatterySystemModel();
             SyncModel(model);
             BatterySystemController.UpdateConfigByChemistry(model);
-            
+            LoadModel(model);
             
         }
         #endregion
