@@ -151,7 +151,7 @@ namespace QuareTix.PV.Main.GUI
         {
             gridItems.DisplayLayout.Override.CellClickAction = Infragistics.Win.UltraWinGrid.CellClickAction.EditAndSelectText;
             gridItems.DisplayLayout.Override.AllowUpdate = Infragistics.Win.DefaultableBoolean.True;
-            gridItems.DisplayLayout.Bands[0].Columns[0].CellActivation = Activation.AllowEdit;
+            gridItems.DisplayLayout.Bands[0].Columns[columnIndex].CellActivation = Activation.AllowEdit;
 
             gridItems.DisplayLayout.Bands[0].Columns[columnIndex].CellDisplayStyle = Infragistics.Win.UltraWinGrid.CellDisplayStyle.Default;
         }
@@ -675,7 +675,7 @@ namespace QuareTix.PV.Main.GUI
             }
             finally
             {
-                System.Windows.Forms.Cursor.Current = ColorsPV.Instance.GardazoWaitCursor;
+                System.Windows.Forms.Cursor.Current = System.Windows.Forms.Cursors.Default;
             }
         }
 
