@@ -254,15 +254,15 @@ namespace QuareTix.PV.Main.GUI
         }
 
         /// <summary>
-        /// Turns on editing for the whole grid. The edit activation is always set on column 0,
-        /// while the display style is set on columnIndex.
+        /// Turns on editing for the whole grid. The edit activation and the display style are
+        /// set on columnIndex.
         /// </summary>
         public void SetGridColumnEditor(int columnIndex)
         {
             ultraGridProperties.DisplayLayout.Override.CellClickAction = Infragistics.Win.UltraWinGrid.CellClickAction.EditAndSelectText;
             ultraGridProperties.DisplayLayout.Override.AllowUpdate = Infragistics.Win.DefaultableBoolean.True;
-            // Column 0 gets AllowEdit whatever columnIndex is passed.
-            ultraGridProperties.DisplayLayout.Bands[0].Columns[0].CellActivation = Infragistics.Win.UltraWinGrid.Activation.AllowEdit;
+            // The column at columnIndex gets AllowEdit.
+            ultraGridProperties.DisplayLayout.Bands[0].Columns[columnIndex].CellActivation = Infragistics.Win.UltraWinGrid.Activation.AllowEdit;
             ultraGridProperties.DisplayLayout.Bands[0].Columns[columnIndex].CellDisplayStyle = Infragistics.Win.UltraWinGrid.CellDisplayStyle.Default;
         }
 
