@@ -782,7 +782,6 @@ namespace QuareTix.PV.Main.GUI
                 }
                 if (IniObj.Instance.ResetDb)
                 {
-                    try
                     {
                         if (MessageBox.Show(Resources.RS_DatenbankSpeichernVorZurücksetzen,
                             ProgramInfo.ProgrammNameVersionRelease,
@@ -792,19 +791,20 @@ namespace QuareTix.PV.Main.GUI
                             Presenter.SaveDb();
                         }
                     }
-                    finally
                     {
-                        // The user database file is deleted even if SaveDb or the message box
-                        // throws, because the reset request must take effect once closing goes
-                        // ahead.
+                        // The user database file is deleted once the optional save has completed,
+                        // because the reset request must take effect once closing goes ahead.
                         File.Delete(ConfigInfo.DbUserPath);
                     }
                 }
             }
-            // Both reset flags are cleared on every path that gets this far, including a cancelled
-            // close. A reset is therefore dropped if the user cancels closing.
-            IniObj.Instance.ResetIni = false;
-            IniObj.Instance.ResetDb = false;
+            // Both reset flags are cleared only when closing goes ahead, so a cancelled close keeps
+            // a requested reset.
+            if (!eventArgs.Cancel)
+            {
+                IniObj.Instance.ResetIni = false;
+                IniObj.Instance.ResetDb = false;
+            }
         }
 
         /// <summary>
@@ -918,7 +918,7 @@ namespace QuareTix.PV.Main.GUI
 			m_ProgramGUIConfig.FensterMax = WindowState == FormWindowState.Maximized;
 
 			// Fenstergröße nur im normalen Zustand vermerken
-			if (!m_ProgramGUIConfig.FensterMax)
+			if (WindowState == FormWindowState.Normal)
 			{
 				m_ProgramGUIConfig.FensterGroesseX = Size.Width;
 				m_ProgramGUIConfig.FensterGroesseY = Size.Height;
