@@ -264,15 +264,15 @@ namespace QuareTix.PV.Main.GUI {
 		}
 
 		/// <summary>
-		/// Opens the grid for editing, although the designer sets it read-only. Column 0 gets edit
-		/// activation. The given column gets its default display style back, and InitializeLayout
+		/// Opens the grid for editing, although the designer sets it read-only. The given column gets edit
+		/// activation and its default display style back, and InitializeLayout
 		/// had set it to plain text.
 		/// </summary>
 		public void SetGridColumnEditor(int columnIndex) {
 			GridGridBetreiber.DisplayLayout.Override.CellClickAction = Infragistics.Win.UltraWinGrid.CellClickAction.EditAndSelectText;
 			GridGridBetreiber.DisplayLayout.Override.AllowUpdate = DefaultableBoolean.True;
 
-			GridGridBetreiber.DisplayLayout.Bands[0].Columns[0].CellActivation = Activation.AllowEdit;
+			GridGridBetreiber.DisplayLayout.Bands[0].Columns[columnIndex].CellActivation = Activation.AllowEdit;
 			GridGridBetreiber.DisplayLayout.Bands[0].Columns[columnIndex].CellDisplayStyle = CellDisplayStyle.Default;
 		}
 
