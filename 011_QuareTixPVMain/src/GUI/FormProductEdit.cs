@@ -20,6 +20,8 @@ namespace QuareTix.PV.Main.GUI
     {
         private IEnumerable<Control> allControls;
 
+        private UltraTreeNode lastSelectedNode;
+
         /// <summary>
         /// Initializes a new instance of the <see cref="FormProductEdit"/> class.
         /// </summary>
@@ -320,12 +322,19 @@ namespace QuareTix.PV.Main.GUI
                 return;
             }
 
-            // Any empty numeric editor cancels the section change, so the user cannot leave a
-            // panel with a blank number.
+            // Any empty numeric editor puts the selection back on the current section, so the
+            // user cannot leave a panel with a blank number.
             if (this.CheckErrorControl())
             {
+                if (this.lastSelectedNode != null && this.lastSelectedNode != e.NewSelections[0])
+                {
+                    this.lastSelectedNode.Selected = true;
+                }
+
                 return;
             }
+
+            this.lastSelectedNode = e.NewSelections[0];
 
             // The node tag holds the Id set in CreateTreeViewItem; only the first selected node is
             // used.
