@@ -60,6 +60,12 @@ namespace QuareTix.PV.Main.Database.Tests
             }
         }
 
+        private sealed class TariffList : IDbEditView<ListableItemViewModel>
+        {
+            public ListableItemViewModel ViewModel { get; set; }
+            public void Initialize() { }
+        }
+
         /// <summary>Plays the user in the window of type TWindow, then closes what is open.</summary>
         private static Timer PlayUser<TWindow>(Action<Form> use)
         {
@@ -103,6 +109,38 @@ namespace QuareTix.PV.Main.Database.Tests
             }
 
             Assert.Equal(new[] { true }, shown);
+        }
+
+        /// <summary>Pressing add twice on a tariff's empty consumption table gives one new row, the second press going back to it.</summary>
+        [Fact]
+        public void FeedInTariffAddPressedTwiceGivesOneBlankRow()
+        {
+            var canada = new Guid(DefaultTariffs.CANADA);
+            ConfigInfo.ConfigDir = folder;
+            File.WriteAllText(Path.Combine(folder, Properties.Resources.RS_CountrycodesDeu), "CAN Canada\n");
+            int rows = -1;
+            using (var context = IoCFactory.Resolve<PvDbContext>())
+            {
+                var country = Country.CreateCountry(canada, DateTime.Now);
+                country.Name = "Canada";
+                context.CountrySet.AddObject(country);
+                context.SaveChanges();
+                var service = new TariffService(context) { IsDemandTarif = false, TranslatedCountries = new Dictionary<Guid, string> { { canada, "Canada" } } };
+                var tariffs = new TariffList();
+                new DbListableItemPresenter<ProductionTariffViewModel>(tariffs, new PVDBViewLoader(), service, new DbListableItemPresenterConfiguration(), Guid.Empty).Initialize();
+                using (PlayUser<GUI.FormProductionTariff>(window =>
+                {
+                    var add = (Button)window.Controls.Find("buttonAddConsumption", true)[0];
+                    add.PerformClick();
+                    add.PerformClick();
+                    rows = ((DataGridView)window.Controls.Find("dataGridViewConsumption", true)[0]).Rows.Count;
+                }))
+                {
+                    tariffs.ViewModel.NewItem.Execute(null);
+                }
+            }
+
+            Assert.Equal(1, rows);
         }
     }
 }

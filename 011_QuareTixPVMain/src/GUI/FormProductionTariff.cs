@@ -395,10 +395,10 @@ namespace QuareTix.PV.Main.GUI
             // is that pressing the add button again on an untouched new row only jumps back to it
             // instead of stacking more blank rows. The same three values are compared in both
             // halves, so edit both halves together.
-            if ( bindingList.Count == 0 || (bindingList.Last ( ).Range != 0.0
+            if ( bindingList.Count == 0 || ((bindingList.Last ( ).Range != 0.0
                                             || bindingList.Last ( ).Key != 0.0
-                                            || bindingList.Last ( ).Value != 00.0
-                                            || (bindingList.Last ( ).Range != 100.0
+                                            || bindingList.Last ( ).Value != 00.0)
+                                            && (bindingList.Last ( ).Range != 100.0
                                                 || bindingList.Last ( ).Key != 0.0
                                                 || bindingList.Last ( ).Value != 0.0
                 )))
@@ -453,6 +453,7 @@ namespace QuareTix.PV.Main.GUI
             this.currentColumnEdited = (sender as DataGridView).CurrentCellAddress.X;
             // The editing TextBox is the sender inside DataGrid_KeyPress, which reads its Text and
             // SelectionLength.
+            e.Control.KeyPress -= new KeyPressEventHandler(DataGrid_KeyPress);
             e.Control.KeyPress += new KeyPressEventHandler(DataGrid_KeyPress);
         }
 
