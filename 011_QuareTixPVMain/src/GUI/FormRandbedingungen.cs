@@ -150,25 +150,27 @@ namespace QuareTix.PV.Main.GUI {
             _balkenDimFaktor.From = verschaltungsGrenzen.AbsMinDimFaktor.MinGui;
             _balkenDimFaktor.To = verschaltungsGrenzen.AbsMaxDimFaktor.MaxGui;
 
+            var absMin = verschaltungsGrenzen.AbsMinDimFaktor.ValueGui;
+            var absMax = verschaltungsGrenzen.AbsMaxDimFaktor.ValueGui;
             // Only in manual mode are the absolute outer values pulled back into range. In
             // calculate mode they are shown as they come, and the bar is locked.
             if (!check_DimFaktorBerechnen.Checked)
             {
-                if (verschaltungsGrenzen.AbsMinDimFaktor.ValueGui < verschaltungsGrenzen.AbsMinDimFaktor.MinGui)
+                if (absMin < verschaltungsGrenzen.AbsMinDimFaktor.MinGui)
                 {
-                    // Clamping writes back into the container it was given. When called from the
-                    // recalculation, that is the temporary copy.
-                    verschaltungsGrenzen.AbsMinDimFaktor.ValueGui = verschaltungsGrenzen.AbsMinDimFaktor.MinGui;
+                    // Clamping only changes the shown values; the container it was given stays
+                    // as it is.
+                    absMin = verschaltungsGrenzen.AbsMinDimFaktor.MinGui;
                 }
-                if (verschaltungsGrenzen.AbsMaxDimFaktor.ValueGui > verschaltungsGrenzen.AbsMaxDimFaktor.MaxGui)
+                if (absMax > verschaltungsGrenzen.AbsMaxDimFaktor.MaxGui)
                 {
-                    verschaltungsGrenzen.AbsMaxDimFaktor.ValueGui = verschaltungsGrenzen.AbsMaxDimFaktor.MaxGui;
+                    absMax = verschaltungsGrenzen.AbsMaxDimFaktor.MaxGui;
                 }
             }
-            _balkenDimFaktor.AbsMin = verschaltungsGrenzen.AbsMinDimFaktor.ValueGui;
+            _balkenDimFaktor.AbsMin = absMin;
             _balkenDimFaktor.RelMin = verschaltungsGrenzen.RelMinDimFaktor.ValueGui;
             _balkenDimFaktor.RelMax = verschaltungsGrenzen.RelMaxDimFaktor.ValueGui;
-            _balkenDimFaktor.AbsMax = verschaltungsGrenzen.AbsMaxDimFaktor.ValueGui;
+            _balkenDimFaktor.AbsMax = absMax;
             // A calculated sizing factor cannot be edited by hand, so the bar is read-only while
             // the box is ticked.
             _balkenDimFaktor.IsEnabled = !check_DimFaktorBerechnen.Checked;
@@ -183,6 +185,7 @@ namespace QuareTix.PV.Main.GUI {
         private void Randbedingungen_Anzeigen(VerschaltungsGrenzen verschaltungsGrenzen)
         {
             check_Schieflast.Checked = verschaltungsGrenzen.IstSchieflast;
+            num_Schieflast.Enabled = check_Schieflast.Checked;
             num_Schieflast.Value = verschaltungsGrenzen.Schieflast.Value;
             
             _gMinMppU.Value1 = verschaltungsGrenzen.GMinMppU.Value;
