@@ -138,6 +138,10 @@ namespace QuareTix.PV.Main.GUI
             // Resolves the picture path. An empty path clears the image. An existing file is
             // loaded as is. A relative path that does not exist is retried against the
             // executable's folder. Any other path clears the image.
+            var previousImage = upbPhoto.Image as IDisposable;
+            upbPhoto.Image = null;
+            if (previousImage != null)
+                previousImage.Dispose();
             if (string.IsNullOrEmpty(m_strPhotoFile))
             {
                 upbPhoto.Image = null;
@@ -168,8 +172,17 @@ namespace QuareTix.PV.Main.GUI
 
         private void LoadPhotoIntern(string photo)
         {
-            var bitmap = new System.Drawing.Bitmap(photo);
-            upbPhoto.Image = bitmap;
+            try
+            {
+                using (var source = new System.Drawing.Bitmap(photo))
+                {
+                    upbPhoto.Image = new System.Drawing.Bitmap(source);
+                }
+            }
+            catch (ArgumentException)
+            {
+                upbPhoto.Image = null;
+            }
         }
 
         #endregion Method LoadPhoto
@@ -346,7 +359,7 @@ namespace QuareTix.PV.Main.GUI
                 // A path with no extension gives an empty string. The extension is matched as a
                 // substring of the image filter resource text.
                 string pathEnding = Path.GetExtension(path) ?? "";
-                if (Properties.Resources.RS_BildDateienBMP.Contains(pathEnding))
+                if (pathEnding.Length > 0 && Properties.Resources.RS_BildDateienBMP.Contains(pathEnding))
                 {
                     m_strPhotoFile = path;
                     LoadPhoto();
@@ -367,7 +380,7 @@ namespace QuareTix.PV.Main.GUI
                 foreach (string path in pathArray)
                 {
                     string pathEnding = Path.GetExtension(path) ?? "";
-                    if (Properties.Resources.RS_BildDateienBMP.Contains(pathEnding))
+                    if (pathEnding.Length > 0 && Properties.Resources.RS_BildDateienBMP.Contains(pathEnding))
                     {
                         e.Effect = DragDropEffects.Copy;
                         break;
@@ -383,6 +396,10 @@ namespace QuareTix.PV.Main.GUI
             if (disposing && (components != null))
             {
                 components.Dispose();
+            }
+            if (disposing && upbPhoto != null && upbPhoto.Image is IDisposable)
+            {
+                ((IDisposable)upbPhoto.Image).Dispose();
             }
             base.Dispose(disposing);
         }
