@@ -35,17 +35,18 @@ namespace QuareTix.PV.Main.GUI
 			// Min is only the negation of max, so exactly one of the two radio buttons is checked.
 			rbMinBelegen.Checked = !vk.IsMaxBelegen;
 
+			var anzahlWRTypen = vk.AnzahlWRTypen.Value;
 			foreach (object nWRTypeItem in nudSameTypesCount.Items)
 			{
-				// A count of 3 is shown as 2, and the passed object is changed as well. In the
+				// A count of 3 is shown as 2; the passed object is not changed. In the
 				// constructor this is the model's own object.
-				if (vk.AnzahlWRTypen.Value == 3)
+				if (anzahlWRTypen == 3)
 				{
-					vk.AnzahlWRTypen.Value = 2;
+					anzahlWRTypen = 2;
 				}
 
 				// If no item matches, the previous selection stays as it was.
-				if (Convert.ToInt32(nWRTypeItem) == vk.AnzahlWRTypen.Value)
+				if (Convert.ToInt32(nWRTypeItem) == anzahlWRTypen)
 				{
 					nudSameTypesCount.SelectedItem = nWRTypeItem;
 					break;
