@@ -213,7 +213,10 @@ namespace QuareTix.PV.Main.GUI
             // ValidierungStrom.
             Image image = new InverterValidation(wrObj, _moduleAreaList.AreaList(wrObj.ConnectedModulAreaIDs)).PaintDimensionierungsfaktor(_pictureBoxDimensioningFactor.Width, _pictureBoxDimensioningFactor.Height, false);
 
+            Image oldImage = _pictureBoxDimensioningFactor.Image;
             _pictureBoxDimensioningFactor.Image = image;
+            if (oldImage != null && !ReferenceEquals(oldImage, image))
+                oldImage.Dispose();
         }
 
         /// <summary>
@@ -236,7 +239,10 @@ namespace QuareTix.PV.Main.GUI
         {
             ModuleAreaList moduleAreaList = _moduleAreaList.AreaList(wrObj.ConnectedModulAreaIDs);
             InverterValidation i = new InverterValidation(wrObj, moduleAreaList);
+            Image oldImage = _pictureBoxElectricity.Image;
             _pictureBoxElectricity.Image = i.PaintStrom(_pictureBoxElectricity.Width, _pictureBoxElectricity.Height, false);
+            if (oldImage != null && !ReferenceEquals(oldImage, _pictureBoxElectricity.Image))
+                oldImage.Dispose();
         }
 
         #endregion
@@ -299,8 +305,11 @@ namespace QuareTix.PV.Main.GUI
         private void setMpp_PruefungControl(MppPruefungDTO a)
         {
             // The previous tracker control is removed before a new one is added, so only the
-            // current tracker is shown. The removed control is not disposed here.
+            // current tracker is shown. The removed control is disposed here.
+            List<Control> oldControls = _panelLowestLevel.Controls.Cast<Control>().ToList();
             _panelLowestLevel.Controls.Clear();
+            foreach (Control oldControl in oldControls)
+                oldControl.Dispose();
             PruefungMPP m = new PruefungMPP(a);
             _panelLowestLevel.Controls.Add(m);
         }
