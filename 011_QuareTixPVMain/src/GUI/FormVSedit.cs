@@ -157,9 +157,10 @@ namespace QuareTix.PV.Main.GUI
                 // The label is centred by half the measured text size, e.g. a 30 px cell and 8 px
                 // wide text start the string at X + 11.
                 SizeF size = e.Graphics.MeasureString(MesserCellText, GuiConfig.Instance.SmallFont);
+                using (Brush textBrush = new SolidBrush(ColorsPV.Instance.Hints))
                 e.Graphics.DrawString(MesserCellText,
                                       GuiConfig.Instance.SmallFont,
-                                      new SolidBrush(ColorsPV.Instance.Hints), new Point(e.CellBounds.X +
+                                      textBrush, new Point(e.CellBounds.X +
                                                                        Convert.ToInt32(e.CellBounds.Width/2 -
                                                                                        size.Width/2),
                                                                        e.CellBounds.Y +
@@ -209,9 +210,10 @@ namespace QuareTix.PV.Main.GUI
 
                 
                 SizeF size = e.Graphics.MeasureString(mppCount.ToString(), GuiConfig.Instance.SmallFont);
+                using (Brush textBrush = new SolidBrush(ColorsPV.Instance.Hints))
                 e.Graphics.DrawString(mppCount.ToString(),
                                       GuiConfig.Instance.SmallFont,
-                                      new SolidBrush(ColorsPV.Instance.Hints), new Point(e.CellBounds.X +
+                                      textBrush, new Point(e.CellBounds.X +
                                                                        Convert.ToInt32(e.CellBounds.Width/2 -
                                                                                        size.Width/2),
                                                                        e.CellBounds.Y +
@@ -497,8 +499,13 @@ namespace QuareTix.PV.Main.GUI
         private void FillWechselrichterModuleArea()
         {
             InverterValidation validation = new InverterValidation(_wr, m_modulAreaList);
+            Image oldDimensionierung = pbDimensionierung.Image, oldStrom = pnlInverter.Image;
             pbDimensionierung.Image = validation.PaintDimensionierungsfaktor(pbDimensionierung.Width, pbDimensionierung.Height, true);
             pnlInverter.Image = validation.PaintStrom(pnlInverter.Width, pnlInverter.Height, true);
+            if (oldDimensionierung != null)
+                oldDimensionierung.Dispose();
+            if (oldStrom != null)
+                oldStrom.Dispose();
         }
         /// <summary>
         /// male die Balken für die Lineale an den Rändern der Verschaltungseditor-Tabelle
@@ -561,9 +568,14 @@ namespace QuareTix.PV.Main.GUI
                                         ColorsPV.Instance.BrushRed,
                                         new PointF(xPos - 12, 14));
                 }
+                p.Dispose();
+                brush.Dispose();
             }
 
+            Image oldHorizontal = picVSHLineal.Image;
             picVSHLineal.Image = linealHorizontal;
+            if (oldHorizontal != null)
+                oldHorizontal.Dispose();
         }
 
         private void PaintLinealVertikal()
@@ -592,8 +604,13 @@ namespace QuareTix.PV.Main.GUI
                                         brush,
                                         new PointF(w - 15, end - yPos - 6));
                 }
+                p.Dispose();
+                brush.Dispose();
             }
+            Image oldVertikal = picVSTA.Image;
             picVSTA.Image = linealVertikal;
+            if (oldVertikal != null)
+                oldVertikal.Dispose();
         }
 
         private void DisplayValues()
@@ -636,6 +653,8 @@ namespace QuareTix.PV.Main.GUI
 
         private void setTimerMessBlinken()
         {
+            if (m_blinkTimer != null)
+                m_blinkTimer.Dispose();
             m_blinkTimer = new Timer { Interval = 500 };
             // Every 500 ms the marked cell switches between its saved image and empty, so it
             // blinks.
@@ -643,6 +662,13 @@ namespace QuareTix.PV.Main.GUI
                 m_colorHeaderCellBackup.Value = m_colorHeaderCellBackup.Value == null ? m_colorHeadreValueBackup : null;
 
             m_blinkTimer.Start();
+        }
+
+        protected override void OnFormClosed(FormClosedEventArgs e)
+        {
+            if (m_blinkTimer != null)
+                m_blinkTimer.Dispose();
+            base.OnFormClosed(e);
         }
 
         private void setDesktopMsgbox()
