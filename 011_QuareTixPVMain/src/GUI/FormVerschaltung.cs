@@ -151,7 +151,7 @@ namespace QuareTix.PV.Main.GUI
             // Tolerance goes back to its default on every reset, so a search with changed settings
             // starts from that default.
             _calc.SetDefaultToleranz();
-            DisplayVs(_state);
+            UiAnzeigeKonfiguration();
         }
 
 
@@ -226,7 +226,9 @@ namespace QuareTix.PV.Main.GUI
             {
                 if (sizeBezogenGroupBox.Controls[i] is LinkLabel)
                 {
+                    var link = sizeBezogenGroupBox.Controls[i];
                     sizeBezogenGroupBox.Controls.RemoveAt(i);
+                    link.Dispose();
                 }
             }
         }
