@@ -18,7 +18,8 @@ namespace QuareTix.PV.Main.GUI {
 
       // Selected items get the selection fill, a grey frame inset by one pixel and black text.
       var rc = new Rectangle(Point.Empty, e.Item.Size);
-      e.Graphics.FillRectangle(new SolidBrush(ColorsPV.Instance.Selection), rc);
+      using(var brush = new SolidBrush(ColorsPV.Instance.Selection))
+        e.Graphics.FillRectangle(brush, rc);
       e.Graphics.DrawRectangle(Pens.DimGray, 1, 0, rc.Width - 2, rc.Height - 1);
       e.Item.ForeColor = Color.Black;
     }
