@@ -64,6 +64,10 @@ namespace QuareTix.PV.Main.GUI
 		{
 			//--------------------------------------------------------------------------------
 			chart1.Series.Clear();
+            if (comboBox3.SelectedItem == null)
+            {
+                return;
+            }
             System.Windows.Forms.DataVisualization.Charting.Series series1 = new System.Windows.Forms.DataVisualization.Charting.Series(comboBox3.SelectedItem.ToString());
             //--------------------------------------------------------------------------------
             string name = comboBox3.SelectedItem.ToString();
