@@ -186,8 +186,16 @@ namespace QuareTix.PV.Main.GUI
 
                 // Text auf den Balken zeichnen
                 g.DrawString(string.Format(SR.FingerKalkulation.ObereGrenzebenchme, guete), GuiConfig.Instance.SmallFont, brushblue, new PointF(35, 1));
+
+                pen1.Dispose();
+                brushred.Dispose();
+                brushblack.Dispose();
+                brushblue.Dispose();
             }
+            var oldImage = BarASU.Image as Image;
             BarASU.Image = image;
+            if (oldImage != null && !ReferenceEquals(oldImage, image))
+                oldImage.Dispose();
         }
     }
 }
