@@ -29,12 +29,13 @@ namespace QuareTix.PV.Main.GUI
             {
                 List<string> list = TextCut(label, _span);
                 string translation = str;
-                foreach (var item in list)
+                for (int i = 0; i < list.Count; i++)
                 {
+                    var item = list[i];
                     translation += item;
-                    // IndexOf finds the first equal string. If an earlier piece equals the last
-                    // one, a separator is added after the last piece too.
-                    if (list.IndexOf(item) != list.Count - 1)
+                    // The position in the list decides whether a separator follows, so no
+                    // separator is added after the last piece.
+                    if (i != list.Count - 1)
                         translation = translation + "\n" + str;
                 }
                 return translation;
