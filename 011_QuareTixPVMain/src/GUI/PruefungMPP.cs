@@ -251,11 +251,18 @@ namespace QuareTix.PV.Main.GUI
 
         protected override void Dispose(bool disposing)
         {
-            // components holds only the tooltip; the bar images set on the picture boxes are not
-            // disposed here.
+            // components holds only the tooltip; the bar images set on the picture boxes are
+            // disposed here as well.
             if (disposing && components != null)
             {
                 components.Dispose();
+            }
+            if (disposing)
+            {
+                if (pbUMppMinMax.Image != null) pbUMppMinMax.Image.Dispose();
+                if (pbUQmax.Image != null) pbUQmax.Image.Dispose();
+                if (pbIdcMax.Image != null) pbIdcMax.Image.Dispose();
+                if (pbLeistung.Image != null) pbLeistung.Image.Dispose();
             }
             base.Dispose(disposing);
         }
