@@ -13,9 +13,9 @@ namespace QuareTix.PV.Main.GUI
 
          int borderRadius = 1;
          var borderColor = ProgramConfiguration.ColorsPV.Instance.BorderColor;
-         // Draws around the clip rectangle, so during a partial repaint the border follows the
-         // invalidated area instead of the panel edge.
-         ControlPaint.DrawBorder(e.Graphics, e.ClipRectangle, borderColor, borderRadius, ButtonBorderStyle.Solid, borderColor, borderRadius, ButtonBorderStyle.Solid, borderColor, borderRadius, ButtonBorderStyle.Solid, borderColor, borderRadius, ButtonBorderStyle.Solid);
+         // Draws around the client rectangle, so during a partial repaint the border still follows the
+         // panel edge.
+         ControlPaint.DrawBorder(e.Graphics, ClientRectangle, borderColor, borderRadius, ButtonBorderStyle.Solid, borderColor, borderRadius, ButtonBorderStyle.Solid, borderColor, borderRadius, ButtonBorderStyle.Solid, borderColor, borderRadius, ButtonBorderStyle.Solid);
       }
    }
 }
