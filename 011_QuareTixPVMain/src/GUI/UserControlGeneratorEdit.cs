@@ -186,7 +186,7 @@ namespace QuareTix.PV.Main.GUI
             this.chartFuelConsumption.ScatterLineChart.Scatter.IconSize = Infragistics.UltraChart.Shared.Styles.SymbolIconSize.Size1;
 
             this.chartFuelConsumption.Axis.X.RangeMin = 0;
-            this.chartFuelConsumption.Axis.X.RangeType = Infragistics.UltraChart.Shared.Styles.AxisRangeType.Automatic;
+            this.chartFuelConsumption.Axis.X.RangeType = Infragistics.UltraChart.Shared.Styles.AxisRangeType.Custom;
 
             // Last() throws on an empty sequence, so the spline must hold at least one point. The
             // X axis ends at the largest load value.
@@ -327,13 +327,13 @@ namespace QuareTix.PV.Main.GUI
         }
 
         /// <summary>
-        /// This runs after every grid cell edit. The chart is rebuilt, and then the spline
-        /// recalculation command runs.
+        /// This runs after every grid cell edit. The spline recalculation command runs, and then
+        /// the chart is rebuilt.
         /// </summary>
         private void GenerationParametersEditorView_AfterExitEditMode(object sender, EventArgs e)
         {
-            this.InitializeChartValues();
             this.ViewModel.RecalculateGeneratorFuelConsumptionsSpline.Execute(null);
+            this.InitializeChartValues();
         }
 
         /// <summary>
