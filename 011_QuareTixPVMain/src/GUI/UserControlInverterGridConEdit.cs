@@ -384,7 +384,7 @@ namespace QuareTix.PV.Main.GUI
             // Column 0 holds the row captions, so grid column k maps to tracker k-1. For example,
             // grid column 3 edits MppTracker[2].
             int wa1 = gridMPP.ActiveCell.Column.Index - 1;
-            int wa2 = gridMPP.ActiveCell.Row.Index;
+            int wa2 = gridMPP.ActiveCell.Row.ListIndex;
             // The entered value is rounded to two decimals before it is stored.
             double wert = Convert.ToDouble(gridMPP.ActiveCell.Text).Round(2);
             // Row indexes follow the fixed row order built in GenerateMPP_Grid: 0 current, 1
