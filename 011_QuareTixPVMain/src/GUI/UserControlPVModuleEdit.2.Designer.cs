@@ -73,7 +73,7 @@ namespace QuareTix.PV.Main.GUI
             this.textBoxEfficiency.DataBindings.Add(tmpBinding);
             tmpPVM = ViewModel;
             tmpStr = QuareTix.Common.AlsavexExtensionMethods.FieldName<QuareTix.PV.ViewModels.DbPvModuleViewModel, global::System.Nullable<System.Double>>(tmpPVM, param0 => param0.FillFactorStc);
-            tmpBinding0 = new System.Windows.Forms.Binding("comboBoxModuleFFSTC", (object)this.ViewModel, tmpStr, true, System.Windows.Forms.DataSourceUpdateMode.OnPropertyChanged, (object)(global::System.String.Empty));
+            tmpBinding0 = new System.Windows.Forms.Binding("Text", (object)this.ViewModel, tmpStr, true, System.Windows.Forms.DataSourceUpdateMode.OnPropertyChanged, (object)(global::System.String.Empty));
             tmpBinding0.FormatString = "n";
             this.comboBoxFillFactor.DataBindings.Add(tmpBinding0);
             tmpPVM = ViewModel;
