@@ -238,7 +238,7 @@ namespace QuareTix.PV.Main.GUI
 
                 foreach (var control in controls)
                 {
-                    if (control is Label)
+                    if (control is Label || control is UltraLabel || control is UltraFormattedLinkLabel || control.HasChildren)
                     {
                     }
                     else
