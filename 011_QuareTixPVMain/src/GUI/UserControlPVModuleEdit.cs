@@ -192,7 +192,7 @@ namespace QuareTix.PV.Main.GUI
             this.w8KjI0RmSX.Image = IsThinFilmCellType(ViewModel.PV_CellTypeID)
                 ? (!ViewModel.StandardCellConnection
                     ? Images.modul_duenn_parallel
-                    : Images.modul_duenn_senkrecht_disabled)
+                    : Images.modul_duenn_parallel_disabled)
                 : !ViewModel.StandardCellConnection
                     ? Images.modul_parallel
                     : Images.modul_parallel_disabled;
