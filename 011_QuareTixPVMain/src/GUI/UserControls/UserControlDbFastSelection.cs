@@ -128,8 +128,9 @@ namespace QuareTix.PV.Main.GUI.UserControls
             // into the view model.
             if (!((Control)sender).Focused) return;
 
-            // This goes through ToString and a Guid parse. An empty list leaves SelectedValue
-            // null, and this line then throws.
+            // This goes through ToString and a Guid parse. Typed text that matches no maker, or
+            // an empty list, leaves SelectedValue null, and nothing is taken.
+            if (comboBoxCompany.SelectedValue == null) return;
             ViewModel.SelectedDataset1Id = new Guid(comboBoxCompany.SelectedValue.ToString());
             // The view model narrows the model list to the chosen manufacturer, so the model combo
             // box is rebound right after.
@@ -154,6 +155,7 @@ namespace QuareTix.PV.Main.GUI.UserControls
             // Same focus guard as for the manufacturer list: programmatic rebinding must not
             // overwrite the selected model.
             if (!((Control)sender).Focused) return;
+            if (this.comboBoxModel.SelectedValue == null) return;
             ViewModel.SelectedDataset2Id = (Guid)this.comboBoxModel.SelectedValue;
             ViewModel.OnAvailableDatsets2Changed.Execute(null);
         }
@@ -187,6 +189,7 @@ namespace QuareTix.PV.Main.GUI.UserControls
             ViewModel.OnConfigureFavorites.Execute(null);
             SetBindingsInCtrls();
             SetSelectedValues();
+            SetCbOnlyFavorites();
             SetControlsVisible();
         }
 
