@@ -99,6 +99,7 @@ namespace QuareTix.PV.Main.GUI.UserControls
                 // The location list is disabled while the country change reloads locations. The
                 // finally block re-enables it even when the command throws or returns early.
                 this.comboboxLocations.Enabled = false;
+                if (comboboxCountries.SelectedValue == null) return;
                 ViewModel.SelectedCountryId = (Guid)comboboxCountries.SelectedValue;
                 // Returning here still runs the finally block, so the cursor and the enabled state
                 // are restored.
@@ -121,6 +122,7 @@ namespace QuareTix.PV.Main.GUI.UserControls
                 System.Windows.Forms.Cursor.Current = ProgramConfiguration.ColorsPV.Instance.GardazoWaitCursor;
                 this.comboboxCountries.Enabled = false;
                 this.comboboxLocations.Enabled = false;
+                if (comboboxLocations.SelectedValue == null) return;
                 ViewModel.SelectedLoactionId = (Guid)comboboxLocations.SelectedValue;
                 if (!isViewInitialized) return;
                 ViewModel.OnLocationChanged.Execute(null);
