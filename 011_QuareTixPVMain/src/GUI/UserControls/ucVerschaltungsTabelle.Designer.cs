@@ -69,7 +69,24 @@ namespace QuareTix.PV.Main.GUI.UserControls
             resultList.Add(new Panel { Height = 10 });
             resultList.AddRange(getWrTabelle(verschaltung));
 
+            var oldControls = new List<Control>();
+            foreach (Control old in _pnlClientArea.ClientArea.Controls)
+                oldControls.Add(old);
+
             _pnlClientArea.ClientArea.Controls.Clear();
+
+            // A change in one of the old controls may have started this reload (their handlers
+            // call it), so they are disposed once the current event has finished.
+            foreach (Control old in oldControls)
+            {
+                if (old == this._panAddWr)
+                    continue;
+                if (IsHandleCreated)
+                    BeginInvoke(new Action(old.Dispose));
+                else
+                    old.Dispose();
+            }
+
             this._pnlClientArea.ResumeLayout(true);
 
             int height = 0;
