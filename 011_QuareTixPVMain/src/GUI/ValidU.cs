@@ -131,7 +131,8 @@ namespace QuareTix.PV.Main.GUI
 
             // When the reference equals the inverter's limit, the label switches to the general
             // system voltage text.
-            if (referenceU == ModelClass.Instance.InverterData.Verschaltungsgrenzen.MaxSystemSpannung.Value)
+            if (ModelClass.Instance.InverterData.Verschaltungsgrenzen.IstMaxSystemSpannung &&
+                referenceU == ModelClass.Instance.InverterData.Verschaltungsgrenzen.MaxSystemSpannung.Value)
             {
                 MaximumTextKey = Resources.RS_Systemspannung;
             }
