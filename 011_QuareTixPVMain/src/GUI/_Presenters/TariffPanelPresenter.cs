@@ -18,6 +18,7 @@ namespace QuareTix.PV.Main.GUI._Presenters
       private BackgroundWorker m_backgroundWorker;
       private int m_percent;
       private string m_message;
+      private Exception m_error;
       #region ActionToCall
       public Action ActionToCall;
       private Action m_TimeIsUp;
@@ -71,10 +72,13 @@ namespace QuareTix.PV.Main.GUI._Presenters
          // RunWorkerCompleted closes the view.
          m_backgroundWorker.RunWorkerAsync();
          m_view.ShowDialog();
+         if (m_error != null)
+            throw new InvalidOperationException(m_error.Message, m_error);
       }
 
       private void m_bgWorker_RunWorkerCompleted(object sender, RunWorkerCompletedEventArgs e)
       {
+         m_error = e.Error;
          // Brief pause before closing the dialog.
          Thread.Sleep(10);
          m_view.Close();
