@@ -94,16 +94,16 @@ namespace QuareTix.PV.Main.GUI._Views
          int remainMin = remain / 60;
          int remainSec = remain % 60;
 
-         // Steps the value one above the target and back down so the bar repaints; setting 1000 +
-         // 1 would exceed the maximum.
-         progress.Value = percent + 1; // works with this trick .... 
-         progress.Value -= 1;
-         progress.Value += 1;
+         // Steps the value one above the target and back down so the bar repaints; the step is
+         // clamped to the bar's range.
+         progress.Value = System.Math.Min(percent + 1, progress.Maximum); // works with this trick .... 
+         progress.Value = System.Math.Max(percent - 1, progress.Minimum);
+         progress.Value = percent;
 
          labelProgress.Text = String.Format(Resources.RS_TagXvonY, message, c_maxDaysInYear);
-         // Minutes are shown only when at least one full minute remains.
-         var min = (totalMin > 0 ? totalMin + Resources.RS_tariffPanelPresenter_Minute : "");
-         labelElapsedTime.Text = min + totalSec + "s";
+         // Minutes are shown only when the value is at least one full minute.
+         var min = (elapsed / 60000 > 0 ? elapsed / 60000 + Resources.RS_tariffPanelPresenter_Minute : "");
+         labelElapsedTime.Text = min + (elapsed / 1000) % 60 + "s";
          var remMin = (remainMin > 0 ? remainMin + Resources.RS_tariffPanelPresenter_Minute : "");
          labelRemainingTime.Text = remMin + remainSec + "s";
       }
