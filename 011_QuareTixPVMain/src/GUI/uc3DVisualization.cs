@@ -75,6 +75,8 @@ namespace QuareTix.PV.Main.GUI
                 float x = (bitmap.Width - labelSize.Width) / 2;
                 // The text is centred horizontally and drawn at a fixed y of 300 pixels.
                 graphics.DrawString(Properties.Resources.RS_Kein_Bild_vorhanden, stringFont, brushh, x, 300);
+                brushh.Dispose();
+                stringFont.Dispose();
             }
             if (picProject.DefaultImage != null)
             {
@@ -111,8 +113,8 @@ namespace QuareTix.PV.Main.GUI
             return;
             // This degradation control sits at index 0 of the panel, where UcDegradationvalues
             // looks for it.
-            var ucDegradation = new ucDegradation { Dock = DockStyle.Fill };
-            rightPanelDegradation.Controls.Add(ucDegradation);
+            if (rightPanelDegradation.Controls.Count == 0)
+                rightPanelDegradation.Controls.Add(new ucDegradation { Dock = DockStyle.Fill });
             // The field captions come from the first module area, so at least one area must exist
             // once the empty-project check has passed.
             ModuleArea modulArea = ModelClass.Instance.PVModule.Modulfelder[0];
@@ -209,8 +211,8 @@ namespace QuareTix.PV.Main.GUI
             rootNode.Selected = true;
 
             // One counter numbers both area nodes and their loss nodes, so sibling keys stay
-            // unique. The root's key "0" sits in a separate collection.
-            int key = 0;
+            // unique. Counting starts at 1 because the root already uses key "0".
+            int key = 1;
             foreach (var modulArea in ModelClass.Instance.PVModule.Modulfelder)
             {
                 var caption = modulArea.ModulflaechenName;
