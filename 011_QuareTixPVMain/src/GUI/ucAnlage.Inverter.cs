@@ -415,8 +415,10 @@ namespace QuareTix.PV.Main.GUI
         private void linkCheckSystem_Click(object sender, EventArgs e)
         {
             // Uses the field id of the first selected area, so at least one area must be selected.
-            FormVSUeberpruefung form = new FormVSUeberpruefung(this.GetVerschaltungen(), this.GetSelectedAreas()[0].ModulfeldId, this.GetAreaList());
-            form.ShowDialog();
+            using (FormVSUeberpruefung form = new FormVSUeberpruefung(this.GetVerschaltungen(), this.GetSelectedAreas()[0].ModulfeldId, this.GetAreaList()))
+            {
+                form.ShowDialog();
+            }
         }
 
         private void AddSystem_Click(object sender, EventArgs e)
@@ -498,7 +500,7 @@ namespace QuareTix.PV.Main.GUI
             {
                 InverterView = this
             };
-            this.panelTable.Controls.Clear();
+            ClearAndDispose(this.panelTable.Controls);
             this.panelTable.Controls.Add(table);
             table.Dock = DockStyle.Fill;
             this.ApplyFeatureSettings();
@@ -583,7 +585,7 @@ namespace QuareTix.PV.Main.GUI
         [System.Runtime.CompilerServices.MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.NoInlining)]
         private void FillModuleAreas()
         {
-            this.groupModuleAreas.Controls.Clear();
+            ClearAndDispose(this.groupModuleAreas.Controls);
             Panel panel = new Panel
             {
                 Height = 20
@@ -680,6 +682,23 @@ namespace QuareTix.PV.Main.GUI
             bool flag = this.HasSelectedSystem() && this.GetSelectedSystem().IsAnlagenWr;
             this.AnlagenWrDeleteAllowed(flag && (num == 1));
             this.AddAllowed(num > 1);
+        }
+
+        private void ClearAndDispose(Control.ControlCollection controls)
+        {
+            Control[] old = new Control[controls.Count];
+            controls.CopyTo(old, 0);
+            controls.Clear();
+            // Released after the current message: a renamed area reloads the module areas from
+            // the grid's own end-edit event.
+            Action release = () =>
+            {
+                foreach (Control control in old)
+                {
+                    control.Dispose();
+                }
+            };
+            if (this.IsHandleCreated) this.BeginInvoke(release); else release();
         }
 
         private void AddAllowed(bool isAllowed)
@@ -865,7 +884,12 @@ namespace QuareTix.PV.Main.GUI
         private void linkConstraints_Click(object sender, System.EventArgs e)
         {
             // Anything other than OK leaves the page as it was.
-            if (!(new FormRandbedingungen(this.GetAreaList()).ShowDialog() == DialogResult.OK))
+            DialogResult result;
+            using (FormRandbedingungen form = new FormRandbedingungen(this.GetAreaList()))
+            {
+                result = form.ShowDialog();
+            }
+            if (!(result == DialogResult.OK))
             {
                 return;
             }
@@ -927,6 +951,7 @@ namespace QuareTix.PV.Main.GUI
                 // OK with no result is treated as cancel.
                 if (f.Verschaltung == null)
                 {
+                    f.Dispose();
                     return;
                 }
                 if (!this.HasSelectedSystem())
@@ -936,6 +961,7 @@ namespace QuareTix.PV.Main.GUI
                 this.ChangedVerschaltung(f.Verschaltung);
                 this.LoadTable();
             }
+            f.Dispose();
         }
 
         private void linkInverterSelection_LinkClicked(object sender, Infragistics.Win.FormattedLinkLabel.LinkClickedEventArgs e)
