@@ -292,7 +292,7 @@ namespace QuareTix.PV.Main.GUI
             BalkenPainter balkenpainter = new BalkenPainter(pictureBox_BattSpeicher_Spannung.Width, pictureBox_BattSpeicher_Spannung.Height)
           {
               WithHeader = true,
-              TitelGrafik = Properties.Resources.RS_Batteriespannung + Properties.Resources.RS_Batteriespannung,
+              TitelGrafik = Properties.Resources.RS_Batteriespannung,
               MinimaleZeichengroesse = 0.00,
               MaximaleZeichengroesse = Battwechselrichter.Batt_MaxInputVoltage * 1.2,
               MinimalerWert = 0.00,
