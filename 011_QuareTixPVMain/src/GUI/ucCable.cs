@@ -734,7 +734,7 @@ namespace QuareTix.PV.Main.GUI
             _userControlMPP.ultraLabelMaxAnzahlSträngeValue.Text = _aktKabel.DCInputCount.ToString();
             _userControlMPP.comboBoxMPPTrackerAuswahl.Items.Clear();
             // Only MPP trackers that have modules in series are listed. The selected combo index
-            // is then used as the index into ErweiterungDerStringKabel.
+            // is then used as the index among these listed trackers.
             foreach (var stringKabel in _aktKabel.ErweiterungDerStringKabel.Where(s => s.Model.MppTracker.NumberInSeries != 0))
             {
                 _userControlMPP.comboBoxMPPTrackerAuswahl.Items.Add(string.Format(stringKabel.BezugsText));
@@ -767,7 +767,7 @@ namespace QuareTix.PV.Main.GUI
             // write back into the model, and so that the refresh in AnzeigeAnpassen is skipped.
             _wert = true;
             //MPPTracker Anzeige Änderungen
-            _aktStringKabel = _aktKabel.ErweiterungDerStringKabel[_userControlMPP.comboBoxMPPTrackerAuswahl.SelectedIndex];
+            _aktStringKabel = _aktKabel.ErweiterungDerStringKabel.Where(s => s.Model.MppTracker.NumberInSeries != 0).ElementAt(_userControlMPP.comboBoxMPPTrackerAuswahl.SelectedIndex);
             Controller.AktMppKabel = _aktStringKabel;
             AnzeigeAnpassen();
             GUIAnDCVerknüpfungAnpassen();
@@ -1079,8 +1079,10 @@ namespace QuareTix.PV.Main.GUI
                 list2.Add(gui);
             }
 
-            var form = new FormKabel(list, list2);
-            form.ShowDialog();
+            using (var form = new FormKabel(list, list2))
+            {
+                form.ShowDialog();
+            }
         }
 
         private void kabelVerschaltenToolStripButton_Click(object sender, EventArgs e)
