@@ -102,7 +102,7 @@ namespace QuareTix.PV.Main.GUI
 			ultraTextEditorLeitungsschutzschalter.Top = checkBoxLeitungsschutzschalter.Top + (checkBoxOffset - editorOffset);
 			ultraLabelLSPolzahl.Top = checkBoxLeitungsschutzschalter.Top;
 			checkBoxFI.Top = checkBoxLeitungsschutzschalter.Top + checkBoxLeitungsschutzschalter.Height + 2 * m;
-			ultraTextEditorFI.Top = checkBoxFI.Top;
+			ultraTextEditorFI.Top = checkBoxFI.Top + (checkBoxOffset - editorOffset);
 			// The collapsed height is set last, so the child positions above stay computed and
 			// expanding again restores them without extra work.
 			if (!isExpanded) { this.Height = 4 * m; }
@@ -122,11 +122,19 @@ namespace QuareTix.PV.Main.GUI
 		{
 			foreach (System.Windows.Forms.Control control in groupBox.Controls)
 			{
-				control.TabStop = enabled;
+				SetTabStop(control, enabled);
 			}
 			// The toggle link stays reachable by Tab even while collapsed, so the panel can be
 			// expanded again.
 			linkLabelToggle.TabStop = true;
+		}
+
+		private static void SetTabStop(System.Windows.Forms.Control control, bool enabled)
+		{
+			// The nested cable properties' inputs follow too: a container's TabStop leaves its children tabbable.
+			control.TabStop = enabled;
+			foreach (System.Windows.Forms.Control child in control.Controls)
+				SetTabStop(child, enabled);
 		}
 		
 		private void linkLabelToggle_LinkClicked(object sender, System.Windows.Forms.LinkLabelLinkClickedEventArgs e)
