@@ -82,11 +82,18 @@ namespace QuareTix.PV.Main.GUI
         private void ButtonsTabStopMachen(bool a)
         {
             foreach (Control k in this.groupBoxInhalt.Controls)
-                k.TabStop = a;
+                TabStopSetzen(k, a);
 
             // The toggle link stays tabbable even when everything else is taken out of the tab
             // order, so the section can be reopened by keyboard.
             linkLabelAusklappen.TabStop = true;
+        }
+
+        private static void TabStopSetzen(Control c, bool a)
+        {
+            c.TabStop = a;
+            foreach (Control k in c.Controls)
+                TabStopSetzen(k, a);
         }
 
         /// <summary>
