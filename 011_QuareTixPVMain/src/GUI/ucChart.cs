@@ -124,6 +124,11 @@ namespace QuareTix.PV.Main.GUI
                 g.DrawString("200Wh (50W)", GuiConfig.Instance.AlsavexFont, fBlack, (xdLimitLinie2 + TimeEnd / 2) - mHalfX, yMaxPlotZone - LimitZone2 - LimitBereich2 - mHalfY);
                 //Bild im Panel anzeigen
                 _pictureBox.Image = _drawing;
+
+                pBlack.Dispose();
+                pcolor.Dispose();
+                fBlack.Dispose();
+                fcolor.Dispose();
             }
 
 		}
@@ -140,6 +145,10 @@ namespace QuareTix.PV.Main.GUI
             if (disposing && components != null)
             {
                 components.Dispose();
+            }
+            if (disposing && _drawing != null)
+            {
+                _drawing.Dispose();
             }
             base.Dispose(disposing);
         }
