@@ -70,7 +70,7 @@ namespace QuareTix.PV.Main.GUI
             {
                 // Replaces the list with a single message label; a later ClusterList set hides it
                 // again.
-                pMainPanel.Controls.Clear();
+                ClearMainPanel();
                 pMainPanel.Controls.Add(lVIHeader);
                 lVIHeader.Text = value;
                 lVIHeader.Visible = true;
@@ -92,7 +92,9 @@ namespace QuareTix.PV.Main.GUI
             {
                 _clusterList = value;
                 lVIHeader.Visible = false;
-                // A new list is drawn from the current page start, which is not reset here.
+                // A new list is drawn from the current page start, which goes back to the first page
+                // only when the new list ends before it.
+                if (_pageIndex >= _clusterList.Count) _pageIndex = 0;
                 DrawConfigs(_clusterList, _pageIndex);
                 UpdateNumbers();
             }
@@ -105,7 +107,7 @@ namespace QuareTix.PV.Main.GUI
         private void DrawConfigs(List<List<Cluster.Cluster>> ClusterList, int a)
         {
             Cursor = Cursors.WaitCursor;
-            pMainPanel.Controls.Clear();
+            ClearMainPanel();
             pMainPanel.SuspendLayout();
 
             int actTop = 5;
@@ -161,6 +163,13 @@ namespace QuareTix.PV.Main.GUI
             ChangeBackColor(a);
             pMainPanel.ResumeLayout(true);
             Cursor = Cursors.Default;
+        }
+
+        private void ClearMainPanel()
+        {
+            var removed = pMainPanel.Controls.Cast<Control>().Where(c => c != lVIHeader).ToList();
+            pMainPanel.Controls.Clear();
+            foreach (Control c in removed) c.Dispose();
         }
 
         public void DrawVerschaltung(Cluster.Cluster WRList, Panel pa)
@@ -314,7 +323,11 @@ namespace QuareTix.PV.Main.GUI
             {
                 if (pnlButtons.Controls[i] is LinkLabel)
                 {
+                    var link = pnlButtons.Controls[i];
                     pnlButtons.Controls.RemoveAt(i);
+                    // Released after the current message, since the clicked link may still be in its event.
+                    Action release = () => { link.Font.Dispose(); link.Dispose(); };
+                    if (IsHandleCreated) BeginInvoke(release); else release();
                 }
             }
         }
