@@ -58,9 +58,9 @@ namespace QuareTix.PV.Main.GUI
             {
                 cb_mcBoxSystem.SelectedIndex = mcBoxes.FindIndex(a => a.Id == _pObjClusterkonfiguration.SelectedMcBox.Id);
             }
-            else
+            else if (mcBoxes.Count > 0)
             {
-                // An empty filtered list makes this index and mcBoxes[0] fail; otherwise the first
+                // With a non-empty filtered list the first
                 // allowed box replaces a selection that is no longer offered.
                 cb_mcBoxSystem.SelectedIndex = 0;
                 _pObjClusterkonfiguration.SelectedMcBox = mcBoxes[0];
@@ -85,6 +85,7 @@ namespace QuareTix.PV.Main.GUI
                 var u2 = ModelClass.Instance.Clusterkonfiguration.Clusters[0].Batterie.BatterieDBParameter.Units;
 
 		        ModelClass.Instance.Clusterkonfiguration = dlg.Verschaltung;
+		        _pObjClusterkonfiguration = ModelClass.Instance.Clusterkonfiguration;
 
                 foreach (var cluster in ModelClass.Instance.Clusterkonfiguration.Clusters)
                 {
@@ -123,6 +124,7 @@ namespace QuareTix.PV.Main.GUI
                     }
                 }
 		    }
+		    dlg.Dispose();
 
 			// Runs whether or not the dialog was confirmed.
 			ErrorHandling.ErrorController.Instance.CollectErrorsAndSend();
