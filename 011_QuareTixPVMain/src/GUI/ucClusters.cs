@@ -81,6 +81,8 @@ namespace QuareTix.PV.Main.GUI
             this._Verbrauchsdaten = ModelClass.Instance.VerbrauchData;
             this._PVModul = ModelClass.Instance.PVModule;
             Presenter = new ClustersPresenter(_Clusterkonfiguration);
+            if (_ucBatterie != null) _ucBatterie.Dispose();
+            if (_ucClusterKonfiguration != null) _ucClusterKonfiguration.Dispose();
             _ucBatterie = new ucBatterie(_Clusterkonfiguration);
             _ucBatterie.Dock = DockStyle.Fill;
             _ucClusterKonfiguration = new ucClusterkonfiguration(Presenter);
@@ -120,9 +122,9 @@ namespace QuareTix.PV.Main.GUI
                 try
                 {
                     result = Convert.ToInt32(a);
-                    // A zero or an input that does not convert to an integer keeps the cluster's
-                    // previous inverter count, so clearing the cell never writes 0 into the model.
-                    if (result == 0) result = _Clusterkonfiguration.Clusters[_Idx].AnzahlWR.Value;
+                    // A zero, a negative value or an input that does not convert to an integer keeps
+                    // the cluster's previous inverter count, so clearing the cell never writes 0 into the model.
+                    if (result <= 0) result = _Clusterkonfiguration.Clusters[_Idx].AnzahlWR.Value;
                 }
                 catch { result =_Clusterkonfiguration.Clusters[_Idx].AnzahlWR.Value; }
                 
@@ -144,9 +146,9 @@ namespace QuareTix.PV.Main.GUI
                 try
                 {
                     result = Convert.ToInt32(a);
-                    // As for inverters, a zero or non-numeric entry falls back to the battery
+                    // As for inverters, a zero, negative or non-numeric entry falls back to the battery
                     // count already stored for this cluster.
-                    if (result == 0) result = _Clusterkonfiguration.Clusters[_Idx].AnzahlBatt.Value;
+                    if (result <= 0) result = _Clusterkonfiguration.Clusters[_Idx].AnzahlBatt.Value;
                 }
                 catch { result = _Clusterkonfiguration.Clusters[_Idx].AnzahlBatt.Value; }
 
@@ -402,8 +404,8 @@ namespace QuareTix.PV.Main.GUI
             // change and nothing is saved.
             if (_BoxValue == null) return;
             // For a level-2 node the parent is its cluster. For a cluster node the parent is the
-            // system node, so _Idx is 0; the name branch therefore uses its own index instead.
-            _Idx = treeClusters.SelectedNodes[0].Parent.Index;
+            // system node, so the cluster node's own index is used instead.
+            _Idx = treeClusters.SelectedNodes[0].Level == 1 ? treeClusters.SelectedNodes[0].Index : treeClusters.SelectedNodes[0].Parent.Index;
             _ItemTyp = treeClusters.SelectedNodes[0].Tag.ToString();
 
             if (node.Level == 1)
