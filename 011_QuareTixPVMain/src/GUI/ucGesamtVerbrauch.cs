@@ -61,13 +61,14 @@ namespace QuareTix.PV.Main.GUI
 
             // Each array holds one month's three stacked shares, in the order named in mySeries.
             List<double[]> listVerbraucherwerte = new List<double[]>();
+            int myMonatIndex = 0;
 
             // The loop runs once per entry of the total consumption list, so the three priority
             // lists must be at least as long or the indexer throws.
             foreach (double monat in myVerbrauch)
             {
                 double myMonat = (double)monat;
-                int myIndex = myVerbrauch.IndexOf(myMonat);
+                int myIndex = myMonatIndex++;
 
                 double myWert = myVerbrauch[myIndex];
                 double value = myKeinPrio[myIndex];
@@ -120,7 +121,10 @@ namespace QuareTix.PV.Main.GUI
                     //chart als outputstream laden
                     _chartMonatsverlauf.SaveImage(ms, ChartImageFormat.Bmp);
                     //bitmap aus outputstream erstellen
-                    Clipboard.SetImage(new Bitmap(ms));
+                    using (Bitmap myBitmap = new Bitmap(ms))
+                    {
+                        Clipboard.SetImage(myBitmap);
+                    }
                 }
             }
         }
