@@ -362,7 +362,10 @@ namespace QuareTix.PV.Main.GUI
             {
                 chartMain.SaveImage(stream, ChartImageFormat.Bmp);
                 // The Bitmap is created while the stream is still open, inside the using block.
-                Clipboard.SetImage(new Bitmap(stream));
+                using (var bitmap = new Bitmap(stream))
+                {
+                    Clipboard.SetImage(bitmap);
+                }
             }
         }
 
