@@ -63,7 +63,11 @@ namespace QuareTix.PV.Main.GUI {
             // never made smaller than the panel, so a short plan still fills the visible area.
             planPresenter.PaintElements(drawingPanel.Width - 24);
             planPresenter.HeightBitmap = Math.Max(planPresenter.HeightBitmap, drawingPanel.Height - 38);
+            var oldImage = pictbxSchaltplan.Image as IDisposable;
             pictbxSchaltplan.Image = planPresenter.PaintSchaltplan();
+            if (oldImage != null) {
+                oldImage.Dispose();
+            }
         }
 
         private void btnCreateDXF_Click(object sender, EventArgs e) {
@@ -133,8 +137,8 @@ namespace QuareTix.PV.Main.GUI {
         /// </summary>
         private void contextMenuStrip1_ItemClicked(object sender, ToolStripItemClickedEventArgs e) {
             // This copies the image currently shown, so it has the on-screen size and not the
-            // export size.
-            Clipboard.SetDataObject(pictbxSchaltplan.Image);
+            // export size. The clipboard gets its own copy, since a redraw disposes the one shown.
+            Clipboard.SetDataObject(new Bitmap((Image)pictbxSchaltplan.Image));
         }
 
         private void cmbPaperFormat_SelectedIndexChanged(object sender, EventArgs e) {
