@@ -296,7 +296,13 @@ namespace QuareTix.PV.Main.GUI
             {
                 return;
             }
+            Control[] oldCharts = new Control[pnlChart.Controls.Count];
+            pnlChart.Controls.CopyTo(oldCharts, 0);
             pnlChart.Controls.Clear();
+            foreach (Control oldChart in oldCharts)
+            {
+                oldChart.Dispose();
+            }
 
             ucChart chart = new ucChart(this.startMinutes, this.endMinutes, socMin1, socMin2, socMax1, socMax2, pnlChart.Width, pnlChart.Height)
             {
@@ -337,7 +343,7 @@ namespace QuareTix.PV.Main.GUI
                 isNotValid = true;
             }
 
-            if (endMinutes <= startMinutes + TimeStepMinutes)
+            if (endMinutes < startMinutes + TimeStepMinutes)
             {
                 this.startMinutes = endMinutes - TimeStepMinutes;
                 isNotValid = true;
@@ -382,7 +388,7 @@ namespace QuareTix.PV.Main.GUI
 
             // The end is moved, never the start, so the time the user did not touch stays fixed.
             // Example: start 10:00 (600) and end 10:10 gives end 10:15 (615).
-            if (endMinutes <= startMinutes + TimeStepMinutes)
+            if (endMinutes < startMinutes + TimeStepMinutes)
             {
                 endMinutes = startMinutes + TimeStepMinutes;
                 isNotValid = true;
@@ -456,6 +462,11 @@ namespace QuareTix.PV.Main.GUI
         /// </summary>
         private void AdjustSocRange(UltraNumericEditor a, UltraNumericEditor b, bool c)
         {
+            if (this.IsInitializing)
+            {
+                return;
+            }
+
             int Value = Convert.ToInt32(a.Value);   //Min-SOC
             int Value2 = Convert.ToInt32(b.Value);  //Max-SOC
 
