@@ -187,7 +187,7 @@ namespace QuareTix.PV.Main.GUI
 			udnPvfEingabeAnzahlModule.MaxValue = Presenter.MaxAnzahlModule;
 			uhd_VerschattungProzent.MinValue = moduleAreaSelected.Verschattung.ProzentualeVerschattung.Min.ToFloat();
 			uhd_VerschattungProzent.MaxValue = moduleAreaSelected.Verschattung.ProzentualeVerschattung.Max.ToFloat();
-			m_strTooltipCopyText = btnPvfPasteModulArea.ToolTipText;
+			m_strTooltipCopyText = m_strTooltipCopyText ?? btnPvfPasteModulArea.ToolTipText;
 			// Only the first child is disposed before clearing, so reloading the page never stacks
 			// two degradation controls.
 			if (panelDegradation.Controls.Count > 0)
@@ -358,6 +358,10 @@ namespace QuareTix.PV.Main.GUI
 				Margin = new Padding(3, 10, 3, 3)
 			};
 
+			while (pnlVerschattungsDarstellung.Controls.Count > 0)
+			{
+				pnlVerschattungsDarstellung.Controls[0].Dispose();
+			}
 			pnlVerschattungsDarstellung.Controls.Clear();
 			pnlVerschattungsDarstellung.Controls.Add(uc);
         }
@@ -480,14 +484,15 @@ namespace QuareTix.PV.Main.GUI
 		/// </summary>
 		private void OnClickPanel(object sender, EventArgs e)
 		{
-			// When PhotoPlan is missing the user may open the download link, but the code still
-			// goes on to start PhotoPlan.
+			// When PhotoPlan is missing the user may open the download link, and PhotoPlan is
+			// not started.
 			if (!PhotoPlan.IsInstalled)
 			{
 				if (ShowQuestionBox(Properties.Resources.RS_PhotPlanNichtInstalliert) == DialogResult.Yes)
 				{
 					System.Diagnostics.Process.Start(Properties.Resources.RS_LinkPhotoPlan);
 				}
+				return;
 			}
 
 			PhotoPlan photoPlan = new PhotoPlan(moduleAreaSelected.ModulfeldId);
@@ -840,7 +845,9 @@ namespace QuareTix.PV.Main.GUI
 				
 				picbxImagePhotoplanPicture.BorderStyle = UIElementBorderStyle.None;
 				picbxImagePhotoplanPicture.Cursor = Cursors.Hand;
+				Image oldImage = picbxImagePhotoplanPicture.Image as Image;
 				picbxImagePhotoplanPicture.Image = image;
+				if (oldImage != null) oldImage.Dispose();
 				// Removing before adding keeps exactly one Click handler, however often this
 				// method runs.
 				this.picbxImagePhotoplanPicture.Click -= new System.EventHandler(this.OnClickPanel);
