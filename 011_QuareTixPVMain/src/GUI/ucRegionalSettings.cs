@@ -80,7 +80,7 @@ namespace QuareTix.PV.Main.GUI
 
             getCountries();
 
-            var name = string.Empty;
+            string name = null;
 
             //get MeteoSyn
             if (File.Exists(_configNew.ClimateData))
@@ -88,8 +88,8 @@ namespace QuareTix.PV.Main.GUI
                 name = new MeteoSynPresenter().GetMeteoName(_configNew.ClimateData);
             }
 
-            // The file name message only appears when GetMeteoName returns null. A missing file
-            // leaves the name empty, so the box stays blank.
+            // The file name message appears when the name is null. A missing file leaves the name
+            // null, so the message is shown.
             textBox1.Text = name ?? string.Format(Resources.RS_Datei_nicht_gefunden,
                                                   Path.GetFileName(_configNew.ClimateData));
 
