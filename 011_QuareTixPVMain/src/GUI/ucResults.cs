@@ -95,6 +95,10 @@ namespace QuareTix.PV.Main.GUI
                 _diagramm = value;
                 // The previous overview chart is removed before one of the two chart types is
                 // added, so the panel holds at most one chart.
+                while (panelOverviewChart.Controls.Count > 0)
+                {
+                    panelOverviewChart.Controls[0].Dispose();
+                }
                 panelOverviewChart.Controls.Clear();
                 if (!ModelClass.Instance.SystemData.OffGrid)
                 {
@@ -162,9 +166,8 @@ namespace QuareTix.PV.Main.GUI
                 panelOverviewChart.Controls[0].Visible = false;
             }
 
-            // Passing an empty list goes through the setter's early return, so the label texts
-            // stay as they are.
-            Ergebnisse = new List<string>();
+            // Passing 16 empty strings sets every label text to empty.
+            Ergebnisse = Enumerable.Repeat(string.Empty, 16).ToList();
         }
 
         /// <summary>
