@@ -161,7 +161,7 @@ namespace QuareTix.PV.Main.GUI
             }
             else
             {
-                comboBoxSystemTyp.SelectedIndex = oldItem;
+                comboBoxSystemTyp.SelectedIndex = Math.Min(oldItem, _projectTypesInGui.Count - 1);
             }
 
             _changedProjectType = false;
@@ -265,24 +265,21 @@ namespace QuareTix.PV.Main.GUI
             if (m_clsMeteoModel.GetMeteoFile == filenameMeteo)
                 return;
 
-            string selectedFilename = filenameMeteo;
             var containsMeteo = new KeyValuePair<string, string>(Path.GetFileName(ProgramConfiguration.ConfigInfo.MeteoDefaultPath), new MeteoSynPresenter().GetMeteoName( ProgramConfiguration.ConfigInfo.MeteoDefaultPath));
             // The dialog may return a different file, the same one, or null. Null means the choice
             // was dropped.
             filenameMeteo = new KsViewLoader(ProgramConfiguration.ProgramInfo.DomainPv).ShowDemoClimateDlg(filenameMeteo, Path.GetDirectoryName(ProgramConfiguration.ConfigInfo.MeteoDefaultPath), containsMeteo);
 
-            // The file was kept as chosen, so the fast selection panel is synced to it. When it is
-            // null, the panel goes back to the file that is currently loaded.
-            if (selectedFilename == filenameMeteo)
+            // The fast selection panel is synced to the file the dialog returned. When it is
+            // null, the panel goes back to the file that is currently loaded. The presenter is
+            // not yet assigned while its own first selection comes in.
+            if (filenameMeteo == null)
             {
-                if (filenameMeteo == null)
-                {
-                    _meteoFastSelectionPresenter.SelectLocation(m_clsMeteoModel.GetMeteoFile);
-                }
-                else
-                {
-                    _meteoFastSelectionPresenter.SelectLocation(filenameMeteo);
-                }
+                _meteoFastSelectionPresenter?.SelectLocation(m_clsMeteoModel.GetMeteoFile);
+            }
+            else
+            {
+                _meteoFastSelectionPresenter?.SelectLocation(filenameMeteo);
             }
 
             // Null keeps the current climate data unchanged.
@@ -392,23 +389,27 @@ namespace QuareTix.PV.Main.GUI
         }
         private void OnMeteoSelectionDataButtonClick(object sender, LinkLabelLinkClickedEventArgs e)
         {
-            var forma = new FormVerlusteMeteo();
-            // The sizing factor is recalculated only when the loss dialog is confirmed with OK.
-            if (DialogResult.OK == forma.ShowDialog())
+            using (var forma = new FormVerlusteMeteo())
             {
-                DimensionierungsfaktorBerechnen.Recalculate();
+                // The sizing factor is recalculated only when the loss dialog is confirmed with OK.
+                if (DialogResult.OK == forma.ShowDialog())
+                {
+                    DimensionierungsfaktorBerechnen.Recalculate();
+                }
             }
         }
 
         private void OnAcNetzButtonClick(object sender, EventArgs e)
         {
-            var frmACNetz = new FormACNetz();
-            // The AC grid labels and status are refreshed only when the dialog is confirmed with
-            // OK.
-            if (DialogResult.OK == frmACNetz.ShowDialog())
+            using (var frmACNetz = new FormACNetz())
             {
-                GuiSystemTypes();
-                UpdateStatus();
+                // The AC grid labels and status are refreshed only when the dialog is confirmed with
+                // OK.
+                if (DialogResult.OK == frmACNetz.ShowDialog())
+                {
+                    GuiSystemTypes();
+                    UpdateStatus();
+                }
             }
         }
 
