@@ -71,7 +71,7 @@ namespace QuareTix.PV.Main.GUI
             base.LoadPage();
             // Binds the editor's DataContext to the current's Value here; LoadAndBindData then
             // binds the editor's own Value property separately.
-            this.neSollstromGeneratorAuswahl.DataBindings.Add(new System.Windows.Forms.Binding("DataContext", ModelClass.Instance.ZusatzgeneratorData.Generatorstrom, "Value"));
+            SetOrResetDataBinding(this.neSollstromGeneratorAuswahl, new System.Windows.Forms.Binding("DataContext", ModelClass.Instance.ZusatzgeneratorData.Generatorstrom, "Value"));
             this.LoadAndBindData();
         }
 
@@ -144,7 +144,9 @@ namespace QuareTix.PV.Main.GUI
                                      };
 		    var wertMitLinie = new WertMitLinie {AbstandAufSkala = neSollstromGeneratorAuswahl.Value.ToFloat(), Text = Math.Round(neSollstromGeneratorAuswahl.Value.ToFloat(), 1).ToString()};
 		    balkenPainter.WerteListe.Add(wertMitLinie);
+			var altesBild = pictureBoxStrombildGeneratorAuswahl.Image;
 			pictureBoxStrombildGeneratorAuswahl.Image = balkenPainter.PaintBar();
+			altesBild?.Dispose();
 		}
 
         private void ZeichneGeneratorleistungsbild()
