@@ -105,6 +105,7 @@ namespace QuareTix.PV.Main.Inverter
             AnzahlWrTypen = 1;
             switch (Count)
             {
+                case 0:
                 case 1:
                     break;
                 case 2:
