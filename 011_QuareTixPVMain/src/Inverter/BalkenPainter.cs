@@ -150,7 +150,7 @@ namespace QuareTix.PV.Main.Inverter
 
                 if (this.WithHeader)
                 {
-                    grafik1.DrawString(TitelGrafik, GuiConfig.Instance.SmallFont, new SolidBrush(Color.Black), new PointF(0, 0));
+                    grafik1.DrawString(TitelGrafik, GuiConfig.Instance.SmallFont, Brushes.Black, new PointF(0, 0));
                 }
 
                 var R = ColorsPV.Instance.PenRed;
@@ -215,8 +215,8 @@ namespace QuareTix.PV.Main.Inverter
                 {
                     int abstand = this.BarSkalenPosition(zahlMitText.AbstandAufSkala);
                     string text = zahlMitText.Text;
-                    int textBreite = PixelBreiteDesTextes(text);
                     float textPos = XTextPosition(ref text, ref abstand);
+                    int textBreite = PixelBreiteDesTextes(text);
                     int oben = zahlMitText.IstHochgesetzt ? 1 : 0;
                     // lastPosObenUnten holds one running x position for the lower row (index 0)
                     // and one for the raised row (index 1), so labels in the same row move right
@@ -229,14 +229,17 @@ namespace QuareTix.PV.Main.Inverter
                     Color textFarbe = Auswahlfarbe(zahlMitText.AbstandAufSkala);
 
                     var myBrush = new SolidBrush(textFarbe);
+                    var markPen = new Pen(textFarbe) { Width = 2 };
                     var TextPosition = new PointF(lastPosObenUnten[oben], zahlMitText.IstHochgesetzt ? GrenzwerteTextVerticalOffset : MarkHeight);
-                    grafik1.DrawLine(new Pen(textFarbe) { Width = 2 }, new Point(abstand, MarkVStart), new Point(abstand, this.Barend()));
+                    grafik1.DrawLine(markPen, new Point(abstand, MarkVStart), new Point(abstand, this.Barend()));
                     grafik1.FillPolygon(myBrush, new[] { new Point(abstand - 3, this.Barend() - 6), new Point(abstand, this.Barend()), new Point(abstand + 3, this.Barend() - 6) });
 
                     // Clears a white box behind the label so lines or earlier text under it do not
                     // show through.
-                    grafik1.FillRectangle(new SolidBrush(Color.White), TextPosition.X - 5, TextPosition.Y, (textBreite + MarkHeight), 12);
+                    grafik1.FillRectangle(Brushes.White, TextPosition.X - 5, TextPosition.Y, (textBreite + MarkHeight), 12);
                     grafik1.DrawString(text, GuiConfig.Instance.SmallFont, myBrush, TextPosition);
+                    markPen.Dispose();
+                    myBrush.Dispose();
                     // The next label in this row starts after this one's width.
                     lastPosObenUnten[oben] = lastPosObenUnten[oben] + textBreite;
                 }
@@ -395,15 +398,15 @@ namespace QuareTix.PV.Main.Inverter
         /// <returns>The pen.</returns>
         private Pen GetPen()
         {
-            // Each call creates a new pen; the same holds for the brush below.
-            return new Pen(SystemColors.ControlDarkDark);
+            // Each call returns the shared system pen; the same holds for the brush below.
+            return SystemPens.ControlDarkDark;
         }
 
         /// <summary>Gets the brush for scale and limit texts.</summary>
         /// <returns>The brush.</returns>
         private Brush GetBrush()
         {
-            return new SolidBrush(SystemColors.ControlDarkDark);
+            return SystemBrushes.ControlDarkDark;
         }
 
         /// <summary>Gets or sets a value indicating whether to paint with header.</summary>
