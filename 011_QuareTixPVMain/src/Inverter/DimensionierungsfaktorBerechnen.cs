@@ -37,10 +37,11 @@ namespace QuareTix.PV.Main.Inverter
             if (!grenzen.IstDimFaktorBerechnen) return;
             var sF = new SimulationFrameworkController();
             // Power-weighted mean of simulated irradiation: each field's radiation counts by its
-            // share of generator power. An empty list or zero total power gives a division by
-            // zero, i.e. NaN or infinity.
+            // share of generator power. An empty list or zero total power gives no valid factor;
+            // the stored limits then keep their current values.
             double dimFaktor = areaList.Sum(feld => sF.SimulateRadiation(feld)*feld.Generatorleistung)/
                                areaList.Generatorleistung;
+            if (double.IsNaN(dimFaktor) || double.IsInfinity(dimFaktor)) return;
             BerechenMitFittungsParametern(dimFaktor);
         }
 
