@@ -27,7 +27,7 @@ namespace QuareTix.PV.Main.Inverter
                     return this.diff;
                 }
                 this.diff = 0;
-                if (this.Tupellist.Length == 0)
+                if (this.Tupellist.Length == 0 || this.Laenge == 0)
                 {
                     return this.diff;
                 }
