@@ -346,7 +346,9 @@ namespace QuareTix.PV.Main.Inverter
             // follow-up updates.
             if (!mpptCopy.NewWert(strings, myGrid.Value,free))
             {
+                muteTheEvent = true;
                 myGrid.Cell.Value = strings ? mpptCopy.Strings : mpptCopy.NumberInSeries;
+                muteTheEvent = false;
                 return;
             }
             
