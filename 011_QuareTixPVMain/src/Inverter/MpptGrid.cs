@@ -201,7 +201,7 @@ namespace QuareTix.PV.Main.Inverter
 				str = cell.Value.ToString();
 			}
 			int textWidth = 0;
-			// The Graphics from CreateGraphics is never disposed here.
+			// The Graphics from CreateGraphics is disposed after the last measurement.
 			Graphics g = konf.Grid.CreateGraphics();
 
 
@@ -239,6 +239,7 @@ namespace QuareTix.PV.Main.Inverter
 				}
 			}
 			SizeF sizeF2 = g.MeasureString(str, GuiConfig.Instance.AlsavexFont);
+			g.Dispose();
 			// Example: a 75 px text needs 100 px; 25 px is room for the drop-down button.
 			int desireWidth = sizeF2.Width.ToInt() + 25;
 
@@ -262,9 +263,9 @@ namespace QuareTix.PV.Main.Inverter
 
 		void _EditingPanelPaint(object sender, PaintEventArgs e)
 		{
-			// ClipRectangle is only the area being repainted, so a partial repaint draws the frame
-			// around that area only.
-			DrawRoundedRectangle(e.Graphics, e.ClipRectangle);
+			// ClientRectangle covers the whole panel, so a partial repaint still draws the frame
+			// around the whole editor.
+			DrawRoundedRectangle(e.Graphics, ((Control)sender).ClientRectangle);
 		}
 
 		/// <summary>
@@ -322,6 +323,7 @@ namespace QuareTix.PV.Main.Inverter
 			{
 				e.DrawPath(pen, path);
 			}
+			path.Dispose();
 		}
 
 		/// <summary>
@@ -357,8 +359,10 @@ namespace QuareTix.PV.Main.Inverter
 			// Bearbeitungsmaske oeffnen
 			if (e.ColumnIndex != 0) return;
 
-			FormVSUeberpruefung editWindow = new FormVSUeberpruefung(verschaltungsListe, konfig.CellTag<Guid>(), moduleAeraList);
-			editWindow.ShowDialog();
+			using (FormVSUeberpruefung editWindow = new FormVSUeberpruefung(verschaltungsListe, konfig.CellTag<Guid>(), moduleAeraList))
+			{
+				editWindow.ShowDialog();
+			}
 		}
 
 		/// <summary>
