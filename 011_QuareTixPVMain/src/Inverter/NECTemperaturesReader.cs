@@ -56,8 +56,8 @@ namespace QuareTix.PV.Main.Inverter
 
         public static void CalculateNecTemperatures(VerschaltungsGrenzen localGrenzen, List<int> Einbausituationen)
         {
-            CalculateNecTemperatures(ModelClass.Instance.InverterData.Verschaltungsgrenzen,
-                        ModelClass.Instance.PVModule.Modulfelder.Einbausituationen,false);
+            CalculateNecTemperatures(localGrenzen,
+                        Einbausituationen,false);
         }
         public static void CalculateNecTemperatures(VerschaltungsGrenzen localGrenzen, List<int> Einbausituationen,bool withMessageBox)
         {
