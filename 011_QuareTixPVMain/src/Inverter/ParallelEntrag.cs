@@ -55,13 +55,13 @@ namespace QuareTix.PV.Main.Inverter
         /// <param name="aGroup">Zu vergleichende Gruppe.</param>
         public bool IsContaining(Gruppe aGroup)
         {
-            bool rc = true;
+            bool rc = false;
             foreach (Gruppe box1Group in this)
             {
 
-                rc = rc && box1Group.Compare(aGroup);
+                rc = rc || box1Group.Compare(aGroup);
             }
-            return true;
+            return rc;
         }
     }
     #endregion
@@ -102,6 +102,7 @@ namespace QuareTix.PV.Main.Inverter
                     aHilf = aHilf + ", ";
                 }
             }
+            aHilf = aHilf + "]";
             return aHilf;
         }  
     }
