@@ -203,7 +203,7 @@ namespace QuareTix.PV.Main.Inverter
 
             if (this.AbstandWirkungsgrad != 0)
             {
-                vsPunkte += System.Convert.ToInt32(System.Math.Ceiling(vsObj.Wirkungsgradverlust/this.AbstandWirkungsgrad)) ;
+                vsPunkte += System.Convert.ToInt32(System.Math.Ceiling((this.MaxWirkungsgrad - vsObj.Wirkungsgradverlust)/this.AbstandWirkungsgrad)) ;
             }
 
             return vsPunkte;

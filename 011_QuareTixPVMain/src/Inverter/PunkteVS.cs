@@ -130,7 +130,7 @@ namespace QuareTix.PV.Main.Inverter
             }
             if (AbstandWirkungsgrad != 0)
             {
-                punkteHoch += Convert.ToInt32(Math.Ceiling(a.Wirkungsgradverlust / AbstandWirkungsgrad));
+                punkteHoch += Convert.ToInt32(Math.Ceiling((MaxWirkungsgrad - a.Wirkungsgradverlust) / AbstandWirkungsgrad));
             }
             return punkteHoch;
         }
