@@ -183,7 +183,7 @@ namespace QuareTix.PV.Main.Inverter
 
             if (aSchief.Has2Phasen)
             {
-                VerteileAufPhase(aSchief.RestACLeistung);
+                VerteileAufZweitePhase(aSchief.RestACLeistung);
             }
 
             addResultToPhases(aSchief.resultPhasen);
@@ -191,21 +191,41 @@ namespace QuareTix.PV.Main.Inverter
 
         private void addResultToPhases(Phasen aPhase)
         {
-            // Only some orders are counted: a single-phase unit, or a two-phase unit whose chosen
-            // pair contains the named phase in these patterns.
-            if (strBuch == "11" || strBuch == "101" || strBuch == "110")
+            // A single-phase unit counts on its phase, a two-phase unit on the line pair it was
+            // placed on (1 and 2 is L1-L2, 2 and 3 is L2-L3, 3 and 1 is L3-L1).
+            if (strBuch == "1" || strBuch == "11" || strBuch == "101" || strBuch == "110" || strBuch == "12" || strBuch == "21")
             {
                 aPhase.Phase1 += 1;
             }
 
-            if (strBuch == "12" || strBuch == "120" || strBuch == "210")
+            if (strBuch == "2" || strBuch == "23" || strBuch == "32" || strBuch == "120" || strBuch == "210")
             {
                 aPhase.Phase2 += 1;
             }
 
-            if (strBuch == "13" || strBuch == "130" || strBuch == "310")
+            if (strBuch == "3" || strBuch == "13" || strBuch == "31" || strBuch == "130" || strBuch == "310")
             {
                 aPhase.Phase3 += 1;
+            }
+        }
+
+        private void VerteileAufZweitePhase(double restWrKW)
+        {
+            // Lowest of the two phases not chosen first; ties go to the lower phase number.
+            if (strBuch != "1" && Phase1 <= (strBuch == "2" ? Phase3 : Phase2))
+            {
+                Phase1 += restWrKW;
+                strBuch += "1";
+            }
+            else if (strBuch != "2" && (strBuch == "3" || Phase2 <= Phase3))
+            {
+                Phase2 += restWrKW;
+                strBuch += "2";
+            }
+            else
+            {
+                Phase3 += restWrKW;
+                strBuch += "3";
             }
         }
 
