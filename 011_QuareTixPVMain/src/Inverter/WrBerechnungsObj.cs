@@ -349,9 +349,9 @@ namespace QuareTix.PV.Main.Inverter
 			{
 				List<IndexObj> list = new List<IndexObj>();
 
-				for (Int32 i = 0; i < Math.Floor((mZuLassendeKombinationen.Count*1.0)/50000.0); i++)
+				for (Int32 i = 0; i < Math.Ceiling((mZuLassendeKombinationen.Count*1.0)/50000.0); i++)
 				{
-					List<IndexObj> temp = mZuLassendeKombinationen.GetRange(i*50000, 50000);
+					List<IndexObj> temp = mZuLassendeKombinationen.GetRange(i*50000, Math.Min(50000, mZuLassendeKombinationen.Count - i*50000));
 					List<IGrouping<Int32, IndexObj>> gruppe = temp.GroupBy(a => a.Sum).ToList();
 
 					foreach (IGrouping<Int32, IndexObj> indexObjs in gruppe)
