@@ -60,9 +60,11 @@ namespace QuareTix.PV.Main.Inverter
             {
                 // Removes at most one tracker per module field per pass, and only for fields that
                 // have more than one tracker.
+                var anzahlVorher = MppListe.Count;
                 DeleteMppWithMoreModulAreaIDs();
                 AdaptMpPs();
                 sumModuleEingang = MppListe.Sum(a => a.BezugsMPPs.Count);
+                if (MppListe.Count == anzahlVorher) break;
             }
             // angleichen auf Anzahl MPPs!!!
             while (anzahlMpp > sumModuleEingang)
