@@ -28,9 +28,10 @@ namespace M3E6kizdadsSVc3gE8 {
                 string pvDefaultPath = QuareTix.PV.Main.ProgramConfiguration.ConfigInfo.DefaultProjectPath;
                 // AddFile throws when the archive already holds an entry with the same name, so
                 // the old entry is removed first. The entry sits at the archive root, so its name
-                // is the bare file name. Removing a missing entry, as on the first save, leaves
-                // the archive as it is.
-                zipFile.RemoveEntry(Path.GetFileName(pvDefaultPath));
+                // is the bare file name. The entry is removed only when present, so the first
+                // save leaves the archive as it is.
+                if (zipFile.ContainsEntry(Path.GetFileName(pvDefaultPath)))
+                    zipFile.RemoveEntry(Path.GetFileName(pvDefaultPath));
                 // The XML goes to a file on disk first, because AddFile takes a path. The using
                 // block closes the writer so the file is complete before the archive reads it when
                 // Save runs.
@@ -47,7 +48,8 @@ namespace M3E6kizdadsSVc3gE8 {
                 string productValuesPath = QuareTix.PV.Main.ProgramConfiguration.ConfigInfo.OffGridDefaultPath;
                 // This replaces only the off-grid entry. The PV entry in the same archive stays
                 // untouched.
-                zipFile.RemoveEntry(Path.GetFileName(productValuesPath));
+                if (zipFile.ContainsEntry(Path.GetFileName(productValuesPath)))
+                    zipFile.RemoveEntry(Path.GetFileName(productValuesPath));
                 using (TextWriter textWriter = new StreamWriter(productValuesPath))
                     new XmlSerializer(typeof(QuareTix.PV.Serialization.OffGridData)).Serialize(textWriter, offGridData);
                 zipFile.AddFile(productValuesPath, "");
