@@ -457,6 +457,21 @@ namespace QuareTix.PV.Main
                 return;
             }
 
+            if (File.Exists(fileName))
+            {
+                try
+                {
+                    using (File.Open(fileName, FileMode.Open, FileAccess.ReadWrite, FileShare.None)) { }
+                }
+                catch (Exception)
+                {
+                    MessageBox.Show(Resources.RS_DateiGeoeffnet);
+                    ModelClass.Instance.FileName = null;
+                    Speichern();
+                    return;
+                }
+            }
+
             // The project is first written to the parent of the temp directory under the target's
             // file name. The target is replaced only after that write finishes, so a failed save
             // does not destroy the existing file first.
@@ -532,6 +547,21 @@ namespace QuareTix.PV.Main
                 ModelClass.Instance.FileName = null;
                 Speichern();
                 return;
+            }
+
+            if (File.Exists(fileName))
+            {
+                try
+                {
+                    using (File.Open(fileName, FileMode.Open, FileAccess.ReadWrite, FileShare.None)) { }
+                }
+                catch (Exception)
+                {
+                    MessageBox.Show(Resources.RS_DateiGeoeffnet);
+                    ModelClass.Instance.FileName = null;
+                    Speichern();
+                    return;
+                }
             }
 
             string currentDir = ProgramConfiguration.ConfigInfo.TempDir;
