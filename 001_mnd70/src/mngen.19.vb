@@ -217,11 +217,10 @@ Partial Module mngen
         End If
 
 
-        ' dpmm(i) always ends equal to tdi(i), because dtti is reset to dpmm(i) - tdi(i) before
-        ' the subtraction. The other four values are shifted by that same dtti. For i = 0, the
-        ' dtti that enters is whatever the latitude block above left.
+        ' dtti is recomputed for each month: dpmm(i) ends equal to tdi(i), and the other four
+        ' values are shifted by that same dtti.
         For i = 0 To 11
-            dpmm(i) = rdt(25 + i * 26) - dtti
+            dpmm(i) = rdt(25 + i * 26)
             dtti = dpmm(i) - tdi(i)
             dpmm(i) = dpmm(i) - dtti
             dpmi(i) = rdt(26 + i * 26) - dtti   'dpmm( ) modified, others not modified
@@ -361,7 +360,7 @@ Partial Module mngen
         End If
 
         For i = 0 To 11
-            dpmm(i) = rdt(25 + i * 26) - dtti
+            dpmm(i) = rdt(25 + i * 26)
             dtti = dpmm(i) - tdi(i)
             dpmm(i) = dpmm(i) - dtti
             dpmi(i) = rdt(26 + i * 26) - dtti   'dpmm( ) modified, others not modified
