@@ -180,11 +180,10 @@ namespace QuareTix.PV.Main.Updater
 
             if (item != null)
             {
-                // A manufacturer passes if it is on the allowed list, or if both lists are empty.
-                // When the allowed list is empty but the forbidden list is not, every manufacturer
-                // is rejected.
+                // A manufacturer passes if it is on the allowed list, or if the allowed list is
+                // empty; the forbidden list is checked afterwards in either case.
                 bool isCompanyAllowed = item.AllowedCompanyList.Exists(delegate(Guid g) { return g.Equals(e.CompanyID); }) ||
-                    (item.AllowedCompanyList.Count == 0 && item.ForbiddenCompanyList.Count == 0);
+                    (item.AllowedCompanyList.Count == 0);
 
                 if (!isCompanyAllowed)
                 {
