@@ -122,19 +122,11 @@ namespace QuareTix.PV.Main.GUI
 		{
 			foreach (System.Windows.Forms.Control control in groupBox.Controls)
 			{
-				SetTabStop(control, enabled);
+				ucCableStrangleitungen.TabStopSetzen(control, enabled);
 			}
 			// The toggle link stays reachable by Tab even while collapsed, so the panel can be
 			// expanded again.
 			linkLabelToggle.TabStop = true;
-		}
-
-		private static void SetTabStop(System.Windows.Forms.Control control, bool enabled)
-		{
-			// The nested cable properties' inputs follow too: a container's TabStop leaves its children tabbable.
-			control.TabStop = enabled;
-			foreach (System.Windows.Forms.Control child in control.Controls)
-				SetTabStop(child, enabled);
 		}
 		
 		private void linkLabelToggle_LinkClicked(object sender, System.Windows.Forms.LinkLabelLinkClickedEventArgs e)

@@ -107,18 +107,11 @@ namespace QuareTix.PV.Main.GUI
         private void ButtonsTabStopMachen(bool a)
         {
             foreach (Control k in this.groupBoxInhalt.Controls)
-                TabStopSetzen(k, a);
+                ucCableStrangleitungen.TabStopSetzen(k, a);
 
             // Keeps the toggle link reachable by keyboard after all group box controls lose their
             // tab stops.
             linkLabelAusklappen.TabStop = true;
-        }
-
-        private static void TabStopSetzen(Control c, bool a)
-        {
-            c.TabStop = a;
-            foreach (Control k in c.Controls)
-                TabStopSetzen(k, a);
         }
 
         private void linkLabelAusklappen_Click(object sender, LinkLabelLinkClickedEventArgs e)

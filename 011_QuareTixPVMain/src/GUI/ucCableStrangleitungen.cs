@@ -89,7 +89,11 @@ namespace QuareTix.PV.Main.GUI
             linkLabelAusklappen.TabStop = true;
         }
 
-        private static void TabStopSetzen(Control c, bool a)
+        /// <summary>
+        /// Sets TabStop on the control and all controls inside it: a container's TabStop leaves
+        /// its children tabbable. The other cable sections use it too.
+        /// </summary>
+        internal static void TabStopSetzen(Control c, bool a)
         {
             c.TabStop = a;
             foreach (Control k in c.Controls)
