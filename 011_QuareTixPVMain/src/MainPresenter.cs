@@ -457,19 +457,12 @@ namespace QuareTix.PV.Main
                 return;
             }
 
-            if (File.Exists(fileName))
+            if (IsOpenElsewhere(fileName))
             {
-                try
-                {
-                    using (File.Open(fileName, FileMode.Open, FileAccess.ReadWrite, FileShare.None)) { }
-                }
-                catch (Exception)
-                {
-                    MessageBox.Show(Resources.RS_DateiGeoeffnet);
-                    ModelClass.Instance.FileName = null;
-                    Speichern();
-                    return;
-                }
+                MessageBox.Show(Resources.RS_DateiGeoeffnet);
+                ModelClass.Instance.FileName = null;
+                Speichern();
+                return;
             }
 
             // The project is first written to the parent of the temp directory under the target's
@@ -549,19 +542,12 @@ namespace QuareTix.PV.Main
                 return;
             }
 
-            if (File.Exists(fileName))
+            if (IsOpenElsewhere(fileName))
             {
-                try
-                {
-                    using (File.Open(fileName, FileMode.Open, FileAccess.ReadWrite, FileShare.None)) { }
-                }
-                catch (Exception)
-                {
-                    MessageBox.Show(Resources.RS_DateiGeoeffnet);
-                    ModelClass.Instance.FileName = null;
-                    Speichern();
-                    return;
-                }
+                MessageBox.Show(Resources.RS_DateiGeoeffnet);
+                ModelClass.Instance.FileName = null;
+                Speichern();
+                return;
             }
 
             string currentDir = ProgramConfiguration.ConfigInfo.TempDir;
@@ -599,6 +585,26 @@ namespace QuareTix.PV.Main
             if (File.Exists(destFileName))
             {
                 File.Delete(destFileName);
+            }
+        }
+
+        /// <summary>
+        /// True when the existing target can't be opened exclusively, for example because another
+        /// program holds it. Checked before anything is written, so a locked target leaves the
+        /// project unsaved and the save dialog opens again.
+        /// </summary>
+        private static bool IsOpenElsewhere(string fileName)
+        {
+            if (!File.Exists(fileName))
+                return false;
+            try
+            {
+                using (File.Open(fileName, FileMode.Open, FileAccess.ReadWrite, FileShare.None)) { }
+                return false;
+            }
+            catch (Exception)
+            {
+                return true;
             }
         }
 
