@@ -64,6 +64,8 @@ namespace QuareTix.PV.Main.Meteo
         {
             SetCountries();
             SetCountryAndLocation();
+            if (m_ControlModel.SelectedLoactionId != Guid.Empty)
+                NotifyOnChanged();
             m_ControlModel.OnCountryChanged = new DelegateCommand(OnSelectedCountryChanged);
             m_ControlModel.OnShowExtendedSelection = new DelegateCommand(OnShowExtendedSelection);
             m_ControlModel.OnLocationChanged = new DelegateCommand(() =>
@@ -92,7 +94,7 @@ namespace QuareTix.PV.Main.Meteo
                 m_ControlModel.SelectedCountryId = selectedId.ID;
                 // Loads the country's locations before the name lookup below, because that lookup
                 // searches m_Locations.
-                OnSelectedCountryChanged();
+                GetAndSetLocationsForSelectedCountry();
                 m_ControlModel.SelectedLoactionId = m_Locations.FirstOrDefault(x => x.Value.Name.Equals(locationName)).Key;
             }
         }
