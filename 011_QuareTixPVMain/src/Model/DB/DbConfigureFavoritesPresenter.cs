@@ -176,6 +176,10 @@ namespace QuareTix.PV.Main.Model.DB
 			{
 				RemovedList.Add(removedProduct);
 			}
+			else
+			{
+				product.IsSelected = true;
+			}
 			FillRemovedTable();
 			FillListBox();
 		}
