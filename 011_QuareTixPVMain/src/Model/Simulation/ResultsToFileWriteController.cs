@@ -202,7 +202,7 @@ namespace QuareTix.PV.Main.Model.Simulation
 
                 if (str.Contains("C"))
                 {
-                    exportUnit = str.Replace("C", exportOptions.EnergyUnit);
+                    exportUnit = str.Replace(exportOptions.C, exportOptions.TemperatureUnit);
                 }
                 else if (str.Contains(exportOptions.K))
                 {
