@@ -179,12 +179,13 @@ namespace QuareTix.PV.Main.Model.Simulation
                 ms = new MemoryStream();
                 foreach (Abschattungsgrad abg in list)
                 {
+                    this.WriteToStream(ms, encoder, StringResources.NUMBER_SIGN);
                     this.WriteToStream(ms, encoder, abg.time + StringResources.PIPE + abg.hor);                    
                 }
                 // Relies on difShadows being index-aligned with dirShadows and at least as long.
                 // IndexOf finds the first equal list reference, so a list added twice takes the
                 // first one's diffuse value.
-                this.WriteToStream(ms, encoder, "" + difShadows[dirShadows.IndexOf(list)]);
+                this.WriteToStream(ms, encoder, StringResources.NUMBER_SIGN + difShadows[dirShadows.IndexOf(list)]);
                 dirHashes.Add(GetHash(ms));
 
             }
