@@ -115,7 +115,7 @@ namespace QuareTix.PV.Main.Plan {
         }
 
         public PlanBlock Verbrauch() {
-            var kreis = new PlanCircle(StandardVektoren.Null, StandardVektoren.Quadrat) { FillColor = ColorsPV.Instance.GreenFillColor };
+            var kreis = new PlanCircle(StandardVektoren.Null, StandardVektoren.Quadrat) { FillColor = IstReduziertesSchema ? ColorsPV.Instance.GreenFillColor : Color.White };
             var sqrt = Convert.ToSingle(Math.Sqrt(2));
             // Each diagonal starts r/√2 from the centre on both axes and spans r·√2 on both axes.
             // The two ends therefore lie on the circle at 45°, so for r = 10 the line runs from
@@ -184,9 +184,9 @@ namespace QuareTix.PV.Main.Plan {
             }
             var innenViereck = Leitung(viereck.OrtsVector, StandardVektoren.Quadrat);
 
-            var inLabel = new PlanText(viereck.OrtsVector + new Vector2((float)(0.2d * StandardVektoren.Breite.X), StandardVektoren.Hoehe.Y * 3f / 5f), StandardVektoren.EinZeichen) { Text = battWR ? Resources.RS_DC : Resources.RS_AC1 };
+            var inLabel = new PlanText(viereck.OrtsVector + new Vector2((float)(0.2d * StandardVektoren.Breite.X), StandardVektoren.Hoehe.Y * 3f / 5f), StandardVektoren.EinZeichen) { Text = battWR ? Resources.RS_AC1 : Resources.RS_DC };
             var outLabel = new PlanText(viereck.OrtsVector + new Vector2((float)(0.6d * StandardVektoren.Breite.X), (float)(StandardVektoren.Hoehe.Y * 1d / 5d)),
-                StandardVektoren.EinZeichen) { Text = battWR ? Resources.RS_AC1 : Resources.RS_DC };
+                StandardVektoren.EinZeichen) { Text = battWR ? Resources.RS_DC : Resources.RS_AC1 };
             var elements = new List<PlanElement> { viereck, innenViereck, inLabel, outLabel };
             var size = StandardVektoren.Breite;
             if (mitTrennschalter) {
@@ -227,19 +227,19 @@ namespace QuareTix.PV.Main.Plan {
             var neig = new Vector2(0, 2);
             var klein = new Vector2(4, 0);
             var pfeil = new PlanPolygon(plan40.RightPorts[0] - neig - klein, new List<Vector2> { StandardVektoren.Null, 2 * neig, klein + neig, StandardVektoren.Null }) { FillColor = Color.Black };
+            var zaehlerElemente = new List<PlanElement> { viereck, strich, text, plan40, pfeil };
             PlanPolygon pfeil2 = null;
             // A second arrow head at the left end marks flow in both directions.
             if (!flussRechts) {
                 pfeil2 = new PlanPolygon(plan40.LeftPorts[0] - neig, new List<Vector2> { neig, 2 * neig + klein, klein, neig }) { FillColor = Color.Black };
+                zaehlerElemente.Add(pfeil2);
             }
 
-            var planBlock = CreateBlock(Resources.RS_Zaehler.ToUpper(), new List<PlanElement> { viereck, strich, text, plan40, pfeil }, StandardVektoren.Breite, StandardVektoren.Hoehe + viereck.OrtsVector);
+            var planBlock = CreateBlock(Resources.RS_Zaehler.ToUpper(), zaehlerElemente, StandardVektoren.Breite, StandardVektoren.Hoehe + viereck.OrtsVector);
             // The default ports would sit at half the enlarged height. They are reset here to the
             // middle of the shifted box.
             planBlock.LeftPorts[0] = viereck.OrtsVector + StandardVektoren.HalbeHoehe;
             planBlock.RightPorts[0] = planBlock.LeftPorts[0] + StandardVektoren.Breite;
-            if (!flussRechts)
-                planBlock.PlanElements.Add(pfeil2);
             return planBlock;
         }
 
