@@ -82,8 +82,11 @@ namespace QuareTix.PV.Main.Plan
 
             this.HeightBitmap = 1188f;
 
-            var bitmap = this.PaintSchaltplan();
-            bitmap.Save(bmpFileName);
+            using (var bitmap = this.PaintSchaltplan())
+            {
+                bitmap.Save(bmpFileName);
+            }
+
             try
             {
                 // Opening the file with the associated program is optional. A missing association
