@@ -578,7 +578,8 @@ namespace QuareTix.PV.Main.Plan
             // must be built before _paintBattery is called.
             PlanPolygon netzleitung = StandardVektoren.Leitung(wrwechselrichter.RightPorts[0] - StandardVektoren.Breite, -StandardVektoren.Hoehe * 4);
 
-            retval.AddRange(_paintBattery(netzleitung));
+            if (CA)
+                retval.AddRange(_paintBattery(netzleitung));
 
             // Verbraucher in Summe aller WR
             var storage = new List<PlanElement>();
