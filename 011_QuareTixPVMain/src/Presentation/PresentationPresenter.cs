@@ -36,8 +36,10 @@ namespace QuareTix.PV.Main.Presentation
 		
         public void ReportSettings()
         {
-			var settings = new FormReportSettings();
-            settings.ShowDialog();          
+			using (var settings = new FormReportSettings())
+            {
+                settings.ShowDialog();
+            }
         }
 
         /// <summary>
@@ -183,10 +185,13 @@ namespace QuareTix.PV.Main.Presentation
 					// size of 1151 by 637.
 					if (module.Verschattung.IsHorizontVerschattung)
 					{
-						var horizonPresenter = new HorizonPresenter(
-							module.Verschattung.HorizonPoints,
-							ModelClass.Instance.Meteo.GeometricData) { UsedFont = new Font(Fonts.DetailGraphicDiagramm, 14f, GraphicsUnit.Point) };
-						dataObject.Horizontbild.Add(key, horizonPresenter.DrawHorizon(1151, 637));
+						using (var horizonFont = new Font(Fonts.DetailGraphicDiagramm, 14f, GraphicsUnit.Point))
+						{
+							var horizonPresenter = new HorizonPresenter(
+								module.Verschattung.HorizonPoints,
+								ModelClass.Instance.Meteo.GeometricData) { UsedFont = horizonFont };
+							dataObject.Horizontbild.Add(key, horizonPresenter.DrawHorizon(1151, 637));
+						}
 					}
 				}
             }
