@@ -125,10 +125,12 @@ namespace QuareTix.PV.Main.Presentation
 		}
 		private void PrintVariablesSimple()
 		{
+			bool printStarted = false;
 			try
 			{
 				if(!StartLLWithPreviewWindow())
 					return;
+				printStarted = true;
 				// Only the first entry of each variable row is passed again here; further entries
 				// keep the values set in InitLL.
 				var variabels = from a in reportTable where a.IsVariable == true select a;
@@ -139,6 +141,7 @@ namespace QuareTix.PV.Main.Presentation
 				this.LL.Core.LlPrint();
 				PrintTable();
 
+				printStarted = false;
 				this.LL.Core.LlPrintEnd();
 
 			}
@@ -149,6 +152,11 @@ namespace QuareTix.PV.Main.Presentation
 			catch (Exception e)
 			{
 				MessageBox.Show(Resources.RS_DiePraesentationKannNichtErzeugtWerden + "\n" + e.Message);
+			}
+			finally
+			{
+				if (printStarted)
+					this.LL.Core.LlPrintEnd();
 			}
 		}
 
@@ -290,9 +298,9 @@ namespace QuareTix.PV.Main.Presentation
 		{
 			this.LL.Fields.Dispose();
 			this.LL.Variables.Dispose();
-			this.LL.Dispose();
-			// Core is reached after LL itself is disposed.
+			// Core is released before LL itself is disposed.
 			this.LL.Core.Dispose();
+			this.LL.Dispose();
 		}
 
 
