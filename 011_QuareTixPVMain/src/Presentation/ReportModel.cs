@@ -263,7 +263,8 @@ namespace QuareTix.PV.Main.Presentation
             // left over from the previous call or from construction.
             GetItem(Plaene).Visible = GetItem(DachplanImAnhang).Visible ||
                                       GetItem(Photoplan       ).Visible ||
-                                      GetItem(Schaltplan      ).Visible;
+                                      GetItem(Schaltplan      ).Visible ||
+                                      GetItem(Kabelplan       ).Visible;
 
             // An empty screenshot list hides the section even when 3D planning is active.
             GetItem(Screenshots          ).Visible        = systemtypinfo.Has3D &&
