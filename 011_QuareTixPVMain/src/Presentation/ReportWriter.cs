@@ -197,6 +197,7 @@ namespace QuareTix.PV.Main.Presentation
           var bitmap = new Bitmap(keyValuePair.Value);
           bitmap.RotateFlip(RotateFlipType.Rotate270FlipNone);
           Table.PlanBild(scaleImage(bitmap), true);
+          bitmap.Dispose();
         }
       }
 
@@ -222,6 +223,7 @@ namespace QuareTix.PV.Main.Presentation
           bitmap.RotateFlip(RotateFlipType.Rotate270FlipNone);
           Table.PlanText(screenshotpro.Description);
           Table.PlanBild(scaleImage(bitmap), true);
+          bitmap.Dispose();
         }
       }
     }
@@ -1004,7 +1006,9 @@ namespace QuareTix.PV.Main.Presentation
       if (economy.Amortisationsdauer.Visible)
       {
         string amortisationText = economy.isKreditlaufzeitLaengerAlsAmortisationsdauer ? Properties.Resources.RS_MindestlaufzeitDerAnlage : Properties.Resources.RS_Amortisationsdauer;
-        string amortisationValue = economy.Amortisationsdauer.Wert + " " + economy.Amortisationsdauer.Unit;
+        string amortisationValue = economy.isKreditlaufzeitLaengerAlsAmortisationsdauer
+          ? economy.Mindestlaufzeit.Wert + " " + economy.Mindestlaufzeit.Unit
+          : economy.Amortisationsdauer.Wert + " " + economy.Amortisationsdauer.Unit;
         Table.ZweiSpalten(amortisationText, amortisationValue);
       }
 
@@ -1165,9 +1169,9 @@ namespace QuareTix.PV.Main.Presentation
       Table.FettText(Properties.Resources.RS_Zahlungsuebersicht);
       string investText = ModelClass.Instance.SystemData.OffGrid ? Properties.Resources.RS_SummeInvestitionkosten : Properties.Resources.RS_GesamteInvestitionskosten;
       Table.ZweiSpalten(investText, economy.InvestitionskostenProJahr.Wert + " " + economy.InvestitionskostenProJahr.Unit);
-      // The same label is printed twice, first with the absolute total and then with the per-kWp
-      // value.
-      Table.ZweiSpalten(investText, economy.InvestitionskostenProKWp.Wert + " " + economy.InvestitionskostenProKWp.Unit);
+      // The absolute total is printed first, then the per-kWp value under the specific-cost
+      // label.
+      Table.ZweiSpalten(Properties.Resources.RS_SpezifischeKosten, economy.InvestitionskostenProKWp.Wert + " " + economy.InvestitionskostenProKWp.Unit);
 
       if (economy.Foerderungen.Visible)
         Table.ZweiSpalten(Properties.Resources.RS_Foerderungen, economy.Foerderungen.Wert + " " + economy.Foerderungen.Unit);
