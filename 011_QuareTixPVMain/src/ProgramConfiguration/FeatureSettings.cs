@@ -793,9 +793,9 @@ namespace QuareTix.PV.Main.ProgramConfiguration
                 return;
             }
 
-            // Unlike the other sections, FullMeteoSyn itself is not null-checked, so a Program
-            // section without that element fails here before GenerateMeteo is read.
-            if (result.Program.FullMeteoSyn.ID != null)
+            // Like the other sections, FullMeteoSyn is null-checked, so a Program section
+            // without that element still goes on to read GenerateMeteo.
+            if (result.Program.FullMeteoSyn != null && result.Program.FullMeteoSyn.ID != null)
             {
                 // Only the exact ID "fullMeteoSynAPI" sets the flag; any other value leaves it
                 // false.
