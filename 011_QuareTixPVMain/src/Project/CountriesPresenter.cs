@@ -45,12 +45,16 @@ namespace QuareTix.PV.Main.Project
         {
             // Each line of the code file is expected as a three-character ISO code, one separator
             // character, then the name, e.g. "DEU Deutschland" gives IsoCode "DEU" and name
-            // "Deutschland"; a line shorter than three characters throws.
+            // "Deutschland"; a line shorter than three characters is skipped.
             List<string> lines = readFile(ProgramConfiguration.ConfigInfo.CountryCodePath);
             for (int i = 0; i < Countries.Count; i++)
             {
                 for (int j = 0; j < lines.Count; j++)
                 {
+                    if (lines[j].Length < 3)
+                    {
+                        continue;
+                    }
                     string isocode = lines[j].Substring(0, 3);
                     if (Countries[i].IsoCode == isocode)
                     {
