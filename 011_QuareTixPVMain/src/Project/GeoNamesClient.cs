@@ -394,6 +394,7 @@ namespace QuareTix.PV.Main.Project
     private BackgroundProcess backgroundProcess;
     private object input;
     private object output;
+    private Exception error;
     #region Initialization and Configuration
 
     public ProgressPresenter(IProgressView view)
@@ -410,8 +411,11 @@ namespace QuareTix.PV.Main.Project
       // The worker must start before ShowDialog, because ShowDialog blocks until the completed
       // handler closes the view. Calling Activate again while the worker is busy makes
       // RunWorkerAsync throw InvalidOperationException.
+      this.error = null;
       this.backgroundWorker.RunWorkerAsync();
       this.ansicht.ShowDialog();
+      if (this.error != null)
+        System.Runtime.ExceptionServices.ExceptionDispatchInfo.Capture(this.error).Throw();
     }
 
     #endregion
@@ -421,7 +425,8 @@ namespace QuareTix.PV.Main.Project
     private void OnBackgroundWorkerRunWorkerCompleted(object sender, RunWorkerCompletedEventArgs e)
     {
       // The dialog closes on success, failure and cancellation alike. An exception from the
-      // process only appears in e.Error, and Output then keeps its previous value.
+      // process is kept and rethrown by Activate once the dialog has closed.
+      this.error = e.Error;
       this.ansicht.Close();
     }
     #endregion
