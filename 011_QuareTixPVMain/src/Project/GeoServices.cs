@@ -16,8 +16,8 @@ namespace QuareTix.PV.Main.Project {
 			public GeoLocation Location {
 				get {
 					// Only the first result is used, matching maxRows=1 in the request. A reply
-					// without a postalCodes array makes this property throw.
-					return postalCodes.Length > 0 ? new PVLocation(postalCodes[0]) : null;
+					// without a postalCodes array yields null.
+					return postalCodes != null && postalCodes.Length > 0 ? new PVLocation(postalCodes[0]) : null;
 				}
 			}
 		}
@@ -39,6 +39,9 @@ namespace QuareTix.PV.Main.Project {
 			catch (System.Net.WebException) {
 				MessageBox.Show(Resources.RS_KeinInternetVorhandenKeinNEC);
 				return null;
+			}
+			finally {
+				client.Dispose();
 			}
 
 			locationsClass l = JsonConvert.DeserializeObject<locationsClass>(rlt);
