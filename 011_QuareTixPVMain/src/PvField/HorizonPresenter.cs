@@ -117,6 +117,7 @@ namespace QuareTix.PV.Main.PvField
                 DrawNorthSouthEastWestLegend(g, width, height);
                 var pen = new Pen(GuiConfig.Instance.ProgrammColors.Hints);
                 g.DrawRectangle(pen, PictureStartX, PictureStartY, PictureWidth, PictureHeight);
+                pen.Dispose();
                 DrawGrid(g);
 
                 DrawSonnenStand(g);
@@ -238,10 +239,10 @@ namespace QuareTix.PV.Main.PvField
         {
             // Everything except digits, '.' and '|' is stripped, so a minus sign is lost and -5 is
             // read as 5; an empty result counts as 0.
-            var parseable = Regex.Replace(s, @"[^\d|^.]", string.Empty);
+            var parseable = Regex.Replace(s.Replace(',', '.'), @"[^\d|^.]", string.Empty);
             if (parseable == string.Empty)
                 parseable = "0";
-            return Convert.ToDouble(parseable).Round(0).ToInt();
+            return Convert.ToDouble(parseable, CultureInfo.InvariantCulture).Round(0).ToInt();
         }
 
         /// <summary>
@@ -251,7 +252,7 @@ namespace QuareTix.PV.Main.PvField
         public void ReadHorizon(string fileName)
         {
             string[] strArr;
-            using (FileStream fs = new FileStream(fileName, FileMode.Open))
+            using (FileStream fs = new FileStream(fileName, FileMode.Open, FileAccess.Read, FileShare.ReadWrite))
             {
                 byte[] data = new byte[fs.Length];
                 var sb = string.Empty;
@@ -263,7 +264,7 @@ namespace QuareTix.PV.Main.PvField
                 fs.Close();
                 // Lines are split on Environment.NewLine only, so a file with bare LF line ends
                 // arrives as one line and fails the two-field test.
-                strArr = sb.Split(new[] { Environment.NewLine }, StringSplitOptions.None);
+                strArr = sb.TrimStart('\uFEFF').Split(new[] { Environment.NewLine }, StringSplitOptions.None);
             }
 
             // The list is cleared only after the whole file has been read, so a file that cannot
@@ -299,7 +300,7 @@ namespace QuareTix.PV.Main.PvField
                     continue;
                 }
 
-                HorizonList.Add(hinzuAddierenderWinkel, vertikalWinkel.ToInt());
+                HorizonList[hinzuAddierenderWinkel] = vertikalWinkel.ToInt();
             }
         }
 
