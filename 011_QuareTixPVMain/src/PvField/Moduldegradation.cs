@@ -122,9 +122,9 @@ namespace QuareTix.PV.Main.PvField
         }
         private double Berechne_SteigungExponent(int Jahre, double Verlust)
         {
-            // Zero years return 1 instead of dividing by zero, which makes the linear curve rise
-            // by 1 % per year.
-            if (Jahre == 0) return 1d;
+            // Zero years return 0 instead of dividing by zero, which keeps the linear curve flat
+            // at 100 %.
+            if (Jahre == 0) return 0d;
             return (Verlust - 100) / (Jahre * 1.0);
         }
 
@@ -147,9 +147,10 @@ namespace QuareTix.PV.Main.PvField
             double d = x39;
             double oldzeit;
             double zeit;
+            double fehler = double.MaxValue;
             // Amplitude and offset shift by 0.1 until the curve meets the first point within 0.1,
             // then the time constant is recomputed until the second point is also met within 0.1;
-            // if the points cannot both be met, the loop has no exit.
+            // if the points cannot both be met, the loop stops once the gap no longer shrinks.
             do
             {
                 oldzeit = Berechne_zeitkonstante(k, d, x4, x3);
@@ -162,6 +163,8 @@ namespace QuareTix.PV.Main.PvField
                 }
 
                 zeit = k * Math.Exp((-x4 / oldzeit)) + d;
+                if (!(Math.Abs(zeit - x3) < fehler)) break;
+                fehler = Math.Abs(zeit - x3);
             } while (Math.Abs(zeit - x3) > 0.10);
             double MaxJahr = Math.Max(x201, x40);
             for (double lf_jahr = 0.0; lf_jahr < MaxJahr; lf_jahr = lf_jahr + SchrittweiteInJahren)
