@@ -315,7 +315,7 @@ namespace QuareTix.PV.Main.PvField
 		/// </summary>
 		private int GetModuleString()
 		{
-			return Roof2D == null
+			return Roof2D == null || Roof2D.AllocationField == null
 				   ? 0
 				   : Roof2D.AllocationField.Sum(a => a.AllocationFieldItems == null ? 0 : a.AllocationFieldItems.Count());
 		}
@@ -339,6 +339,7 @@ namespace QuareTix.PV.Main.PvField
 			ModulneigungDirekteEingabe.Value = anFeld.ModulneigungDirekteEingabe.Value;
 			OwnConsumtion.Value = anFeld.OwnConsumtion.Value;
 			RatioPVToConsumption.Value = anFeld.RatioPVToConsumption.Value;
+			GewuenschteGeneratorleistung.Value = anFeld.GewuenschteGeneratorleistung.Value;
 			Verschattung = new Verschattung(anFeld.Verschattung.IsHorizontVerschattung, anFeld.Verschattung.ProzentualeVerschattung.Value, anFeld.Verschattung.HorizonPoints);
 			IdxModuldegradation = anFeld.IdxModuldegradation;
 			Jahr1.Value = anFeld.Jahr1.Value;
