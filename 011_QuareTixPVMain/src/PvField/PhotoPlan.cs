@@ -79,11 +79,12 @@ namespace QuareTix.PV.Main.PvField
             // long array names.
             while(Path.Combine(Dir, newName, DataConvertExtensionClass.ConvertToUTF(52633)).Length >= 260)
                 newName = newName.Substring(0, newName.Length - 1);
+            if (oldName == newName)
+                return;
             foreach (FileInfo fi in di.GetFiles(oldName + DataConvertExtensionClass.ConvertToUTF(52651)))
             {
-                // Replace changes every occurrence of oldName in the file name, not only the
-                // leading prefix.
-                string newFile = Path.Combine(Dir, fi.Name.Replace(oldName, newName));
+                // Only the leading oldName prefix of the file name is replaced.
+                string newFile = Path.Combine(Dir, newName + fi.Name.Substring(oldName.Length));
                 // File.Move throws if the target exists, so an older result with the new name is
                 // removed first.
                 if (File.Exists(newFile))
@@ -169,21 +170,22 @@ namespace QuareTix.PV.Main.PvField
             // Amorphous
             if (typ == ((int)PVCellTypNames.EnumCellTyp.Amorph_Passend))
             {
-                // Only the stored CellCount changes here. The grid below still uses
-                // Anzahl_Zellen_P, which was read before this line.
+                // The stored CellCount changes here, and the grid below uses the same new count.
                 module.CellCount = relation.Round(0).ToInt();
+                Anzahl_Zellen_P = Convert.ToDouble(module.CellCount);
             }
 
             double faktor = Math.Sqrt(Anzahl_Zellen_P / relation);
 
-            // A faktor that rounds to 0 (very few cells against a large relation) makes the
-            // division on the next line a division by zero.
-            frametiles_V = faktor.Round(0).ToInt();
+            // A faktor that rounds to 0 (very few cells against a large relation) is raised to 1,
+            // so the division on the next line stays valid.
+            frametiles_V = Math.Max(1, faktor.Round(0).ToInt());
             frametiles_H = (Anzahl_Zellen_P / frametiles_V).Round(0).ToInt();
 
             // fehler bei einem Modul ohne schwarzen Rand
-            frametiles_V = Math.Min(frametiles_H, frametiles_V);
+            int shortSide = Math.Min(frametiles_H, frametiles_V);
             frametiles_H = Math.Max(frametiles_H, frametiles_V);
+            frametiles_V = shortSide;
         }
 
         private string CheckNull(double? toBeConverted)
@@ -385,8 +387,10 @@ namespace QuareTix.PV.Main.PvField
 
                 try
                 {
-                    RegistryKey myKey = Registry.LocalMachine.OpenSubKey(DataConvertExtensionClass.ConvertToUTF(58005));
-                    return myKey.GetValue(DataConvertExtensionClass.ConvertToUTF(58113)).ToString();
+                    using (RegistryKey myKey = Registry.LocalMachine.OpenSubKey(DataConvertExtensionClass.ConvertToUTF(58005)))
+                    {
+                        return myKey.GetValue(DataConvertExtensionClass.ConvertToUTF(58113)).ToString();
+                    }
                 }
                 catch (Exception)
                 {
