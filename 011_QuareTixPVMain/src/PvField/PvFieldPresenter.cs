@@ -235,16 +235,18 @@ namespace QuareTix.PV.Main.PvField {
         /// Shows the dimensionierungsfaktor.
         /// </summary>
         public void ShowDimensionerungsfaktor() {
-            var dlg = new FormDimensionierungsfaktor(this.View, this, this.CurrentModulArea) { Text = Resources.RS_GewuenschteGeneratorleistung };
-            dlg.ShowDialog();
+            using (var dlg = new FormDimensionierungsfaktor(this.View, this, this.CurrentModulArea) { Text = Resources.RS_GewuenschteGeneratorleistung }) {
+                dlg.ShowDialog();
+            }
         }
 
         /// <summary>
         /// Modul anzahls the aus verbrauch form.
         /// </summary>
         public void ModulAnzahlAusVerbrauchForm() {
-            var dlg = new ModulAnzahlAusVerbrauchForm(this.View, this, this.CurrentModulArea) { Text = Resources.RS_PVzuVerbrauch };
-            dlg.ShowDialog();
+            using (var dlg = new ModulAnzahlAusVerbrauchForm(this.View, this, this.CurrentModulArea) { Text = Resources.RS_PVzuVerbrauch }) {
+                dlg.ShowDialog();
+            }
         }       
                 
         /// <summary>
