@@ -335,8 +335,7 @@ namespace QuareTix.PV.Main.PvField
 		/// <returns>Das gesuchte Modulfeld</returns>
 		public ModuleArea GetModulfeld(Guid aModulfeldId)
 		{
-			// First throws if no area has this id, so the null check in GetModulFeldIndexInList
-			// never comes into play for an unknown id.
+			// First throws if no area has this id.
 			ModuleArea megaFeld = Modulfelder.First(aFeld => aFeld.ModulfeldId == aModulfeldId);
 			return megaFeld;
 		}
@@ -344,7 +343,7 @@ namespace QuareTix.PV.Main.PvField
 		public int GetModulFeldIndexInList(Guid modulFeldId)
 		{
 			var indexInList = -1;
-			var area = GetModulfeld(modulFeldId);
+			var area = Modulfelder.FirstOrDefault(aFeld => aFeld.ModulfeldId == modulFeldId);
 			if (area == null) return indexInList;
 			indexInList = Modulfelder.IndexOf(area);
 			return indexInList;
