@@ -115,7 +115,7 @@ namespace QuareTix.PV.Serialization
       simRes.ClusterResults.Clear();
       // Cluster results are read only when the current model in ModelClass.Instance is off-grid,
       // so the same file can load differently depending on the open project.
-      if (ModelClass.Instance.SystemData.OffGrid)
+      if (ModelClass.Instance.SystemData.OffGrid && sim.ClusterResult != null)
       {
 
         foreach (var item in sim.ClusterResult)
