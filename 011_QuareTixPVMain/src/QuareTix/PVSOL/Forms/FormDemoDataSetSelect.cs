@@ -50,10 +50,10 @@ namespace QuareTix.PVSOL.Forms
 			// Attach data to list box
 			this._dataSetsListBox.DataSource = null;
 			// The BindingSource exposes the dictionary's key/value pairs as list items: the key is
-			// shown as text and the value is read back as SelectedValue.
+			// shown as text and is also read back as SelectedValue.
 			this._dataSetsListBox.DataSource = new BindingSource(demoDataDict, null);
 			this._dataSetsListBox.DisplayMember = "Key";
-			this._dataSetsListBox.ValueMember = "Value";
+			this._dataSetsListBox.ValueMember = "Key";
 
 			// Display selected value
 			if (demoDataDict.ContainsKey(selectedDataSet))
@@ -62,7 +62,8 @@ namespace QuareTix.PVSOL.Forms
 			}
 			else
 			{
-				this._dataSetsListBox.SelectedIndex = 0;
+				if (demoDataDict.Count > 0)
+					this._dataSetsListBox.SelectedIndex = 0;
 				// On an empty dictionary FirstOrDefault yields a default pair, so the key would be
 				// null.
 				this.SelectedDataSet = demoDataDict.FirstOrDefault().Key;
