@@ -84,7 +84,7 @@ namespace QuareTix.PV.Main.Results
                     SimulationResults.FillGeneratorUndVerbrauchsTable();
 
                     diagramm.Data = SimulationResults.PvGeneratorEnergieUndVerbrauchTable;
-                    diagramm.Titel += " with " + Resources.RS_MitVerbrauch;
+                    diagramm.Titel += " " + Resources.RS_MitVerbrauch;
                 }
 
 
