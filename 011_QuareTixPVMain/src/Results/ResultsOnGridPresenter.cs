@@ -282,10 +282,9 @@ namespace QuareTix.PV.Main.Results
                                     sb.Append(wrObj.Haeufigkeit
                                     + " " + Properties.Resources.RS_mal
                                     + " " + wrObj.Inverter.Name + ", ");
-                                    // Removes the last three characters. That drops the trailing
-                                    // ", " that was appended and one more character, which is the
-                                    // last character of the inverter name.
-                                    sb.Remove(sb.Length - 3,3);
+                                    // Removes the last two characters. That drops the trailing
+                                    // ", " that was appended.
+                                    sb.Remove(sb.Length - 2,2);
                                     ResultsGroup.ResultsTable table = CreateGridGeneral();
                                     table.TableName = sb.ToString();
                                     // Tracker tables start at index 1, because index 0 holds the
