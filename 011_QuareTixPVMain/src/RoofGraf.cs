@@ -80,16 +80,22 @@ namespace QuareTix.PV.Main
             // it is deleted again after reading.
             string outTempPath = System.IO.Path.Combine(System.IO.Path.GetTempPath(), Guid.NewGuid().ToString());
             System.IO.Directory.CreateDirectory(outTempPath);
+            try
+            {
             zip.UnzipFiles(ProgramConfiguration.ConfigInfo.ProjectDefaultValuesPath.Replace(".zip", "\\"), outTempPath);
             // Only the first .rst file is used; if the archive holds none, First throws and the
-            // temp folder is left behind.
+            // temp folder is still removed.
             var files = System.IO.Directory.GetFiles(outTempPath, "*.rst");
             using (TextReader tr = new StreamReader(files.First()))
             {
                 var serializer = new XmlSerializer(typeof(Roof2D));
                 roof2DDefault = serializer.Deserialize(tr) as Roof2D;
             }
-            System.IO.Directory.Delete(outTempPath, true);
+            }
+            finally
+            {
+                System.IO.Directory.Delete(outTempPath, true);
+            }
             return roof2DDefault;
         }
 
@@ -399,11 +405,11 @@ namespace QuareTix.PV.Main
         {
             // At least two entries are needed, since the last split part is treated as the empty
             // trailing entry.
-            if (Einbauten.Length < 2)
-                return;
-
             diffHoriz = 0.0;
             diffVert = 0.0;
+
+            if (Einbauten.Length < 2)
+                return;
 
             for (int i = 0; i < Einbauten.Length - 1; i++)
             {
