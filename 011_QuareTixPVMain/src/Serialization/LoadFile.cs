@@ -88,12 +88,25 @@ namespace QuareTix.PV.Main.Serialization
       // Unzips into a new folder with a GUID name, next to the temp directory. A test load then
       // cannot overwrite the working files in TempDir.
       DirectoryInfo directoryInfo = Directory.CreateDirectory(Path.Combine(Directory.GetParent(ConfigInfo.TempDir).FullName, Guid.NewGuid().ToString()));
-      zipper.UnzipFiles(fileName, directoryInfo.FullName);
+      try
+      {
+        zipper.UnzipFiles(fileName, directoryInfo.FullName);
 
-      // The project file is found by the file name of ConfigInfo.ProjectPath, inside the unzipped
-      // folder.
-      PVData data = Load.LoadProjectFile(Path.Combine(directoryInfo.FullName, Path.GetFileName(ConfigInfo.ProjectPath)));
-      return data;
+        // The project file is found by the file name of ConfigInfo.ProjectPath, inside the unzipped
+        // folder.
+        PVData data = Load.LoadProjectFile(Path.Combine(directoryInfo.FullName, Path.GetFileName(ConfigInfo.ProjectPath)));
+        return data;
+      }
+      finally
+      {
+        try
+        {
+          directoryInfo.Delete(true);
+        }
+        catch(Exception)
+        {
+        }
+      }
     }
 
     [MethodImpl( MethodImplOptions.NoInlining )]
