@@ -958,7 +958,8 @@ namespace QuareTix.PV.Main.Serialization
                 return;
 
             PVDataDatenbanken odsXml = pvData.Datenbanken;
-            PvDbContext context = IoCFactory.Resolve<PvDbContext>();
+            using (PvDbContext context = IoCFactory.Resolve<PvDbContext>())
+            {
             var importer = new Version20Importer(context);
 
             AlsavexEventHandlerWithConfirmation confirmationEvent = null;
@@ -1029,6 +1030,7 @@ namespace QuareTix.PV.Main.Serialization
             }
 
             context.SaveChanges();
+            }
         }
 
         [MethodImpl(MethodImplOptions.NoInlining)]
@@ -1541,11 +1543,12 @@ namespace QuareTix.PV.Main.Serialization
                 wrobj.HasLeistungsoptimierer = wrxml.HatLeistungsOpt;
 
                 // The tracker list is grown or trimmed to the saved length. New trackers borrow
-                // the module area of the first saved tracker's first part, so that entry must
-                // exist whenever the list has to grow.
+                // the module area of the first saved tracker that has a part, or an empty ID when
+                // none has one.
+                var firstTeil = wrxml.MPPListe.Select(m => m.ModulfeldTeil).FirstOrDefault(t => t != null && t.Length > 0);
                 while (wrobj.MppListe.Count < wrxml.MPPListe.Length)
                 {
-                    wrobj.MppListe.Add(new QuareTix.PV.Main.Inverter.MPPTracker(1, 9, new Guid(wrxml.MPPListe[0].ModulfeldTeil[0].ModulfeldId), wrobj.WrGuid));
+                    wrobj.MppListe.Add(new QuareTix.PV.Main.Inverter.MPPTracker(1, 9, firstTeil == null ? Guid.Empty : new Guid(firstTeil[0].ModulfeldId), wrobj.WrGuid));
                 }
                 while (wrobj.MppListe.Count > wrxml.MPPListe.Length)
                 {
