@@ -1195,8 +1195,8 @@ namespace QuareTix.PV.Main.Serialization
             db.SetAttributeValue("Version", ProgramConfiguration.ProgramInfo.DbVersion);
 
             using (PvDbContext context = IoCFactory.Resolve<PvDbContext>())
+            using (DBEntitySerializer serializer = new DBEntitySerializer())
             {
-                DBEntitySerializer serializer = new DBEntitySerializer();
                 serializer.context = context;
                 // A project without any product from the database has added nothing yet.
                 if (DbElements == null) DbElements = new Dictionary<Guid, XElement>();
@@ -1355,7 +1355,7 @@ namespace QuareTix.PV.Main.Serialization
 
             Zipper zip = new Zipper();
             //Path to the ZIP 
-            string sUnzippedDir = projectdir + "\\" + sFullUnZipDir.Split(Path.DirectorySeparatorChar).Last();
+            string sUnzippedDir = Path.Combine(projectdir, "report_" + sFullUnZipDir.Split(Path.DirectorySeparatorChar).Last());
             Directory.CreateDirectory(sUnzippedDir); //Create a new Folder using the Path
             try
             {
