@@ -407,7 +407,7 @@ namespace QuareTix.PV.Main.Simulation
             for (int i = 0; i < 12; i++)
             {
                 double gen = Results.ResultsVerbrauch.VerbrauchGeregelt.MonthlyValuesSI[i];
-                double pv = Results.PVGeneratorenergieAC.MonthlyValuesSI[i];
+                double pv = Results.ResultsOffGrid.PVGeneratorenergieAC.MonthlyValuesSI[i];
                 double backup = Results.ResultsOffGrid.Zusatzgeneratorenergie.MonthlyValuesSI[i];
                 Results.ResultsOffGrid.Systemwirkungsgrad.MonthlyValuesSI[i] = gen / (pv + backup);
             }
