@@ -650,10 +650,10 @@ namespace QuareTix.PV.Main.Simulation
                 {
                   strB.Append(ModelClass.Instance.PVModule.GetModulfeld(Id).ModulflaechenName + ", ");
                 }
-                // Removes the last three characters: the trailing ", " plus one more character
-                // before it. With no connected areas this cuts into the inverter and tracker text,
-                // and with fewer than three characters in total it throws.
-                strB.Remove(strB.Length - 3, 3);
+                // Removes the last two characters, the trailing ", ". With no connected areas this
+                // cuts into the inverter and tracker text, and with fewer than two characters in
+                // total it throws.
+                strB.Remove(strB.Length - 2, 2);
                 strB.Append("): ");
 
                 SimulationManagerResult smR = new SimulationManagerResult();
@@ -923,13 +923,14 @@ namespace QuareTix.PV.Main.Simulation
           {
             StringBuilder strB = new StringBuilder();
             strB.Append(wr.Inverter.Name + Res.RS_An_imSinneVon_VerbundenMit);
+            int namesStart = strB.Length;
             foreach (Guid Id in pvSystem.ConnectedModulAreaIDs)
             {
               strB.Append(ModelClass.Instance.PVModule.GetModulfeld(Id).ModulflaechenName + ", ");
             }
-            // Same trim as for trackers: removes three characters from the end of the label built
-            // so far.
-            strB.Remove(strB.Length - 3, 3);
+            // Removes the trailing ", " when at least one area name was appended.
+            if (strB.Length > namesStart)
+              strB.Remove(strB.Length - 2, 2);
             strB.Append("): ");
 
             string path = iPvSystem + Probes.PV_Interconnections_Separator + iWr;
