@@ -105,14 +105,14 @@ namespace QuareTix.PV.Main.Simulation
         }
 
         /// <summary>
-        /// The type is ignored and hourly logging is always returned, so this disagrees with
-        /// MakeSimulationClasses for BestOrientation, which logs every two hours.
+        /// Hourly logging is returned, except for BestOrientation, which logs every two hours as in
+        /// MakeSimulationClasses.
         /// </summary>
         public SimulationFrameworkSimInfoBuilder MakeSimulationFrameworkSimInfoBuilder(SimulationType type)
         {
             return new SimulationFrameworkSimInfoBuilder()
             {
-                LogInterval = SimTimes.EineStunde,
+                LogInterval = type == SimulationType.BestOrientation ? SimTimes.EineStunde + SimTimes.EineStunde : SimTimes.EineStunde,
                 MinimalTimeStep = SimTimes.EineMinute,
                 StartTime = SimTimes.Beginn0,
                 StopTime = SimTimes.EinJahr
