@@ -285,10 +285,10 @@ namespace QuareTix.PV.Main.Simulation
                 ModelClass.Instance.Result.SimulationResults = m_ResultManager.CalculateResults(m_Results);
                 ModelClass.Instance.Result.SimulationResults.ModelString = well_wieder_maNneu;
 
-                // The first shade-free run, or one with no stored maximum, becomes the reference.
+                // Every shade-free run that reaches this point becomes the new reference.
                 // Its available energy is AC generator energy minus feed-in curtailment; for
                 // example 10000 − 500 = 9500.
-                if (withoutShadow && (m_OldAbschModellString.Equals(string.Empty) || Math.Abs(m_MaximaleLeistungW - 0) < 0.000000001))
+                if (withoutShadow)
                 {
                     m_OldAbschModellString = well_wieder_maNneu;
                     ModelClass.Instance.Result.SimulationResults.ModelStringWithoutShadow = m_OldAbschModellString;
