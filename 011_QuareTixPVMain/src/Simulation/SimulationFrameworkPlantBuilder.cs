@@ -339,7 +339,7 @@ namespace QuareTix.PV.Main.Simulation
             int start_cumulated_seconds = 0;
             int InvStart = model.Time1Secs.ToInt();
             int InvEnd = model.Time2Secs.ToInt();
-            bool gString = false;
+            bool gString = InvStart <= 0 && InvEnd > 0;
             // Percentages are converted to fractions rounded to 5 digits. Priority-2 time uses
             // SOC2/SOC1, and priority-1 time uses SOC4/SOC3.
             string gSOCPrio1 = (model.SOC2.Value / 100.0).Round(5).ToInvString();
@@ -385,9 +385,8 @@ namespace QuareTix.PV.Main.Simulation
                 }
                 start_cumulated_seconds = start_cumulated_seconds + 900;
             }
-            // This drops the leading comma. The schedule needs at least one switch point: if the
-            // window covers the whole day, nothing is appended and Remove throws on the empty
-            // builder.
+            // This drops the leading comma. The first time step always writes a switch point, so
+            // the builder is never empty here.
             gZeitreihe.Remove(0, 1);
             gSOCPrio1Zeitreihe.Remove(0, 1);
             gSOCPrio2Zeitreihe.Remove(0, 1);
@@ -416,8 +415,8 @@ namespace QuareTix.PV.Main.Simulation
                     auslastString.Append(((tupel.Value1 / 100.0).Round(2)).ToInvString() + ";");
                     kennlinienString.Append(((tupel.Value2 / 1000.0).Round(5)).ToInvString() + ";");
                 }
-                generator.AddParameter(SimDict.pn_Verbrauch, kennlinienString.Remove(kennlinienString.Length - 2, 2).ToString());
-                generator.AddParameter(SimDict.pn_Auslastung, auslastString.Remove(auslastString.Length - 2, 2).ToString());
+                generator.AddParameter(SimDict.pn_Verbrauch, kennlinienString.Remove(kennlinienString.Length - 1, 1).ToString());
+                generator.AddParameter(SimDict.pn_Auslastung, auslastString.Remove(auslastString.Length - 1, 1).ToString());
             }
 
             Plant.ComponentInterfaces.Add(generator);
@@ -1936,7 +1935,8 @@ namespace QuareTix.PV.Main.Simulation
                     for (int j = 0; j < anzModule; j++)
                     {
                         toReturn.Add(new List<Abschattungsgrad>());
-                        toReturn[j].Add(new Abschattungsgrad(shadings[0].time, shadings[0].hor, shadings[0].ver));
+                        Abschattungsgrad seed = j < shadings.Count ? shadings[j] : shadings[0];
+                        toReturn[j].Add(new Abschattungsgrad(seed.time, seed.hor, seed.ver));
                     }
                 }
                 else
