@@ -82,7 +82,7 @@ namespace QuareTix.PV.Main.Updater
 
         private void ugSchedules_InitializeLayout(object sender, InitializeLayoutEventArgs e)
         {
-            for (int i = 0; i < ugSchedules.Rows.Count; i++)
+            for (int i = 0; i < ugSchedules.DisplayLayout.Bands[0].Columns.Count; i++)
             {
                 ugSchedules.DisplayLayout.Bands[0].Columns[i].Layout.Override.RowSelectorAppearance.BackColor = m_SelectionColor;
                 ugSchedules.DisplayLayout.Bands[0].Columns[i].Layout.Override.SelectedCellAppearance.BackColor = m_SelectionColor;
