@@ -94,10 +94,9 @@ namespace QuareTix.PV.Main.Visual3D
 
                 pvModuleXml.Einbau = "false"; //visuelle Darstellung ist uninteressant, da nur in der Bibliothek enthalten
                 
-                // A null frame width takes this branch, not the default: null / 1000 stays null,
-                // so RahmenBreite becomes whatever ToInvString yields for null. Only an exact zero
-                // gets the 0.005 m default.
-                if ((pvModule.WidthOfFrame==null)||((double)pvModule.WidthOfFrame != 0))
+                // A null or zero frame width gets the 0.005 m default; any other value is
+                // converted from millimetres to metres.
+                if ((pvModule.WidthOfFrame!=null)&&((double)pvModule.WidthOfFrame != 0))
                     pvModuleXml.RahmenBreite = (pvModule.WidthOfFrame / 1000).ToInvString();
                 else 
                     pvModuleXml.RahmenBreite = "0.005";
