@@ -38,7 +38,7 @@ namespace QuareTix.PV.Main.Visual3D
 
             Modulverschaltung_PVSol xml = ReadXml<Modulverschaltung_PVSol>(ProgramConfiguration.ConfigInfo.Visu3DImportModulflaechen);
             //Modulflächen importieren und anlegen.
-            if (xml!=null && xml.ReferenzModul.Length > 0)
+            if (xml!=null && xml.ReferenzModul != null && xml.ReferenzModul.Length > 0)
             {
                 result.areaList = ImportReferenceModules(xml);
             }
@@ -56,7 +56,7 @@ namespace QuareTix.PV.Main.Visual3D
                     // Only the first connected area ID decides whether a system goes into the
                     // result. Systems whose area is not in the list are treated as unbalanced-load
                     // entries.
-                    if (result.areaList.HasId(vSimple.ConnectedModulAreaIDs[0]))
+                    if (result.areaList != null && result.areaList.HasId(vSimple.ConnectedModulAreaIDs[0]))
                         result.vsListe.Add(vSimple);
                     else
                         Erstelle_PowerConditionListe(vSimple);
@@ -144,11 +144,11 @@ namespace QuareTix.PV.Main.Visual3D
 
             if (Directory.Exists(visuFolder))
             {
-                // Every V3D_ file is deleted, whatever its extension, but only the XML files from
+                // Every V3D_ file is deleted, whatever its extension, and the V3D_ files from
                 // the archive are moved back in. Delete and move errors are ignored, so a locked
                 // file can be left behind.
                 string[] existingXmlAndJpg = Directory.GetFiles(ProgramConfiguration.ConfigInfo.Visu3DDir, "V3D_*.*");
-                string[] newXmlAndJpg = Directory.GetFiles(visuFolder, "V3D_*.xml");
+                string[] newXmlAndJpg = Directory.GetFiles(visuFolder, "V3D_*.*");
 
                 foreach (string completeFile in existingXmlAndJpg)
                 {
@@ -403,7 +403,7 @@ namespace QuareTix.PV.Main.Visual3D
                 //Ich muss leider auf die Nummer  vertrauen, da PVSol anscheinend keine Indizes definiert.
                 String bs = mppXML.AllgDaten.Nummer;
                 //Da es keine Nummer gibt, erzeugen wir eine.
-                bs = bs.IsEmpty() ? wr.MppListe.Count.ToString() : bs;
+                bs = bs.IsEmpty() ? (wr.MppListe.Count + 1).ToString() : bs;
                 // Nummer may name several MPPs joined by '+'. The numbers are 1-based, so "1+3"
                 // adds reference MPPs 0 and 2.
                 var splitParallelize = bs.Split('+');
