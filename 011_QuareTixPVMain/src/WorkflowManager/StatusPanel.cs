@@ -41,6 +41,10 @@ namespace QuareTix.PV.Main.WorkflowManager
         private UltraButton ultraButtonMinimize;
 
         private UltraButton ultraButtonRestore;
+
+        private Font headerFont;
+
+        private Font regularFont;
         #endregion
 
         [MethodImpl(MethodImplOptions.NoInlining)]
@@ -128,6 +132,16 @@ namespace QuareTix.PV.Main.WorkflowManager
             if (disposing && this.components != null)
             {
                 this.components.Dispose();
+            }
+
+            if (disposing && this.headerFont != null)
+            {
+                this.headerFont.Dispose();
+            }
+
+            if (disposing && this.regularFont != null)
+            {
+                this.regularFont.Dispose();
             }
 
             base.Dispose(disposing);
@@ -395,13 +409,23 @@ namespace QuareTix.PV.Main.WorkflowManager
         [MethodImpl(MethodImplOptions.NoInlining)]        
         private void setHeaderText(DataGridViewBand aRowtoFormat)
         {
-            aRowtoFormat.DefaultCellStyle.Font = new Font(this.dataGridViewStatus.Font, FontStyle.Bold);
+            if (this.headerFont == null)
+            {
+                this.headerFont = new Font(this.dataGridViewStatus.Font, FontStyle.Bold);
+            }
+
+            aRowtoFormat.DefaultCellStyle.Font = this.headerFont;
         }
 
         [MethodImpl(MethodImplOptions.NoInlining)]        
         private void setRegularRow(DataGridViewBand aRowtoFormat)
         {
-            aRowtoFormat.DefaultCellStyle.Font = new Font(this.dataGridViewStatus.Font, FontStyle.Regular);
+            if (this.regularFont == null)
+            {
+                this.regularFont = new Font(this.dataGridViewStatus.Font, FontStyle.Regular);
+            }
+
+            aRowtoFormat.DefaultCellStyle.Font = this.regularFont;
             aRowtoFormat.DefaultCellStyle.ForeColor = ColorsPV.Instance.HeadersAndDiagram;
         }
 
@@ -511,8 +535,12 @@ namespace QuareTix.PV.Main.WorkflowManager
                 regionHeigth += dataGridViewStatus.Rows[0].Height;
             }
 
-            aE.Graphics.FillRectangle(new SolidBrush(dataGridViewStatus.DefaultCellStyle.BackColor), r);
-            aE.Graphics.DrawString(cell.ErrorText, row.DefaultCellStyle.Font, new SolidBrush(ColorsPV.Instance.HeadersAndDiagram), new PointF(regionWidth, regionHeigth));
+            using (var backBrush = new SolidBrush(dataGridViewStatus.DefaultCellStyle.BackColor))
+            using (var textBrush = new SolidBrush(ColorsPV.Instance.HeadersAndDiagram))
+            {
+                aE.Graphics.FillRectangle(backBrush, r);
+                aE.Graphics.DrawString(cell.ErrorText, row.DefaultCellStyle.Font, textBrush, new PointF(regionWidth, regionHeigth));
+            }
             aE.Handled = true;
         }
 
