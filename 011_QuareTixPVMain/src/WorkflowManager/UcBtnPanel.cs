@@ -154,7 +154,8 @@ namespace QuareTix.PV.Main.WorkflowManager
 
         public void ArrangeButtons()
         {
-            // Buttons switched off are skipped here but keep their old location and visibility.
+            // Buttons switched off are skipped here and keep their old location; hidden ones are
+            // made invisible by SetButtonVisibility.
             // Order comes from enumerating the dictionary, which for add-only use follows the
             // order of the Add calls in the constructor. Reordering those calls reorders the bar.
             var buttons = _buttonControlList.Where(kv => kv.Value.IsEnabled).Select(kv => kv.Value.Button).ToList();
@@ -167,10 +168,10 @@ namespace QuareTix.PV.Main.WorkflowManager
                 // Spacing grows with the bar's width and is capped above 1000 px. At 925 px it is
                 // 7; at 950 px it is 7 + 0.10667 * 25 = 9.67, cut to 9; at 1000 px it is 7 + 8 =
                 // 15, so the formula meets the cap there. Below 925 px the term goes negative, so
-                // at 850 px the gap is 7 - 8 = -1 and buttons touch or overlap.
+                // at 850 px the formula gives 7 - 8 = -1; the gap is held at 0 so buttons only touch.
                 var spaceWidth = Width > 1000
                     ? BUTTON_SPACE_MIN
-                    : (int) (7 + 0.10666666666666667*(Width - 925d));
+                    : Math.Max(0, (int) (7 + 0.10666666666666667*(Width - 925d)));
 
                 buttons[i].Location = new Point(
                     buttons[i - 1].Location.X + buttons[i - 1].Width + (int) spaceWidth,
@@ -190,6 +191,7 @@ namespace QuareTix.PV.Main.WorkflowManager
             // This writes the same flag as SetButtonEnabled, so layout treats hidden and disabled
             // alike.
             _buttonControlList[id].IsEnabled = isVisible;
+            _buttonControlList[id].Button.Visible = isVisible;
         }
 
         public void SetStatusBtnBack(bool isEnabled)
