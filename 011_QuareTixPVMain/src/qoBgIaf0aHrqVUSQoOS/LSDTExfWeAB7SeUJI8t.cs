@@ -531,7 +531,7 @@ namespace qoBgIaf0aHrqVUSQoOS
                 int count = _distinctCounts[index];
                 int remainder = _totalModuleCount - count;
                 // Only the larger member of each pair is recorded, so each pair is combined once.
-                if (remainder >= count)
+                if (remainder >= count || count == _totalModuleCount)
                     continue;
                 if (sortedCounts.ContainsKey(remainder))
                     _candidateCounts.Add(count);
