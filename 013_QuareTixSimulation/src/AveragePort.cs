@@ -211,8 +211,8 @@ namespace QuareTix.Simulation
             // overwrites its earlier entry.
             if (logTimes.Last() > info.EndOfTimeStep)
             {
-                logTimes.Remove(logTimes.Last());
-                valuesToLog.Remove(valuesToLog.Last());
+                logTimes.RemoveAt(logTimes.Count - 1);
+                valuesToLog.RemoveAt(valuesToLog.Count - 1);
             }
             if (logTimes.Last() < info.EndOfTimeStep)
             {
@@ -352,8 +352,9 @@ namespace QuareTix.Simulation
 				double d = (double)o;
 				sb.Append(Convert.ToString(d, CultureInfo.InvariantCulture) + ", ");
 			}
-			// Removes the trailing ", "; with no logged data the builder is empty and this throws.
-			sb.Remove(sb.Length - 2, 2);
+			// Removes the trailing ", "; with no logged data the builder is empty and stays so.
+			if (sb.Length >= 2)
+				sb.Remove(sb.Length - 2, 2);
 			return sb.ToString();
 		}
 		
