@@ -131,8 +131,7 @@ namespace QuareTix.Simulation
 		[System.Runtime.CompilerServices.MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.NoInlining)]
 		protected internal override void Initialise()
 		{
-			// A value set from a string takes precedence over the context's initial value, even
-			// when the string was empty and initialValue stayed default.
+			// A value set from a string takes precedence over the context's initial value.
 			if (initalised)
 			{
 				oldValue = initialValue;
@@ -169,9 +168,9 @@ namespace QuareTix.Simulation
 		[System.Runtime.CompilerServices.MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.NoInlining)]
 		protected internal override void SetInitalValueFromString(string textValue)
 		{
-			// Marked as initialised even when the string is empty or cannot be converted, in which
-			// case initialValue keeps its previous or default value.
-			initalised = true;
+			// Marked as initialised only when the string converts; otherwise Initialise falls back
+			// to the context value or the default.
+			initalised = false;
 			if (textValue.Equals(string.Empty))
 			{
 				// found no init value, use the context if there is one
@@ -181,6 +180,7 @@ namespace QuareTix.Simulation
 				try
 				{
                     initialValue = (T)Convert.ChangeType(textValue, typeof(T), CultureInfo.InvariantCulture);
+                    initalised = true;
                 }
 				catch (InvalidCastException)
 				{
