@@ -33,7 +33,7 @@ namespace QuareTix.Simulation
                 lastIndex = 0;
                 // Stops at the last sample whose time is not after the step start, or one before
                 // the final index.
-                while (timeLine[lastIndex + 1] < simTime && lastIndex + 1 < timeLine.Length)
+                while (lastIndex + 1 < timeLine.Length && timeLine[lastIndex + 1] < simTime)
                 {
                     lastIndex++;
                     if (lastIndex + 1 == timeLine.Length)
@@ -111,6 +111,12 @@ namespace QuareTix.Simulation
             {
                 time1++;
             }
+            // A zero-length step cannot be averaged, so the value in force at simTime is returned
+            // instead of dividing by zero.
+            if (end - simTime == 0)
+            {
+                return variable[time[time1] <= simTime ? time1 : Math.Max(time1 - 1, 0)];
+            }
             // Before the first sample, the first value is returned without averaging.
             if (time1 == 0) return variable[0];
             do
@@ -123,8 +129,8 @@ namespace QuareTix.Simulation
                 }
                 else
                 {
-                    zwischenergebnis += variable[time1 - 1] * Math.Min(time[time1] - AbschnittLinks, simTime + deltaT - AbschnittLinks);
-                    AbschnittLinks += Math.Min(time[time1] - AbschnittLinks, simTime + deltaT - AbschnittLinks);
+                    zwischenergebnis += variable[time1 - 1] * Math.Min(Math.Min(time[time1] - AbschnittLinks, simTime + deltaT - AbschnittLinks), end - AbschnittLinks);
+                    AbschnittLinks += Math.Min(Math.Min(time[time1] - AbschnittLinks, simTime + deltaT - AbschnittLinks), end - AbschnittLinks);
                 }
                 if (time1 < time.Length)
                 {
@@ -160,7 +166,7 @@ namespace QuareTix.Simulation
             // instead of dividing by zero.
             if (end - simTime == 0)
             {
-                return variable[Math.Max(time1 - 1, 0)];
+                return time1 == 0 || time[time1] <= simTime ? variable[time1] : Linear(variable[time1], variable[time1 - 1], time[time1], time[time1 - 1], simTime);
             }
 			if (time1 == 0) return variable[0];
 			do
@@ -175,7 +181,7 @@ namespace QuareTix.Simulation
 				{
 					// Each segment ends at the next sample or at the step end, whichever comes
 					// first, so one straight line covers it.
-					AbschnittRechts = AbschnittLinks + Math.Min(simTime+stepsize - AbschnittLinks, time[time1] - AbschnittLinks);
+					AbschnittRechts = AbschnittLinks + Math.Min(Math.Min(simTime+stepsize - AbschnittLinks, time[time1] - AbschnittLinks), end - AbschnittLinks);
                     // On a straight line the mean over a segment equals the mean of its two end
                     // values, e.g. 2 and 4 give 3 times the segment length.
                     zwischenergebnis += (AbschnittRechts - AbschnittLinks) * (Linear(variable[time1], variable[time1 - 1], time[time1], time[time1 - 1], AbschnittLinks) + Linear(variable[time1], variable[time1 - 1], time[time1], time[time1 - 1], AbschnittRechts)) / 2;
