@@ -115,7 +115,7 @@ namespace QuareTix.Simulation
             if (logTimes.Last() > info.EndOfTimeStep)
             {
                 logTimes.Remove(logTimes.Last());
-                loggedValues.Remove(loggedValues.Last());
+                loggedValues.RemoveAt(loggedValues.Count - 1);
             }
             // There is one entry per step end time: a new time appends a sample, and the same time
             // overwrites the last sample.
@@ -215,7 +215,7 @@ namespace QuareTix.Simulation
                 data = (double)item;
                 s.Append(Convert.ToString(data, CultureInfo.InvariantCulture) + "; ");
             }
-            s.Remove(s.Length - 2, 2);
+            if (s.Length > 0) s.Remove(s.Length - 2, 2);
             return s.ToString();
         }
 
