@@ -46,8 +46,8 @@ namespace QuareTix.Simulation
                     /// Remove snapshot value from future of snapshot
                     if (snapshotTime.Last() > info.EndOfTimeStep)
                     {
-                        snapshotTime.Remove(snapshotTime.Last());
-                        snapshotValue.Remove(snapshotValue.Last());
+                        snapshotTime.RemoveAt(snapshotTime.Count - 1);
+                        snapshotValue.RemoveAt(snapshotValue.Count - 1);
                     }
 
                     // Only one snapshot is kept per step end: a later time appends, an equal time
@@ -99,8 +99,8 @@ namespace QuareTix.Simulation
             string delimiter = ";";
             StringBuilder data = new StringBuilder();
 
-            // Joins the period's notices with ";", skipping empties and a notice equal to the text
-            // already ending the result, so "a","a","b" gives "a;b".
+            // Joins the period's notices with ";", skipping empties and a notice equal to the last
+            // entry already in the result, so "a","a","b" gives "a;b".
             foreach (string str in snapshotValue)
             {
                 if (!string.IsNullOrEmpty(str))
@@ -112,7 +112,8 @@ namespace QuareTix.Simulation
                     else
                     {
                         int length = str.Length;
-                        if (data.Length < length || data.ToString(data.Length - length, length) != str)
+                        if (data.Length < length || data.ToString(data.Length - length, length) != str
+                            || (data.Length > length && data[data.Length - length - 1] != delimiter[0]))
                         {
                             data.Append(delimiter + str);
                         }
@@ -168,7 +169,7 @@ namespace QuareTix.Simulation
             StringBuilder data = new StringBuilder();
 
             // Merges all logged entries into one ";" list, adding each part only if its text is
-            // not already found anywhere in the result, so "x;y" then "y;z" gives "x;y;z".
+            // not already an entry in the result, so "x;y" then "y;z" gives "x;y;z".
             foreach (string str in valueStore.Data)
             {
                 if (!string.IsNullOrEmpty(str))
@@ -183,14 +184,14 @@ namespace QuareTix.Simulation
                         {
                             string[] splitStr = str.Split(delimiter.ToCharArray());
                             foreach (string s in splitStr)
-                                if (!data.ToString().Contains(s))
+                                if (!data.ToString().Split(delimiter.ToCharArray()).Contains(s))
                                 {
                                     data.Append(delimiter + s);
                                 }
                         }
                         else
                         {
-                            if (!data.ToString().Contains(str))
+                            if (!data.ToString().Split(delimiter.ToCharArray()).Contains(str))
                             {
                                 data.Append(delimiter + str);
                             }
