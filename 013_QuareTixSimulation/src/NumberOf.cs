@@ -13,7 +13,7 @@ namespace QuareTix.Simulation
             unit = "NR";
             minValue = "";
             maxValue = "";
-            initialValue = "8.70016860777347E-09";
+            initialValue = "0";
         }
 
         public static NumberOf Instance
