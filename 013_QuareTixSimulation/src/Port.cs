@@ -308,9 +308,9 @@ namespace QuareTix.Simulation
 					sb.Append(Convert.ToString(d, CultureInfo.InvariantCulture) + "|");
 				}
 
-				// Cuts the trailing "|" along with the last character of the final value; throws
-				// when nothing was logged.
-				sb.Remove(sb.Length - 2, 2);
+				// Cuts the trailing "|".
+				if (sb.Length > 0)
+					sb.Remove(sb.Length - 1, 1);
 				return sb.ToString();
 			}
 		}
@@ -361,6 +361,11 @@ namespace QuareTix.Simulation
 		[System.Runtime.CompilerServices.MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.NoInlining)]
 		protected internal override object[] ReturnDataAndAggregationAsArray()
 		{
+			if (!LogThis || data == null)
+			{
+				object[] noData = { this.FullName };
+				return noData;
+			}
 			return ReturnDataAndAggregationAsArray<T>(data.Data);
 		}
 		#endregion
