@@ -118,8 +118,8 @@ namespace QuareTix.SimulationLibrary
                     break;
             }
 
-            // This runs on every call whatever the case, using the same array as both arguments.
-            double result = Interpolation.LinearInterpolation(anArrayParameter.Value, anArrayParameter.Value, info.SimulationTime, info.StepSize, info.StopTime);
+            // This runs on every call whatever the case, using the two array parameters as arguments.
+            double result = Interpolation.LinearInterpolation(anArrayParameter.Value, anotherArrayParameter.Value, info.SimulationTime, info.StepSize, info.StopTime);
             // The tolerance is 0.001, so 0.00014 compares as equal to 0.
             DoubleComparer comp = new DoubleComparer(0.001);
             if (comp.Compare(0.00014, 0) == 0)
