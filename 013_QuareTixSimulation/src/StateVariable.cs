@@ -156,8 +156,8 @@ namespace QuareTix.Simulation
             {
                 StringBuilder s = new StringBuilder();
                 foreach (T val in values.Data) s.Append(Convert.ToString(val, System.Globalization.CultureInfo.InvariantCulture) + ", ");
-                // Trims the trailing ", ". This throws when no values were logged.
-                s.Remove(s.Length - 2, 2);
+                // Trims the trailing ", " when any values were logged.
+                if (s.Length >= 2) s.Remove(s.Length - 2, 2);
                 return s.ToString();
             }
             return "";
