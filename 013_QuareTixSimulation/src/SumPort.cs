@@ -378,9 +378,9 @@ namespace QuareTix.Simulation
 					sb.Append(Convert.ToString(t, CultureInfo.InvariantCulture) + "|");
 				}
 
-				// Two characters are cut from the end, which removes the trailing "|" and the last
-				// character of the final value; with no logged values this throws.
-				sb.Remove(sb.Length - 2, 2);
+				// The trailing "|" is cut from the end when there are logged values.
+				if (sb.Length > 0)
+					sb.Remove(sb.Length - 1, 1);
 				return sb.ToString();
 			}
 		}
