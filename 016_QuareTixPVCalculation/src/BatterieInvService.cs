@@ -235,6 +235,10 @@ namespace QuareTix.PV.Calculation
 
                 batterieInv = repository1.FindBatterieInvBySpecification(spec).First();
             }
+            else if (!batterieInv.ID.Equals(id))
+            {
+                return null;
+            }
 
             // IsUserDefined must be set, or .Value throws. Products that are not user defined are
             // shown read-only.
