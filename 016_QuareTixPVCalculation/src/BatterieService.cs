@@ -245,7 +245,7 @@ namespace QuareTix.PV.Calculation
 				                                                                      }).Key;
 
 				// These two labels are kept out of the editable capacity list.
-				if (!tupel.Value1.Equals("48h@350A") && !tupel.Value1.Equals("1h@350A"))
+				if (tupel.Value1 != null && !tupel.Value1.Equals("48h@350A") && !tupel.Value1.Equals("1h@350A"))
 				{
 					dto.CapactiyCurrent.Add(tupel);
 				}
@@ -274,6 +274,8 @@ namespace QuareTix.PV.Calculation
 			IEnumerable<Products_PVBattery> batList = GetDBObjectListByProductIds(idList);
 
 			Dictionary<Guid, XElement> ret = new Dictionary<Guid, XElement>();
+			if (batList == null)
+				return ret;
 			// The serializer is disposed once all batteries are converted, and it uses this
 			// service's context.
 			using(DBEntitySerializer serializer = new DBEntitySerializer())
