@@ -40,9 +40,9 @@ namespace QuareTix.PV.Calculation
             using (PvDbContext pvDbContext = IoCFactory.Resolve<PvDbContext>())
             {
                 // Unlike GetCompanyForName, this match is not lowered, so case handling depends on
-                // the database. Any name containing the given text counts as a match, so "Sol"
-                // returns an existing "Solaris" instead of adding a new company.
-                Company company = pvDbContext.CompanySet.FirstOrDefault(p => p.Name.Contains(name));
+                // the database. Only a name equal to the given text counts as a match, so "Sol"
+                // adds a new company even when an existing "Solaris" is stored.
+                Company company = pvDbContext.CompanySet.FirstOrDefault(p => p.Name == name);
 
                 if (company != null)
                 {
