@@ -270,6 +270,10 @@ namespace QuareTix.PV.Calculation
                 this.EconomyModel.Bruttoangaben                        = persistierung.Input.Bruttoangaben.ToBool();
                 this.EconomyModel.Kapitalzins                          = persistierung.Input.Kapitalzins.ToDouble();
                 this.EconomyModel.Betrachtungszeitraum                 = persistierung.Input.Betrachtungszeitraum.ToDouble();
+                if (persistierung.Input.Inbetriebnahme != null)
+                {
+                    this.EconomyModel.DatumDerInbetriebnahme           = persistierung.Input.Inbetriebnahme.ToDouble();
+                }
                 this.EconomyModel.Investitionen                        = this.LoadPaymentSequence(persistierung.Input.Investitionen);
                 this.EconomyModel.EinmaligeZahlungen                   = this.LoadPaymentSequence(persistierung.Input.EinmaligeZahlungen);
                 this.EconomyModel.Foerderungen                         = this.LoadPaymentSequence(persistierung.Input.Foerderungen);
