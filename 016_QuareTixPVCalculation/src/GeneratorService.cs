@@ -72,11 +72,11 @@ namespace QuareTix.PV.Calculation
 
         public DBBasicDataViewModel GetDBBasicDataViewModel(Guid id)
         {
-            // A product loaded from the project file takes precedence over the database, and its
-            // ID is not compared with the requested one.
+            // A product loaded from the project file takes precedence over the database when its
+            // ID matches the requested one.
             Products_Generator dBGenerator = this.ProductFromProjectFile as Products_Generator;
 
-            if (dBGenerator == null)
+            if (dBGenerator == null || !dBGenerator.ID.Equals(id))
             {
                 GeneratorRepository generatorRepository = new GeneratorRepository(this.Context);
 
