@@ -127,8 +127,9 @@ namespace QuareTix.PV.Calculation
             for (int i = 1; i < dbBatterieViewModel.MppTracker.Count; i++)
             {
                 DBMppTracker temp = Mapper.Map<DBMppTracker, DBMppTracker>(baseTracker);
-                // The copy also takes over tracker 0's ID, so several trackers can share one ID
-                // until they are saved. On save they are remapped to new InvMPP rows.
+                // The copy gets a new ID, so every tracker keeps its own ID. On save they are
+                // remapped to new InvMPP rows.
+                temp.ID = Guid.NewGuid();
                 temp.Postion = i;
                 dbBatterieViewModel.MppTracker[i] = temp;
             }
