@@ -68,7 +68,7 @@ namespace QuareTix.PV.Calculation
             {
                if (parNode.Attributes.GetNamedItem(SimDict.ID).InnerText == parName) return parNode;
             }
-            return cosmetics[0];
+            throw new InvalidOperationException("Parameter '" + parName + "' was not found.");
         }
 
         [MethodImpl(MethodImplOptions.NoInlining)]
