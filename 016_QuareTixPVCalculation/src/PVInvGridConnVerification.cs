@@ -106,11 +106,10 @@ namespace QuareTix.PV.Calculation
                 message = string.Format(zw, this.GetFieldCaption(AlsavexExtensionMethods.FieldName(this.verificationModel, x => x.AC_PowerRating)), string.Format("{0:0.###}", this.verificationModel.AC_PowerRating), this.GetFieldUnit(AlsavexExtensionMethods.FieldName(this.verificationModel, x => x.AC_PowerRating))
                                                                 , this.GetFieldCaption(AlsavexExtensionMethods.FieldName(this.verificationModel, x => x.DC_PowerRating)), string.Format("{0:0.###}", this.verificationModel.DC_PowerRating), this.GetFieldUnit(AlsavexExtensionMethods.FieldName(this.verificationModel, x => x.DC_PowerRating)));
                 id = AlsavexExtensionMethods.FieldName(this.verificationModel, x => x.AC_PowerRating);
-                if (Errorlist.ContainsKey(id))
+                if (!Errorlist.ContainsKey(id))
                 {
-                    return;
-                }                
-                Errorlist.Add(id, message);
+                    Errorlist.Add(id, message);
+                }
             }
 
             if (this.verificationModel.MaxAC_Power > this.verificationModel.MaxDC_Power)
@@ -210,11 +209,10 @@ namespace QuareTix.PV.Calculation
                         message = string.Format(zw, this.GetFieldCaption(AlsavexExtensionMethods.FieldName(this.verificationModel, x => x.NominalVoltageDC)), string.Format("{0:0.###}", this.verificationModel.NominalVoltageDC), this.GetFieldUnit(AlsavexExtensionMethods.FieldName(this.verificationModel, x => x.NominalVoltageDC)),
                                                                         this.GetFieldCaption(AlsavexExtensionMethods.FieldName(mpp, x => x.U_MPP_Max)), string.Format("{0:0.###}", mpp.U_MPP_Max), this.GetFieldUnit(AlsavexExtensionMethods.FieldName(mpp, x => x.U_MPP_Max)));
                         id = AlsavexExtensionMethods.FieldName(this.verificationModel, x => x.NominalVoltageDC);
-                        if (errorlist.ContainsKey(id))
+                        if (!errorlist.ContainsKey(id))
                         {
-                            return;
+                            errorlist.Add(id, message);
                         }
-                        errorlist.Add(id, message);
                     }
                    
                     // The lower limit is 80 % of the tracker's minimum MPP voltage. For example,
