@@ -199,7 +199,7 @@ namespace QuareTix.PV.Calculation
             float f = 0.0f;
             if (mv != 0)
             {
-                if (this.pvModule.Uoc2 == 0.0)
+                if (this.pvModule.OpenCircuitVoltage == 0.0)
                 {
                     f = 0.0f;
                 }
@@ -240,8 +240,8 @@ namespace QuareTix.PV.Calculation
         {
             float wirkGrad = 0;
             // Pmpp in W over area in mm², times 1000 × 100, gives percent; e.g. 240 W on 1650 ×
-            // 992 mm is about 14.7. The guard passes when only one side is positive.
-            if (this.pvModule.Width > 0 || this.pvModule.Height > 0)
+            // 992 mm is about 14.7. The guard requires both sides to be positive.
+            if (this.pvModule.Width > 0 && this.pvModule.Height > 0)
                 wirkGrad = Convert.ToSingle((this.pvModule.MPP_Voltage * this.pvModule.MPP_Current) / (this.pvModule.Width * this.pvModule.Height) * 100 * 1000);
             return wirkGrad;
 
