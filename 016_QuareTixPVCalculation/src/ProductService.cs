@@ -79,6 +79,10 @@ namespace QuareTix.PV.Calculation
                 throw new ArgumentNullException("path");
             }
             MemberExpression memberExpression = path.Body as MemberExpression;
+            if (memberExpression == null && path.Body.NodeType == ExpressionType.Convert)
+            {
+                memberExpression = ((UnaryExpression)path.Body).Operand as MemberExpression;
+            }
             // Nested paths like a => a.Company.Name fail here because the member's owner
             // expression is not the parameter itself.
             if (memberExpression == null || !memberExpression.Member.DeclaringType.IsAssignableFrom(typeof(T)) ||
@@ -96,6 +100,11 @@ namespace QuareTix.PV.Calculation
 
         public void Dispose()
         {
+            IDisposable disposableContext = Context as IDisposable;
+            if (disposableContext != null)
+            {
+                disposableContext.Dispose();
+            }
         }
 
         /// <summary>
