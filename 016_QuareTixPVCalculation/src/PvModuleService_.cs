@@ -237,6 +237,14 @@ namespace QuareTix.PV.Calculation
             // persist only when the context is saved.
             Mapper.Map(dbPvModuleViewModel, pvModule);
 
+            // The view model keeps showing percentages after the save.
+            dbPvModuleViewModel.ModuleEfficiency = dbPvModuleViewModel.ModuleEfficiency * 100;
+            dbPvModuleViewModel.EpsilonEmisson = dbPvModuleViewModel.EpsilonEmisson * 100;
+            dbPvModuleViewModel.AlphaAbsorption = dbPvModuleViewModel.AlphaAbsorption * 100;
+            dbPvModuleViewModel.IAM = dbPvModuleViewModel.IAM * 100;
+            dbPvModuleViewModel.OutputpowerCoefficient = dbPvModuleViewModel.OutputpowerCoefficient * 100;
+            dbPvModuleViewModel.IncreaseU0 = dbPvModuleViewModel.IncreaseU0 * 100;
+
             // The cell type is a navigation property and is replaced by the entity with the chosen
             // ID; when no ID matches, the reference becomes null.
             if (!pvModule.PV_CellType.ID.Equals(dbPvModuleViewModel.PV_CellTypeID))
