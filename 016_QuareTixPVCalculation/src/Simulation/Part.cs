@@ -17,16 +17,17 @@ namespace QuareTix.PV.Calculation.Simulation
         public List<IStateVariable> StateVariableInterfaces { get; set; }
 
         /// <summary>
-        /// This constructor creates only the parameter list; StateVariableInterfaces and
-        /// PortInterfaces stay null, and AddStateVariable throws.
+        /// This constructor creates the parameter, state variable and port lists.
         /// </summary>
         public Part()
         {
             this.ParameterInterfaces = new List<IParameter>();
+            this.StateVariableInterfaces = new List<IStateVariable>();
+            this.PortInterfaces = new List<IPort>();
         }
 
         /// <summary>
-        /// PortInterfaces stays null in both constructors.
+        /// Both constructors create the PortInterfaces list.
         /// </summary>
         public Part(string Name, string Type)
         {
@@ -35,6 +36,7 @@ namespace QuareTix.PV.Calculation.Simulation
 
             this.ParameterInterfaces = new List<IParameter>();
             this.StateVariableInterfaces = new List<IStateVariable>();
+            this.PortInterfaces = new List<IPort>();
         }
         public void AddParameter(string ParamName, string ParamValue)
         {
