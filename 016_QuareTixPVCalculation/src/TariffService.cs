@@ -436,16 +436,16 @@ namespace QuareTix.PV.Calculation
                     {
                         // With a wildcard only at the start, a name matches if it ends with the
                         // rest of the criteria. With a wildcard only at the end, it matches if it
-                        // starts with the rest. Any other position falls back to a substring
-                        // search for the whole criteria, wildcard included.
+                        // starts with the rest. Any other position matches if the name contains
+                        // the parts between the wildcards in order.
+                        if (idx != 0 && idx == searchCriteria.Length - 1 && searchCriteria.IndexOf(Properties.Resource.RS_WKK) == 0)
+                            return ContainsPartsInOrder(p.Name, searchCriteria.Split(new[] { Properties.Resource.RS_WKK }, StringSplitOptions.None));
                         if (idx == 0) // wkk at start
                             return p.Name.EndsWith(sz, StringComparison.CurrentCultureIgnoreCase);
                         else if (idx == searchCriteria.Length - 1) //wkk at end
                             return p.Name.StartsWith(sz, StringComparison.CurrentCultureIgnoreCase);
 
-                        // The comparison ignores case, so ToLower does not change which names
-                        // match.
-                        return p.Name.IndexOf(searchCriteria.ToLower(), StringComparison.CurrentCultureIgnoreCase) != -1;
+                        return ContainsPartsInOrder(p.Name, searchCriteria.Split(new[] { Properties.Resource.RS_WKK }, StringSplitOptions.None));
                     }
                     else
                     {
@@ -676,6 +676,21 @@ namespace QuareTix.PV.Calculation
             // not turn into SQL, but each call reads the whole table.
             var tariffs = context.Tariffs.AsEnumerable().Where(predicate);
             return tariffs.Select(t => t);
+        }
+
+        private static Boolean ContainsPartsInOrder(String name, String[] parts)
+        {
+            int pos = 0;
+            foreach (var part in parts)
+            {
+                if (part.Length == 0)
+                    continue;
+                pos = name.IndexOf(part, pos, StringComparison.CurrentCultureIgnoreCase);
+                if (pos == -1)
+                    return false;
+                pos += part.Length;
+            }
+            return true;
         }
 
         private void SaveDemandTariffViewModel(DbDemandTarifEditViewModel demandTariffViewModel)
