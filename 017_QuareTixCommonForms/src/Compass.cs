@@ -65,9 +65,8 @@ namespace QuareTix.Common.Forms
 			PointF o1 = new PointF(p_mitteX, fontBottomPosY);
 			PointF o2 = new PointF(p_mitteX, font.Height);
 			e.Graphics.DrawLine(defaultPen, o1, o2);
-			// The horizontal axis reuses the bottom text position as its right end, so it only
-			// fits a square panel.
-			o1.X = fontBottomPosY;
+			// The horizontal axis ends at the right edge of the circle.
+			o1.X = p.Width - font.Height;
 			o1.Y = p_mitteY;
 			o2.X = font.Height;
 			o2.Y = p_mitteY;
@@ -108,12 +107,16 @@ namespace QuareTix.Common.Forms
 			PointF[] down = new PointF[3] { pd0, pu1, pu2 };
 
 			//UpPfeil
-            e.Graphics.FillPolygon(new SolidBrush(colors.BordersMainMenuFonts), up);
+            using (SolidBrush upBrush = new SolidBrush(colors.BordersMainMenuFonts))
+                e.Graphics.FillPolygon(upBrush, up);
             // The tail shares its base points with the head, so both triangles meet on one edge.
-            e.Graphics.FillPolygon(new SolidBrush(colors.BottomPanelsBordersToolBars), down);
+            using (SolidBrush downBrush = new SolidBrush(colors.BottomPanelsBordersToolBars))
+                e.Graphics.FillPolygon(downBrush, down);
 			e.Graphics.DrawLine(defaultPen, new PointF(p_mitteX, p_mitteY), new PointF(p_mitteX + xLaenge2, p_mitteY + yLaenge2));
          
 			defaultPen.Dispose();
+			grayBrush.Dispose();
+			font.Dispose();
         }
     }
 }
