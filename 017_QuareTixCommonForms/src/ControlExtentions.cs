@@ -10,7 +10,7 @@ namespace QuareTix.Common.Forms
    {
       /// <summary>
       /// Writes the bindings of this control, then of all children recursively; any exception is
-      /// swallowed, which stops writing the rest.
+      /// passed on to the caller, which stops writing the rest.
       /// </summary>
       public static void WriteDataBindings(this Control control)
       {
@@ -24,6 +24,7 @@ namespace QuareTix.Common.Forms
          }
          catch (Exception ex)
          {
+            throw;
          }
       }
    }
