@@ -280,8 +280,12 @@ namespace QuareTix.Common.Forms
             // designer image.
             if (File.Exists(this._infoPresenter.ImageCompanyPath))
             {
-                // A Bitmap built from a path keeps the file open for as long as the Bitmap exists.
-                this.picCompany.Image = new Bitmap(this._infoPresenter.ImageCompanyPath);
+                // A Bitmap built from a path keeps the file open for as long as the Bitmap exists,
+                // so a copy is shown and the file is released at once.
+                using (Bitmap fileBitmap = new Bitmap(this._infoPresenter.ImageCompanyPath))
+                {
+                    this.picCompany.Image = new Bitmap(fileBitmap);
+                }
             }
             // Each part fills its own controls, so the order of these calls does not matter.
             this.CreateSystemInfoProgramm();
@@ -360,13 +364,17 @@ namespace QuareTix.Common.Forms
         }
 
         /// <summary>
-        /// Disposes the designer components, then the base form.
+        /// Disposes the designer components and the company picture, then the base form.
         /// </summary>
         protected override void Dispose(bool disposing)
         {
             if (disposing && (this.components != null))
             {
                 this.components.Dispose();
+            }
+            if (disposing && (this.picCompany != null) && (this.picCompany.Image != null))
+            {
+                this.picCompany.Image.Dispose();
             }
             base.Dispose(disposing);
         }
