@@ -292,6 +292,8 @@ namespace QuareTix.Common.Forms
                 }
             }
 
+            g.Dispose();
+
             // When there are more items than MaxDropDownItems the list scrolls, so the scroll bar
             // width is added to keep the widest text from being covered.
             if (comboBox.Items.Count > comboBox.MaxDropDownItems)
