@@ -22,6 +22,7 @@ namespace QuareTix.Common.Forms
             Inputbox dlg = new Inputbox { PromptText = promptText, Text = title, Description = description };
             result.DialogResult = dlg.ShowDialog();
             result.Text = dlg.PromptText;
+            dlg.Dispose();
 
             return result;
         }
