@@ -123,8 +123,9 @@ namespace QuareTix.Common.Forms
 			Graphics graphics = Graphics.FromImage(img);
 			try
 			{
-				SolidBrush solidBrush = new SolidBrush(_TextColor);
-				Font font = new Font("Microsoft Sans Serif", 9f);
+				using (SolidBrush solidBrush = new SolidBrush(_TextColor))
+				using (Font font = new Font("Microsoft Sans Serif", 9f))
+				{
 				string str = _VersionsnummerRelease;
 				SizeF sizeF = graphics.MeasureString(str, font);
 				// Text is right-aligned 33 px from the right edge. For example, with width 400 and
@@ -142,6 +143,7 @@ namespace QuareTix.Common.Forms
 				x = AlsavexExtensionMethods.ToInt(value - sizeF.Width);
 				y = AlsavexExtensionMethods.ToInt(_SplashStartY + sizeF.Height);
 				graphics.DrawString(_CopyrightInfo, font, solidBrush, new Point(x, y));
+				}
 			}
 			finally
 			{
