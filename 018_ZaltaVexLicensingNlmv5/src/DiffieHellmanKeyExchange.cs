@@ -195,6 +195,11 @@ namespace ZaltaVex.Licensing.Nlm.v5
             {
                 throw new ArgumentNullException("publicKey");
             }
+            if (this.SessionKeyHandle != IntPtr.Zero)
+            {
+                CryptDestroyKey(this.SessionKeyHandle);
+                this.SessionKeyHandle = IntPtr.Zero;
+            }
             CheckResult(CryptImportKey(this.ProviderHandle, publicKey, publicKey.Length, this.LocalKeyHandle, 0, out this.SessionKeyHandle));
             int pdbLen = 0;
             uint num2 = 0x6603;
