@@ -200,7 +200,7 @@ namespace ZaltaVex.Licensing.Nlm.v5
         /// true if the specified <see cref="System.Object"/> is equal to this instance; otherwise, false.
         /// </returns>
         public override bool Equals(System.Object obj) {
-            if (obj == null) {
+            if (!(obj is Machine)) {
                 return false;
             }
 
