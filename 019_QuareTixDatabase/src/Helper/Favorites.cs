@@ -92,9 +92,6 @@ namespace QuareTix.Database.Helper
 
 		public void WriteToFile(string fileName)
 		{
-            if (!File.Exists(fileName))
-                return;
-
             // FileMode.Create truncates the file, so the file afterwards holds exactly the current
             // list.
             using (var f = new FileStream(fileName, FileMode.Create))
