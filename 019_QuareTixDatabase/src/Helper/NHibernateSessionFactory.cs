@@ -99,6 +99,7 @@ namespace QuareTix.Database.Helper
 		public void Cleanup()
 		{
 			CleanupCaches();
+			_sessionFactory.Close();
 			// Clearing the cached factory makes the next OpenSession rebuild it and check the
 			// schema version again.
 			_sessionFactory = null;
