@@ -178,6 +178,7 @@ namespace QuareTix.Database.ImportExport
             if (!File.Exists(UpdateFilename))
                 throw new COMException(String.Format("File not exists! File: \"{0}\"", UpdateFilename), 517);
 
+            File.Delete(Path.Combine(_tempFolder, ScheduleFile));
             using (var zip = new ZipFile(UpdateFilename))
             {
                 if (zip.Count == 0)
@@ -223,7 +224,7 @@ namespace QuareTix.Database.ImportExport
         {
             using (var engine = new SqlCeEngine(connectionString))
             {
-                engine.Compact(connectionString);
+                engine.Compact(null);
             }
         }
 
@@ -286,10 +287,12 @@ namespace QuareTix.Database.ImportExport
                         var sqlSTmt = string.Empty;
                         try
                         {
-                            var cmd = conn.CreateCommand();
-                            sqlSTmt = stmt.ToString();
-                            cmd.CommandText = sqlSTmt;
-                            cmd.ExecuteNonQuery();
+                            using (var cmd = conn.CreateCommand())
+                            {
+                                sqlSTmt = stmt.ToString();
+                                cmd.CommandText = sqlSTmt;
+                                cmd.ExecuteNonQuery();
+                            }
                             // Cleared only after a successful run; on failure the exception
                             // carries both the message and the batch text, with code 516.
                             stmt.Remove(0, stmt.Length);
