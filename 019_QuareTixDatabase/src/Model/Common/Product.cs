@@ -396,9 +396,9 @@ namespace QuareTix.Database.Model.Common
         {
             if (ReferenceEquals(null, obj)) return false;
             if (ReferenceEquals(this, obj)) return true;
-            // Requires the exact type, so a subclass instance is never equal to a plain Product
+            // Accepts any Product, so subclass instances and proxies are compared by their fields
             // through this overload.
-            if (obj.GetType() != typeof (Product)) return false;
+            if (!(obj is Product)) return false;
             return Equals((Product) obj);
         }
 
