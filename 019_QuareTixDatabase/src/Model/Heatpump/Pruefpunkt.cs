@@ -70,8 +70,8 @@ namespace QuareTix.Database.Model.Heatpump
         }
 
         /// <summary>
-        /// Includes the hash of the owner. Changing Waermepumpe while this point is in a hashed set
-        /// leaves it filed under its old hash.
+        /// Includes only whether an owner is set, not the owner's hash. Setting or clearing
+        /// Waermepumpe while this point is in a hashed set leaves it filed under its old hash.
         /// </summary>
         public override int GetHashCode()
         {
@@ -90,7 +90,7 @@ namespace QuareTix.Database.Model.Heatpump
                 result = (result*397) ^ UpdatedAt.GetHashCode();
                 result = (result*397) ^ Userdefined.GetHashCode();
                 result = (result*397) ^ Version;
-                result = (result*397) ^ (Waermepumpe != null ? Waermepumpe.GetHashCode() : 0);
+                result = (result*397) ^ (Waermepumpe != null ? 1 : 0);
                 return result;
             }
         }
