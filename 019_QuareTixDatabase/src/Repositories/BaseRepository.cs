@@ -274,7 +274,7 @@ namespace QuareTix.Database.Repositories
             {
                 return (session.CreateCriteria<Company>().Add(Restrictions.Eq("Name", companyName)).
                     SetResultTransformer(new DistinctRootEntityResultTransformer()).
-                    UniqueResult<Company>()) != null;
+                    SetMaxResults(1).UniqueResult<Company>()) != null;
 
 
             }
