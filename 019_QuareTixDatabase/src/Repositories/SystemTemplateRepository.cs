@@ -153,11 +153,11 @@ namespace QuareTix.Database.Repositories
 			{
 				var criteria = AddSystemTemplateFilter(session.CreateCriteria(typeof(SystemTemplate)));
 				criteria = AddLicenseDependentSystemTemplateFilter(criteria);
-				// Adds a join to Company; the Name restriction and the ordering passed here apply
-				// to the company alias, so results are ordered by company name, not template name.
+				// Adds a join to Company; the Name restriction passed here applies to the company
+				// alias, while results are ordered by template name.
+				criteria.AddOrder(Order.Asc("Name"));
 				criteria.CreateCriteria("Company")
-						.Add(Restrictions.Eq("Name", companyName))
-						.AddOrder(Order.Asc("Name"));
+						.Add(Restrictions.Eq("Name", companyName));
 				criteria = AddAvailabilityFilter(criteria);
 				criteria.SetResultTransformer(new DistinctRootEntityResultTransformer());
 				return criteria.List<SystemTemplate>();
