@@ -44,7 +44,7 @@ namespace QuareTix.PV.Contracts
                                        "Local Time:{3}\n Operating System: {4} {5}\n" +
                                        "Processor Count:{6}\n" +
                                        "HasShutdownStarted: {7}\n\n",
-                                       asm.GetName(), asm.GetName().Version, Environment.Version, DateTime.Now.ToString("yyyyMMdd hh:mm:ss"),
+                                       asm.GetName(), asm.GetName().Version, Environment.Version, DateTime.Now.ToString("yyyyMMdd HH:mm:ss"),
                                         os.Platform, os.VersionString, Environment.ProcessorCount, Environment.HasShutdownStarted ? "true" : "false");
 
             Assembly[] loadedAssemblies = AppDomain.CurrentDomain.GetAssemblies();
@@ -155,7 +155,7 @@ namespace QuareTix.PV.Contracts
             }
             catch (Exception)
             {
-                IssueId = "Fehler bei der Anmeldung am ProNet Server";
+                IssueId = null;
             }
 
             return IssueId;
