@@ -40,6 +40,7 @@ namespace QuareTix.PV.Contracts
             if (ProdInfo.CompareTo("0784a061-9a78-4003-9c64-c9134fbb99b3") == 0)
             {
                 GetSpeicherFieldInfo(pfis);
+                return pfis;
             }
 
             if (ProdInfo.CompareTo("8fe57949-f2c7-4c93-a7ec-28029f90c052") == 0)
