@@ -19,13 +19,13 @@ namespace QuareTix.PV.Contracts.Model
             // Compares only the two voltage bounds, the tracker current and the tracker power,
             // each rounded to two decimals, so 600.004 and 600.0 count as equal. ID, Postion and
             // the related grid connection are ignored, so two trackers with different keys can be
-            // equal. Reading .Value throws InvalidOperationException when any of these four is
-            // null on either side. GetHashCode is not overridden to match, so equal instances may
+            // equal. A value unset on one side only makes the trackers unequal; unset on both
+            // sides counts as equal. GetHashCode is not overridden to match, so equal instances may
             // hash apart in dictionaries and sets.
-            return U_MPP_Min.Value.Round(2).Equals(invMPP.U_MPP_Min.Value.Round(2)) &&
-                U_MPP_Max.Value.Round(2).Equals(invMPP.U_MPP_Max.Value.Round(2)) &&
-                MaxCurrentPerMPP_Tracker.Value.Round(2).Equals(invMPP.MaxCurrentPerMPP_Tracker.Value.Round(2)) &&
-                MaxPowerPerMPP_Tracker.Value.Round(2).Equals(invMPP.MaxPowerPerMPP_Tracker.Value.Round(2));
+            return object.Equals(U_MPP_Min?.Round(2), invMPP.U_MPP_Min?.Round(2)) &&
+                object.Equals(U_MPP_Max?.Round(2), invMPP.U_MPP_Max?.Round(2)) &&
+                object.Equals(MaxCurrentPerMPP_Tracker?.Round(2), invMPP.MaxCurrentPerMPP_Tracker?.Round(2)) &&
+                object.Equals(MaxPowerPerMPP_Tracker?.Round(2), invMPP.MaxPowerPerMPP_Tracker?.Round(2));
         }
     }
 }
