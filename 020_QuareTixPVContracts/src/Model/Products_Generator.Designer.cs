@@ -177,6 +177,6 @@ namespace QuareTix.PV.Contracts.Model
 
         #endregion
         
-        public string _Fuels { get { return this.Fuels.Name; } }
+        public string _Fuels { get { Fuels fuels = this.Fuels; return fuels != null ? fuels.Name : null; } }
     }
 }
