@@ -874,10 +874,10 @@ namespace QuareTix.PV.Contracts.Model
         {
             get
             {
-                // Returns 1 only when neither Width nor Height is positive; a null counts as not
-                // positive here. If just one of them is missing, the fallback is skipped and the
-                // lifted arithmetic below gives null.
-                if (!(Width > 0) && !(Height > 0))
+                // Returns 1 when neither Width nor Height is positive, or when either one is zero
+                // or negative; a null counts as not positive here. If just one of them is missing,
+                // the fallback is skipped and the lifted arithmetic below gives null.
+                if ((!(Width > 0) && !(Height > 0)) || Width <= 0 || Height <= 0)
                     return 1;
 
                 // Profiler: This must be calculated
