@@ -979,7 +979,11 @@ namespace QuareTix.PV.Contracts.Model
         {
             // The entity is detached before serialization so that the serializer sees a plain
             // object graph rather than one tracked by this context; it is attached again
-            // afterwards, so the source stays tracked by this context when the method returns.
+            // afterwards in its previous state, so the source stays tracked by this context when
+            // the method returns.
+            ObjectStateEntry sourceEntry = this.ObjectStateManager.GetObjectStateEntry(obj);
+            EntityState sourceState = sourceEntry.State;
+            string sourceSetName = sourceEntry.EntitySet.Name;
             this.Detach(obj);
             DataContractSerializer ser = new DataContractSerializer(obj.GetType());
             MemoryStream memoryStream = new MemoryStream();
@@ -990,10 +994,23 @@ namespace QuareTix.PV.Contracts.Model
             // members match the source, which is what makes the result a deep clone rather than a
             // shared reference.
             T result = (T)ser.ReadObject(memoryStream);
-            // Re-attaching uses the source's existing EntityKey, so the source object is expected
-            // to carry a key; the clone gets its key cleared on the next line so the context can
-            // later add it as a new object instead of treating it as the existing row.
-            this.Attach(obj as IEntityWithKey);
+            // A source that was added is added again; otherwise re-attaching uses the source's
+            // existing EntityKey and restores a modified state. The clone gets its key cleared
+            // so the context can later add it as a new object instead of treating it as the
+            // existing row.
+            if (sourceState == EntityState.Added)
+            {
+                (obj as EntityObject).EntityKey = null;
+                this.AddObject(sourceSetName, obj);
+            }
+            else
+            {
+                this.Attach(obj as IEntityWithKey);
+                if (sourceState == EntityState.Modified)
+                {
+                    this.ObjectStateManager.ChangeObjectState(obj, EntityState.Modified);
+                }
+            }
             (result as EntityObject).EntityKey = null;
 
             return result;
