@@ -91,6 +91,7 @@ namespace QuareTix.MeteoSynModul
             _count = content.FindAll(FindBase).Count;
             DataSets = new List<LocationWithMonthlyValues>();
             ConvertContent();
+            ConvertedLocations = DataSets;
             return true;
         }
 
