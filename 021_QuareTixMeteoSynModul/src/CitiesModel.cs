@@ -83,10 +83,10 @@ namespace QuareTix.MeteoSynModul
             }
             catch (Exception e)
             {
-                // Failures are only logged at Debug; Cities keeps whatever GetAll assigned before
-                // the error.
-                Log.Debug(e);
-                return new List<Location>();
+                // Failures are logged at Error; Cities keeps whatever GetAll assigned before
+                // the error, and that list is returned.
+                Log.Error(e);
+                return Cities ?? new List<Location>();
             }
         }
 
