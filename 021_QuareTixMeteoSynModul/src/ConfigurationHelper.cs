@@ -87,11 +87,10 @@ namespace QuareTix.MeteoSynModul
         {
             var lang = GetLang();
             // With the feature on, a command-line "lang=xx" wins over the ini value.
-            if (FeatureToggle.IsOn("lang"))
+            if (FeatureToggle.IsOn("lang") && FeatureToggle.Arguments.IndexOf("lang") >= 0)
             {
                 // Takes "lang" plus three characters, so only two-letter codes such as "lang=de"
-                // parse. If "lang" is not in the command line, IndexOf returns -1 and Substring
-                // throws.
+                // parse. If "lang" is not in the command line, the ini value is used.
                 string[] options = FeatureToggle.Arguments.Substring(FeatureToggle.Arguments.IndexOf("lang"), "lang".Length + 3).Split('=');
                 if (options.Length == 2)
                 {
@@ -207,19 +206,22 @@ namespace QuareTix.MeteoSynModul
         /// </summary>
         public void InstallComInterface(string exepath)
         {
-            var process = new Process
+            using (var process = new Process
             {
                 StartInfo =  
                 {
                     FileName = @"C:\WINDOWS\Microsoft.NET\Framework\v2.0.50727\RegAsm.exe",
                     Arguments = string.Format(@"/codebase ""{0}""",exepath)
                 }
-            };
-            
-            // Start only reports whether the process was launched, not whether registration
-            // succeeded.
-            var sucess = process.Start();
-            WriteMessageToConsole(sucess.ToString());
+            })
+            {
+                // Start only reports whether the process was launched; the exit code tells whether
+                // registration succeeded.
+                var sucess = process.Start();
+                WriteMessageToConsole(sucess.ToString());
+                process.WaitForExit();
+                WriteMessageToConsole(process.ExitCode.ToString());
+            }
         }
         
 
@@ -230,11 +232,13 @@ namespace QuareTix.MeteoSynModul
             {
                 // Moves the stored SelectedCountry value into SelectedLocation and then sets
                 // SelectedCountry to "DEU".
-                RegistryKey key = Registry.CurrentUser.CreateSubKey(RegPath);
-                var country = (string)key.GetValue("SelectedCountry");
-                key.SetValue("SelectedLocation", country);
-                key.SetValue("SelectedCountry", "DEU");
-                WriteMessageToConsole(country);
+                using (RegistryKey key = Registry.CurrentUser.CreateSubKey(RegPath))
+                {
+                    var country = (string)key.GetValue("SelectedCountry");
+                    key.SetValue("SelectedLocation", country);
+                    key.SetValue("SelectedCountry", "DEU");
+                    WriteMessageToConsole(country);
+                }
             }
             catch (Exception e)
             {
