@@ -71,7 +71,10 @@ namespace QuareTix.MeteoSynModul
 
         public string Iso2ToIso3(string iso2)
         {
-            var found = AllCountries.Find(l => l.wmo2 == iso2);
+            var found = AllCountries == null ? null : AllCountries.Find(l => l.wmo2 == iso2);
+            if (found == null)
+                return "--";
+
             return found.wmo3;
         }
 
