@@ -19,7 +19,7 @@ namespace QuareTix.MeteoSynModul
             string firstLine = datfile.Content[0];
             // The country group is optional, so names without a code also match; split[2] may then
             // be missing or empty.
-            var regex = new Regex("(\".*)( [A-Z][A-Z]){0,1}\"");
+            var regex = new Regex("(\".*?)(?: ([A-Z][A-Z])){0,1}\"");
             if (regex.IsMatch(firstLine))
             {
 
@@ -43,9 +43,8 @@ namespace QuareTix.MeteoSynModul
         public static DatFile GetContent(DatFile dat)
         {
             dat.Content.Clear();
-            // Uses the reader's default encoding, not Latin-1 as DatFile does, so accented names
-            // can read differently.
-            using (StreamReader sr = new StreamReader(Path.Combine(dat.FilePath, dat.FileName)))
+            // Uses Latin-1, the same encoding SaveDat writes.
+            using (StreamReader sr = new StreamReader(Path.Combine(dat.FilePath, dat.FileName), Encoding.GetEncoding("iso-8859-1")))
             {
                 while (!sr.EndOfStream)
                 {
