@@ -418,6 +418,7 @@ namespace QuareTix.MeteoSynModul
         private void SetMonthCellBehaviour()
         {
             // DataChanged is raised when a cell loses focus, not on each keystroke.
+            gdData.BeforeCellDeactivate -= GdDataCellChange;
             gdData.BeforeCellDeactivate += GdDataCellChange;
 
             gdData.DisplayLayout.Bands[0].Columns[MonthColName].TabStop = false;
