@@ -70,6 +70,7 @@ namespace QuareTix.MeteoSynModul.Database
             {
 
                 Console.WriteLine(e.Message);
+                throw;
             }
         }
     }
