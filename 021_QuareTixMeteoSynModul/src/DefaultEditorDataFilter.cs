@@ -14,7 +14,7 @@ namespace QuareTix.MeteoSynModul
             if (c == ConversionDirection.EditorToOwner)
             {
                 conversionArgs.Handled = true;
-                if (conversionArgs.Value.ToString() == "default")
+                if (conversionArgs.Value != null && conversionArgs.Value.ToString() == "default")
                     return -999;
                 return conversionArgs.Value;
             }
