@@ -55,6 +55,7 @@ namespace QuareTix.MeteoSynModul
             }
             catch (Exception)
             {
+                ConvertMessage = Infrastructure.Messages.FormatFehler;
                 ConvertedLocations = new List<LocationWithMonthlyValues>();
             }
             return ConvertedLocations.Count > 0;
