@@ -62,8 +62,8 @@ namespace QuareTix.MeteoSynModul
                 if (!_importer.CallMeteonorm(set)) return FalseAndReport(Resources.Meteonormaufruf_gescheitert);
                 if (!_importer.CreateWBV(ref set.location, _importer.Hours)) return FalseAndReport(Resources.Wbv_File_konnte_nicht_erzeugt_werden);
 
-                if (_importer.LocationIsInDatabase(set.location)) return FalseAndReport(string.Format(Resources.Standort_0_ist_schon_in_der_Datenbank, set.location.Name));
-                if (!_importer.ImportLocation(_importer.Wbv, set.location)) return FalseAndReport(Resources.Datenimport_ist_gescheitert);
+                if (_importer.LocationIsInDatabase(set.location)) { DeleteWbv(); return FalseAndReport(string.Format(Resources.Standort_0_ist_schon_in_der_Datenbank, set.location.Name)); }
+                if (!_importer.ImportLocation(_importer.Wbv, set.location)) { DeleteWbv(); return FalseAndReport(Resources.Datenimport_ist_gescheitert); }
                 string msg = GetImportMessage(set.location);
 
                 SendMessage(msg);
@@ -76,6 +76,11 @@ namespace QuareTix.MeteoSynModul
         }
 
         #endregion IImportManager Members
+
+        private void DeleteWbv()
+        {
+            if (System.IO.File.Exists(_importer.Wbv)) System.IO.File.Delete(_importer.Wbv);
+        }
 
         private bool FalseAndReport(string msg)
         {
