@@ -31,10 +31,10 @@ namespace QuareTix.MeteoSynModul
             double minuten = (geo - Math.Floor(geo)) * 0.6;
 
             string suffix, prefix, minute;
-            double secMinutes = Math.Floor(minuten * 100);
+            double secMinutes = (double)Math.Floor((decimal)minuten * 100);
             minute = secMinutes.ToString(CultureInfo.InvariantCulture);
             // Pads minutes under ten with a leading zero, e.g. 0.05 minutes-fraction becomes "05".
-            suffix = minuten < 0.1 ? "0" : string.Empty;
+            suffix = secMinutes < 10 ? "0" : string.Empty;
             prefix = grad < 10 ? "0" : string.Empty;
             var geoGrad=prefix+grad + suffix + minute;
             return geoGrad;
@@ -54,11 +54,11 @@ namespace QuareTix.MeteoSynModul
         /// </summary>
         public static string GetDecimalToGradString(double coord)
         {
-            // The small offset pushes the value off whole degrees, so the text always contains a
-            // decimal point and list[1] exists.
-            coord = coord + 0.00001;
+            // The small offset, away from zero, keeps a value such as 47.5 from reading as 47.4999;
+            // the format always writes a decimal point, so list[1] exists.
+            coord = coord + (coord < 0 ? -0.00001 : 0.00001);
 
-            string[] list = coord.ToString(CultureInfo.InvariantCulture).Split('.');
+            string[] list = coord.ToString("0.0###############", CultureInfo.InvariantCulture).Split('.');
             if (list[1].Length == 1)
             {
                 list[1] = list[1] + "0";
@@ -163,7 +163,7 @@ namespace QuareTix.MeteoSynModul
             dictionary.Add("CN","CHN");
             dictionary.Add("CI","CIV");
             dictionary.Add("CM","CMR");
-            dictionary.Add("CD","COG");
+            dictionary.Add("CD","COD");
             dictionary.Add("CG","COG");
             dictionary.Add("CK","COK");
             dictionary.Add("CO","COL");
