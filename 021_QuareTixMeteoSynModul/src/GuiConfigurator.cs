@@ -55,13 +55,15 @@ namespace QuareTix.MeteoSynModul
 
 		#region Fonts
 
+		private Font bigFont, boldFont, smallFont, alsavexFont;
+
 		/// <summary>
-		/// Each font getter creates a new Font every time it is read, and the controls that receive
-		/// it own it.
+		/// Each font getter creates its Font once and returns that shared instance on every read;
+		/// the controls that receive it do not own it.
 		/// </summary>
 		public Font BigFont
 		{
-			get { return new System.Drawing.Font("Tahoma", 12, FontStyle.Bold); }
+			get { return bigFont ?? (bigFont = new System.Drawing.Font("Tahoma", 12, FontStyle.Bold)); }
 		}
 
 		public Font BoldFont
@@ -69,7 +71,7 @@ namespace QuareTix.MeteoSynModul
 			get
 			{
 
-				var f = new System.Drawing.Font("Tahoma", 8, FontStyle.Bold);
+				var f = boldFont ?? (boldFont = new System.Drawing.Font("Tahoma", 8, FontStyle.Bold));
 				return f;
 			}
 		}
@@ -81,7 +83,7 @@ namespace QuareTix.MeteoSynModul
 			get
 			{
 
-				var f = new System.Drawing.Font("Tahoma", 7);
+				var f = smallFont ?? (smallFont = new System.Drawing.Font("Tahoma", 7));
 				return f;
 			}
 		}
@@ -91,7 +93,7 @@ namespace QuareTix.MeteoSynModul
 			get
 			{
 
-				var f = new System.Drawing.Font("Tahoma", 8);
+				var f = alsavexFont ?? (alsavexFont = new System.Drawing.Font("Tahoma", 8));
 				return f;
 			}
 		}
