@@ -442,10 +442,19 @@ namespace QuareTix.MeteoSynModul
         var wbvAlt = TaskEx.Run(WbvAlt);
         var wbvTZ = TaskEx.Run(WbvTZ);
 
-        // Blocks until both web service calls finish. An exception in either one surfaces here as
-        // an AggregateException, outside the try block below, so it is not caught by the catch
-        // that sets _errorOccurred.
-        Task.WaitAll(wbvAlt, wbvTZ);
+        // Waits without blocking until both web service calls finish. A failure in either one is
+        // reported in the same way as a failed creation below.
+        try
+        {
+          await TaskEx.WhenAll(wbvAlt, wbvTZ);
+        }
+        catch (Exception e)
+        {
+          _errorOccurred = true;
+          log.Error("CreateWbvInBackground failed", e);
+          DomainEvents.Raise(new Notice { Message = Resources.InterpolationPresenter_CreateWbvInBackground_Klimadaten_konnten_nicht_erzeugt_werden_ });
+          return;
+        }
 
         loc.location.TZone = wbvTZ.Result;
         loc.location.Alt = wbvAlt.Result;
