@@ -6,7 +6,7 @@ namespace QuareTix.MeteoSynModul
 {
 	/// <summary>
 	/// Process-wide publish/subscribe for domain events. Callbacks stay registered until
-	/// ClearCallbacks is called.
+	/// Unregister or ClearCallbacks is called.
 	/// </summary>
 	public static class DomainEvents
 	{
@@ -43,6 +43,12 @@ namespace QuareTix.MeteoSynModul
                 actions = new List<Delegate>();
           
             actions.Add(callback);
+        }
+
+        public static void Unregister<T>(Action<T> callback) where T : IDomainEvent
+        {
+            if (actions != null)
+                actions.Remove(callback);
         }
 
 	}

@@ -44,6 +44,7 @@ namespace QuareTix.MeteoSynModul
     private GroupBox groupBox1;
     private RadioButton rbDatenEingabe;
     private RadioButton rbMeteonorm;
+    private readonly Action<Notice> _noticeReceiver;
 
     public InterpolationView()
     {
@@ -59,7 +60,8 @@ namespace QuareTix.MeteoSynModul
 
       // A Notice may be raised on another thread, so MessageNotifier marshals it onto the UI
       // thread.
-      DomainEvents.Register<Notice>(s => MessageNotifier(s.Message));
+      _noticeReceiver = s => MessageNotifier(s.Message);
+      DomainEvents.Register(_noticeReceiver);
     }
 
     public void AttachDataImportView(DataImportView dataImportView)
@@ -355,7 +357,8 @@ namespace QuareTix.MeteoSynModul
       {
         // BeginInvoke throws if the window handle does not exist yet. The catch then drops the
         // notice.
-        MethodInvoker method = delegate { MessageContainer.Text = Environment.NewLine + message; };
+        // An empty notice clears the earlier messages; any other notice is added below them.
+        MethodInvoker method = delegate { MessageContainer.Text = (string.IsNullOrEmpty(message) ? string.Empty : MessageContainer.Text) + Environment.NewLine + message; };
 
         BeginInvoke(method);
       }
@@ -508,6 +511,7 @@ namespace QuareTix.MeteoSynModul
         var location = GetLocationFromInputValues();
         _presenter.ShowDataInput(location);
         _dataImportView.Visible = true;
+        mapBrowser.Visible = false;
       }
       else
       {
@@ -528,6 +532,11 @@ namespace QuareTix.MeteoSynModul
 
     protected override void Dispose(bool disposing)
     {
+      if (disposing)
+      {
+        MessageBus<Script>.Instance.MessageReceiver -= ExeCuteScript;
+        DomainEvents.Unregister(_noticeReceiver);
+      }
       if (disposing && components != null)
       {
         components.Dispose();
