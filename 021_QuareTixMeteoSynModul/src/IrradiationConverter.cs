@@ -35,8 +35,8 @@ namespace QuareTix.MeteoSynModul
 
         private static double BaseToW_m2(double input)
         {
-            // W/m² is treated as the daily amount divided by 24 hours.
-            return input/24;
+            // The hourly amount in Wh/m² equals the mean irradiance in W/m².
+            return input;
         }
 
         private static double BaseToWhd_m2(double input)
@@ -75,7 +75,7 @@ namespace QuareTix.MeteoSynModul
 
         private static double W_m2ToBase(double input)
         {
-            return input*24;
+            return input;
         }
 
         private static double Whd_m2ToBase(double input)
