@@ -236,6 +236,8 @@ namespace QuareTix.MeteoSynModul
         private void LocationsGrid_KeyPress(object sender, KeyPressEventArgs e)
         {
             int c = 0;
+            if (LocationsGrid.ActiveRow == null && (e.KeyChar == '\r' || e.KeyChar == '(' || e.KeyChar == '&'))
+                return;
             switch (e.KeyChar)
             {
                 // Enter propagates the active row as the chosen location.
