@@ -207,20 +207,26 @@ namespace QuareTix.MeteoSynModul
         }
 
         /// <summary>
-        /// Any failure in copying or saving gives false without a log entry; a copy done before a
-        /// failing save stays in the folder.
+        /// Any failure in copying or saving is logged and gives false; a copy done before a
+        /// failing save is removed from the folder again.
         /// </summary>
         public bool ImportLocation(string file, Location location)
         {
+            string dest = null;
             try
             {
-                var dest = CopyFile(file);
+                dest = CopyFile(file);
                 location.FileName = dest;
                 SaveLocationToDatabase(location);
                 return true;
             }
-            catch
+            catch (Exception ex)
             {
+                Log.Debug("ImportLocation failed", ex);
+                if (dest != null && File.Exists(dest))
+                {
+                    File.Delete(dest);
+                }
                 return false;
             }
         }
