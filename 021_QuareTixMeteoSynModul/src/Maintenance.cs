@@ -105,10 +105,12 @@ namespace QuareTix.MeteoSynModul
 
 		public static bool RegistryEntryExist(string entry)
 		{
-			var regKey = Registry.LocalMachine.OpenSubKey(entry);
-			if (regKey != null)
+			using (var regKey = Registry.LocalMachine.OpenSubKey(entry))
 			{
-				return true;
+				if (regKey != null)
+				{
+					return true;
+				}
 			}
 			return false;
 		}
