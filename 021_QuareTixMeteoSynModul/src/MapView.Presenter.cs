@@ -194,6 +194,8 @@ namespace QuareTix.MeteoSynModul
                     _view.SetCities(CityModel.Cities);
                     _view.SetStates(CityModel.States);
                     SetBoundingForSelectedCountry();
+                    if (CityModel.SelectedLocationHolder != null)
+                        _mapApi.SetCity(CityModel.SelectedLocationHolder).AddSpecialMarker();
                 }));
         }
 
