@@ -76,8 +76,9 @@ namespace QuareTix.MeteoSynModul
         }
         public void SendMessage(object sender, T Message)
         {
-            if (MessageStore != null)
-                MessageStore(sender, new MessageBusEventArgs<T>(Message));
+            var handler = MessageStore;
+            if (handler != null)
+                handler(sender, new MessageBusEventArgs<T>(Message));
         }
     }
 
