@@ -45,9 +45,9 @@ namespace QuareTix.MeteoSynModul {
 
         }
         /// <summary>
-        /// Runs the database setup on a pool thread and returns at once. Every exception, thread
-        /// aborts included, is swallowed, so a failed setup only shows as a missing
-        /// IUnitOfWorkFactory later.
+        /// Runs the database setup on a pool thread and returns at once. Thread aborts are
+        /// swallowed and other exceptions are logged, so a failed setup shows as a missing
+        /// IUnitOfWorkFactory later, with its cause in the log.
         /// </summary>
         public static void ConfigureAndRegisterDatabaseAsync()
         {
@@ -63,7 +63,7 @@ namespace QuareTix.MeteoSynModul {
                 }
                 catch (Exception e)
                 {
-
+                    _log.Error("database setup failed", e);
                 }
                     // Cleared after both the success and the failure path, so the polling loop in
                     // Initialize never waits on a failed setup.
@@ -136,7 +136,14 @@ namespace QuareTix.MeteoSynModul {
             catch
             {
                 //ok try to reinitialize Container
-                Initialize();
+                try
+                {
+                    Initialize();
+                }
+                catch (Exception e)
+                {
+                    _log.Error("could not reinitialize container:", e);
+                }
                 t = _container.Resolve<T>();
             }
 
@@ -223,7 +230,7 @@ namespace QuareTix.MeteoSynModul {
 
         /// <summary>
         /// Meant to be called more than once: a second call makes Castle reject the duplicate
-        /// names, and the catch turns this into an info log.
+        /// names, and the catch turns this into a logged warning.
         /// </summary>
         public static void ImportManagerInit()
         {
@@ -235,10 +242,8 @@ namespace QuareTix.MeteoSynModul {
                     Castle.MicroKernel.Registration.Component.For<IClimaConverter>().
                         ImplementedBy<MeteonormFileConverter>().Named("meteonormFileConverter")
                     );
-                // "wbvFileConverter" is registered again here; when the first Register call has
-                // already added it, this call throws and the registrations after it are skipped.
-                _container.Register(Castle.MicroKernel.Registration.Component.For<IClimaConverter>().
-                    ImplementedBy<WbvFileConverter>().Named("wbvFileConverter"),
+                // The import managers are bound to the converters registered above.
+                _container.Register(
                    Castle.MicroKernel.Registration.Component.For<IImportManager>().ImplementedBy<WbvImportManager>().
                         ServiceOverrides(Castle.MicroKernel.Registration.ServiceOverride.ForKey("IClimaConverter").Eq("wbvFileConverter")),
                     Castle.MicroKernel.Registration.Component.For<IImportManager>().ImplementedBy<MeteonormImportManager>().
@@ -278,7 +283,7 @@ namespace QuareTix.MeteoSynModul {
             }
             catch (Exception ex)
             {
-                _log.Info("importmanager allready registered");
+                _log.Warn("importmanager registration failed", ex);
             }
 
         }
@@ -320,7 +325,6 @@ namespace QuareTix.MeteoSynModul {
             _container.Register(Castle.MicroKernel.Registration.Component.For<Bounding>());
             _container.Register(Castle.MicroKernel.Registration.Component.For<DbVersion>());
             _container.Register(Castle.MicroKernel.Registration.Component.For<ConfigObj>());
-            _container.Register(Castle.MicroKernel.Registration.Component.For<IWbvCreator>().ImplementedBy<WbvCreator>());
             _container.Register(Castle.MicroKernel.Registration.Component.For<UserSettings>());
             _container.Register(Castle.MicroKernel.Registration.Component.For<Country>());
             _container.Register(Castle.MicroKernel.Registration.Component.For<IniFileHelper>());
@@ -330,9 +334,6 @@ namespace QuareTix.MeteoSynModul {
             _container.Register(
                 Castle.MicroKernel.Registration.Component.For<IRepository<Bounding>>().
                     ImplementedBy<Rhino.Commons.NHRepository<Bounding>>());
-            _container.Register(
-                Castle.MicroKernel.Registration.Component.For<IRepository<DbVersion>>().
-                    ImplementedBy<Rhino.Commons.NHRepository<DbVersion>>());
             _container.Register(
                 Castle.MicroKernel.Registration.Component.For<IRepository<DbVersion>>().
                     ImplementedBy<Rhino.Commons.NHRepository<DbVersion>>());
