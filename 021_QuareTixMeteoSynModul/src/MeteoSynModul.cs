@@ -191,9 +191,20 @@ namespace QuareTix.MeteoSynModul
 				};
 			// The continuation resumes on the UI thread, so WmoCreated can touch the splash and
 			// close the form.
-			await CreateWbvForWmoAsync(location, progress);
+			try
+			{
+				await CreateWbvForWmoAsync(location, progress);
 
-			this.WmoCreated();
+				this.WmoCreated();
+			}
+			catch (Exception ex)
+			{
+				Log.Error("create weather file failed", ex);
+				this._splash.Close();
+				this.MessageContainer.Text = ex.Message;
+				this.btnShowLogFile.Visible = true;
+				this.btnShowLogFile.Enabled = true;
+			}
 		}
 
 		/// <summary>
@@ -390,7 +401,7 @@ namespace QuareTix.MeteoSynModul
 
 			progress.ProgressChanged += (s, m) => this._splash.ProgressChanged(m.Count, m.Text);
 
-			await this.InitializeApplicationAsync(progress);
+			await System.Threading.Tasks.TaskEx.Run(() => this.InitializeApplicationAsync(progress));
 			// Runs after the await, back on the UI thread, once the database step has finished or
 			// failed.
 			this.InitializeCompleted();
@@ -410,7 +421,7 @@ namespace QuareTix.MeteoSynModul
 				{
 					Log.Debug("file not exist");
 					// ReSharper disable LocalizableElement
-					if (string.Empty != location.WmoId | location.WmoId.Equals("extra"))
+					if (string.Empty != location.WmoId || location.WmoId.Equals("extra"))
 					{
 						this.CreateWMOFile(location);
 					}
@@ -641,6 +652,7 @@ namespace QuareTix.MeteoSynModul
 
 		protected override void Dispose(bool disposing)
 		{
+			Application.RemoveMessageFilter(this);
 			if (disposing && (components != null))
 			{
 				components.Dispose();
