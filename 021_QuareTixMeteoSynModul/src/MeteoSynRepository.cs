@@ -51,10 +51,10 @@ namespace QuareTix.MeteoSynModul
             }
             else
             {
-                // With a station number, the location is replaced by one holding only WmoId, so
-                // the position, altitude, time zone and GStart/GEnd passed on are those of a new
+                // With a station number, the location is replaced by one holding WmoId, GStart and
+                // GEnd, so the position, altitude and time zone passed on are those of a new
                 // Location.
-                var loc = new Location {WmoId = location.WmoId};
+                var loc = new Location {WmoId = location.WmoId, GStart = location.GStart, GEnd = location.GEnd};
                 location = loc;
             }
             
@@ -126,7 +126,7 @@ namespace QuareTix.MeteoSynModul
         public MeteonormHours GetHourlyClimateDataForWmo(string wmo, short start, short end)
         {
             var mh = new MeteonormHours();
-            mh.hours = mnd_module1.get_meteo_h(wmo, "Bern", -999.0f, -999.0f, -999.0f, -13f, 0, 1950, 1951, mh.import,
+            mh.hours = mnd_module1.get_meteo_h(wmo, "", -999.0f, -999.0f, -999.0f, -13f, 0, start, end, mh.import,
                                                mndData);
             return mh;
         }
