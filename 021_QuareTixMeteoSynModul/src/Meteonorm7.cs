@@ -118,7 +118,7 @@ namespace QuareTix.MeteoSynModul
             // Loaded monthly values apply to this one call only; the next Calculate starts from a
             // fresh -999 table.
             _importDataInitialized = false;
-            mnd_class1.f8763_4s result = mnd_module1.get_meteo_gardazo_h(_wmoId, "stat", _lat, _lon, _alt, _timezone, 0, 2000, 2005, _impdata, _mndPath, 1);
+            mnd_class1.f8763_4s result = mnd_module1.get_meteo_gardazo_h(_wmoId, "stat", _lat, _lon, _alt, _timezone, 0, (short)(location.GStart != 0 ? location.GStart : 2000), (short)(location.GStart != 0 ? location.GEnd : 2005), _impdata, _mndPath, 1);
             return result;
         }
 
