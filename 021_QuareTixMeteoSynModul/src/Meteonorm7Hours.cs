@@ -39,9 +39,9 @@ namespace QuareTix.MeteoSynModul
         {
             get
             {
-                // The code picks an entry of errorMsg by index; codes at or past its count give
-                // the fixed text.
-                if (ErrorCode < errorMsg.Count)
+                // The code picks an entry of errorMsg by key; codes with no entry give the fixed
+                // text.
+                if (errorMsg.ContainsKey((int)ErrorCode))
                     return errorMsg[(int)hours.fd[0, 8761]];
                 else
                     return "Unknown Error";
