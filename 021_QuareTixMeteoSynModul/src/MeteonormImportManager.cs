@@ -90,7 +90,7 @@ namespace QuareTix.MeteoSynModul
             catch (Exception ex)
             {
                 Log.Debug("error in convert", ex);
-                return false;
+                return FalseAndReport(ex.Message);
             }
         }
 
