@@ -23,19 +23,21 @@ namespace QuareTix.MeteoSynModul
 
 		protected override void OnPaint( PaintEventArgs e )
 		{
-			Rectangle rec = e.ClipRectangle;
+			Rectangle rec = ClientRectangle;
 			// The fill width scales with Value/Maximum, minus 4 for the border. For example, width
 			// 200 at half progress gives 96.
 			rec.Width = (int)( rec.Width * ( (double) Value / (double) Maximum ) ) - 4;
 			if ( ProgressBarRenderer.IsSupported )
 			{
-				ProgressBarRenderer.DrawHorizontalBar( e.Graphics, e.ClipRectangle );
+				ProgressBarRenderer.DrawHorizontalBar( e.Graphics, ClientRectangle );
 			}
 			// The same 4 pixels come off the height, and the fill starts at 2,2 so it sits inside
 			// the border.
 			rec.Height = rec.Height - 4;
-			var b = new SolidBrush( _brushColor );
-			e.Graphics.FillRectangle( b, 2, 2, rec.Width, rec.Height );
+			using ( var b = new SolidBrush( _brushColor ) )
+			{
+				e.Graphics.FillRectangle( b, 2, 2, rec.Width, rec.Height );
+			}
 		}
 	}
 }
