@@ -37,10 +37,8 @@ namespace QuareTix.MeteoSynModul
             // client.
             ServicePointManager.Expect100Continue = false;
             IWebProxy systemWebProxy = WebRequest.GetSystemWebProxy();
-            // Asks the system proxy settings which proxy is used for the map host.
-            var uri = systemWebProxy.GetProxy(new Uri("http://maps.example"));
             UseDefaultCredentials = true;
-            Proxy =new WebProxy(uri);
+            Proxy = systemWebProxy;
             Proxy.Credentials = CredentialCache.DefaultCredentials;
         }
     }
