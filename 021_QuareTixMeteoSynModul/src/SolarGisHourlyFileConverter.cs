@@ -218,9 +218,9 @@ namespace QuareTix.MeteoSynModul
                     .FirstOrDefault();
                 int pos = tzone.IndexOf("UTC");
                 string correction = tzone.Substring(pos + 3).Split(',')[0];
-                // Parses the text after "UTC" up to a comma with the current culture; when no line
+                // Parses the text after "UTC" up to a comma with the invariant culture; when no line
                 // contains UTC, or parsing fails, the offset is 0.
-                return Convert.ToDouble(correction);
+                return Convert.ToDouble(correction, CultureInfo.InvariantCulture);
             }
             catch
             {
