@@ -79,7 +79,8 @@ namespace QuareTix.MeteoSynModul
             loc.TZone = _geoservice.GetTimeZone(loc);
 
             if (_importer.LocationIsInDatabase(loc)) return false;
-            if (!_importer.ImportLocation(file, loc)) return false;
+            if (!_importer.CreateWBV(ref loc, _fileConverter.Hours)) return false;
+            if (!_importer.ImportLocation(_importer.Wbv, loc)) return false;
 
             // Raised only after a successful import, so listeners see the country once its data is
             // stored.
