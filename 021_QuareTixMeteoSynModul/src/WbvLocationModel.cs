@@ -146,7 +146,7 @@ namespace QuareTix.MeteoSynModul
                 return false;
             }
 
-            if (File.Exists(destinationPath))
+            if (File.Exists(fileName))
             {
                 DomainEvents.Raise(new ErrorOccured { Message = Resources.WbvLocationModel_ImportWbv_Import_failed___File_allready_exists });
                 _log.Error("Import failed - File allready exists");
@@ -155,8 +155,8 @@ namespace QuareTix.MeteoSynModul
             }
             try
             {
-                // The overwrite flag is true, so an existing file of the same name in the country
-                // folder is replaced.
+                // The overwrite flag is true; an existing file of the same name in the country
+                // folder is already rejected above.
                 File.Copy(wbv, fileName, true);
                 LastMessage = Resources.WbvLocationModel_ImportWbv_import_successful;
                 // The success message is set before the inner import, which may still overwrite it
@@ -260,7 +260,8 @@ namespace QuareTix.MeteoSynModul
 
                         if (endFile.Contains("aabat"))
                         {
-                            System.Diagnostics.Debugger.Break();
+                            if (System.Diagnostics.Debugger.IsAttached)
+                                System.Diagnostics.Debugger.Break();
                             allWmoLocations.Where(a => a.Name.Contains("Adapa")).FirstOrDefault();
                         }
 
