@@ -32,7 +32,7 @@ namespace QuareTix.MeteoSynModul
 
         public async Task<bool> MapServerIsReachableAsync()
         {
-            // This client is never disposed, unlike the one in the synchronous version.
+            // This client is disposed once the request ends, as in the synchronous version.
             var client = new ProxyfiedWebclient(); 
             try
             {
@@ -42,6 +42,10 @@ namespace QuareTix.MeteoSynModul
             catch (Exception)
             {
                 return false;
+            }
+            finally
+            {
+                client.Dispose();
             }
         }
     }
