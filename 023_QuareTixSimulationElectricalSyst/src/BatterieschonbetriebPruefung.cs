@@ -21,10 +21,10 @@ namespace QuareTix.SimulationElectricalSystems
         /// </summary>
         public Batterieschonbetrieb Check(double timeOffDayInSeconds, double soc)
         {
-            // The stage with the higher threshold is tested first, so when both windows apply and
-            // the charge is below both thresholds, the stricter stage (the lower threshold) does
-            // not win; only the first matching stage is returned.
-            if (SchwelleSB1 > SchwelleSB2)
+            // The stage with the lower threshold is tested first, so when both windows apply and
+            // the charge is below both thresholds, the stricter stage (the lower threshold)
+            // wins; only the first matching stage is returned.
+            if (SchwelleSB1 < SchwelleSB2)
             {
                 //Stufe1
                 if (timeOffDayInSeconds < StopSB1 || timeOffDayInSeconds > StartSB1)
