@@ -534,7 +534,7 @@ namespace QuareTix.SimulationElectricalSystems
                         SOC_C10.Value = SOCVonCEntnommen();
                         SOC10.NewValue = SOC_C10.Value;
 
-                        DOD.Value = 1 - t9;
+                        DOD.Value = 1 - SOC.NewValue;
                         return -fI;
                     }
                 }
@@ -566,7 +566,7 @@ namespace QuareTix.SimulationElectricalSystems
         private double SOCVonCEntnommen()
         {
             // SOC relative to the nominal capacity reduced by wear, without the Peukert effect.
-            return 1 - (CEntnommen.Value / (CNenn.Value * KapazitaetsFaktor(Zyklenbelastung.Value)));
+            return 1 - (CEntnommen.Value / (CNenn.Value * KapazitaetsFaktor(Zyklenbelastung.Value - ZyklenbelastungBeimTausch.Value)));
         }
 
         private double NeuerLadezustandAusCEntnommen(double I_Ampere, double C)
