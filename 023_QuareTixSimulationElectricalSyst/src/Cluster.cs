@@ -182,12 +182,12 @@ namespace QuareTix.SimulationElectricalSystems {
                 Pbatt = Pcluster * wirkungsgradKennlinie.GetY(System.Math.Abs(Ladefaktor));
                 Ibatt = Pbatt / Ubatt;
             }
-            // The limit is compared against ILadeMax times the number of inverters, but it is
-            // clamped to ILadeMax alone. The cluster current is then recomputed from the clamped
+            // The limit is compared against and clamped to ILadeMax times the number of
+            // inverters. The cluster current is then recomputed from the clamped
             // value.
             if (Ibatt < -ILadeMax.Value * AnzahlWR.Value) // Ladestrom auf den maximalen Ladestrom begrenzen
             {
-                Ibatt = -ILadeMax.Value;
+                Ibatt = -ILadeMax.Value * AnzahlWR.Value;
                 Pbatt = Ibatt * Ubatt;
                 Ladefaktor = Pbatt / AnzahlWR.Value / (Imax.Value * Ucluster);
                 Pcluster = Pbatt * (1 / wirkungsgradKennlinie.GetY(System.Math.Abs(Ladefaktor)));
