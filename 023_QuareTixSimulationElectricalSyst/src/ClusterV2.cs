@@ -241,7 +241,7 @@ namespace QuareTix.SimulationElectricalSystems
             // current is then recomputed from the limited value.
             if (Fwk_cluster < -ILadeMax.Value * AnzahlWR.Value)
             {
-                Fwk_cluster = -ILadeMax.Value;
+                Fwk_cluster = -ILadeMax.Value * AnzahlWR.Value;
 
                 I = Fwk_cluster * Umon;
                 P = I / AnzahlWR.Value / (Imax.Value * UPluspol);
@@ -859,7 +859,7 @@ namespace QuareTix.SimulationElectricalSystems
                     ILade_soll.NewValue = LoadCurrentSetpoint;
                     // The efficiency for phase 1 is taken from the curve at the load fraction of
                     // the current actually set.
-                    Fwk_cluster = KennlinieWR.GetY(Icluster_ist / AnzahlWR.Value / Imax.Value);
+                    Fwk_cluster = KennlinieWR.GetY(Math.Abs(Icluster_ist / AnzahlWR.Value / Imax.Value));
                     OutPbatt.NewValue = -SchrittErsteBerechnungME * Ipvs;
                     OutLoadStrategy.NewValue = ladestrategie.Value;
 
@@ -904,6 +904,10 @@ namespace QuareTix.SimulationElectricalSystems
                         Icluster_ist = Icluster_soll;
                     }
                     OutIcluster_ist.NewValue = Icluster_ist;
+                    if (SwitchedToEntladen.Value)
+                    {
+                        KumulierteEntladungbeiFloat.Value += SOC.Value - InSOC.NewValue;
+                    }
                     SOC.Value = InSOC.NewValue;
                     OutSOC.NewValue = InSOC.NewValue;
                     loop = 0;
