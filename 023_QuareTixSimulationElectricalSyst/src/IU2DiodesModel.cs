@@ -204,7 +204,7 @@ namespace QuareTix.SimulationElectricalSystems
             // The coefficient satisfies photoCurrent = (ratio·Cs + Cs) terms at uoc, where the
             // caller takes Cs1 = ratio·coefficient and Cs2 = coefficient. This fixes the split
             // between the two diodes by ratio.
-            return ((photoCurrent * expUoc1) / (ratio * tPowKappa1 * bandgapFactor1 * expUoc1 + tPowKappa2 * bandgapFactor2 * expUoc2));
+            return (photoCurrent / (ratio * tPowKappa1 * bandgapFactor1 * expUoc1 + tPowKappa2 * bandgapFactor2 * expUoc2));
         }
 
         [MethodImpl(MethodImplOptions.NoInlining)]
