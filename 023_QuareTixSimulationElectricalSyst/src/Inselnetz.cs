@@ -232,7 +232,7 @@ namespace QuareTix.SimulationElectricalSystems
             GenBetrieb = new StateVariable<int>(this, "BetriebsartGen", info);
 
             //Parameter
-            Unetz = new Parameter<double>(this, "Unetz", CurrentContext.Instance);
+            Unetz = new Parameter<double>(this, "Unetz", VoltageContext.Instance);
             GeneratorVorhanden = new Parameter<bool>(this, "Gen_Vorhanden", YesNoDefaultYes.Instance);
             Gen_Last = new Parameter<bool>(this, "Gen_Last", YesNo.Instance);
             Gen_Last_obere = new Parameter<double>(this, "Gen_Last_obere", PowerContext.Instance);
