@@ -78,7 +78,7 @@ namespace QuareTix.SimulationElectricalSystems
                             this.ubneu = this.Ub_start.Value;
                             OutUb.SetIterationStartValue(this.ubneu);
                             loop += 1;
-                            status = SimulationStatus.StopSimNow;
+                            status = SimulationStatus.MoreIterationNeeded;
                         }
                     }
                     break;
