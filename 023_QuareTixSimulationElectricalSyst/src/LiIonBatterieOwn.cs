@@ -216,8 +216,8 @@ namespace QuareTix.SimulationElectricalSystems
                 // running total.
                 CBatSelfDischarge.Value += CBatStep.Value;
                 var SOC = SOCFromCBat(CBat.Value);
-                // The charge step is divided by StepSize and then again by 3600.
-                ICell.Value = CBatStep.Value / info.StepSize / 3600.0;
+                // The charge step is divided by StepSize and multiplied by 3600 to give a current.
+                ICell.Value = CBatStep.Value / info.StepSize * 3600.0;
                 vocFunction.Value = EvaluateVocFunction(_AktivMaterial, ICell.Value, SOC);
                 VCell.Value = vocFunction.Value;
                 VBat.Value = VCell.Value * NumCelSer.Value;
@@ -359,7 +359,7 @@ namespace QuareTix.SimulationElectricalSystems
         {
             // As a side effect this writes the CBatMax state. A wear of 0.5 leaves 0.9 of the
             // rated capacity.
-            CBatMax.Value = CBatRated.Value * QCapMax(Zyklenbelastung.Value);
+            CBatMax.Value = CBatRated.Value * QCapMax(Zyklenbelastung.Value - ZyklenbelastungBeimTausch.Value);
             return CBatMax.Value;
         }
 
