@@ -349,6 +349,7 @@ namespace QuareTix.SimulationElectricalSystems
                     customZ = 1.0;
                     if (InPDCmaxACAbregelung.NewValueAvailable)
                     {
+                        abregelungPAC = false;
                         // Re-tracking happens only when the AC-derived limit differs from the
                         // loop-0 power by 1e-6 or more. Otherwise the loop-0 point stands.
                         if (!(Math.Abs(InPDCmaxACAbregelung.NewValue - psc) < 1E-06))
