@@ -43,12 +43,12 @@ namespace ModulThermieModelle
         [MethodImpl(MethodImplOptions.NoInlining)]
         internal override void Init()
         {
-            // Montageart, not Bauweise, is passed to the coefficient lookups. Montageart values
-            // other than 0 and 1 give A, B and DeltaT of 0.
+            // Bauweise, derived from Montageart, is passed to the coefficient lookups, so only
+            // constructions 0 and 1 reach them.
             Bauweise = BauweiseErmitteln(Montageart);
-            A = SandiaModel.GetA(Modultyp, Montageart);
-            B = SandiaModel.GetB(Modultyp, Montageart);
-            DeltaT = SandiaModel.GetDeltaT(Modultyp, Montageart);
+            A = SandiaModel.GetA(Modultyp, Bauweise);
+            B = SandiaModel.GetB(Modultyp, Bauweise);
+            DeltaT = SandiaModel.GetDeltaT(Modultyp, Bauweise);
         }
         [MethodImpl(MethodImplOptions.NoInlining)]
         internal override double ComputeTModul(double E_gz, double T_u, double T_z, double v_rel)
