@@ -227,9 +227,12 @@ namespace QuareTix.SimulationElectricalSystems
             }
 
 
-            // The scan resumes at the index cached by the previous call, so lookups are only
-            // correct while the time moves forward. A time lying before the cached row gets a
-            // wrong result from that row.
+            // The scan resumes at the index cached by the previous call. A time lying before
+            // the cached row restarts the scan at the first row.
+            if (LastIndexBeschattung >= AnzahlEintraegeBeschattung || (LastIndexBeschattung > 0 && ZeitReihe.Value[LastIndexBeschattung - 1] > NGMittlereGlobaleBestrahlungA))
+            {
+                LastIndexBeschattung = 0;
+            }
             int i = LastIndexBeschattung; ;
             for (; i < AnzahlEintraegeBeschattung; i++)
             {
@@ -245,17 +248,16 @@ namespace QuareTix.SimulationElectricalSystems
                 }
                 else if (ZeitReihe.Value[i] > NGMittlereGlobaleBestrahlungA)
                 {
-                    // If the first visited row is already later than the time, i - 1 is invalid:
-                    // -1 when the cache is at 0, or an earlier row when it is not.
-                    NoHintenBegrenzung = AbschattungsgradHorizontal.Value[i - 1];
-                    NoVorneBegrenzung = AbschattungsgradVertikal.Value[i - 1];
+                    // A time before the first row takes the last row, wrapping over the year end.
+                    int vorher = i > 0 ? i - 1 : LaengeBeschattung - 1;
+                    NoHintenBegrenzung = AbschattungsgradHorizontal.Value[vorher];
+                    NoVorneBegrenzung = AbschattungsgradVertikal.Value[vorher];
                     LastIndexBeschattung = i;
                     break;
                 }
-                // The guard allows just over 8760 scanned rows, one per hour of the year. A longer
-                // series scanned in one go throws even when its data is correct.
+                // The guard allows as many scanned rows as the series holds.
                 isschleifenabbruch = isschleifenabbruch + 1;
-                if (isschleifenabbruch > 8760)
+                if (isschleifenabbruch > AnzahlEintraegeBeschattung)
                 {
                     throw new Exception("Die Zeitreihe stimmt nicht, es ist kein Wert abgespeichert, der die aktuelle Zeit einschließt");
                 }
@@ -390,9 +392,10 @@ namespace QuareTix.SimulationElectricalSystems
                 Spannungen = UvonIKennlinie.xWerte;
 
                 // Four extra slots are reserved for the points taken from the middle of the
-                // diffuse curve.
-                double[] neueSpannungen = new double[UvonIKennlinie.xWerte.Length + 4];
-                double[] neueStromstaerken = new double[UvonIKennlinie.xWerte.Length + 4];
+                // diffuse curve, when it has enough points to give them.
+                int mittelpunkte = UvonIKennlinieDiffus.xWerte.Length > 3 ? 4 : 0;
+                double[] neueSpannungen = new double[UvonIKennlinie.xWerte.Length + mittelpunkte];
+                double[] neueStromstaerken = new double[UvonIKennlinie.xWerte.Length + mittelpunkte];
 
                 // an (durchgezogener) Kennlinieninterpolationsgrenze 1
                 for (int j = 0; j < UvonIKennlinie.xWerte.Length; j++)
@@ -414,10 +417,10 @@ namespace QuareTix.SimulationElectricalSystems
 
                 // und dann eine Zeile weiter einen
                 int StaerkeNeueSpannungen = 0;
-                if (UvonIKennlinieDiffus.xWerte.Length > 2)
+                if (UvonIKennlinieDiffus.xWerte.Length > 3)
                 {
                     // This takes the four diffuse points around its midpoint, from Length/2 - 2 up
-                    // to Length/2 + 1. A diffuse curve of length 3 makes the start index -1.
+                    // to Length/2 + 1, so the diffuse curve needs at least four points.
                     for (int j = ((UvonIKennlinieDiffus.xWerte.Length / 2) - 2); j < ((UvonIKennlinieDiffus.xWerte.Length / 2) + 2); j++)
                     {
                         double NeuesUC = UvonIKennlinieDiffus.xWerte[j];
@@ -428,10 +431,9 @@ namespace QuareTix.SimulationElectricalSystems
                         double IC = (NeuesIC + NeuesIC1) * (1 - NoAndereBeschattungsgradeByteClass4);
                         Aktualisiere_Pmpp(NeuesUC, IC);
 
-                        // The write starts at Length - 1, so the first midpoint overwrites the
-                        // last direct point. The final array slot then stays at (0, 0).
-                        neueSpannungen[StaerkeNeueSpannungen + UvonIKennlinie.xWerte.Length - 1] = NeuesUC;
-                        neueStromstaerken[StaerkeNeueSpannungen + UvonIKennlinie.xWerte.Length - 1] = IC;
+                        // The midpoints fill the four slots after the direct points.
+                        neueSpannungen[StaerkeNeueSpannungen + UvonIKennlinie.xWerte.Length] = NeuesUC;
+                        neueStromstaerken[StaerkeNeueSpannungen + UvonIKennlinie.xWerte.Length] = IC;
 
                         StaerkeNeueSpannungen++;
                     }
