@@ -195,7 +195,7 @@ namespace QuareTix.SimulationElectricalSystems
 		{
 			// Below the irradiance where the temperature-shifted open-circuit voltage would be
 			// zero or negative, the characteristic is zeroed.
-			if (irradiation <= 0.0 || FF <= 0.0 || Math.Log(irradiation / G0) * U0STC <= Math.Log(1000.0 / G0) * DU0)
+			if (irradiation <= 0.0 || FF <= 0.0 || Math.Log(irradiation / G0) * U0STC <= 0.0 - Math.Log(1000.0 / G0) * DU0)
 			{
 				U0 = 0.0;
 				I0 = 0.0;
