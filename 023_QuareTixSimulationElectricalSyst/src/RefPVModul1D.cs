@@ -435,7 +435,7 @@ namespace QuareTix.SimulationElectricalSystems
             {
                 if( i > curve[RowCurrent, j] )
                 {
-                    int k = Math.Max( j, 1 );
+                    int k = Math.Min( j + 1, CurvePoints - 1 );
                     // Same segment rule as GetI with the axes swapped. Two points with equal
                     // current would divide by zero.
                     result = curve[RowVoltage, k] + ( curve[RowVoltage, k] - curve[RowVoltage, k - 1] ) / ( curve[RowCurrent, k] - curve[RowCurrent, k - 1] ) * ( i - curve[RowCurrent, k] );
