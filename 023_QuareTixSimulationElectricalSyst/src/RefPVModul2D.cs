@@ -247,8 +247,9 @@ namespace QuareTix.SimulationElectricalSystems
                 currents[i - 1] = Math.Round(photoCurrent * photoCurrentScale * mppCurrentRatio + Math.Sin((double)(i - 10) / 20.0 * Math.PI) * photoCurrent * photoCurrentScale * (1.0 - mppCurrentRatio), 3);
                 voltages[i - 1] = IU2DiodesModel.Iterate(currents[i - 1], voltages[i - 2], thermalVoltage, photoCurrent, saturationCurrent, saturationCurrent2, IU2DiodesModel.ModelParameter.RsSTC, parallelResistance, M1.Value, M2.Value);
             }
-            // Only a strictly positive power can become the maximum. If none is, mppIndex stays 0.
-            int mppIndex = 0;
+            // Only a strictly positive power can become the maximum. If none is, mppIndex stays 1,
+            // so both neighbours exist.
+            int mppIndex = 1;
             for (int i = 1; i <= 20; i++)
             {
                 powers[i - 1] = currents[i - 1] * voltages[i - 1];
