@@ -125,13 +125,15 @@ namespace QuareTix.SimulationElectricalSystems {
             if (withDiffuse) {
                 // The diffuse curve reuses the same code by swapping the irradiance for a moment;
                 // it is restored afterwards so the direct value holds again after the call. The
-                // direct curve's coefficients are overwritten.
+                // direct curve's points and coefficients are then computed again.
                 double einstrahlung = Modul.Einstrahlung;
                 Modul.Einstrahlung = Modul.DiffusEinstrahlung;
                 BerechneKennlinienPunkte(Modul, false);
                 BerechneFitkoeffizienten(Modul, Koeffizienten);
                 UvonIKennlinieDiffus = ErzeugeUvonIKennlinie(Modul, Koeffizienten);
                 Modul.Einstrahlung = einstrahlung;
+                BerechneKennlinienPunkte(Modul, false);
+                BerechneFitkoeffizienten(Modul, Koeffizienten);
             }
         }
         /// <summary>
