@@ -148,7 +148,7 @@ namespace QuareTix.SimulationElectricalSystems
             double F1 = SandiaModel.GetF1(AMa, A0.Value, A1.Value, A2.Value, A3.Value, A4.Value);
             double Theta = SandiaModel.GetTheta(solarAzimuthanlgDEG, azimutWinklDEG, aWinkDEG, zenitwinkelDEG);
             double F2 = SandiaModel.GetF2(Theta, B0.Value, B1.Value, B2.Value, B3.Value, B4.Value, B5.Value);
-            _k[_ix_ISC] = SandiaModel.GetIsc(Modul.TKs, F1, diffusIrra, F2, Fd.Value, diffusIrra2, AlphaIsc.Value, temp);
+            _k[_ix_ISC] = SandiaModel.GetIsc(Modul.TKs, F1, directIrra, F2, Fd.Value, diffusIrra2, AlphaIsc.Value, temp);
             // Ee is derived back from the computed Isc, so Isc must be set before Impp, Umpp, Uoc,
             // Ix and Ixx, which all take Ee.
             double Ee = SandiaModel.GetEe(_k[_ix_ISC], Modul.TKs, AlphaIsc.Value, temp);
