@@ -145,7 +145,7 @@ namespace QuareTix.SimulationElectricalSystems
         public static double GetAM(double gammaSDEG)
         {
             double gammaS = GetAngleRAD(gammaSDEG);
-            return 1 / (Math.Cos(gammaS) + 0.05057 * Math.Pow(96.08 - gammaSDEG, -1.634));
+            return 1 / (Math.Cos(gammaS) + 0.5057 * Math.Pow(96.08 - gammaSDEG, -1.634));
         }
 
         public static double GetTheta(double alphaMDEG, double gammaMDEG, double alphaSDEG, double gammaSDEG)
