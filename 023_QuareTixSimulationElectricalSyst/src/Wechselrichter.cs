@@ -179,9 +179,9 @@ namespace QuareTix.SimulationElectricalSystems
 
             if (a > 1)                                  // controllo se la potenza è maggiore di 1, x che non posso avere una potenza >1 potenza nominale
             {
-                // Above nominal load the curve is not extrapolated. The last x value (1) divided
-                // by the load is returned, so the value falls as 1/a. Example: a = 1.25 gives 0.8.
-                return (b.xWerte[b.xWerte.GetUpperBound(0)] / a);
+                // Above nominal load the curve is not extrapolated. The efficiency at the last x value (1)
+                // divided by the load is returned, so the value falls as 1/a from the nominal efficiency.
+                return (b.GetY(b.xWerte[b.xWerte.GetUpperBound(0)]) * b.xWerte[b.xWerte.GetUpperBound(0)] / a);
             }
 
             return b.GetY(a);                           // in questo caso ritorno il valore della Y, (x,y) coppia di punti
@@ -265,9 +265,9 @@ namespace QuareTix.SimulationElectricalSystems
 
                     P_WR_DC_MPP = InPDCTest.NewValue * EtaWR11;                   
 
-                    // Dividing by EtaWR11 turns the AC-side limit back into a DC power. It yields
-                    // NaN or infinity when the efficiency is 0, for example below the start power.
-                    OutPDCmaxACAbregelung.NewValue = Math.Min(P_WR_DC_MPP, PDCmaxACAbregelung)/ EtaWR11; 
+                    // Dividing by EtaWR11 turns the AC-side limit back into a DC power. When the
+                    // efficiency is 0, for example below the start power, the DC power is passed on.
+                    OutPDCmaxACAbregelung.NewValue = EtaWR11 > 0 ? Math.Min(P_WR_DC_MPP, PDCmaxACAbregelung) / EtaWR11 : InPDCTest.NewValue; 
 
                     // nächster loop
                     this.loop++;
