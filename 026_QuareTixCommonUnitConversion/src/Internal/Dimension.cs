@@ -90,9 +90,9 @@ namespace QuareTix.Common.UnitConversion.Internal
             var sb = new StringBuilder();
             for (var i = 0; i < DimensionCount; i++)
             {
-                // Appending an int uses the current culture; the result is read back with
+                // Formatted with the invariant culture; the result is read back with
                 // invariant parsing.
-                sb.Append(fFaktoren[i]);
+                sb.Append(fFaktoren[i].ToString(CultureInfo.InvariantCulture));
                 if (i < (DimensionCount-1) ) sb.Append(delimiter);
             }
             return sb.ToString();
