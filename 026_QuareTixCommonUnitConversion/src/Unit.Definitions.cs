@@ -16,7 +16,7 @@ namespace QuareTix.Common.UnitConversion
 		/// <summary>
 		/// Kelvin
 		/// </summary>
-		public static readonly Unit Kelvin = new Unit ( new Guid ( "848cced9-af91-4f6c-989f-89ed66c0a5c1" ), "Kelvin", "K", 1, 0, new Dimension ( @"Temperature\Kelvin", ',' ) );
+		public static readonly Unit Kelvin = new Unit ( new Guid ( "848cced9-af91-4f6c-989f-89ed66c0a5c1" ), "Kelvin", "K", 1, 0, new Dimension ( @"Temperature,\", ',' ) );
 		/// <summary>
 		/// Zentimeter
 		/// </summary>
@@ -176,7 +176,7 @@ namespace QuareTix.Common.UnitConversion
 		/// <summary>
 		/// ProKelvin
 		/// </summary>
-		public static readonly Unit ProKelvin = new Unit ( new Guid ( "09E5A018-8C81-40fe-AAEE-BA09B956E826" ), "/Kelvin", "/Kelvin", 1, 0, new Dimension ( @"Temperature,\", ',' ) );
+		public static readonly Unit ProKelvin = new Unit ( new Guid ( "09E5A018-8C81-40fe-AAEE-BA09B956E826" ), "/Kelvin", "/Kelvin", 1, 0, new Dimension ( @"Inverse Temperature,\", ',' ) );
 		/// <summary>
 		/// Prozent pro Kelvin
 		/// </summary>
@@ -220,7 +220,7 @@ namespace QuareTix.Common.UnitConversion
 		/// <summary>
 		/// Meter Kelvin pro Watt.
 		/// </summary>
-		public static readonly Unit MeterKelvinProWatt = new Unit ( new Guid ( "0FB9C643-379A-40e7-BE51-0D929E5C5781" ), "Meter Kelvin/Watt", "m·K/W", 1, 0, new Dimension ( @"Heat Coefficient,\", ',' ) );
+		public static readonly Unit MeterKelvinProWatt = new Unit ( new Guid ( "0FB9C643-379A-40e7-BE51-0D929E5C5781" ), "Meter Kelvin/Watt", "m·K/W", 1, 0, new Dimension ( @"Thermal resistivity,\", ',' ) );
 		/// <summary>
 		/// Watt pro Meter
 		/// </summary>
@@ -249,7 +249,7 @@ namespace QuareTix.Common.UnitConversion
 		/// <summary>
 		/// Square Feet
 		/// </summary>
-		public static readonly Unit SquareFeet = new Unit ( new Guid ( "5B6BC9C4-50C6-4d5f-86D0-BFE5E123BC87" ), "Square feet", "sq ft", 0.09290304, 0, new Dimension ( @"Area,\", ',' ) );
+		public static readonly Unit SquareFeet = new Unit ( new Guid ( "5B6BC9C4-50C6-4d5f-86D0-BFE5E123BC87" ), "Square feet", "sq ft", 0.09290304, 0, new Dimension ( @"Surface,\", ',' ) );
 		/// <summary>
 		/// Pfund
 		/// </summary>
@@ -273,7 +273,7 @@ namespace QuareTix.Common.UnitConversion
 		/// <summary>
 		/// Joule
 		/// </summary>
-		public static readonly Unit Joule = new Unit ( new Guid ( "757BA9BF-E8D5-48b0-9E14-D619D6222CBC" ), "Joule", "J", 1, 0, new Dimension ( @"Fuel efficiency,\", ',' ) );
+		public static readonly Unit Joule = new Unit ( new Guid ( "757BA9BF-E8D5-48b0-9E14-D619D6222CBC" ), "Joule", "J", 1, 0, new Dimension ( @"Energy,\", ',' ) );
 		/// <summary>
 		/// Kilowattstunde pro Kilometer
 		/// </summary>
@@ -281,7 +281,7 @@ namespace QuareTix.Common.UnitConversion
 		/// <summary>
 		/// Dimensionlos
 		/// </summary>
-		public static readonly Unit Dimensionlos = new Unit ( new Guid ( "F7E209C1-E0FA-48f7-884F-C154C0A1DA75" ), "Dimensionlos", "", 1, 0, new Dimension ( @"Fuel efficiency,\", ',' ) );
+		public static readonly Unit Dimensionlos = new Unit ( new Guid ( "F7E209C1-E0FA-48f7-884F-C154C0A1DA75" ), "Dimensionlos", "", 1, 0, new Dimension ( @"Dimensionless,\", ',' ) );
 		/// <summary>
 		/// JouleProQmKelvin
 		/// </summary>
@@ -301,6 +301,6 @@ namespace QuareTix.Common.UnitConversion
 		/// <summary>
 		/// Amperestunde
 		/// </summary>
-		public static readonly Unit Amperserstunde = new Unit ( new Guid ( "D7AF1B83-A136-4b88-88E2-BCC0AEDC7AFA" ), "Amperestunde", "Ah", 0.000277777777777778, 0, new Dimension ( @"Electric flow,\", ',' ) );
+		public static readonly Unit Amperserstunde = new Unit ( new Guid ( "D7AF1B83-A136-4b88-88E2-BCC0AEDC7AFA" ), "Amperestunde", "Ah", 3600, 0, new Dimension ( @"Electric flow,\", ',' ) );
 	}
 }
