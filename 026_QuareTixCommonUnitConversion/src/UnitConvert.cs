@@ -560,14 +560,14 @@ namespace QuareTix.Common.UnitConversion
 			bool hadMinus = false;
 
 			string decSeperator,groupSeperator;
-			// Only a CultureInfo supplies separators; any other provider falls back to the current
-			// culture's separators, even if it formatted the value differently.
+			// A CultureInfo supplies its own separators; any other provider is asked for its
+			// NumberFormatInfo, falling back to the current culture's when it gives none.
 			if (groupProvider is CultureInfo) {
 				decSeperator = ((CultureInfo)groupProvider).NumberFormat.NumberDecimalSeparator;
 				groupSeperator = ((CultureInfo)groupProvider).NumberFormat.NumberGroupSeparator;
 			} else {
-				decSeperator = CultureInfo.CurrentCulture.NumberFormat.NumberDecimalSeparator;
-				groupSeperator = CultureInfo.CurrentCulture.NumberFormat.NumberGroupSeparator;
+				decSeperator = NumberFormatInfo.GetInstance(groupProvider).NumberDecimalSeparator;
+				groupSeperator = NumberFormatInfo.GetInstance(groupProvider).NumberGroupSeparator;
 			}
 
 			// The sign is taken off first so that the three-digit steps count only digits; it is
