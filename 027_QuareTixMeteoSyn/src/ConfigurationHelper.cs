@@ -234,14 +234,16 @@ namespace QuareTix.MeteoSyn
          */
         public void InstallComInterface(string exepath)
         {
-            var process = new Process();
-            process.StartInfo.FileName = Path.Combine(exepath, "MX_Wbv_Inco.exe");
-            process.StartInfo.Arguments = "/Regserver";
+            using (var process = new Process())
+            {
+                process.StartInfo.FileName = Path.Combine(exepath, "MX_Wbv_Inco.exe");
+                process.StartInfo.Arguments = "/Regserver";
 
-            // The process is not awaited; the logged result only tells whether it started.
-            var result = process.Start();
-            
-            WriteMessageToConsole(result.ToString());
+                // The process is not awaited; the logged result only tells whether it started.
+                var result = process.Start();
+
+                WriteMessageToConsole(result.ToString());
+            }
         }
 
         public void TestTheApi()
@@ -250,16 +252,18 @@ namespace QuareTix.MeteoSyn
             try
             {
                 // CreateSubKey opens the key, creating it if absent, under the current user.
-                var config = Registry.CurrentUser.CreateSubKey(Registrykey);
+                using (var config = Registry.CurrentUser.CreateSubKey(Registrykey))
+                {
+                    var programFilesPath = (string) config.GetValue("ProgramFilesPath");
+                    // The previous ProgramFilesPath is copied to "backup" before being overwritten.
+                    if (programFilesPath != null)
+                        config.SetValue("backup", programFilesPath);
 
-                var programFilesPath = (string) config.GetValue("ProgramFilesPath");
-                // The previous ProgramFilesPath is copied to "backup" before being overwritten.
-                config.SetValue("backup", programFilesPath);
-
-                config.SetValue("ProgramFilesPath", @"C:\\Users\\Public\\Software_j\\Program_Files");
+                    config.SetValue("ProgramFilesPath", @"C:\\Users\\Public\\Software_j\\Program_Files");
 
 
-                WriteMessageToConsole(programFilesPath);
+                    WriteMessageToConsole(programFilesPath);
+                }
             }
             catch (Exception ex)
             {
