@@ -57,6 +57,7 @@ namespace QuareTix.MeteoSyn.Database {
         }
       } catch (Exception ex) {
         Console.WriteLine(ex.Message);
+        throw;
       }
     }
   }
