@@ -34,6 +34,7 @@ namespace QuareTix.MeteoSyn.Infrastructure
                 climateData.Location.TZone = meteonorm7.CalcTZone(climateData.Location);
             }
 
+            Error = false;
             climateData.MeteonormHours = meteonorm7.GetHourlyClimateData(climateData.Location);
             // Runs even when ErrorCode is positive, so Location may be filled from failed data.
             FillLocationWithMeteonormValues(climateData.Location, climateData.MeteonormHours);
