@@ -43,21 +43,21 @@ namespace QuareTix.MeteoSyn
 
         #region Conversion Methods
         /// <summary>
-        /// Dividing by 24 hours, so 2400 in Wh_m2 gives 100 in W_m2.
+        /// The base is already hourly, so 100 in Wh_m2 gives 100 in W_m2.
         /// </summary>
         private static Double ConvertWh_m2_To_W_m2(Double input)
         {
-            return input / 24.0D;
+            return input;
         }
 
         private static Double ConvertW_m2_To_Wh_m2(Double input)
         {
-            return input * 24.0D;
+            return input;
         }
 
         /// <summary>
-        /// Goes in the same direction as ConvertWh_m2_To_W_m2 (divide by 24). Changing one of the
-        /// two does not change the other.
+        /// Divides by 24 to turn a daily sum into the hourly base. ConvertWh_m2_To_W_m2 does not
+        /// divide again.
         /// </summary>
         private static Double ConvertWhd_m2_To_Wh_m2(Double input)
         {
