@@ -22,7 +22,7 @@ namespace QuareTix.MeteoSyn {
     public virtual Location Execute() {
       // Returns null when no row matches; an empty WmoId matches any location stored with an empty
       // WMO ID.
-      return db.SingleOrDefault<Location>("WHERE WmoId = @0", WmoId);
+      return db.FirstOrDefault<Location>("WHERE WmoId = @0", WmoId);
     }
   }
 }
