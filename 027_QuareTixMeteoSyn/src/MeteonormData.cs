@@ -79,7 +79,7 @@ namespace QuareTix.MeteoSyn
             // is reported by ErrorMessage as an unexpected error.
             errorMsg = new Dictionary<float, string>
                        {
-                           {0, "Error"},
+                           {0, "no error occurred."},
                            {1, "no digital relief on input.calculated irradiation may be failure."},
                            {2, "irradiation database does not exist."},
                            {3, "no valid measured records for this location found."},
