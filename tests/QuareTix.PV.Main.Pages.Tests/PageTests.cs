@@ -66,12 +66,14 @@ namespace QuareTix.PV.Main.Pages.Tests
                 ZeitraumVon = new DateTime(1991, 1, 1), ZeitraumBis = new DateTime(2010, 12, 31), DSource = "DWD" };
             new WBVFileWriter().Write(file, header, new WbvContent());
             new global::QuareTix.MeteoSynApi.MeteoSynApi().ImportWbv(file);
+            // A location of the same country listed before it.
+            new global::QuareTix.MeteoSynApi.MeteoSynApi().ImportWbv(ClimateFile(Path.GetDirectoryName(file), "Aachen", 50.8));
             global::QuareTix.MeteoSyn.Location notified = null;
             var view = new FastSelectionView();
 
             new MeteoFastSelectionPresenter(view, () => Guid.Empty, location => notified = location, file).Initialize();
 
-            Assert.NotNull(notified);
+            Assert.Equal("Potsdam", notified.Name);
             Assert.Equal("Potsdam", view.ViewModel.Locations[view.ViewModel.SelectedLoactionId]);
         }
 
