@@ -309,6 +309,15 @@ namespace QuareTix.PV.Main.Pages.Tests
             }
         }
 
+        /// <summary>A look-up that fails behind the progress window reaches its caller as the error it raised.</summary>
+        [Fact]
+        public void FailedLookUpBehindTheProgressWindowReachesTheCaller()
+        {
+            var presenter = new ProgressPresenter(new ProgressView("GeoNames")) { BackgroundProcess = input => throw new TimeoutException() };
+
+            Assert.Throws<TimeoutException>(() => ProgramEnvironment.WithWindowsClosed("MessageBox", () => { presenter.Activate(); return true; }));
+        }
+
         /// <summary>
         /// The page as the workflow loads it shows the project's description and site address in their formatted text
         /// editors (its commissioning date runs the error check, which needs the wired inverter).
