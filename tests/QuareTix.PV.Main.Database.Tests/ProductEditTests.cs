@@ -323,6 +323,20 @@ namespace QuareTix.PV.Main.Database.Tests
         }
 
         [Fact]
+        public void FavouriteUntickedAndAddedAgainInTheFavouritesWindowIsSaved()
+        {
+            new Favorites().AddProduct(DBProductTypeInfo.PvCompanyId, moduleId);
+            var view = new View<DbConfigureFavoritesViewModel>();
+            new Model.DB.DbConfigureFavoritesPresenter(view, DBProductTypeInfo.PvModuleId).Initialize();
+
+            view.ViewModel.OnRemoveFavorite.Execute(moduleId);
+            view.ViewModel.OnAddFavorite.Execute(moduleId);
+            view.ViewModel.OnOk.Execute(null);
+
+            Assert.True(new Favorites().IsProductInFavorites(moduleId));
+        }
+
+        [Fact]
         public void DemoVersionRefusesToDeleteAModule()
         {
             var view = new ListView();
