@@ -105,6 +105,14 @@ namespace QuareTix.PV.Main.Plant.Tests
         }
 
         [Fact]
+        public void TwoWayMeterTakesItsLegendNumber()
+        {
+            var run = InProgramDomain(r => r.LabelTwoWayMeter());
+
+            Assert.True(run.Error == null, run.Error);
+        }
+
+        [Fact]
         public void ClusterConfigurationFromTheDialogReplacesTheClusters()
         {
             var run = InProgramDomain(r => r.ConfigureClusters());
@@ -301,6 +309,22 @@ namespace QuareTix.PV.Main.Plant.Tests
             finally
             {
                 try { File.Delete(dxf); File.Delete(bmp); } catch (IOException) { }
+            }
+            return run;
+        }
+
+        public PlanRun LabelTwoWayMeter()
+        {
+            var run = new PlanRun();
+            try
+            {
+                Start();
+                // As the legend numbers the blocks of the plan (PlanLegende.FillLegendenTexte).
+                new BlockGeneration(PlanArt.Schaltplan).Zaehler(false).LegendenText().Text = "1";
+            }
+            catch (Exception ex)
+            {
+                run.Error = ex.ToString();
             }
             return run;
         }
