@@ -16,6 +16,7 @@ using QuareTix.PV.Main.DB;
 using QuareTix.PV.Main.Inverter;
 using QuareTix.PV.Main.Plan;
 using QuareTix.PV.Main.ProgramConfiguration;
+using QuareTix.PV.Main.PvField;
 using QuareTix.PV.Main.Units;
 using QuareTix.PV.ViewModels;
 using Xunit;
@@ -129,6 +130,19 @@ namespace QuareTix.PV.Main.Plant.Tests
             Assert.Equal(12, run.CopyBatteryCount);
             Assert.Equal("BWR test", run.CopyInverterName);
             Assert.DoesNotContain(run.CopyName, run.Names);
+        }
+
+        [Fact]
+        public void AreaInRoofModeWithoutAllocationFieldsHasNoModules()
+        {
+            Assert.Equal("0", InProgramDomain(r => r.ModulesOfAreaInRoofMode()));
+        }
+
+        [Fact]
+        public void HorizonFileWithByteOrderMarkAndARepeatedAngleLoadsEveryAngle()
+        {
+            // File angles are shifted by 180 degrees.
+            Assert.Equal(new[] { 180, 185 }, InProgramDomain(r => r.ReadHorizon("5 10", "0 10", "0 12")));
         }
     }
 
@@ -361,6 +375,34 @@ namespace QuareTix.PV.Main.Plant.Tests
                 run.Error = ex.ToString();
             }
             return run;
+        }
+
+        /// <summary>The module count of the first area switched to roof mode before any roof is drawn.</summary>
+        public string ModulesOfAreaInRoofMode()
+        {
+            try
+            {
+                Start();
+                var area = ModelClass.Instance.PVModule.Modulfelder[0];
+                area.IdxEingabeDirektGrafisch = ModuleArea.Generatorauslegung.Dachbelegung;
+                return area.UsedModulAnzahl.ToString();
+            }
+            catch (Exception ex)
+            {
+                return ex.ToString();
+            }
+        }
+
+        /// <summary>The horizontal angles read from a horizon file of these lines, saved as UTF-8 with a byte-order mark.</summary>
+        public int[] ReadHorizon(params string[] lines)
+        {
+            Start();
+            var file = Path.Combine(Path.GetTempPath(), Path.GetRandomFileName() + ".hor");
+            File.WriteAllText(file, string.Join(Environment.NewLine, lines), new System.Text.UTF8Encoding(true));
+            var presenter = new HorizonPresenter(new Dictionary<int, int>(), null);
+            presenter.ReadHorizon(file);
+            File.Delete(file);
+            return presenter.HorizonList.Keys.OrderBy(k => k).ToArray();
         }
     }
 }
