@@ -7,8 +7,10 @@ using System.Reflection;
 using System.Threading;
 using QuareTix.Common.UnitConversion;
 using QuareTix.Common.UnitConversion.Internal;
+using QuareTix.PV.Calculation.Simulation;
 using QuareTix.PV.Contracts;
 using QuareTix.PV.Main;
+using QuareTix.PV.Main.BackUpGenerator;
 using QuareTix.PV.Main.DB;
 using QuareTix.PV.Main.ErrorHandling;
 using QuareTix.PV.Main.Model.Serialization;
@@ -121,6 +123,66 @@ namespace QuareTix.PV.Main.Simulation.Tests
             // the first year.
             Assert.Equal(12.0, run.FirstMonth, 5);
             Assert.Equal(144.0, run.FirstYearFeedIn, 5);
+        }
+
+        [Fact]
+        public void EachModuleStartsWithItsOwnShadingFromTheDirectShadingFile()
+        {
+            // One 60-minute step for two modules: 3 bytes each, the 2nd horizontal, the 3rd vertical.
+            string file = Path.GetTempFileName();
+            using (var writer = new BinaryWriter(File.Create(file)))
+            {
+                writer.Write(2); writer.Write(60); writer.Write(1);
+                writer.Write(new byte[] { 0, 10, 20, 0, 30, 40 });
+            }
+            var shading = SimulationFrameworkPlantBuilder.GetDirectShadowValuesFrom3DBinary(file);
+            File.Delete(file);
+
+            Assert.Equal(10, shading[0][0].hor);
+            Assert.Equal(30, shading[1][0].hor);
+            Assert.Equal(40, shading[1][0].ver);
+        }
+
+        [Fact]
+        public void OffGridScheduleAndGeneratorCurveKeepEveryValue()
+        {
+            var parts = new OffGridParts();
+            // A priority-1 window from midnight: its switch point at time 0 comes first; a window
+            // over the whole day has only that one.
+            Assert.StartsWith("1;0,0;28800,1;86400", parts.Parameter(parts.Soc("00:00", "08:00"), SimDict.pn_ZeitReihe));
+            Assert.Equal("1;0", parts.Parameter(parts.Soc("00:00", "23:59"), SimDict.pn_ZeitReihe));
+
+            var generator = new ZusatzgeneratorModel();
+            generator.Parameter.Consumption.Add(new QuareTix.PV.ViewModels.TupelViewModel<double, double> { Value1 = 50, Value2 = 1500 });
+            generator.Parameter.Consumption.Add(new QuareTix.PV.ViewModels.TupelViewModel<double, double> { Value1 = 100, Value2 = 2500 });
+            Component curve = parts.Generator(generator);
+            Assert.Equal("1.5;2.5", parts.Parameter(curve, SimDict.pn_Verbrauch));
+            Assert.Equal("0.5;1", parts.Parameter(curve, SimDict.pn_Auslastung));
+        }
+    }
+
+    /// <summary>The off-grid builder's SOC schedule and backup generator, as its BuildPlant makes them.</summary>
+    public class OffGridParts : PVOffGridPlantBuilder
+    {
+        public Component Soc(string from, string to)
+        {
+            plant = new QuareTix.PV.Calculation.Simulation.Plant();
+            var prio = new QuareTix.PV.Main.Consumption.Prio();
+            prio.Time1.Value = from;
+            prio.Time2.Value = to;
+            return MakeSocControl("1", prio);
+        }
+
+        public Component Generator(ZusatzgeneratorModel model)
+        {
+            plant = new QuareTix.PV.Calculation.Simulation.Plant();
+            BuildZusatzgenerator(new Component("Inselnetz", "", ""), model);
+            return (Component)plant.ComponentInterfaces.Single();
+        }
+
+        public string Parameter(Component component, string name)
+        {
+            return component.ParameterInterfaces.Single(p => p.Name == name).ValueString;
         }
     }
 
