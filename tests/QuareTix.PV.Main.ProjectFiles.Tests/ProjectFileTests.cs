@@ -137,6 +137,17 @@ namespace QuareTix.PV.Main.ProjectFiles.Tests
             Assert.True(LoadFile.TestIfCanLoad(file));
         }
 
+        [Fact]
+        public void CheckingAProjectLeavesNoUnzippedCopyBehind()
+        {
+            string file = ProjectFileOfVersion(ProgramInfo.FileVersion);
+            string tempParent = Directory.GetParent(ConfigInfo.TempDir).FullName;
+            int folders = Directory.GetDirectories(tempParent).Length;
+
+            Assert.True(LoadFile.TestIfCanLoad(file));
+            Assert.Equal(folders, Directory.GetDirectories(tempParent).Length);
+        }
+
         /// <summary>A project file (zip) holding only the project XML with the given file version.</summary>
         private static string ProjectFileOfVersion(double version)
         {
