@@ -273,9 +273,8 @@ namespace QuareTix.Simulation
             {
                 StringBuilder s = new StringBuilder();
                 foreach (double val in vals.Data) { double t = val; s.Append(Convert.ToString(t, System.Globalization.CultureInfo.InvariantCulture) + ", "); }
-                // Trims the trailing ", ". If vals.Data is empty, nothing was appended and Remove
-                // would throw.
-                s.Remove(s.Length - 2, 2);
+                // Trims the trailing ", " when any values were logged.
+                if (s.Length >= 2) s.Remove(s.Length - 2, 2);
                 return s.ToString();
             }
             return "";

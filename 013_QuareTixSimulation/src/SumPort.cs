@@ -201,8 +201,8 @@ namespace QuareTix.Simulation
 			if (logTimes.Last() > info.EndOfTimeStep)
 			{
 				//remove the last element
-				logTimes.Remove(logTimes.Last());
-				pwrMsgs.Remove(pwrMsgs.Last());
+				logTimes.RemoveAt(logTimes.Count - 1);
+				pwrMsgs.RemoveAt(pwrMsgs.Count - 1);
 			}
 			// fügt hier ggf eine weitere Zeile hinzu
 			if (logTimes.Last() < info.EndOfTimeStep)
