@@ -343,7 +343,7 @@ namespace QuareTix.SimulationElectricalSystems
             }
 
             // Ergebnisse zurückgeben, Konvergenz bestätigen
-            CBatt.NewValue = CNenn.Value * KapazitaetsFaktor(Zyklenbelastung.Value);
+            CBatt.NewValue = CNenn.Value * KapazitaetsFaktor(Zyklenbelastung.Value - ZyklenbelastungBeimTausch.Value);
             OutP.NewValue = IE * (AnzahlZellenParallel.Value * AnzahlZellenSeriell.Value);
             OutU.NewValue = UEinzelzelle * AnzahlZellenSeriell.Value;
             return SimulationStatus.Converged;
@@ -466,7 +466,7 @@ namespace QuareTix.SimulationElectricalSystems
                 Cnt = (IEn * info.StepSize) / 3600;
 
                 // Spannung bestimmen
-                double[] Bat_UIT0NTVS = EntladeSpannungen(CEntnommen.Value, Cnt, CNennLin, IEn, PeukertKapa10, PeukertBasisStromDurchZelle, PeukertTabelle, Ri.Value, Zyklenbelastung.Value, BatterieBauart.Bauart);
+                double[] Bat_UIT0NTVS = EntladeSpannungen(CEntnommen.Value, Cnt, CNennLin, IEn, PeukertKapa10, PeukertBasisStromDurchZelle, PeukertTabelle, Ri.Value, Zyklenbelastung.Value - ZyklenbelastungBeimTausch.Value, BatterieBauart.Bauart);
                 UBtAus = Bat_UIT0NTVS[1];
                 var I1NTVS = IEn * Bat_UIT0NTVS[0];
                 var I2NTVS = IEn * Bat_UIT0NTVS[1];
@@ -517,7 +517,7 @@ namespace QuareTix.SimulationElectricalSystems
                     // The charge that may still be drawn equals DODmax times the rate-dependent
                     // capacity, reduced for wear, minus the charge already taken. With 0 or less
                     // left, nothing is drawn.
-                    double CabEntrNTVS = DODmax.Value * (PeukertTabelle.GetLinearY(PeukertZeit(PeukertKapa10, PeukertBasisStromDurchZelle, IEn)) * KapazitaetsFaktor(Zyklenbelastung.Value)) - CEntnommen.Value;
+                    double CabEntrNTVS = DODmax.Value * (PeukertTabelle.GetLinearY(PeukertZeit(PeukertKapa10, PeukertBasisStromDurchZelle, IEn)) * KapazitaetsFaktor(Zyklenbelastung.Value - ZyklenbelastungBeimTausch.Value)) - CEntnommen.Value;
                     if (CabEntrNTVS <= 0)
                     {
                         MehrAlsMöglich.Value = true;
@@ -574,7 +574,7 @@ namespace QuareTix.SimulationElectricalSystems
             // The capacity for the given current comes from the Peukert discharge time, looked up
             // in the capacity/time table and reduced by wear.
             var UablesNT = PeukertTabelle.GetLinearY(PeukertZeit(PeukertKapa10, PeukertBasisStromDurchZelle, I_Ampere));
-            var Cc = UablesNT * KapazitaetsFaktor(Zyklenbelastung.Value);
+            var Cc = UablesNT * KapazitaetsFaktor(Zyklenbelastung.Value - ZyklenbelastungBeimTausch.Value);
             return 1 - (C / Cc);
         }
 
