@@ -805,6 +805,10 @@ namespace QuareTix.SimulationElectricalSystems {
 
                     if (((Port)InSOC).NewValueAvailable == false)
                         return status;
+                    if (SwitchedToEntladen.Value)
+                    {
+                        KumulierteEntladungbeiFloat.Value = KumulierteEntladungbeiFloat.Value + (SOC.Value - InSOC.NewValue);
+                    }
                     SOC.Value = InSOC.NewValue;
                     OutSOC.NewValue = InSOC.NewValue;
                     loop = 0;
