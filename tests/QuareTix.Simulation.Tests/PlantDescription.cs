@@ -62,6 +62,14 @@ namespace QuareTix.Simulation.Tests
         public ContextType Context { get { return null; } }
     }
 
+    internal class StateVariableDto : IStateVariable
+    {
+        public string Name { get; set; }
+        public string InitialValueString { get; set; }
+        public ContextType Context { get { return null; } }
+        public bool Logging { get; set; }
+    }
+
     internal class ConnectionDto : IConnection
     {
         public ConnectionDto(string fromComponent, string fromPort, string toComponent, string toPort)

@@ -108,7 +108,7 @@ namespace QuareTix.Simulation.Tests
         /// One string of ten 250 W modules (reference module after the PVSol model) behind an
         /// MPP tracker, wired as the application's plant builder wires a grid-connected field.
         /// </summary>
-        private static PlantDto PvPlant()
+        private static PlantDto PvPlant(string shadingTimes = "0", string shading = "0")
         {
             PlantDto plant = new PlantDto();
             plant.ComponentInterfaces.Add(new ComponentDto("Meteo", "Meteo", Electrical)
@@ -128,7 +128,7 @@ namespace QuareTix.Simulation.Tests
             for (int i = 1; i <= 10; i++)
             {
                 generator.PartInterfaces.Add(new PartDto("M" + i, "PVModul").With("Pv-Modul", "R1").With("PV-Feld", "F1").With("Strang", "1")
-                    .With("ZeitReihe", "0").With("AbschattungsgradHorizontal", "0").With("AbschattungsgradVertikal", "0").With("Abschattung diffus (%)", "0"));
+                    .With("ZeitReihe", shadingTimes).With("AbschattungsgradHorizontal", shading).With("AbschattungsgradVertikal", shading).With("Abschattung diffus (%)", "0"));
             }
             plant.ComponentInterfaces.Add(generator);
             plant.ComponentInterfaces.Add(new ComponentDto("Tracker", "MPPTracker", Electrical)
@@ -171,6 +171,47 @@ namespace QuareTix.Simulation.Tests
             // A year at 400 W/m² on average is 3504 kWh/m²; the field yields close to 2.5 kWp times that.
             double kWh = generator.Sum() / 3.6e6;
             Assert.InRange(kWh, 0.9 * 2.5 * 3504, 2.5 * 3504);
+        }
+
+        [Fact]
+        public void ShadingRowsStartingAfterTheRunStartAreReadAcrossTheYearEnd()
+        {
+            // Before the first row (3600 s) the last row of the year is in force: no shading.
+            SimulationFrameworkManager manager = new SimulationFrameworkManager();
+            manager.LoadSystem(PvPlant("3600;7200", "0;0"), new SimulationInfosDto { startTime = 0, stopTime = 86400, logInterval = 3600, minimalTimeStep = 60 });
+            manager.SetLogging("PVGen", "E");
+            manager.FilePath = resultFile;
+
+            manager.StartSimulation();
+
+            Assert.InRange(Column(manager.ReturnResults(), "PVGen_E")[0] / 3600, 450, 520);
+        }
+
+        [Fact]
+        public void IdleLithiumBatteryRunsADayAndLosesOnlyItsSelfDischarge()
+        {
+            // The battery's replacement count is a count-typed integer state, which has to take
+            // the count context's initial value at the start.
+            PlantDto plant = new PlantDto();
+            plant.ComponentInterfaces.Add(new ComponentDto("Bedarf", "KonstanteVorgabe", General).With("()", "0"));
+            ComponentDto battery = new ComponentDto("Batterie", "LiIonBatterie", Electrical)
+                .With("CBatRated", "100").With("DODRated", "0.8").With("NumCelPar", "1").With("NumCelSer", "1")
+                .With("RiRated", "0.01").With("VBatRated", "3.7").With("SelfDischarge", "0.02").With("AktivMaterialSwitch", "0")
+                .With("ZyklenDOD", "0.5;1").With("ZyklenAnzahl", "6000;3000");
+            battery.StateVariableInterfaces.Add(new StateVariableDto { Name = "CBat", InitialValueString = "50" });
+            plant.ComponentInterfaces.Add(battery);
+            plant.ConnectionInterfaces.Add(new ConnectionDto("Bedarf", "WertOut", "Batterie", "PReq"));
+            SimulationFrameworkManager manager = new SimulationFrameworkManager();
+            manager.LoadSystem(plant, new SimulationInfosDto { startTime = 0, stopTime = 24 * 3600, logInterval = 3600, minimalTimeStep = 60 });
+            manager.SetLogging("Batterie", "SOCOut");
+            manager.FilePath = resultFile;
+
+            manager.StartSimulation();
+
+            // 2 % a month (2,630,016 s) of the charge held, over the hour before the start and
+            // the 24 hours of the day.
+            double soc = Column(manager.ReturnResults(), "Batterie_SOCOut").Last();
+            Assert.Equal(0.5 * Math.Pow(1 - 0.02 * 3600 / 2630016, 25), soc, 9);
         }
 
         [Fact]
