@@ -26,9 +26,8 @@ namespace QuareTix.PV.Calculation
         {
             using (PvDbContext pvDbContext = IoCFactory.Resolve<PvDbContext>())
             {
-                // Matches any company whose name contains the text, ignoring case; with several
-                // matches, whichever comes first is returned. Null if none.
-                Company company = pvDbContext.CompanySet.FirstOrDefault(p => p.Name.ToLower().Contains(name.ToLower()));
+                // Matches the company whose name equals the text, ignoring case. Null if none.
+                Company company = pvDbContext.CompanySet.FirstOrDefault(p => p.Name.ToLower() == name.ToLower());
                 return company;
             }
 
