@@ -233,10 +233,20 @@ namespace QuareTix.PV.Main.DB {
                                 return p.Name.StartsWith(sz, StringComparison.CurrentCultureIgnoreCase);
                             }
 
-                            // A '*' in the middle is not treated as a wildcard. The whole pattern,
-                            // '*' included, is searched as a substring. For example, "S*n" only
-                            // matches names that literally contain "s*n".
-                            return (p.Name.IndexOf(productName.ToLower(), StringComparison.CurrentCultureIgnoreCase) != -1);
+                            // A '*' in the middle stands for any text, so the parts around it
+                            // must appear in the name in this order. For example, "S*n" matches
+                            // "Solar Sun".
+                            int pos = 0;
+                            foreach (string part in productNames)
+                            {
+                                pos = p.Name.IndexOf(part, pos, StringComparison.CurrentCultureIgnoreCase);
+                                if (pos == -1)
+                                {
+                                    return false;
+                                }
+                                pos += part.Length;
+                            }
+                            return true;
                         }
                         else
                         {
