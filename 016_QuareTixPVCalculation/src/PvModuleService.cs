@@ -308,6 +308,14 @@ namespace QuareTix.PV.Calculation
             Mapper.CreateMap<DbPvModuleViewModel, Products_PVModule>();
             Mapper.Map(dbPvModuleViewModel, entity);
 
+            // The view model keeps showing percentages after the save.
+            dbPvModuleViewModel.ModuleEfficiency = dbPvModuleViewModel.ModuleEfficiency * 100;
+            dbPvModuleViewModel.EpsilonEmisson = dbPvModuleViewModel.EpsilonEmisson * 100;
+            dbPvModuleViewModel.AlphaAbsorption = dbPvModuleViewModel.AlphaAbsorption * 100;
+            dbPvModuleViewModel.IAM = dbPvModuleViewModel.IAM * 100;
+            dbPvModuleViewModel.OutputpowerCoefficient = dbPvModuleViewModel.OutputpowerCoefficient * 100;
+            dbPvModuleViewModel.IncreaseU0 = dbPvModuleViewModel.IncreaseU0 * 100;
+
             // The mapper copies only the cell type ID from the view model, so the navigation
             // property is compared and replaced here. If no cell type has the chosen ID, the
             // entity's cell type becomes null.
