@@ -20,6 +20,7 @@ namespace QuareTix.PV.Calculation.Tests
                     PVLeistung = 9.5,
                     Kapitalzins = 0.025,
                     Betrachtungszeitraum = 25,
+                    DatumDerInbetriebnahme = 42736,
                     MonatlicheEinsparungen = new List<double> { 10.5, 20.25 },
                 };
                 model.Investitionen.Positionen[0].Betrag = 1234.5;
@@ -44,6 +45,7 @@ namespace QuareTix.PV.Calculation.Tests
                 Assert.Equal(9.5, loaded.PVLeistung);
                 Assert.Equal(0.025, loaded.Kapitalzins);
                 Assert.Equal(25, loaded.Betrachtungszeitraum);
+                Assert.Equal(42736, loaded.DatumDerInbetriebnahme);
                 Assert.Equal(new List<double> { 10.5, 20.25 }, loaded.MonatlicheEinsparungen);
                 Assert.Equal(1234.5, loaded.Investitionen.Positionen[0].Betrag);
                 Assert.Equal("KfW", loaded.Kredite[0].Kreditname);
