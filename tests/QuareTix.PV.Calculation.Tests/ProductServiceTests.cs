@@ -3,6 +3,7 @@ using System.Linq;
 using QuareTix.PV.Contracts;
 using QuareTix.PV.Contracts.Model;
 using QuareTix.PV.IoC;
+using QuareTix.PV.ViewModels;
 using Xunit;
 
 namespace QuareTix.PV.Calculation.Tests
@@ -99,6 +100,19 @@ namespace QuareTix.PV.Calculation.Tests
                 var original = context.Products.OfType<Products_PVInvGridConn>().Single(p => p.ID == id);
                 Assert.Equal(2, original.InvMPP.Count);
             }
+        }
+
+        [Fact]
+        public void EqualizedTrackersOfAnInverterKeepTheirOwnIds()
+        {
+            var viewModel = new DbInverterGridConViewModel();
+            viewModel.MppTracker.Add(new DBMppTracker { ID = Guid.NewGuid(), Postion = 0, U_MPP_Min = 150 });
+            viewModel.MppTracker.Add(new DBMppTracker { ID = Guid.NewGuid(), Postion = 1, U_MPP_Min = 180 });
+
+            new InverterGridConService().EqualizeAllMppTrackerValues(viewModel);
+
+            Assert.Equal(150, viewModel.MppTracker[1].U_MPP_Min);
+            Assert.NotEqual(viewModel.MppTracker[0].ID, viewModel.MppTracker[1].ID);
         }
 
         [Fact]
