@@ -160,7 +160,7 @@ namespace QuareTix.Database.Model.Heatpump
                 hashCode = hashCode*397 ^ (Description != null ? Description.GetHashCode() : 0);
                 hashCode = hashCode*397 ^ UpdatedAt.GetHashCode();
                 hashCode = hashCode*397 ^ Userdefined.GetHashCode();
-                hashCode = hashCode*397 ^ (Waermepumpe != null ? Waermepumpe.GetHashCode() : 0);
+                hashCode = hashCode*397 ^ (Waermepumpe != null ? 1 : 0);
                 hashCode = hashCode*397 ^ Idx;
                 hashCode = hashCode*397 ^ TGrenzQuelle.GetHashCode();
                 hashCode = hashCode*397 ^ TGrenzSenke.GetHashCode();

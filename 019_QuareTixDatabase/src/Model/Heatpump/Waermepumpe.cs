@@ -278,7 +278,7 @@ namespace QuareTix.Database.Model.Heatpump
 
         /// <summary>
         /// Uses the same fields as Equals, so equal units hash alike. Child sets are left out,
-        /// because the hash of a Pruefpunkt includes its Waermepumpe.
+        /// as in Equals.
         /// </summary>
         public override int GetHashCode()
         {
