@@ -575,7 +575,7 @@ namespace QuareTix.Database.Repositories {
 			// The company is inserted only if it matches neither by name nor by ID. If a name
 			// match exists under a different ID, product.Company keeps its own ID and is not
 			// replaced by the stored one.
-			if (GetCompanyByName(product.Company.Name) == null) {
+			if (!CompanyExists(product.Company.Name)) {
 				if (GetCompanyByID(product.Company.ID) == null) {
 					product.Company = InsertCompany(product.Company);
 				}
