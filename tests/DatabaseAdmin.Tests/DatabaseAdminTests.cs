@@ -9,6 +9,7 @@ using QuareTix.Database;
 using QuareTix.Database.Helper;
 using QuareTix.Database.Model.Collector;
 using QuareTix.Database.Model.Common;
+using QuareTix.Database.Model.Heatpump;
 using QuareTix.Database.Repositories;
 using Xunit;
 
@@ -219,6 +220,67 @@ namespace DatabaseAdmin.Tests
 
             var ex = Assert.Throws<COMException>(() => Execute("-d", db, "-p", Password, "-u", package));
             Assert.Equal(514, ex.ErrorCode);
+        }
+
+        [Fact]
+        public void Update_WithoutSchedule_FailsWith514_AfterAnUpdateThatFailed()
+        {
+            string db = NewDatabase("update.sdf");
+            string failing = UpdatePackage("failing.zip", Tuple.Create("schedule.txt", "bad.sql\r\n"), Tuple.Create("bad.sql", "update NoSuchTable set x = 1\r\nGO\r\n"));
+            Assert.Throws<COMException>(() => Execute("-d", db, "-p", Password, "-u", failing));
+            string package = UpdatePackage("noschedule.zip", Tuple.Create("products.sql", "update DatabaseUpdates set Description = 'x'\r\nGO\r\n"));
+
+            var ex = Assert.Throws<COMException>(() => Execute("-d", db, "-p", Password, "-u", package));
+            Assert.Equal(514, ex.ErrorCode);
+        }
+
+        [Fact]
+        public void Update_KeepsUserdefinedProducts_OfTwoCompaniesWithTheSameName()
+        {
+            string db = NewDatabase("twins.sdf");
+            AddProduct(db, new Flachkollektor { Name = "Twin Collector", Userdefined = true }, "Twin");
+            var repository = new ProductRepository<Product> { SessionFactory = new NHibernateSessionFactory(db, Password) };
+            repository.SaveOrUpdateCompany(new Company { ID = Guid.NewGuid(), Name = "Twin", UpdatedAt = new DateTime(2017, 1, 1), Userdefined = true });
+            string package = UpdatePackage("twins.zip", Tuple.Create("schedule.txt", "version.sql\r\n"), Tuple.Create("version.sql", "update DatabaseUpdates set Description = 'Update 2'\r\nGO\r\n"));
+
+            Execute("-d", db, "-p", Password, "-u", package);
+
+            Assert.True(repository.CompanyExists("Twin"));
+            Assert.NotNull(FindProduct(db, "Twin Collector"));
+        }
+
+        [Fact]
+        public void DeletingTestPointAndLimit_OfAnEditedHeatPump_RemovesThem()
+        {
+            string db = NewDatabase("heatpump.sdf");
+            var pump = new SoleWasserWaermepumpe { Name = "Own Pump", Userdefined = true };
+            pump.Pruefpunkte.Add(new Pruefpunkt { ID = Guid.NewGuid(), Waermepumpe = pump, Heizleistung = 8000 });
+            pump.Einsatzgrenzen.Add(new Einsatzgrenze { ID = Guid.NewGuid(), Waermepumpe = pump, TGrenzQuelle = -20 });
+            Guid id = AddProduct(db, pump, "Pump Maker");
+            var repository = new HeatpumpRepository { SessionFactory = new NHibernateSessionFactory(db, Password) };
+            var first = (Waermepumpe)repository.GetProductByID(id);
+            first.Gewicht = 120;
+            repository.DeletePruefpunkt(first, first.Pruefpunkte.First());
+            var second = (Waermepumpe)repository.GetProductByID(id);
+            second.Gewicht = 130;
+            repository.DeleteEinsatzgrenze(second, second.Einsatzgrenzen.First());
+
+            Assert.Empty(first.Pruefpunkte);
+            Assert.Empty(second.Einsatzgrenzen);
+            Assert.Equal(0, Convert.ToInt32(Scalar(db, "select count(*) from Heatpump_Pruefpunkte")));
+        }
+
+        [Fact]
+        public void Favorites_AreWrittenToAFileThatDoesNotExistYet()
+        {
+            string file = Path.Combine(_dir, "favorites.txt");
+            var favorites = new Favorites();
+            favorites.Add("Own Collector");
+
+            favorites.WriteToFile(file);
+
+            favorites.ReadFromFile(file);
+            Assert.True(favorites.Contains("Own Collector"));
         }
 
         [Fact]
