@@ -235,7 +235,8 @@ namespace QuareTix.MeteoSynModul
                 using (RegistryKey key = Registry.CurrentUser.CreateSubKey(RegPath))
                 {
                     var country = (string)key.GetValue("SelectedCountry");
-                    key.SetValue("SelectedLocation", country);
+                    if (country != null)
+                        key.SetValue("SelectedLocation", country);
                     key.SetValue("SelectedCountry", "DEU");
                     WriteMessageToConsole(country);
                 }
