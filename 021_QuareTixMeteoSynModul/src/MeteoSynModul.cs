@@ -380,7 +380,8 @@ namespace QuareTix.MeteoSynModul
 		{
 			BeginInvoke((MethodInvoker)delegate
 			{
-				MessageContainer.Text = Environment.NewLine + message;
+				// An empty notice clears the earlier messages; any other notice is added below them.
+				MessageContainer.Text = (string.IsNullOrEmpty(message) ? string.Empty : MessageContainer.Text) + Environment.NewLine + message;
 			});
 		}
 
