@@ -57,9 +57,8 @@ namespace QuareTix.MeteoSynModul
             {
                 Location.FileName = string.Empty;
             }
-            // The result of Insert is cast to bool, so this depends on what Insert returns for
-            // this table.
-            return (bool)_db.Insert("locations", "ID", false, Location);
+            // Insert returns the key value, or null when it returns no key.
+            return _db.Insert("locations", "ID", false, Location) != null;
         }
     }
 }
