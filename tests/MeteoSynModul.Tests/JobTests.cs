@@ -94,6 +94,25 @@ namespace MeteoSynModul.Tests
         }
 
         [Fact]
+        public void ListKeysOnTheEmptyListOfACountryWithoutLocationsDoNothing()
+        {
+            var presenter = _f.Resolve<ListPresenter>();
+            var view = (QuareTix.MeteoSynModul.ListView)typeof(ListPresenter).GetField("_view", BindingFlags.NonPublic | BindingFlags.Instance).GetValue(presenter);
+            using (var form = new Form())
+            {
+                form.Controls.Add(view);
+                form.Show();
+                presenter.CountrySelected(_f.Resolve<ICountryModel>().AllCountries.Single(c => c.wmo3 == "FRA"));
+                Application.DoEvents();
+                var keyPress = typeof(QuareTix.MeteoSynModul.ListView).GetMethod("LocationsGrid_KeyPress", BindingFlags.NonPublic | BindingFlags.Instance);
+
+                // Enter, next row and previous row with no active row.
+                foreach (var key in "\r(&")
+                    keyPress.Invoke(view, new object[] { view, new KeyPressEventArgs(key) });
+            }
+        }
+
+        [Fact]
         public void WbvImportCopiesTheFileIntoTheUserFolderOfItsCountry()
         {
             var file = _f.WriteWbv(Path.Combine(_f.Root, "incoming"), "Potsdam", "DEU", 52.38, 13.06, 1991, 2010);
