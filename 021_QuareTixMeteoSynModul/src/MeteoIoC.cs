@@ -165,7 +165,14 @@ namespace QuareTix.MeteoSynModul {
             {
                 _log.Error("could not resolve:", e);
                 //ok try to reinitialize Container
-                Initialize();
+                try
+                {
+                    Initialize();
+                }
+                catch (Exception ie)
+                {
+                    _log.Error("could not reinitialize container:", ie);
+                }
                 t = _container.Resolve<T>(args);
             }
             return t;
