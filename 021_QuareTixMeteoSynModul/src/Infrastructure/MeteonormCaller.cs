@@ -38,6 +38,7 @@ namespace QuareTix.MeteoSynModul.Infrastructure
                 climateData.Location.TZone = this._meteonormRepository.CalcTZone(climateData.Location);
                     
             }
+            this.Error = false;
             climateData.MeteonormHours = this._meteonormRepository.GetHourlyClimateData(climateData.Location);
 
             // ergänze Setuplocation. 
@@ -45,8 +46,6 @@ namespace QuareTix.MeteoSynModul.Infrastructure
             // muß dies in den locationValues erscheinen.
             this.SetLocationValues(climateData.Location, climateData.MeteonormHours);
 
-            // Error only ever changes from false to true; a later successful Execute does not
-            // reset it.
             if (climateData.MeteonormHours.ErrorCode > 0)
             {
                 this.Error = true;
