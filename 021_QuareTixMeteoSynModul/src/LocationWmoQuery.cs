@@ -19,9 +19,9 @@ namespace QuareTix.MeteoSynModul
 
         public virtual Location Execute()
         {
-            // SingleOrDefault returns null when no row matches and throws when more than one row
-            // carries the same id.
-            return _db.SingleOrDefault<Location>("select * from Locations where wmoid =@0", WmoId);
+            // Returns null when no row matches; with more than one row carrying the same id
+            // (e.g. the empty id) the first one.
+            return _db.FirstOrDefault<Location>("select * from Locations where wmoid =@0", WmoId);
         }
     }
 }
