@@ -154,9 +154,9 @@ namespace QuareTix.MeteoSyn
             // -999 table unless a caller sets new values.
             _importSet = false;
 
-            // Fixed arguments are passed here: the year range 2000 to 2005, the flag 1 and the
-            // "c:\" path. Only the site values and _import vary from call to call.
-            var res = mnd_module1.get_meteo_gardazo_h(_wmoId, @"c:\", _latitude, _longitude, _alt, _zone, 0, 2000, 2005, _import,
+            // Fixed arguments are passed here: the flag 1 and the "c:\" path. The year range is the
+            // location's own, 2000 to 2005 when it has none.
+            var res = mnd_module1.get_meteo_gardazo_h(_wmoId, @"c:\", _latitude, _longitude, _alt, _zone, 0, (short)(location.GStart != 0 ? location.GStart : 2000), (short)(location.GStart != 0 ? location.GEnd : 2005), _import,
                                                _mndPath, 1);
             return res;
         }
