@@ -126,6 +126,20 @@ namespace MeteoSynModul.Tests
         }
 
         [Fact]
+        public void DroppedWbvDoesNotReplaceAFileOfTheSameNameInTheUserFolder()
+        {
+            var model = _f.Resolve<WbvLocationModel>();
+            var userDir = Path.Combine(_f.MeteoDir, "_userfiles");
+            Assert.True(model.ImportWbv(_f.WriteWbv(Path.Combine(_f.Root, "drop1"), "Cottbus", "DEU", 51.76, 14.33, 1991, 2010), userDir));
+            var second = _f.WriteWbv(Path.Combine(_f.Root, "drop2"), "Cottbus", "DEU", 51.76, 14.33, 1981, 1990);
+
+            Assert.False(model.ImportWbv(second, userDir));
+
+            Assert.Equal(1991, WbvHeaderReader.GetHeader(Path.Combine(userDir, "DEU", "Cottbus.wbv")).ZeitraumVon.Year);
+            Assert.Single(Locations("DEU"), l => l.Name == "Cottbus");
+        }
+
+        [Fact]
         public void MeteonormDatImportCompletesTheLocationFromTheGeoServicesAndWritesAWbv()
         {
             var file = ClimateFiles.Meteonorm(Path.Combine(_f.Root, "mn"), "Berlin Dahlem");
