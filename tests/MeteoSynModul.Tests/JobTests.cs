@@ -94,6 +94,25 @@ namespace MeteoSynModul.Tests
         }
 
         [Fact]
+        public void ListKeysOnTheEmptyListOfACountryWithoutLocationsDoNothing()
+        {
+            var presenter = _f.Resolve<ListPresenter>();
+            var view = (QuareTix.MeteoSynModul.ListView)typeof(ListPresenter).GetField("_view", BindingFlags.NonPublic | BindingFlags.Instance).GetValue(presenter);
+            using (var form = new Form())
+            {
+                form.Controls.Add(view);
+                form.Show();
+                presenter.CountrySelected(_f.Resolve<ICountryModel>().AllCountries.Single(c => c.wmo3 == "FRA"));
+                Application.DoEvents();
+                var keyPress = typeof(QuareTix.MeteoSynModul.ListView).GetMethod("LocationsGrid_KeyPress", BindingFlags.NonPublic | BindingFlags.Instance);
+
+                // Enter, next row and previous row with no active row.
+                foreach (var key in "\r(&")
+                    keyPress.Invoke(view, new object[] { view, new KeyPressEventArgs(key) });
+            }
+        }
+
+        [Fact]
         public void WbvImportCopiesTheFileIntoTheUserFolderOfItsCountry()
         {
             var file = _f.WriteWbv(Path.Combine(_f.Root, "incoming"), "Potsdam", "DEU", 52.38, 13.06, 1991, 2010);
@@ -104,6 +123,20 @@ namespace MeteoSynModul.Tests
             Assert.True(File.Exists(Path.Combine(_f.MeteoDir, "_userfiles", "DEU", "Potsdam.wbv")));
             Assert.Contains("Potsdam", LocationNames("DEU"));
             Assert.False(importer.Convert(file));
+        }
+
+        [Fact]
+        public void DroppedWbvDoesNotReplaceAFileOfTheSameNameInTheUserFolder()
+        {
+            var model = _f.Resolve<WbvLocationModel>();
+            var userDir = Path.Combine(_f.MeteoDir, "_userfiles");
+            Assert.True(model.ImportWbv(_f.WriteWbv(Path.Combine(_f.Root, "drop1"), "Cottbus", "DEU", 51.76, 14.33, 1991, 2010), userDir));
+            var second = _f.WriteWbv(Path.Combine(_f.Root, "drop2"), "Cottbus", "DEU", 51.76, 14.33, 1981, 1990);
+
+            Assert.False(model.ImportWbv(second, userDir));
+
+            Assert.Equal(1991, WbvHeaderReader.GetHeader(Path.Combine(userDir, "DEU", "Cottbus.wbv")).ZeitraumVon.Year);
+            Assert.Single(Locations("DEU"), l => l.Name == "Cottbus");
         }
 
         [Fact]

@@ -66,12 +66,14 @@ namespace QuareTix.PV.Main.Pages.Tests
                 ZeitraumVon = new DateTime(1991, 1, 1), ZeitraumBis = new DateTime(2010, 12, 31), DSource = "DWD" };
             new WBVFileWriter().Write(file, header, new WbvContent());
             new global::QuareTix.MeteoSynApi.MeteoSynApi().ImportWbv(file);
+            // A location of the same country listed before it.
+            new global::QuareTix.MeteoSynApi.MeteoSynApi().ImportWbv(ClimateFile(Path.GetDirectoryName(file), "Aachen", 50.8));
             global::QuareTix.MeteoSyn.Location notified = null;
             var view = new FastSelectionView();
 
             new MeteoFastSelectionPresenter(view, () => Guid.Empty, location => notified = location, file).Initialize();
 
-            Assert.NotNull(notified);
+            Assert.Equal("Potsdam", notified.Name);
             Assert.Equal("Potsdam", view.ViewModel.Locations[view.ViewModel.SelectedLoactionId]);
         }
 
@@ -305,6 +307,15 @@ namespace QuareTix.PV.Main.Pages.Tests
                 Assert.Equal(string.Empty, city);
                 Assert.Equal(string.Empty, state);
             }
+        }
+
+        /// <summary>A look-up that fails behind the progress window reaches its caller as the error it raised.</summary>
+        [Fact]
+        public void FailedLookUpBehindTheProgressWindowReachesTheCaller()
+        {
+            var presenter = new ProgressPresenter(new ProgressView("GeoNames")) { BackgroundProcess = input => throw new TimeoutException() };
+
+            Assert.Throws<TimeoutException>(() => ProgramEnvironment.WithWindowsClosed("MessageBox", () => { presenter.Activate(); return true; }));
         }
 
         /// <summary>
