@@ -40,7 +40,6 @@ namespace QuareTix.PV.Contracts
             if (ProdInfo.CompareTo("0784a061-9a78-4003-9c64-c9134fbb99b3") == 0)
             {
                 GetSpeicherFieldInfo(pfis);
-                return pfis;
             }
 
             if (ProdInfo.CompareTo("8fe57949-f2c7-4c93-a7ec-28029f90c052") == 0)
@@ -54,11 +53,6 @@ namespace QuareTix.PV.Contracts
             }
 
             if (ProdInfo.CompareTo("3fdcc3f1-c672-4c58-85f0-6157bff152ea") == 0)
-            {
-                GetAkuFieldInfo(pfis);
-            }
-
-            if (ProdInfo.CompareTo("0784a061-9a78-4003-9c64-c9134fbb99b3") == 0)
             {
                 GetAkuFieldInfo(pfis);
             }
