@@ -292,15 +292,6 @@ namespace QuareTix.PV.Calculation
         /// <param name="dbPvModuleViewModel">The db PV module view model.</param>
         public void SaveViewModel(DbPvModuleViewModel dbPvModuleViewModel)
         {
-            // Percental values to absolute values
-            dbPvModuleViewModel.ModuleEfficiency = dbPvModuleViewModel.ModuleEfficiency / 100;
-            dbPvModuleViewModel.EpsilonEmisson = dbPvModuleViewModel.EpsilonEmisson / 100;
-            dbPvModuleViewModel.AlphaAbsorption = dbPvModuleViewModel.AlphaAbsorption / 100;
-            dbPvModuleViewModel.IAM = dbPvModuleViewModel.IAM / 100;
-            dbPvModuleViewModel.OutputpowerCoefficient = dbPvModuleViewModel.OutputpowerCoefficient / 100;
-
-            dbPvModuleViewModel.IncreaseU0 = dbPvModuleViewModel.IncreaseU0 / 100;
-
             var repository = new ProductRepository(this.Context, this.IncludesDictionary);
             var spec = new PvModuleSpecification { ProductId = dbPvModuleViewModel.ID };
             var entity = repository.GetBySpec<Products_PVModule>(spec).FirstOrDefault();
@@ -308,13 +299,14 @@ namespace QuareTix.PV.Calculation
             Mapper.CreateMap<DbPvModuleViewModel, Products_PVModule>();
             Mapper.Map(dbPvModuleViewModel, entity);
 
-            // The view model keeps showing percentages after the save.
-            dbPvModuleViewModel.ModuleEfficiency = dbPvModuleViewModel.ModuleEfficiency * 100;
-            dbPvModuleViewModel.EpsilonEmisson = dbPvModuleViewModel.EpsilonEmisson * 100;
-            dbPvModuleViewModel.AlphaAbsorption = dbPvModuleViewModel.AlphaAbsorption * 100;
-            dbPvModuleViewModel.IAM = dbPvModuleViewModel.IAM * 100;
-            dbPvModuleViewModel.OutputpowerCoefficient = dbPvModuleViewModel.OutputpowerCoefficient * 100;
-            dbPvModuleViewModel.IncreaseU0 = dbPvModuleViewModel.IncreaseU0 * 100;
+            // Percental values to absolute values, on the entity, so the view model keeps showing
+            // percentages after the save.
+            entity.ModuleEfficiency = entity.ModuleEfficiency / 100;
+            entity.EpsilonEmisson = entity.EpsilonEmisson / 100;
+            entity.AlphaAbsorption = entity.AlphaAbsorption / 100;
+            entity.IAM = entity.IAM / 100;
+            entity.OutputpowerCoefficient = entity.OutputpowerCoefficient / 100;
+            entity.IncreaseU0 = entity.IncreaseU0 / 100;
 
             // The mapper copies only the cell type ID from the view model, so the navigation
             // property is compared and replaced here. If no cell type has the chosen ID, the

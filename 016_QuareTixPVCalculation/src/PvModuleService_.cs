@@ -214,16 +214,6 @@ namespace QuareTix.PV.Calculation
 
         public void SaveViewModel(DbPvModuleViewModel dbPvModuleViewModel)
         {
-            // This reverses the *100 scaling done on load. It runs before mapping, so the entity
-            // receives fractions, e.g. 85 becomes 0.85. Module efficiency is included here
-            // although it is computed rather than scaled on load.
-            dbPvModuleViewModel.ModuleEfficiency = dbPvModuleViewModel.ModuleEfficiency / 100;
-            dbPvModuleViewModel.EpsilonEmisson = dbPvModuleViewModel.EpsilonEmisson / 100;
-            dbPvModuleViewModel.AlphaAbsorption = dbPvModuleViewModel.AlphaAbsorption / 100;
-            dbPvModuleViewModel.IAM = dbPvModuleViewModel.IAM / 100;
-            dbPvModuleViewModel.OutputpowerCoefficient = dbPvModuleViewModel.OutputpowerCoefficient / 100;
-            dbPvModuleViewModel.IncreaseU0 = dbPvModuleViewModel.IncreaseU0 / 100;
-
             var repository = new DB.ProductRepository(Context, IncludesDictionary);
             PvModuleSpecification spec = new PvModuleSpecification
             {
@@ -237,13 +227,16 @@ namespace QuareTix.PV.Calculation
             // persist only when the context is saved.
             Mapper.Map(dbPvModuleViewModel, pvModule);
 
-            // The view model keeps showing percentages after the save.
-            dbPvModuleViewModel.ModuleEfficiency = dbPvModuleViewModel.ModuleEfficiency * 100;
-            dbPvModuleViewModel.EpsilonEmisson = dbPvModuleViewModel.EpsilonEmisson * 100;
-            dbPvModuleViewModel.AlphaAbsorption = dbPvModuleViewModel.AlphaAbsorption * 100;
-            dbPvModuleViewModel.IAM = dbPvModuleViewModel.IAM * 100;
-            dbPvModuleViewModel.OutputpowerCoefficient = dbPvModuleViewModel.OutputpowerCoefficient * 100;
-            dbPvModuleViewModel.IncreaseU0 = dbPvModuleViewModel.IncreaseU0 * 100;
+            // This reverses the *100 scaling done on load. It runs on the entity after mapping, so
+            // the entity receives fractions, e.g. 85 becomes 0.85, and the view model keeps its
+            // percentages. Module efficiency is included here although it is computed rather than
+            // scaled on load.
+            pvModule.ModuleEfficiency = pvModule.ModuleEfficiency / 100;
+            pvModule.EpsilonEmisson = pvModule.EpsilonEmisson / 100;
+            pvModule.AlphaAbsorption = pvModule.AlphaAbsorption / 100;
+            pvModule.IAM = pvModule.IAM / 100;
+            pvModule.OutputpowerCoefficient = pvModule.OutputpowerCoefficient / 100;
+            pvModule.IncreaseU0 = pvModule.IncreaseU0 / 100;
 
             // The cell type is a navigation property and is replaced by the entity with the chosen
             // ID; when no ID matches, the reference becomes null.
