@@ -44,9 +44,11 @@ namespace QuareTix.MeteoSynApi.Infrastructure {
           InsertWmoLocations(wmos);
           ImportWbvLocationsToDB(meteoFolder);
         } catch (Exception) {
-          // Restoring the backup does not skip the marker insert below, so a failed rebuild is
-          // still marked as done.
+          // A failed rebuild is restored from the backup and passed on to the caller, so the
+          // marker insert below is skipped.
           File.Copy(temp, path, true);
+          File.Delete(temp);
+          throw;
         }
         File.Delete(temp);
 
@@ -80,7 +82,7 @@ namespace QuareTix.MeteoSynApi.Infrastructure {
           var loc = WbvLocationMapper.WbvToLocation(hdr);
           loc.FileName = item.FullName;
           // Only named stations without a WMO ID are taken from the files.
-          if (loc.Name != null && string.IsNullOrEmpty(loc.WmoId) && (loc.DSource != "msyn" | !loc.DSource.Contains("WbvFromSixYearsImport"))) {
+          if (loc.Name != null && string.IsNullOrEmpty(loc.WmoId) && (loc.DSource != "msyn" && (loc.DSource == null || !loc.DSource.Contains("WbvFromSixYearsImport")))) {
             locs.Add(loc);
           }
         } catch (Exception ex) {
