@@ -13,6 +13,7 @@ namespace QuareTix.Simulation
         #region Private Members
         Dictionary<string, Type> knowncomponents;
         Dictionary<string, Type> knownsubcomponents;
+        HashSet<Assembly> scannedassemblies = new HashSet<Assembly>();
 
         /// <summary>
         /// A singleton component factory.
@@ -67,6 +68,10 @@ namespace QuareTix.Simulation
 
                 //Does not contains assembly, try to open it and try again
                 Assembly a = Assembly.Load(dll);
+                if (!scannedassemblies.Add(a))
+                {
+                    throw new SimulationFrameworkException("Requested component type \"" + key + "\" not found in assembly \"" + dll + "\"");
+                }
 
                 foreach (Type potentialcomponent in a.GetTypes())
                 {
