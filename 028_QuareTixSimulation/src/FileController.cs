@@ -100,8 +100,8 @@ namespace QuareTix.Simulation
             
             string gplotname = "";
             string gplot = "";
-            // The first and last entries of results are skipped. Column i+1 of the data file is
-            // plotted, and the final series is plotted twice, the second time titled " Total".
+            // The first entry of results is skipped. Column i+1 of the data file is plotted, and
+            // the last column follows the final series, titled " Total".
             for (int i = 1; i < results.Count - 1; i++)
             {
                 gplotname = results[i][0];
@@ -112,7 +112,7 @@ namespace QuareTix.Simulation
                 else
                 {
                     gplot += "'" + file + "' using 1:" + (i + 1) + " title '" + gplotname + "' w lines lw 1, '"
-                        + file + "' using 1:" + (i + 1) + " title '" + gplotname + " Total' w lines lw 1";
+                        + file + "' using 1:" + (i + 2) + " title '" + gplotname + " Total' w lines lw 1";
                 }
             }
 
