@@ -139,7 +139,7 @@ namespace QuareTix.Simulation
         protected Object[] ReturnDataAndAggregationAsArray<T>(List<T> loggedValues)
         {
             if (!LogThis || loggedValues == null)
-                return new Object[] { this.FullName, null };
+                return new Object[] { null, null, this.FullName };
 
             int avgOffset = 3;  //1 = Aggregation, 2 = Unit, 3 = FullName
             Object[] v = new Object[loggedValues.Count + avgOffset];
