@@ -88,6 +88,8 @@ namespace QuareTix.Simulation
 			this.fileStream = new FileStream(this.ResultFilePath, FileMode.Append);
 			this.bufferedStream = new BufferedStream(this.fileStream);
 			this.writer = new StreamWriter(this.bufferedStream);
+			try
+			{
 			this.plant = p;
 			this.orderDetermined = false;
 			this.componentOrder = new List<ComponentTime>();
@@ -305,6 +307,12 @@ namespace QuareTix.Simulation
 					}
 				}
 			} while (this.timeController.Time < this.timeController.StopTime);
+			}
+			catch (Exception)
+			{
+				this.CloseResultFile();
+				throw;
+			}
 			this.FlushLog();
 			this.CloseResultFile();
 		}
@@ -313,6 +321,7 @@ namespace QuareTix.Simulation
 		{
 			// The writer is closed first so its pending text reaches the buffered stream and file
 			// before they close.
+			this.FlushLog();
 			this.writer.Close();
 			this.bufferedStream.Close();
 			this.fileStream.Close();
@@ -442,7 +451,7 @@ namespace QuareTix.Simulation
 					{
 						if (entry.Time < this.timeController.EndOfStepTime)
 						{
-							stringBuilder.Append(entry.Component.Name + eIOTCwgtN7fvJXNYMS.emYpxP33xAq8jO8oJ1.eopWKtZX1(2828) + entry.ToString() + eIOTCwgtN7fvJXNYMS.emYpxP33xAq8jO8oJ1.eopWKtZX1(2852));
+							stringBuilder.Append(entry.Component.Name + eIOTCwgtN7fvJXNYMS.emYpxP33xAq8jO8oJ1.eopWKtZX1(2828) + entry.Time.ToString() + eIOTCwgtN7fvJXNYMS.emYpxP33xAq8jO8oJ1.eopWKtZX1(2852));
 						}
 					}
 					throw new SimulationException(stringBuilder.ToString());
@@ -619,6 +628,7 @@ namespace QuareTix.Simulation
 			// Saved state tokens are matched to pending by position, so the pending order must not
 			// change between saving and Reset.
 			List<int> list2 = pending.Select(SimulationController.RememberComponentState).ToList<int>();
+			List<double> startTimes = pending.Select(pendingEntry => pendingEntry.Time).ToList<double>();
 			foreach (IIterationPort current in iterationComponent.IterationPorts)
 			{
 				current.PrepareConnectionForIteration();
@@ -692,6 +702,7 @@ namespace QuareTix.Simulation
 					{
 						list6.Add(current6);
 						current6.Component.Reset(list2[num4]);
+						current6.Time = startTimes[num4];
 						num4++;
 					}
 					pending = list6;
@@ -732,7 +743,7 @@ namespace QuareTix.Simulation
 					}
 					if (simulationStatus == SimulationStatus.RequestTimeStepReduction)
 					{
-						new SimulationException(eIOTCwgtN7fvJXNYMS.emYpxP33xAq8jO8oJ1.eopWKtZX1(3686) + iterationComponent.Name + eIOTCwgtN7fvJXNYMS.emYpxP33xAq8jO8oJ1.eopWKtZX1(3710) + this.timeController.MinStepSize.ToString() + eIOTCwgtN7fvJXNYMS.emYpxP33xAq8jO8oJ1.eopWKtZX1(3806) + this.timeController.Time.ToString() + eIOTCwgtN7fvJXNYMS.emYpxP33xAq8jO8oJ1.eopWKtZX1(3852) + this.timeController.StepSize.ToString() + eIOTCwgtN7fvJXNYMS.emYpxP33xAq8jO8oJ1.eopWKtZX1(3870));
+						throw new SimulationException(eIOTCwgtN7fvJXNYMS.emYpxP33xAq8jO8oJ1.eopWKtZX1(3686) + iterationComponent.Name + eIOTCwgtN7fvJXNYMS.emYpxP33xAq8jO8oJ1.eopWKtZX1(3710) + this.timeController.MinStepSize.ToString() + eIOTCwgtN7fvJXNYMS.emYpxP33xAq8jO8oJ1.eopWKtZX1(3806) + this.timeController.Time.ToString() + eIOTCwgtN7fvJXNYMS.emYpxP33xAq8jO8oJ1.eopWKtZX1(3852) + this.timeController.StepSize.ToString() + eIOTCwgtN7fvJXNYMS.emYpxP33xAq8jO8oJ1.eopWKtZX1(3870));
 					}
 					if (simulationStatus == SimulationStatus.Index)
 					{
