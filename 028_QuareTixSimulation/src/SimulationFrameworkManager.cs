@@ -446,7 +446,7 @@ namespace QuareTix.Simulation
         /// <returns>column of specific parameter</returns>
         public static List<T> GetResultsColumnOfFile<T>(string path,string componentName, string resultName, out string unitName)
         {
-            using (FileStream fsSource = File.Open(path, FileMode.Open))
+            using (FileStream fsSource = File.Open(path, FileMode.Open, FileAccess.Read, FileShare.ReadWrite))
             using (BufferedStream bs = new BufferedStream(fsSource))
             using (StreamReader sr = new StreamReader(bs))
             {
@@ -456,6 +456,7 @@ namespace QuareTix.Simulation
                 string line;
                 int columnToReturn = -1;
                 unitName = "";
+                bool unitLineRead = false;
                 List<T> columnValues = new List<T>();
                 // Reading stops at the first empty line or at end of file.
                 while ((line = sr.ReadLine()) != "")
@@ -479,10 +480,11 @@ namespace QuareTix.Simulation
                             }
                         }
                     }
-                    else if (unitName.Equals(""))
+                    else if (!unitLineRead)
                     {
                         //unit is in second line
                         unitName = split[columnToReturn];
+                        unitLineRead = true;
                     }
                     else
                     {
@@ -504,7 +506,7 @@ namespace QuareTix.Simulation
         public static List<List<string>> GetResultsFile(string path)
         {
             List<List<string>> results = new List<List<string>>();
-            using (FileStream fsSource = File.Open(path, FileMode.Open))
+            using (FileStream fsSource = File.Open(path, FileMode.Open, FileAccess.Read, FileShare.ReadWrite))
             using (BufferedStream bs = new BufferedStream(fsSource))
             using (StreamReader sr = new StreamReader(bs))
             {
