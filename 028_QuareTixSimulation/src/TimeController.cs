@@ -387,10 +387,8 @@ namespace QuareTix.Simulation
             {
                 resultBuilder.Append(Convert.ToString(df, CultureInfo.InvariantCulture) + ",");
             }
-            // Two characters are removed although only one trailing comma was added, so the last
-            // character of the final value is also dropped. With nothing logged, Length is 0 and
-            // this call throws.
-            resultBuilder.Remove(resultBuilder.Length - 2, 2);
+            // The single trailing comma is removed; with nothing logged there is none to remove.
+            if (resultBuilder.Length > 0) resultBuilder.Remove(resultBuilder.Length - 1, 1);
             return resultBuilder.ToString();
         }
 
