@@ -23,11 +23,11 @@ namespace QuareTix.MeteoSyn.Tests
             Directory.Delete(dir, true);
         }
 
-        private static string WriteWbv(string folder, string name, int from, int to)
+        private static string WriteWbv(string folder, string name, int from, int to, string dSource = "DWD")
         {
             Directory.CreateDirectory(folder);
             var header = new WbvHeader { Name = name, Country = "DEU", Lat = 52.5, Lon = -13.4, TZone = -1, Alt = 34, Gm = 1000000, Tm = 9.5,
-                ZeitraumVon = new DateTime(from, 1, 1), ZeitraumBis = new DateTime(to, 12, 31), DSource = "DWD" };
+                ZeitraumVon = new DateTime(from, 1, 1), ZeitraumBis = new DateTime(to, 12, 31), DSource = dSource };
             var file = Path.Combine(folder, name + ".wbv");
             new WBVFileWriter().Write(file, header, new WbvContent());
             return file;
@@ -49,6 +49,17 @@ namespace QuareTix.MeteoSyn.Tests
             Assert.Equal("Aachen", location.Name);
             Assert.Equal(13.4, location.Lon, 6);
             Assert.True(File.Exists(location.FileName));
+        }
+
+        [Fact]
+        public void InitializeDatabaseListsAClimateFileWithoutDataSource()
+        {
+            WriteWbv(Path.Combine(dir, "climate"), "Rostock", 2001, 2010, null);
+            var api = new MeteoSynApi.MeteoSynApi(dir);
+
+            api.InitializeDatabase();
+
+            Assert.Equal(new[] { "Rostock" }, api.GetLocationNamesForCountry("DEU").Select(l => l.Name).ToArray());
         }
 
         [Fact]
