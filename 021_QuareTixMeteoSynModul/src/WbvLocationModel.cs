@@ -249,10 +249,10 @@ namespace QuareTix.MeteoSynModul
                     Location loc = WbvLocationMapper.WbvToLocation(wbvHeader);
                     endFile = info.FullName;
                     loc.FileName = info.FullName;
-                    // Only named files without a WMO id are added. The DSource test throws on null
-                    // DSource, and that file is then skipped by the catch below.
+                    // Only named files without a WMO id are added. A file without DSource passes
+                    // the DSource test and is added as well.
                     if ((loc.Name != null) && (string.IsNullOrEmpty(loc.WmoId)) && 
-                        ((loc.DSource != "Meteonorm 7") | (!loc.DSource.Contains("Meteonorm"))))
+                        ((loc.DSource == null) || (loc.DSource != "Meteonorm 7") | (!loc.DSource.Contains("Meteonorm"))))
                     {
                         endFile = loc.Name;
                         var hit = new Location();
