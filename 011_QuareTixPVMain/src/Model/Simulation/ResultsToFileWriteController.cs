@@ -64,7 +64,7 @@ namespace QuareTix.PV.Main.Model.Simulation
                 {
                     using (StreamWriter hourlyStreamWriteHourdata = new StreamWriter(hourlyBufferedStreamWrite, Encoding.UTF8))
                     {
-                        using (FileStream hourlyStreamRead = File.Open(hourlyfilepath, FileMode.Open))
+                        using (FileStream hourlyStreamRead = File.Open(hourlyfilepath, FileMode.Open, FileAccess.Read, FileShare.ReadWrite))
                         {
                             using (BufferedStream hourlyBufferedStreamRead = new BufferedStream(hourlyStreamRead))
                             {
