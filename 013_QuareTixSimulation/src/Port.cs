@@ -353,8 +353,8 @@ namespace QuareTix.Simulation
 
 		/// <summary>Returns the data as well as the last aggregated value of this <see cref="Port"/> as an array of objects.</summary>
 		/// <returns>An array containing the ports data saved to the <see cref="Data"/>-Property.
-		/// The first element is a string stating the Fullname, the subsequent ones are
-		/// the data points. Subsequently the last aggregated value of the port is appended.</returns>
+		/// The first three elements are the last aggregated value, the unit and the Fullname
+		/// (the first two null without logged data), the subsequent ones are the data points.</returns>
 		/// <remarks>The data of the array is fetched via the Data-Logger. This means that if you want to use this function
 		/// without using the logger, you will have to log the data manually before calling it using the this.Data.Log(Data)
 		/// function.</remarks>
@@ -363,7 +363,7 @@ namespace QuareTix.Simulation
 		{
 			if (!LogThis || data == null)
 			{
-				object[] noData = { this.FullName };
+				object[] noData = { null, null, this.FullName };
 				return noData;
 			}
 			return ReturnDataAndAggregationAsArray<T>(data.Data);

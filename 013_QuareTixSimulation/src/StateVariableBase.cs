@@ -71,7 +71,7 @@ namespace QuareTix.Simulation
         protected object[] ReturnDataAndAggregationAsArray<T>(List<T> loggedValues)
         {
             if (!LogThis || loggedValues == null)
-                return new object[] { FullName, null };
+                return new object[] { null, null, FullName };
             object[] v = new object[loggedValues.Count + 3];
             v[0] = ReturnAggregatedValue();
             v[1] = Unit;
