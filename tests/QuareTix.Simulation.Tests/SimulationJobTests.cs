@@ -228,6 +228,18 @@ namespace QuareTix.Simulation.Tests
         }
 
         [Fact]
+        public void UnknownTypeFromALibraryAlreadyScannedIsReportedAsNotFound()
+        {
+            // The plant's own components have the general library scanned before this one.
+            PlantDto plant = SmallPlant();
+            plant.ComponentInterfaces.Add(new ComponentDto("Tippfehler", "KonstanteVorgab", General));
+            SimulationFrameworkManager manager = new SimulationFrameworkManager();
+
+            SimulationFrameworkException e = Assert.Throws<SimulationFrameworkException>(() => manager.LoadSystem(plant, OneYearHourly()));
+            Assert.Contains("KonstanteVorgab", e.Message);
+        }
+
+        [Fact]
         public void LogIntervalLongerThanTheRunIsRefusedAtStart()
         {
             SimulationFrameworkManager manager = new SimulationFrameworkManager();
