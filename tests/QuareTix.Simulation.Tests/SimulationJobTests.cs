@@ -215,6 +215,24 @@ namespace QuareTix.Simulation.Tests
         }
 
         [Fact]
+        public void RunStoppedByTheUserKeepsEveryHourLoggedUpToTheStop()
+        {
+            // Two days, hourly: the stop comes with the progress of hour 29 (604 per mille),
+            // five hours after the buffer was last written at hour 24.
+            SimulationFrameworkManager manager = new SimulationFrameworkManager();
+            manager.LoadSystem(SmallPlant(), new SimulationInfosDto { startTime = 0, stopTime = 2 * 86400, logInterval = 3600, minimalTimeStep = 60 });
+            manager.SetLogging("Leistung", "Multiplikation_Produkt");
+            manager.FilePath = resultFile;
+            manager.OnSimStep = (perMille, day) => { if (perMille >= 600) manager.setStop(true); };
+
+            manager.StartSimulation();
+
+            // The file's separators are hidden strings, so its records are found by their time
+            // column: the last one logged is hour 29's, at 104400 s.
+            Assert.Contains("104400", File.ReadAllText(resultFile));
+        }
+
+        [Fact]
         public void ConnectionBetweenPortsOfDifferentTypesIsRefused()
         {
             PlantDto plant = SmallPlant();
@@ -247,6 +265,18 @@ namespace QuareTix.Simulation.Tests
             manager.FilePath = resultFile;
 
             Assert.Throws<SimulationException>(() => manager.StartSimulation());
+        }
+
+        [Fact]
+        public void RefusedRunReleasesItsResultFile()
+        {
+            SimulationFrameworkManager manager = new SimulationFrameworkManager();
+            manager.LoadSystem(SmallPlant(), new SimulationInfosDto { startTime = 0, stopTime = 3600, logInterval = 7200, minimalTimeStep = 60 });
+            manager.FilePath = resultFile;
+            Assert.Throws<SimulationException>(() => manager.StartSimulation());
+
+            // A sharing violation here means the run still holds the file open.
+            new FileStream(resultFile, FileMode.Open, FileAccess.ReadWrite, FileShare.None).Dispose();
         }
     }
 }
