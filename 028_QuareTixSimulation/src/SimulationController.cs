@@ -313,7 +313,6 @@ namespace QuareTix.Simulation
 				this.CloseResultFile();
 				throw;
 			}
-			this.FlushLog();
 			this.CloseResultFile();
 		}
 		[System.Runtime.CompilerServices.MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.NoInlining)]
