@@ -337,11 +337,11 @@ namespace QuareTix.PV.Main.Pages.Tests
                 page.LoadPage();
 
                 // fteDescription and fteAddress, under their designer names.
-                Assert.Equal("Roof of the barn", page.Controls.Find("nk5Qxmj1JCw", true).Single().Text);
-                Assert.Equal("Main street 1", page.Controls.Find("lyKQxYMZCWR", true).Single().Text);
+                Assert.Equal("Roof of the barn", page.Controls.Find("fteDescription", true).Single().Text);
+                Assert.Equal("Main street 1", page.Controls.Find("fteAddress", true).Single().Text);
 
                 // The user types a new description and leaves the editor.
-                page.Controls.Find("nk5Qxmj1JCw", true).Single().Text = "Roof of the stable";
+                page.Controls.Find("fteDescription", true).Single().Text = "Roof of the stable";
                 form.ValidateChildren();
 
                 Assert.Equal("Roof of the stable", m.ProjectData.Projektbeschreibung.Value);

@@ -499,16 +499,16 @@ namespace QuareTix.PV.Main.GUI
             // picMergeAddress
             // 
             this.picMergeAddress.Cursor = Cursors.Hand;
-            resources.ApplyResources(this.picMergeAddress, "PmQQxWZ28uQ");
+            resources.ApplyResources(this.picMergeAddress, "picMergeAddress");
             this.picMergeAddress.Image = Images.datenabgleich;
-            this.picMergeAddress.Name = "PmQQxWZ28uQ";
+            this.picMergeAddress.Name = "picMergeAddress";
             this.picMergeAddress.TabStop = false;
-            this.toolTip.SetToolTip(this.picMergeAddress, resources.GetString("PmQQxWZ28uQ.ToolTip"));
+            this.toolTip.SetToolTip(this.picMergeAddress, resources.GetString("picMergeAddress.ToolTip"));
             this.picMergeAddress.Click += this.picMergeAddress_Click;
             // 
             // tlpMain
             // 
-            resources.ApplyResources(this.tlpMain, "jv8Qxv1FhD4");
+            resources.ApplyResources(this.tlpMain, "tlpMain");
             this.tlpMain.Controls.Add(this.lblProjectTitle, 4, 6);
             this.tlpMain.Controls.Add(this.txtProjectTitle, 5, 6);
             this.tlpMain.Controls.Add(this.lblProjectNumber, 1, 2);
@@ -537,213 +537,213 @@ namespace QuareTix.PV.Main.GUI
             this.tlpMain.Controls.Add(this.tlpAddressHeader, 1, 11);
             this.tlpMain.Controls.Add(this.btnEditCustomer, 5, 2);
             this.tlpMain.Controls.Add(this.dteCommissioningDate, 5, 3);
-            this.tlpMain.Name = "jv8Qxv1FhD4";
+            this.tlpMain.Name = "tlpMain";
             // 
             // lblProjectTitle
             // 
-            resources.ApplyResources(this.lblProjectTitle, "suUQxBqKQVb");
-            this.lblProjectTitle.Name = "suUQxBqKQVb";
+            resources.ApplyResources(this.lblProjectTitle, "lblProjectTitle");
+            this.lblProjectTitle.Name = "lblProjectTitle";
             // 
             // txtProjectTitle
             // 
-            resources.ApplyResources(this.txtProjectTitle, "a5FQx1CyyKT");
-            this.txtProjectTitle.Name = "a5FQx1CyyKT";
+            resources.ApplyResources(this.txtProjectTitle, "txtProjectTitle");
+            this.txtProjectTitle.Name = "txtProjectTitle";
             this.txtProjectTitle.Validating += this.txtLong_Validating;
             // 
             // lblProjectNumber
             // 
-            resources.ApplyResources(this.lblProjectNumber, "Tp6Qx54wNeO");
-            this.lblProjectNumber.Name = "Tp6Qx54wNeO";
+            resources.ApplyResources(this.lblProjectNumber, "lblProjectNumber");
+            this.lblProjectNumber.Name = "lblProjectNumber";
             // 
             // lblCommissioningDate
             // 
-            resources.ApplyResources(this.lblCommissioningDate, "vEbQxbVSF73");
-            this.lblCommissioningDate.Name = "vEbQxbVSF73";
+            resources.ApplyResources(this.lblCommissioningDate, "lblCommissioningDate");
+            this.lblCommissioningDate.Name = "lblCommissioningDate";
             // 
             // lblEditor
             // 
-            resources.ApplyResources(this.lblEditor, "UTNQxGIGhlW");
-            this.lblEditor.Name = "UTNQxGIGhlW";
+            resources.ApplyResources(this.lblEditor, "lblEditor");
+            this.lblEditor.Name = "lblEditor";
             // 
             // lblCustomer
             // 
-            resources.ApplyResources(this.lblCustomer, "YDsQx4c81ya");
+            resources.ApplyResources(this.lblCustomer, "lblCustomer");
             this.lblCustomer.ForeColor = Color.Black;
-            this.lblCustomer.Name = "YDsQx4c81ya";
+            this.lblCustomer.Name = "lblCustomer";
             // 
             // lblSiteHeader
             // 
-            resources.ApplyResources(this.lblSiteHeader, "QBUQxDy9B4H");
+            resources.ApplyResources(this.lblSiteHeader, "lblSiteHeader");
             this.tlpMain.SetColumnSpan(this.lblSiteHeader, 2);
-            this.lblSiteHeader.Name = "QBUQxDy9B4H";
+            this.lblSiteHeader.Name = "lblSiteHeader";
             // 
             // lblCountry
             // 
-            resources.ApplyResources(this.lblCountry, "mxdQxJxnefx");
-            this.lblCountry.Name = "mxdQxJxnefx";
+            resources.ApplyResources(this.lblCountry, "lblCountry");
+            this.lblCountry.Name = "lblCountry";
             // 
             // cboCountry
             // 
             this.cboCountry.DisplayMember = "Name";
-            resources.ApplyResources(this.cboCountry, "F46QxKOfQdb");
+            resources.ApplyResources(this.cboCountry, "cboCountry");
             this.cboCountry.FormattingEnabled = true;
-            this.cboCountry.Name = "F46QxKOfQdb";
+            this.cboCountry.Name = "cboCountry";
             this.cboCountry.SelectedIndexChanged += this.cboCountry_SelectedIndexChanged;
             // 
             // lblStreet
             // 
-            resources.ApplyResources(this.lblStreet, "iMFQxnscjNi");
-            this.lblStreet.Name = "iMFQxnscjNi";
+            resources.ApplyResources(this.lblStreet, "lblStreet");
+            this.lblStreet.Name = "lblStreet";
             // 
             // txtStreet
             // 
-            resources.ApplyResources(this.txtStreet, "apRQxk9a1Ya");
-            this.txtStreet.Name = "apRQxk9a1Ya";
+            resources.ApplyResources(this.txtStreet, "txtStreet");
+            this.txtStreet.Name = "txtStreet";
             this.txtStreet.Validating += this.txtShort_Validating;
             // 
             // lblZipCode
             // 
-            resources.ApplyResources(this.lblZipCode, "sdfQxZVM1DP");
-            this.lblZipCode.Name = "sdfQxZVM1DP";
+            resources.ApplyResources(this.lblZipCode, "lblZipCode");
+            this.lblZipCode.Name = "lblZipCode";
             // 
             // tlpZipCode
             // 
-            resources.ApplyResources(this.tlpZipCode, "QiNQx0UCO8W");
+            resources.ApplyResources(this.tlpZipCode, "tlpZipCode");
             this.tlpZipCode.Controls.Add(this.txtZipCode, 0, 0);
             this.tlpZipCode.Controls.Add(this.btnZipSearch, 1, 0);
-            this.tlpZipCode.Name = "QiNQx0UCO8W";
+            this.tlpZipCode.Name = "tlpZipCode";
             // 
             // txtZipCode
             // 
-            resources.ApplyResources(this.txtZipCode, "cC6QxpQeGLE");
-            this.txtZipCode.Name = "cC6QxpQeGLE";
+            resources.ApplyResources(this.txtZipCode, "txtZipCode");
+            this.txtZipCode.Name = "txtZipCode";
             this.txtZipCode.Validating += this.txtShort_Validating;
             // 
             // btnZipSearch
             // 
             this.btnZipSearch.Image = Images.suche;
-            resources.ApplyResources(this.btnZipSearch, "CZeQxFg8MXH");
-            this.btnZipSearch.Name = "CZeQxFg8MXH";
+            resources.ApplyResources(this.btnZipSearch, "btnZipSearch");
+            this.btnZipSearch.Name = "btnZipSearch";
             this.btnZipSearch.UseVisualStyleBackColor = true;
             this.btnZipSearch.Click += this.btnZipSearch_Click;
             // 
             // lblCity
             // 
-            resources.ApplyResources(this.lblCity, "kIIQxgvub8k");
-            this.lblCity.Name = "kIIQxgvub8k";
+            resources.ApplyResources(this.lblCity, "lblCity");
+            this.lblCity.Name = "lblCity";
             // 
             // txtCity
             // 
-            resources.ApplyResources(this.txtCity, "A99QxNk1kcv");
-            this.txtCity.Name = "A99QxNk1kcv";
+            resources.ApplyResources(this.txtCity, "txtCity");
+            this.txtCity.Name = "txtCity";
             this.txtCity.Validating += this.txtShort_Validating;
             // 
             // lblState
             // 
-            resources.ApplyResources(this.lblState, "nopQxUYxbjX");
-            this.lblState.Name = "nopQxUYxbjX";
+            resources.ApplyResources(this.lblState, "lblState");
+            this.lblState.Name = "lblState";
             // 
             // txtState
             // 
-            resources.ApplyResources(this.txtState, "PPfQxS5qLip");
-            this.txtState.Name = "PPfQxS5qLip";
+            resources.ApplyResources(this.txtState, "txtState");
+            this.txtState.Name = "txtState";
             this.txtState.Validating += this.txtShort_Validating;
             // 
             // fteAddress
             // 
-            resources.ApplyResources(this.fteAddress, "lyKQxYMZCWR");
-            this.fteAddress.Name = "lyKQxYMZCWR";
+            resources.ApplyResources(this.fteAddress, "fteAddress");
+            this.fteAddress.Name = "fteAddress";
             this.tlpMain.SetRowSpan(this.fteAddress, 3);
             // 
             // lblDescription
             // 
-            resources.ApplyResources(this.lblDescription, "tlTQxfeCGF0");
-            this.lblDescription.Name = "tlTQxfeCGF0";
+            resources.ApplyResources(this.lblDescription, "lblDescription");
+            this.lblDescription.Name = "lblDescription";
             // 
             // fteDescription
             // 
-            resources.ApplyResources(this.fteDescription, "nk5Qxmj1JCw");
-            this.fteDescription.Name = "nk5Qxmj1JCw";
+            resources.ApplyResources(this.fteDescription, "fteDescription");
+            this.fteDescription.Name = "fteDescription";
             this.tlpMain.SetRowSpan(this.fteDescription, 2);
             // 
             // lblImage
             // 
-            resources.ApplyResources(this.lblImage, "WD6QxruTjNP");
-            this.lblImage.Name = "WD6QxruTjNP";
+            resources.ApplyResources(this.lblImage, "lblImage");
+            this.lblImage.Name = "lblImage";
             // 
             // picProjectImage
             // 
             ((System.Windows.Forms.Control)(picProjectImage)).AllowDrop = true;
             this.picProjectImage.BorderShadowColor = Color.Empty;
             this.picProjectImage.BorderStyle = Infragistics.Win.UIElementBorderStyle.Solid;
-            resources.ApplyResources(this.picProjectImage, "oWYQxhLqn3J");
-            ((System.Windows.Forms.Control)(picProjectImage)).Name = "oWYQxhLqn3J";
+            resources.ApplyResources(this.picProjectImage, "picProjectImage");
+            ((System.Windows.Forms.Control)(picProjectImage)).Name = "picProjectImage";
             this.tlpMain.SetRowSpan(this.picProjectImage, 4);
             ((Control)(picProjectImage)).DragDrop += this.picProjectImage_DragDrop;
             ((Control)(picProjectImage)).DragEnter += this.picProjectImage_DragEnter;
             // 
             // tlpImageButtons
             // 
-            resources.ApplyResources(this.tlpImageButtons, "J6ZQx2nOsN8");
+            resources.ApplyResources(this.tlpImageButtons, "tlpImageButtons");
             this.tlpImageButtons.Controls.Add(this.btnLoadImage, 0, 0);
             this.tlpImageButtons.Controls.Add(this.btnDeleteImage, 1, 0);
-            this.tlpImageButtons.Name = "J6ZQx2nOsN8";
+            this.tlpImageButtons.Name = "tlpImageButtons";
             // 
             // btnLoadImage
             // 
             this.btnLoadImage.Image = Images.projekt_oeffnen;
-            resources.ApplyResources(this.btnLoadImage, "TQPQxux5CCP");
-            this.btnLoadImage.Name = "TQPQxux5CCP";
+            resources.ApplyResources(this.btnLoadImage, "btnLoadImage");
+            this.btnLoadImage.Name = "btnLoadImage";
             this.btnLoadImage.UseVisualStyleBackColor = true;
             this.btnLoadImage.Click += this.btnLoadImage_Click;
             // 
             // btnDeleteImage
             // 
             this.btnDeleteImage.Image = Images.loeschen;
-            resources.ApplyResources(this.btnDeleteImage, "xAgQx7FsvAv");
-            this.btnDeleteImage.Name = "xAgQx7FsvAv";
+            resources.ApplyResources(this.btnDeleteImage, "btnDeleteImage");
+            this.btnDeleteImage.Name = "btnDeleteImage";
             this.btnDeleteImage.TabStop = false;
             this.btnDeleteImage.UseVisualStyleBackColor = true;
             this.btnDeleteImage.Click += this.btnDeleteImage_Click;
             // 
             // txtEditor
             // 
-            resources.ApplyResources(this.txtEditor, "NmmQxltmffJ");
-            this.txtEditor.Name = "NmmQxltmffJ";
+            resources.ApplyResources(this.txtEditor, "txtEditor");
+            this.txtEditor.Name = "txtEditor";
             this.txtEditor.Validating += this.txtShort_Validating;
             // 
             // txtProjectNumber
             // 
-            resources.ApplyResources(this.txtProjectNumber, "wy3Qxdl2M9F");
-            this.txtProjectNumber.Name = "wy3Qxdl2M9F";
+            resources.ApplyResources(this.txtProjectNumber, "txtProjectNumber");
+            this.txtProjectNumber.Name = "txtProjectNumber";
             this.txtProjectNumber.Validating += this.txtShort_Validating;
             // 
             // tlpAddressHeader
             // 
-            resources.ApplyResources(this.tlpAddressHeader, "J6nQxj90vHc");
+            resources.ApplyResources(this.tlpAddressHeader, "tlpAddressHeader");
             this.tlpAddressHeader.Controls.Add(this.picMergeAddress, 1, 0);
             this.tlpAddressHeader.Controls.Add(this.lblAddress, 0, 0);
-            this.tlpAddressHeader.Name = "J6nQxj90vHc";
+            this.tlpAddressHeader.Name = "tlpAddressHeader";
             // 
             // lblAddress
             // 
-            resources.ApplyResources(this.lblAddress, "eBPQx3jca3i");
-            this.lblAddress.Name = "eBPQx3jca3i";
+            resources.ApplyResources(this.lblAddress, "lblAddress");
+            this.lblAddress.Name = "lblAddress";
             // 
             // btnEditCustomer
             // 
-            resources.ApplyResources(this.btnEditCustomer, "fLNQxqDVo5C");
+            resources.ApplyResources(this.btnEditCustomer, "btnEditCustomer");
             this.btnEditCustomer.Image = Images.bearbeiten;
-            this.btnEditCustomer.Name = "fLNQxqDVo5C";
+            this.btnEditCustomer.Name = "btnEditCustomer";
             this.btnEditCustomer.UseVisualStyleBackColor = true;
             this.btnEditCustomer.Click += this.btnEditCustomer_Click;
             // 
             // dteCommissioningDate
             // 
-            resources.ApplyResources(this.dteCommissioningDate, "yGtQxRCo2KO");
+            resources.ApplyResources(this.dteCommissioningDate, "dteCommissioningDate");
             this.dteCommissioningDate.BorderStyle = Infragistics.Win.UIElementBorderStyle.Solid;
             this.dteCommissioningDate.DisplayStyle = Infragistics.Win.EmbeddableElementDisplayStyle.System;
-            this.dteCommissioningDate.Name = "yGtQxRCo2KO";
+            this.dteCommissioningDate.Name = "dteCommissioningDate";
             this.dteCommissioningDate.ValueChanged += this.dteCommissioningDate_ValueChanged;
             // 
             // ucProject
