@@ -183,16 +183,16 @@ namespace QuareTix.PV.Main.GUI
             this.panel.Controls.Add(this.labelText2);
             this.panel.Controls.Add(this.labelUnit1);
             this.panel.Controls.Add(this.labelText1);
-            resources.ApplyResources(this.panel, "xpSEy9lVNRl");
-            this.panel.Name = "xpSEy9lVNRl";
+            resources.ApplyResources(this.panel, "panel");
+            this.panel.Name = "panel";
             // 
             // numericEditor2
             // 
             this.numericEditor2.AlwaysInEditMode = true;
-            resources.ApplyResources(this.numericEditor2, "PWWEye3N59D");
+            resources.ApplyResources(this.numericEditor2, "numericEditor2");
             this.numericEditor2.BorderStyle = Infragistics.Win.UIElementBorderStyle.Dotted;
             this.numericEditor2.MaskInput = "-nnnnn.nn";
-            this.numericEditor2.Name = "PWWEye3N59D";
+            this.numericEditor2.Name = "numericEditor2";
             this.numericEditor2.NumericType = Infragistics.Win.UltraWinEditors.NumericType.Double;
             this.numericEditor2.PromptChar = ' ';
             this.numericEditor2.UseOsThemes = Infragistics.Win.DefaultableBoolean.False;
@@ -200,33 +200,33 @@ namespace QuareTix.PV.Main.GUI
             // numericEditor1
             // 
             this.numericEditor1.AlwaysInEditMode = true;
-            resources.ApplyResources(this.numericEditor1, "a9aEysNZsdB");
+            resources.ApplyResources(this.numericEditor1, "numericEditor1");
             this.numericEditor1.BorderStyle = Infragistics.Win.UIElementBorderStyle.Dotted;
             this.numericEditor1.MaskInput = "-nnnnn.nn";
-            this.numericEditor1.Name = "a9aEysNZsdB";
+            this.numericEditor1.Name = "numericEditor1";
             this.numericEditor1.NumericType = Infragistics.Win.UltraWinEditors.NumericType.Double;
             this.numericEditor1.PromptChar = ' ';
             this.numericEditor1.UseOsThemes = Infragistics.Win.DefaultableBoolean.False;
             // 
             // labelUnit2
             // 
-            resources.ApplyResources(this.labelUnit2, "ad0EyORnM0T");
-            this.labelUnit2.Name = "ad0EyORnM0T";
+            resources.ApplyResources(this.labelUnit2, "labelUnit2");
+            this.labelUnit2.Name = "labelUnit2";
             // 
             // labelText2
             // 
-            resources.ApplyResources(this.labelText2, "VOFEyosQFdr");
-            this.labelText2.Name = "VOFEyosQFdr";
+            resources.ApplyResources(this.labelText2, "labelText2");
+            this.labelText2.Name = "labelText2";
             // 
             // labelUnit1
             // 
-            resources.ApplyResources(this.labelUnit1, "RDoEywNqrvw");
-            this.labelUnit1.Name = "RDoEywNqrvw";
+            resources.ApplyResources(this.labelUnit1, "labelUnit1");
+            this.labelUnit1.Name = "labelUnit1";
             // 
             // labelText1
             // 
-            resources.ApplyResources(this.labelText1, "DN0EyH2ITyu");
-            this.labelText1.Name = "DN0EyH2ITyu";
+            resources.ApplyResources(this.labelText1, "labelText1");
+            this.labelText1.Name = "labelText1";
             // 
             // PanelZweiWerte
             // 
