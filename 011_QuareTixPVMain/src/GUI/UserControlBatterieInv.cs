@@ -495,18 +495,18 @@ namespace QuareTix.PV.Main.GUI
             // 
             // tabPageGeneral
             // 
-            resources.ApplyResources(this.tabPageGeneral, "WWmQ5Q71XQ0");
-            this.tabPageGeneral.Name = "WWmQ5Q71XQ0";
+            resources.ApplyResources(this.tabPageGeneral, "tabPageGeneral");
+            this.tabPageGeneral.Name = "tabPageGeneral";
             // 
             // tabPageAc
             // 
             this.tabPageAc.Controls.Add(this.tableLayoutAc);
-            resources.ApplyResources(this.tabPageAc, "JXjQ5EM8cJc");
-            this.tabPageAc.Name = "JXjQ5EM8cJc";
+            resources.ApplyResources(this.tabPageAc, "tabPageAc");
+            this.tabPageAc.Name = "tabPageAc";
             // 
             // tableLayoutAc
             // 
-            resources.ApplyResources(this.tableLayoutAc, "w3MQ568aMa3");
+            resources.ApplyResources(this.tableLayoutAc, "tableLayoutAc");
             this.tableLayoutAc.Controls.Add(this.labelAcRatedVoltage, 1, 1);
             this.tableLayoutAc.Controls.Add(this.labelAcRatedPower, 1, 2);
             this.tableLayoutAc.Controls.Add(this.labelAc30MinPower, 1, 3);
@@ -515,80 +515,80 @@ namespace QuareTix.PV.Main.GUI
             this.tableLayoutAc.Controls.Add(this.editAcRatedPower, 2, 2);
             this.tableLayoutAc.Controls.Add(this.editAc30MinPower, 2, 3);
             this.tableLayoutAc.Controls.Add(this.editAc60MinPower, 2, 4);
-            this.tableLayoutAc.Name = "w3MQ568aMa3";
+            this.tableLayoutAc.Name = "tableLayoutAc";
             // 
             // labelAcRatedVoltage
             // 
-            resources.ApplyResources(this.labelAcRatedVoltage, "V4pQ5XDkkQZ");
-            this.labelAcRatedVoltage.Name = "V4pQ5XDkkQZ";
+            resources.ApplyResources(this.labelAcRatedVoltage, "labelAcRatedVoltage");
+            this.labelAcRatedVoltage.Name = "labelAcRatedVoltage";
             // 
             // labelAcRatedPower
             // 
-            resources.ApplyResources(this.labelAcRatedPower, "iueQ58wv7x5");
-            this.labelAcRatedPower.Name = "iueQ58wv7x5";
+            resources.ApplyResources(this.labelAcRatedPower, "labelAcRatedPower");
+            this.labelAcRatedPower.Name = "labelAcRatedPower";
             // 
             // labelAc30MinPower
             // 
-            resources.ApplyResources(this.labelAc30MinPower, "DjqQ5iLCLEJ");
-            this.labelAc30MinPower.Name = "DjqQ5iLCLEJ";
+            resources.ApplyResources(this.labelAc30MinPower, "labelAc30MinPower");
+            this.labelAc30MinPower.Name = "labelAc30MinPower";
             // 
             // labelAc60MinPower
             // 
-            resources.ApplyResources(this.labelAc60MinPower, "XEFQ59T1eFg");
-            this.labelAc60MinPower.Name = "XEFQ59T1eFg";
+            resources.ApplyResources(this.labelAc60MinPower, "labelAc60MinPower");
+            this.labelAc60MinPower.Name = "labelAc60MinPower";
             // 
             // editAcRatedVoltage
             // 
-            resources.ApplyResources(this.editAcRatedVoltage, "GkyQ5e3BTld");
-            this.editAcRatedVoltage.Name = "GkyQ5e3BTld";
+            resources.ApplyResources(this.editAcRatedVoltage, "editAcRatedVoltage");
+            this.editAcRatedVoltage.Name = "editAcRatedVoltage";
             // 
             // editAcRatedPower
             // 
-            resources.ApplyResources(this.editAcRatedPower, "DIdQ5sTITgt");
-            this.editAcRatedPower.Name = "DIdQ5sTITgt";
+            resources.ApplyResources(this.editAcRatedPower, "editAcRatedPower");
+            this.editAcRatedPower.Name = "editAcRatedPower";
             // 
             // editAc30MinPower
             // 
-            resources.ApplyResources(this.editAc30MinPower, "BRjQ5Ob0YO4");
-            this.editAc30MinPower.Name = "BRjQ5Ob0YO4";
+            resources.ApplyResources(this.editAc30MinPower, "editAc30MinPower");
+            this.editAc30MinPower.Name = "editAc30MinPower";
             // 
             // editAc60MinPower
             // 
-            resources.ApplyResources(this.editAc60MinPower, "FMjQ5oZ3YNb");
-            this.editAc60MinPower.Name = "FMjQ5oZ3YNb";
+            resources.ApplyResources(this.editAc60MinPower, "editAc60MinPower");
+            this.editAc60MinPower.Name = "editAc60MinPower";
             // 
             // tabPageGenerator
             // 
             this.tabPageGenerator.Controls.Add(this.tableLayoutGenerator);
-            resources.ApplyResources(this.tabPageGenerator, "yjBQ5cU3ms3");
-            this.tabPageGenerator.Name = "yjBQ5cU3ms3";
+            resources.ApplyResources(this.tabPageGenerator, "tabPageGenerator");
+            this.tabPageGenerator.Name = "tabPageGenerator";
             // 
             // tableLayoutGenerator
             // 
-            resources.ApplyResources(this.tableLayoutGenerator, "KSuQ5w0gTGV");
+            resources.ApplyResources(this.tableLayoutGenerator, "tableLayoutGenerator");
             this.tableLayoutGenerator.Controls.Add(this.labelAcMaxGenCurrent, 1, 1);
             this.tableLayoutGenerator.Controls.Add(this.editAcMaxGenCurrent, 2, 1);
-            this.tableLayoutGenerator.Name = "KSuQ5w0gTGV";
+            this.tableLayoutGenerator.Name = "tableLayoutGenerator";
             // 
             // labelAcMaxGenCurrent
             // 
-            resources.ApplyResources(this.labelAcMaxGenCurrent, "I8KQ5HTXCyX");
-            this.labelAcMaxGenCurrent.Name = "I8KQ5HTXCyX";
+            resources.ApplyResources(this.labelAcMaxGenCurrent, "labelAcMaxGenCurrent");
+            this.labelAcMaxGenCurrent.Name = "labelAcMaxGenCurrent";
             // 
             // editAcMaxGenCurrent
             // 
-            resources.ApplyResources(this.editAcMaxGenCurrent, "vgQQ5apQHIS");
-            this.editAcMaxGenCurrent.Name = "vgQQ5apQHIS";
+            resources.ApplyResources(this.editAcMaxGenCurrent, "editAcMaxGenCurrent");
+            this.editAcMaxGenCurrent.Name = "editAcMaxGenCurrent";
             // 
             // tabPageBattery
             // 
             this.tabPageBattery.Controls.Add(this.tableLayoutBattery);
-            resources.ApplyResources(this.tabPageBattery, "OZbQ5C4suAU");
-            this.tabPageBattery.Name = "OZbQ5C4suAU";
+            resources.ApplyResources(this.tabPageBattery, "tabPageBattery");
+            this.tabPageBattery.Name = "tabPageBattery";
             // 
             // tableLayoutBattery
             // 
-            resources.ApplyResources(this.tableLayoutBattery, "xjYQ5MxP9I7");
+            resources.ApplyResources(this.tableLayoutBattery, "tableLayoutBattery");
             this.tableLayoutBattery.Controls.Add(this.labelBattMaxInputVoltage, 1, 1);
             this.tableLayoutBattery.Controls.Add(this.labelBattMinInputVoltage, 1, 2);
             this.tableLayoutBattery.Controls.Add(this.labelBattRatedInputVoltage, 1, 3);
@@ -597,64 +597,64 @@ namespace QuareTix.PV.Main.GUI
             this.tableLayoutBattery.Controls.Add(this.editBattMinInputVoltage, 2, 2);
             this.tableLayoutBattery.Controls.Add(this.editBattRatedInputVoltage, 2, 3);
             this.tableLayoutBattery.Controls.Add(this.editBattMaxCurrent, 2, 4);
-            this.tableLayoutBattery.Name = "xjYQ5MxP9I7";
+            this.tableLayoutBattery.Name = "tableLayoutBattery";
             // 
             // labelBattMaxInputVoltage
             // 
-            resources.ApplyResources(this.labelBattMaxInputVoltage, "Hs5Q5tZoG1t");
-            this.labelBattMaxInputVoltage.Name = "Hs5Q5tZoG1t";
+            resources.ApplyResources(this.labelBattMaxInputVoltage, "labelBattMaxInputVoltage");
+            this.labelBattMaxInputVoltage.Name = "labelBattMaxInputVoltage";
             // 
             // labelBattMinInputVoltage
             // 
-            resources.ApplyResources(this.labelBattMinInputVoltage, "PRXQ5PsaZLD");
-            this.labelBattMinInputVoltage.Name = "PRXQ5PsaZLD";
+            resources.ApplyResources(this.labelBattMinInputVoltage, "labelBattMinInputVoltage");
+            this.labelBattMinInputVoltage.Name = "labelBattMinInputVoltage";
             // 
             // labelBattRatedInputVoltage
             // 
-            resources.ApplyResources(this.labelBattRatedInputVoltage, "P5gQ5AjJpwH");
-            this.labelBattRatedInputVoltage.Name = "P5gQ5AjJpwH";
+            resources.ApplyResources(this.labelBattRatedInputVoltage, "labelBattRatedInputVoltage");
+            this.labelBattRatedInputVoltage.Name = "labelBattRatedInputVoltage";
             // 
             // labelBattMaxCurrent
             // 
-            resources.ApplyResources(this.labelBattMaxCurrent, "IM9Q5fyu4qr");
-            this.labelBattMaxCurrent.Name = "IM9Q5fyu4qr";
+            resources.ApplyResources(this.labelBattMaxCurrent, "labelBattMaxCurrent");
+            this.labelBattMaxCurrent.Name = "labelBattMaxCurrent";
             // 
             // editBattMaxInputVoltage
             // 
-            resources.ApplyResources(this.editBattMaxInputVoltage, "nyPQ5lAlwgp");
-            this.editBattMaxInputVoltage.Name = "nyPQ5lAlwgp";
+            resources.ApplyResources(this.editBattMaxInputVoltage, "editBattMaxInputVoltage");
+            this.editBattMaxInputVoltage.Name = "editBattMaxInputVoltage";
             // 
             // editBattMinInputVoltage
             // 
-            resources.ApplyResources(this.editBattMinInputVoltage, "wTtQ5Bcravo");
-            this.editBattMinInputVoltage.Name = "wTtQ5Bcravo";
+            resources.ApplyResources(this.editBattMinInputVoltage, "editBattMinInputVoltage");
+            this.editBattMinInputVoltage.Name = "editBattMinInputVoltage";
             // 
             // editBattRatedInputVoltage
             // 
-            resources.ApplyResources(this.editBattRatedInputVoltage, "oZTQ5Gkkl1b");
-            this.editBattRatedInputVoltage.Name = "oZTQ5Gkkl1b";
+            resources.ApplyResources(this.editBattRatedInputVoltage, "editBattRatedInputVoltage");
+            this.editBattRatedInputVoltage.Name = "editBattRatedInputVoltage";
             // 
             // editBattMaxCurrent
             // 
-            resources.ApplyResources(this.editBattMaxCurrent, "aBIQ5dYOGVZ");
-            this.editBattMaxCurrent.Name = "aBIQ5dYOGVZ";
+            resources.ApplyResources(this.editBattMaxCurrent, "editBattMaxCurrent");
+            this.editBattMaxCurrent.Name = "editBattMaxCurrent";
             // 
             // tabPageEfficiency
             // 
             this.tabPageEfficiency.Controls.Add(this.tableLayoutEfficiency);
-            resources.ApplyResources(this.tabPageEfficiency, "G5eQ5yogfOy");
-            this.tabPageEfficiency.Name = "G5eQ5yogfOy";
+            resources.ApplyResources(this.tabPageEfficiency, "tabPageEfficiency");
+            this.tabPageEfficiency.Name = "tabPageEfficiency";
             // 
             // tableLayoutEfficiency
             // 
-            resources.ApplyResources(this.tableLayoutEfficiency, "Yi6Q51HTLmg");
+            resources.ApplyResources(this.tableLayoutEfficiency, "tableLayoutEfficiency");
             this.tableLayoutEfficiency.Controls.Add(this.gridEfficiency, 3, 4);
             this.tableLayoutEfficiency.Controls.Add(this.chartEfficiency, 1, 4);
             this.tableLayoutEfficiency.Controls.Add(this.labelConsumptionWithoutLoad, 1, 1);
             this.tableLayoutEfficiency.Controls.Add(this.labelConsumptionStandby, 1, 2);
             this.tableLayoutEfficiency.Controls.Add(this.editConsumptionWithoutLoad, 2, 1);
             this.tableLayoutEfficiency.Controls.Add(this.editConsumptionStandby, 2, 2);
-            this.tableLayoutEfficiency.Name = "Yi6Q51HTLmg";
+            this.tableLayoutEfficiency.Name = "tableLayoutEfficiency";
             this.tableLayoutEfficiency.SetColumnSpan(this.gridEfficiency, 2);
             // 
             // gridEfficiency
@@ -761,8 +761,8 @@ namespace QuareTix.PV.Main.GUI
             this.gridEfficiency.DisplayLayout.Override.TemplateAddRowAppearance = appearance12;
             this.gridEfficiency.DisplayLayout.ScrollBounds = Infragistics.Win.UltraWinGrid.ScrollBounds.ScrollToFill;
             this.gridEfficiency.DisplayLayout.ScrollStyle = Infragistics.Win.UltraWinGrid.ScrollStyle.Immediate;
-            resources.ApplyResources(this.gridEfficiency, "mowQ5rCFxDE");
-            this.gridEfficiency.Name = "mowQ5rCFxDE";
+            resources.ApplyResources(this.gridEfficiency, "gridEfficiency");
+            this.gridEfficiency.Name = "gridEfficiency";
             this.tableLayoutEfficiency.SetRowSpan(this.gridEfficiency, 2);
             this.gridEfficiency.InitializeLayout += new Infragistics.Win.UltraWinGrid.InitializeLayoutEventHandler(this.GridEfficiency_InitializeLayout);
             // 
@@ -934,7 +934,7 @@ namespace QuareTix.PV.Main.GUI
             this.chartEfficiency.Axis.Z2.MinorGridLines.Visible = false;
             this.chartEfficiency.Axis.Z2.TickmarkStyle = Infragistics.UltraChart.Shared.Styles.AxisTickStyle.Smart;
             this.chartEfficiency.Axis.Z2.Visible = false;
-            resources.ApplyResources(this.chartEfficiency, "iprQ5hMM4m9");
+            resources.ApplyResources(this.chartEfficiency, "chartEfficiency");
             this.chartEfficiency.Border.Color = System.Drawing.Color.Transparent;
             this.chartEfficiency.ColorModel.AlphaLevel = ((byte)(150));
             this.chartEfficiency.ColorModel.ColorBegin = System.Drawing.Color.Pink;
@@ -942,48 +942,48 @@ namespace QuareTix.PV.Main.GUI
             this.chartEfficiency.ColorModel.ModelStyle = Infragistics.UltraChart.Shared.Styles.ColorModels.CustomLinear;
             this.tableLayoutEfficiency.SetColumnSpan(this.chartEfficiency, 2);
             this.chartEfficiency.Effects.Effects.Add(gradientEffect1);
-            this.chartEfficiency.Name = "iprQ5hMM4m9";
+            this.chartEfficiency.Name = "chartEfficiency";
             this.tableLayoutEfficiency.SetRowSpan(this.chartEfficiency, 2);
             this.chartEfficiency.TitleBottom.HorizontalAlign = System.Drawing.StringAlignment.Center;
-            this.chartEfficiency.TitleBottom.Text = resources.GetString("iprQ5hMM4m9.TitleBottom.Text");
+            this.chartEfficiency.TitleBottom.Text = resources.GetString("chartEfficiency.TitleBottom.Text");
             this.chartEfficiency.TitleLeft.HorizontalAlign = System.Drawing.StringAlignment.Center;
-            this.chartEfficiency.TitleLeft.Text = resources.GetString("iprQ5hMM4m9.TitleLeft.Text");
+            this.chartEfficiency.TitleLeft.Text = resources.GetString("chartEfficiency.TitleLeft.Text");
             this.chartEfficiency.TitleLeft.Visible = true;
             this.chartEfficiency.TitleTop.HorizontalAlign = System.Drawing.StringAlignment.Center;
-            this.chartEfficiency.TitleTop.Text = resources.GetString("iprQ5hMM4m9.TitleTop.Text");
+            this.chartEfficiency.TitleTop.Text = resources.GetString("chartEfficiency.TitleTop.Text");
             this.chartEfficiency.TitleTop.Visible = false;
             this.chartEfficiency.Tooltips.HighlightFillColor = System.Drawing.Color.DimGray;
             this.chartEfficiency.Tooltips.HighlightOutlineColor = System.Drawing.Color.DarkGray;
             // 
             // labelConsumptionWithoutLoad
             // 
-            resources.ApplyResources(this.labelConsumptionWithoutLoad, "qTGQ55OBAlB");
-            this.labelConsumptionWithoutLoad.Name = "qTGQ55OBAlB";
+            resources.ApplyResources(this.labelConsumptionWithoutLoad, "labelConsumptionWithoutLoad");
+            this.labelConsumptionWithoutLoad.Name = "labelConsumptionWithoutLoad";
             // 
             // labelConsumptionStandby
             // 
-            resources.ApplyResources(this.labelConsumptionStandby, "CTeQ5L8vl2V");
-            this.labelConsumptionStandby.Name = "CTeQ5L8vl2V";
+            resources.ApplyResources(this.labelConsumptionStandby, "labelConsumptionStandby");
+            this.labelConsumptionStandby.Name = "labelConsumptionStandby";
             // 
             // editConsumptionWithoutLoad
             // 
-            resources.ApplyResources(this.editConsumptionWithoutLoad, "tAOQ572PkNk");
-            this.editConsumptionWithoutLoad.Name = "tAOQ572PkNk";
+            resources.ApplyResources(this.editConsumptionWithoutLoad, "editConsumptionWithoutLoad");
+            this.editConsumptionWithoutLoad.Name = "editConsumptionWithoutLoad";
             // 
             // editConsumptionStandby
             // 
-            resources.ApplyResources(this.editConsumptionStandby, "TkxQ5u3BUvh");
-            this.editConsumptionStandby.Name = "TkxQ5u3BUvh";
+            resources.ApplyResources(this.editConsumptionStandby, "editConsumptionStandby");
+            this.editConsumptionStandby.Name = "editConsumptionStandby";
             // 
             // tabPagePhases
             // 
             this.tabPagePhases.Controls.Add(this.tableLayoutPhases);
-            resources.ApplyResources(this.tabPagePhases, "RmYQ5DuGbO2");
-            this.tabPagePhases.Name = "RmYQ5DuGbO2";
+            resources.ApplyResources(this.tabPagePhases, "tabPagePhases");
+            this.tabPagePhases.Name = "tabPagePhases";
             // 
             // tableLayoutPhases
             // 
-            resources.ApplyResources(this.tableLayoutPhases, "D1VQ53kMG4p");
+            resources.ApplyResources(this.tableLayoutPhases, "tableLayoutPhases");
             this.tableLayoutPhases.Controls.Add(this.labelCan1Phase, 1, 1);
             this.tableLayoutPhases.Controls.Add(this.labelMaxParallel1Phase, 1, 2);
             this.tableLayoutPhases.Controls.Add(this.labelCan2Phase, 1, 3);
@@ -996,118 +996,118 @@ namespace QuareTix.PV.Main.GUI
             this.tableLayoutPhases.Controls.Add(this.tableLayout3Phase, 2, 5);
             this.tableLayoutPhases.Controls.Add(this.editMaxParallel2Phase, 2, 4);
             this.tableLayoutPhases.Controls.Add(this.editMaxParallel1Phase, 2, 2);
-            this.tableLayoutPhases.Name = "D1VQ53kMG4p";
+            this.tableLayoutPhases.Name = "tableLayoutPhases";
             // 
             // labelCan1Phase
             // 
-            resources.ApplyResources(this.labelCan1Phase, "On2Q5xr4wf5");
-            this.labelCan1Phase.Name = "On2Q5xr4wf5";
+            resources.ApplyResources(this.labelCan1Phase, "labelCan1Phase");
+            this.labelCan1Phase.Name = "labelCan1Phase";
             // 
             // labelMaxParallel1Phase
             // 
-            resources.ApplyResources(this.labelMaxParallel1Phase, "c15Q5F6sRIs");
-            this.labelMaxParallel1Phase.Name = "c15Q5F6sRIs";
+            resources.ApplyResources(this.labelMaxParallel1Phase, "labelMaxParallel1Phase");
+            this.labelMaxParallel1Phase.Name = "labelMaxParallel1Phase";
             // 
             // labelCan2Phase
             // 
-            resources.ApplyResources(this.labelCan2Phase, "hOWQ5Ki0IgD");
-            this.labelCan2Phase.Name = "hOWQ5Ki0IgD";
+            resources.ApplyResources(this.labelCan2Phase, "labelCan2Phase");
+            this.labelCan2Phase.Name = "labelCan2Phase";
             // 
             // labelMaxParallel2Phase
             // 
-            resources.ApplyResources(this.labelMaxParallel2Phase, "PIaQ5JVEe2b");
-            this.labelMaxParallel2Phase.Name = "PIaQ5JVEe2b";
+            resources.ApplyResources(this.labelMaxParallel2Phase, "labelMaxParallel2Phase");
+            this.labelMaxParallel2Phase.Name = "labelMaxParallel2Phase";
             // 
             // labelMaxParallel3Phase
             // 
-            resources.ApplyResources(this.labelMaxParallel3Phase, "A9UQ5khHLaq");
-            this.labelMaxParallel3Phase.Name = "A9UQ5khHLaq";
+            resources.ApplyResources(this.labelMaxParallel3Phase, "labelMaxParallel3Phase");
+            this.labelMaxParallel3Phase.Name = "labelMaxParallel3Phase";
             // 
             // editMaxParallel3Phase
             // 
-            resources.ApplyResources(this.editMaxParallel3Phase, "CuRQ5nMFTp3");
-            this.editMaxParallel3Phase.Name = "CuRQ5nMFTp3";
+            resources.ApplyResources(this.editMaxParallel3Phase, "editMaxParallel3Phase");
+            this.editMaxParallel3Phase.Name = "editMaxParallel3Phase";
             // 
             // tableLayout1Phase
             // 
-            resources.ApplyResources(this.tableLayout1Phase, "ReUQ5USXhXq");
+            resources.ApplyResources(this.tableLayout1Phase, "tableLayout1Phase");
             this.tableLayoutPhases.SetColumnSpan(this.tableLayout1Phase, 2);
             this.tableLayout1Phase.Controls.Add(this.radio1PhaseNo, 0, 0);
             this.tableLayout1Phase.Controls.Add(this.radio1PhaseYes, 0, 0);
-            this.tableLayout1Phase.Name = "ReUQ5USXhXq";
+            this.tableLayout1Phase.Name = "tableLayout1Phase";
             // 
             // radio1PhaseNo
             // 
-            resources.ApplyResources(this.radio1PhaseNo, "jt3Q5gkLOGU");
-            this.radio1PhaseNo.Name = "jt3Q5gkLOGU";
+            resources.ApplyResources(this.radio1PhaseNo, "radio1PhaseNo");
+            this.radio1PhaseNo.Name = "radio1PhaseNo";
             this.radio1PhaseNo.TabStop = true;
             this.radio1PhaseNo.UseVisualStyleBackColor = true;
             // 
             // radio1PhaseYes
             // 
-            resources.ApplyResources(this.radio1PhaseYes, "r5MQ5ptUstM");
-            this.radio1PhaseYes.Name = "r5MQ5ptUstM";
+            resources.ApplyResources(this.radio1PhaseYes, "radio1PhaseYes");
+            this.radio1PhaseYes.Name = "radio1PhaseYes";
             this.radio1PhaseYes.TabStop = true;
             this.radio1PhaseYes.UseVisualStyleBackColor = true;
             // 
             // tableLayout2Phase
             // 
-            resources.ApplyResources(this.tableLayout2Phase, "pvNQ5ZKNXnV");
+            resources.ApplyResources(this.tableLayout2Phase, "tableLayout2Phase");
             this.tableLayoutPhases.SetColumnSpan(this.tableLayout2Phase, 2);
             this.tableLayout2Phase.Controls.Add(this.radio2PhaseNo, 0, 0);
             this.tableLayout2Phase.Controls.Add(this.radio2PhaseYes, 0, 0);
-            this.tableLayout2Phase.Name = "pvNQ5ZKNXnV";
+            this.tableLayout2Phase.Name = "tableLayout2Phase";
             // 
             // radio2PhaseNo
             // 
-            resources.ApplyResources(this.radio2PhaseNo, "Ep4Q5RJurrN");
-            this.radio2PhaseNo.Name = "Ep4Q5RJurrN";
+            resources.ApplyResources(this.radio2PhaseNo, "radio2PhaseNo");
+            this.radio2PhaseNo.Name = "radio2PhaseNo";
             this.radio2PhaseNo.TabStop = true;
             this.radio2PhaseNo.UseVisualStyleBackColor = true;
             // 
             // radio2PhaseYes
             // 
-            resources.ApplyResources(this.radio2PhaseYes, "JjbQ5bj5n10");
-            this.radio2PhaseYes.Name = "JjbQ5bj5n10";
+            resources.ApplyResources(this.radio2PhaseYes, "radio2PhaseYes");
+            this.radio2PhaseYes.Name = "radio2PhaseYes";
             this.radio2PhaseYes.TabStop = true;
             this.radio2PhaseYes.UseVisualStyleBackColor = true;
             // 
             // labelCan3Phase
             // 
-            resources.ApplyResources(this.labelCan3Phase, "eZeQ5qoUbqo");
-            this.labelCan3Phase.Name = "eZeQ5qoUbqo";
+            resources.ApplyResources(this.labelCan3Phase, "labelCan3Phase");
+            this.labelCan3Phase.Name = "labelCan3Phase";
             // 
             // tableLayout3Phase
             // 
-            resources.ApplyResources(this.tableLayout3Phase, "tr6Q5vUW4gX");
+            resources.ApplyResources(this.tableLayout3Phase, "tableLayout3Phase");
             this.tableLayoutPhases.SetColumnSpan(this.tableLayout3Phase, 2);
             this.tableLayout3Phase.Controls.Add(this.radio3PhaseNo, 0, 0);
             this.tableLayout3Phase.Controls.Add(this.radio3PhaseYes, 0, 0);
-            this.tableLayout3Phase.Name = "tr6Q5vUW4gX";
+            this.tableLayout3Phase.Name = "tableLayout3Phase";
             // 
             // radio3PhaseNo
             // 
-            resources.ApplyResources(this.radio3PhaseNo, "qUVQ5ms1Cqx");
-            this.radio3PhaseNo.Name = "qUVQ5ms1Cqx";
+            resources.ApplyResources(this.radio3PhaseNo, "radio3PhaseNo");
+            this.radio3PhaseNo.Name = "radio3PhaseNo";
             this.radio3PhaseNo.TabStop = true;
             this.radio3PhaseNo.UseVisualStyleBackColor = true;
             // 
             // radio3PhaseYes
             // 
-            resources.ApplyResources(this.radio3PhaseYes, "L1JQ5Yf2AMa");
-            this.radio3PhaseYes.Name = "L1JQ5Yf2AMa";
+            resources.ApplyResources(this.radio3PhaseYes, "radio3PhaseYes");
+            this.radio3PhaseYes.Name = "radio3PhaseYes";
             this.radio3PhaseYes.TabStop = true;
             this.radio3PhaseYes.UseVisualStyleBackColor = true;
             // 
             // editMaxParallel2Phase
             // 
-            resources.ApplyResources(this.editMaxParallel2Phase, "gflQ5NWU0Sf");
-            this.editMaxParallel2Phase.Name = "gflQ5NWU0Sf";
+            resources.ApplyResources(this.editMaxParallel2Phase, "editMaxParallel2Phase");
+            this.editMaxParallel2Phase.Name = "editMaxParallel2Phase";
             // 
             // editMaxParallel1Phase
             // 
-            resources.ApplyResources(this.editMaxParallel1Phase, "EVvQ5SV93BR");
-            this.editMaxParallel1Phase.Name = "EVvQ5SV93BR";
+            resources.ApplyResources(this.editMaxParallel1Phase, "editMaxParallel1Phase");
+            this.editMaxParallel1Phase.Name = "editMaxParallel1Phase";
             // 
             // tabControl
             // 
@@ -1118,8 +1118,8 @@ namespace QuareTix.PV.Main.GUI
             this.tabControl.Controls.Add(this.tabPageBattery);
             this.tabControl.Controls.Add(this.tabPageEfficiency);
             this.tabControl.Controls.Add(this.tabPagePhases);
-            resources.ApplyResources(this.tabControl, "XCuQ1ziuIL7");
-            this.tabControl.Name = "XCuQ1ziuIL7";
+            resources.ApplyResources(this.tabControl, "tabControl");
+            this.tabControl.Name = "tabControl";
             this.tabControl.SharedControlsPage = this.tabSharedControlsPage;
             this.tabControl.Style = Infragistics.Win.UltraWinTabControl.UltraTabControlStyle.Wizard;
             ultraTab1.TabPage = this.tabPageGeneral;
@@ -1148,8 +1148,8 @@ namespace QuareTix.PV.Main.GUI
             // 
             // tabSharedControlsPage
             // 
-            resources.ApplyResources(this.tabSharedControlsPage, "os3Q5VpXICM");
-            this.tabSharedControlsPage.Name = "os3Q5VpXICM";
+            resources.ApplyResources(this.tabSharedControlsPage, "tabSharedControlsPage");
+            this.tabSharedControlsPage.Name = "tabSharedControlsPage";
             // 
             // UserControlBatterieInv
             // 
