@@ -856,14 +856,14 @@ namespace QuareTix.PV.Main.GUI
             // 
             // imageListBig
             // 
-            this.imageListBig.ImageStream = ((System.Windows.Forms.ImageListStreamer)(resources.GetObject("cEjQ7DqT1rw.ImageStream")));
+            this.imageListBig.ImageStream = ((System.Windows.Forms.ImageListStreamer)(resources.GetObject("imageListBig.ImageStream")));
             this.imageListBig.TransparentColor = System.Drawing.Color.Transparent;
             this.imageListBig.Images.SetKeyName(0, "");
             this.imageListBig.Images.SetKeyName(1, "");
             // 
             // imageListSmall
             // 
-            this.imageListSmall.ImageStream = ((System.Windows.Forms.ImageListStreamer)(resources.GetObject("JTfQ7rmYDSU.ImageStream")));
+            this.imageListSmall.ImageStream = ((System.Windows.Forms.ImageListStreamer)(resources.GetObject("imageListSmall.ImageStream")));
             this.imageListSmall.TransparentColor = System.Drawing.Color.Transparent;
             this.imageListSmall.Images.SetKeyName(0, "");
             // 
@@ -872,34 +872,34 @@ namespace QuareTix.PV.Main.GUI
             this.contextMenuCopy.Items.AddRange(new System.Windows.Forms.ToolStripItem[] {
             this.menuItemKopieren});
             this.contextMenuCopy.Name = "contextMenuStrip3";
-            resources.ApplyResources(this.contextMenuCopy, "UemQ7kDRpad");
+            resources.ApplyResources(this.contextMenuCopy, "contextMenuCopy");
             // 
             // menuItemKopieren
             // 
-            resources.ApplyResources(this.menuItemKopieren, "dI9Q7SGaIp2");
-            this.menuItemKopieren.Name = "dI9Q7SGaIp2";
+            resources.ApplyResources(this.menuItemKopieren, "menuItemKopieren");
+            this.menuItemKopieren.Name = "menuItemKopieren";
             this.menuItemKopieren.Click += new System.EventHandler(this.ContextKopieren_Click);
             // 
             // tableLayoutPanelMain
             // 
             this.tableLayoutPanelMain.BackColor = System.Drawing.SystemColors.HighlightText;
-            resources.ApplyResources(this.tableLayoutPanelMain, "U1OQ77OT7es");
+            resources.ApplyResources(this.tableLayoutPanelMain, "tableLayoutPanelMain");
             this.tableLayoutPanelMain.Controls.Add(this.groupBoxMain, 1, 2);
-            this.tableLayoutPanelMain.Name = "U1OQ77OT7es";
+            this.tableLayoutPanelMain.Name = "tableLayoutPanelMain";
             // 
             // groupBoxMain
             // 
             this.groupBoxMain.BorderStyle = Infragistics.Win.Misc.GroupBoxBorderStyle.RectangularSolid;
             this.tableLayoutPanelMain.SetColumnSpan(this.groupBoxMain, 6);
             this.groupBoxMain.Controls.Add(this.splitContainer);
-            resources.ApplyResources(this.groupBoxMain, "n05Q7hUfG9k");
-            this.groupBoxMain.Name = "n05Q7hUfG9k";
+            resources.ApplyResources(this.groupBoxMain, "groupBoxMain");
+            this.groupBoxMain.Name = "groupBoxMain";
             // 
             // splitContainer
             // 
-            resources.ApplyResources(this.splitContainer, "ikIQ7uIPxW7");
+            resources.ApplyResources(this.splitContainer, "splitContainer");
             this.splitContainer.BackColor = System.Drawing.SystemColors.Control;
-            this.splitContainer.Name = "ikIQ7uIPxW7";
+            this.splitContainer.Name = "splitContainer";
             // 
             // splitContainer.Panel1
             // 
@@ -915,7 +915,7 @@ namespace QuareTix.PV.Main.GUI
             // 
             // Ergebnisbaum
             // 
-            resources.ApplyResources(this.Ergebnisbaum, "rqMQ7qVc6Il");
+            resources.ApplyResources(this.Ergebnisbaum, "Ergebnisbaum");
             appearance1.ForeColor = System.Drawing.Color.Black;
             resources.ApplyResources(appearance1.FontData, "appearance1.FontData");
             resources.ApplyResources(appearance1, "appearance1");
@@ -977,7 +977,7 @@ namespace QuareTix.PV.Main.GUI
             this.Ergebnisbaum.HideExpansionIndicators = Infragistics.Win.UltraWinTree.HideExpansionIndicators.Never;
             this.Ergebnisbaum.HideSelection = false;
             this.Ergebnisbaum.ImageTransparentColor = System.Drawing.Color.Transparent;
-            this.Ergebnisbaum.Name = "rqMQ7qVc6Il";
+            this.Ergebnisbaum.Name = "Ergebnisbaum";
             this.Ergebnisbaum.NodeConnectorColor = System.Drawing.SystemColors.ControlDark;
             this.Ergebnisbaum.NodeConnectorStyle = Infragistics.Win.UltraWinTree.NodeConnectorStyle.Dotted;
             ultraTreeNode1.AllowCellEdit = Infragistics.Win.UltraWinTree.AllowCellEdit.Disabled;
@@ -1007,142 +1007,142 @@ namespace QuareTix.PV.Main.GUI
             // 
             // InfoBarcodeFwA
             // 
-            resources.ApplyResources(this.InfoBarcodeFwA, "cp4QuiM8sDc");
-            this.InfoBarcodeFwA.Name = "cp4QuiM8sDc";
+            resources.ApplyResources(this.InfoBarcodeFwA, "InfoBarcodeFwA");
+            this.InfoBarcodeFwA.Name = "InfoBarcodeFwA";
             // 
             // InfoÖkonPerf
             // 
             this.InfoÖkonPerf.Controls.Add(this.pictureBoxInfo);
-            resources.ApplyResources(this.InfoÖkonPerf, "oe3QuX7vtBI");
-            this.InfoÖkonPerf.Name = "oe3QuX7vtBI";
+            resources.ApplyResources(this.InfoÖkonPerf, "InfoÖkonPerf");
+            this.InfoÖkonPerf.Name = "InfoÖkonPerf";
             // 
             // pictureBoxInfo
             // 
-            resources.ApplyResources(this.pictureBoxInfo, "LiLQu8lKl7s");
-            this.pictureBoxInfo.Name = "LiLQu8lKl7s";
+            resources.ApplyResources(this.pictureBoxInfo, "pictureBoxInfo");
+            this.pictureBoxInfo.Name = "pictureBoxInfo";
             this.pictureBoxInfo.TabStop = false;
             // 
             // InfoÜberblick
             // 
             this.InfoÜberblick.Controls.Add(this.tableLayoutPanelOverview);
-            resources.ApplyResources(this.InfoÜberblick, "BH2Q7NoyiSX");
-            this.InfoÜberblick.Name = "BH2Q7NoyiSX";
+            resources.ApplyResources(this.InfoÜberblick, "InfoÜberblick");
+            this.InfoÜberblick.Name = "InfoÜberblick";
             // 
             // tableLayoutPanelOverview
             // 
-            resources.ApplyResources(this.tableLayoutPanelOverview, "PG9Q7nLAEee");
+            resources.ApplyResources(this.tableLayoutPanelOverview, "tableLayoutPanelOverview");
             this.tableLayoutPanelOverview.Controls.Add(this.tableLayoutPanelGroups, 0, 1);
             this.tableLayoutPanelOverview.Controls.Add(this.panelOverviewChart, 0, 3);
-            this.tableLayoutPanelOverview.Name = "PG9Q7nLAEee";
+            this.tableLayoutPanelOverview.Name = "tableLayoutPanelOverview";
             this.tableLayoutPanelOverview.Resize += new System.EventHandler(this.ultraTabPageControl5_Resize);
             // 
             // tableLayoutPanelGroups
             // 
-            resources.ApplyResources(this.tableLayoutPanelGroups, "gqgQ7Ud2FDQ");
+            resources.ApplyResources(this.tableLayoutPanelGroups, "tableLayoutPanelGroups");
             this.tableLayoutPanelGroups.Controls.Add(this.ultraGroupBox2, 0, 0);
             this.tableLayoutPanelGroups.Controls.Add(this.ultraGroupBox3, 1, 0);
             this.tableLayoutPanelGroups.Controls.Add(this.ultraGroupBox4, 0, 1);
-            this.tableLayoutPanelGroups.Name = "gqgQ7Ud2FDQ";
+            this.tableLayoutPanelGroups.Name = "tableLayoutPanelGroups";
             // 
             // ultraGroupBox2
             // 
             this.ultraGroupBox2.Controls.Add(this.tableLayoutPanelSystem);
-            resources.ApplyResources(this.ultraGroupBox2, "gFUQ7gvOWZM");
-            this.ultraGroupBox2.Name = "gFUQ7gvOWZM";
+            resources.ApplyResources(this.ultraGroupBox2, "ultraGroupBox2");
+            this.ultraGroupBox2.Name = "ultraGroupBox2";
             // 
             // tableLayoutPanelSystem
             // 
-            resources.ApplyResources(this.tableLayoutPanelSystem, "RLPQ7pAxFRN");
+            resources.ApplyResources(this.tableLayoutPanelSystem, "tableLayoutPanelSystem");
             this.tableLayoutPanelSystem.Controls.Add(this.lblPAC, 0, 0);
             this.tableLayoutPanelSystem.Controls.Add(this.lblPDC, 1, 0);
             this.tableLayoutPanelSystem.Controls.Add(this.lblEacYear, 0, 1);
             this.tableLayoutPanelSystem.Controls.Add(this.lblErtrag, 1, 1);
             this.tableLayoutPanelSystem.Controls.Add(this.lblPRatio, 0, 2);
             this.tableLayoutPanelSystem.Controls.Add(this.lblSystemCosts, 1, 2);
-            this.tableLayoutPanelSystem.Name = "RLPQ7pAxFRN";
+            this.tableLayoutPanelSystem.Name = "tableLayoutPanelSystem";
             // 
             // lblPAC
             // 
-            resources.ApplyResources(this.lblPAC, "RPdQ7YRttlI");
-            this.lblPAC.Name = "RPdQ7YRttlI";
+            resources.ApplyResources(this.lblPAC, "lblPAC");
+            this.lblPAC.Name = "lblPAC";
             // 
             // lblPDC
             // 
-            resources.ApplyResources(this.lblPDC, "GiWQ7Z8dVP2");
+            resources.ApplyResources(this.lblPDC, "lblPDC");
             this.lblPDC.ForeColor = System.Drawing.SystemColors.ControlDarkDark;
-            this.lblPDC.Name = "GiWQ7Z8dVP2";
+            this.lblPDC.Name = "lblPDC";
             // 
             // lblEacYear
             // 
-            resources.ApplyResources(this.lblEacYear, "yT6Q7mcCvWh");
-            this.lblEacYear.Name = "yT6Q7mcCvWh";
+            resources.ApplyResources(this.lblEacYear, "lblEacYear");
+            this.lblEacYear.Name = "lblEacYear";
             // 
             // lblErtrag
             // 
-            resources.ApplyResources(this.lblErtrag, "mrRQ7RBjWJC");
+            resources.ApplyResources(this.lblErtrag, "lblErtrag");
             this.lblErtrag.ForeColor = System.Drawing.SystemColors.ControlDarkDark;
-            this.lblErtrag.Name = "mrRQ7RBjWJC";
+            this.lblErtrag.Name = "lblErtrag";
             // 
             // lblPRatio
             // 
-            resources.ApplyResources(this.lblPRatio, "oP0Q7v9ggiL");
-            this.lblPRatio.Name = "oP0Q7v9ggiL";
+            resources.ApplyResources(this.lblPRatio, "lblPRatio");
+            this.lblPRatio.Name = "lblPRatio";
             // 
             // lblSystemCosts
             // 
-            resources.ApplyResources(this.lblSystemCosts, "ysgQ7bP100m");
+            resources.ApplyResources(this.lblSystemCosts, "lblSystemCosts");
             this.lblSystemCosts.ForeColor = System.Drawing.SystemColors.ControlDarkDark;
-            this.lblSystemCosts.Name = "ysgQ7bP100m";
+            this.lblSystemCosts.Name = "lblSystemCosts";
             // 
             // ultraGroupBox3
             // 
             this.ultraGroupBox3.Controls.Add(this.tableLayoutPanelEnergy);
-            resources.ApplyResources(this.ultraGroupBox3, "ypGQ74XViLc");
-            this.ultraGroupBox3.Name = "ypGQ74XViLc";
+            resources.ApplyResources(this.ultraGroupBox3, "ultraGroupBox3");
+            this.ultraGroupBox3.Name = "ultraGroupBox3";
             // 
             // tableLayoutPanelEnergy
             // 
-            resources.ApplyResources(this.tableLayoutPanelEnergy, "JFfQ72CGiuT");
+            resources.ApplyResources(this.tableLayoutPanelEnergy, "tableLayoutPanelEnergy");
             this.tableLayoutPanelEnergy.Controls.Add(this.lblDirectConsmumption, 0, 0);
             this.tableLayoutPanelEnergy.Controls.Add(this.lblSelfconsumption, 1, 0);
             this.tableLayoutPanelEnergy.Controls.Add(this.lblPowerProducedFromPV, 0, 1);
             this.tableLayoutPanelEnergy.Controls.Add(this.lblPowerProducedby, 1, 1);
             this.tableLayoutPanelEnergy.Controls.Add(this.lblPowerBalanceToGrid, 0, 2);
             this.tableLayoutPanelEnergy.Controls.Add(this.lblPowerBalanceFromGrid, 1, 2);
-            this.tableLayoutPanelEnergy.Name = "JFfQ72CGiuT";
+            this.tableLayoutPanelEnergy.Name = "tableLayoutPanelEnergy";
             // 
             // lblDirectConsmumption
             // 
-            resources.ApplyResources(this.lblDirectConsmumption, "spJQuV0AbVD");
-            this.lblDirectConsmumption.Name = "spJQuV0AbVD";
+            resources.ApplyResources(this.lblDirectConsmumption, "lblDirectConsmumption");
+            this.lblDirectConsmumption.Name = "lblDirectConsmumption";
             // 
             // lblSelfconsumption
             // 
-            resources.ApplyResources(this.lblSelfconsumption, "jknQ7WJ78Jp");
+            resources.ApplyResources(this.lblSelfconsumption, "lblSelfconsumption");
             this.lblSelfconsumption.ForeColor = System.Drawing.SystemColors.ControlDarkDark;
-            this.lblSelfconsumption.Name = "jknQ7WJ78Jp";
+            this.lblSelfconsumption.Name = "lblSelfconsumption";
             // 
             // lblPowerProducedFromPV
             // 
-            resources.ApplyResources(this.lblPowerProducedFromPV, "Y2fQ7zr7Pi4");
-            this.lblPowerProducedFromPV.Name = "Y2fQ7zr7Pi4";
+            resources.ApplyResources(this.lblPowerProducedFromPV, "lblPowerProducedFromPV");
+            this.lblPowerProducedFromPV.Name = "lblPowerProducedFromPV";
             // 
             // lblPowerProducedby
             // 
-            resources.ApplyResources(this.lblPowerProducedby, "sE5Q7jtLc9m");
+            resources.ApplyResources(this.lblPowerProducedby, "lblPowerProducedby");
             this.lblPowerProducedby.ForeColor = System.Drawing.SystemColors.ControlDarkDark;
-            this.lblPowerProducedby.Name = "sE5Q7jtLc9m";
+            this.lblPowerProducedby.Name = "lblPowerProducedby";
             // 
             // lblPowerBalanceToGrid
             // 
-            resources.ApplyResources(this.lblPowerBalanceToGrid, "zC3Q7IloF0w");
-            this.lblPowerBalanceToGrid.Name = "zC3Q7IloF0w";
+            resources.ApplyResources(this.lblPowerBalanceToGrid, "lblPowerBalanceToGrid");
+            this.lblPowerBalanceToGrid.Name = "lblPowerBalanceToGrid";
             // 
             // lblPowerBalanceFromGrid
             // 
-            resources.ApplyResources(this.lblPowerBalanceFromGrid, "kvaQ7TAxung");
+            resources.ApplyResources(this.lblPowerBalanceFromGrid, "lblPowerBalanceFromGrid");
             this.lblPowerBalanceFromGrid.ForeColor = System.Drawing.SystemColors.ControlDarkDark;
-            this.lblPowerBalanceFromGrid.Name = "kvaQ7TAxung";
+            this.lblPowerBalanceFromGrid.Name = "lblPowerBalanceFromGrid";
             // 
             // ultraGroupBox4
             // 
@@ -1153,50 +1153,50 @@ namespace QuareTix.PV.Main.GUI
             this.ultraGroupBox4.Appearance = appearance8;
             this.tableLayoutPanelGroups.SetColumnSpan(this.ultraGroupBox4, 2);
             this.ultraGroupBox4.Controls.Add(this.tableLayoutPanelEnvironment);
-            resources.ApplyResources(this.ultraGroupBox4, "R4XQ70S8WPa");
-            this.ultraGroupBox4.Name = "R4XQ70S8WPa";
+            resources.ApplyResources(this.ultraGroupBox4, "ultraGroupBox4");
+            this.ultraGroupBox4.Name = "ultraGroupBox4";
             // 
             // tableLayoutPanelEnvironment
             // 
-            resources.ApplyResources(this.tableLayoutPanelEnvironment, "lR2QuQveNxr");
+            resources.ApplyResources(this.tableLayoutPanelEnvironment, "tableLayoutPanelEnvironment");
             this.tableLayoutPanelEnvironment.Controls.Add(this.lblPrimaryEnergy, 0, 0);
             this.tableLayoutPanelEnvironment.Controls.Add(this.lblCumualativeEnergy, 1, 0);
             this.tableLayoutPanelEnvironment.Controls.Add(this.lblCF, 3, 0);
             this.tableLayoutPanelEnvironment.Controls.Add(this.lblSPA, 4, 0);
-            this.tableLayoutPanelEnvironment.Name = "lR2QuQveNxr";
+            this.tableLayoutPanelEnvironment.Name = "tableLayoutPanelEnvironment";
             // 
             // lblPrimaryEnergy
             // 
-            resources.ApplyResources(this.lblPrimaryEnergy, "BjCQuyYORAX");
-            this.lblPrimaryEnergy.Name = "BjCQuyYORAX";
+            resources.ApplyResources(this.lblPrimaryEnergy, "lblPrimaryEnergy");
+            this.lblPrimaryEnergy.Name = "lblPrimaryEnergy";
             // 
             // lblCumualativeEnergy
             // 
-            resources.ApplyResources(this.lblCumualativeEnergy, "u8PQuEIaJLc");
+            resources.ApplyResources(this.lblCumualativeEnergy, "lblCumualativeEnergy");
             this.lblCumualativeEnergy.ForeColor = System.Drawing.SystemColors.ControlDarkDark;
-            this.lblCumualativeEnergy.Name = "u8PQuEIaJLc";
+            this.lblCumualativeEnergy.Name = "lblCumualativeEnergy";
             // 
             // lblCF
             // 
-            resources.ApplyResources(this.lblCF, "DbrQuCnCDZj");
-            this.lblCF.Name = "DbrQuCnCDZj";
+            resources.ApplyResources(this.lblCF, "lblCF");
+            this.lblCF.Name = "lblCF";
             // 
             // lblSPA
             // 
-            resources.ApplyResources(this.lblSPA, "r4HQuc2Y5Uy");
+            resources.ApplyResources(this.lblSPA, "lblSPA");
             this.lblSPA.ForeColor = System.Drawing.SystemColors.ControlDarkDark;
-            this.lblSPA.Name = "r4HQuc2Y5Uy";
+            this.lblSPA.Name = "lblSPA";
             // 
             // panelOverviewChart
             // 
-            resources.ApplyResources(this.panelOverviewChart, "HIaQu60sGZZ");
-            this.panelOverviewChart.Name = "HIaQu60sGZZ";
+            resources.ApplyResources(this.panelOverviewChart, "panelOverviewChart");
+            this.panelOverviewChart.Name = "panelOverviewChart";
             // 
             // panelDiagramm
             // 
             this.panelDiagramm.Controls.Add(this.ergebnisDiagramm);
-            resources.ApplyResources(this.panelDiagramm, "MkQQ7xaTExi");
-            this.panelDiagramm.Name = "MkQQ7xaTExi";
+            resources.ApplyResources(this.panelDiagramm, "panelDiagramm");
+            this.panelDiagramm.Name = "panelDiagramm";
             this.panelDiagramm.Resize += new System.EventHandler(this.panel33_Resize);
             // 
             // ergebnisDiagramm
@@ -1376,7 +1376,7 @@ namespace QuareTix.PV.Main.GUI
             this.ergebnisDiagramm.Axis.Z2.MinorGridLines.Visible = false;
             this.ergebnisDiagramm.Axis.Z2.TickmarkStyle = Infragistics.UltraChart.Shared.Styles.AxisTickStyle.Smart;
             this.ergebnisDiagramm.Axis.Z2.Visible = false;
-            resources.ApplyResources(this.ergebnisDiagramm, "FgXQ7FhI2Yj");
+            resources.ApplyResources(this.ergebnisDiagramm, "ergebnisDiagramm");
             this.ergebnisDiagramm.Border.Color = System.Drawing.Color.Transparent;
             this.ergebnisDiagramm.Border.CornerRadius = 10;
             this.ergebnisDiagramm.ColorModel.AlphaLevel = ((byte)(150));
@@ -1454,7 +1454,7 @@ namespace QuareTix.PV.Main.GUI
             this.ergebnisDiagramm.Legend.MoreIndicatorText = resources.GetString("ergebnisDiagramm.Legend.MoreIndicatorText");
             this.ergebnisDiagramm.Legend.SpanPercentage = 10;
             this.ergebnisDiagramm.Legend.Visible = true;
-            this.ergebnisDiagramm.Name = "FgXQ7FhI2Yj";
+            this.ergebnisDiagramm.Name = "ergebnisDiagramm";
             // 
             // ergebnisDiagramm
             // 
@@ -1484,15 +1484,15 @@ namespace QuareTix.PV.Main.GUI
             // 
             // InfoErgebnisse
             // 
-            resources.ApplyResources(this.InfoErgebnisse, "F3QQ73UynQD");
+            resources.ApplyResources(this.InfoErgebnisse, "InfoErgebnisse");
             this.InfoErgebnisse.Controls.Add(this.panelGridBorder);
             this.InfoErgebnisse.Controls.Add(this.dataGridView1);
-            this.InfoErgebnisse.Name = "F3QQ73UynQD";
+            this.InfoErgebnisse.Name = "InfoErgebnisse";
             // 
             // panelGridBorder
             // 
-            resources.ApplyResources(this.panelGridBorder, "cjoQ7JEd05g");
-            this.panelGridBorder.Name = "cjoQ7JEd05g";
+            resources.ApplyResources(this.panelGridBorder, "panelGridBorder");
+            this.panelGridBorder.Name = "panelGridBorder";
             // 
             // dataGridView1
             // 
@@ -1503,9 +1503,9 @@ namespace QuareTix.PV.Main.GUI
             this.dataGridView1.ColumnHeadersHeightSizeMode = System.Windows.Forms.DataGridViewColumnHeadersHeightSizeMode.AutoSize;
             this.dataGridView1.ColumnHeadersVisible = false;
             this.dataGridView1.ContextMenuStrip = this.contextMenuCopy;
-            resources.ApplyResources(this.dataGridView1, "aJwQ7KWBOOp");
+            resources.ApplyResources(this.dataGridView1, "dataGridView1");
             this.dataGridView1.EditMode = System.Windows.Forms.DataGridViewEditMode.EditProgrammatically;
-            this.dataGridView1.Name = "aJwQ7KWBOOp";
+            this.dataGridView1.Name = "dataGridView1";
             this.dataGridView1.RowHeadersVisible = false;
             this.dataGridView1.RowTemplate.Height = 18;
             this.dataGridView1.RowTemplate.ReadOnly = true;
