@@ -464,18 +464,18 @@ namespace QuareTix.PV.Main.GUI
             // 
             // tabPageGeneral
             // 
-            resources.ApplyResources(this.tabPageGeneral, "Ib8Q6fss5LH");
-            this.tabPageGeneral.Name = "Ib8Q6fss5LH";
+            resources.ApplyResources(this.tabPageGeneral, "tabPageGeneral");
+            this.tabPageGeneral.Name = "tabPageGeneral";
             // 
             // tabPageElectrical
             // 
             this.tabPageElectrical.Controls.Add(this.tableLayoutPanelElectrical);
-            resources.ApplyResources(this.tabPageElectrical, "fITQ6lMwZi2");
-            this.tabPageElectrical.Name = "fITQ6lMwZi2";
+            resources.ApplyResources(this.tabPageElectrical, "tabPageElectrical");
+            this.tabPageElectrical.Name = "tabPageElectrical";
             // 
             // tableLayoutPanelElectrical
             // 
-            resources.ApplyResources(this.tableLayoutPanelElectrical, "qcQQ6Lf18aH");
+            resources.ApplyResources(this.tableLayoutPanelElectrical, "tableLayoutPanelElectrical");
             this.tableLayoutPanelElectrical.Controls.Add(this.numericEditorRatedPower, 2, 2);
             this.tableLayoutPanelElectrical.Controls.Add(this.numericEditorRatedVoltage, 2, 1);
             this.tableLayoutPanelElectrical.Controls.Add(this.labelRatedVoltage, 1, 1);
@@ -483,59 +483,59 @@ namespace QuareTix.PV.Main.GUI
             this.tableLayoutPanelElectrical.Controls.Add(this.labelNumberOfPhases, 1, 3);
             this.tableLayoutPanelElectrical.Controls.Add(this.comboBoxNumberOfPhases, 2, 3);
             this.tableLayoutPanelElectrical.Controls.Add(this.labelHint, 3, 1);
-            this.tableLayoutPanelElectrical.Name = "qcQQ6Lf18aH";
+            this.tableLayoutPanelElectrical.Name = "tableLayoutPanelElectrical";
             // 
             // numericEditorRatedPower
             // 
-            resources.ApplyResources(this.numericEditorRatedPower, "oGmQ6rmAmvF");
-            this.numericEditorRatedPower.Name = "oGmQ6rmAmvF";
+            resources.ApplyResources(this.numericEditorRatedPower, "numericEditorRatedPower");
+            this.numericEditorRatedPower.Name = "numericEditorRatedPower";
             // 
             // numericEditorRatedVoltage
             // 
-            resources.ApplyResources(this.numericEditorRatedVoltage, "cEvQ6D5kdm5");
-            this.numericEditorRatedVoltage.Name = "cEvQ6D5kdm5";
+            resources.ApplyResources(this.numericEditorRatedVoltage, "numericEditorRatedVoltage");
+            this.numericEditorRatedVoltage.Name = "numericEditorRatedVoltage";
             // 
             // labelRatedVoltage
             // 
-            resources.ApplyResources(this.labelRatedVoltage, "loDQ67FQqRu");
-            this.labelRatedVoltage.Name = "loDQ67FQqRu";
+            resources.ApplyResources(this.labelRatedVoltage, "labelRatedVoltage");
+            this.labelRatedVoltage.Name = "labelRatedVoltage";
             // 
             // labelRatedPower
             // 
-            resources.ApplyResources(this.labelRatedPower, "gVGQ6uF3i99");
-            this.labelRatedPower.Name = "gVGQ6uF3i99";
+            resources.ApplyResources(this.labelRatedPower, "labelRatedPower");
+            this.labelRatedPower.Name = "labelRatedPower";
             // 
             // labelNumberOfPhases
             // 
-            resources.ApplyResources(this.labelNumberOfPhases, "lQ6Q6hkxgE3");
-            this.labelNumberOfPhases.Name = "lQ6Q6hkxgE3";
+            resources.ApplyResources(this.labelNumberOfPhases, "labelNumberOfPhases");
+            this.labelNumberOfPhases.Name = "labelNumberOfPhases";
             // 
             // comboBoxNumberOfPhases
             // 
-            resources.ApplyResources(this.comboBoxNumberOfPhases, "oGSQ6FZbtju");
+            resources.ApplyResources(this.comboBoxNumberOfPhases, "comboBoxNumberOfPhases");
             this.comboBoxNumberOfPhases.FormattingEnabled = true;
-            this.comboBoxNumberOfPhases.Name = "oGSQ6FZbtju";
+            this.comboBoxNumberOfPhases.Name = "comboBoxNumberOfPhases";
             this.comboBoxNumberOfPhases.SelectedValueChanged += new System.EventHandler(this.ComboBoxNumberOfPhasesSelectedValueChanged);
             // 
             // labelHint
             // 
-            resources.ApplyResources(this.labelHint, "NcNQ6K7CMnx");
-            this.labelHint.Name = "NcNQ6K7CMnx";
+            resources.ApplyResources(this.labelHint, "labelHint");
+            this.labelHint.Name = "labelHint";
             // 
             // tabPageFuel
             // 
             this.tabPageFuel.Controls.Add(this.tableLayoutPanelFuel);
-            resources.ApplyResources(this.tabPageFuel, "kBUQ6B4dh4j");
-            this.tabPageFuel.Name = "kBUQ6B4dh4j";
+            resources.ApplyResources(this.tabPageFuel, "tabPageFuel");
+            this.tabPageFuel.Name = "tabPageFuel";
             // 
             // tableLayoutPanelFuel
             // 
-            resources.ApplyResources(this.tableLayoutPanelFuel, "aHAQ6GtowjD");
+            resources.ApplyResources(this.tableLayoutPanelFuel, "tableLayoutPanelFuel");
             this.tableLayoutPanelFuel.Controls.Add(this.gridFuelConsumption, 3, 3);
             this.tableLayoutPanelFuel.Controls.Add(this.labelFuel, 1, 1);
             this.tableLayoutPanelFuel.Controls.Add(this.comboBoxFuel, 2, 1);
             this.tableLayoutPanelFuel.Controls.Add(this.chartFuelConsumption, 1, 3);
-            this.tableLayoutPanelFuel.Name = "aHAQ6GtowjD";
+            this.tableLayoutPanelFuel.Name = "tableLayoutPanelFuel";
             // 
             // gridFuelConsumption
             // 
@@ -641,22 +641,22 @@ namespace QuareTix.PV.Main.GUI
             this.gridFuelConsumption.DisplayLayout.Override.TemplateAddRowAppearance = appearance12;
             this.gridFuelConsumption.DisplayLayout.ScrollBounds = Infragistics.Win.UltraWinGrid.ScrollBounds.ScrollToFill;
             this.gridFuelConsumption.DisplayLayout.ScrollStyle = Infragistics.Win.UltraWinGrid.ScrollStyle.Immediate;
-            resources.ApplyResources(this.gridFuelConsumption, "lHJQ6xjZW9s");
-            this.gridFuelConsumption.Name = "lHJQ6xjZW9s";
+            resources.ApplyResources(this.gridFuelConsumption, "gridFuelConsumption");
+            this.gridFuelConsumption.Name = "gridFuelConsumption";
             this.tableLayoutPanelFuel.SetRowSpan(this.gridFuelConsumption, 5);
             this.gridFuelConsumption.AfterExitEditMode += new System.EventHandler(this.GenerationParametersEditorView_AfterExitEditMode);
             this.gridFuelConsumption.BeforeExitEditMode += new Infragistics.Win.UltraWinGrid.BeforeExitEditModeEventHandler(this.ultraGrid1_BeforeExitEditMode);
             // 
             // labelFuel
             // 
-            resources.ApplyResources(this.labelFuel, "xXIQ63xl20P");
-            this.labelFuel.Name = "xXIQ63xl20P";
+            resources.ApplyResources(this.labelFuel, "labelFuel");
+            this.labelFuel.Name = "labelFuel";
             // 
             // comboBoxFuel
             // 
-            resources.ApplyResources(this.comboBoxFuel, "pPIQ6qtyYnC");
+            resources.ApplyResources(this.comboBoxFuel, "comboBoxFuel");
             this.comboBoxFuel.FormattingEnabled = true;
-            this.comboBoxFuel.Name = "pPIQ6qtyYnC";
+            this.comboBoxFuel.Name = "comboBoxFuel";
             // 
             // chartFuelConsumption
             // 
@@ -826,7 +826,7 @@ namespace QuareTix.PV.Main.GUI
             this.chartFuelConsumption.Axis.Z2.MinorGridLines.Visible = false;
             this.chartFuelConsumption.Axis.Z2.TickmarkStyle = Infragistics.UltraChart.Shared.Styles.AxisTickStyle.Smart;
             this.chartFuelConsumption.Axis.Z2.Visible = false;
-            resources.ApplyResources(this.chartFuelConsumption, "IYGQ6deWjOG");
+            resources.ApplyResources(this.chartFuelConsumption, "chartFuelConsumption");
             this.chartFuelConsumption.Border.Color = System.Drawing.Color.Transparent;
             this.chartFuelConsumption.ColorModel.AlphaLevel = ((byte)(150));
             this.chartFuelConsumption.ColorModel.ColorBegin = System.Drawing.Color.Pink;
@@ -834,15 +834,15 @@ namespace QuareTix.PV.Main.GUI
             this.chartFuelConsumption.ColorModel.ModelStyle = Infragistics.UltraChart.Shared.Styles.ColorModels.CustomLinear;
             this.tableLayoutPanelFuel.SetColumnSpan(this.chartFuelConsumption, 2);
             this.chartFuelConsumption.Effects.Effects.Add(gradientEffect1);
-            this.chartFuelConsumption.Name = "IYGQ6deWjOG";
+            this.chartFuelConsumption.Name = "chartFuelConsumption";
             this.tableLayoutPanelFuel.SetRowSpan(this.chartFuelConsumption, 5);
             this.chartFuelConsumption.TitleBottom.HorizontalAlign = System.Drawing.StringAlignment.Center;
-            this.chartFuelConsumption.TitleBottom.Text = resources.GetString("IYGQ6deWjOG.TitleBottom.Text");
+            this.chartFuelConsumption.TitleBottom.Text = resources.GetString("chartFuelConsumption.TitleBottom.Text");
             this.chartFuelConsumption.TitleLeft.HorizontalAlign = System.Drawing.StringAlignment.Center;
-            this.chartFuelConsumption.TitleLeft.Text = resources.GetString("IYGQ6deWjOG.TitleLeft.Text");
+            this.chartFuelConsumption.TitleLeft.Text = resources.GetString("chartFuelConsumption.TitleLeft.Text");
             this.chartFuelConsumption.TitleLeft.Visible = true;
             this.chartFuelConsumption.TitleTop.HorizontalAlign = System.Drawing.StringAlignment.Center;
-            this.chartFuelConsumption.TitleTop.Text = resources.GetString("IYGQ6deWjOG.TitleTop.Text");
+            this.chartFuelConsumption.TitleTop.Text = resources.GetString("chartFuelConsumption.TitleTop.Text");
             this.chartFuelConsumption.TitleTop.Visible = false;
             this.chartFuelConsumption.Tooltips.HighlightFillColor = System.Drawing.Color.DimGray;
             this.chartFuelConsumption.Tooltips.HighlightOutlineColor = System.Drawing.Color.DarkGray;
@@ -850,13 +850,13 @@ namespace QuareTix.PV.Main.GUI
             // tabPageAdditional
             // 
             this.tabPageAdditional.Controls.Add(this.tableLayoutPanelAdditional);
-            resources.ApplyResources(this.tabPageAdditional, "TOdQ61hPVov");
-            this.tabPageAdditional.Name = "TOdQ61hPVov";
+            resources.ApplyResources(this.tabPageAdditional, "tabPageAdditional");
+            this.tabPageAdditional.Name = "tabPageAdditional";
             // 
             // tableLayoutPanelAdditional
             // 
-            resources.ApplyResources(this.tableLayoutPanelAdditional, "gshQ65CPf78");
-            this.tableLayoutPanelAdditional.Name = "gshQ65CPf78";
+            resources.ApplyResources(this.tableLayoutPanelAdditional, "tableLayoutPanelAdditional");
+            this.tableLayoutPanelAdditional.Name = "tableLayoutPanelAdditional";
             // 
             // tabControl
             // 
@@ -865,8 +865,8 @@ namespace QuareTix.PV.Main.GUI
             this.tabControl.Controls.Add(this.tabPageElectrical);
             this.tabControl.Controls.Add(this.tabPageFuel);
             this.tabControl.Controls.Add(this.tabPageAdditional);
-            resources.ApplyResources(this.tabControl, "tbcQ6PeAY7E");
-            this.tabControl.Name = "tbcQ6PeAY7E";
+            resources.ApplyResources(this.tabControl, "tabControl");
+            this.tabControl.Name = "tabControl";
             this.tabControl.SharedControlsPage = this.tabSharedControlsPage;
             this.tabControl.Style = Infragistics.Win.UltraWinTabControl.UltraTabControlStyle.VisualStudio2005;
             ultraTab1.TabPage = this.tabPageGeneral;
@@ -889,8 +889,8 @@ namespace QuareTix.PV.Main.GUI
             // 
             // tabSharedControlsPage
             // 
-            resources.ApplyResources(this.tabSharedControlsPage, "VwHQ6A9S6Pd");
-            this.tabSharedControlsPage.Name = "VwHQ6A9S6Pd";
+            resources.ApplyResources(this.tabSharedControlsPage, "tabSharedControlsPage");
+            this.tabSharedControlsPage.Name = "tabSharedControlsPage";
             // 
             // UserControlGeneratorEdit
             // 
