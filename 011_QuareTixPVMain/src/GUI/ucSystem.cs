@@ -586,8 +586,8 @@ namespace QuareTix.PV.Main.GUI
             // 
             // toolStripSeparator1
             // 
-            this.toolStripSeparator1.Name = "NETQVNP0Evd";
-            resources.ApplyResources(this.toolStripSeparator1, "NETQVNP0Evd");
+            this.toolStripSeparator1.Name = "toolStripSeparator1";
+            resources.ApplyResources(this.toolStripSeparator1, "toolStripSeparator1");
             // 
             // btnMeteo
             // 
@@ -629,26 +629,26 @@ namespace QuareTix.PV.Main.GUI
             // toolStripButton1
             // 
             this.toolStripButton1.DisplayStyle = System.Windows.Forms.ToolStripItemDisplayStyle.Image;
-            resources.ApplyResources(this.toolStripButton1, "kwSQVJ1Khl9");
-            this.toolStripButton1.Name = "kwSQVJ1Khl9";
+            resources.ApplyResources(this.toolStripButton1, "toolStripButton1");
+            this.toolStripButton1.Name = "toolStripButton1";
             // 
             // toolStripButton2
             // 
             this.toolStripButton2.DisplayStyle = System.Windows.Forms.ToolStripItemDisplayStyle.Image;
-            resources.ApplyResources(this.toolStripButton2, "RpJQVk4yieH");
-            this.toolStripButton2.Name = "RpJQVk4yieH";
+            resources.ApplyResources(this.toolStripButton2, "toolStripButton2");
+            this.toolStripButton2.Name = "toolStripButton2";
             // 
             // toolStripButton3
             // 
             this.toolStripButton3.DisplayStyle = System.Windows.Forms.ToolStripItemDisplayStyle.Image;
-            resources.ApplyResources(this.toolStripButton3, "Cb9QVS7TmWP");
-            this.toolStripButton3.Name = "Cb9QVS7TmWP";
+            resources.ApplyResources(this.toolStripButton3, "toolStripButton3");
+            this.toolStripButton3.Name = "toolStripButton3";
             // 
             // toolStripButton4
             // 
             this.toolStripButton4.DisplayStyle = System.Windows.Forms.ToolStripItemDisplayStyle.Image;
-            resources.ApplyResources(this.toolStripButton4, "fA4QVnFUNjt");
-            this.toolStripButton4.Name = "fA4QVnFUNjt";
+            resources.ApplyResources(this.toolStripButton4, "toolStripButton4");
+            this.toolStripButton4.Name = "toolStripButton4";
             // 
             // financialAnalysisTypeBindingSource
             // 
