@@ -127,21 +127,21 @@ namespace QuareTix.PV.Main.GUI
             // 
             // tableLayoutPanelMain
             // 
-            resources.ApplyResources(this.tableLayoutPanelMain, "Gg3QhztTlZn");
+            resources.ApplyResources(this.tableLayoutPanelMain, "tableLayoutPanelMain");
             this.tableLayoutPanelMain.Controls.Add(this.groupBoxVerbrauch, 1, 2);
             this.tableLayoutPanelMain.Controls.Add(this.panelBottom, 1, 3);
-            this.tableLayoutPanelMain.Name = "Gg3QhztTlZn";
+            this.tableLayoutPanelMain.Name = "tableLayoutPanelMain";
             // 
             // groupBoxVerbrauch
             // 
             this.groupBoxVerbrauch.Controls.Add(this.splitContainer);
-            resources.ApplyResources(this.groupBoxVerbrauch, "gKtQrcnIkS1");
-            this.groupBoxVerbrauch.Name = "gKtQrcnIkS1";
+            resources.ApplyResources(this.groupBoxVerbrauch, "groupBoxVerbrauch");
+            this.groupBoxVerbrauch.Name = "groupBoxVerbrauch";
             // 
             // splitContainer
             // 
-            resources.ApplyResources(this.splitContainer, "dMCQrVTGSAl");
-            this.splitContainer.Name = "dMCQrVTGSAl";
+            resources.ApplyResources(this.splitContainer, "splitContainer");
+            this.splitContainer.Name = "splitContainer";
             // 
             // splitContainer.Panel1
             // 
@@ -173,11 +173,11 @@ namespace QuareTix.PV.Main.GUI
             this.treeVerbrauch.ColumnSettings.LabelPosition = Infragistics.Win.UltraWinTree.NodeLayoutLabelPosition.None;
             this.treeVerbrauch.ColumnSettings.ShowBandNodes = Infragistics.Win.UltraWinTree.ShowBandNodes.Never;
             this.treeVerbrauch.ColumnSettings.ShowSortIndicators = Infragistics.Win.DefaultableBoolean.False;
-            resources.ApplyResources(this.treeVerbrauch, "BYRQrQ5OdiE");
+            resources.ApplyResources(this.treeVerbrauch, "treeVerbrauch");
             this.treeVerbrauch.HideExpansionIndicators = Infragistics.Win.UltraWinTree.HideExpansionIndicators.Always;
             this.treeVerbrauch.HideSelection = false;
             this.treeVerbrauch.ImageTransparentColor = System.Drawing.Color.Transparent;
-            this.treeVerbrauch.Name = "BYRQrQ5OdiE";
+            this.treeVerbrauch.Name = "treeVerbrauch";
             this.treeVerbrauch.NodeConnectorColor = System.Drawing.SystemColors.ControlDark;
             this.treeVerbrauch.NodeConnectorStyle = Infragistics.Win.UltraWinTree.NodeConnectorStyle.Dotted;
             this.treeVerbrauch.AfterSelect += new Infragistics.Win.UltraWinTree.AfterNodeSelectEventHandler(this.treeVerbrauch_AfterSelect);
@@ -186,13 +186,13 @@ namespace QuareTix.PV.Main.GUI
             // 
             this.panelLastabwurf.BackColor = System.Drawing.SystemColors.ControlLight;
             this.panelLastabwurf.Controls.Add(this.checkBoxLastabwurf);
-            resources.ApplyResources(this.panelLastabwurf, "WuYQrCwG1CR");
-            this.panelLastabwurf.Name = "WuYQrCwG1CR";
+            resources.ApplyResources(this.panelLastabwurf, "panelLastabwurf");
+            this.panelLastabwurf.Name = "panelLastabwurf";
             // 
             // checkBoxLastabwurf
             // 
-            resources.ApplyResources(this.checkBoxLastabwurf, "Fp8QrEGbBAd");
-            this.checkBoxLastabwurf.Name = "Fp8QrEGbBAd";
+            resources.ApplyResources(this.checkBoxLastabwurf, "checkBoxLastabwurf");
+            this.checkBoxLastabwurf.Name = "checkBoxLastabwurf";
             this.checkBoxLastabwurf.TabStop = false;
             this.checkBoxLastabwurf.UseVisualStyleBackColor = true;
             this.checkBoxLastabwurf.CheckedChanged += new System.EventHandler(this.checkBoxLastabwurf_CheckedChanged);
@@ -200,97 +200,97 @@ namespace QuareTix.PV.Main.GUI
             // panelDetails
             // 
             this.panelDetails.BackColor = System.Drawing.Color.White;
-            resources.ApplyResources(this.panelDetails, "mTBQrMgCOD2");
-            this.panelDetails.Name = "mTBQrMgCOD2";
+            resources.ApplyResources(this.panelDetails, "panelDetails");
+            this.panelDetails.Name = "panelDetails";
             // 
             // panelBottom
             // 
             this.panelBottom.Controls.Add(this.groupBoxOffGrid);
             this.panelBottom.Controls.Add(this.panelNetz);
-            resources.ApplyResources(this.panelBottom, "aCYQrBiQQRd");
-            this.panelBottom.Name = "aCYQrBiQQRd";
+            resources.ApplyResources(this.panelBottom, "panelBottom");
+            this.panelBottom.Name = "panelBottom";
             // 
             // groupBoxOffGrid
             // 
             this.groupBoxOffGrid.Controls.Add(this.tableLayoutPanelJahresverbrauch);
             this.groupBoxOffGrid.Controls.Add(this.tableLayoutPanelLeistung);
-            resources.ApplyResources(this.groupBoxOffGrid, "DScQrybqECv");
-            this.groupBoxOffGrid.Name = "DScQrybqECv";
+            resources.ApplyResources(this.groupBoxOffGrid, "groupBoxOffGrid");
+            this.groupBoxOffGrid.Name = "groupBoxOffGrid";
             // 
             // tableLayoutPanelJahresverbrauch
             // 
-            resources.ApplyResources(this.tableLayoutPanelJahresverbrauch, "XvOQrOV9RmV");
+            resources.ApplyResources(this.tableLayoutPanelJahresverbrauch, "tableLayoutPanelJahresverbrauch");
             this.tableLayoutPanelJahresverbrauch.Controls.Add(this.labelJahresverbrauchCaption, 0, 0);
             this.tableLayoutPanelJahresverbrauch.Controls.Add(this.labelLastabwurfCaption, 0, 1);
             this.tableLayoutPanelJahresverbrauch.Controls.Add(this.labelJahresverbrauch, 1, 0);
             this.tableLayoutPanelJahresverbrauch.Controls.Add(this.labelLastabwurfSumme, 1, 1);
-            this.tableLayoutPanelJahresverbrauch.Name = "XvOQrOV9RmV";
+            this.tableLayoutPanelJahresverbrauch.Name = "tableLayoutPanelJahresverbrauch";
             // 
             // labelJahresverbrauchCaption
             // 
-            resources.ApplyResources(this.labelJahresverbrauchCaption, "QSyQroDqXFA");
-            this.labelJahresverbrauchCaption.Name = "QSyQroDqXFA";
+            resources.ApplyResources(this.labelJahresverbrauchCaption, "labelJahresverbrauchCaption");
+            this.labelJahresverbrauchCaption.Name = "labelJahresverbrauchCaption";
             // 
             // labelLastabwurfCaption
             // 
-            resources.ApplyResources(this.labelLastabwurfCaption, "QEdQrw22poY");
-            this.labelLastabwurfCaption.Name = "QEdQrw22poY";
+            resources.ApplyResources(this.labelLastabwurfCaption, "labelLastabwurfCaption");
+            this.labelLastabwurfCaption.Name = "labelLastabwurfCaption";
             // 
             // labelJahresverbrauch
             // 
-            resources.ApplyResources(this.labelJahresverbrauch, "dQnQrHOOPfB");
+            resources.ApplyResources(this.labelJahresverbrauch, "labelJahresverbrauch");
             this.labelJahresverbrauch.ForeColor = System.Drawing.SystemColors.ControlDarkDark;
-            this.labelJahresverbrauch.Name = "dQnQrHOOPfB";
+            this.labelJahresverbrauch.Name = "labelJahresverbrauch";
             // 
             // labelLastabwurfSumme
             // 
-            resources.ApplyResources(this.labelLastabwurfSumme, "NTKQraDq4PG");
+            resources.ApplyResources(this.labelLastabwurfSumme, "labelLastabwurfSumme");
             this.labelLastabwurfSumme.ForeColor = System.Drawing.SystemColors.ControlDarkDark;
-            this.labelLastabwurfSumme.Name = "NTKQraDq4PG";
+            this.labelLastabwurfSumme.Name = "labelLastabwurfSumme";
             // 
             // tableLayoutPanelLeistung
             // 
-            resources.ApplyResources(this.tableLayoutPanelLeistung, "i3oQr61lblv");
+            resources.ApplyResources(this.tableLayoutPanelLeistung, "tableLayoutPanelLeistung");
             this.tableLayoutPanelLeistung.Controls.Add(this.radioButtonBerechnen, 0, 0);
             this.tableLayoutPanelLeistung.Controls.Add(this.radioButtonEingeben, 0, 1);
             this.tableLayoutPanelLeistung.Controls.Add(this.labelZeitBerechnet, 2, 0);
             this.tableLayoutPanelLeistung.Controls.Add(this.labelZeitEingegeben, 2, 1);
             this.tableLayoutPanelLeistung.Controls.Add(this.numericLeistungEingabe, 1, 1);
             this.tableLayoutPanelLeistung.Controls.Add(this.labelLeistungBerechnet, 1, 0);
-            this.tableLayoutPanelLeistung.Name = "i3oQr61lblv";
+            this.tableLayoutPanelLeistung.Name = "tableLayoutPanelLeistung";
             // 
             // radioButtonBerechnen
             // 
-            resources.ApplyResources(this.radioButtonBerechnen, "Kv4QrXdJHE6");
-            this.radioButtonBerechnen.Name = "Kv4QrXdJHE6";
+            resources.ApplyResources(this.radioButtonBerechnen, "radioButtonBerechnen");
+            this.radioButtonBerechnen.Name = "radioButtonBerechnen";
             this.radioButtonBerechnen.TabStop = true;
             this.radioButtonBerechnen.UseVisualStyleBackColor = true;
             // 
             // radioButtonEingeben
             // 
-            resources.ApplyResources(this.radioButtonEingeben, "uZ4Qr8w8vkW");
-            this.radioButtonEingeben.Name = "uZ4Qr8w8vkW";
+            resources.ApplyResources(this.radioButtonEingeben, "radioButtonEingeben");
+            this.radioButtonEingeben.Name = "radioButtonEingeben";
             this.radioButtonEingeben.TabStop = true;
             this.radioButtonEingeben.UseVisualStyleBackColor = true;
             this.radioButtonEingeben.CheckedChanged += new System.EventHandler(this.radioButtonEingeben_CheckedChanged);
             // 
             // labelZeitBerechnet
             // 
-            resources.ApplyResources(this.labelZeitBerechnet, "fT0QrisSTYu");
-            this.labelZeitBerechnet.Name = "fT0QrisSTYu";
+            resources.ApplyResources(this.labelZeitBerechnet, "labelZeitBerechnet");
+            this.labelZeitBerechnet.Name = "labelZeitBerechnet";
             // 
             // labelZeitEingegeben
             // 
-            resources.ApplyResources(this.labelZeitEingegeben, "XmdQr9hPHVA");
-            this.labelZeitEingegeben.Name = "XmdQr9hPHVA";
+            resources.ApplyResources(this.labelZeitEingegeben, "labelZeitEingegeben");
+            this.labelZeitEingegeben.Name = "labelZeitEingegeben";
             // 
             // numericLeistungEingabe
             // 
-            resources.ApplyResources(this.numericLeistungEingabe, "a76QreDZ0VG");
+            resources.ApplyResources(this.numericLeistungEingabe, "numericLeistungEingabe");
             this.numericLeistungEingabe.MaskInput = "nnn.nnn.nnn";
             this.numericLeistungEingabe.MaxValue = ((object)(100000d));
             this.numericLeistungEingabe.MinValue = ((object)(0d));
-            this.numericLeistungEingabe.Name = "a76QreDZ0VG";
+            this.numericLeistungEingabe.Name = "numericLeistungEingabe";
             this.numericLeistungEingabe.NumericType = Infragistics.Win.UltraWinEditors.NumericType.Double;
             this.numericLeistungEingabe.PromptChar = ' ';
             this.numericLeistungEingabe.KeyUp += new System.Windows.Forms.KeyEventHandler(this.numericLeistungEingabe_KeyUp);
@@ -298,44 +298,44 @@ namespace QuareTix.PV.Main.GUI
             // 
             // labelLeistungBerechnet
             // 
-            resources.ApplyResources(this.labelLeistungBerechnet, "McmQrsGfRo5");
+            resources.ApplyResources(this.labelLeistungBerechnet, "labelLeistungBerechnet");
             this.labelLeistungBerechnet.ForeColor = System.Drawing.SystemColors.ControlDarkDark;
-            this.labelLeistungBerechnet.Name = "McmQrsGfRo5";
+            this.labelLeistungBerechnet.Name = "labelLeistungBerechnet";
             // 
             // panelNetz
             // 
             this.panelNetz.Controls.Add(this.tableLayoutPanelNetz);
-            resources.ApplyResources(this.panelNetz, "XyXQrtHqmoO");
-            this.panelNetz.Name = "XyXQrtHqmoO";
+            resources.ApplyResources(this.panelNetz, "panelNetz");
+            this.panelNetz.Name = "panelNetz";
             // 
             // tableLayoutPanelNetz
             // 
-            resources.ApplyResources(this.tableLayoutPanelNetz, "XCdQrGtP2hw");
+            resources.ApplyResources(this.tableLayoutPanelNetz, "tableLayoutPanelNetz");
             this.tableLayoutPanelNetz.Controls.Add(this.labelJahresverbrauchNetzCaption, 0, 0);
             this.tableLayoutPanelNetz.Controls.Add(this.labelSpitzenlastWert, 1, 1);
             this.tableLayoutPanelNetz.Controls.Add(this.labelSpitzenlast, 0, 1);
             this.tableLayoutPanelNetz.Controls.Add(this.labelJahresverbrauchNetz, 1, 0);
-            this.tableLayoutPanelNetz.Name = "XCdQrGtP2hw";
+            this.tableLayoutPanelNetz.Name = "tableLayoutPanelNetz";
             // 
             // labelJahresverbrauchNetzCaption
             // 
-            resources.ApplyResources(this.labelJahresverbrauchNetzCaption, "HWsQrlgSbXc");
-            this.labelJahresverbrauchNetzCaption.Name = "HWsQrlgSbXc";
+            resources.ApplyResources(this.labelJahresverbrauchNetzCaption, "labelJahresverbrauchNetzCaption");
+            this.labelJahresverbrauchNetzCaption.Name = "labelJahresverbrauchNetzCaption";
             // 
             // labelSpitzenlastWert
             // 
-            resources.ApplyResources(this.labelSpitzenlastWert, "E7DQrPmycPe");
-            this.labelSpitzenlastWert.Name = "E7DQrPmycPe";
+            resources.ApplyResources(this.labelSpitzenlastWert, "labelSpitzenlastWert");
+            this.labelSpitzenlastWert.Name = "labelSpitzenlastWert";
             // 
             // labelSpitzenlast
             // 
-            resources.ApplyResources(this.labelSpitzenlast, "hIlQrAkseO9");
-            this.labelSpitzenlast.Name = "hIlQrAkseO9";
+            resources.ApplyResources(this.labelSpitzenlast, "labelSpitzenlast");
+            this.labelSpitzenlast.Name = "labelSpitzenlast";
             // 
             // labelJahresverbrauchNetz
             // 
-            resources.ApplyResources(this.labelJahresverbrauchNetz, "gT0QrfWJXpa");
-            this.labelJahresverbrauchNetz.Name = "gT0QrfWJXpa";
+            resources.ApplyResources(this.labelJahresverbrauchNetz, "labelJahresverbrauchNetz");
+            this.labelJahresverbrauchNetz.Name = "labelJahresverbrauchNetz";
             // 
             // ucVerbrauch
             // 
