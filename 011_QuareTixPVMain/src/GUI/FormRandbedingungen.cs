@@ -588,18 +588,18 @@ namespace QuareTix.PV.Main.GUI {
             // 
             // lbl_MaxIwr
             // 
-            resources.ApplyResources(this.lbl_MaxIwr, "LDJC7JPYO");
-            this.lbl_MaxIwr.Name = "LDJC7JPYO";
+            resources.ApplyResources(this.lbl_MaxIwr, "lbl_MaxIwr");
+            this.lbl_MaxIwr.Name = "lbl_MaxIwr";
             // 
             // lbl_Ueberschrift
             // 
-            resources.ApplyResources(this.lbl_Ueberschrift, "lX9F1aUCO");
+            resources.ApplyResources(this.lbl_Ueberschrift, "lbl_Ueberschrift");
             this.tableLayoutPanel_Grenzen.SetColumnSpan(this.lbl_Ueberschrift, 2);
-            this.lbl_Ueberschrift.Name = "lX9F1aUCO";
+            this.lbl_Ueberschrift.Name = "lbl_Ueberschrift";
             // 
             // pnl_Legende
             // 
-            resources.ApplyResources(this.pnl_Legende, "nzqQN2l9I");
+            resources.ApplyResources(this.pnl_Legende, "pnl_Legende");
             this.pnl_Legende.BackColor = System.Drawing.Color.Transparent;
             this.pnl_Legende.Controls.Add(this.pnl_Rot);
             this.pnl_Legende.Controls.Add(this.label15);
@@ -608,12 +608,12 @@ namespace QuareTix.PV.Main.GUI {
             this.pnl_Legende.Controls.Add(this.label17);
             this.pnl_Legende.Controls.Add(this.label18);
             this.pnl_Legende.Controls.Add(this.pnl_Gruen);
-            this.pnl_Legende.Name = "nzqQN2l9I";
+            this.pnl_Legende.Name = "pnl_Legende";
             // 
             // pnl_Rot
             // 
-            resources.ApplyResources(this.pnl_Rot, "RU1HKlauk");
-            this.pnl_Rot.Name = "RU1HKlauk";
+            resources.ApplyResources(this.pnl_Rot, "pnl_Rot");
+            this.pnl_Rot.Name = "pnl_Rot";
             // 
             // label15
             // 
@@ -627,8 +627,8 @@ namespace QuareTix.PV.Main.GUI {
             // 
             // pnl_Gelb
             // 
-            resources.ApplyResources(this.pnl_Gelb, "pVXpFpKti5k");
-            this.pnl_Gelb.Name = "pVXpFpKti5k";
+            resources.ApplyResources(this.pnl_Gelb, "pnl_Gelb");
+            this.pnl_Gelb.Name = "pnl_Gelb";
             // 
             // label17
             // 
@@ -642,13 +642,13 @@ namespace QuareTix.PV.Main.GUI {
             // 
             // pnl_Gruen
             // 
-            resources.ApplyResources(this.pnl_Gruen, "QcFgDR5");
-            this.pnl_Gruen.Name = "QcFgDR5";
+            resources.ApplyResources(this.pnl_Gruen, "pnl_Gruen");
+            this.pnl_Gruen.Name = "pnl_Gruen";
             // 
             // lbl_MaxMppU
             // 
-            resources.ApplyResources(this.lbl_MaxMppU, "rBghYd8GV");
-            this.lbl_MaxMppU.Name = "rBghYd8GV";
+            resources.ApplyResources(this.lbl_MaxMppU, "lbl_MaxMppU");
+            this.lbl_MaxMppU.Name = "lbl_MaxMppU";
             // 
             // lbl_MinMppU
             // 
@@ -689,32 +689,32 @@ namespace QuareTix.PV.Main.GUI {
             // 
             // num_MaxSystemSpannung
             // 
-            resources.ApplyResources(this.num_MaxSystemSpannung, "UeVMaxCsYdd");
-            this.num_MaxSystemSpannung.MaskInput = resources.GetString("UeVMaxCsYdd.MaskInput");
-            this.num_MaxSystemSpannung.Name = "UeVMaxCsYdd";
+            resources.ApplyResources(this.num_MaxSystemSpannung, "num_MaxSystemSpannung");
+            this.num_MaxSystemSpannung.MaskInput = resources.GetString("num_MaxSystemSpannung.MaskInput");
+            this.num_MaxSystemSpannung.Name = "num_MaxSystemSpannung";
             this.num_MaxSystemSpannung.NumericType = Infragistics.Win.UltraWinEditors.NumericType.Double;
             this.num_MaxSystemSpannung.PromptChar = ' ';
             // 
             // lbl_MaxSystemSpannungEinheit
             // 
-            resources.ApplyResources(this.lbl_MaxSystemSpannungEinheit, "CoDNOZFnT");
-            this.lbl_MaxSystemSpannungEinheit.Name = "CoDNOZFnT";
+            resources.ApplyResources(this.lbl_MaxSystemSpannungEinheit, "lbl_MaxSystemSpannungEinheit");
+            this.lbl_MaxSystemSpannungEinheit.Name = "lbl_MaxSystemSpannungEinheit";
             // 
             // lbl_Temperaturen
             // 
-            resources.ApplyResources(this.lbl_Temperaturen, "IBvMYWdPE");
+            resources.ApplyResources(this.lbl_Temperaturen, "lbl_Temperaturen");
             this.tableLayoutPanel_Grenzen2.SetColumnSpan(this.lbl_Temperaturen, 2);
-            this.lbl_Temperaturen.Name = "IBvMYWdPE";
+            this.lbl_Temperaturen.Name = "lbl_Temperaturen";
             // 
             // lbl_TMinMppU
             // 
-            resources.ApplyResources(this.lbl_TMinMppU, "dltQp98S8");
-            this.lbl_TMinMppU.Name = "dltQp98S8";
+            resources.ApplyResources(this.lbl_TMinMppU, "lbl_TMinMppU");
+            this.lbl_TMinMppU.Name = "lbl_TMinMppU";
             // 
             // lbl_TMaxMppU
             // 
-            resources.ApplyResources(this.lbl_TMaxMppU, "EKpIgzoAF");
-            this.lbl_TMaxMppU.Name = "EKpIgzoAF";
+            resources.ApplyResources(this.lbl_TMaxMppU, "lbl_TMaxMppU");
+            this.lbl_TMaxMppU.Name = "lbl_TMaxMppU";
             // 
             // label12
             // 
@@ -723,8 +723,8 @@ namespace QuareTix.PV.Main.GUI {
             // 
             // check_Schieflast
             // 
-            resources.ApplyResources(this.check_Schieflast, "YErYT5kOl");
-            this.check_Schieflast.Name = "YErYT5kOl";
+            resources.ApplyResources(this.check_Schieflast, "check_Schieflast");
+            this.check_Schieflast.Name = "check_Schieflast";
             this.check_Schieflast.UseVisualStyleBackColor = true;
             this.check_Schieflast.CheckedChanged += new System.EventHandler(this.localSchieflastEnabled_CheckedChanged);
             // 
@@ -732,33 +732,33 @@ namespace QuareTix.PV.Main.GUI {
             // 
             this.pnl_Schieflast.Controls.Add(this.num_Schieflast);
             this.pnl_Schieflast.Controls.Add(this.lbl_SchieflastEinheit);
-            resources.ApplyResources(this.pnl_Schieflast, "SBSQ2Mn40iF");
-            this.pnl_Schieflast.Name = "SBSQ2Mn40iF";
+            resources.ApplyResources(this.pnl_Schieflast, "pnl_Schieflast");
+            this.pnl_Schieflast.Name = "pnl_Schieflast";
             // 
             // num_Schieflast
             // 
-            resources.ApplyResources(this.num_Schieflast, "NUB15iVnV");
-            this.num_Schieflast.Name = "NUB15iVnV";
+            resources.ApplyResources(this.num_Schieflast, "num_Schieflast");
+            this.num_Schieflast.Name = "num_Schieflast";
             this.num_Schieflast.NumericType = Infragistics.Win.UltraWinEditors.NumericType.Double;
             this.num_Schieflast.PromptChar = ' ';
             // 
             // lbl_SchieflastEinheit
             // 
-            resources.ApplyResources(this.lbl_SchieflastEinheit, "ZmbQhCqMF");
-            this.lbl_SchieflastEinheit.Name = "ZmbQhCqMF";
+            resources.ApplyResources(this.lbl_SchieflastEinheit, "lbl_SchieflastEinheit");
+            this.lbl_SchieflastEinheit.Name = "lbl_SchieflastEinheit";
             // 
             // check_NecTemperatures
             // 
-            resources.ApplyResources(this.check_NecTemperatures, "OHd4r6QcN");
+            resources.ApplyResources(this.check_NecTemperatures, "check_NecTemperatures");
             this.tableLayoutPanel_Grenzen2.SetColumnSpan(this.check_NecTemperatures, 2);
-            this.check_NecTemperatures.Name = "OHd4r6QcN";
+            this.check_NecTemperatures.Name = "check_NecTemperatures";
             this.check_NecTemperatures.UseVisualStyleBackColor = true;
             this.check_NecTemperatures.CheckedChanged += new System.EventHandler(this.check_NecTemperaturesCheckedChanged);
             // 
             // check_MaxSystemSpannung
             // 
-            resources.ApplyResources(this.check_MaxSystemSpannung, "pE44o2ZTC");
-            this.check_MaxSystemSpannung.Name = "pE44o2ZTC";
+            resources.ApplyResources(this.check_MaxSystemSpannung, "check_MaxSystemSpannung");
+            this.check_MaxSystemSpannung.Name = "check_MaxSystemSpannung";
             this.check_MaxSystemSpannung.UseCompatibleTextRendering = true;
             this.check_MaxSystemSpannung.UseVisualStyleBackColor = true;
             this.check_MaxSystemSpannung.CheckedChanged += new System.EventHandler(this.check_MaxSystemSpannungCheckedChanged);
@@ -778,15 +778,15 @@ namespace QuareTix.PV.Main.GUI {
             // 
             // lbl_Verschiebefaktor
             // 
-            resources.ApplyResources(this.lbl_Verschiebefaktor, "EN9WKC4eo");
+            resources.ApplyResources(this.lbl_Verschiebefaktor, "lbl_Verschiebefaktor");
             this.lbl_Verschiebefaktor.ForeColor = System.Drawing.SystemColors.ControlDarkDark;
-            this.lbl_Verschiebefaktor.Name = "EN9WKC4eo";
+            this.lbl_Verschiebefaktor.Name = "lbl_Verschiebefaktor";
             // 
             // pnl_VerschiebefaktorText
             // 
             this.pnl_VerschiebefaktorText.Controls.Add(this.label11);
-            resources.ApplyResources(this.pnl_VerschiebefaktorText, "Yt4Q27Nij4B");
-            this.pnl_VerschiebefaktorText.Name = "Yt4Q27Nij4B";
+            resources.ApplyResources(this.pnl_VerschiebefaktorText, "pnl_VerschiebefaktorText");
+            this.pnl_VerschiebefaktorText.Name = "pnl_VerschiebefaktorText";
             // 
             // label11
             // 
@@ -796,14 +796,14 @@ namespace QuareTix.PV.Main.GUI {
             // pnl_Abregelung
             // 
             this.pnl_Abregelung.Controls.Add(this.lbl_Abregelung);
-            resources.ApplyResources(this.pnl_Abregelung, "RU9Q2u9YUKe");
-            this.pnl_Abregelung.Name = "RU9Q2u9YUKe";
+            resources.ApplyResources(this.pnl_Abregelung, "pnl_Abregelung");
+            this.pnl_Abregelung.Name = "pnl_Abregelung";
             // 
             // lbl_Abregelung
             // 
-            resources.ApplyResources(this.lbl_Abregelung, "b6l8Vh6CT");
+            resources.ApplyResources(this.lbl_Abregelung, "lbl_Abregelung");
             this.lbl_Abregelung.ForeColor = System.Drawing.SystemColors.ControlDarkDark;
-            this.lbl_Abregelung.Name = "b6l8Vh6CT";
+            this.lbl_Abregelung.Name = "lbl_Abregelung";
             // 
             // ulbl_Netz
             // 
@@ -811,13 +811,13 @@ namespace QuareTix.PV.Main.GUI {
             resources.ApplyResources(appearance1.FontData, "appearance1.FontData");
             ((Infragistics.Shared.SubObjectBase)(appearance1)).ForceApplyResources = resources.GetString("appearance1.ForceApplyResources");
             this.ulbl_Netz.Appearance = appearance1;
-            resources.ApplyResources(this.ulbl_Netz, "OOtQ2r32jJn");
-            this.ulbl_Netz.Name = "OOtQ2r32jJn";
+            resources.ApplyResources(this.ulbl_Netz, "ulbl_Netz");
+            this.ulbl_Netz.Name = "ulbl_Netz";
             // 
             // lbl_AbregelungText
             // 
-            resources.ApplyResources(this.lbl_AbregelungText, "stqQ2xlYaKi");
-            this.lbl_AbregelungText.Name = "stqQ2xlYaKi";
+            resources.ApplyResources(this.lbl_AbregelungText, "lbl_AbregelungText");
+            this.lbl_AbregelungText.Name = "lbl_AbregelungText";
             // 
             // pnl_Buttons
             // 
@@ -826,14 +826,14 @@ namespace QuareTix.PV.Main.GUI {
             this.pnl_Buttons.Controls.Add(this.btn_StandardLaden);
             this.pnl_Buttons.Controls.Add(this.btn_Abbrechen);
             this.pnl_Buttons.Controls.Add(this.btn_OK);
-            resources.ApplyResources(this.pnl_Buttons, "CancelClick");
-            this.pnl_Buttons.Name = "CancelClick";
+            resources.ApplyResources(this.pnl_Buttons, "pnl_Buttons");
+            this.pnl_Buttons.Name = "pnl_Buttons";
             // 
             // btn_Hilfe
             // 
-            resources.ApplyResources(this.btn_Hilfe, "ybBTnJ99g");
+            resources.ApplyResources(this.btn_Hilfe, "btn_Hilfe");
             this.btn_Hilfe.Image = Images.help;
-            this.btn_Hilfe.Name = "ybBTnJ99g";
+            this.btn_Hilfe.Name = "btn_Hilfe";
             this.btn_Hilfe.UseVisualStyleBackColor = true;
             this.btn_Hilfe.Click += new System.EventHandler(this.btn_HilfeClick);
             this.btn_Hilfe.HelpRequested += new System.Windows.Forms.HelpEventHandler(this.BtnHelpRequested);
@@ -854,26 +854,26 @@ namespace QuareTix.PV.Main.GUI {
             // 
             // btn_Abbrechen
             // 
-            resources.ApplyResources(this.btn_Abbrechen, "KGsHsU4wQ");
+            resources.ApplyResources(this.btn_Abbrechen, "btn_Abbrechen");
             this.btn_Abbrechen.DialogResult = System.Windows.Forms.DialogResult.Cancel;
-            this.btn_Abbrechen.Name = "KGsHsU4wQ";
+            this.btn_Abbrechen.Name = "btn_Abbrechen";
             this.btn_Abbrechen.UseVisualStyleBackColor = true;
             // 
             // btn_OK
             // 
-            resources.ApplyResources(this.btn_OK, "BestätigenAllColors");
+            resources.ApplyResources(this.btn_OK, "btn_OK");
             this.btn_OK.DialogResult = System.Windows.Forms.DialogResult.OK;
-            this.btn_OK.Name = "BestätigenAllColors";
+            this.btn_OK.Name = "btn_OK";
             this.btn_OK.UseVisualStyleBackColor = true;
             this.btn_OK.Click += new System.EventHandler(this.BestätigenOkButtonClick);
             // 
             // tableLayoutPanel_Main
             // 
             this.tableLayoutPanel_Main.BackColor = System.Drawing.Color.Transparent;
-            resources.ApplyResources(this.tableLayoutPanel_Main, "dRjQ0RCZ4VT");
+            resources.ApplyResources(this.tableLayoutPanel_Main, "tableLayoutPanel_Main");
             this.tableLayoutPanel_Main.Controls.Add(this.tabControl, 0, 0);
             this.tableLayoutPanel_Main.Controls.Add(this.pnl_Buttons, 0, 1);
-            this.tableLayoutPanel_Main.Name = "dRjQ0RCZ4VT";
+            this.tableLayoutPanel_Main.Name = "tableLayoutPanel_Main";
             // 
             // tabControl
             // 
