@@ -397,8 +397,8 @@ namespace QuareTix.PV.Main.WorkflowManager
             appearance2.ForceApplyResources = "";
             this.btnBack.HotTrackAppearance = appearance2;
             this.btnBack.ImageSize = new System.Drawing.Size(23, 23);
-            resources.ApplyResources(this.btnBack, "vPfE9KGRG6A");
-            this.btnBack.Name = "vPfE9KGRG6A";
+            resources.ApplyResources(this.btnBack, "btnBack");
+            this.btnBack.Name = "btnBack";
             appearance3.BorderColor = System.Drawing.Color.Transparent;
             appearance3.Image = ((object)(resources.GetObject("appearance3.Image")));
             resources.ApplyResources(appearance3.FontData, "appearance3.FontData");
@@ -409,7 +409,7 @@ namespace QuareTix.PV.Main.WorkflowManager
             this.btnBack.ShowOutline = false;
             this.btnBack.TabStop = false;
             this.btnBack.Tag = "Previous";
-            this.toolTip.SetToolTip(this.btnBack, resources.GetString("vPfE9KGRG6A.ToolTip"));
+            this.toolTip.SetToolTip(this.btnBack, resources.GetString("btnBack.ToolTip"));
             this.btnBack.UseOsThemes = Infragistics.Win.DefaultableBoolean.False;
             this.btnBack.Click += new System.EventHandler(this.OnBackClick);
             // 
@@ -431,8 +431,8 @@ namespace QuareTix.PV.Main.WorkflowManager
             appearance5.ForceApplyResources = "";
             this.btnNext.HotTrackAppearance = appearance5;
             this.btnNext.ImageSize = new System.Drawing.Size(23, 23);
-            resources.ApplyResources(this.btnNext, "KdvE9JMjPx4");
-            this.btnNext.Name = "KdvE9JMjPx4";
+            resources.ApplyResources(this.btnNext, "btnNext");
+            this.btnNext.Name = "btnNext";
             appearance6.BorderColor = System.Drawing.Color.Transparent;
             appearance6.Image = ((object)(resources.GetObject("appearance6.Image")));
             resources.ApplyResources(appearance6.FontData, "appearance6.FontData");
@@ -443,7 +443,7 @@ namespace QuareTix.PV.Main.WorkflowManager
             this.btnNext.ShowOutline = false;
             this.btnNext.TabStop = false;
             this.btnNext.Tag = "Next";
-            this.toolTip.SetToolTip(this.btnNext, resources.GetString("KdvE9JMjPx4.ToolTip"));
+            this.toolTip.SetToolTip(this.btnNext, resources.GetString("btnNext.ToolTip"));
             this.btnNext.UseOsThemes = Infragistics.Win.DefaultableBoolean.False;
             this.btnNext.Click += new System.EventHandler(this.OnNextClick);
             // 
@@ -468,8 +468,8 @@ namespace QuareTix.PV.Main.WorkflowManager
             appearance8.ForceApplyResources = "";
             this.btnProjectData.HotTrackAppearance = appearance8;
             this.btnProjectData.ImageSize = new System.Drawing.Size(41, 41);
-            resources.ApplyResources(this.btnProjectData, "XnhE9kNZp2I");
-            this.btnProjectData.Name = "XnhE9kNZp2I";
+            resources.ApplyResources(this.btnProjectData, "btnProjectData");
+            this.btnProjectData.Name = "btnProjectData";
             appearance9.BorderColor = System.Drawing.Color.Transparent;
             appearance9.Image = ((object)(resources.GetObject("appearance9.Image")));
             resources.ApplyResources(appearance9.FontData, "appearance9.FontData");
@@ -480,7 +480,7 @@ namespace QuareTix.PV.Main.WorkflowManager
             this.btnProjectData.ShowOutline = false;
             this.btnProjectData.TabStop = false;
             this.btnProjectData.Tag = "ProjectData";
-            this.toolTip.SetToolTip(this.btnProjectData, resources.GetString("XnhE9kNZp2I.ToolTip"));
+            this.toolTip.SetToolTip(this.btnProjectData, resources.GetString("btnProjectData.ToolTip"));
             this.btnProjectData.UseOsThemes = Infragistics.Win.DefaultableBoolean.False;
             this.btnProjectData.Click += new System.EventHandler(this.OnStepButtonClick);
             // 
@@ -504,8 +504,8 @@ namespace QuareTix.PV.Main.WorkflowManager
             appearance11.ForceApplyResources = "";
             this.btnPvModules.HotTrackAppearance = appearance11;
             this.btnPvModules.ImageSize = new System.Drawing.Size(41, 41);
-            resources.ApplyResources(this.btnPvModules, "eHHE9S2HFkE");
-            this.btnPvModules.Name = "eHHE9S2HFkE";
+            resources.ApplyResources(this.btnPvModules, "btnPvModules");
+            this.btnPvModules.Name = "btnPvModules";
             appearance12.BorderColor = System.Drawing.Color.Transparent;
             appearance12.Image = ((object)(resources.GetObject("appearance12.Image")));
             resources.ApplyResources(appearance12.FontData, "appearance12.FontData");
@@ -516,7 +516,7 @@ namespace QuareTix.PV.Main.WorkflowManager
             this.btnPvModules.ShowOutline = false;
             this.btnPvModules.TabStop = false;
             this.btnPvModules.Tag = "PVModul";
-            this.toolTip.SetToolTip(this.btnPvModules, resources.GetString("eHHE9S2HFkE.ToolTip"));
+            this.toolTip.SetToolTip(this.btnPvModules, resources.GetString("btnPvModules.ToolTip"));
             this.btnPvModules.UseOsThemes = Infragistics.Win.DefaultableBoolean.False;
             this.btnPvModules.Click += new System.EventHandler(this.OnStepButtonClick);
             // 
@@ -540,8 +540,8 @@ namespace QuareTix.PV.Main.WorkflowManager
             appearance14.ForceApplyResources = "";
             this.btnInverters.HotTrackAppearance = appearance14;
             this.btnInverters.ImageSize = new System.Drawing.Size(41, 41);
-            resources.ApplyResources(this.btnInverters, "CdrE9NVmslJ");
-            this.btnInverters.Name = "CdrE9NVmslJ";
+            resources.ApplyResources(this.btnInverters, "btnInverters");
+            this.btnInverters.Name = "btnInverters";
             appearance15.BorderColor = System.Drawing.Color.Transparent;
             appearance15.Image = ((object)(resources.GetObject("appearance15.Image")));
             resources.ApplyResources(appearance15.FontData, "appearance15.FontData");
@@ -576,8 +576,8 @@ namespace QuareTix.PV.Main.WorkflowManager
             appearance17.ForceApplyResources = "";
             this.btnCable.HotTrackAppearance = appearance17;
             this.btnCable.ImageSize = new System.Drawing.Size(41, 41);
-            resources.ApplyResources(this.btnCable, "ioiE9n0ZaMx");
-            this.btnCable.Name = "ioiE9n0ZaMx";
+            resources.ApplyResources(this.btnCable, "btnCable");
+            this.btnCable.Name = "btnCable";
             appearance18.BorderColor = System.Drawing.Color.Transparent;
             appearance18.Image = ((object)(resources.GetObject("appearance18.Image")));
             resources.ApplyResources(appearance18.FontData, "appearance18.FontData");
@@ -588,7 +588,7 @@ namespace QuareTix.PV.Main.WorkflowManager
             this.btnCable.ShowOutline = false;
             this.btnCable.TabStop = false;
             this.btnCable.Tag = "Cable";
-            this.toolTip.SetToolTip(this.btnCable, resources.GetString("ioiE9n0ZaMx.ToolTip"));
+            this.toolTip.SetToolTip(this.btnCable, resources.GetString("btnCable.ToolTip"));
             this.btnCable.UseOsThemes = Infragistics.Win.DefaultableBoolean.False;
             this.btnCable.Click += new System.EventHandler(this.OnStepButtonClick);
             // 
@@ -612,8 +612,8 @@ namespace QuareTix.PV.Main.WorkflowManager
             appearance20.ForceApplyResources = "";
             this.btnEconomics.HotTrackAppearance = appearance20;
             this.btnEconomics.ImageSize = new System.Drawing.Size(41, 41);
-            resources.ApplyResources(this.btnEconomics, "pRmE9UUfgok");
-            this.btnEconomics.Name = "pRmE9UUfgok";
+            resources.ApplyResources(this.btnEconomics, "btnEconomics");
+            this.btnEconomics.Name = "btnEconomics";
             appearance21.BorderColor = System.Drawing.Color.Transparent;
             appearance21.Image = ((object)(resources.GetObject("appearance21.Image")));
             resources.ApplyResources(appearance21.FontData, "appearance21.FontData");
@@ -624,7 +624,7 @@ namespace QuareTix.PV.Main.WorkflowManager
             this.btnEconomics.ShowOutline = false;
             this.btnEconomics.TabStop = false;
             this.btnEconomics.Tag = "Economics";
-            this.toolTip.SetToolTip(this.btnEconomics, resources.GetString("pRmE9UUfgok.ToolTip"));
+            this.toolTip.SetToolTip(this.btnEconomics, resources.GetString("btnEconomics.ToolTip"));
             this.btnEconomics.UseOsThemes = Infragistics.Win.DefaultableBoolean.False;
             this.btnEconomics.Click += new System.EventHandler(this.OnStepButtonClick);
             // 
@@ -648,8 +648,8 @@ namespace QuareTix.PV.Main.WorkflowManager
             appearance23.ForceApplyResources = "";
             this.btnResults.HotTrackAppearance = appearance23;
             this.btnResults.ImageSize = new System.Drawing.Size(41, 41);
-            resources.ApplyResources(this.btnResults, "BpkE9gI0Qeg");
-            this.btnResults.Name = "BpkE9gI0Qeg";
+            resources.ApplyResources(this.btnResults, "btnResults");
+            this.btnResults.Name = "btnResults";
             appearance24.BorderColor = System.Drawing.Color.Transparent;
             appearance24.Image = ((object)(resources.GetObject("appearance24.Image")));
             resources.ApplyResources(appearance24.FontData, "appearance24.FontData");
@@ -660,7 +660,7 @@ namespace QuareTix.PV.Main.WorkflowManager
             this.btnResults.ShowOutline = false;
             this.btnResults.TabStop = false;
             this.btnResults.Tag = "Results";
-            this.toolTip.SetToolTip(this.btnResults, resources.GetString("BpkE9gI0Qeg.ToolTip"));
+            this.toolTip.SetToolTip(this.btnResults, resources.GetString("btnResults.ToolTip"));
             this.btnResults.UseOsThemes = Infragistics.Win.DefaultableBoolean.False;
             this.btnResults.Click += new System.EventHandler(this.OnStepButtonClick);
             // 
@@ -685,8 +685,8 @@ namespace QuareTix.PV.Main.WorkflowManager
             appearance26.ForceApplyResources = "";
             this.btnConsumption.HotTrackAppearance = appearance26;
             this.btnConsumption.ImageSize = new System.Drawing.Size(41, 41);
-            resources.ApplyResources(this.btnConsumption, "PEyE9padtcM");
-            this.btnConsumption.Name = "PEyE9padtcM";
+            resources.ApplyResources(this.btnConsumption, "btnConsumption");
+            this.btnConsumption.Name = "btnConsumption";
             appearance27.BorderColor = System.Drawing.Color.Transparent;
             appearance27.Image = ((object)(resources.GetObject("appearance27.Image")));
             resources.ApplyResources(appearance27.FontData, "appearance27.FontData");
@@ -697,7 +697,7 @@ namespace QuareTix.PV.Main.WorkflowManager
             this.btnConsumption.ShowOutline = false;
             this.btnConsumption.TabStop = false;
             this.btnConsumption.Tag = "Consumption";
-            this.toolTip.SetToolTip(this.btnConsumption, resources.GetString("PEyE9padtcM.ToolTip"));
+            this.toolTip.SetToolTip(this.btnConsumption, resources.GetString("btnConsumption.ToolTip"));
             this.btnConsumption.UseOsThemes = Infragistics.Win.DefaultableBoolean.False;
             this.btnConsumption.Click += new System.EventHandler(this.OnStepButtonClick);
             // 
@@ -721,8 +721,8 @@ namespace QuareTix.PV.Main.WorkflowManager
             appearance29.ForceApplyResources = "";
             this.btnGenerator.HotTrackAppearance = appearance29;
             this.btnGenerator.ImageSize = new System.Drawing.Size(41, 41);
-            resources.ApplyResources(this.btnGenerator, "BYRE9ZjYEG2");
-            this.btnGenerator.Name = "BYRE9ZjYEG2";
+            resources.ApplyResources(this.btnGenerator, "btnGenerator");
+            this.btnGenerator.Name = "btnGenerator";
             appearance30.BorderColor = System.Drawing.Color.Transparent;
             appearance30.Image = ((object)(resources.GetObject("appearance30.Image")));
             resources.ApplyResources(appearance30.FontData, "appearance30.FontData");
@@ -733,7 +733,7 @@ namespace QuareTix.PV.Main.WorkflowManager
             this.btnGenerator.ShowOutline = false;
             this.btnGenerator.TabStop = false;
             this.btnGenerator.Tag = "Generator";
-            this.toolTip.SetToolTip(this.btnGenerator, resources.GetString("BYRE9ZjYEG2.ToolTip"));
+            this.toolTip.SetToolTip(this.btnGenerator, resources.GetString("btnGenerator.ToolTip"));
             this.btnGenerator.UseOsThemes = Infragistics.Win.DefaultableBoolean.False;
             this.btnGenerator.Click += new System.EventHandler(this.OnStepButtonClick);
             // 
@@ -757,8 +757,8 @@ namespace QuareTix.PV.Main.WorkflowManager
             appearance32.ForceApplyResources = "";
             this.btnClusters.HotTrackAppearance = appearance32;
             this.btnClusters.ImageSize = new System.Drawing.Size(41, 41);
-            resources.ApplyResources(this.btnClusters, "OcpE9RJBfod");
-            this.btnClusters.Name = "OcpE9RJBfod";
+            resources.ApplyResources(this.btnClusters, "btnClusters");
+            this.btnClusters.Name = "btnClusters";
             appearance33.BorderColor = System.Drawing.Color.Transparent;
             appearance33.Image = ((object)(resources.GetObject("appearance33.Image")));
             resources.ApplyResources(appearance33.FontData, "appearance33.FontData");
@@ -769,7 +769,7 @@ namespace QuareTix.PV.Main.WorkflowManager
             this.btnClusters.ShowOutline = false;
             this.btnClusters.TabStop = false;
             this.btnClusters.Tag = "Clusters";
-            this.toolTip.SetToolTip(this.btnClusters, resources.GetString("OcpE9RJBfod.ToolTip"));
+            this.toolTip.SetToolTip(this.btnClusters, resources.GetString("btnClusters.ToolTip"));
             this.btnClusters.UseOsThemes = Infragistics.Win.DefaultableBoolean.False;
             this.btnClusters.Click += new System.EventHandler(this.OnStepButtonClick);
             // 
@@ -793,8 +793,8 @@ namespace QuareTix.PV.Main.WorkflowManager
             appearance35.ForceApplyResources = "";
             this.btnVariant.HotTrackAppearance = appearance35;
             this.btnVariant.ImageSize = new System.Drawing.Size(41, 41);
-            resources.ApplyResources(this.btnVariant, "olqE9b3u2Gx");
-            this.btnVariant.Name = "olqE9b3u2Gx";
+            resources.ApplyResources(this.btnVariant, "btnVariant");
+            this.btnVariant.Name = "btnVariant";
             appearance36.BorderColor = System.Drawing.Color.Transparent;
             appearance36.Image = ((object)(resources.GetObject("appearance36.Image")));
             resources.ApplyResources(appearance36.FontData, "appearance36.FontData");
@@ -805,7 +805,7 @@ namespace QuareTix.PV.Main.WorkflowManager
             this.btnVariant.ShowOutline = false;
             this.btnVariant.TabStop = false;
             this.btnVariant.Tag = "Variant";
-            this.toolTip.SetToolTip(this.btnVariant, resources.GetString("olqE9b3u2Gx.ToolTip"));
+            this.toolTip.SetToolTip(this.btnVariant, resources.GetString("btnVariant.ToolTip"));
             this.btnVariant.UseOsThemes = Infragistics.Win.DefaultableBoolean.False;
             this.btnVariant.Click += new System.EventHandler(this.OnStepButtonClick);
             // 
@@ -829,8 +829,8 @@ namespace QuareTix.PV.Main.WorkflowManager
             appearance38.ForceApplyResources = "";
             this.btnWelcome.HotTrackAppearance = appearance38;
             this.btnWelcome.ImageSize = new System.Drawing.Size(41, 41);
-            resources.ApplyResources(this.btnWelcome, "MVaE9v7ZpXd");
-            this.btnWelcome.Name = "MVaE9v7ZpXd";
+            resources.ApplyResources(this.btnWelcome, "btnWelcome");
+            this.btnWelcome.Name = "btnWelcome";
             appearance39.BorderColor = System.Drawing.Color.Transparent;
             appearance39.Image = ((object)(resources.GetObject("appearance39.Image")));
             resources.ApplyResources(appearance39.FontData, "appearance39.FontData");
@@ -841,7 +841,7 @@ namespace QuareTix.PV.Main.WorkflowManager
             this.btnWelcome.ShowOutline = false;
             this.btnWelcome.TabStop = false;
             this.btnWelcome.Tag = "Welcome";
-            this.toolTip.SetToolTip(this.btnWelcome, resources.GetString("MVaE9v7ZpXd.ToolTip"));
+            this.toolTip.SetToolTip(this.btnWelcome, resources.GetString("btnWelcome.ToolTip"));
             this.btnWelcome.UseOsThemes = Infragistics.Win.DefaultableBoolean.False;
             this.btnWelcome.Click += new System.EventHandler(this.OnStepButtonClick);
             // 
@@ -866,8 +866,8 @@ namespace QuareTix.PV.Main.WorkflowManager
             appearance41.ForceApplyResources = "";
             this.btnSystemType.HotTrackAppearance = appearance41;
             this.btnSystemType.ImageSize = new System.Drawing.Size(41, 41);
-            resources.ApplyResources(this.btnSystemType, "R6rE9mUN1Zg");
-            this.btnSystemType.Name = "R6rE9mUN1Zg";
+            resources.ApplyResources(this.btnSystemType, "btnSystemType");
+            this.btnSystemType.Name = "btnSystemType";
             appearance42.BorderColor = System.Drawing.Color.Transparent;
             appearance42.Image = ((object)(resources.GetObject("appearance42.Image")));
             resources.ApplyResources(appearance42.FontData, "appearance42.FontData");
@@ -878,7 +878,7 @@ namespace QuareTix.PV.Main.WorkflowManager
             this.btnSystemType.ShowOutline = false;
             this.btnSystemType.TabStop = false;
             this.btnSystemType.Tag = "ProductClassification";
-            this.toolTip.SetToolTip(this.btnSystemType, resources.GetString("R6rE9mUN1Zg.ToolTip"));
+            this.toolTip.SetToolTip(this.btnSystemType, resources.GetString("btnSystemType.ToolTip"));
             this.btnSystemType.UseOsThemes = Infragistics.Win.DefaultableBoolean.False;
             this.btnSystemType.Click += new System.EventHandler(this.OnStepButtonClick);
             // 
@@ -902,8 +902,8 @@ namespace QuareTix.PV.Main.WorkflowManager
             appearance44.ForceApplyResources = "";
             this.btnCircuitPlan.HotTrackAppearance = appearance44;
             this.btnCircuitPlan.ImageSize = new System.Drawing.Size(41, 41);
-            resources.ApplyResources(this.btnCircuitPlan, "pWBE9Y46YKr");
-            this.btnCircuitPlan.Name = "pWBE9Y46YKr";
+            resources.ApplyResources(this.btnCircuitPlan, "btnCircuitPlan");
+            this.btnCircuitPlan.Name = "btnCircuitPlan";
             appearance45.BorderColor = System.Drawing.Color.Transparent;
             appearance45.Image = ((object)(resources.GetObject("appearance45.Image")));
             resources.ApplyResources(appearance45.FontData, "appearance45.FontData");
@@ -914,7 +914,7 @@ namespace QuareTix.PV.Main.WorkflowManager
             this.btnCircuitPlan.ShowOutline = false;
             this.btnCircuitPlan.TabStop = false;
             this.btnCircuitPlan.Tag = "Circuit Plan";
-            this.toolTip.SetToolTip(this.btnCircuitPlan, resources.GetString("pWBE9Y46YKr.ToolTip"));
+            this.toolTip.SetToolTip(this.btnCircuitPlan, resources.GetString("btnCircuitPlan.ToolTip"));
             this.btnCircuitPlan.UseOsThemes = Infragistics.Win.DefaultableBoolean.False;
             this.btnCircuitPlan.Click += new System.EventHandler(this.OnStepButtonClick);
             // 
@@ -937,8 +937,8 @@ namespace QuareTix.PV.Main.WorkflowManager
             appearance47.ForceApplyResources = "";
             this.btnBatterySystem.HotTrackAppearance = appearance47;
             this.btnBatterySystem.ImageSize = new System.Drawing.Size(41, 41);
-            resources.ApplyResources(this.btnBatterySystem, "XGiE94G5bNP");
-            this.btnBatterySystem.Name = "XGiE94G5bNP";
+            resources.ApplyResources(this.btnBatterySystem, "btnBatterySystem");
+            this.btnBatterySystem.Name = "btnBatterySystem";
             appearance48.BorderColor = System.Drawing.Color.Transparent;
             resources.ApplyResources(appearance48.FontData, "appearance48.FontData");
             resources.ApplyResources(appearance48, "appearance48");
@@ -948,7 +948,7 @@ namespace QuareTix.PV.Main.WorkflowManager
             this.btnBatterySystem.ShowOutline = false;
             this.btnBatterySystem.TabStop = false;
             this.btnBatterySystem.Tag = "BatterySystem";
-            this.toolTip.SetToolTip(this.btnBatterySystem, resources.GetString("XGiE94G5bNP.ToolTip"));
+            this.toolTip.SetToolTip(this.btnBatterySystem, resources.GetString("btnBatterySystem.ToolTip"));
             this.btnBatterySystem.UseOsThemes = Infragistics.Win.DefaultableBoolean.False;
             this.btnBatterySystem.Click += new System.EventHandler(this.OnStepButtonClick);
             // 
@@ -972,8 +972,8 @@ namespace QuareTix.PV.Main.WorkflowManager
             appearance50.ForceApplyResources = "";
             this.btnDesign3D.HotTrackAppearance = appearance50;
             this.btnDesign3D.ImageSize = new System.Drawing.Size(41, 41);
-            resources.ApplyResources(this.btnDesign3D, "l4CE92qLlQL");
-            this.btnDesign3D.Name = "l4CE92qLlQL";
+            resources.ApplyResources(this.btnDesign3D, "btnDesign3D");
+            this.btnDesign3D.Name = "btnDesign3D";
             appearance51.BorderColor = System.Drawing.Color.Transparent;
             appearance51.Image = ((object)(resources.GetObject("appearance51.Image")));
             resources.ApplyResources(appearance51.FontData, "appearance51.FontData");
@@ -984,7 +984,7 @@ namespace QuareTix.PV.Main.WorkflowManager
             this.btnDesign3D.ShowOutline = false;
             this.btnDesign3D.TabStop = false;
             this.btnDesign3D.Tag = "Dimension";
-            this.toolTip.SetToolTip(this.btnDesign3D, resources.GetString("l4CE92qLlQL.ToolTip"));
+            this.toolTip.SetToolTip(this.btnDesign3D, resources.GetString("btnDesign3D.ToolTip"));
             this.btnDesign3D.UseOsThemes = Infragistics.Win.DefaultableBoolean.False;
             this.btnDesign3D.Click += new System.EventHandler(this.OnStepButtonClick);
             // 
@@ -1008,8 +1008,8 @@ namespace QuareTix.PV.Main.WorkflowManager
             appearance53.ForceApplyResources = "";
             this.btnPresentation.HotTrackAppearance = appearance53;
             this.btnPresentation.ImageSize = new System.Drawing.Size(41, 41);
-            resources.ApplyResources(this.btnPresentation, "NrJE90WlBd5");
-            this.btnPresentation.Name = "NrJE90WlBd5";
+            resources.ApplyResources(this.btnPresentation, "btnPresentation");
+            this.btnPresentation.Name = "btnPresentation";
             appearance54.BorderColor = System.Drawing.Color.Transparent;
             appearance54.Image = ((object)(resources.GetObject("appearance54.Image")));
             resources.ApplyResources(appearance54.FontData, "appearance54.FontData");
@@ -1025,8 +1025,8 @@ namespace QuareTix.PV.Main.WorkflowManager
             // 
             // pbCompanyLogo
             // 
-            resources.ApplyResources(this.pbCompanyLogo, "Yq3E9FVKbTa");
-            this.pbCompanyLogo.Name = "Yq3E9FVKbTa";
+            resources.ApplyResources(this.pbCompanyLogo, "pbCompanyLogo");
+            this.pbCompanyLogo.Name = "pbCompanyLogo";
             this.pbCompanyLogo.TabStop = false;
             // 
             // UcBtnPanel
