@@ -727,8 +727,8 @@ namespace QuareTix.PV.Main.Pages.Tests
             {
                 form.Controls.Add(step);
                 form.Show();
-                var autonomy = (Infragistics.Win.UltraWinEditors.UltraNumericEditor)step.Controls.Find("epJQsXSfPo0", true).Single();
-                var period = (ComboBox)step.Controls.Find("jQAQs6pJxcu", true).Single();
+                var autonomy = (Infragistics.Win.UltraWinEditors.UltraNumericEditor)step.Controls.Find("numAutonomyTime", true).Single();
+                var period = (ComboBox)step.Controls.Find("cmbDesignPeriod", true).Single();
                 Assert.Equal(3.0, autonomy.Value);
                 Assert.Equal(4, period.SelectedIndex);
 
@@ -804,7 +804,7 @@ namespace QuareTix.PV.Main.Pages.Tests
                 timer.Start();
 
                 // "Batterien auswählen"
-                ((Button)step.Controls.Find("aTIQs9LMBLA", true).Single()).PerformClick();
+                ((Button)step.Controls.Find("btnSelectBatteries", true).Single()).PerformClick();
             }
             // The product table's check box column (DBProductPresenter) comes first.
             Assert.Equal("SelectionDS", columns[0]);

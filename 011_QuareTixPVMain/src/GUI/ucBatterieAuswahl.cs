@@ -303,11 +303,11 @@ namespace QuareTix.PV.Main.GUI
             this.panelTitle.SuspendLayout();
             this.SuspendLayout();
 
-            resources.ApplyResources(this.tableLayoutPanelMain, "NPCQsEaskkM");
+            resources.ApplyResources(this.tableLayoutPanelMain, "tableLayoutPanelMain");
             this.tableLayoutPanelMain.Controls.Add(this.panelSettings, 0, 1);
             this.tableLayoutPanelMain.Controls.Add(this.panelTitle, 0, 0);
             this.tableLayoutPanelMain.Controls.Add(this.panelClusterList, 0, 2);
-            this.tableLayoutPanelMain.Name = "NPCQsEaskkM";
+            this.tableLayoutPanelMain.Name = "tableLayoutPanelMain";
             this.panelSettings.Controls.Add(this.labelSettings1);
             this.panelSettings.Controls.Add(this.labelSettings2);
             this.panelSettings.Controls.Add(this.numAutonomyTime);
@@ -317,56 +317,56 @@ namespace QuareTix.PV.Main.GUI
             this.panelSettings.Controls.Add(this.cmbDesignPeriod);
             this.panelSettings.Controls.Add(this.labelSettings3);
             this.panelSettings.Controls.Add(this.labelSettings4);
-            resources.ApplyResources(this.panelSettings, "qRGQsswTABV");
-            this.panelSettings.Name = "qRGQsswTABV";
+            resources.ApplyResources(this.panelSettings, "panelSettings");
+            this.panelSettings.Name = "panelSettings";
 
-            resources.ApplyResources(this.labelSettings1, "igQQscIAmJ3");
-            this.labelSettings1.Name = "igQQscIAmJ3";
+            resources.ApplyResources(this.labelSettings1, "labelSettings1");
+            this.labelSettings1.Name = "labelSettings1";
 
-            resources.ApplyResources(this.labelSettings2, "ebcQseAAiCL");
-            this.labelSettings2.Name = "ebcQseAAiCL";
+            resources.ApplyResources(this.labelSettings2, "labelSettings2");
+            this.labelSettings2.Name = "labelSettings2";
 
-            resources.ApplyResources(this.numAutonomyTime, "epJQsXSfPo0");
+            resources.ApplyResources(this.numAutonomyTime, "numAutonomyTime");
             this.numAutonomyTime.MaskInput = "nn:nn";
             this.numAutonomyTime.MaxValue = ((object)(100d));
             this.numAutonomyTime.MinValue = ((object)(0.5d));
-            this.numAutonomyTime.Name = "epJQsXSfPo0";
+            this.numAutonomyTime.Name = "numAutonomyTime";
             this.numAutonomyTime.NumericType = Infragistics.Win.UltraWinEditors.NumericType.Double;
             this.numAutonomyTime.PromptChar = ' ';
             this.numAutonomyTime.ValidationError += new Infragistics.Win.UltraWinEditors.UltraNumericEditorBase.ValidationErrorEventHandler(this.numAutonomyTime_ValidationError);
 
-            resources.ApplyResources(this.labelSelectedBatteries, "a99QsCD3Hr9");
-            this.labelSelectedBatteries.Name = "a99QsCD3Hr9";
+            resources.ApplyResources(this.labelSelectedBatteries, "labelSelectedBatteries");
+            this.labelSelectedBatteries.Name = "labelSelectedBatteries";
 
             this.btnDetermineConfig.Image = Images.batterie;
-            resources.ApplyResources(this.btnDetermineConfig, "aK6Qs8iUHqM");
-            this.btnDetermineConfig.Name = "aK6Qs8iUHqM";
+            resources.ApplyResources(this.btnDetermineConfig, "btnDetermineConfig");
+            this.btnDetermineConfig.Name = "btnDetermineConfig";
             this.btnDetermineConfig.UseVisualStyleBackColor = true;
             this.btnDetermineConfig.Click += new EventHandler(this.btnDetermineConfig_Click);
 
-            resources.ApplyResources(this.btnSelectBatteries, "aTIQs9LMBLA");
-            this.btnSelectBatteries.Name = "aTIQs9LMBLA";
+            resources.ApplyResources(this.btnSelectBatteries, "btnSelectBatteries");
+            this.btnSelectBatteries.Name = "btnSelectBatteries";
             this.btnSelectBatteries.UseVisualStyleBackColor = true;
             this.btnSelectBatteries.Click += new EventHandler(this.btnSelectBatteries_Click);
 
             this.cmbDesignPeriod.FormattingEnabled = true;
-            resources.ApplyResources(this.cmbDesignPeriod, "jQAQs6pJxcu");
-            this.cmbDesignPeriod.Name = "jQAQs6pJxcu";
+            resources.ApplyResources(this.cmbDesignPeriod, "cmbDesignPeriod");
+            this.cmbDesignPeriod.Name = "cmbDesignPeriod";
 
-            resources.ApplyResources(this.labelSettings3, "JZKQsyqYfcC");
-            this.labelSettings3.Name = "JZKQsyqYfcC";
+            resources.ApplyResources(this.labelSettings3, "labelSettings3");
+            this.labelSettings3.Name = "labelSettings3";
 
-            resources.ApplyResources(this.labelSettings4, "lqlQsiLiQp5");
-            this.labelSettings4.Name = "lqlQsiLiQp5";
+            resources.ApplyResources(this.labelSettings4, "labelSettings4");
+            this.labelSettings4.Name = "labelSettings4";
             this.panelTitle.Controls.Add(this.labelTitle);
-            resources.ApplyResources(this.panelTitle, "JZ4QsOVqcCf");
-            this.panelTitle.Name = "JZ4QsOVqcCf";
+            resources.ApplyResources(this.panelTitle, "panelTitle");
+            this.panelTitle.Name = "panelTitle";
 
-            resources.ApplyResources(this.labelTitle, "vcZQso75nNa");
-            this.labelTitle.Name = "vcZQso75nNa";
+            resources.ApplyResources(this.labelTitle, "labelTitle");
+            this.labelTitle.Name = "labelTitle";
 
-            resources.ApplyResources(this.panelClusterList, "WIdQswygwvR");
-            this.panelClusterList.Name = "WIdQswygwvR";
+            resources.ApplyResources(this.panelClusterList, "panelClusterList");
+            this.panelClusterList.Name = "panelClusterList";
 
             resources.ApplyResources(this, "$this");
             this.AutoScaleMode = AutoScaleMode.Font;
