@@ -77,60 +77,60 @@ namespace QuareTix.PV.Main.GUI
             this.tableLayoutPanel1.SetColumnSpan(this.comboBox1, 2);
             this.comboBox1.DisplayMember = "Eh5zzuXGnO";
             this.comboBox1.FormattingEnabled = true;
-            this.comboBox1.Name = "Eh5zzuXGnO";
+            this.comboBox1.Name = "comboBox1";
             this.comboBox1.ValueMember = "LocalizedTitel";
             this.comboBox1.SelectedIndexChanged += new System.EventHandler(this.comboBox1_SelectedIndexChanged);
             // 
             // label6
             // 
             resources.ApplyResources(this.label6, "label6");
-            this.label6.Name = "CSsz48Fvp2";
+            this.label6.Name = "label6";
             // 
             // unitBox
             // 
-            resources.ApplyResources(this.unitBox, "xJQzYurhqW");
+            resources.ApplyResources(this.unitBox, "unitBox");
             this.tableLayoutPanel1.SetColumnSpan(this.unitBox, 2);
             this.unitBox.DisplayMember = "xJQzYurhqW";
             this.unitBox.FormattingEnabled = true;
-            this.unitBox.Name = "xJQzYurhqW";
+            this.unitBox.Name = "unitBox";
             this.unitBox.ValueMember = "xJQzYurhqW";
             // 
             // label3
             // 
             resources.ApplyResources(this.label3, "label3");
             this.tableLayoutPanel1.SetColumnSpan(this.label3, 3);
-            this.label3.Name = "winzj3AZrR";
+            this.label3.Name = "label3";
             // 
             // label5
             // 
             resources.ApplyResources(this.label5, "label5");
-            this.label5.Name = "imCzvp8HJt";
+            this.label5.Name = "label5";
             // 
             // countryBox
             // 
-            resources.ApplyResources(this.countryBox, "ar2zmBh0aH");
+            resources.ApplyResources(this.countryBox, "countryBox");
             this.tableLayoutPanel1.SetColumnSpan(this.countryBox, 2);
             this.countryBox.DisplayMember = "ar2zmBh0aH";
             this.countryBox.FormattingEnabled = true;
-            this.countryBox.Name = "ar2zmBh0aH";
+            this.countryBox.Name = "countryBox";
             // 
             // label7
             // 
             resources.ApplyResources(this.label7, "label7");
-            this.label7.Name = "RPOzb2SwPj";
+            this.label7.Name = "label7";
             // 
             // textBox1
             // 
-            resources.ApplyResources(this.textBox1, "lQRz2So8Uk");
-            this.textBox1.Name = "lQRz2So8Uk";
+            resources.ApplyResources(this.textBox1, "textBox1");
+            this.textBox1.Name = "textBox1";
             this.textBox1.ReadOnly = true;
             this.textBox1.TabStop = false;
             this.textBox1.Tag = "";
             // 
             // meteoSynBtn
             // 
-            resources.ApplyResources(this.meteoSynBtn, "d8jz0UoLGu");
-            this.meteoSynBtn.Name = "d8jz0UoLGu";
+            resources.ApplyResources(this.meteoSynBtn, "meteoSynBtn");
+            this.meteoSynBtn.Name = "meteoSynBtn";
             this.meteoSynBtn.UseVisualStyleBackColor = true;
             this.meteoSynBtn.Click += new System.EventHandler(this.meteoSynBtn_Click);
             // 
@@ -138,19 +138,19 @@ namespace QuareTix.PV.Main.GUI
             // 
             resources.ApplyResources(this.label18, "label18");
             this.tableLayoutPanel1.SetColumnSpan(this.label18, 3);
-            this.label18.Name = "sgGzT506sM";
+            this.label18.Name = "label18";
             // 
             // label20
             // 
             resources.ApplyResources(this.label20, "label20");
-            this.label20.Name = "cMwzRQHe3c";
+            this.label20.Name = "label20";
             // 
             // projectTemplateText
             // 
             this.projectTemplateText.BorderStyle = System.Windows.Forms.BorderStyle.None;
             this.tableLayoutPanel1.SetColumnSpan(this.projectTemplateText, 2);
-            resources.ApplyResources(this.projectTemplateText, "mUNQVVPYFO6");
-            this.projectTemplateText.Name = "mUNQVVPYFO6";
+            resources.ApplyResources(this.projectTemplateText, "projectTemplateText");
+            this.projectTemplateText.Name = "projectTemplateText";
             this.projectTemplateText.ReadOnly = true;
             this.projectTemplateText.TabStop = false;
             // 
