@@ -1387,8 +1387,8 @@ Module Chain_algorithms
                 If mynewrows.Length > 0 Then
                     For n = 0 To mynewrows.Length - 1
                         If Not IsDBNull(mynewrows(n).Item(4)) Then
-                            latit = 0.01745329 * CSng((mynewrows(n).Item("lat")))
-                            longit = 0.01745329 * CSng((mynewrows(n).Item("lon")))
+                            latit = DGTORD * CSng((mynewrows(n).Item("lat")))
+                            longit = DGTORD * CSng((mynewrows(n).Item("lon")))
                             longit_sin = System.Math.Sin(longit) : longit_cos = System.Math.Cos(longit)
                             llat_sin = System.Math.Sin(lonrad) : llat_cos = System.Math.Cos(lonrad)
                             latit_sin = System.Math.Sin(latit) : latit_cos = System.Math.Cos(latit)
@@ -1623,8 +1623,8 @@ Module Chain_algorithms
                 If mynewrows.Length > 0 Then
                     For n = 0 To mynewrows.Length - 1
                         If Not IsDBNull(mynewrows(n).Item(4)) Then
-                            latit = 0.01745329 * CSng((mynewrows(n).Item("lat")))
-                            longit = 0.01745329 * CSng((mynewrows(n).Item("lon")))
+                            latit = DGTORD * CSng((mynewrows(n).Item("lat")))
+                            longit = DGTORD * CSng((mynewrows(n).Item("lon")))
                             longit_sin = System.Math.Sin(longit) : longit_cos = System.Math.Cos(longit)
                             llat_sin = System.Math.Sin(lonrad) : llat_cos = System.Math.Cos(lonrad)
                             latit_sin = System.Math.Sin(latit) : latit_cos = System.Math.Cos(latit)

@@ -410,8 +410,8 @@ Foundstations:
                     ' Column 4 is tested by position, not by name, so the column order of the
                     ' table matters here.
                     If Not (IsDBNull(foundrows(index).Item(4))) Then
-                        lat1 = 0.01745329 * CSng(foundrows(index)("lat"))
-                        lon1 = 0.01745329 * CSng(foundrows(index)("lon"))
+                        lat1 = DGTORD * CSng(foundrows(index)("lat"))
+                        lon1 = DGTORD * CSng(foundrows(index)("lon"))
                         sinlon1 = Math.Sin(lon1)
                         coslon1 = Math.Cos(lon1)
                         sinlonrad = Math.Sin(lonrad)
@@ -572,8 +572,8 @@ VK25:
                 Do Until index = foundrows.Length - 1
                     index = index + 1
                     If Not (IsDBNull(foundrows(index).Item(4))) Then
-                        lat1 = 0.01745329 * CSng(foundrows(index)("lat"))
-                        lon1 = 0.01745329 * CSng(foundrows(index)("lon"))
+                        lat1 = DGTORD * CSng(foundrows(index)("lat"))
+                        lon1 = DGTORD * CSng(foundrows(index)("lon"))
                         sinlon1 = Math.Sin(lon1)
                         coslon1 = Math.Cos(lon1)
                         sinlonrad = Math.Sin(lonrad)

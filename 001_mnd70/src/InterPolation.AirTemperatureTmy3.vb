@@ -500,8 +500,8 @@ o7:
                         ' Angles are in radians. The chord between both points on the unit sphere
                         ' gives the central angle as 2*asin(chord/2), and 6378 turns that angle
                         ' into a ground distance.
-                        erdradmittel = 0.01745329 * CSng(drs(ii).Item("lat"))
-                        L_r = 0.01745329 * CSng(drs(ii).Item("lon"))
+                        erdradmittel = DGTORD * CSng(drs(ii).Item("lat"))
+                        L_r = DGTORD * CSng(drs(ii).Item("lon"))
                         x1 = Math.Sin(L_r)
                         ja = Math.Cos(L_r)
                         dr1 = Math.Sin(lonrad)

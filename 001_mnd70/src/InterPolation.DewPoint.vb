@@ -304,9 +304,9 @@ jump:
                     If Not IsDBNull(ddo(coco)(4)) Then
 
                         ' Degrees to radians.
-                        LatRad2 = 0.01745329 * CSng(ddo(coco)("lat"))
+                        LatRad2 = DGTORD * CSng(ddo(coco)("lat"))
 
-                        LonRad2 = 0.01745329 * CSng(ddo(coco)("lon"))
+                        LonRad2 = DGTORD * CSng(ddo(coco)("lon"))
 
                         sinLon2 = System.Math.Sin(LonRad2)
                         cosLon2 = System.Math.Cos(LonRad2)

@@ -306,8 +306,8 @@ LabStfound:
             If (Rows2.Length > 0) Then
                 For k = 0 To Rows2.Length - 1
                     If (Not IsDBNull(Rows2(k).Item(4))) Then ' check that we have not a null value here to avoid exception
-                        lat1 = CSng(0.01745329 * CSng(Rows2(k).Item("lat"))) ' --> Rad
-                        lon1 = CSng(0.01745329 * CSng(Rows2(k).Item("lon"))) ' --> Rad
+                        lat1 = CSng(DGTORD * CSng(Rows2(k).Item("lat"))) ' --> Rad
+                        lon1 = CSng(DGTORD * CSng(Rows2(k).Item("lon"))) ' --> Rad
                         Dim sinlon As Single = Sin(lon1)
                         Dim coslon As Single = Cos(lon1)
                         Dim sinlonrad As Single = Sin(lonrad)

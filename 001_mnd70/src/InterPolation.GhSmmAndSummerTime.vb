@@ -103,8 +103,8 @@ Partial Module InterPolation
                     For ii As Int16 = 0 To rows.Length - 1
                         If Not IsDBNull(rows(ii).Item(4)) Then
 
-                            xq = 0.01745329 * CSng(rows(ii)("lat"))
-                            xs = 0.01745329 * CSng(rows(ii)("lon"))
+                            xq = DGTORD * CSng(rows(ii)("lat"))
+                            xs = DGTORD * CSng(rows(ii)("lon"))
                             da = Sin(xs)
                             d = Cos(xs)
                             dis = Sin(lonrad)

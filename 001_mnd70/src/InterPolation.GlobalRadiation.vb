@@ -262,9 +262,9 @@ Partial Module InterPolation
                         Continue Do
                     End If
 
-                    ' 0.01745329 converts degrees to radians.
-                    LatI = CType(0.01745329 * CType(FoundRec(Lnber)("lat"), Single), Single)
-                    LonI = CType(0.01745329 * CType(FoundRec(Lnber)("lon"), Single), Single)
+                    ' DGTORD converts degrees to radians.
+                    LatI = CType(DGTORD * CType(FoundRec(Lnber)("lat"), Single), Single)
+                    LonI = CType(DGTORD * CType(FoundRec(Lnber)("lon"), Single), Single)
                     mlat = CType(Sin(LonI), Single)
                     mlon = CType(Cos(LonI), Single)
                     NearestAlfa = CType(Sin(lonrad), Single)
@@ -436,8 +436,8 @@ Partial Module InterPolation
                     If IsDBNull(FoundRec(Lnber)(4)) Then
                         Continue Do
                     Else
-                        LatI = CType(0.01745329 * CType(FoundRec(Lnber)("lat"), Single), Single)
-                        LonI = CType(0.01745329 * CType(FoundRec(Lnber)("lon"), Single), Single)
+                        LatI = CType(DGTORD * CType(FoundRec(Lnber)("lat"), Single), Single)
+                        LonI = CType(DGTORD * CType(FoundRec(Lnber)("lon"), Single), Single)
                         mlat = CType(Sin(LonI), Single)
                         mlon = CType(Cos(LonI), Single)
                         NearestAlfa = CType(Sin(lonrad), Single)

@@ -261,8 +261,8 @@ Partial Module InterPolation
                     If Not IsDBNull(datalist(jmax).Item(4)) Then
 
                         '*** calculation of distance between site of X and the other sites
-                        dlat = CSng(0.01745329 * CSng(datalist(jmax).Item("lat")))
-                        dlon = CSng(0.01745329 * CSng(datalist(jmax).Item("lon")))
+                        dlat = CSng(DGTORD * CSng(datalist(jmax).Item("lat")))
+                        dlon = CSng(DGTORD * CSng(datalist(jmax).Item("lon")))
                         slon = System.Math.Sin(dlon)
                         clon = System.Math.Cos(dlon)
                         slat = System.Math.Sin(lonrad)

@@ -687,11 +687,11 @@ Partial Module InterPolation
                                 End If
                             End If
                             If has_dd Then
-                                ' Wind is split into east and north components (0.01745329 is
+                                ' Wind is split into east and north components (DGTORD is
                                 ' pi/180). Averaging components keeps 350 and 10 degrees from
                                 ' averaging to 180. Example: ff 2 at 90 degrees gives E 2, N 0.
-                                FFE(dofy, hi) = ff(dofy, hi) * Sin(dd(dofy, hi) * 0.01745329)
-                                FFN(dofy, hi) = ff(dofy, hi) * Cos(dd(dofy, hi) * 0.01745329)
+                                FFE(dofy, hi) = ff(dofy, hi) * Sin(dd(dofy, hi) * DGTORD)
+                                FFN(dofy, hi) = ff(dofy, hi) * Cos(dd(dofy, hi) * DGTORD)
                                 If ff(dofy, hi) > -100 And dd(dofy, hi) > -100 Then
                                     ffei(m) += FFE(dofy, hi)
                                     ffni(m) += FFN(dofy, hi)

@@ -259,9 +259,9 @@ joeran:
                 For i2 = 0 To RowsFound.Length - 1
                     rrget = -999
                     If Not IsDBNull(RowsFound(i2).Item(4)) Then
-                        ' 0.01745329 is pi / 180, converting degrees to radians.
-                        distance = 0.01745329 * CSng(RowsFound(i2)("lat"))
-                        latrstat1 = 0.01745329 * CSng(RowsFound(i2)("lon"))
+                        ' DGTORD is pi / 180, converting degrees to radians.
+                        distance = DGTORD * CSng(RowsFound(i2)("lat"))
+                        latrstat1 = DGTORD * CSng(RowsFound(i2)("lon"))
                         sinlatstat1 = Sin(latrstat1)
                         coslatstat1 = Cos(latrstat1)
                         sinlon = Sin(lonrad)

@@ -255,8 +255,8 @@ EvaluateStations:
 					If IsDBNull(rows(rowIndex)(4)) Then Continue While
 					' convert to radians, then calculate distance between
 					' station and current observation location
-					stLatRad = 0.01745329 * CSng(rows(rowIndex)("lat"))
-					stLonRad = 0.01745329 * CSng(rows(rowIndex)("lon"))
+					stLatRad = DGTORD * CSng(rows(rowIndex)("lat"))
+					stLonRad = DGTORD * CSng(rows(rowIndex)("lon"))
 					sinStLon = System.Math.Sin(stLonRad)
 					cosStLon = System.Math.Cos(stLonRad)
 					sinLon = System.Math.Sin(lonrad)

@@ -141,9 +141,9 @@ Partial Module InterPolation
                             ' Months flagged below -900 in either direction or speed are left out
                             ' of the vector sums, and the yearly entry is set to -999.
                             If (dDi2(cx, iii) > -900.0! And FFi2(cx, iii) > -900.0! And dDi2(12, iii) <> -999.0!) = True Then
-                                ' 0.01745329 is pi/180 and converts degrees to radians.
-                                j += FFi2(cx, iii) * Cos(dDi2(cx, iii) * 0.01745329)
-                                i += FFi2(cx, iii) * Sin(dDi2(cx, iii) * 0.01745329)
+                                ' DGTORD is pi/180 and converts degrees to radians.
+                                j += FFi2(cx, iii) * Cos(dDi2(cx, iii) * DGTORD)
+                                i += FFi2(cx, iii) * Sin(dDi2(cx, iii) * DGTORD)
                             Else
                                 dDi2(12, iii) = -999.0!
                             End If
@@ -356,8 +356,8 @@ Partial Module InterPolation
                             dDi2(cx, iii) = myReader("dd" & sachtext)
                             If dDi2(12, iii) <> -999.0! Then dDi2(12, iii) += dDi2(cx, iii)
                             If (dDi2(cx, iii) > -900.0! And FFi2(cx, iii) > -900.0! And dDi2(12, iii) <> -999.0!) = True Then
-                                j += FFi2(cx, iii) * Cos(dDi2(cx, iii) * 0.01745329)
-                                i += FFi2(cx, iii) * Sin(dDi2(cx, iii) * 0.01745329)
+                                j += FFi2(cx, iii) * Cos(dDi2(cx, iii) * DGTORD)
+                                i += FFi2(cx, iii) * Sin(dDi2(cx, iii) * DGTORD)
                             Else
                                 dDi2(12, iii) = -999.0!
                             End If

@@ -352,8 +352,8 @@ Partial Module InterPolation
                     ' The null test reads the fifth column by position, so it depends on the
                     ' column order of the sunshine table.
                     If Not IsDBNull(myobjDAll1(irec).Item(4)) Then
-                        latrate = 0.01745329 * CSng(myobjDAll1(irec)("lat"))
-                        longrate = 0.01745329 * CSng(myobjDAll1(irec)("lon"))
+                        latrate = DGTORD * CSng(myobjDAll1(irec)("lat"))
+                        longrate = DGTORD * CSng(myobjDAll1(irec)("lon"))
                         sinlongst = Math.Sin(longrate)
                         coslongst = Math.Cos(longrate)
                         sinlongsd = Math.Sin(lonrad)

@@ -197,7 +197,7 @@ nlayer:
                 Do Until (k = d.Length - 1)
                     k = k + 1
                     If IsDBNull(d(k).Item(4)) = False Then
-                        btds = 0.01745329 * CSng(d(k).Item("lat")) : btde = 0.01745329 * CSng(d(k).Item("lon"))
+                        btds = DGTORD * CSng(d(k).Item("lat")) : btde = DGTORD * CSng(d(k).Item("lon"))
                         s1 = Math.Sin(btde) : s0 = Math.Cos(btde)
                         s2 = Math.Sin(btds) : s3 = Math.Cos(btds)
                         Q = Math.Sin(latrad) : Q0 = Math.Cos(latrad)

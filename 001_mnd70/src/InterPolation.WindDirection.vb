@@ -229,8 +229,8 @@ Partial Module InterPolation
             Do
                 i = i + 1
                 If IsDBNull(foundRows(i).Item(4)) = True Then var = -999 : GoTo 31
-                dd0 = 0.01745329 * CSng(foundRows(i).Item("lat"))
-                dd1 = 0.01745329 * CSng(foundRows(i).Item("lon"))
+                dd0 = DGTORD * CSng(foundRows(i).Item("lat"))
+                dd1 = DGTORD * CSng(foundRows(i).Item("lon"))
                 d1 = Sin(dd1)
                 e1 = Cos(dd1)
                 d2 = Sin(lonrad)
@@ -373,8 +373,8 @@ Partial Module InterPolation
                 dim0 = vcount
                 ' Directions are summed as vectors weighted by ffi so that 350° and 10° average
                 ' near 0° rather than 180°.
-                If ddi(kpe) > -990 Then ddsum = ffi(kpe) * Cos(ddi(kpe) * 0.01745329) + ddsum
-                If ddi(kpe) > -990 Then ddy = ffi(kpe) * Sin(ddi(kpe) * 0.01745329) + ddy
+                If ddi(kpe) > -990 Then ddsum = ffi(kpe) * Cos(ddi(kpe) * DGTORD) + ddsum
+                If ddi(kpe) > -990 Then ddy = ffi(kpe) * Sin(ddi(kpe) * DGTORD) + ddy
             Next kpe
             If ffi(12) <= 0 Then
                 ddi(12) = CShort(ddi(12) / 12)
@@ -410,8 +410,8 @@ Partial Module InterPolation
                     var = -999
                 End If
                 ddi(kpe) = CShort(Round(var, 1))
-                If ddi(kpe) > -990 Then ddsum = ffi(kpe) * Cos(ddi(kpe) * 0.01745329) + ddsum
-                If ddi(kpe) > -990 Then ddy = ffi(kpe) * Sin(ddi(kpe) * 0.01745329) + ddy
+                If ddi(kpe) > -990 Then ddsum = ffi(kpe) * Cos(ddi(kpe) * DGTORD) + ddsum
+                If ddi(kpe) > -990 Then ddy = ffi(kpe) * Sin(ddi(kpe) * DGTORD) + ddy
                 kpe = kpe + 1
             Loop While kpe <= 11
             If ffi(12) <= 0 Then

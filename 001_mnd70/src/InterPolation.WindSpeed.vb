@@ -350,8 +350,8 @@ Apa3:
                         ' Rows with a null fifth column are passed over in the distance
                         ' calculation.
                         If Not IsDBNull(drows(II).Item(4)) Then
-                            latdiff = CSng(0.01745329 * CSng(drows(II)("lat")))
-                            lati = CSng(0.01745329 * CSng(drows(II)("lon")))
+                            latdiff = CSng(DGTORD * CSng(drows(II)("lat")))
+                            lati = CSng(DGTORD * CSng(drows(II)("lon")))
 
                             lambdarad = CSng(Math.Sin(lati))
                             funkl = CSng(Math.Cos(lati))

@@ -282,8 +282,8 @@ MND003:
                         ' Distance and speed are recomputed only for rows whose fifth column is
                         ' not null.
                         If IsDBNull(deZeile(anz).Item(4)) = False Then
-                            roi = 0.01745329 * CType(deZeile(anz)("lat"), System.Single)        'Breite des gewählten Ortes
-                            HandRho = 0.01745329 * CType(deZeile(anz)("lon"), System.Single)  'Länge des gewählten Ortes
+                            roi = DGTORD * CType(deZeile(anz)("lat"), System.Single)        'Breite des gewählten Ortes
+                            HandRho = DGTORD * CType(deZeile(anz)("lon"), System.Single)  'Länge des gewählten Ortes
                             sinlam = Sin(HandRho) : coslam = Cos(HandRho) : sinrho = Sin(lonrad) : cosrho = Cos(lonrad)
                             sinphie = Sin(roi) : cosphie = Cos(roi) : sinphi = Sin(latrad) : cosphi = Cos(latrad)
                             ' Treats site and station as unit vectors (cos lat·sin lon, cos

@@ -24,8 +24,8 @@ Partial Module InterPolation
     SIndex = SIndexProv
 
     ' Degrees to radians: 47 degrees gives about 0.8203.
-    latrad = latitude * 0.01745329
-    lonrad = longitude * 0.01745329
+    latrad = latitude * DGTORD
+    lonrad = longitude * DGTORD
     If STyp <> 1 Then SKuerzel = Microsoft.VisualBasic.Left(SName, 4)
 
     If NearCH(longitude, latitude) Then

@@ -911,14 +911,14 @@ Module OutPut
 
                 lon2 = myReader("lon")
             End While
-            ' 0.01745329 converts degrees to radians.
-            x1 = Math.Sin(lon2 * 0.01745329)
-            y1 = Math.Cos(lon2 * 0.01745329)
+            ' DGTORD converts degrees to radians.
+            x1 = Math.Sin(lon2 * DGTORD)
+            y1 = Math.Cos(lon2 * DGTORD)
             z1 = Math.Sin(lonrad)
             x2 = Math.Cos(lonrad)
 
-            y2 = Math.Sin(lat2 * 0.01745329)
-            z2 = Math.Cos(lat2 * 0.01745329)
+            y2 = Math.Sin(lat2 * DGTORD)
+            z2 = Math.Cos(lat2 * DGTORD)
             i = Math.Sin(latrad)
             k = Math.Cos(latrad)
 
@@ -1082,10 +1082,10 @@ Module OutPut
         ' bn = 3.5 + 4.57 × 2 = 12.64 and gk = 6.57 + 5.57 × 0.6 × 0.5 ≈ 8.24.
         If gh_quality_Ip < 2.0 Then
             bn_quality = 3.5
-            gk_quality = gh_quality_Ip + Math.Sin(FlNeigDeg * 0.01745329)
+            gk_quality = gh_quality_Ip + Math.Sin(FlNeigDeg * DGTORD)
         Else
             bn_quality = 3.5 + (gh_quality_Ip - 2.0) * 2.0
-            gk_quality = gh_quality_Ip + (gh_quality_Ip - 1.0) * 0.6 * Math.Sin(FlNeigDeg * 0.01745329)
+            gk_quality = gh_quality_Ip + (gh_quality_Ip - 1.0) * 0.6 * Math.Sin(FlNeigDeg * DGTORD)
         End If
         ' The caps apply after the formulas above.
         If (bn_quality > 25) Then bn_quality = 25.0

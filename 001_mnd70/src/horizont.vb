@@ -223,10 +223,10 @@ Module horizont
                 HorPt += 1
             Next
             For k = 0 To HorPt - 1
-                ' 0.01745329 is pi/180. From here on AzHor and HHor are in radians, which is what
+                ' DGTORD is pi/180. From here on AzHor and HHor are in radians, which is what
                 ' Hor_To_Azi and ZZ expect.
-                AzHor(k) = 0.01745329 * aueazi(k)
-                HHor(k) = 0.01745329 * auelev(k)
+                AzHor(k) = DGTORD * aueazi(k)
+                HHor(k) = DGTORD * auelev(k)
             Next
             FileClose(hili)
 

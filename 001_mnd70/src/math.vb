@@ -429,7 +429,7 @@ Module mnd_math
     ''' </summary>
     Function DegToRad(ByVal A As Single) As Single
         ' Convert angle from degree minute to radiant
-        DegToRad = 0.01745329 * ((A - Fix(A)) / 0.6 + Fix(A))
+        DegToRad = DGTORD * ((A - Fix(A)) / 0.6 + Fix(A))
     End Function
     ''' <summary>
     ''' Builds a 4-character key from the first 8 characters. It removes spaces, dots,
@@ -990,8 +990,8 @@ Module mnd_math
         ' 200 give 46.95108° and 7.43864°.
         latitude = a2 * 100.0 / 36.0
         longitude = a1 * 100.0 / 36.0
-        latrad = 0.01745329 * latitude
-        lonrad = 0.01745329 * longitude
+        latrad = DGTORD * latitude
+        lonrad = DGTORD * longitude
     End Sub
     ''' <summary>
     ''' Right-aligns to width Y with at most 8 spaces of padding, then turns the first comma
@@ -1139,8 +1139,8 @@ Module mnd_math
 
                 For hi = 0 To 23
                     ' calculate averages
-                    FFE(dofy, hi) = ff(dofy, hi) * System.Math.Sin(dd(dofy, hi) * 0.01745329) 'in m/s    sin of angle of street from north (1,0,-1)
-                    FFN(dofy, hi) = ff(dofy, hi) * System.Math.Cos(dd(dofy, hi) * 0.01745329) 'in m/s    cos of angle of street from north (-1,0,1)
+                    FFE(dofy, hi) = ff(dofy, hi) * System.Math.Sin(dd(dofy, hi) * DGTORD) 'in m/s    sin of angle of street from north (1,0,-1)
+                    FFN(dofy, hi) = ff(dofy, hi) * System.Math.Cos(dd(dofy, hi) * DGTORD) 'in m/s    cos of angle of street from north (-1,0,1)
                     If ff(dofy, hi) > 0 Then
                         'Wie hoch ist das vertikale Profil in Funktion der lokalen Windgeschwindigkeit?
                         faktor = 10
@@ -1150,8 +1150,8 @@ Module mnd_math
                         ' up to 100. Each side gets faktor, and sin²+cos² = 1 splits the rest:
                         ' faktor 10 leaves 60, 5 leaves 80, 0 leaves 100.
                         ee_nord_s = 100 - faktor * 4
-                        ee_west = System.Math.Sin(dd(dofy, hi) * 0.01745329)  'sin of angle of street from north (1,0,-1)
-                        ee_nord = System.Math.Cos(dd(dofy, hi) * 0.01745329)  'cos of angle of street from north (-1,0,1)
+                        ee_west = System.Math.Sin(dd(dofy, hi) * DGTORD)  'sin of angle of street from north (1,0,-1)
+                        ee_nord = System.Math.Cos(dd(dofy, hi) * DGTORD)  'cos of angle of street from north (-1,0,1)
                         FFaNh(dofy, hi) = faktor
                         FFaSh(dofy, hi) = faktor
                         ' winddirectionprotection:

@@ -192,10 +192,10 @@ Partial Module mnd_module1
                     For hi = 0 To 23
                         s2 = s2 + 1
                         myRet_d.fd(0, j) += bew(dofy, hi)
-                        ' Direction is averaged as a speed-weighted vector. 0.01745329 converts
+                        ' Direction is averaged as a speed-weighted vector. DGTORD converts
                         ' degrees to radians.
-                        dirsin = dirsin + ff(dofy, hi) * Sin(dd(dofy, hi) * 0.01745329)
-                        dircos = dircos + ff(dofy, hi) * Cos(dd(dofy, hi) * 0.01745329)
+                        dirsin = dirsin + ff(dofy, hi) * Sin(dd(dofy, hi) * DGTORD)
+                        dircos = dircos + ff(dofy, hi) * Cos(dd(dofy, hi) * DGTORD)
                         myRet_d.fd(2, j) += ff(dofy, hi)
                         myRet_d.fd(3, j) += ff(dofy, hi) * 0.97
                         ' Precipitation is summed, not averaged, so the division by 1 below keeps

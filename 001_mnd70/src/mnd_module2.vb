@@ -2959,10 +2959,10 @@ Module mnd_module2
         IZRM = IZRMX
         ' IZRS is IZRM converted from minutes to hours, for example -30 gives -0.5.
         IZRS = IZRM / 60
-        ' Degrees to radians, with 0.01745329 close to pi / 180. For example 48 degrees gives
+        ' Degrees to radians, with DGTORD close to pi / 180. For example 48 degrees gives
         ' 0.8378.
-        latrad = latitude * 0.01745329
-        lonrad = longitude * 0.01745329
+        latrad = latitude * DGTORD
+        lonrad = longitude * DGTORD
         Call DayNrofMonth_dll() '-----------------------!!!
         ' Year, location and meteo setup must run in this order before the per-day loop.
         Call SetYear(yearx)

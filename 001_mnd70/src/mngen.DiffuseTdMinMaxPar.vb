@@ -163,8 +163,8 @@ Partial Module mngen
             Do While Not EOF(ifil) And dsum_dist > 5
                 dflat = CShort(dflat + 1)
                 FileGet(ifil, dat, dflat, False)
-                i_lon = CSng(0.01745329 * dat(1))
-                i_lat = CSng(0.01745329 * dat(2))
+                i_lon = CSng(DGTORD * dat(1))
+                i_lat = CSng(DGTORD * dat(2))
                 i_alt = dat(3)
                 ' Only stations within 20 degrees in both longitude and latitude are scored.
                 If (Abs(i_lon - lonrad) * 57.29577951 < 20) And (Abs(i_lat - latrad) * 57.29577951 < 20) Then

@@ -457,7 +457,7 @@ Partial Module mngen
 
         ' mm is the diffuse fraction. The remaining horizontal beam divided by the sine of
         ' elevation tr gives the normal value.
-        dirskart = (G3(1) - (G3(1) * mm)) / Sin(tr * 0.01745329)
+        dirskart = (G3(1) - (G3(1) * mm)) / Sin(tr * DGTORD)
         If dirskart < 0 Then dirskart = 0
     End Function
 
@@ -560,7 +560,7 @@ Partial Module mngen
         sRiss = 4.448 - 12.962 * sinhsob + 34.601 * sinhsob ^ 2 - 48.784 * sinhsob ^ 3 + 27.511 * sinhsob ^ 4
         sRissss = -2.77 + 9.164 * sinhsob - 18.876 * sinhsob ^ 2 + 23.776 * sinhsob ^ 3 - 13.014 * sinhsob ^ 4
         sRi = 0.312 - 0.217 * sinhsob - 0.805 * sinhsob ^ 2 + 0.318 * sinhsob ^ 3
-        foteig = (1.0 - 0.2249 * (sinflneig ^ 2) + 0.1231 * Sin(2.0 * FlNeigDeg * 0.01745329) - 0.0342 * Sin(4.0 * FlNeigDeg * 0.01745329)) / 0.7751
+        foteig = (1.0 - 0.2249 * (sinflneig ^ 2) + 0.1231 * Sin(2.0 * FlNeigDeg * DGTORD) - 0.0342 * Sin(4.0 * FlNeigDeg * DGTORD)) / 0.7751
         foteiwi = 0.408 - 0.323 * sinhsob + 0.384 * sinhsob ^ 2 - 0.17 * sinhsob ^ 3
         Rbser = Exp(sRis + sRiss * CosTheta + sRissss * CosTheta ^ 2 + sRi * CosTheta ^ 3) + foteig * foteiwi
         ' The blend weight is 0 up to a DH/Gh of about 0.2125 and 1 from about 0.97. At 0.227 the
@@ -574,7 +574,7 @@ Partial Module mngen
         rimd = 0.5 + lok
         Rds = 2 * rimd / (PI * (3 + 2 * rimd))
         ' For a horizontal plane, Rdot is 1.
-        Rdot = Cos(FlNeigDeg * 0.01745329 / 2) ^ 2 + Rds * (sinflneig - FlNeigDeg * 0.01745329 * cosflneig - PI * Sin(FlNeigDeg * 0.01745329 / 2) ^ 2)
+        Rdot = Cos(FlNeigDeg * DGTORD / 2) ^ 2 + Rds * (sinflneig - FlNeigDeg * DGTORD * cosflneig - PI * Sin(FlNeigDeg * DGTORD / 2) ^ 2)
         geff = DH * ((1.0 - lok) * Rbser + lok * Rdot) + reflaf
 
 
@@ -616,7 +616,7 @@ Partial Module mngen
         ' The beam share of I0 sets how much diffuse comes from the sun's direction. The rest
         ' spreads isotropically by cos²(tilt/2).
         Kh = (Gh - DH) / I0(dofy)
-        linefakt = ((1.0 - Kh) * ((Cos(FlNeigDeg * 0.01745329 / 2)) ^ 2))
+        linefakt = ((1.0 - Kh) * ((Cos(FlNeigDeg * DGTORD / 2)) ^ 2))
         thetaz = Acos(CosTheta) * 57.29577951
         If thetaz < 90.0 Then
             linefakt = Kh * CosTheta / sinhs + linefakt
@@ -653,8 +653,8 @@ Partial Module mngen
         ' Hb is positive only when A1 is under 0.15. A1, Hb and 1-A1-Hb always sum to 1; for
         ' example, A1 0.1 gives 0.1, 0.1 and 0.8.
         Hb = Max(0.3 - 2 * A1, 0.0)
-        AsOt = Cos(FlNeigDeg * 0.01745329 / 2) ^ 2
-        hifr = DH * (A1 * Bs + Hb * Cos(FlNeigDeg * 0.01745329) + (1.0 - A1 - Hb) * AsOt) + B
+        AsOt = Cos(FlNeigDeg * DGTORD / 2) ^ 2
+        hifr = DH * (A1 * Bs + Hb * Cos(FlNeigDeg * DGTORD) + (1.0 - A1 - Hb) * AsOt) + B
         gkmin = dirk + hifr
         dkmin = hifr
     End Sub 'Tilt_Minute

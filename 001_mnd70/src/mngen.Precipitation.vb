@@ -459,8 +459,8 @@ Partial Module mngen
                                 End If
                                 If j < -180 Then j = j + 360
                                 If System.Math.Abs(j) < 90 Then
-                                    ' 0.01745329 converts degrees to radians.
-                                    Mr = Mr * System.Math.Cos(0.01745329 * j)
+                                    ' DGTORD converts degrees to radians.
+                                    Mr = Mr * System.Math.Cos(DGTORD * j)
                                 Else
                                     Mr = 0
                                 End If

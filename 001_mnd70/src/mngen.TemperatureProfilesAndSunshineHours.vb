@@ -165,8 +165,8 @@ expand:
                 If Not IsDBNull(mr(zs)(4)) Then
 
 
-                    rbr = 0.01745329 * CSng(mr(zs)("lat"))
-                    rla = 0.01745329 * CSng(mr(zs)("lon"))
+                    rbr = DGTORD * CSng(mr(zs)("lat"))
+                    rla = DGTORD * CSng(mr(zs)("lon"))
                     sinrla = Math.Sin(rla)
                     cosrla = Math.Cos(rla)
                     sinlon = Math.Sin(lonrad)

@@ -66,14 +66,14 @@ Partial Module mngen
         ' 0.15.
         Ghs = Max(0.3 - 2 * idifh, 0.0)
 
-        ' Isotropic sky view factor of the plane; 0.01745329 converts degrees to radians. A 30
+        ' Isotropic sky view factor of the plane; DGTORD converts degrees to radians. A 30
         ' degree tilt gives cos(15)^2, about 0.933.
-        f = (System.Math.Cos(FlNeigDeg * 0.01745329 / 2)) ^ 2
+        f = (System.Math.Cos(FlNeigDeg * DGTORD / 2)) ^ 2
         ' The three diffuse weights sum to 1. An index of 0.1 gives 0.1 circumsolar, 0.1 horizon
         ' and 0.8 isotropic. Ground reflection is added on top.
         difkt = (DH * _
                (idifh * Anisotr _
-                + Ghs * Math.Cos(FlNeigDeg * 0.01745329) _
+                + Ghs * Math.Cos(FlNeigDeg * DGTORD) _
                 + (1 - idifh - Ghs) * f)) + rgo
 
         gk = dirk + difkt

@@ -32,8 +32,8 @@ Partial Module mngen
             Do While Not EOF(f) And spmin > 5
                 nr = nr + 1
                 FileGet(f, afl, nr)
-                lon2 = 0.01745329 * afl(2)
-                lat2 = 0.01745329 * afl(1)
+                lon2 = DGTORD * afl(2)
+                lat2 = DGTORD * afl(1)
                 zo2 = afl(3)
                 If System.Math.Abs(lon2 - globaldefinitions.lonrad) * 57.29577951 < 30 And System.Math.Abs(lat2 - globaldefinitions.latrad) * 57.29577951 < 30 Then
                     'Distanz der Orte in [km] berechnen:
