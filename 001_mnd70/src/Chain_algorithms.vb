@@ -1404,7 +1404,7 @@ Module Chain_algorithms
 
                             ' Latitude differences are penalised. Example: 5 degrees apart near 45
                             ' degrees latitude gives 1 + 0.1 * 5 * 1.71 = 1.85.
-                            factor_bb = 1 + 0.1 * System.Math.Abs(latrad - latit) * 57.29577951 * (1 + (latit_sin + dz_sin) / 2)
+                            factor_bb = 1 + 0.1 * System.Math.Abs(latrad - latit) * RDTODG * (1 + (latit_sin + dz_sin) / 2)
 
                             ' Great-circle km on a 6378 km radius. The altitude difference counts
                             ' one tenth, so 1000 in altitude weighs like 100 km. Example: 1 degree
@@ -1639,7 +1639,7 @@ Module Chain_algorithms
                             If dl_p > System.Math.PI / 2 Then
                                 dl_p = dl_p - System.Math.PI / 2
                             End If
-                            factor_bb = 1 + 0.1 * System.Math.Abs(latrad - latit) * 57.29577951 * (1 + (latit_sin + dz_sin) / 2)
+                            factor_bb = 1 + 0.1 * System.Math.Abs(latrad - latit) * RDTODG * (1 + (latit_sin + dz_sin) / 2)
                             adh = factor_bb * System.Math.Sqrt((dl_p * 6378) ^ 2 + (0.1 * (mynewrows(n).Item("alt") - altitude)) ^ 2)
                         Else
                             Continue For

@@ -432,7 +432,7 @@ Foundstations:
                         ' 45°N and 2° apart give 1 + 0.3 × 2 × 1.71 ≈ 2.0, so the effective
                         ' distance doubles. South of the equator the sines are negative, so the
                         ' factor grows more slowly there.
-                        hba = 1 + 0.3 * Math.Abs(latrad - lat1) * 57.29577951 * (1 + (lat2 + sinlatrad) / 2)
+                        hba = 1 + 0.3 * Math.Abs(latrad - lat1) * RDTODG * (1 + (lat2 + sinlatrad) / 2)
                         ' Effective distance combines the central angle times 6378 (Earth radius
                         ' in km) with 0.4 × the altitude difference, added in quadrature, then
                         ' scales the result by the latitude factor. For example, 100 km apart with
@@ -586,7 +586,7 @@ VK25:
                         stat_distance = 2 * Math.Asin(hba / 2)
                         If stat_distance < 0 Then stat_distance = -stat_distance
                         If stat_distance > Math.PI / 2 Then stat_distance = stat_distance - Math.PI / 2
-                        hba = 1 + 0.3 * Math.Abs(latrad - lat1) * 57.29577951 * (1 + (lat2 + sinlatrad) / 2)
+                        hba = 1 + 0.3 * Math.Abs(latrad - lat1) * RDTODG * (1 + (lat2 + sinlatrad) / 2)
                         stat_distance = hba * Math.Sqrt((stat_distance * 6378) ^ 2 + (0.4 * (foundrows(index)("alt") - altitude)) ^ 2)
                     Else
                         stat_distance = uncertainty_user

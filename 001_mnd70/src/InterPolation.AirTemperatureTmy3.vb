@@ -521,7 +521,7 @@ o7:
                         ' plus the mean sine of both latitudes. For a site at 40 and a station at
                         ' 42 this is 1 + 0.3*2*(1 + 0.656), about 2.0, so the distance is nearly
                         ' doubled.
-                        abs_untlat_fak2 = 1 + 0.3 * Math.Abs(latrad - erdradmittel) * 57.29577951 * (1 + (dL1 + dh1) / 2)
+                        abs_untlat_fak2 = 1 + 0.3 * Math.Abs(latrad - erdradmittel) * RDTODG * (1 + (dL1 + dh1) / 2)
 
                         ' The altitude difference, scaled by 0.4, is added in quadrature. Points
                         ' 100 apart with a height difference of 500 give sqrt(100^2 + 200^2) = 224

@@ -336,7 +336,7 @@ jump:
                         ' Latitude difference inflates the distance. The factor is 1 + 0.3 per
                         ' degree of latitude difference times (1 + mean sine of both latitudes).
                         ' Sites at 45° and 46° give about 1 + 0.3 * 1 * 1.71 ≈ 1.51.
-                        distkorrstufe = 1.0 + 0.3 * System.Math.Abs(latrad - LatRad2) * 57.29577951 * (1 + (sinLat2 + sinLatRad) / 2)
+                        distkorrstufe = 1.0 + 0.3 * System.Math.Abs(latrad - LatRad2) * RDTODG * (1 + (sinLat2 + sinLatRad) / 2)
 
                         ' Altitude difference is added in quadrature at 0.4 per unit. At 100 km
                         ' apart with a 500 difference, sqrt(100² + 200²) ≈ 224, before the

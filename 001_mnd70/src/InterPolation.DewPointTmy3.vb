@@ -333,7 +333,7 @@ LabStfound:
                         ' Lengthens the distance for stations at another latitude, more so further
                         ' poleward. Example: site at 45 N and station at 46 N gives 1 + 0.3 * 1 *
                         ' (1 + (0.719 + 0.707) / 2) = 1.51.
-                        latcorr = 1 + 0.3 * Abs(latrad - lat1) * 57.29577951 * (1 + (sinlatm + sinlatrad) / 2)
+                        latcorr = 1 + 0.3 * Abs(latrad - lat1) * RDTODG * (1 + (sinlatm + sinlatrad) / 2)
                         ' now distance is corrected for latitude and height difference
                         distreal = latcorr * Sqrt((charph * 6378) ^ 2 + (0.4 * (Rows2(k).Item("alt") - altitude)) ^ 2)
                         ' td3 is read only for a station inside the radius. Both tests below also

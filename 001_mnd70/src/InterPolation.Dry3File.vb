@@ -354,9 +354,9 @@ Partial Module InterPolation
 
 
             If ffei(month) > 0 Then
-                ddi(month) = 90 - 57.29577951 * System.Math.Atan(ffni(month) / ffei(month))
+                ddi(month) = 90 - RDTODG * System.Math.Atan(ffni(month) / ffei(month))
             ElseIf ffei(month) < 0 Then
-                ddi(month) = 270 - 57.29577951 * System.Math.Atan(ffni(month) / ffei(month))
+                ddi(month) = 270 - RDTODG * System.Math.Atan(ffni(month) / ffei(month))
             ElseIf ffni(month) > 0 Then
                 ddi(month) = 360
             ElseIf ffni(month) < 0 Then
@@ -384,9 +384,9 @@ Partial Module InterPolation
         If ffi(12) <= 0 Then
             ddi(12) = (ddi(12) = (ddi(12) / 12))
         ElseIf ffei(12) > 0 Then
-            ddi(12) = 90 - 57.29577951 * System.Math.Atan(ffni(12) / ffei(12))
+            ddi(12) = 90 - RDTODG * System.Math.Atan(ffni(12) / ffei(12))
         ElseIf ffei(12) < 0 Then
-            ddi(12) = 270 - 57.29577951 * System.Math.Atan(ffni(12) / ffei(12))
+            ddi(12) = 270 - RDTODG * System.Math.Atan(ffni(12) / ffei(12))
         ElseIf ffni(12) > 0 Then
             ddi(12) = 360
         ElseIf ffni(12) < 0 Then

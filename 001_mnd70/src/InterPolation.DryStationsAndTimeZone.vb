@@ -64,13 +64,13 @@ Partial Module InterPolation
             ffni(i) = DRYWerte(i + 12)
             ffni(12) = ffni(12) + ffni(i)
             If ffei(i) > 0 Then
-                ' 57.29577951 is 180/π and turns radians into degrees. For example, ffei 3 and
+                ' RDTODG is 180/π and turns radians into degrees. For example, ffei 3 and
                 ' ffni 4 give an atan of 53.13°, so ddi is 36.87.
-                ddi(i) = 90 - 57.29577951 * Math.Atan(ffni(i) / ffei(i))
+                ddi(i) = 90 - RDTODG * Math.Atan(ffni(i) / ffei(i))
             ElseIf ffei(i) < 0 Then
                 ' A negative ffei moves the angle into the other half circle. For example, ffei -3
                 ' and ffni 4 give 270 + 53.13 = 323.13.
-                ddi(i) = 270 - 57.29577951 * Math.Atan(ffni(i) / ffei(i))
+                ddi(i) = 270 - RDTODG * Math.Atan(ffni(i) / ffei(i))
             ElseIf ffni(i) > 0 Then
                 ddi(i) = 360
             ElseIf ffni(i) < 0 Then
@@ -86,9 +86,9 @@ Partial Module InterPolation
         If ffi(12) <= 0 Then
             ddi(12) = 0
         ElseIf ffei(12) > 0 Then
-            ddi(12) = 90 - 57.29577951 * Math.Atan(ffni(12) / ffei(12))
+            ddi(12) = 90 - RDTODG * Math.Atan(ffni(12) / ffei(12))
         ElseIf ffei(12) < 0 Then
-            ddi(12) = 270 - 57.29577951 * Math.Atan(ffni(12) / ffei(12))
+            ddi(12) = 270 - RDTODG * Math.Atan(ffni(12) / ffei(12))
         ElseIf ffni(12) > 0 Then
             ddi(12) = 360
         ElseIf ffni(12) < 0 Then

@@ -285,11 +285,11 @@ Partial Module InterPolation
 
                     If alfarect > System.Math.PI / 2 Then alfarect = CType(alfarect - System.Math.PI / 2, Single)
 
-                    ' Anisotropy factor: 1 + 0.3 × latitude difference in degrees (57.29577951 =
+                    ' Anisotropy factor: 1 + 0.3 × latitude difference in degrees (RDTODG =
                     ' 180/π) × (1 + mean sine of both latitudes). For two points near 45°N that
                     ' are 1° apart in latitude: 1 + 0.3 × 1 × (1 + 0.707) ≈ 1.51. North–south
                     ' separation therefore counts more than east–west separation.
-                    W_res = 1 + 0.3 * Abs(latrad - LatI) * 57.29577951 * (1 + (latutemp + longtemp) / 2) 'Anisotropie factor
+                    W_res = 1 + 0.3 * Abs(latrad - LatI) * RDTODG * (1 + (latutemp + longtemp) / 2) 'Anisotropie factor
                     ' Effective distance in km is the anisotropy factor × √(arc² + (0.15 ×
                     ' altitude difference)²), with arc = central angle × 6378. An altitude
                     ' difference of 1000 weighs like 150 km of horizontal distance.
@@ -454,7 +454,7 @@ Partial Module InterPolation
 
                         If alfarect > System.Math.PI / 2 Then alfarect = CType(alfarect - System.Math.PI / 2, Single)
 
-                        W_res = 1 + 0.3 * Abs(latrad - LatI) * 57.29577951 * (1 + (latutemp + longtemp) / 2) 'Anisotropie factor
+                        W_res = 1 + 0.3 * Abs(latrad - LatI) * RDTODG * (1 + (latutemp + longtemp) / 2) 'Anisotropie factor
                         W_b = CType(W_res * Sqrt((alfarect * 6378) ^ 2 + (0.15 * (FoundRec(Lnber)("alt") - altitude)) ^ 2), Single)     'Distance
 
                     End If

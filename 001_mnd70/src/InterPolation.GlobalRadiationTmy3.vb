@@ -284,7 +284,7 @@ Partial Module InterPolation
 
                         ' Distance penalty that grows with latitude difference in degrees. For
                         ' a 2 degree difference with both sines at 0.5: 1 + 0.3*2*1.5 = 1.9.
-                        altdiff = 1 + 0.3 * System.Math.Abs(latrad - dlat) * 57.29577951 * (1 + (sa + sl1) / 2)
+                        altdiff = 1 + 0.3 * System.Math.Abs(latrad - dlat) * RDTODG * (1 + (sa + sl1) / 2)
                         ' Effective distance in km. The altitude difference counts at 0.15 per
                         ' unit. For example, 100 km apart and 1000 higher gives sqrt(100^2 +
                         ' 150^2) = 180, which is then scaled by altdiff.

@@ -803,9 +803,9 @@ Partial Module InterPolation
                         ' 45, and E -1, N 1 gives 315. Pure north gives 360 and pure south 180.
                         ' When both are 0, ddi keeps its earlier value.
                         If ffei(m) > 0 Then
-                            ddi(m) = 90 - 57.29577951 * Atan(ffni(m) / ffei(m))
+                            ddi(m) = 90 - RDTODG * Atan(ffni(m) / ffei(m))
                         ElseIf ffei(m) < 0 Then
-                            ddi(m) = 270 - 57.29577951 * Atan(ffni(m) / ffei(m))
+                            ddi(m) = 270 - RDTODG * Atan(ffni(m) / ffei(m))
                         ElseIf ffni(m) > 0 Then
                             ddi(m) = 360
                         ElseIf ffni(m) < 0 Then
@@ -882,9 +882,9 @@ Partial Module InterPolation
                 ffei(12) = ffei(12) / 12
                 ffni(12) = ffni(12) / 12
                 If ffei(12) > 0 Then
-                    ddi(12) = 90 - 57.29577951 * Atan(ffni(m) / ffei(12))
+                    ddi(12) = 90 - RDTODG * Atan(ffni(m) / ffei(12))
                 ElseIf ffei(m) < 0 Then
-                    ddi(12) = 270 - 57.29577951 * Atan(ffni(m) / ffei(12))
+                    ddi(12) = 270 - RDTODG * Atan(ffni(m) / ffei(12))
                 ElseIf ffni(12) > 0 Then
                     ddi(12) = 360
                 ElseIf ffni(12) < 0 Then

@@ -283,7 +283,7 @@ joeran:
                         ' Penalty factor that grows with the latitude difference in degrees and
                         ' with the mean sine of both latitudes. For example, at 45 degrees with a
                         ' 1 degree offset: 1 + 0.3 * 1 * (1 + 0.707) = 1.512.
-                        lp = 1 + 0.3 * Abs(latrad - distance) * 57.29577951 * (1 + (sinlat + ssinlatstat) / 2)
+                        lp = 1 + 0.3 * Abs(latrad - distance) * RDTODG * (1 + (sinlat + ssinlatstat) / 2)
                         ' Effective distance in km. Horizontal distance is combined with 0.2 times
                         ' the altitude difference, then scaled by lp. For example, 50 km and 100
                         ' height gives sqrt(2500 + 400) = 53.85, times lp.

@@ -272,7 +272,7 @@ EvaluateStations:
 					If angle < 0 Then angle = -angle
 					If angle > System.Math.PI / 2 Then angle = angle - System.Math.PI / 2
 					' correction factor for the latitude difference
-					latFactor = 1 + 0.3 * Math.Abs(latrad - stLatRad) * 57.29577951 * (1 + (sinStLat + sinLat) / 2)
+					latFactor = 1 + 0.3 * Math.Abs(latrad - stLatRad) * RDTODG * (1 + (sinStLat + sinLat) / 2)
 					' Altitude difference counts 0.3 per meter in quadrature. For 100 horizontal
 					' and 1000 m height difference: sqrt(100^2 + 300^2) ≈ 316.
 					distance = latFactor * System.Math.Sqrt((angle * 6378) ^ 2 + (0.3 * (rows(rowIndex)("alt") - altitude)) ^ 2)

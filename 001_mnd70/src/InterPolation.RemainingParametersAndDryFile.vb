@@ -156,11 +156,11 @@ Partial Module InterPolation
                     Rainday = Rainday + ppt(tag, tempcount)
                     'winddirektion
                     If FFE(tag, tempcount) > 0 Then
-                        ' 57.29577951 is 180/π. Example: FFE=1, FFN=1 gives 90−45 = 45; FFE=−1,
+                        ' RDTODG is 180/π. Example: FFE=1, FFN=1 gives 90−45 = 45; FFE=−1,
                         ' FFN=1 gives 270+45 = 315.
-                        dd(tag, tempcount) = CSng(90 - 57.29577951 * Math.Atan(FFN(tag, tempcount) / FFE(tag, tempcount)))
+                        dd(tag, tempcount) = CSng(90 - RDTODG * Math.Atan(FFN(tag, tempcount) / FFE(tag, tempcount)))
                     ElseIf FFE(tag, tempcount) < 0 Then
-                        dd(tag, tempcount) = CSng(270 - 57.29577951 * Math.Atan(FFN(tag, tempcount) / FFE(tag, tempcount)))
+                        dd(tag, tempcount) = CSng(270 - RDTODG * Math.Atan(FFN(tag, tempcount) / FFE(tag, tempcount)))
                     Else
                         If FFN(tag, tempcount) > 0 Then
                             ' Wind from due north is 360, so 0 is left for calm.

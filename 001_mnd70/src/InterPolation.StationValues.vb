@@ -157,11 +157,11 @@ Partial Module InterPolation
                                 ' This turns the vector back into a compass bearing clockwise from
                                 ' north. Example: i = j > 0 gives 90 - 45 = 45°, and j = 0 gives
                                 ' 90°.
-                                dDi2(12, iii) = 90.0 - 57.29577951 * Math.Atan(j / i)
+                                dDi2(12, iii) = 90.0 - RDTODG * Math.Atan(j / i)
                             ElseIf i < 0.0 Then
                                 ' With a westerly component, 270 keeps the result in 180..360.
                                 ' Example: i = j < 0 gives 270 - 45 = 225°.
-                                dDi2(12, iii) = 270.0 - 57.29577951 * Math.Atan(j / i)
+                                dDi2(12, iii) = 270.0 - RDTODG * Math.Atan(j / i)
                             ElseIf j > 0.0 Then
                                 ' A pure north vector is stored as 360 rather than 0.
                                 dDi2(12, iii) = 360.0!
@@ -366,9 +366,9 @@ Partial Module InterPolation
                             If FFi2(12, iii) <= 0.0 Then
                                 dDi2(12, iii) = -999.0!
                             ElseIf i > 0.0 Then
-                                dDi2(12, iii) = 90.0 - 57.29577951 * Math.Atan(j / i)
+                                dDi2(12, iii) = 90.0 - RDTODG * Math.Atan(j / i)
                             ElseIf i < 0.0 Then
-                                dDi2(12, iii) = 270.0 - 57.29577951 * Math.Atan(j / i)
+                                dDi2(12, iii) = 270.0 - RDTODG * Math.Atan(j / i)
                             ElseIf j > 0.0 Then
                                 dDi2(12, iii) = 360.0!
                             ElseIf j < 0.0 Then

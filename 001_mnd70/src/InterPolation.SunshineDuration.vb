@@ -378,7 +378,7 @@ Partial Module InterPolation
                         ' The effective distance grows with the latitude difference: 1 + 0.3 ×
                         ' degrees apart × (1 + mean sine of both latitudes). For two points near
                         ' 45° that are 1° apart, this gives about 1 + 0.3 × 1.71 ≈ 1.51.
-                        ankfakt = 1 + 0.3 * Math.Abs(latrad - latrate) * 57.29577951 * (1 + (sinlatst + sinlatsd) / 2)
+                        ankfakt = 1 + 0.3 * Math.Abs(latrad - latrate) * RDTODG * (1 + (sinlatst + sinlatsd) / 2)
 
                         ' Height enters at 0.4 per unit of altitude difference, combined with the
                         ' horizontal distance as a right triangle. For example, 30 across and 100

@@ -250,7 +250,7 @@ Partial Module InterPolation
                 ' Stretches distance by north-south separation, more so at higher latitudes.
                 ' Example: both points near 45° and 1° apart in latitude gives 1 + 0.3*1*(1 +
                 ' 0.707), about 1.51.
-                rwd = 1 + 0.3 * Abs(latrad - dd0) * 57.29577951 * (1 + (d3 + d4) / 2)
+                rwd = 1 + 0.3 * Abs(latrad - dd0) * RDTODG * (1 + (d3 + d4) / 2)
                 ' Adds a vertical term of 0.1 times the altitude difference to the surface
                 ' distance in km before applying the stretch factor.
                 dist = rwd * Sqrt((arc * 6378) ^ 2 + (0.1 * (foundRows(i).Item("alt") - altitude)) ^ 2)
@@ -383,13 +383,13 @@ Partial Module InterPolation
             ' For a positive sine sum, 90 - atan(cos/sin) gives the angle in (0, 180). Example:
             ' cos = -1, sin = 1 gives 90 + 45 = 135.
             If ddy > 0 Then
-                ddi(12) = CShort(90 - 57.29577951 * Atan(ddsum / ddy))
+                ddi(12) = CShort(90 - RDTODG * Atan(ddsum / ddy))
                 Exit Sub
             End If
             If ddy < 0 Then
                 ' For a negative sine sum, the same formula offset by 270 gives the angle in (180,
                 ' 360).
-                ddi(12) = CShort(270 - 57.29577951 * Atan(ddsum / ddy))
+                ddi(12) = CShort(270 - RDTODG * Atan(ddsum / ddy))
                 Exit Sub
             End If
             ' Pure north is stored as 360, not 0.
@@ -419,11 +419,11 @@ Partial Module InterPolation
                 Exit Sub
             End If
             If ddy > 0 Then
-                ddi(12) = CShort(90 - 57.29577951 * Atan(ddsum / ddy))
+                ddi(12) = CShort(90 - RDTODG * Atan(ddsum / ddy))
                 Exit Sub
             End If
             If ddy < 0 Then
-                ddi(12) = CShort(270 - 57.29577951 * Atan(ddsum / ddy))
+                ddi(12) = CShort(270 - RDTODG * Atan(ddsum / ddy))
                 Exit Sub
             End If
             If ddsum > 0 Then

@@ -375,7 +375,7 @@ Apa3:
 
                             ' Lengthens distances across latitude. Example: a 2 degree latitude
                             ' difference near the equator gives 1 + 0.3*2*1 = 1.6.
-                            distfaktor = CSng(1.0 + 0.3 * Math.Abs(latrad - latdiff) * 57.29577951 * (1.0F + (deltaphirad + phirad) / 2.0F))
+                            distfaktor = CSng(1.0 + 0.3 * Math.Abs(latrad - latdiff) * RDTODG * (1.0F + (deltaphirad + phirad) / 2.0F))
                             ' Each metre of height difference counts as 0.3 km. Example: 100 km
                             ' apart with 1000 m height difference gives sqrt(100^2 + 300^2) = 316
                             ' before distfaktor.

@@ -298,7 +298,7 @@ MND003:
                             ' Latitude penalty of 0.3 per degree of difference, scaled by 1 plus
                             ' the mean sine of both latitudes. A site at 0° and a station at 2°
                             ' give 1 + 0.3·2·1.017 ≈ 1.61.
-                            Gewicht = 1 + 0.3 * Abs(latrad - roi) * 57.29577951 * (1 + (sinphie + sinphi) / 2)
+                            Gewicht = 1 + 0.3 * Abs(latrad - roi) * RDTODG * (1 + (sinphie + sinphi) / 2)
 
                             ' Height difference enters at 0.3 per metre in the same units as km. A
                             ' 100 m difference counts like 30 km of horizontal distance.

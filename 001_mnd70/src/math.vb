@@ -787,7 +787,7 @@ Module mnd_math
     ''' </summary>
     Public Function RadToDeg(ByVal A) As Single
         ' Convert angle from radiant to degree minute
-        RadToDeg = (A * 57.29577951 - Fix(A * 57.29577951)) * 0.6 + Fix(A * 57.29577951)
+        RadToDeg = (A * RDTODG - Fix(A * RDTODG)) * 0.6 + Fix(A * RDTODG)
     End Function
     ''' <summary>
     ''' Zero-pads to width Y, which must not exceed the trimmed length by more than 6. A minus

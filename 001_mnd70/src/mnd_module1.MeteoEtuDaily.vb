@@ -222,9 +222,9 @@ Partial Module mnd_module1
                     ' 90 - 45 = 45 degrees. Pure north gives 360, so 0 means there is no
                     ' resultant.
                     If (dirsin > 0) Then
-                        myRet_d.fd(1, j) = (90 - 57.29577951 * Math.Atan(dircos / dirsin))
+                        myRet_d.fd(1, j) = (90 - RDTODG * Math.Atan(dircos / dirsin))
                     ElseIf (dirsin < 0) Then
-                        myRet_d.fd(1, j) = (270 - 57.29577951 * Math.Atan(dircos / dirsin))
+                        myRet_d.fd(1, j) = (270 - RDTODG * Math.Atan(dircos / dirsin))
                     Else
                         If (dircos > 0) Then
                             myRet_d.fd(1, j) = 360

@@ -152,10 +152,10 @@ Partial Public Module mnd_module1
                             meteo.fd(3, j) = globaldefinitions.Gh(globaldefinitions.dofy, globaldefinitions.hi)
                             meteo.fd(4, j) = globaldefinitions.dh(globaldefinitions.dofy, globaldefinitions.hi)
                         End If
-                        ' Azs and hs are in radians. 57.29577951 is 180/π, so for example 0.5 rad
+                        ' Azs and hs are in radians. RDTODG is 180/π, so for example 0.5 rad
                         ' becomes 28.6 degrees.
-                        meteo.fd(5, j) = CSng(globaldefinitions.Azs * 57.29577951)
-                        meteo.fd(6, j) = CSng(globaldefinitions.hs * 57.29577951)
+                        meteo.fd(5, j) = CSng(globaldefinitions.Azs * RDTODG)
+                        meteo.fd(6, j) = CSng(globaldefinitions.hs * RDTODG)
                         meteo.fd(7, j) = globaldefinitions.td(globaldefinitions.dofy, globaldefinitions.hi)
                         meteo.fd(8, j) = globaldefinitions.ppt(globaldefinitions.dofy, globaldefinitions.hi)
                         meteo.fd(9, j) = globaldefinitions.ff(globaldefinitions.dofy, globaldefinitions.hi)

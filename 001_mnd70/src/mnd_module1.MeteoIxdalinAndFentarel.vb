@@ -205,9 +205,9 @@ Partial Module mnd_module1
                         ret.fd(0, j) = Gh(dofy, hi) 'Wh/sqm
                         ret.fd(1, j) = Dh(dofy, hi) 'Wh/sqm
                         ret.fd(2, j) = ta(dofy, hi) 'degC
-                        ' 57.29577951 is 180/π and turns radians into degrees.
-                        ret.fd(3, j) = Azs * 57.29577951 'deg
-                        ret.fd(4, j) = hs * 57.29577951 'deg
+                        ' RDTODG is 180/π and turns radians into degrees.
+                        ret.fd(3, j) = Azs * RDTODG 'deg
+                        ret.fd(4, j) = hs * RDTODG 'deg
                         ret.fd(5, j) = ff(dofy, hi) 'm/s
                         ret.fd(6, j) = bew(dofy, hi) 'percent
                         ret.fd(7, j) = snta(dofy, hi) 'hour
@@ -564,8 +564,8 @@ Partial Module mnd_module1
                                 ret.fd(0, j) = ghmixx 'W/sqm
                                 ret.fd(1, j) = dhmixx 'W/sqm
                                 ret.fd(2, j) = to_t 'degC
-                                ret.fd(3, j) = Azs * 57.29577951 'deg
-                                ret.fd(4, j) = hs * 57.29577951 'deg
+                                ret.fd(3, j) = Azs * RDTODG 'deg
+                                ret.fd(4, j) = hs * RDTODG 'deg
                                 ret.fd(5, j) = ff_t 'm/s
                                 ' bew, snta, tsurf and albedo are hourly values repeated for all
                                 ' six blocks of the hour.

@@ -167,7 +167,7 @@ Partial Module mngen
                 i_lat = CSng(DGTORD * dat(2))
                 i_alt = dat(3)
                 ' Only stations within 20 degrees in both longitude and latitude are scored.
-                If (Abs(i_lon - lonrad) * 57.29577951 < 20) And (Abs(i_lat - latrad) * 57.29577951 < 20) Then
+                If (Abs(i_lon - lonrad) * RDTODG < 20) And (Abs(i_lat - latrad) * RDTODG < 20) Then
                     sin_i_lat = CSng(Sin(i_lon))
                     cos_i_lat = CSng(Cos(i_lon))
                     sin_latrad = CSng(Sin(lonrad))
@@ -184,7 +184,7 @@ Partial Module mngen
                     If sum_dist > (PI / 2) Then sum_dist = CSng(sum_dist - (PI / 2))
                     ' Latitude difference inflates the distance, so stations at a similar latitude
                     ' are preferred.
-                    delta_rho = CSng(1 + (0.3 * Abs(latrad - i_lat) * 57.29577951 * (1 + ((sin_i_lon + sin_lonrad) / 2))))
+                    delta_rho = CSng(1 + (0.3 * Abs(latrad - i_lat) * RDTODG * (1 + ((sin_i_lon + sin_lonrad) / 2))))
                     ' The altitude difference counts at one tenth, combined with the surface
                     ' distance.
                     dsum_dist = CSng(delta_rho * Sqrt((sum_dist * 6378) ^ 2 + (0.1 * (i_alt - altitude)) ^ 2))

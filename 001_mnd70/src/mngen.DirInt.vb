@@ -118,7 +118,7 @@ Partial Module mngen
                 Else
 
                     ' airmass (winkelfunktion)
-                    ZSD(Ai) = ZArr(Ai) * 57.29577951
+                    ZSD(Ai) = ZArr(Ai) * RDTODG
                     ' Clearness index kt = G / (INull × cos z). The cosine floor of 0.065 keeps kt
                     ' finite near the horizon. Example: G=500, INull=1367, cos z=0.5 gives 0.7315.
                     KTD(Ai) = KTArr(Ai) / (INull * Math.Max(0.065, COS_ZS(Ai)))
@@ -433,7 +433,7 @@ Partial Module mngen
                 Else
 
                     ' airmass (winkelfunktion)
-                    ZSD(i) = ZArr(i) * 57.29577951
+                    ZSD(i) = ZArr(i) * RDTODG
                     KTD(i) = KTArr(i) / (INull * Math.Max(0.0521791, cos_zs(i)))
                     ZAird(i) = Math.Min(15.25, 1.0# / (cos_zs(i) + 0.15 * (93.885 - ZSD(i)) ^ (-1.253)))
 

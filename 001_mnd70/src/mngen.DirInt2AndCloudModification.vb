@@ -139,7 +139,7 @@ Partial Module mngen
                 If arrCosZ3(i) < 0.0 Then
                     arrsdb(i) = -999.0
                 Else
-                    arrZ3a(i) = Z3(i) * 57.29577951
+                    arrZ3a(i) = Z3(i) * RDTODG
                     ' The cosine is floored so that low sun angles cannot make this ratio grow
                     ' without bound.
                     arrsd(i) = G3(i) / (INull * Max(0.0521791, arrCosZ3(i)))

@@ -137,7 +137,7 @@ Partial Module mngen
                     End If
                     ' hs is converted from radians to degrees. Only hours with the sun more than 5
                     ' degrees high feed hs0 and hsx.
-                    If hs * 57.29577951# > 5.0 Then
+                    If hs * RDTODG > 5.0 Then
                         hm2mo = hm2mo + 1
                         If Gh(dofy, ih) > 0.0 Then
                             hsx = (1.0 - dh(dofy, ih) / Gh(dofy, ih)) / (1.0 - gdif(dofy, ih) / Gcs(dofy, ih))

@@ -372,7 +372,7 @@ Partial Module mngen
             If (AS3(i) < 0) Then
                 Go(i) = -999
             Else
-                Z3R(i) = Z3(i) * 57.29577951
+                Z3R(i) = Z3(i) * RDTODG
                 ' The cosine is floored at 0.0521791 so near-horizon readings keep a finite
                 ' clearness index.
                 RIokin(i) = G3(i) / (INull * Max(0.0521791, AS3(i)))
@@ -384,14 +384,14 @@ Partial Module mngen
             End If
         Next
 
-        tr = 57.29577951 * (PI / 2 - Z3(1))
+        tr = RDTODG * (PI / 2 - Z3(1))
         kk = 0.83 - 0.56 * (Exp(-0.06 * tr))
         maxK = 0.95 * kk
 
         sa = 0.07 + 0.046 * (90.0 - tr) / (tr + 3.0)
         lok = 0.5 * (1.0 + Sin(PI * (RIokin(1) - 0.22) / (kk - 0.22) - PI / 2.0))
         If (tr < 1.4) Then sa = 1.0
-        reflafx = 0.81 ^ ((1.0 / Sin(tr / 57.29577951)) ^ 0.6)
+        reflafx = 0.81 ^ ((1.0 / Sin(tr / RDTODG)) ^ 0.6)
 
         ta = 0.5 * (1.0 + Sin(PI * (maxK - 0.22) / (kk - 0.22) - PI / 2.0))
         sn = 1.0 - (1.0 - sa) * (0.11 * Sqrt(ta) + 0.15 * ta + 0.74 * ta ^ 2)
@@ -555,7 +555,7 @@ Partial Module mngen
         End If
         reflaf = rhox * rriso * Gh
         ' This is elevation in degrees over 100, with hs in radians; 30 degrees gives 0.30.
-        sinhsob = (hs * 0.01) * 57.29577951
+        sinhsob = (hs * 0.01) * RDTODG
         sRis = -0.897 - 3.364 * sinhsob + 3.96 * sinhsob ^ 2 - 1.909 * sinhsob ^ 3
         sRiss = 4.448 - 12.962 * sinhsob + 34.601 * sinhsob ^ 2 - 48.784 * sinhsob ^ 3 + 27.511 * sinhsob ^ 4
         sRissss = -2.77 + 9.164 * sinhsob - 18.876 * sinhsob ^ 2 + 23.776 * sinhsob ^ 3 - 13.014 * sinhsob ^ 4
@@ -617,7 +617,7 @@ Partial Module mngen
         ' spreads isotropically by cos²(tilt/2).
         Kh = (Gh - DH) / I0(dofy)
         linefakt = ((1.0 - Kh) * ((Cos(FlNeigDeg * DGTORD / 2)) ^ 2))
-        thetaz = Acos(CosTheta) * 57.29577951
+        thetaz = Acos(CosTheta) * RDTODG
         If thetaz < 90.0 Then
             linefakt = Kh * CosTheta / sinhs + linefakt
         End If

@@ -407,7 +407,7 @@ expand:
         ' central spot of the two stations under consideration).
 
         If dg(1) < 1.0 Or dz(1) > Math.PI / 2 Then
-            ' dz is in radians, as it is converted later with 57.29577951 degrees per radian. A
+            ' dz is in radians, as it is converted later with RDTODG degrees per radian. A
             ' middle direction below 1 or a middle station more than 90 degrees away returns 0.
             variability = 0.0
             Exit Function
@@ -433,10 +433,10 @@ expand:
         If dv(0) < -998.0 And dv(2) < -998.0 Then
             ' both west and east
             variability = 0.0
-        ElseIf dv(0) < -998.0 Or dz(0) * 57.29577951 >= 85.0 Then
+        ElseIf dv(0) < -998.0 Or dz(0) * RDTODG >= 85.0 Then
             ' just west
             variability = Math.Abs(dv(2) - dv(1))
-        ElseIf dv(2) < -990.0 Or dz(2) * 57.29577951 >= 85.0 Then
+        ElseIf dv(2) < -990.0 Or dz(2) * RDTODG >= 85.0 Then
             ' just east
             variability = Math.Abs(dv(1) - dv(0))
         Else

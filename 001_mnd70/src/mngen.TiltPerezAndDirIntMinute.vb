@@ -131,7 +131,7 @@ Partial Module mngen
 
         Dim SunFak As Single
         Dim Rtheta As Single
-        Rtheta = 57.29577951 * Acos(CosTheta)
+        Rtheta = RDTODG * Acos(CosTheta)
 
         ' Clamping to 0 gives no direct or circumsolar gain when the sun is behind the
         ' surface.
@@ -304,7 +304,7 @@ Partial Module mngen
                 If Coszenit(Ikt) < 0 Then
                     Za(Ikt) = -999
                 Else
-                    Zenit(Ikt) = Z3(Ikt) * 57.29577951
+                    Zenit(Ikt) = Z3(Ikt) * RDTODG
                     ' The cosine floor keeps the clearness finite when the sun is close to the
                     ' horizon.
                     Kt(Ikt) = G3(Ikt) / (INull * Max(0.0521791, Coszenit(Ikt)))

@@ -166,7 +166,7 @@ Partial Module mngen
 
                                 '....Waermemodul Anfang
                                 If Azs < 0 Then fl_az = -90 Else fl_az = +90
-                                fl_neig = System.Math.Atan(Math.Tan(System.Math.PI / 2 - hs) * System.Math.Cos(fl_az * DGTORD - Azs)) * 57.29577951
+                                fl_neig = System.Math.Atan(Math.Tan(System.Math.PI / 2 - hs) * System.Math.Cos(fl_az * DGTORD - Azs)) * RDTODG
 
                                 ' A negative atan result is moved into the 0 to 90° range.
                                 If fl_neig < 0 Then fl_neig = 90 + fl_neig
@@ -180,7 +180,7 @@ Partial Module mngen
                                     ' t / (lmin - cos t)) in degrees, scaled by sin|Azs|, then
                                     ' converted back. With t = 45°, lmin ≈ 3.333 and Azs = 90°,
                                     ' this gives about 15.07°, so a lower sun lays the panel flat.
-                                    max_abw = Math.Abs(System.Math.Atan(Math.Sin(fl_neig * DGTORD) / (lmin - System.Math.Cos(fl_neig * DGTORD))) * 57.29577951) * Math.Cos(1.5707961 - Math.Abs(Azs)) * DGTORD
+                                    max_abw = Math.Abs(System.Math.Atan(Math.Sin(fl_neig * DGTORD) / (lmin - System.Math.Cos(fl_neig * DGTORD))) * RDTODG) * Math.Cos(1.5707961 - Math.Abs(Azs)) * DGTORD
 
                                     If hs < max_abw Then fl_neig = 0
                                 End If
@@ -223,7 +223,7 @@ Partial Module mngen
 
                                 ' The tilt equals the sun's zenith angle and the azimuth equals
                                 ' the sun's azimuth, so the second panel faces the sun directly.
-                                Call SetPlane(90 - 57.29577951 * hs, 57.29577951 * Azs)
+                                Call SetPlane(90 - RDTODG * hs, RDTODG * Azs)
 
                                 If SHF Then
                                     rdiso = horizont.RdZZ_numint
@@ -327,7 +327,7 @@ Partial Module mngen
                                     '....Waermemodul Anfang
                                     If Azs < 0 Then fl_az = -90 Else fl_az = +90
 
-                                    fl_neig = System.Math.Atan(Math.Tan(System.Math.PI / 2 - hs) * System.Math.Cos(fl_az * DGTORD - Azs)) * 57.29577951
+                                    fl_neig = System.Math.Atan(Math.Tan(System.Math.PI / 2 - hs) * System.Math.Cos(fl_az * DGTORD - Azs)) * RDTODG
 
                                     If fl_neig < 0 Then fl_neig = 90 + fl_neig
 
@@ -335,7 +335,7 @@ Partial Module mngen
                                     If fl_neig > 45 Then fl_neig = 45
 
                                     If fl_neig > 0 Then
-                                        max_abw = Math.Abs(System.Math.Atan(Math.Sin(fl_neig * DGTORD) / (lmin - System.Math.Cos(fl_neig * DGTORD))) * 57.29577951) * Math.Cos(1.5707961 - Math.Abs(Azs)) * DGTORD
+                                        max_abw = Math.Abs(System.Math.Atan(Math.Sin(fl_neig * DGTORD) / (lmin - System.Math.Cos(fl_neig * DGTORD))) * RDTODG) * Math.Cos(1.5707961 - Math.Abs(Azs)) * DGTORD
 
                                         If hs < max_abw Then fl_neig = 0
                                     End If
@@ -374,7 +374,7 @@ Partial Module mngen
                                     Dkh(dofy, hi) = Dkh1
                                     BMh(dofy, hi) = Bmh1
 
-                                    Call SetPlane(90 - 57.29577951 * hs, 57.29577951 * Azs)
+                                    Call SetPlane(90 - RDTODG * hs, RDTODG * Azs)
 
                                     If SHF Then
 
@@ -471,7 +471,7 @@ Partial Module mngen
 
                                     If Azs < 0 Then fl_az = -90 Else fl_az = +90
 
-                                    fl_neig = System.Math.Atan(Math.Tan(System.Math.PI / 2 - hs) * System.Math.Cos(fl_az * DGTORD - Azs)) * 57.29577951
+                                    fl_neig = System.Math.Atan(Math.Tan(System.Math.PI / 2 - hs) * System.Math.Cos(fl_az * DGTORD - Azs)) * RDTODG
 
                                     If fl_neig < 0 Then fl_neig = 90 + fl_neig
 
@@ -479,7 +479,7 @@ Partial Module mngen
                                     If fl_neig > 45 Then fl_neig = 45
 
                                     If fl_neig > 0 Then
-                                        max_abw = Math.Abs(System.Math.Atan(Math.Sin(fl_neig * DGTORD) / (lmin - System.Math.Cos(fl_neig * DGTORD))) * 57.29577951) * Math.Cos(1.5707961 - Math.Abs(Azs)) * DGTORD
+                                        max_abw = Math.Abs(System.Math.Atan(Math.Sin(fl_neig * DGTORD) / (lmin - System.Math.Cos(fl_neig * DGTORD))) * RDTODG) * Math.Cos(1.5707961 - Math.Abs(Azs)) * DGTORD
 
                                         If hs < max_abw Then fl_neig = 0
                                     End If
@@ -516,7 +516,7 @@ Partial Module mngen
                                     Dkh(dofy, hi) = Dkh1
                                     BMh(dofy, hi) = Bmh1
 
-                                    Call SetPlane(90 - 57.29577951 * hs, 57.29577951 * Azs)
+                                    Call SetPlane(90 - RDTODG * hs, RDTODG * Azs)
 
                                     If SHF Then
 

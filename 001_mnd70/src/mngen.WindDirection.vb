@@ -35,7 +35,7 @@ Partial Module mngen
                 lon2 = DGTORD * afl(2)
                 lat2 = DGTORD * afl(1)
                 zo2 = afl(3)
-                If System.Math.Abs(lon2 - globaldefinitions.lonrad) * 57.29577951 < 30 And System.Math.Abs(lat2 - globaldefinitions.latrad) * 57.29577951 < 30 Then
+                If System.Math.Abs(lon2 - globaldefinitions.lonrad) * RDTODG < 30 And System.Math.Abs(lat2 - globaldefinitions.latrad) * RDTODG < 30 Then
                     'Distanz der Orte in [km] berechnen:
                     If lon2 <> 0 Or lat2 <> 0 Or zo2 <> 0 Then
                         A = System.Math.Sin(lon2) : B = System.Math.Cos(lon2) : C = System.Math.Sin(globaldefinitions.lonrad) : a1 = System.Math.Cos(globaldefinitions.lonrad)
@@ -45,7 +45,7 @@ Partial Module mngen
                         If winkel < 0 Then winkel = -winkel
                         If winkel > System.Math.PI / 2 Then winkel = winkel - System.Math.PI / 2
 
-                        spf = 1 + 0.3 * System.Math.Abs((globaldefinitions.latrad - lat2)) * 57.29577951 * (1 + (a2 + a4) / 2)
+                        spf = 1 + 0.3 * System.Math.Abs((globaldefinitions.latrad - lat2)) * RDTODG * (1 + (a2 + a4) / 2)
                         ' The arc angle is turned into km with an Earth radius of 6378. Height
                         ' difference enters at weight 0.2, and spf adds a penalty that grows with
                         ' latitude difference.
