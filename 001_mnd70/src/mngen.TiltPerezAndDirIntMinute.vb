@@ -100,7 +100,7 @@ Partial Module mngen
 
         'Vorbereitung des Winkelmodifizierungsfaktors
         '--------------------------------------------
-        az = 1.041 * Zs ^ 3
+        az = ktp * Zs ^ 3
 
         ' Sky clearness from the beam-to-diffuse ratio with a sun-height term; beam 0 gives
         ' exactly 1 and so always lands in the first bin.
