@@ -179,7 +179,7 @@ Partial Module InterPolation
             If yearx > 2300 And yearx <= 2600 Then rri(i) = CShort(rr90(i) + rr_fut(3, i) _
                 + (rr_fut(3, i) - rr_fut(2, i)) * 0.55 _
                     + (rr_fut(3, i) - rr_fut(2, i)) * 0.25 * (yearx - 2300) / (2600 - 2300))
-            rri(12) = CShort(rri(12) + rri(i))
+            rri(12) = rri(12) + rri(i)
             If yearx <= 2020 Then ghi(i) = gh90(i) + gh_fut(0, i) * (yearx - 1975) / 45
             If yearx > 2020 And yearx <= 2055 Then ghi(i) = gh90(i) + gh_fut(0, i) _
                 + (gh_fut(1, i) - gh_fut(0, i)) * (yearx - 2020) / (2055 - 2020)
@@ -209,8 +209,8 @@ Partial Module InterPolation
             If rdi(i) < 0.1 * rd90(i) Then rdi(i) = CShort(0.1 * rd90(i))
             If rdi(i) < 1 And rri(i) > 10 Then rdi(i) = 1
             ' nie mehr als alle tage des monats haben!
-            If rdi(i) > Sonne.DaysPerMonth(i) Then rdi(i) = CShort(Sonne.DaysPerMonth(i))
-            rdi(12) = CShort(rdi(12) + rdi(i))
+            If rdi(i) > Sonne.DaysPerMonth(i) Then rdi(i) = Sonne.DaysPerMonth(i)
+            rdi(12) = rdi(12) + rdi(i)
         Next
         tti(12) = tti(12) / 12 : tdi(12) = tdi(12) / 12 : ghi(12) = ghi(12) / 12
     End Sub

@@ -203,13 +203,13 @@ Partial Module InterPolation
                 ' both give 1.95. At 800 the surcharge is (240 - 105) / 100 = 1.35. Above 2000
                 ' nothing is added.
                 If (alt > 200 And alt <= 500) Then
-                    n(i) += CDbl(0.15 * alt - 30) / 100
+                    n(i) += (0.15 * alt - 30) / 100
                 End If
                 If (alt > 500 And alt <= 1000) Then
-                    n(i) += CDbl(0.3 * alt - 105) / 100
+                    n(i) += (0.3 * alt - 105) / 100
                 End If
                 If (alt > 1000 And alt <= 2000) Then
-                    n(i) += CDbl(0.45 * alt - 255) / 100
+                    n(i) += (0.45 * alt - 255) / 100
                 End If
 
             Next i

@@ -45,7 +45,7 @@ Module Sonne
     ''' </summary>
     Public Function DaysPerMonth(ByVal m As Integer) As Short
         If m >= 12 Then Return CShort(365 + sy(2))
-        If m = 1 Then Return CShort(MonthDays(1) + sy(2))
+        If m = 1 Then Return MonthDays(1) + sy(2)
         Return MonthDays(m)
     End Function
 

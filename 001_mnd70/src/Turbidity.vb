@@ -193,7 +193,7 @@ Module Turbidity
             z0 = CShort(altitude)
             ' A cell at 200 m and a site at 1200 m give exp(-0.25) = 0.779, so water vapour drops
             ' by about a fifth.
-            altcor = CType(System.Math.Exp((elev - z0) / 4000), Double)  'altitude, 4000 (max elev roughly 5000m)
+            altcor = System.Math.Exp((elev - z0) / 4000)  'altitude, 4000 (max elev roughly 5000m)
             FileClose(zl2)
         Catch ex As Exception
             Dim se As String = ex.Message

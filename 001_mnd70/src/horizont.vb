@@ -490,7 +490,7 @@ Leer:
                     If emax >= hili Then emax = hili
                     If nmax >= 3600 Then emax = 3600
 
-                    ReDim elev(CShort(emax - emin) - 1, CShort(nmax - nmin) - 1)
+                    ReDim elev(emax - emin - 1, nmax - nmin - 1)
 
                     Try
 
@@ -499,7 +499,7 @@ Leer:
                         FileOpen(tmp, datadir + sunshiade + ".rdm", OpenMode.Random, OpenAccess.Read, , hili * 2)
 
                         n = -1
-                        For i = nmin To CInt(nmax - 1)
+                        For i = nmin To nmax - 1
 
                             If i > 0 Then
                                 ' Random-access records are numbered from 1, so row i is record i
@@ -510,9 +510,9 @@ Leer:
                             End If
                             If i >= 3600 Then FileGet(tmp, bb, 3600, False, False)
 
-                            Toosp = CShort(nmax - nmin - (i - nmin)) - 1
+                            Toosp = nmax - nmin - (i - nmin) - 1
 
-                            For j = emin To CInt(emax - 1)
+                            For j = emin To emax - 1
 
                                 If j < hili Then
                                     elev(j - emin, i - nmin) = bb(j)
@@ -531,18 +531,18 @@ Leer:
                     End Try
 
                     'Remove single spikes (> 300 m) in the elevation data
-                    For i = nmin + 1 To CInt(nmax - 2)
+                    For i = nmin + 1 To nmax - 2
 
-                        For j = emin + 1 To CInt(emax - 2)
+                        For j = emin + 1 To emax - 2
 
                             If elev(j - emin, i - nmin) - elev(j - emin - 1, i - nmin) > 300 And elev(j - emin, i - nmin) - elev(j - emin + 1, i - nmin) > 300 Then
                                 elev(j - emin, i - nmin) = 0.5 * (elev(j - emin - 1, i - nmin) + elev(j - emin + 1, i - nmin))
                             End If
                         Next
                     Next
-                    For j = emin + 1 To CInt(emax - 2)
+                    For j = emin + 1 To emax - 2
 
-                        For i = nmin + 1 To CInt(nmax - 2)
+                        For i = nmin + 1 To nmax - 2
                             If elev(j - emin, i - nmin) - elev(j - emin, i - nmin - 1) > 300 And elev(j - emin, i - nmin) - elev(j - emin, i - nmin + 1) > 300 Then
                                 elev(j - emin, i - nmin) = 0.5 * (elev(j - emin, i - nmin - 1) + elev(j - emin, i - nmin + 1))
                             End If
@@ -577,18 +577,18 @@ Leer:
                             ' Example: a cell 10 steps away (926 m) and 100 m above the site gives
                             ' atan(100 / 926) = 6.2 degrees.
                             elem = CSng(92.6 * System.Math.Sqrt((nl - 300) ^ 2 + (nb - 300) ^ 2))
-                            If (nl <= CShort(emax - emin) - 1) Then
-                                If (nb <= CShort(nmax - nmin) - 1) Then
+                            If (nl <= emax - emin - 1) Then
+                                If (nb <= nmax - nmin - 1) Then
                                     ' Rays that leave the window use the last row or column.
                                     neigung = System.Math.Atan((elev(nl, nb) - highestaltitude) / elem) / rauhi0
                                 Else
-                                    neigung = System.Math.Atan((elev(nl, CShort(nmax - nmin) - 1) - highestaltitude) / elem) / rauhi0
+                                    neigung = System.Math.Atan((elev(nl, nmax - nmin - 1) - highestaltitude) / elem) / rauhi0
                                 End If
                             Else
-                                If (nb <= CShort(nmax - nmin) - 1) Then
-                                    neigung = System.Math.Atan((elev(CShort(emax - emin) - 1, nb) - highestaltitude) / elem) / rauhi0
+                                If (nb <= nmax - nmin - 1) Then
+                                    neigung = System.Math.Atan((elev(emax - emin - 1, nb) - highestaltitude) / elem) / rauhi0
                                 Else
-                                    neigung = System.Math.Atan((elev(CShort(emax - emin) - 1, CShort(nmax - nmin) - 1) - highestaltitude) / elem) / rauhi0
+                                    neigung = System.Math.Atan((elev(emax - emin - 1, nmax - nmin - 1) - highestaltitude) / elem) / rauhi0
                                 End If
                             End If
                             ' hhmin starts at 0, so a ray that never rises above the site gives 0
@@ -886,7 +886,7 @@ Leer:
                     If emax >= hili Then emax = hili
                     If nmax >= 3600 Then emax = 3600
 
-                    ReDim elev(CShort(emax - emin) - 1, CShort(nmax - nmin) - 1)
+                    ReDim elev(emax - emin - 1, nmax - nmin - 1)
 
                     Try
 
@@ -895,7 +895,7 @@ Leer:
                         FileOpen(tmp, datadir + C2 + ".rdm", OpenMode.Random, OpenAccess.Read, , hili * 2)
 
                         n = -1
-                        For i = nmin To CInt(nmax - 1)
+                        For i = nmin To nmax - 1
 
                             If i > 0 Then
                                 FileGet(tmp, bb, i + 1, False, False)
@@ -904,9 +904,9 @@ Leer:
                             End If
                             If i >= 3600 Then FileGet(tmp, bb, 3600, False, False)
 
-                            Toosp = CShort(nmax - nmin - (i - nmin)) - 1
+                            Toosp = nmax - nmin - (i - nmin) - 1
 
-                            For j = emin To CInt(emax - 1)
+                            For j = emin To emax - 1
 
                                 If j < hili Then
                                     elev(j - emin, i - nmin) = bb(j)
@@ -925,17 +925,17 @@ Leer:
                     End Try
 
                     'Remove single spikes (> 300 m) in the elevation data
-                    For i = nmin + 1 To CInt(nmax - 2)
+                    For i = nmin + 1 To nmax - 2
 
-                        For j = emin + 1 To CInt(emax - 2)
+                        For j = emin + 1 To emax - 2
                             If elev(j - emin, i - nmin) - elev(j - emin - 1, i - nmin) > 300 And elev(j - emin, i - nmin) - elev(j - emin + 1, i - nmin) > 300 Then
                                 elev(j - emin, i - nmin) = 0.5 * (elev(j - emin - 1, i - nmin) + elev(j - emin + 1, i - nmin))
                             End If
                         Next
                     Next
-                    For j = emin + 1 To CInt(emax - 2)
+                    For j = emin + 1 To emax - 2
 
-                        For i = nmin + 1 To CInt(nmax - 2)
+                        For i = nmin + 1 To nmax - 2
                             If elev(j - emin, i - nmin) - elev(j - emin, i - nmin - 1) > 300 And elev(j - emin, i - nmin) - elev(j - emin, i - nmin + 1) > 300 Then
                                 elev(j - emin, i - nmin) = 0.5 * (elev(j - emin, i - nmin - 1) + elev(j - emin, i - nmin + 1))
                             End If

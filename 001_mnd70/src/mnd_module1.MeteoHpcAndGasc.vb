@@ -129,11 +129,11 @@ Partial Public Module mnd_module1
             ' 0.
             j = -1
             For k = 0 To 11
-                globaldefinitions.dpm = CShort(Sonne.DaysPerMonth(k))
+                globaldefinitions.dpm = Sonne.DaysPerMonth(k)
                 For globaldefinitions.dofm = 0 To globaldefinitions.dpm - 1
                     ' tnr gives the day offset of month k+1, using the column chosen by sy. Adding
                     ' dofm turns that offset into the day index used by all the hourly arrays.
-                    globaldefinitions.dofy = CShort(globaldefinitions.dofm + globaldefinitions.tnr(k + 1, globaldefinitions.sy(k + 1)))
+                    globaldefinitions.dofy = globaldefinitions.dofm + globaldefinitions.tnr(k + 1, globaldefinitions.sy(k + 1))
                     ' SetDay must come before SetHour. Azs and hs, read below, only hold the sun
                     ' position for this hour after both calls.
                     Sonne.SetDay(globaldefinitions.dofy)
@@ -294,9 +294,9 @@ Partial Public Module mnd_module1
             End Try
             j = -1
             For k = 0 To 11
-                globaldefinitions.dpm = CShort(Sonne.DaysPerMonth(k))
+                globaldefinitions.dpm = Sonne.DaysPerMonth(k)
                 For globaldefinitions.dofm = 0 To globaldefinitions.dpm - 1
-                    globaldefinitions.dofy = CShort(globaldefinitions.dofm + globaldefinitions.tnr(k + 1, globaldefinitions.sy(k + 1)))
+                    globaldefinitions.dofy = globaldefinitions.dofm + globaldefinitions.tnr(k + 1, globaldefinitions.sy(k + 1))
                     ' SetHour is not called here because no sun position is written.
                     For globaldefinitions.hi = 0 To 23
                         j = j + 1
@@ -458,9 +458,9 @@ Partial Public Module mnd_module1
             dkSum = 0
             j = -1
             For k = 0 To 11
-                globaldefinitions.dpm = CShort(Sonne.DaysPerMonth(k))
+                globaldefinitions.dpm = Sonne.DaysPerMonth(k)
                 For globaldefinitions.dofm = 0 To globaldefinitions.dpm - 1
-                    globaldefinitions.dofy = CShort(globaldefinitions.dofm + globaldefinitions.tnr(k + 1, globaldefinitions.sy(k + 1)))
+                    globaldefinitions.dofy = globaldefinitions.dofm + globaldefinitions.tnr(k + 1, globaldefinitions.sy(k + 1))
                     For globaldefinitions.hi = 0 To 23
                         ' These are the neighbouring hours used for interpolation. At the first
                         ' and last hour of the series the hour's own value is used, which makes

@@ -835,7 +835,7 @@ Partial Module mnd_module1
                                 ' W/sqm. The difference is rounded to a whole Int16 first. A value
                                 ' outside the Int16 range throws, and the outer Catch then returns
                                 ' the partly filled result.
-                                dhmixx = CType(ghmi(dofy, hi * 60 + i) - dhmi(dofy, hi * 60 + i), Int16) / sinhs
+                                dhmixx = (ghmi(dofy, hi * 60 + i) - dhmi(dofy, hi * 60 + i)) / sinhs
 
                             Else
 

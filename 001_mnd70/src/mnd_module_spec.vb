@@ -420,7 +420,7 @@ Module mnd_module_spec
             'correct estimation
             TL_varied = True
             'calculate Linke Turbidity
-            Dim slbd As Single = TLxx_lr(datadir, CInt(12), latitude, longitude)
+            Dim slbd As Single = TLxx_lr(datadir, 12, latitude, longitude)
 
             Ta_WiMo = 0
             Ta_SoMo = 0

@@ -23,7 +23,7 @@ Partial Module mngen
                 DkMonth(mm) = 0
                 dpm = DaysPerMonth(mm)
                 For dofm = 0 To dpm - 1
-                    dofy = CShort(dofm + tnr(mm + 1, sy(mm + 1)))
+                    dofy = dofm + tnr(mm + 1, sy(mm + 1))
                     SetDay(dofy)
                     I0h = I0(dofy)
                     For hi = 0 To 23
@@ -274,7 +274,7 @@ Partial Module mngen
 
             dpm = DaysPerMonth(mm)
             For dofm = 0 To dpm - 1
-                dofy = CShort(dofm + tnr(mm + 1, sy(mm + 1)))
+                dofy = dofm + tnr(mm + 1, sy(mm + 1))
                 For hi = 0 To 23
                     ghmonth(mm) = ghmonth(mm) + Gh(dofy, hi)
                     DhMonth(mm) = DhMonth(mm) + dh(dofy, hi)

@@ -31,7 +31,7 @@ Partial Module mngen
 
         Dim month As Short = 0
         Do
-            daysInMonth = CShort(Sonne.DaysPerMonth(month))
+            daysInMonth = Sonne.DaysPerMonth(month)
             Dim vaporPressure, blackBodyAir As Single
 
             ' First pass: daytime clearness per hour and the first and last sun hour of each day.

@@ -53,7 +53,7 @@ Partial Module mngen
                 rbm = CShort(rdi(y) * 1.3)
             End If
 
-            tpc = CShort(DaysPerMonth(y)) ' days per month
+            tpc = DaysPerMonth(y) ' days per month
 
             ' At most one event per day of the month.
             If rbm > tpc Then rbm = tpc
