@@ -797,7 +797,7 @@ Partial Module InterPolation
         Next
         ' 20000 marks that no station was used.
         nearestGh = 20000
-        NearestStationGh(0) = CStr(0)
+        NearestStationGh(0) = "0"
         ZonalMean_GH()
         NStatGhFlag = 0
 

@@ -166,7 +166,7 @@ Partial Module InterPolation
                             ' Wind from due north is 360, so 0 is left for calm.
                             dd(tag, tempcount) = 360
                         ElseIf FFN(tag, tempcount) < 0 Then
-                            dd(tag, tempcount) = CSng(180)
+                            dd(tag, tempcount) = 180
                         Else
                             ' If ff is nonzero while both components are zero, dd keeps its
                             ' earlier value.

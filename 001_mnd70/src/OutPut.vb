@@ -728,9 +728,9 @@ Module OutPut
                         If SHF Then
                             s_data = Format(mon + 1, "0") & Chr(9) & Format(dofm + 1, "0") & Chr(9) _
                               & Format(dofy + 1, "0") & Chr(9) & Format(hi + 1, "0") & Chr(9) _
-                              & KoTrm(ta(dofy, hi), 1) & Chr(9) & Format(Gkh(dofy, hi), CDbl("0")) _
+                              & KoTrm(ta(dofy, hi), 1) & Chr(9) & Format(Gkh(dofy, hi), "0") _
                               & Chr(9) & KoTrm(td(dofy, hi), 1) _
-                              & Chr(9) & KoTrm(rh(dofy, hi), 1) & Chr(9) & Format(Dkh(dofy, hi), CDbl("0")) _
+                              & Chr(9) & KoTrm(rh(dofy, hi), 1) & Chr(9) & Format(Dkh(dofy, hi), "0") _
                               & Chr(9) & KoTrm(ff(dofy, hi), 1) & Chr(9) & Format(dd(dofy, hi), "0") _
                               & Chr(9) & Format(ird(dofy, hi), "0") _
                               & Chr(9) & KoTrm(ppt(dofy, hi), 1) & Chr(9) & KoTrm(sdhor(dofy, hi), 1) & Chr(9) _
@@ -742,9 +742,9 @@ Module OutPut
                         Else
                             s_data = Format(mon + 1, "0") & Chr(9) & Format(dofm + 1, "0") & Chr(9) _
                              & Format(dofy + 1, "0") & Chr(9) & Format(hi + 1, "0") & Chr(9) _
-                             & KoTrm(ta(dofy, hi), 1) & Chr(9) & Format(Gh(dofy, hi), CDbl("0")) _
+                             & KoTrm(ta(dofy, hi), 1) & Chr(9) & Format(Gh(dofy, hi), "0") _
                              & Chr(9) & KoTrm(td(dofy, hi), 1) _
-                             & Chr(9) & KoTrm(rh(dofy, hi), 1) & Chr(9) & Format(dh(dofy, hi), CDbl("0")) _
+                             & Chr(9) & KoTrm(rh(dofy, hi), 1) & Chr(9) & Format(dh(dofy, hi), "0") _
                              & Chr(9) & KoTrm(ff(dofy, hi), 1) & Chr(9) & Format(dd(dofy, hi), "0") _
                              & Chr(9) & Format(ird(dofy, hi), "0") _
                               & Chr(9) & KoTrm(ppt(dofy, hi), 1) & Chr(9) & KoTrm(sd(dofy, hi), 1) & Chr(9) _
