@@ -75,10 +75,8 @@ Module horizont
     Function Hor_To_Azi(ByVal Azimut As Single) As Single
         'Gives the elevation of the horizon at a given azimut
         Dim i As Short
-        Dim Az As Single
         i = Find_HorAzi(Azimut)
-        Az = Interpolate_Hor(i, Azimut)
-        Hor_To_Azi = Az
+        Hor_To_Azi = Interpolate_Hor(i, Azimut)
     End Function
 
     ''' <summary>
