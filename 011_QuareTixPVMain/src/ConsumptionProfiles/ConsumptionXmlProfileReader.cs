@@ -14,11 +14,11 @@ internal class ConsumptionXmlProfileReader{
         // Validation runs first, before any node is selected.
         XMLValidator.validateXmlDoc(document);
         // Indexing [0] throws if no node matches; there is no fallback.
-        XmlNode profileNode=document.DocumentElement.SelectNodes(BVk3ZdfH11wpNpQOKAI.yVxPwDfImCXTiaalBLi.qu9EHSLpQoZ(
+        XmlNode profileNode=document.DocumentElement.SelectNodes(HiddenStrings.HiddenStringTable.Get(
             51714))[0];
         // Only the first matching node is read; each semicolon-separated value is scaled by 1000,
         // e.g. "1,5;2" gives 1500 and 2000.
-        return this.ReadValues(profileNode.SelectNodes(BVk3ZdfH11wpNpQOKAI.yVxPwDfImCXTiaalBLi.qu9EHSLpQoZ(
+        return this.ReadValues(profileNode.SelectNodes(HiddenStrings.HiddenStringTable.Get(
             51748)));
     }
     [MethodImpl(MethodImplOptions.NoInlining)]

@@ -53,14 +53,14 @@ namespace QuareTix.PV.Main.GUI
             {
                 // Shows series, parallel and their product, e.g. 4 series and 2 parallel give a
                 // total of 8.
-                this.lblBatteryCount.Text = (((((Bidicluster.Battnumber_Serie.ToString() + BVk3ZdfH11wpNpQOKAI.yVxPwDfImCXTiaalBLi.qu9EHSLpQoZ(234686)) 
+                this.lblBatteryCount.Text = (((((Bidicluster.Battnumber_Serie.ToString() + HiddenStrings.HiddenStringTable.Get(234686)) 
                             + Bidicluster.Battnumber_Parallel.ToString()) 
-                            + BVk3ZdfH11wpNpQOKAI.yVxPwDfImCXTiaalBLi.qu9EHSLpQoZ(234696)) 
+                            + HiddenStrings.HiddenStringTable.Get(234696)) 
                             + (Bidicluster.Battnumber_Serie * Bidicluster.Battnumber_Parallel).ToString()) 
-                            + BVk3ZdfH11wpNpQOKAI.yVxPwDfImCXTiaalBLi.qu9EHSLpQoZ(234706));
+                            + HiddenStrings.HiddenStringTable.Get(234706));
                 this.lblBattery.Text = Bidicluster.BattType.Name;
             }
-            this.lblOccurrence.Text = (Bidicluster.Haeufigkeit + BVk3ZdfH11wpNpQOKAI.yVxPwDfImCXTiaalBLi.qu9EHSLpQoZ(234714));
+            this.lblOccurrence.Text = (Bidicluster.Haeufigkeit + HiddenStrings.HiddenStringTable.Get(234714));
         }
         
         public Dictionary<Guid, Color> ModulFeldFarbe
@@ -186,68 +186,68 @@ namespace QuareTix.PV.Main.GUI
             ((ISupportInitialize)(this.pictureBoxBattery)).BeginInit();
             ((ISupportInitialize)(this.pictureBoxBatteryInfo)).BeginInit();
             this.SuspendLayout();
-            resources.ApplyResources(this.tblInverter, BVk3ZdfH11wpNpQOKAI.yVxPwDfImCXTiaalBLi.qu9EHSLpQoZ(234724));
+            resources.ApplyResources(this.tblInverter, HiddenStrings.HiddenStringTable.Get(234724));
             this.tblInverter.Controls.Add(this.lblInverterCount, 0, 0);
             this.tblInverter.Controls.Add(this.lblInverter, 4, 0);
             this.tblInverter.Controls.Add(this.pictureBoxInverterTimes, 1, 0);
             this.tblInverter.Controls.Add(this.pictureBoxInverterInfo, 2, 0);
             this.tblInverter.Controls.Add(this.pictureBoxInverter, 3, 0);
-            this.tblInverter.Name = BVk3ZdfH11wpNpQOKAI.yVxPwDfImCXTiaalBLi.qu9EHSLpQoZ(234738);
-            resources.ApplyResources(this.lblInverterCount, BVk3ZdfH11wpNpQOKAI.yVxPwDfImCXTiaalBLi.qu9EHSLpQoZ(234752));
-            this.lblInverterCount.Name = BVk3ZdfH11wpNpQOKAI.yVxPwDfImCXTiaalBLi.qu9EHSLpQoZ(234780);
-            resources.ApplyResources(this.lblInverter, BVk3ZdfH11wpNpQOKAI.yVxPwDfImCXTiaalBLi.qu9EHSLpQoZ(234808));
-            this.lblInverter.Name = BVk3ZdfH11wpNpQOKAI.yVxPwDfImCXTiaalBLi.qu9EHSLpQoZ(234832);
-            resources.ApplyResources(this.pictureBoxInverterTimes, BVk3ZdfH11wpNpQOKAI.yVxPwDfImCXTiaalBLi.qu9EHSLpQoZ(234856));
+            this.tblInverter.Name = HiddenStrings.HiddenStringTable.Get(234738);
+            resources.ApplyResources(this.lblInverterCount, HiddenStrings.HiddenStringTable.Get(234752));
+            this.lblInverterCount.Name = HiddenStrings.HiddenStringTable.Get(234780);
+            resources.ApplyResources(this.lblInverter, HiddenStrings.HiddenStringTable.Get(234808));
+            this.lblInverter.Name = HiddenStrings.HiddenStringTable.Get(234832);
+            resources.ApplyResources(this.pictureBoxInverterTimes, HiddenStrings.HiddenStringTable.Get(234856));
             this.pictureBoxInverterTimes.Image = ((Image)(Images.mal));
-            this.pictureBoxInverterTimes.Name = BVk3ZdfH11wpNpQOKAI.yVxPwDfImCXTiaalBLi.qu9EHSLpQoZ(234864);
+            this.pictureBoxInverterTimes.Name = HiddenStrings.HiddenStringTable.Get(234864);
             this.pictureBoxInverterTimes.TabStop = false;
-            resources.ApplyResources(this.pictureBoxInverterInfo, BVk3ZdfH11wpNpQOKAI.yVxPwDfImCXTiaalBLi.qu9EHSLpQoZ(234872));
+            resources.ApplyResources(this.pictureBoxInverterInfo, HiddenStrings.HiddenStringTable.Get(234872));
             this.pictureBoxInverterInfo.Cursor = Cursors.Hand;
             this.pictureBoxInverterInfo.Image = ((Image)(Images.meldungen_info));
-            this.pictureBoxInverterInfo.Name = BVk3ZdfH11wpNpQOKAI.yVxPwDfImCXTiaalBLi.qu9EHSLpQoZ(234896);
+            this.pictureBoxInverterInfo.Name = HiddenStrings.HiddenStringTable.Get(234896);
             this.pictureBoxInverterInfo.TabStop = false;
-            this.pictureBoxInverterInfo.Tag = BVk3ZdfH11wpNpQOKAI.yVxPwDfImCXTiaalBLi.qu9EHSLpQoZ(234920);
+            this.pictureBoxInverterInfo.Tag = HiddenStrings.HiddenStringTable.Get(234920);
             this.pictureBoxInverterInfo.Click += new EventHandler(this.PictureBoxInverterInfo_Click);
-            resources.ApplyResources(this.pictureBoxInverter, BVk3ZdfH11wpNpQOKAI.yVxPwDfImCXTiaalBLi.qu9EHSLpQoZ(234926));
+            resources.ApplyResources(this.pictureBoxInverter, HiddenStrings.HiddenStringTable.Get(234926));
             this.pictureBoxInverter.Image = ((Image)(Images.SI5048_16));
-            this.pictureBoxInverter.Name = BVk3ZdfH11wpNpQOKAI.yVxPwDfImCXTiaalBLi.qu9EHSLpQoZ(234952);
+            this.pictureBoxInverter.Name = HiddenStrings.HiddenStringTable.Get(234952);
             this.pictureBoxInverter.TabStop = false;
             ((Control)(this.grpCluster)).Controls.Add(this.tblBattery);
             ((Control)(this.grpCluster)).Controls.Add(this.tblInverter);
-            resources.ApplyResources(this.grpCluster, BVk3ZdfH11wpNpQOKAI.yVxPwDfImCXTiaalBLi.qu9EHSLpQoZ(234978));
-            ((Control)(this.grpCluster)).Name = BVk3ZdfH11wpNpQOKAI.yVxPwDfImCXTiaalBLi.qu9EHSLpQoZ(235000);
-            resources.ApplyResources(this.tblBattery, BVk3ZdfH11wpNpQOKAI.yVxPwDfImCXTiaalBLi.qu9EHSLpQoZ(235022));
+            resources.ApplyResources(this.grpCluster, HiddenStrings.HiddenStringTable.Get(234978));
+            ((Control)(this.grpCluster)).Name = HiddenStrings.HiddenStringTable.Get(235000);
+            resources.ApplyResources(this.tblBattery, HiddenStrings.HiddenStringTable.Get(235022));
             this.tblBattery.Controls.Add(this.pictureBoxBatteryTimes, 1, 0);
             this.tblBattery.Controls.Add(this.lblBattery, 4, 0);
             this.tblBattery.Controls.Add(this.lblBatteryCount, 0, 0);
             this.tblBattery.Controls.Add(this.pictureBoxBattery, 3, 0);
             this.tblBattery.Controls.Add(this.pictureBoxBatteryInfo, 2, 0);
-            this.tblBattery.Name = BVk3ZdfH11wpNpQOKAI.yVxPwDfImCXTiaalBLi.qu9EHSLpQoZ(235048);
-            resources.ApplyResources(this.pictureBoxBatteryTimes, BVk3ZdfH11wpNpQOKAI.yVxPwDfImCXTiaalBLi.qu9EHSLpQoZ(235074));
+            this.tblBattery.Name = HiddenStrings.HiddenStringTable.Get(235048);
+            resources.ApplyResources(this.pictureBoxBatteryTimes, HiddenStrings.HiddenStringTable.Get(235074));
             this.pictureBoxBatteryTimes.Image = ((Image)(Images.mal));
-            this.pictureBoxBatteryTimes.Name = BVk3ZdfH11wpNpQOKAI.yVxPwDfImCXTiaalBLi.qu9EHSLpQoZ(235082);
+            this.pictureBoxBatteryTimes.Name = HiddenStrings.HiddenStringTable.Get(235082);
             this.pictureBoxBatteryTimes.TabStop = false;
-            resources.ApplyResources(this.lblBattery, BVk3ZdfH11wpNpQOKAI.yVxPwDfImCXTiaalBLi.qu9EHSLpQoZ(235090));
-            this.lblBattery.Name = BVk3ZdfH11wpNpQOKAI.yVxPwDfImCXTiaalBLi.qu9EHSLpQoZ(235116);
-            resources.ApplyResources(this.lblBatteryCount, BVk3ZdfH11wpNpQOKAI.yVxPwDfImCXTiaalBLi.qu9EHSLpQoZ(235142));
-            this.lblBatteryCount.Name = BVk3ZdfH11wpNpQOKAI.yVxPwDfImCXTiaalBLi.qu9EHSLpQoZ(235172);
-            resources.ApplyResources(this.pictureBoxBattery, BVk3ZdfH11wpNpQOKAI.yVxPwDfImCXTiaalBLi.qu9EHSLpQoZ(235202));
+            resources.ApplyResources(this.lblBattery, HiddenStrings.HiddenStringTable.Get(235090));
+            this.lblBattery.Name = HiddenStrings.HiddenStringTable.Get(235116);
+            resources.ApplyResources(this.lblBatteryCount, HiddenStrings.HiddenStringTable.Get(235142));
+            this.lblBatteryCount.Name = HiddenStrings.HiddenStringTable.Get(235172);
+            resources.ApplyResources(this.pictureBoxBattery, HiddenStrings.HiddenStringTable.Get(235202));
             this.pictureBoxBattery.Image = ((Image)(Images.batterie));
-            this.pictureBoxBattery.Name = BVk3ZdfH11wpNpQOKAI.yVxPwDfImCXTiaalBLi.qu9EHSLpQoZ(235226);
+            this.pictureBoxBattery.Name = HiddenStrings.HiddenStringTable.Get(235226);
             this.pictureBoxBattery.TabStop = false;
-            resources.ApplyResources(this.pictureBoxBatteryInfo, BVk3ZdfH11wpNpQOKAI.yVxPwDfImCXTiaalBLi.qu9EHSLpQoZ(235250));
+            resources.ApplyResources(this.pictureBoxBatteryInfo, HiddenStrings.HiddenStringTable.Get(235250));
             this.pictureBoxBatteryInfo.Cursor = Cursors.Hand;
             this.pictureBoxBatteryInfo.Image = ((Image)(Images.meldungen_info));
-            this.pictureBoxBatteryInfo.Name = BVk3ZdfH11wpNpQOKAI.yVxPwDfImCXTiaalBLi.qu9EHSLpQoZ(235282);
+            this.pictureBoxBatteryInfo.Name = HiddenStrings.HiddenStringTable.Get(235282);
             this.pictureBoxBatteryInfo.TabStop = false;
             this.pictureBoxBatteryInfo.Click += new EventHandler(this.PictureBoxBatteryInfo_Click);
-            resources.ApplyResources(this.lblOccurrence, BVk3ZdfH11wpNpQOKAI.yVxPwDfImCXTiaalBLi.qu9EHSLpQoZ(235314));
-            this.lblOccurrence.Name = BVk3ZdfH11wpNpQOKAI.yVxPwDfImCXTiaalBLi.qu9EHSLpQoZ(235344);
-            resources.ApplyResources(this, BVk3ZdfH11wpNpQOKAI.yVxPwDfImCXTiaalBLi.qu9EHSLpQoZ(235374));
+            resources.ApplyResources(this.lblOccurrence, HiddenStrings.HiddenStringTable.Get(235314));
+            this.lblOccurrence.Name = HiddenStrings.HiddenStringTable.Get(235344);
+            resources.ApplyResources(this, HiddenStrings.HiddenStringTable.Get(235374));
             this.AutoScaleMode = AutoScaleMode.Font;
             this.Controls.Add(this.lblOccurrence);
             this.Controls.Add(this.grpCluster);
-            this.Name = BVk3ZdfH11wpNpQOKAI.yVxPwDfImCXTiaalBLi.qu9EHSLpQoZ(235388);
+            this.Name = HiddenStrings.HiddenStringTable.Get(235388);
             this.tblInverter.ResumeLayout(false);
             this.tblInverter.PerformLayout();
             ((ISupportInitialize)(this.pictureBoxInverterTimes)).EndInit();

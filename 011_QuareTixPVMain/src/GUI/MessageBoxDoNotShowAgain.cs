@@ -44,7 +44,7 @@ namespace QuareTix.PV.Main.GUI
             panel1_2.BackColor = GuiConfig.Instance.BackGround;
             StartPosition = FormStartPosition.CenterParent;
             this.Text = String.Format(
-                BVk3ZdfH11wpNpQOKAI.yVxPwDfImCXTiaalBLi.qu9EHSLpQoZ(94466),
+                HiddenStrings.HiddenStringTable.Get(94466),
                 ProgramInfo.ProductName,
                 Resources.RS_Fehler);
         }
@@ -94,22 +94,22 @@ namespace QuareTix.PV.Main.GUI
             // 
             // tableLayoutPanel1
             // 
-            resources.ApplyResources(this.tableLayoutPanel1, BVk3ZdfH11wpNpQOKAI.yVxPwDfImCXTiaalBLi.qu9EHSLpQoZ(94484));
+            resources.ApplyResources(this.tableLayoutPanel1, HiddenStrings.HiddenStringTable.Get(94484));
             this.tableLayoutPanel1.Controls.Add(this.panel1, 0, 1);
             this.tableLayoutPanel1.Controls.Add(this.panel3, 0, 0);
-            this.tableLayoutPanel1.Name = BVk3ZdfH11wpNpQOKAI.yVxPwDfImCXTiaalBLi.qu9EHSLpQoZ(94510);
+            this.tableLayoutPanel1.Name = HiddenStrings.HiddenStringTable.Get(94510);
             // 
             // panel1
             // 
             this.panel1.Controls.Add(this.button1);
-            resources.ApplyResources(this.panel1, BVk3ZdfH11wpNpQOKAI.yVxPwDfImCXTiaalBLi.qu9EHSLpQoZ(94536));
-            this.panel1.Name = BVk3ZdfH11wpNpQOKAI.yVxPwDfImCXTiaalBLi.qu9EHSLpQoZ(94562);
+            resources.ApplyResources(this.panel1, HiddenStrings.HiddenStringTable.Get(94536));
+            this.panel1.Name = HiddenStrings.HiddenStringTable.Get(94562);
             // 
             // button1
             // 
-            resources.ApplyResources(this.button1, BVk3ZdfH11wpNpQOKAI.yVxPwDfImCXTiaalBLi.qu9EHSLpQoZ(94588));
+            resources.ApplyResources(this.button1, HiddenStrings.HiddenStringTable.Get(94588));
             this.button1.DialogResult = System.Windows.Forms.DialogResult.OK;
-            this.button1.Name = BVk3ZdfH11wpNpQOKAI.yVxPwDfImCXTiaalBLi.qu9EHSLpQoZ(94602);
+            this.button1.Name = HiddenStrings.HiddenStringTable.Get(94602);
             this.button1.UseVisualStyleBackColor = true;
             this.button1.Click += new System.EventHandler(this.button1_Click);
             // 
@@ -117,72 +117,72 @@ namespace QuareTix.PV.Main.GUI
             // 
             this.panel3.BackColor = System.Drawing.Color.FromArgb(((int)(((byte)(240)))), ((int)(((byte)(246)))), ((int)(((byte)(254)))));
             this.panel3.Controls.Add(this.panel1_2);
-            resources.ApplyResources(this.panel3, BVk3ZdfH11wpNpQOKAI.yVxPwDfImCXTiaalBLi.qu9EHSLpQoZ(94616));
-            this.panel3.Name = BVk3ZdfH11wpNpQOKAI.yVxPwDfImCXTiaalBLi.qu9EHSLpQoZ(94644);
+            resources.ApplyResources(this.panel3, HiddenStrings.HiddenStringTable.Get(94616));
+            this.panel3.Name = HiddenStrings.HiddenStringTable.Get(94644);
             // 
             // panel1_2
             // 
-            resources.ApplyResources(this.panel1_2, BVk3ZdfH11wpNpQOKAI.yVxPwDfImCXTiaalBLi.qu9EHSLpQoZ(94672));
+            resources.ApplyResources(this.panel1_2, HiddenStrings.HiddenStringTable.Get(94672));
             this.panel1_2.Controls.Add(this.tableLayoutPanel3, 1, 1);
             this.panel1_2.Controls.Add(this.l_doNotShowAgainBelow, 1, 4);
             this.panel1_2.Controls.Add(this.checkBox1, 1, 3);
-            this.panel1_2.Name = BVk3ZdfH11wpNpQOKAI.yVxPwDfImCXTiaalBLi.qu9EHSLpQoZ(94710);
+            this.panel1_2.Name = HiddenStrings.HiddenStringTable.Get(94710);
             // 
             // checkBox1
             // 
-            resources.ApplyResources(this.checkBox1, BVk3ZdfH11wpNpQOKAI.yVxPwDfImCXTiaalBLi.qu9EHSLpQoZ(94748));
-            this.checkBox1.Name = BVk3ZdfH11wpNpQOKAI.yVxPwDfImCXTiaalBLi.qu9EHSLpQoZ(94796);
+            resources.ApplyResources(this.checkBox1, HiddenStrings.HiddenStringTable.Get(94748));
+            this.checkBox1.Name = HiddenStrings.HiddenStringTable.Get(94796);
             this.checkBox1.UseVisualStyleBackColor = true;
             // 
             // l_doNotShowAgainBelow
             // 
-            resources.ApplyResources(this.l_doNotShowAgainBelow, BVk3ZdfH11wpNpQOKAI.yVxPwDfImCXTiaalBLi.qu9EHSLpQoZ(94844));
+            resources.ApplyResources(this.l_doNotShowAgainBelow, HiddenStrings.HiddenStringTable.Get(94844));
             this.l_doNotShowAgainBelow.ForeColor = System.Drawing.SystemColors.ControlDarkDark;
-            this.l_doNotShowAgainBelow.Name = BVk3ZdfH11wpNpQOKAI.yVxPwDfImCXTiaalBLi.qu9EHSLpQoZ(94884);
+            this.l_doNotShowAgainBelow.Name = HiddenStrings.HiddenStringTable.Get(94884);
             // 
             // tableLayoutPanel3
             // 
-            resources.ApplyResources(this.tableLayoutPanel3, BVk3ZdfH11wpNpQOKAI.yVxPwDfImCXTiaalBLi.qu9EHSLpQoZ(94924));
+            resources.ApplyResources(this.tableLayoutPanel3, HiddenStrings.HiddenStringTable.Get(94924));
             this.tableLayoutPanel3.Controls.Add(this.panel7, 2, 0);
             this.tableLayoutPanel3.Controls.Add(this.panel4, 0, 0);
             this.tableLayoutPanel3.Controls.Add(this.ultraFormattedTextEditor1, 1, 0);
-            this.tableLayoutPanel3.Name = BVk3ZdfH11wpNpQOKAI.yVxPwDfImCXTiaalBLi.qu9EHSLpQoZ(94968);
+            this.tableLayoutPanel3.Name = HiddenStrings.HiddenStringTable.Get(94968);
             // 
             // panel7
             // 
             this.panel7.BackColor = System.Drawing.Color.FromArgb(((int)(((byte)(192)))), ((int)(((byte)(64)))), ((int)(((byte)(0)))));
-            resources.ApplyResources(this.panel7, BVk3ZdfH11wpNpQOKAI.yVxPwDfImCXTiaalBLi.qu9EHSLpQoZ(95012));
-            this.panel7.Name = BVk3ZdfH11wpNpQOKAI.yVxPwDfImCXTiaalBLi.qu9EHSLpQoZ(95028);
+            resources.ApplyResources(this.panel7, HiddenStrings.HiddenStringTable.Get(95012));
+            this.panel7.Name = HiddenStrings.HiddenStringTable.Get(95028);
             // 
             // panel4
             // 
             this.panel4.BackColor = System.Drawing.Color.FromArgb(((int)(((byte)(192)))), ((int)(((byte)(64)))), ((int)(((byte)(0)))));
-            resources.ApplyResources(this.panel4, BVk3ZdfH11wpNpQOKAI.yVxPwDfImCXTiaalBLi.qu9EHSLpQoZ(95044));
-            this.panel4.Name = BVk3ZdfH11wpNpQOKAI.yVxPwDfImCXTiaalBLi.qu9EHSLpQoZ(95060);
+            resources.ApplyResources(this.panel4, HiddenStrings.HiddenStringTable.Get(95044));
+            this.panel4.Name = HiddenStrings.HiddenStringTable.Get(95060);
             // 
             // ultraFormattedTextEditor1
             // 
             appearance1.BackColor = System.Drawing.Color.Transparent;
             appearance1.BorderColor = System.Drawing.Color.Transparent;
-            resources.ApplyResources(appearance1.FontData, BVk3ZdfH11wpNpQOKAI.yVxPwDfImCXTiaalBLi.qu9EHSLpQoZ(95076));
-            resources.ApplyResources(appearance1, BVk3ZdfH11wpNpQOKAI.yVxPwDfImCXTiaalBLi.qu9EHSLpQoZ(95120));
-            appearance1.ForceApplyResources = BVk3ZdfH11wpNpQOKAI.yVxPwDfImCXTiaalBLi.qu9EHSLpQoZ(95146);
+            resources.ApplyResources(appearance1.FontData, HiddenStrings.HiddenStringTable.Get(95076));
+            resources.ApplyResources(appearance1, HiddenStrings.HiddenStringTable.Get(95120));
+            appearance1.ForceApplyResources = HiddenStrings.HiddenStringTable.Get(95146);
             this.ultraFormattedTextEditor1.Appearance = appearance1;
             this.ultraFormattedTextEditor1.BorderStyle = Infragistics.Win.UIElementBorderStyle.None;
-            resources.ApplyResources(this.ultraFormattedTextEditor1, BVk3ZdfH11wpNpQOKAI.yVxPwDfImCXTiaalBLi.qu9EHSLpQoZ(95168));
-            this.ultraFormattedTextEditor1.Name = BVk3ZdfH11wpNpQOKAI.yVxPwDfImCXTiaalBLi.qu9EHSLpQoZ(95194);
+            resources.ApplyResources(this.ultraFormattedTextEditor1, HiddenStrings.HiddenStringTable.Get(95168));
+            this.ultraFormattedTextEditor1.Name = HiddenStrings.HiddenStringTable.Get(95194);
             this.ultraFormattedTextEditor1.ReadOnly = true;
             this.ultraFormattedTextEditor1.ScrollBarDisplayStyle = Infragistics.Win.UltraWinScrollBar.ScrollBarDisplayStyle.Never;
             // 
             // MessageBoxDoNotShowAgain
             // 
-            resources.ApplyResources(this, BVk3ZdfH11wpNpQOKAI.yVxPwDfImCXTiaalBLi.qu9EHSLpQoZ(95220));
+            resources.ApplyResources(this, HiddenStrings.HiddenStringTable.Get(95220));
             this.AutoScaleMode = System.Windows.Forms.AutoScaleMode.Font;
             this.Controls.Add(this.tableLayoutPanel1);
             this.FormBorderStyle = System.Windows.Forms.FormBorderStyle.FixedDialog;
             this.MaximizeBox = false;
             this.MinimizeBox = false;
-            this.Name = BVk3ZdfH11wpNpQOKAI.yVxPwDfImCXTiaalBLi.qu9EHSLpQoZ(95234);
+            this.Name = HiddenStrings.HiddenStringTable.Get(95234);
             this.SizeGripStyle = System.Windows.Forms.SizeGripStyle.Hide;
             this.tableLayoutPanel1.ResumeLayout(false);
             this.panel1.ResumeLayout(false);

@@ -46,8 +46,8 @@ namespace QuareTix.PV.Main.GUI
             this.numericEditorSecond.CustomMaximum = 0.0;
             this.numericEditorSecond.CustomMinimum = 0.0;
             ((Control)(this.numericEditorSecond)).Location = new Point(0x77, 0x58);
-            this.numericEditorSecond.MaskInput = BVk3ZdfH11wpNpQOKAI.yVxPwDfImCXTiaalBLi.qu9EHSLpQoZ(234546);
-            this.numericEditorSecond.Name = BVk3ZdfH11wpNpQOKAI.yVxPwDfImCXTiaalBLi.qu9EHSLpQoZ(234576);
+            this.numericEditorSecond.MaskInput = HiddenStrings.HiddenStringTable.Get(234546);
+            this.numericEditorSecond.Name = HiddenStrings.HiddenStringTable.Get(234576);
             this.numericEditorSecond.NumericType = NumericType.Double;
             this.numericEditorSecond.PromptChar = ' ';
             ((Control)(this.numericEditorSecond)).Size = new Size(100, 0x15);
@@ -55,8 +55,8 @@ namespace QuareTix.PV.Main.GUI
             this.numericEditorFirst.CustomMaximum = 0.0;
             this.numericEditorFirst.CustomMinimum = 0.0;
             ((Control)(this.numericEditorFirst)).Location = new Point(0x77, 0x22);
-            this.numericEditorFirst.MaskInput = BVk3ZdfH11wpNpQOKAI.yVxPwDfImCXTiaalBLi.qu9EHSLpQoZ(234588);
-            this.numericEditorFirst.Name = BVk3ZdfH11wpNpQOKAI.yVxPwDfImCXTiaalBLi.qu9EHSLpQoZ(234618);
+            this.numericEditorFirst.MaskInput = HiddenStrings.HiddenStringTable.Get(234588);
+            this.numericEditorFirst.Name = HiddenStrings.HiddenStringTable.Get(234618);
             this.numericEditorFirst.NumericType = NumericType.Double;
             this.numericEditorFirst.PromptChar = ' ';
             ((Control)(this.numericEditorFirst)).Size = new Size(100, 0x15);
@@ -66,8 +66,8 @@ namespace QuareTix.PV.Main.GUI
             this.ClientSize = new Size(0x14e, 0x83);
             this.Controls.Add(this.numericEditorSecond);
             this.Controls.Add(this.numericEditorFirst);
-            this.Name = BVk3ZdfH11wpNpQOKAI.yVxPwDfImCXTiaalBLi.qu9EHSLpQoZ(234628);
-            this.Text = BVk3ZdfH11wpNpQOKAI.yVxPwDfImCXTiaalBLi.qu9EHSLpQoZ(234672);
+            this.Name = HiddenStrings.HiddenStringTable.Get(234628);
+            this.Text = HiddenStrings.HiddenStringTable.Get(234672);
             ((ISupportInitialize)(this.numericEditorSecond)).EndInit();
             ((ISupportInitialize)(this.numericEditorFirst)).EndInit();
             this.ResumeLayout(false);

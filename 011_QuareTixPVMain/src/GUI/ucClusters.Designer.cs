@@ -71,127 +71,127 @@ namespace QuareTix.PV.Main.GUI
             // 
             // toolStrip1
             // 
-            resources.ApplyResources(this.toolStrip1, BVk3ZdfH11wpNpQOKAI.yVxPwDfImCXTiaalBLi.qu9EHSLpQoZ(276738));
+            resources.ApplyResources(this.toolStrip1, HiddenStrings.HiddenStringTable.Get(276738));
             this.toolStrip1.BackColor = System.Drawing.Color.White;
             this.toolStrip1.CanOverflow = false;
             this.toolStrip1.GripStyle = System.Windows.Forms.ToolStripGripStyle.Hidden;
             this.toolStrip1.LayoutStyle = System.Windows.Forms.ToolStripLayoutStyle.Flow;
-            this.toolStrip1.Name = BVk3ZdfH11wpNpQOKAI.yVxPwDfImCXTiaalBLi.qu9EHSLpQoZ(276768);
+            this.toolStrip1.Name = HiddenStrings.HiddenStringTable.Get(276768);
             this.toolStrip1.RenderMode = System.Windows.Forms.ToolStripRenderMode.System;
             // 
             // toolStripButton1
             // 
             this.toolStripButton1.DisplayStyle = System.Windows.Forms.ToolStripItemDisplayStyle.Image;
-            resources.ApplyResources(this.toolStripButton1, BVk3ZdfH11wpNpQOKAI.yVxPwDfImCXTiaalBLi.qu9EHSLpQoZ(276798));
-            this.toolStripButton1.Name = BVk3ZdfH11wpNpQOKAI.yVxPwDfImCXTiaalBLi.qu9EHSLpQoZ(276834);
+            resources.ApplyResources(this.toolStripButton1, HiddenStrings.HiddenStringTable.Get(276798));
+            this.toolStripButton1.Name = HiddenStrings.HiddenStringTable.Get(276834);
             // 
             // toolStripButton2
             // 
             this.toolStripButton2.DisplayStyle = System.Windows.Forms.ToolStripItemDisplayStyle.Image;
-            resources.ApplyResources(this.toolStripButton2, BVk3ZdfH11wpNpQOKAI.yVxPwDfImCXTiaalBLi.qu9EHSLpQoZ(276870));
-            this.toolStripButton2.Name = BVk3ZdfH11wpNpQOKAI.yVxPwDfImCXTiaalBLi.qu9EHSLpQoZ(276906);
+            resources.ApplyResources(this.toolStripButton2, HiddenStrings.HiddenStringTable.Get(276870));
+            this.toolStripButton2.Name = HiddenStrings.HiddenStringTable.Get(276906);
             // 
             // toolStripButton3
             // 
             this.toolStripButton3.DisplayStyle = System.Windows.Forms.ToolStripItemDisplayStyle.Image;
             this.toolStripButton3.Image = Images.loeschen;
-            resources.ApplyResources(this.toolStripButton3, BVk3ZdfH11wpNpQOKAI.yVxPwDfImCXTiaalBLi.qu9EHSLpQoZ(276942));
-            this.toolStripButton3.Name = BVk3ZdfH11wpNpQOKAI.yVxPwDfImCXTiaalBLi.qu9EHSLpQoZ(276978);
+            resources.ApplyResources(this.toolStripButton3, HiddenStrings.HiddenStringTable.Get(276942));
+            this.toolStripButton3.Name = HiddenStrings.HiddenStringTable.Get(276978);
             // 
             // toolStrip2
             // 
-            resources.ApplyResources(this.toolStrip2, BVk3ZdfH11wpNpQOKAI.yVxPwDfImCXTiaalBLi.qu9EHSLpQoZ(277014));
+            resources.ApplyResources(this.toolStrip2, HiddenStrings.HiddenStringTable.Get(277014));
             this.toolStrip2.BackColor = System.Drawing.Color.White;
             this.toolStrip2.Items.AddRange(new System.Windows.Forms.ToolStripItem[] {
             this.toolStripButton1,
             this.toolStripButton2,
             this.toolStripButton3});
             this.toolStrip2.LayoutStyle = System.Windows.Forms.ToolStripLayoutStyle.Flow;
-            this.toolStrip2.Name = BVk3ZdfH11wpNpQOKAI.yVxPwDfImCXTiaalBLi.qu9EHSLpQoZ(277038);
+            this.toolStrip2.Name = HiddenStrings.HiddenStringTable.Get(277038);
             this.toolStrip2.RenderMode = System.Windows.Forms.ToolStripRenderMode.System;
             // 
             // tableLayoutPanelMain
             // 
-            resources.ApplyResources(this.tableLayoutPanelMain, BVk3ZdfH11wpNpQOKAI.yVxPwDfImCXTiaalBLi.qu9EHSLpQoZ(277062));
+            resources.ApplyResources(this.tableLayoutPanelMain, HiddenStrings.HiddenStringTable.Get(277062));
             this.tableLayoutPanelMain.Controls.Add(this.groupBoxUebersicht, 1, 3);
             this.tableLayoutPanelMain.Controls.Add(this.groupBoxClusters, 1, 2);
-            this.tableLayoutPanelMain.Name = BVk3ZdfH11wpNpQOKAI.yVxPwDfImCXTiaalBLi.qu9EHSLpQoZ(277100);
+            this.tableLayoutPanelMain.Name = HiddenStrings.HiddenStringTable.Get(277100);
             // 
             // groupBoxUebersicht
             // 
             this.groupBoxUebersicht.Controls.Add(this.tableLayoutPanelUebersicht);
-            resources.ApplyResources(this.groupBoxUebersicht, BVk3ZdfH11wpNpQOKAI.yVxPwDfImCXTiaalBLi.qu9EHSLpQoZ(277138));
-            this.groupBoxUebersicht.Name = BVk3ZdfH11wpNpQOKAI.yVxPwDfImCXTiaalBLi.qu9EHSLpQoZ(277154);
+            resources.ApplyResources(this.groupBoxUebersicht, HiddenStrings.HiddenStringTable.Get(277138));
+            this.groupBoxUebersicht.Name = HiddenStrings.HiddenStringTable.Get(277154);
             // 
             // tableLayoutPanelUebersicht
             // 
-            resources.ApplyResources(this.tableLayoutPanelUebersicht, BVk3ZdfH11wpNpQOKAI.yVxPwDfImCXTiaalBLi.qu9EHSLpQoZ(277170));
+            resources.ApplyResources(this.tableLayoutPanelUebersicht, HiddenStrings.HiddenStringTable.Get(277170));
             this.tableLayoutPanelUebersicht.Controls.Add(this.lblGesamtleistung, 0, 0);
             this.tableLayoutPanelUebersicht.Controls.Add(this.panelGesamtenergie, 2, 1);
             this.tableLayoutPanelUebersicht.Controls.Add(this.lblGesamtleistungWert, 1, 0);
             this.tableLayoutPanelUebersicht.Controls.Add(this.lblAutonomie, 0, 1);
             this.tableLayoutPanelUebersicht.Controls.Add(this.lblAutonomieWert, 1, 1);
             this.tableLayoutPanelUebersicht.Controls.Add(this.panelGesamtleistung, 2, 0);
-            this.tableLayoutPanelUebersicht.Name = BVk3ZdfH11wpNpQOKAI.yVxPwDfImCXTiaalBLi.qu9EHSLpQoZ(277208);
+            this.tableLayoutPanelUebersicht.Name = HiddenStrings.HiddenStringTable.Get(277208);
             // 
             // lblGesamtleistung
             // 
-            resources.ApplyResources(this.lblGesamtleistung, BVk3ZdfH11wpNpQOKAI.yVxPwDfImCXTiaalBLi.qu9EHSLpQoZ(277246));
-            this.lblGesamtleistung.Name = BVk3ZdfH11wpNpQOKAI.yVxPwDfImCXTiaalBLi.qu9EHSLpQoZ(277288);
+            resources.ApplyResources(this.lblGesamtleistung, HiddenStrings.HiddenStringTable.Get(277246));
+            this.lblGesamtleistung.Name = HiddenStrings.HiddenStringTable.Get(277288);
             // 
             // panelGesamtenergie
             // 
             this.panelGesamtenergie.Controls.Add(this.picGesamtenergie);
-            resources.ApplyResources(this.panelGesamtenergie, BVk3ZdfH11wpNpQOKAI.yVxPwDfImCXTiaalBLi.qu9EHSLpQoZ(277330));
-            this.panelGesamtenergie.Name = BVk3ZdfH11wpNpQOKAI.yVxPwDfImCXTiaalBLi.qu9EHSLpQoZ(277346);
+            resources.ApplyResources(this.panelGesamtenergie, HiddenStrings.HiddenStringTable.Get(277330));
+            this.panelGesamtenergie.Name = HiddenStrings.HiddenStringTable.Get(277346);
             this.panelGesamtenergie.Resize += new System.EventHandler(this.ucClusters_Layout_1);
             // 
             // picGesamtenergie
             // 
-            resources.ApplyResources(this.picGesamtenergie, BVk3ZdfH11wpNpQOKAI.yVxPwDfImCXTiaalBLi.qu9EHSLpQoZ(277362));
-            this.picGesamtenergie.Name = BVk3ZdfH11wpNpQOKAI.yVxPwDfImCXTiaalBLi.qu9EHSLpQoZ(277428);
+            resources.ApplyResources(this.picGesamtenergie, HiddenStrings.HiddenStringTable.Get(277362));
+            this.picGesamtenergie.Name = HiddenStrings.HiddenStringTable.Get(277428);
             this.picGesamtenergie.TabStop = false;
             // 
             // lblGesamtleistungWert
             // 
-            resources.ApplyResources(this.lblGesamtleistungWert, BVk3ZdfH11wpNpQOKAI.yVxPwDfImCXTiaalBLi.qu9EHSLpQoZ(277494));
+            resources.ApplyResources(this.lblGesamtleistungWert, HiddenStrings.HiddenStringTable.Get(277494));
             this.lblGesamtleistungWert.ForeColor = System.Drawing.SystemColors.ControlDarkDark;
-            this.lblGesamtleistungWert.Name = BVk3ZdfH11wpNpQOKAI.yVxPwDfImCXTiaalBLi.qu9EHSLpQoZ(277544);
+            this.lblGesamtleistungWert.Name = HiddenStrings.HiddenStringTable.Get(277544);
             // 
             // lblAutonomie
             // 
-            resources.ApplyResources(this.lblAutonomie, BVk3ZdfH11wpNpQOKAI.yVxPwDfImCXTiaalBLi.qu9EHSLpQoZ(277594));
-            this.lblAutonomie.Name = BVk3ZdfH11wpNpQOKAI.yVxPwDfImCXTiaalBLi.qu9EHSLpQoZ(277634);
+            resources.ApplyResources(this.lblAutonomie, HiddenStrings.HiddenStringTable.Get(277594));
+            this.lblAutonomie.Name = HiddenStrings.HiddenStringTable.Get(277634);
             // 
             // lblAutonomieWert
             // 
-            resources.ApplyResources(this.lblAutonomieWert, BVk3ZdfH11wpNpQOKAI.yVxPwDfImCXTiaalBLi.qu9EHSLpQoZ(277674));
+            resources.ApplyResources(this.lblAutonomieWert, HiddenStrings.HiddenStringTable.Get(277674));
             this.lblAutonomieWert.ForeColor = System.Drawing.SystemColors.ControlDarkDark;
-            this.lblAutonomieWert.Name = BVk3ZdfH11wpNpQOKAI.yVxPwDfImCXTiaalBLi.qu9EHSLpQoZ(277722);
+            this.lblAutonomieWert.Name = HiddenStrings.HiddenStringTable.Get(277722);
             // 
             // panelGesamtleistung
             // 
             this.panelGesamtleistung.Controls.Add(this.picGesamtleistung);
-            resources.ApplyResources(this.panelGesamtleistung, BVk3ZdfH11wpNpQOKAI.yVxPwDfImCXTiaalBLi.qu9EHSLpQoZ(277770));
-            this.panelGesamtleistung.Name = BVk3ZdfH11wpNpQOKAI.yVxPwDfImCXTiaalBLi.qu9EHSLpQoZ(277786);
+            resources.ApplyResources(this.panelGesamtleistung, HiddenStrings.HiddenStringTable.Get(277770));
+            this.panelGesamtleistung.Name = HiddenStrings.HiddenStringTable.Get(277786);
             this.panelGesamtleistung.Resize += new System.EventHandler(this.ucClusters_Layout);
             // 
             // picGesamtleistung
             // 
-            resources.ApplyResources(this.picGesamtleistung, BVk3ZdfH11wpNpQOKAI.yVxPwDfImCXTiaalBLi.qu9EHSLpQoZ(277802));
-            this.picGesamtleistung.Name = BVk3ZdfH11wpNpQOKAI.yVxPwDfImCXTiaalBLi.qu9EHSLpQoZ(277870);
+            resources.ApplyResources(this.picGesamtleistung, HiddenStrings.HiddenStringTable.Get(277802));
+            this.picGesamtleistung.Name = HiddenStrings.HiddenStringTable.Get(277870);
             this.picGesamtleistung.TabStop = false;
             // 
             // groupBoxClusters
             // 
             this.groupBoxClusters.Controls.Add(this.splitContainer);
-            resources.ApplyResources(this.groupBoxClusters, BVk3ZdfH11wpNpQOKAI.yVxPwDfImCXTiaalBLi.qu9EHSLpQoZ(277938));
-            this.groupBoxClusters.Name = BVk3ZdfH11wpNpQOKAI.yVxPwDfImCXTiaalBLi.qu9EHSLpQoZ(277960);
+            resources.ApplyResources(this.groupBoxClusters, HiddenStrings.HiddenStringTable.Get(277938));
+            this.groupBoxClusters.Name = HiddenStrings.HiddenStringTable.Get(277960);
             // 
             // splitContainer
             // 
-            resources.ApplyResources(this.splitContainer, BVk3ZdfH11wpNpQOKAI.yVxPwDfImCXTiaalBLi.qu9EHSLpQoZ(277982));
-            this.splitContainer.Name = BVk3ZdfH11wpNpQOKAI.yVxPwDfImCXTiaalBLi.qu9EHSLpQoZ(277996);
+            resources.ApplyResources(this.splitContainer, HiddenStrings.HiddenStringTable.Get(277982));
+            this.splitContainer.Name = HiddenStrings.HiddenStringTable.Get(277996);
             // 
             // splitContainer.Panel1
             // 
@@ -202,9 +202,9 @@ namespace QuareTix.PV.Main.GUI
             // treeClusters
             // 
             appearance1.ForeColor = System.Drawing.Color.Black;
-            resources.ApplyResources(appearance1.FontData, BVk3ZdfH11wpNpQOKAI.yVxPwDfImCXTiaalBLi.qu9EHSLpQoZ(278010));
-            resources.ApplyResources(appearance1, BVk3ZdfH11wpNpQOKAI.yVxPwDfImCXTiaalBLi.qu9EHSLpQoZ(278054));
-            appearance1.ForceApplyResources = BVk3ZdfH11wpNpQOKAI.yVxPwDfImCXTiaalBLi.qu9EHSLpQoZ(278080);
+            resources.ApplyResources(appearance1.FontData, HiddenStrings.HiddenStringTable.Get(278010));
+            resources.ApplyResources(appearance1, HiddenStrings.HiddenStringTable.Get(278054));
+            appearance1.ForceApplyResources = HiddenStrings.HiddenStringTable.Get(278080);
             this.treeClusters.Appearance = appearance1;
             this.treeClusters.BorderStyle = Infragistics.Win.UIElementBorderStyle.None;
             this.treeClusters.ColumnSettings.AllowColMoving = Infragistics.Win.Layout.GridBagLayoutAllowMoving.None;
@@ -217,16 +217,16 @@ namespace QuareTix.PV.Main.GUI
             appearance2.BorderColor2 = System.Drawing.Color.White;
             appearance2.BorderColor3DBase = System.Drawing.Color.White;
             appearance2.ForeColor = System.Drawing.Color.White;
-            resources.ApplyResources(appearance2.FontData, BVk3ZdfH11wpNpQOKAI.yVxPwDfImCXTiaalBLi.qu9EHSLpQoZ(278102));
-            resources.ApplyResources(appearance2, BVk3ZdfH11wpNpQOKAI.yVxPwDfImCXTiaalBLi.qu9EHSLpQoZ(278146));
-            appearance2.ForceApplyResources = BVk3ZdfH11wpNpQOKAI.yVxPwDfImCXTiaalBLi.qu9EHSLpQoZ(278172);
+            resources.ApplyResources(appearance2.FontData, HiddenStrings.HiddenStringTable.Get(278102));
+            resources.ApplyResources(appearance2, HiddenStrings.HiddenStringTable.Get(278146));
+            appearance2.ForceApplyResources = HiddenStrings.HiddenStringTable.Get(278172);
             this.treeClusters.ColumnSettings.ColumnHeaderAppearance = appearance2;
             ultraTreeColumnSet1.AllowCellSizing = Infragistics.Win.UltraWinTree.LayoutSizing.Horizontal;
             ultraTreeColumnSet1.ColumnAutoSizeMode = Infragistics.Win.UltraWinTree.ColumnAutoSizeMode.AllNodesWithDescendants;
             appearance3.BackColor = System.Drawing.Color.Transparent;
-            resources.ApplyResources(appearance3.FontData, BVk3ZdfH11wpNpQOKAI.yVxPwDfImCXTiaalBLi.qu9EHSLpQoZ(278194));
-            resources.ApplyResources(appearance3, BVk3ZdfH11wpNpQOKAI.yVxPwDfImCXTiaalBLi.qu9EHSLpQoZ(278238));
-            appearance3.ForceApplyResources = BVk3ZdfH11wpNpQOKAI.yVxPwDfImCXTiaalBLi.qu9EHSLpQoZ(278264);
+            resources.ApplyResources(appearance3.FontData, HiddenStrings.HiddenStringTable.Get(278194));
+            resources.ApplyResources(appearance3, HiddenStrings.HiddenStringTable.Get(278238));
+            appearance3.ForceApplyResources = HiddenStrings.HiddenStringTable.Get(278264);
             ultraTreeNodeColumn1.ActiveCellAppearance = appearance3;
             ultraTreeNodeColumn1.AllowCellEdit = Infragistics.Win.UltraWinTree.AllowCellEdit.Full;
             ultraTreeNodeColumn1.AllowSorting = Infragistics.Win.DefaultableBoolean.False;
@@ -234,34 +234,34 @@ namespace QuareTix.PV.Main.GUI
             ultraTreeNodeColumn1.CanShowExpansionIndicator = Infragistics.Win.DefaultableBoolean.False;
             appearance4.BorderColor = System.Drawing.Color.DarkGray;
             appearance4.Cursor = System.Windows.Forms.Cursors.IBeam;
-            resources.ApplyResources(appearance4.FontData, BVk3ZdfH11wpNpQOKAI.yVxPwDfImCXTiaalBLi.qu9EHSLpQoZ(278286));
-            resources.ApplyResources(appearance4, BVk3ZdfH11wpNpQOKAI.yVxPwDfImCXTiaalBLi.qu9EHSLpQoZ(278330));
-            appearance4.ForceApplyResources = BVk3ZdfH11wpNpQOKAI.yVxPwDfImCXTiaalBLi.qu9EHSLpQoZ(278356);
+            resources.ApplyResources(appearance4.FontData, HiddenStrings.HiddenStringTable.Get(278286));
+            resources.ApplyResources(appearance4, HiddenStrings.HiddenStringTable.Get(278330));
+            appearance4.ForceApplyResources = HiddenStrings.HiddenStringTable.Get(278356);
             ultraTreeNodeColumn1.CellAppearance = appearance4;
-            ultraTreeNodeColumn1.Key = BVk3ZdfH11wpNpQOKAI.yVxPwDfImCXTiaalBLi.qu9EHSLpQoZ(278378);
+            ultraTreeNodeColumn1.Key = HiddenStrings.HiddenStringTable.Get(278378);
             ultraTreeNodeColumn1.LayoutInfo.PreferredCellSize = new System.Drawing.Size(30, 0);
             ultraTreeNodeColumn1.LayoutInfo.SpanX = 2;
             ultraTreeNodeColumn1.LayoutInfo.SpanY = 2;
             appearance5.BackColor = System.Drawing.Color.Transparent;
-            resources.ApplyResources(appearance5.FontData, BVk3ZdfH11wpNpQOKAI.yVxPwDfImCXTiaalBLi.qu9EHSLpQoZ(278398));
-            resources.ApplyResources(appearance5, BVk3ZdfH11wpNpQOKAI.yVxPwDfImCXTiaalBLi.qu9EHSLpQoZ(278442));
-            appearance5.ForceApplyResources = BVk3ZdfH11wpNpQOKAI.yVxPwDfImCXTiaalBLi.qu9EHSLpQoZ(278468);
+            resources.ApplyResources(appearance5.FontData, HiddenStrings.HiddenStringTable.Get(278398));
+            resources.ApplyResources(appearance5, HiddenStrings.HiddenStringTable.Get(278442));
+            appearance5.ForceApplyResources = HiddenStrings.HiddenStringTable.Get(278468);
             ultraTreeNodeColumn2.ActiveCellAppearance = appearance5;
             ultraTreeNodeColumn2.AllowCellEdit = Infragistics.Win.UltraWinTree.AllowCellEdit.Disabled;
             ultraTreeNodeColumn2.AllowSorting = Infragistics.Win.DefaultableBoolean.False;
             appearance6.BorderColor = System.Drawing.Color.Transparent;
-            resources.ApplyResources(appearance6.FontData, BVk3ZdfH11wpNpQOKAI.yVxPwDfImCXTiaalBLi.qu9EHSLpQoZ(278490));
-            resources.ApplyResources(appearance6, BVk3ZdfH11wpNpQOKAI.yVxPwDfImCXTiaalBLi.qu9EHSLpQoZ(278534));
-            appearance6.ForceApplyResources = BVk3ZdfH11wpNpQOKAI.yVxPwDfImCXTiaalBLi.qu9EHSLpQoZ(278560);
+            resources.ApplyResources(appearance6.FontData, HiddenStrings.HiddenStringTable.Get(278490));
+            resources.ApplyResources(appearance6, HiddenStrings.HiddenStringTable.Get(278534));
+            appearance6.ForceApplyResources = HiddenStrings.HiddenStringTable.Get(278560);
             ultraTreeNodeColumn2.CellAppearance = appearance6;
-            ultraTreeNodeColumn2.Key = BVk3ZdfH11wpNpQOKAI.yVxPwDfImCXTiaalBLi.qu9EHSLpQoZ(278582);
+            ultraTreeNodeColumn2.Key = HiddenStrings.HiddenStringTable.Get(278582);
             ultraTreeNodeColumn2.LayoutInfo.PreferredCellSize = new System.Drawing.Size(20, 0);
             ultraTreeNodeColumn2.LayoutInfo.SpanX = 2;
             ultraTreeNodeColumn2.LayoutInfo.SpanY = 2;
             appearance7.BackColor = System.Drawing.Color.Transparent;
-            resources.ApplyResources(appearance7.FontData, BVk3ZdfH11wpNpQOKAI.yVxPwDfImCXTiaalBLi.qu9EHSLpQoZ(278602));
-            resources.ApplyResources(appearance7, BVk3ZdfH11wpNpQOKAI.yVxPwDfImCXTiaalBLi.qu9EHSLpQoZ(278646));
-            appearance7.ForceApplyResources = BVk3ZdfH11wpNpQOKAI.yVxPwDfImCXTiaalBLi.qu9EHSLpQoZ(278672);
+            resources.ApplyResources(appearance7.FontData, HiddenStrings.HiddenStringTable.Get(278602));
+            resources.ApplyResources(appearance7, HiddenStrings.HiddenStringTable.Get(278646));
+            appearance7.ForceApplyResources = HiddenStrings.HiddenStringTable.Get(278672);
             ultraTreeNodeColumn3.ActiveCellAppearance = appearance7;
             ultraTreeNodeColumn3.AllowCellEdit = Infragistics.Win.UltraWinTree.AllowCellEdit.Disabled;
             ultraTreeNodeColumn3.AllowSorting = Infragistics.Win.DefaultableBoolean.False;
@@ -269,11 +269,11 @@ namespace QuareTix.PV.Main.GUI
             ultraTreeNodeColumn3.CanShowExpansionIndicator = Infragistics.Win.DefaultableBoolean.True;
             appearance8.BorderColor = System.Drawing.Color.Transparent;
             appearance8.Cursor = System.Windows.Forms.Cursors.Arrow;
-            resources.ApplyResources(appearance8.FontData, BVk3ZdfH11wpNpQOKAI.yVxPwDfImCXTiaalBLi.qu9EHSLpQoZ(278694));
-            resources.ApplyResources(appearance8, BVk3ZdfH11wpNpQOKAI.yVxPwDfImCXTiaalBLi.qu9EHSLpQoZ(278738));
-            appearance8.ForceApplyResources = BVk3ZdfH11wpNpQOKAI.yVxPwDfImCXTiaalBLi.qu9EHSLpQoZ(278764);
+            resources.ApplyResources(appearance8.FontData, HiddenStrings.HiddenStringTable.Get(278694));
+            resources.ApplyResources(appearance8, HiddenStrings.HiddenStringTable.Get(278738));
+            appearance8.ForceApplyResources = HiddenStrings.HiddenStringTable.Get(278764);
             ultraTreeNodeColumn3.CellAppearance = appearance8;
-            ultraTreeNodeColumn3.Key = BVk3ZdfH11wpNpQOKAI.yVxPwDfImCXTiaalBLi.qu9EHSLpQoZ(278786);
+            ultraTreeNodeColumn3.Key = HiddenStrings.HiddenStringTable.Get(278786);
             ultraTreeNodeColumn3.LayoutInfo.AllowCellSizing = Infragistics.Win.UltraWinTree.LayoutSizing.Horizontal;
             ultraTreeNodeColumn3.LayoutInfo.AllowLabelSizing = Infragistics.Win.UltraWinTree.LayoutSizing.Horizontal;
             ultraTreeNodeColumn3.LayoutInfo.PreferredCellSize = new System.Drawing.Size(138, 22);
@@ -283,7 +283,7 @@ namespace QuareTix.PV.Main.GUI
             ultraTreeColumnSet1.Columns.Add(ultraTreeNodeColumn1);
             ultraTreeColumnSet1.Columns.Add(ultraTreeNodeColumn2);
             ultraTreeColumnSet1.Columns.Add(ultraTreeNodeColumn3);
-            ultraTreeColumnSet1.Key = BVk3ZdfH11wpNpQOKAI.yVxPwDfImCXTiaalBLi.qu9EHSLpQoZ(278806);
+            ultraTreeColumnSet1.Key = HiddenStrings.HiddenStringTable.Get(278806);
             ultraTreeColumnSet2.AllowCellEdit = Infragistics.Win.UltraWinTree.AllowCellEdit.Full;
             ultraTreeColumnSet2.AllowCellSizing = Infragistics.Win.UltraWinTree.LayoutSizing.Horizontal;
             ultraTreeColumnSet2.BorderStyleCell = Infragistics.Win.UIElementBorderStyle.Rounded1;
@@ -294,11 +294,11 @@ namespace QuareTix.PV.Main.GUI
             ultraTreeNodeColumn4.CanShowExpansionIndicator = Infragistics.Win.DefaultableBoolean.True;
             appearance9.BorderColor = System.Drawing.Color.DarkGray;
             appearance9.Cursor = System.Windows.Forms.Cursors.IBeam;
-            resources.ApplyResources(appearance9.FontData, BVk3ZdfH11wpNpQOKAI.yVxPwDfImCXTiaalBLi.qu9EHSLpQoZ(278838));
-            resources.ApplyResources(appearance9, BVk3ZdfH11wpNpQOKAI.yVxPwDfImCXTiaalBLi.qu9EHSLpQoZ(278884));
-            appearance9.ForceApplyResources = BVk3ZdfH11wpNpQOKAI.yVxPwDfImCXTiaalBLi.qu9EHSLpQoZ(278912);
+            resources.ApplyResources(appearance9.FontData, HiddenStrings.HiddenStringTable.Get(278838));
+            resources.ApplyResources(appearance9, HiddenStrings.HiddenStringTable.Get(278884));
+            appearance9.ForceApplyResources = HiddenStrings.HiddenStringTable.Get(278912);
             ultraTreeNodeColumn4.CellAppearance = appearance9;
-            ultraTreeNodeColumn4.Key = BVk3ZdfH11wpNpQOKAI.yVxPwDfImCXTiaalBLi.qu9EHSLpQoZ(278934);
+            ultraTreeNodeColumn4.Key = HiddenStrings.HiddenStringTable.Get(278934);
             ultraTreeNodeColumn4.LayoutInfo.OriginX = 0;
             ultraTreeNodeColumn4.LayoutInfo.OriginY = 0;
             ultraTreeNodeColumn4.LayoutInfo.PreferredCellSize = new System.Drawing.Size(172, 22);
@@ -306,14 +306,14 @@ namespace QuareTix.PV.Main.GUI
             ultraTreeNodeColumn4.LayoutInfo.SpanX = 3;
             ultraTreeNodeColumn4.LayoutInfo.SpanY = 2;
             ultraTreeColumnSet2.Columns.Add(ultraTreeNodeColumn4);
-            ultraTreeColumnSet2.Key = BVk3ZdfH11wpNpQOKAI.yVxPwDfImCXTiaalBLi.qu9EHSLpQoZ(278958);
+            ultraTreeColumnSet2.Key = HiddenStrings.HiddenStringTable.Get(278958);
             this.treeClusters.ColumnSettings.ColumnSets.Add(ultraTreeColumnSet1);
             this.treeClusters.ColumnSettings.ColumnSets.Add(ultraTreeColumnSet2);
             this.treeClusters.ColumnSettings.HeaderStyle = Infragistics.Win.HeaderStyle.WindowsVista;
             this.treeClusters.ColumnSettings.LabelPosition = Infragistics.Win.UltraWinTree.NodeLayoutLabelPosition.None;
             ultraTreeColumnSet3.BorderStyleCell = Infragistics.Win.UIElementBorderStyle.None;
             ultraTreeColumnSet3.BorderStyleColumnHeader = Infragistics.Win.UIElementBorderStyle.None;
-            ultraTreeNodeColumn5.Key = BVk3ZdfH11wpNpQOKAI.yVxPwDfImCXTiaalBLi.qu9EHSLpQoZ(278984);
+            ultraTreeNodeColumn5.Key = HiddenStrings.HiddenStringTable.Get(278984);
             ultraTreeNodeColumn5.LayoutInfo.PreferredCellSize = new System.Drawing.Size(176, 22);
             ultraTreeNodeColumn5.LayoutInfo.PreferredLabelSize = new System.Drawing.Size(176, 26);
             ultraTreeNodeColumn5.LayoutInfo.SpanX = 2;
@@ -324,34 +324,34 @@ namespace QuareTix.PV.Main.GUI
             this.treeClusters.ColumnSettings.RootColumnSet = ultraTreeColumnSet3;
             this.treeClusters.ColumnSettings.ShowBandNodes = Infragistics.Win.UltraWinTree.ShowBandNodes.Always;
             this.treeClusters.ColumnSettings.ShowSortIndicators = Infragistics.Win.DefaultableBoolean.False;
-            resources.ApplyResources(this.treeClusters, BVk3ZdfH11wpNpQOKAI.yVxPwDfImCXTiaalBLi.qu9EHSLpQoZ(279016));
+            resources.ApplyResources(this.treeClusters, HiddenStrings.HiddenStringTable.Get(279016));
             this.treeClusters.FullRowSelect = true;
             this.treeClusters.HideExpansionIndicators = Infragistics.Win.UltraWinTree.HideExpansionIndicators.Always;
             this.treeClusters.HideSelection = false;
             this.treeClusters.ImageTransparentColor = System.Drawing.Color.Transparent;
-            this.treeClusters.Name = BVk3ZdfH11wpNpQOKAI.yVxPwDfImCXTiaalBLi.qu9EHSLpQoZ(279054);
+            this.treeClusters.Name = HiddenStrings.HiddenStringTable.Get(279054);
             this.treeClusters.NodeConnectorColor = System.Drawing.SystemColors.ControlDark;
             this.treeClusters.NodeConnectorStyle = Infragistics.Win.UltraWinTree.NodeConnectorStyle.Dotted;
             ultraTreeNode1.AllowCellEdit = Infragistics.Win.UltraWinTree.AllowCellEdit.Disabled;
-            ultraTreeNode1.LeftImages.Add(BVk3ZdfH11wpNpQOKAI.yVxPwDfImCXTiaalBLi.qu9EHSLpQoZ(279092));
+            ultraTreeNode1.LeftImages.Add(HiddenStrings.HiddenStringTable.Get(279092));
             ultraTreeNode2.AllowCellEdit = Infragistics.Win.UltraWinTree.AllowCellEdit.Full;
-            resources.ApplyResources(ultraTreeNode2, BVk3ZdfH11wpNpQOKAI.yVxPwDfImCXTiaalBLi.qu9EHSLpQoZ(279132));
+            resources.ApplyResources(ultraTreeNode2, HiddenStrings.HiddenStringTable.Get(279132));
             ultraTreeNode2.ForceApplyResources = "";
             ultraTreeNode1.Nodes.AddRange(new Infragistics.Win.UltraWinTree.UltraTreeNode[] {
             ultraTreeNode2});
-            resources.ApplyResources(ultraTreeNode1, BVk3ZdfH11wpNpQOKAI.yVxPwDfImCXTiaalBLi.qu9EHSLpQoZ(279164));
+            resources.ApplyResources(ultraTreeNode1, HiddenStrings.HiddenStringTable.Get(279164));
             ultraTreeNode1.ForceApplyResources = "";
             this.treeClusters.Nodes.AddRange(new Infragistics.Win.UltraWinTree.UltraTreeNode[] {
             ultraTreeNode1});
             appearance10.ForeColor = System.Drawing.Color.Black;
-            resources.ApplyResources(appearance10.FontData, BVk3ZdfH11wpNpQOKAI.yVxPwDfImCXTiaalBLi.qu9EHSLpQoZ(279196));
-            resources.ApplyResources(appearance10, BVk3ZdfH11wpNpQOKAI.yVxPwDfImCXTiaalBLi.qu9EHSLpQoZ(279242));
-            appearance10.ForceApplyResources = BVk3ZdfH11wpNpQOKAI.yVxPwDfImCXTiaalBLi.qu9EHSLpQoZ(279270);
+            resources.ApplyResources(appearance10.FontData, HiddenStrings.HiddenStringTable.Get(279196));
+            resources.ApplyResources(appearance10, HiddenStrings.HiddenStringTable.Get(279242));
+            appearance10.ForceApplyResources = HiddenStrings.HiddenStringTable.Get(279270);
             _override1.ActiveNodeAppearance = appearance10;
             appearance11.ForeColor = System.Drawing.Color.Black;
-            resources.ApplyResources(appearance11.FontData, BVk3ZdfH11wpNpQOKAI.yVxPwDfImCXTiaalBLi.qu9EHSLpQoZ(279292));
-            resources.ApplyResources(appearance11, BVk3ZdfH11wpNpQOKAI.yVxPwDfImCXTiaalBLi.qu9EHSLpQoZ(279338));
-            appearance11.ForceApplyResources = BVk3ZdfH11wpNpQOKAI.yVxPwDfImCXTiaalBLi.qu9EHSLpQoZ(279366);
+            resources.ApplyResources(appearance11.FontData, HiddenStrings.HiddenStringTable.Get(279292));
+            resources.ApplyResources(appearance11, HiddenStrings.HiddenStringTable.Get(279338));
+            appearance11.ForceApplyResources = HiddenStrings.HiddenStringTable.Get(279366);
             _override1.SelectedNodeAppearance = appearance11;
             this.treeClusters.Override = _override1;
             this.treeClusters.SelectionBehavior = Infragistics.Win.UltraWinTree.SelectionBehavior.ExtendedAcrossCollections;
@@ -362,40 +362,40 @@ namespace QuareTix.PV.Main.GUI
             // 
             // toolStripCluster
             // 
-            resources.ApplyResources(this.toolStripCluster, BVk3ZdfH11wpNpQOKAI.yVxPwDfImCXTiaalBLi.qu9EHSLpQoZ(279388));
+            resources.ApplyResources(this.toolStripCluster, HiddenStrings.HiddenStringTable.Get(279388));
             this.toolStripCluster.BackColor = System.Drawing.Color.White;
             this.toolStripCluster.Items.AddRange(new System.Windows.Forms.ToolStripItem[] {
             this.tsbAdd,
             this.tsbDelete});
             this.toolStripCluster.LayoutStyle = System.Windows.Forms.ToolStripLayoutStyle.Flow;
-            this.toolStripCluster.Name = BVk3ZdfH11wpNpQOKAI.yVxPwDfImCXTiaalBLi.qu9EHSLpQoZ(279412);
+            this.toolStripCluster.Name = HiddenStrings.HiddenStringTable.Get(279412);
             this.toolStripCluster.RenderMode = System.Windows.Forms.ToolStripRenderMode.System;
             // 
             // tsbAdd
             // 
             this.tsbAdd.DisplayStyle = System.Windows.Forms.ToolStripItemDisplayStyle.Image;
             this.tsbAdd.Image = Images.kopieren;
-            resources.ApplyResources(this.tsbAdd, BVk3ZdfH11wpNpQOKAI.yVxPwDfImCXTiaalBLi.qu9EHSLpQoZ(279436));
-            this.tsbAdd.Name = BVk3ZdfH11wpNpQOKAI.yVxPwDfImCXTiaalBLi.qu9EHSLpQoZ(279452);
+            resources.ApplyResources(this.tsbAdd, HiddenStrings.HiddenStringTable.Get(279436));
+            this.tsbAdd.Name = HiddenStrings.HiddenStringTable.Get(279452);
             this.tsbAdd.Click += new System.EventHandler(this.tsbAdd_Click);
             // 
             // tsbDelete
             // 
             this.tsbDelete.DisplayStyle = System.Windows.Forms.ToolStripItemDisplayStyle.Image;
             this.tsbDelete.Image = Images.loeschen;
-            resources.ApplyResources(this.tsbDelete, BVk3ZdfH11wpNpQOKAI.yVxPwDfImCXTiaalBLi.qu9EHSLpQoZ(279468));
-            this.tsbDelete.Name = BVk3ZdfH11wpNpQOKAI.yVxPwDfImCXTiaalBLi.qu9EHSLpQoZ(279492);
+            resources.ApplyResources(this.tsbDelete, HiddenStrings.HiddenStringTable.Get(279468));
+            this.tsbDelete.Name = HiddenStrings.HiddenStringTable.Get(279492);
             this.tsbDelete.Click += new System.EventHandler(this.tsbDelete_Click);
             // 
             // ucClusters
             // 
-            resources.ApplyResources(this, BVk3ZdfH11wpNpQOKAI.yVxPwDfImCXTiaalBLi.qu9EHSLpQoZ(279516));
+            resources.ApplyResources(this, HiddenStrings.HiddenStringTable.Get(279516));
             this.AutoScaleMode = System.Windows.Forms.AutoScaleMode.Dpi;
             this.AutoValidate = System.Windows.Forms.AutoValidate.EnableAllowFocusChange;
             this.BackColor = System.Drawing.SystemColors.HighlightText;
             this.Controls.Add(this.tableLayoutPanelMain);
-            this.Name = BVk3ZdfH11wpNpQOKAI.yVxPwDfImCXTiaalBLi.qu9EHSLpQoZ(279530);
-            this.Tag = BVk3ZdfH11wpNpQOKAI.yVxPwDfImCXTiaalBLi.qu9EHSLpQoZ(279554);
+            this.Name = HiddenStrings.HiddenStringTable.Get(279530);
+            this.Tag = HiddenStrings.HiddenStringTable.Get(279554);
             this.Leave += new System.EventHandler(this.ucClusters_Leave);
             this.toolStrip2.ResumeLayout(false);
             this.toolStrip2.PerformLayout();

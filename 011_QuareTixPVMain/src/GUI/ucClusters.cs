@@ -186,10 +186,10 @@ namespace QuareTix.PV.Main.GUI
         void LabelsAktualisieren() 
         {
             lblGesamtleistungWert.Text = _Clusterkonfiguration.GesamtLeistungEineNachkommastelle +
-                BVk3ZdfH11wpNpQOKAI.yVxPwDfImCXTiaalBLi.qu9EHSLpQoZ(276548);
+                HiddenStrings.HiddenStringTable.Get(276548);
             // An autonomy time within 0.01 of zero counts as none and shows the alternate text
             // instead of a day count.
-            lblAutonomieWert.Text = Math.Abs(Presenter.IstAutonomieZeit-0) < 0.01 ? BVk3ZdfH11wpNpQOKAI.yVxPwDfImCXTiaalBLi.qu9EHSLpQoZ(276564) : Presenter.IstAutonomieZeit + BVk3ZdfH11wpNpQOKAI.yVxPwDfImCXTiaalBLi.qu9EHSLpQoZ(276558)+ QuareTix.PV.Main.Properties.Resources.RS_Tage;
+            lblAutonomieWert.Text = Math.Abs(Presenter.IstAutonomieZeit-0) < 0.01 ? HiddenStrings.HiddenStringTable.Get(276564) : Presenter.IstAutonomieZeit + HiddenStrings.HiddenStringTable.Get(276558)+ QuareTix.PV.Main.Properties.Resources.RS_Tage;
 
             Balkengrafiken_zeichnen();
             UpdateStatus();
@@ -214,7 +214,7 @@ namespace QuareTix.PV.Main.GUI
             {
                 WithHeader = true,
                 TitelGrafik = QuareTix.PV.Main.Properties.Resources.RS_Gesamtleistung +
-                    BVk3ZdfH11wpNpQOKAI.yVxPwDfImCXTiaalBLi.qu9EHSLpQoZ(276570),
+                    HiddenStrings.HiddenStringTable.Get(276570),
                 MinimaleZeichengroesse = 0,
                 MaximaleZeichengroesse = _Clusterkonfiguration.GesamtLeistung * 1.2,
                 MinimalerWert = 0,
@@ -235,16 +235,16 @@ namespace QuareTix.PV.Main.GUI
             // The design mark is 4.8 times the total generator power. For example, a 5 kW
             // generator gives a design start of 24.
             double Auslegungsleistung = 4.8 * _PVModul.GesamtGeneratorleistung;
-            string AuslegungsleistungStr = BVk3ZdfH11wpNpQOKAI.yVxPwDfImCXTiaalBLi.qu9EHSLpQoZ(276584) +
+            string AuslegungsleistungStr = HiddenStrings.HiddenStringTable.Get(276584) +
                 _Clusterkonfiguration.GesamtBatterieenergieAh + 
-                BVk3ZdfH11wpNpQOKAI.yVxPwDfImCXTiaalBLi.qu9EHSLpQoZ(276590) ;
+                HiddenStrings.HiddenStringTable.Get(276590) ;
             // As for power, the scale ends at 1.2 times the battery energy. For example, 20 kWh
             // gives a scale of 0 to 24.
             BalkenPainter balken = new BalkenPainter(picGesamtenergie.Width, picGesamtenergie.Height)
             {
                 WithHeader = true,
                 TitelGrafik = QuareTix.PV.Main.Properties.Resources.RS_Gesamtbatterieenergie + 
-                    BVk3ZdfH11wpNpQOKAI.yVxPwDfImCXTiaalBLi.qu9EHSLpQoZ(276602),
+                    HiddenStrings.HiddenStringTable.Get(276602),
                 MinimaleZeichengroesse = 0,
                 MaximaleZeichengroesse = _Clusterkonfiguration.GesamtBatterieenergieKwh * 1.2,
                 MinimalerWert = 0,
@@ -256,7 +256,7 @@ namespace QuareTix.PV.Main.GUI
             };
 
             WertMitLinie linearwert = new WertMitLinie() { AbstandAufSkala = _Clusterkonfiguration.GesamtBatterieenergieKwh, Text = _Clusterkonfiguration.GesamtBatterieenergieKwh +
-                BVk3ZdfH11wpNpQOKAI.yVxPwDfImCXTiaalBLi.qu9EHSLpQoZ(276618) + AuslegungsleistungStr };
+                HiddenStrings.HiddenStringTable.Get(276618) + AuslegungsleistungStr };
             balken.WerteListe.Add(linearwert);
             this.picGesamtenergie.Image = balken.PaintBar();
         }
@@ -291,25 +291,25 @@ namespace QuareTix.PV.Main.GUI
             {
                 int cid = i + 1;
                 clusterNode = systemNode.Nodes.Add(index.ToString(), QuareTix.PV.Main.Properties.Resources.RS_Cluster +
-                    BVk3ZdfH11wpNpQOKAI.yVxPwDfImCXTiaalBLi.qu9EHSLpQoZ(276624) +
+                    HiddenStrings.HiddenStringTable.Get(276624) +
                     cid);
                 clusterNode.Tag = QuareTix.PV.Main.Properties.Resources.RS_Cluster;
-                clusterNode.Override.ColumnSet = treeClusters.ColumnSettings.ColumnSets[BVk3ZdfH11wpNpQOKAI.yVxPwDfImCXTiaalBLi.qu9EHSLpQoZ(276630)];
+                clusterNode.Override.ColumnSet = treeClusters.ColumnSettings.ColumnSets[HiddenStrings.HiddenStringTable.Get(276630)];
                 clusterNode.Override.CellClickAction = CellClickAction.EditCell;
                 clusterNode.Cells[0].Value = _Clusterkonfiguration.Clusters[i].ClusterName;
                 // A cluster with no name gets a default label with its 1-based number. The model
                 // name is not changed here.
                 if (String.IsNullOrEmpty(_Clusterkonfiguration.Clusters[i].ClusterName))
-                    clusterNode.Cells[0].Value = QuareTix.PV.Main.Properties.Resources.RS_System1 + BVk3ZdfH11wpNpQOKAI.yVxPwDfImCXTiaalBLi.qu9EHSLpQoZ(276656) + cid;
+                    clusterNode.Cells[0].Value = QuareTix.PV.Main.Properties.Resources.RS_System1 + HiddenStrings.HiddenStringTable.Get(276656) + cid;
                 index++;
 
                 //WR
                 wrNode = clusterNode.Nodes.Add(index.ToString(), QuareTix.PV.Main.Properties.Resources.RS_Wechselrichter);
                 wrNode.Tag = QuareTix.PV.Main.Properties.Resources.RS_Wechselrichter;
-                wrNode.Override.ColumnSet = treeClusters.ColumnSettings.ColumnSets[BVk3ZdfH11wpNpQOKAI.yVxPwDfImCXTiaalBLi.qu9EHSLpQoZ(276662)];
+                wrNode.Override.ColumnSet = treeClusters.ColumnSettings.ColumnSets[HiddenStrings.HiddenStringTable.Get(276662)];
                 wrNode.Override.CellClickAction = CellClickAction.EditCell;
                 wrNode.Cells[0].Value = _Clusterkonfiguration.Clusters[i].AnzahlWR.Value.ToString();
-                wrNode.Cells[1].Value = BVk3ZdfH11wpNpQOKAI.yVxPwDfImCXTiaalBLi.qu9EHSLpQoZ(276694);
+                wrNode.Cells[1].Value = HiddenStrings.HiddenStringTable.Get(276694);
                 wrNode.Cells[2].Value = _Clusterkonfiguration.Clusters[i].BattWechselrichter.Parameter.Name;
                 wrNode.Cells[2].Appearance.Image = Images.SI5048_16;
                 wrNode.Expanded = true;
@@ -318,13 +318,13 @@ namespace QuareTix.PV.Main.GUI
                 //Batterie
                 batterieNode = clusterNode.Nodes.Add(index.ToString(), QuareTix.PV.Main.Properties.Resources.RS_Batterie);
                 batterieNode.Tag = QuareTix.PV.Main.Properties.Resources.RS_Batterie;
-                batterieNode.Override.ColumnSet = treeClusters.ColumnSettings.ColumnSets[BVk3ZdfH11wpNpQOKAI.yVxPwDfImCXTiaalBLi.qu9EHSLpQoZ(276700)];
+                batterieNode.Override.ColumnSet = treeClusters.ColumnSettings.ColumnSets[HiddenStrings.HiddenStringTable.Get(276700)];
                 var currentColumn = batterieNode.Override.ColumnSet.Columns[batterieNode.Override.ColumnSet.Columns.Count - 1];
                 // The battery name column is stretched to the tree panel width minus 115 pixels.
                 currentColumn.LayoutInfo.PreferredCellSize = new Size(splitContainer.Panel1.Width - 115, currentColumn.LayoutInfo.PreferredCellSize.Height);
                 batterieNode.Override.CellClickAction = CellClickAction.EditCell;
                 batterieNode.Cells[0].Value = _Clusterkonfiguration.Clusters[i].AnzahlBatt.Value.ToInvString();
-                batterieNode.Cells[1].Value = BVk3ZdfH11wpNpQOKAI.yVxPwDfImCXTiaalBLi.qu9EHSLpQoZ(276732);
+                batterieNode.Cells[1].Value = HiddenStrings.HiddenStringTable.Get(276732);
                 batterieNode.Cells[2].Value = _Clusterkonfiguration.Clusters[i].Batterie.BatterieDBParameter.Name;
                 batterieNode.Cells[2].Appearance.Image = Images.batterie;
                 index++;

@@ -117,9 +117,9 @@ namespace QuareTix.PV.Main.GUI
 
             prio = Data;
 
-			editZeit1Label.Text = string.Concat(Resources.RS_Zeit, BVk3ZdfH11wpNpQOKAI.yVxPwDfImCXTiaalBLi.qu9EHSLpQoZ(297168));
-			editZeit2Label.Text = string.Concat(Resources.RS_Zeit, BVk3ZdfH11wpNpQOKAI.yVxPwDfImCXTiaalBLi.qu9EHSLpQoZ(297178));
-			editZeit3Label.Text = string.Concat(Resources.RS_Zeit, BVk3ZdfH11wpNpQOKAI.yVxPwDfImCXTiaalBLi.qu9EHSLpQoZ(297188));
+			editZeit1Label.Text = string.Concat(Resources.RS_Zeit, HiddenStrings.HiddenStringTable.Get(297168));
+			editZeit2Label.Text = string.Concat(Resources.RS_Zeit, HiddenStrings.HiddenStringTable.Get(297178));
+			editZeit3Label.Text = string.Concat(Resources.RS_Zeit, HiddenStrings.HiddenStringTable.Get(297188));
 			InitEditors();
 
             // The window is read from the stored values, not the editors, because the editor
@@ -196,29 +196,29 @@ namespace QuareTix.PV.Main.GUI
             editZeit1.Value = prio.Time1.Value;
             editZeit2.Value = prio.Time2.Value;
 
-            editSOC1.DataBindings.Add(new Binding(BVk3ZdfH11wpNpQOKAI.yVxPwDfImCXTiaalBLi.qu9EHSLpQoZ(297198), prio.SOC1, BVk3ZdfH11wpNpQOKAI.yVxPwDfImCXTiaalBLi.qu9EHSLpQoZ(297212)));
-			editSOC2.DataBindings.Add(new Binding(BVk3ZdfH11wpNpQOKAI.yVxPwDfImCXTiaalBLi.qu9EHSLpQoZ(297226), prio.SOC2, BVk3ZdfH11wpNpQOKAI.yVxPwDfImCXTiaalBLi.qu9EHSLpQoZ(297240)));
-			editSOC3.DataBindings.Add(new Binding(BVk3ZdfH11wpNpQOKAI.yVxPwDfImCXTiaalBLi.qu9EHSLpQoZ(297254), prio.SOC3, BVk3ZdfH11wpNpQOKAI.yVxPwDfImCXTiaalBLi.qu9EHSLpQoZ(297268)));
-			editSOC4.DataBindings.Add(new Binding(BVk3ZdfH11wpNpQOKAI.yVxPwDfImCXTiaalBLi.qu9EHSLpQoZ(297282), prio.SOC4, BVk3ZdfH11wpNpQOKAI.yVxPwDfImCXTiaalBLi.qu9EHSLpQoZ(297296)));
-			editSOC1.DataBindings.Add(BVk3ZdfH11wpNpQOKAI.yVxPwDfImCXTiaalBLi.qu9EHSLpQoZ(297310), prio.SOC1, BVk3ZdfH11wpNpQOKAI.yVxPwDfImCXTiaalBLi.qu9EHSLpQoZ(297330));
-			editSOC1.DataBindings.Add(BVk3ZdfH11wpNpQOKAI.yVxPwDfImCXTiaalBLi.qu9EHSLpQoZ(297340), prio.SOC1, BVk3ZdfH11wpNpQOKAI.yVxPwDfImCXTiaalBLi.qu9EHSLpQoZ(297360));
-			editSOC2.DataBindings.Add(BVk3ZdfH11wpNpQOKAI.yVxPwDfImCXTiaalBLi.qu9EHSLpQoZ(297370), prio.SOC2, BVk3ZdfH11wpNpQOKAI.yVxPwDfImCXTiaalBLi.qu9EHSLpQoZ(297390));
-			editSOC2.DataBindings.Add(BVk3ZdfH11wpNpQOKAI.yVxPwDfImCXTiaalBLi.qu9EHSLpQoZ(297400), prio.SOC2, BVk3ZdfH11wpNpQOKAI.yVxPwDfImCXTiaalBLi.qu9EHSLpQoZ(297420));
-			editSOC3.DataBindings.Add(BVk3ZdfH11wpNpQOKAI.yVxPwDfImCXTiaalBLi.qu9EHSLpQoZ(297430), prio.SOC3, BVk3ZdfH11wpNpQOKAI.yVxPwDfImCXTiaalBLi.qu9EHSLpQoZ(297450));
-			editSOC3.DataBindings.Add(BVk3ZdfH11wpNpQOKAI.yVxPwDfImCXTiaalBLi.qu9EHSLpQoZ(297460), prio.SOC3, BVk3ZdfH11wpNpQOKAI.yVxPwDfImCXTiaalBLi.qu9EHSLpQoZ(297480));
-			editSOC4.DataBindings.Add(BVk3ZdfH11wpNpQOKAI.yVxPwDfImCXTiaalBLi.qu9EHSLpQoZ(297490), prio.SOC4, BVk3ZdfH11wpNpQOKAI.yVxPwDfImCXTiaalBLi.qu9EHSLpQoZ(297510));
-			editSOC4.DataBindings.Add(BVk3ZdfH11wpNpQOKAI.yVxPwDfImCXTiaalBLi.qu9EHSLpQoZ(297520), prio.SOC4, BVk3ZdfH11wpNpQOKAI.yVxPwDfImCXTiaalBLi.qu9EHSLpQoZ(297540));
+            editSOC1.DataBindings.Add(new Binding(HiddenStrings.HiddenStringTable.Get(297198), prio.SOC1, HiddenStrings.HiddenStringTable.Get(297212)));
+			editSOC2.DataBindings.Add(new Binding(HiddenStrings.HiddenStringTable.Get(297226), prio.SOC2, HiddenStrings.HiddenStringTable.Get(297240)));
+			editSOC3.DataBindings.Add(new Binding(HiddenStrings.HiddenStringTable.Get(297254), prio.SOC3, HiddenStrings.HiddenStringTable.Get(297268)));
+			editSOC4.DataBindings.Add(new Binding(HiddenStrings.HiddenStringTable.Get(297282), prio.SOC4, HiddenStrings.HiddenStringTable.Get(297296)));
+			editSOC1.DataBindings.Add(HiddenStrings.HiddenStringTable.Get(297310), prio.SOC1, HiddenStrings.HiddenStringTable.Get(297330));
+			editSOC1.DataBindings.Add(HiddenStrings.HiddenStringTable.Get(297340), prio.SOC1, HiddenStrings.HiddenStringTable.Get(297360));
+			editSOC2.DataBindings.Add(HiddenStrings.HiddenStringTable.Get(297370), prio.SOC2, HiddenStrings.HiddenStringTable.Get(297390));
+			editSOC2.DataBindings.Add(HiddenStrings.HiddenStringTable.Get(297400), prio.SOC2, HiddenStrings.HiddenStringTable.Get(297420));
+			editSOC3.DataBindings.Add(HiddenStrings.HiddenStringTable.Get(297430), prio.SOC3, HiddenStrings.HiddenStringTable.Get(297450));
+			editSOC3.DataBindings.Add(HiddenStrings.HiddenStringTable.Get(297460), prio.SOC3, HiddenStrings.HiddenStringTable.Get(297480));
+			editSOC4.DataBindings.Add(HiddenStrings.HiddenStringTable.Get(297490), prio.SOC4, HiddenStrings.HiddenStringTable.Get(297510));
+			editSOC4.DataBindings.Add(HiddenStrings.HiddenStringTable.Get(297520), prio.SOC4, HiddenStrings.HiddenStringTable.Get(297540));
 
-            editStartschwelle.DataBindings.Add(new Binding(BVk3ZdfH11wpNpQOKAI.yVxPwDfImCXTiaalBLi.qu9EHSLpQoZ(297550), prio.StartLastschwelle, BVk3ZdfH11wpNpQOKAI.yVxPwDfImCXTiaalBLi.qu9EHSLpQoZ(297564)));
-            editStoppschwelle.DataBindings.Add(new Binding(BVk3ZdfH11wpNpQOKAI.yVxPwDfImCXTiaalBLi.qu9EHSLpQoZ(297578), prio.StoppLastschwelle, BVk3ZdfH11wpNpQOKAI.yVxPwDfImCXTiaalBLi.qu9EHSLpQoZ(297592)));
+            editStartschwelle.DataBindings.Add(new Binding(HiddenStrings.HiddenStringTable.Get(297550), prio.StartLastschwelle, HiddenStrings.HiddenStringTable.Get(297564)));
+            editStoppschwelle.DataBindings.Add(new Binding(HiddenStrings.HiddenStringTable.Get(297578), prio.StoppLastschwelle, HiddenStrings.HiddenStringTable.Get(297592)));
 
-            ckbLastSt.DataBindings.Add(new Binding(BVk3ZdfH11wpNpQOKAI.yVxPwDfImCXTiaalBLi.qu9EHSLpQoZ(297606), prio.LastStart, BVk3ZdfH11wpNpQOKAI.yVxPwDfImCXTiaalBLi.qu9EHSLpQoZ(297624)));
+            ckbLastSt.DataBindings.Add(new Binding(HiddenStrings.HiddenStringTable.Get(297606), prio.LastStart, HiddenStrings.HiddenStringTable.Get(297624)));
 
-            editStartschwelle.DataBindings.Add(new Binding(BVk3ZdfH11wpNpQOKAI.yVxPwDfImCXTiaalBLi.qu9EHSLpQoZ(297638), prio.StartLastschwelle, BVk3ZdfH11wpNpQOKAI.yVxPwDfImCXTiaalBLi.qu9EHSLpQoZ(297658)));
-            editStoppschwelle.DataBindings.Add(new Binding(BVk3ZdfH11wpNpQOKAI.yVxPwDfImCXTiaalBLi.qu9EHSLpQoZ(297668), prio.StoppLastschwelle, BVk3ZdfH11wpNpQOKAI.yVxPwDfImCXTiaalBLi.qu9EHSLpQoZ(297688)));
+            editStartschwelle.DataBindings.Add(new Binding(HiddenStrings.HiddenStringTable.Get(297638), prio.StartLastschwelle, HiddenStrings.HiddenStringTable.Get(297658)));
+            editStoppschwelle.DataBindings.Add(new Binding(HiddenStrings.HiddenStringTable.Get(297668), prio.StoppLastschwelle, HiddenStrings.HiddenStringTable.Get(297688)));
 
-            editStartschwelle.DataBindings.Add(new Binding(BVk3ZdfH11wpNpQOKAI.yVxPwDfImCXTiaalBLi.qu9EHSLpQoZ(297698), prio.StartLastschwelle, BVk3ZdfH11wpNpQOKAI.yVxPwDfImCXTiaalBLi.qu9EHSLpQoZ(297718)));
-            editStoppschwelle.DataBindings.Add(new Binding(BVk3ZdfH11wpNpQOKAI.yVxPwDfImCXTiaalBLi.qu9EHSLpQoZ(297728), prio.StoppLastschwelle, BVk3ZdfH11wpNpQOKAI.yVxPwDfImCXTiaalBLi.qu9EHSLpQoZ(297748)));
+            editStartschwelle.DataBindings.Add(new Binding(HiddenStrings.HiddenStringTable.Get(297698), prio.StartLastschwelle, HiddenStrings.HiddenStringTable.Get(297718)));
+            editStoppschwelle.DataBindings.Add(new Binding(HiddenStrings.HiddenStringTable.Get(297728), prio.StoppLastschwelle, HiddenStrings.HiddenStringTable.Get(297748)));
         }
 
 		/// <summary>
@@ -355,7 +355,7 @@ namespace QuareTix.PV.Main.GUI
                 int mins = this.startMinutes % 60;
                 // Writing the editor raises ValueChanged, which can run this method again. That
                 // pass finds an aligned value and changes nothing further.
-                editZeit1.Value = hours + BVk3ZdfH11wpNpQOKAI.yVxPwDfImCXTiaalBLi.qu9EHSLpQoZ(297758) + mins;
+                editZeit1.Value = hours + HiddenStrings.HiddenStringTable.Get(297758) + mins;
             }
 
             UpdateChart();
@@ -398,7 +398,7 @@ namespace QuareTix.PV.Main.GUI
             {
                 int hours = endMinutes / 60;
                 int mins = endMinutes % 60;
-                editZeit2.Value = hours + BVk3ZdfH11wpNpQOKAI.yVxPwDfImCXTiaalBLi.qu9EHSLpQoZ(297764) + mins;
+                editZeit2.Value = hours + HiddenStrings.HiddenStringTable.Get(297764) + mins;
             }
 
             UpdateChart();
@@ -413,14 +413,14 @@ namespace QuareTix.PV.Main.GUI
             {
                 int hours = startMinutes / 60;
                 int mins = startMinutes % 60;
-                editZeit1.Value = hours + BVk3ZdfH11wpNpQOKAI.yVxPwDfImCXTiaalBLi.qu9EHSLpQoZ(297770) + mins;
+                editZeit1.Value = hours + HiddenStrings.HiddenStringTable.Get(297770) + mins;
             }
 
             if (editZeit2.Value == System.DBNull.Value)
             {
                 int hours = endMinutes / 60;
                 int mins = endMinutes % 60;
-                editZeit2.Value = hours + BVk3ZdfH11wpNpQOKAI.yVxPwDfImCXTiaalBLi.qu9EHSLpQoZ(297776) + mins;
+                editZeit2.Value = hours + HiddenStrings.HiddenStringTable.Get(297776) + mins;
             }
 
             DateTime zeit1 = Convert.ToDateTime(editZeit1.Value);
@@ -617,59 +617,59 @@ namespace QuareTix.PV.Main.GUI
             // pnlChart
             // 
             this.tlpPrio.SetColumnSpan(this.pnlChart, 3);
-            resources.ApplyResources(this.pnlChart, BVk3ZdfH11wpNpQOKAI.yVxPwDfImCXTiaalBLi.qu9EHSLpQoZ(297782));
-            this.pnlChart.Name = BVk3ZdfH11wpNpQOKAI.yVxPwDfImCXTiaalBLi.qu9EHSLpQoZ(297808);
+            resources.ApplyResources(this.pnlChart, HiddenStrings.HiddenStringTable.Get(297782));
+            this.pnlChart.Name = HiddenStrings.HiddenStringTable.Get(297808);
             this.pnlChart.Resize += new System.EventHandler(this.OnChartPanelResize);
             // 
             // editZeit3Label
             // 
-            resources.ApplyResources(this.editZeit3Label, BVk3ZdfH11wpNpQOKAI.yVxPwDfImCXTiaalBLi.qu9EHSLpQoZ(297834));
+            resources.ApplyResources(this.editZeit3Label, HiddenStrings.HiddenStringTable.Get(297834));
             this.editZeit3Label.BackColor = System.Drawing.Color.Transparent;
-            this.editZeit3Label.Name = BVk3ZdfH11wpNpQOKAI.yVxPwDfImCXTiaalBLi.qu9EHSLpQoZ(297850);
+            this.editZeit3Label.Name = HiddenStrings.HiddenStringTable.Get(297850);
             // 
             // editZeit2Label
             // 
-            resources.ApplyResources(this.editZeit2Label, BVk3ZdfH11wpNpQOKAI.yVxPwDfImCXTiaalBLi.qu9EHSLpQoZ(297866));
+            resources.ApplyResources(this.editZeit2Label, HiddenStrings.HiddenStringTable.Get(297866));
             this.editZeit2Label.BackColor = System.Drawing.Color.Transparent;
-            this.editZeit2Label.Name = BVk3ZdfH11wpNpQOKAI.yVxPwDfImCXTiaalBLi.qu9EHSLpQoZ(297882);
+            this.editZeit2Label.Name = HiddenStrings.HiddenStringTable.Get(297882);
             // 
             // editZeit1Label
             // 
-            resources.ApplyResources(this.editZeit1Label, BVk3ZdfH11wpNpQOKAI.yVxPwDfImCXTiaalBLi.qu9EHSLpQoZ(297898));
+            resources.ApplyResources(this.editZeit1Label, HiddenStrings.HiddenStringTable.Get(297898));
             this.editZeit1Label.BackColor = System.Drawing.Color.Transparent;
-            this.editZeit1Label.Name = BVk3ZdfH11wpNpQOKAI.yVxPwDfImCXTiaalBLi.qu9EHSLpQoZ(297914);
+            this.editZeit1Label.Name = HiddenStrings.HiddenStringTable.Get(297914);
             // 
             // lblSOC4
             // 
-            resources.ApplyResources(this.lblSOC4, BVk3ZdfH11wpNpQOKAI.yVxPwDfImCXTiaalBLi.qu9EHSLpQoZ(297930));
+            resources.ApplyResources(this.lblSOC4, HiddenStrings.HiddenStringTable.Get(297930));
             this.lblSOC4.BackColor = System.Drawing.Color.White;
-            this.lblSOC4.Name = BVk3ZdfH11wpNpQOKAI.yVxPwDfImCXTiaalBLi.qu9EHSLpQoZ(297948);
+            this.lblSOC4.Name = HiddenStrings.HiddenStringTable.Get(297948);
             // 
             // lblSOC2
             // 
-            resources.ApplyResources(this.lblSOC2, BVk3ZdfH11wpNpQOKAI.yVxPwDfImCXTiaalBLi.qu9EHSLpQoZ(297966));
+            resources.ApplyResources(this.lblSOC2, HiddenStrings.HiddenStringTable.Get(297966));
             this.lblSOC2.BackColor = System.Drawing.Color.White;
-            this.lblSOC2.Name = BVk3ZdfH11wpNpQOKAI.yVxPwDfImCXTiaalBLi.qu9EHSLpQoZ(297984);
+            this.lblSOC2.Name = HiddenStrings.HiddenStringTable.Get(297984);
             // 
             // lblSOC1
             // 
-            resources.ApplyResources(this.lblSOC1, BVk3ZdfH11wpNpQOKAI.yVxPwDfImCXTiaalBLi.qu9EHSLpQoZ(298002));
+            resources.ApplyResources(this.lblSOC1, HiddenStrings.HiddenStringTable.Get(298002));
             this.lblSOC1.BackColor = System.Drawing.Color.White;
-            this.lblSOC1.Name = BVk3ZdfH11wpNpQOKAI.yVxPwDfImCXTiaalBLi.qu9EHSLpQoZ(298020);
+            this.lblSOC1.Name = HiddenStrings.HiddenStringTable.Get(298020);
             // 
             // lblSOC3
             // 
-            resources.ApplyResources(this.lblSOC3, BVk3ZdfH11wpNpQOKAI.yVxPwDfImCXTiaalBLi.qu9EHSLpQoZ(298038));
+            resources.ApplyResources(this.lblSOC3, HiddenStrings.HiddenStringTable.Get(298038));
             this.lblSOC3.BackColor = System.Drawing.Color.White;
-            this.lblSOC3.Name = BVk3ZdfH11wpNpQOKAI.yVxPwDfImCXTiaalBLi.qu9EHSLpQoZ(298056);
+            this.lblSOC3.Name = HiddenStrings.HiddenStringTable.Get(298056);
             // 
             // editSOC2
             // 
             this.editSOC2.AlwaysInEditMode = true;
-            resources.ApplyResources(this.editSOC2, BVk3ZdfH11wpNpQOKAI.yVxPwDfImCXTiaalBLi.qu9EHSLpQoZ(298074));
+            resources.ApplyResources(this.editSOC2, HiddenStrings.HiddenStringTable.Get(298074));
             this.editSOC2.MaxValue = 100;
             this.editSOC2.MinValue = 0;
-            this.editSOC2.Name = BVk3ZdfH11wpNpQOKAI.yVxPwDfImCXTiaalBLi.qu9EHSLpQoZ(298098);
+            this.editSOC2.Name = HiddenStrings.HiddenStringTable.Get(298098);
             this.editSOC2.PromptChar = ' ';
             this.editSOC2.Value = 45;
             this.editSOC2.ValueChanged += new System.EventHandler(this.OnSOC2ValueChanged);
@@ -678,10 +678,10 @@ namespace QuareTix.PV.Main.GUI
             // editSOC4
             // 
             this.editSOC4.AlwaysInEditMode = true;
-            resources.ApplyResources(this.editSOC4, BVk3ZdfH11wpNpQOKAI.yVxPwDfImCXTiaalBLi.qu9EHSLpQoZ(298122));
+            resources.ApplyResources(this.editSOC4, HiddenStrings.HiddenStringTable.Get(298122));
             this.editSOC4.MaxValue = 100;
             this.editSOC4.MinValue = 0;
-            this.editSOC4.Name = BVk3ZdfH11wpNpQOKAI.yVxPwDfImCXTiaalBLi.qu9EHSLpQoZ(298146);
+            this.editSOC4.Name = HiddenStrings.HiddenStringTable.Get(298146);
             this.editSOC4.PromptChar = ' ';
             this.editSOC4.Value = 20;
             this.editSOC4.ValueChanged += new System.EventHandler(this.OnSOC4ValueChanged);
@@ -690,10 +690,10 @@ namespace QuareTix.PV.Main.GUI
             // editSOC3
             // 
             this.editSOC3.AlwaysInEditMode = true;
-            resources.ApplyResources(this.editSOC3, BVk3ZdfH11wpNpQOKAI.yVxPwDfImCXTiaalBLi.qu9EHSLpQoZ(298170));
+            resources.ApplyResources(this.editSOC3, HiddenStrings.HiddenStringTable.Get(298170));
             this.editSOC3.MaxValue = 100;
             this.editSOC3.MinValue = 0;
-            this.editSOC3.Name = BVk3ZdfH11wpNpQOKAI.yVxPwDfImCXTiaalBLi.qu9EHSLpQoZ(298196);
+            this.editSOC3.Name = HiddenStrings.HiddenStringTable.Get(298196);
             this.editSOC3.PromptChar = ' ';
             this.editSOC3.Value = 50;
             this.editSOC3.ValueChanged += new System.EventHandler(this.OnSOC3ValueChanged);
@@ -702,10 +702,10 @@ namespace QuareTix.PV.Main.GUI
             // editSOC1
             // 
             this.editSOC1.AlwaysInEditMode = true;
-            resources.ApplyResources(this.editSOC1, BVk3ZdfH11wpNpQOKAI.yVxPwDfImCXTiaalBLi.qu9EHSLpQoZ(298222));
+            resources.ApplyResources(this.editSOC1, HiddenStrings.HiddenStringTable.Get(298222));
             this.editSOC1.MaxValue = 100;
             this.editSOC1.MinValue = 0;
-            this.editSOC1.Name = BVk3ZdfH11wpNpQOKAI.yVxPwDfImCXTiaalBLi.qu9EHSLpQoZ(298248);
+            this.editSOC1.Name = HiddenStrings.HiddenStringTable.Get(298248);
             this.editSOC1.PromptChar = ' ';
             this.editSOC1.Value = 75;
             this.editSOC1.ValueChanged += new System.EventHandler(this.OnSOC1ValueChanged);
@@ -715,35 +715,35 @@ namespace QuareTix.PV.Main.GUI
             // 
             this.tlpMain.AllowDrop = true;
             this.tlpMain.BackColor = System.Drawing.Color.White;
-            resources.ApplyResources(this.tlpMain, BVk3ZdfH11wpNpQOKAI.yVxPwDfImCXTiaalBLi.qu9EHSLpQoZ(298274));
+            resources.ApplyResources(this.tlpMain, HiddenStrings.HiddenStringTable.Get(298274));
             this.tlpMain.Controls.Add(this.grpPrio, 0, 0);
             this.tlpMain.Controls.Add(this.grboxCharge, 4, 0);
-            this.tlpMain.Name = BVk3ZdfH11wpNpQOKAI.yVxPwDfImCXTiaalBLi.qu9EHSLpQoZ(298312);
+            this.tlpMain.Name = HiddenStrings.HiddenStringTable.Get(298312);
             this.tlpMain.SetColumnSpan(this.grpPrio, 3);
             // 
             // grpPrio
             // 
             this.grpPrio.Controls.Add(this.tlpPrio);
-            resources.ApplyResources(this.grpPrio, BVk3ZdfH11wpNpQOKAI.yVxPwDfImCXTiaalBLi.qu9EHSLpQoZ(298350));
-            this.grpPrio.Name = BVk3ZdfH11wpNpQOKAI.yVxPwDfImCXTiaalBLi.qu9EHSLpQoZ(298378);
+            resources.ApplyResources(this.grpPrio, HiddenStrings.HiddenStringTable.Get(298350));
+            this.grpPrio.Name = HiddenStrings.HiddenStringTable.Get(298378);
             // 
             // tlpPrio
             // 
-            resources.ApplyResources(this.tlpPrio, BVk3ZdfH11wpNpQOKAI.yVxPwDfImCXTiaalBLi.qu9EHSLpQoZ(298406));
+            resources.ApplyResources(this.tlpPrio, HiddenStrings.HiddenStringTable.Get(298406));
             this.tlpPrio.Controls.Add(this.grpZeit2, 3, 3);
             this.tlpPrio.Controls.Add(this.pnlChart, 1, 1);
             this.tlpPrio.Controls.Add(this.grpZeit1, 1, 3);
-            this.tlpPrio.Name = BVk3ZdfH11wpNpQOKAI.yVxPwDfImCXTiaalBLi.qu9EHSLpQoZ(298444);
+            this.tlpPrio.Name = HiddenStrings.HiddenStringTable.Get(298444);
             // 
             // grpZeit2
             // 
             this.grpZeit2.Controls.Add(this.tlpZeit2);
-            resources.ApplyResources(this.grpZeit2, BVk3ZdfH11wpNpQOKAI.yVxPwDfImCXTiaalBLi.qu9EHSLpQoZ(298482));
-            this.grpZeit2.Name = BVk3ZdfH11wpNpQOKAI.yVxPwDfImCXTiaalBLi.qu9EHSLpQoZ(298506);
+            resources.ApplyResources(this.grpZeit2, HiddenStrings.HiddenStringTable.Get(298482));
+            this.grpZeit2.Name = HiddenStrings.HiddenStringTable.Get(298506);
             // 
             // tlpZeit2
             // 
-            resources.ApplyResources(this.tlpZeit2, BVk3ZdfH11wpNpQOKAI.yVxPwDfImCXTiaalBLi.qu9EHSLpQoZ(298530));
+            resources.ApplyResources(this.tlpZeit2, HiddenStrings.HiddenStringTable.Get(298530));
             this.tlpZeit2.Controls.Add(this.lblSOC3Unit, 3, 3);
             this.tlpZeit2.Controls.Add(this.editZeit2, 2, 1);
             this.tlpZeit2.Controls.Add(this.lblSOC4Unit, 3, 2);
@@ -752,21 +752,21 @@ namespace QuareTix.PV.Main.GUI
             this.tlpZeit2.Controls.Add(this.lblSOC4, 1, 2);
             this.tlpZeit2.Controls.Add(this.editSOC4, 2, 2);
             this.tlpZeit2.Controls.Add(this.lblSOC3, 1, 3);
-            this.tlpZeit2.Name = BVk3ZdfH11wpNpQOKAI.yVxPwDfImCXTiaalBLi.qu9EHSLpQoZ(298568);
+            this.tlpZeit2.Name = HiddenStrings.HiddenStringTable.Get(298568);
             // 
             // lblSOC3Unit
             // 
-            resources.ApplyResources(this.lblSOC3Unit, BVk3ZdfH11wpNpQOKAI.yVxPwDfImCXTiaalBLi.qu9EHSLpQoZ(298606));
+            resources.ApplyResources(this.lblSOC3Unit, HiddenStrings.HiddenStringTable.Get(298606));
             this.lblSOC3Unit.BackColor = System.Drawing.Color.White;
-            this.lblSOC3Unit.Name = BVk3ZdfH11wpNpQOKAI.yVxPwDfImCXTiaalBLi.qu9EHSLpQoZ(298622);
+            this.lblSOC3Unit.Name = HiddenStrings.HiddenStringTable.Get(298622);
             // 
             // editZeit2
             // 
-            resources.ApplyResources(this.editZeit2, BVk3ZdfH11wpNpQOKAI.yVxPwDfImCXTiaalBLi.qu9EHSLpQoZ(298638));
+            resources.ApplyResources(this.editZeit2, HiddenStrings.HiddenStringTable.Get(298638));
             this.tlpZeit2.SetColumnSpan(this.editZeit2, 2);
             this.editZeit2.EditAs = (Infragistics.Win.UltraWinMaskedEdit.EditAsType)8;
-            this.editZeit2.InputMask = BVk3ZdfH11wpNpQOKAI.yVxPwDfImCXTiaalBLi.qu9EHSLpQoZ(298660);
-            this.editZeit2.Name = BVk3ZdfH11wpNpQOKAI.yVxPwDfImCXTiaalBLi.qu9EHSLpQoZ(298684);
+            this.editZeit2.InputMask = HiddenStrings.HiddenStringTable.Get(298660);
+            this.editZeit2.Name = HiddenStrings.HiddenStringTable.Get(298684);
             this.editZeit2.PromptChar = ' ';
             this.editZeit2.SpinButtonDisplayStyle = Infragistics.Win.SpinButtonDisplayStyle.OnRight;
             this.editZeit2.SpinButtonStyle = (Infragistics.Win.UIElementButtonStyle)10;
@@ -778,24 +778,24 @@ namespace QuareTix.PV.Main.GUI
 			// 
 			// lblSOC4Unit
 			// 
-			resources.ApplyResources(this.lblSOC4Unit, BVk3ZdfH11wpNpQOKAI.yVxPwDfImCXTiaalBLi.qu9EHSLpQoZ(298706));
+			resources.ApplyResources(this.lblSOC4Unit, HiddenStrings.HiddenStringTable.Get(298706));
 			this.lblSOC4Unit.BackColor = System.Drawing.Color.White;
-			this.lblSOC4Unit.Name = BVk3ZdfH11wpNpQOKAI.yVxPwDfImCXTiaalBLi.qu9EHSLpQoZ(298732);
+			this.lblSOC4Unit.Name = HiddenStrings.HiddenStringTable.Get(298732);
 			// 
 			// lblZeit2
 			// 
-			resources.ApplyResources(this.lblZeit2, BVk3ZdfH11wpNpQOKAI.yVxPwDfImCXTiaalBLi.qu9EHSLpQoZ(298758));
-			this.lblZeit2.Name = BVk3ZdfH11wpNpQOKAI.yVxPwDfImCXTiaalBLi.qu9EHSLpQoZ(298788);
+			resources.ApplyResources(this.lblZeit2, HiddenStrings.HiddenStringTable.Get(298758));
+			this.lblZeit2.Name = HiddenStrings.HiddenStringTable.Get(298788);
 			// 
 			// grpZeit1
 			// 
 			this.grpZeit1.Controls.Add(this.tlpZeit1);
-			resources.ApplyResources(this.grpZeit1, BVk3ZdfH11wpNpQOKAI.yVxPwDfImCXTiaalBLi.qu9EHSLpQoZ(298818));
-			this.grpZeit1.Name = BVk3ZdfH11wpNpQOKAI.yVxPwDfImCXTiaalBLi.qu9EHSLpQoZ(298842);
+			resources.ApplyResources(this.grpZeit1, HiddenStrings.HiddenStringTable.Get(298818));
+			this.grpZeit1.Name = HiddenStrings.HiddenStringTable.Get(298842);
 			// 
 			// tlpZeit1
 			// 
-			resources.ApplyResources(this.tlpZeit1, BVk3ZdfH11wpNpQOKAI.yVxPwDfImCXTiaalBLi.qu9EHSLpQoZ(298866));
+			resources.ApplyResources(this.tlpZeit1, HiddenStrings.HiddenStringTable.Get(298866));
 			this.tlpZeit1.Controls.Add(this.lblZeit1, 1, 1);
 			this.tlpZeit1.Controls.Add(this.editZeit1, 2, 1);
 			this.tlpZeit1.Controls.Add(this.editSOC1, 2, 3);
@@ -804,20 +804,20 @@ namespace QuareTix.PV.Main.GUI
 			this.tlpZeit1.Controls.Add(this.lblSOC1, 1, 3);
 			this.tlpZeit1.Controls.Add(this.lblSOC2Unit, 3, 2);
 			this.tlpZeit1.Controls.Add(this.lblSOC1Unit, 3, 3);
-			this.tlpZeit1.Name = BVk3ZdfH11wpNpQOKAI.yVxPwDfImCXTiaalBLi.qu9EHSLpQoZ(298904);
+			this.tlpZeit1.Name = HiddenStrings.HiddenStringTable.Get(298904);
 			// 
 			// lblZeit1
 			// 
-			resources.ApplyResources(this.lblZeit1, BVk3ZdfH11wpNpQOKAI.yVxPwDfImCXTiaalBLi.qu9EHSLpQoZ(298942));
-			this.lblZeit1.Name = BVk3ZdfH11wpNpQOKAI.yVxPwDfImCXTiaalBLi.qu9EHSLpQoZ(298972);
+			resources.ApplyResources(this.lblZeit1, HiddenStrings.HiddenStringTable.Get(298942));
+			this.lblZeit1.Name = HiddenStrings.HiddenStringTable.Get(298972);
 			// 
 			// editZeit1
 			// 
-			resources.ApplyResources(this.editZeit1, BVk3ZdfH11wpNpQOKAI.yVxPwDfImCXTiaalBLi.qu9EHSLpQoZ(299002));
+			resources.ApplyResources(this.editZeit1, HiddenStrings.HiddenStringTable.Get(299002));
 			this.tlpZeit1.SetColumnSpan(this.editZeit1, 2);
 			this.editZeit1.EditAs = (Infragistics.Win.UltraWinMaskedEdit.EditAsType)8;
-			this.editZeit1.InputMask = BVk3ZdfH11wpNpQOKAI.yVxPwDfImCXTiaalBLi.qu9EHSLpQoZ(299024);
-			this.editZeit1.Name = BVk3ZdfH11wpNpQOKAI.yVxPwDfImCXTiaalBLi.qu9EHSLpQoZ(299048);
+			this.editZeit1.InputMask = HiddenStrings.HiddenStringTable.Get(299024);
+			this.editZeit1.Name = HiddenStrings.HiddenStringTable.Get(299048);
 			this.editZeit1.PromptChar = ' ';
 			this.editZeit1.SpinButtonDisplayStyle = Infragistics.Win.SpinButtonDisplayStyle.OnRight;
 			this.editZeit1.SpinButtonStyle = (Infragistics.Win.UIElementButtonStyle)10;
@@ -829,84 +829,84 @@ namespace QuareTix.PV.Main.GUI
 			// 
 			// lblSOC2Unit
 			// 
-			resources.ApplyResources(this.lblSOC2Unit, BVk3ZdfH11wpNpQOKAI.yVxPwDfImCXTiaalBLi.qu9EHSLpQoZ(299070));
+			resources.ApplyResources(this.lblSOC2Unit, HiddenStrings.HiddenStringTable.Get(299070));
 			this.lblSOC2Unit.BackColor = System.Drawing.Color.White;
-			this.lblSOC2Unit.Name = BVk3ZdfH11wpNpQOKAI.yVxPwDfImCXTiaalBLi.qu9EHSLpQoZ(299094);
+			this.lblSOC2Unit.Name = HiddenStrings.HiddenStringTable.Get(299094);
 			// 
 			// lblSOC1Unit
 			// 
-			resources.ApplyResources(this.lblSOC1Unit, BVk3ZdfH11wpNpQOKAI.yVxPwDfImCXTiaalBLi.qu9EHSLpQoZ(299118));
+			resources.ApplyResources(this.lblSOC1Unit, HiddenStrings.HiddenStringTable.Get(299118));
 			this.lblSOC1Unit.BackColor = System.Drawing.Color.White;
-			this.lblSOC1Unit.Name = BVk3ZdfH11wpNpQOKAI.yVxPwDfImCXTiaalBLi.qu9EHSLpQoZ(299144);
+			this.lblSOC1Unit.Name = HiddenStrings.HiddenStringTable.Get(299144);
 			// 
 			// grboxCharge
 			// 
 			this.grboxCharge.Controls.Add(this.ckbLastSt);
 			this.grboxCharge.Controls.Add(this.tlpLast);
-			resources.ApplyResources(this.grboxCharge, BVk3ZdfH11wpNpQOKAI.yVxPwDfImCXTiaalBLi.qu9EHSLpQoZ(299170));
-			this.grboxCharge.Name = BVk3ZdfH11wpNpQOKAI.yVxPwDfImCXTiaalBLi.qu9EHSLpQoZ(299214);
+			resources.ApplyResources(this.grboxCharge, HiddenStrings.HiddenStringTable.Get(299170));
+			this.grboxCharge.Name = HiddenStrings.HiddenStringTable.Get(299214);
 			// 
 			// ckbLastSt
 			// 
-			resources.ApplyResources(this.ckbLastSt, BVk3ZdfH11wpNpQOKAI.yVxPwDfImCXTiaalBLi.qu9EHSLpQoZ(299258));
-			this.ckbLastSt.Name = BVk3ZdfH11wpNpQOKAI.yVxPwDfImCXTiaalBLi.qu9EHSLpQoZ(299292);
+			resources.ApplyResources(this.ckbLastSt, HiddenStrings.HiddenStringTable.Get(299258));
+			this.ckbLastSt.Name = HiddenStrings.HiddenStringTable.Get(299292);
 			this.ckbLastSt.CheckedChanged += new System.EventHandler(this.OnLastStartCheckedChanged);
 			// 
 			// tlpLast
 			// 
-			resources.ApplyResources(this.tlpLast, BVk3ZdfH11wpNpQOKAI.yVxPwDfImCXTiaalBLi.qu9EHSLpQoZ(299326));
+			resources.ApplyResources(this.tlpLast, HiddenStrings.HiddenStringTable.Get(299326));
 			this.tlpLast.Controls.Add(this.lblStartschwelle, 1, 1);
 			this.tlpLast.Controls.Add(this.lblStoppschwelleUnit, 3, 2);
 			this.tlpLast.Controls.Add(this.lblStoppschwelle, 1, 2);
 			this.tlpLast.Controls.Add(this.lblStartschwelleUnit, 3, 1);
 			this.tlpLast.Controls.Add(this.editStartschwelle, 2, 1);
 			this.tlpLast.Controls.Add(this.editStoppschwelle, 2, 2);
-			this.tlpLast.Name = BVk3ZdfH11wpNpQOKAI.yVxPwDfImCXTiaalBLi.qu9EHSLpQoZ(299364);
+			this.tlpLast.Name = HiddenStrings.HiddenStringTable.Get(299364);
 			// 
 			// lblStartschwelle
 			// 
-			resources.ApplyResources(this.lblStartschwelle, BVk3ZdfH11wpNpQOKAI.yVxPwDfImCXTiaalBLi.qu9EHSLpQoZ(299402));
-			this.lblStartschwelle.Name = BVk3ZdfH11wpNpQOKAI.yVxPwDfImCXTiaalBLi.qu9EHSLpQoZ(299426);
+			resources.ApplyResources(this.lblStartschwelle, HiddenStrings.HiddenStringTable.Get(299402));
+			this.lblStartschwelle.Name = HiddenStrings.HiddenStringTable.Get(299426);
 			// 
 			// lblStoppschwelleUnit
 			// 
-			resources.ApplyResources(this.lblStoppschwelleUnit, BVk3ZdfH11wpNpQOKAI.yVxPwDfImCXTiaalBLi.qu9EHSLpQoZ(299450));
-			this.lblStoppschwelleUnit.Name = BVk3ZdfH11wpNpQOKAI.yVxPwDfImCXTiaalBLi.qu9EHSLpQoZ(299470);
+			resources.ApplyResources(this.lblStoppschwelleUnit, HiddenStrings.HiddenStringTable.Get(299450));
+			this.lblStoppschwelleUnit.Name = HiddenStrings.HiddenStringTable.Get(299470);
 			// 
 			// lblStoppschwelle
 			// 
-			resources.ApplyResources(this.lblStoppschwelle, BVk3ZdfH11wpNpQOKAI.yVxPwDfImCXTiaalBLi.qu9EHSLpQoZ(299490));
-			this.lblStoppschwelle.Name = BVk3ZdfH11wpNpQOKAI.yVxPwDfImCXTiaalBLi.qu9EHSLpQoZ(299512);
+			resources.ApplyResources(this.lblStoppschwelle, HiddenStrings.HiddenStringTable.Get(299490));
+			this.lblStoppschwelle.Name = HiddenStrings.HiddenStringTable.Get(299512);
 			// 
 			// lblStartschwelleUnit
 			// 
-			resources.ApplyResources(this.lblStartschwelleUnit, BVk3ZdfH11wpNpQOKAI.yVxPwDfImCXTiaalBLi.qu9EHSLpQoZ(299534));
-			this.lblStartschwelleUnit.Name = BVk3ZdfH11wpNpQOKAI.yVxPwDfImCXTiaalBLi.qu9EHSLpQoZ(299554);
+			resources.ApplyResources(this.lblStartschwelleUnit, HiddenStrings.HiddenStringTable.Get(299534));
+			this.lblStartschwelleUnit.Name = HiddenStrings.HiddenStringTable.Get(299554);
 			// 
 			// editStartschwelle
 			// 
-			resources.ApplyResources(this.editStartschwelle, BVk3ZdfH11wpNpQOKAI.yVxPwDfImCXTiaalBLi.qu9EHSLpQoZ(299574));
-			this.editStartschwelle.MaskInput = BVk3ZdfH11wpNpQOKAI.yVxPwDfImCXTiaalBLi.qu9EHSLpQoZ(299610);
-			this.editStartschwelle.Name = BVk3ZdfH11wpNpQOKAI.yVxPwDfImCXTiaalBLi.qu9EHSLpQoZ(299640);
+			resources.ApplyResources(this.editStartschwelle, HiddenStrings.HiddenStringTable.Get(299574));
+			this.editStartschwelle.MaskInput = HiddenStrings.HiddenStringTable.Get(299610);
+			this.editStartschwelle.Name = HiddenStrings.HiddenStringTable.Get(299640);
 			this.editStartschwelle.NumericType = Infragistics.Win.UltraWinEditors.NumericType.Double;
 			this.editStartschwelle.PromptChar = ' ';
 			this.editStartschwelle.Validated += new System.EventHandler(this.OnStartschwelleValidated);
 			// 
 			// editStoppschwelle
 			// 
-			resources.ApplyResources(this.editStoppschwelle, BVk3ZdfH11wpNpQOKAI.yVxPwDfImCXTiaalBLi.qu9EHSLpQoZ(299676));
-			this.editStoppschwelle.MaskInput = BVk3ZdfH11wpNpQOKAI.yVxPwDfImCXTiaalBLi.qu9EHSLpQoZ(299712);
-			this.editStoppschwelle.Name = BVk3ZdfH11wpNpQOKAI.yVxPwDfImCXTiaalBLi.qu9EHSLpQoZ(299742);
+			resources.ApplyResources(this.editStoppschwelle, HiddenStrings.HiddenStringTable.Get(299676));
+			this.editStoppschwelle.MaskInput = HiddenStrings.HiddenStringTable.Get(299712);
+			this.editStoppschwelle.Name = HiddenStrings.HiddenStringTable.Get(299742);
 			this.editStoppschwelle.NumericType = Infragistics.Win.UltraWinEditors.NumericType.Double;
 			this.editStoppschwelle.PromptChar = ' ';
 			this.editStoppschwelle.Validated += new System.EventHandler(this.OnStoppschwelleValidated);
             // 
             // ucPrioritaet
             // 
-            resources.ApplyResources(this, BVk3ZdfH11wpNpQOKAI.yVxPwDfImCXTiaalBLi.qu9EHSLpQoZ(299778));
+            resources.ApplyResources(this, HiddenStrings.HiddenStringTable.Get(299778));
             this.AutoScaleMode = System.Windows.Forms.AutoScaleMode.Font;
             this.Controls.Add(this.tlpMain);
-            this.Name = BVk3ZdfH11wpNpQOKAI.yVxPwDfImCXTiaalBLi.qu9EHSLpQoZ(299792);
+            this.Name = HiddenStrings.HiddenStringTable.Get(299792);
             this.Load += new System.EventHandler(this.OnControlLoad);
             ((System.ComponentModel.ISupportInitialize)(this.editSOC2)).EndInit();
             ((System.ComponentModel.ISupportInitialize)(this.editSOC4)).EndInit();

@@ -418,14 +418,14 @@ namespace QuareTix.PV.Main.GUI
         private void BindData()
         {
             verbrauchModel = ModelClass.Instance.VerbrauchData;
-            SetOrResetDataBinding(checkBoxLastabwurf, new System.Windows.Forms.Binding(BVk3ZdfH11wpNpQOKAI.yVxPwDfImCXTiaalBLi.qu9EHSLpQoZ(279566), verbrauchModel.Lastabwurf, BVk3ZdfH11wpNpQOKAI.yVxPwDfImCXTiaalBLi.qu9EHSLpQoZ(279584)));
-            SetOrResetDataBinding(numericLeistungEingabe, new System.Windows.Forms.Binding(BVk3ZdfH11wpNpQOKAI.yVxPwDfImCXTiaalBLi.qu9EHSLpQoZ(279598), verbrauchModel.LeistungEingabe, BVk3ZdfH11wpNpQOKAI.yVxPwDfImCXTiaalBLi.qu9EHSLpQoZ(279612)));
+            SetOrResetDataBinding(checkBoxLastabwurf, new System.Windows.Forms.Binding(HiddenStrings.HiddenStringTable.Get(279566), verbrauchModel.Lastabwurf, HiddenStrings.HiddenStringTable.Get(279584)));
+            SetOrResetDataBinding(numericLeistungEingabe, new System.Windows.Forms.Binding(HiddenStrings.HiddenStringTable.Get(279598), verbrauchModel.LeistungEingabe, HiddenStrings.HiddenStringTable.Get(279612)));
             // Both buttons are set explicitly from the model. Setting radioButtonEingeben raises
             // its CheckedChanged handler, which enables or disables the numeric editor to match.
             this.radioButtonEingeben.Checked = verbrauchModel.LeistungEingebenStattBerechnen.Value;
             radioButtonBerechnen.Checked = !verbrauchModel.LeistungEingebenStattBerechnen.Value;
             UpdateBerechneteLeistung();
-            labelZeitEingegeben.Text = string.Format(BVk3ZdfH11wpNpQOKAI.yVxPwDfImCXTiaalBLi.qu9EHSLpQoZ(279632), verbrauchModel.VerbrauchMaxLeistungZeitEingegeben);
+            labelZeitEingegeben.Text = string.Format(HiddenStrings.HiddenStringTable.Get(279632), verbrauchModel.VerbrauchMaxLeistungZeitEingegeben);
             // Must exist before BuildTree, because BuildTree selects a node. That raises
             // AfterSelect, which reads this dictionary.
             lastabwurfControls = new Dictionary<VerbrauchGruppe, ucLastabwurf>();
@@ -455,9 +455,9 @@ namespace QuareTix.PV.Main.GUI
             node.Tag = verbrauchModel.KeinPrio;
             if (checkBoxLastabwurf.Checked)
             {
-                node = root.Nodes.Add(QuareTix.PV.Main.Properties.Resources.RS_Lastabwurf + BVk3ZdfH11wpNpQOKAI.yVxPwDfImCXTiaalBLi.qu9EHSLpQoZ(279656));
+                node = root.Nodes.Add(QuareTix.PV.Main.Properties.Resources.RS_Lastabwurf + HiddenStrings.HiddenStringTable.Get(279656));
                 node.Tag = verbrauchModel.Prio1;
-                node = root.Nodes.Add(QuareTix.PV.Main.Properties.Resources.RS_Lastabwurf + BVk3ZdfH11wpNpQOKAI.yVxPwDfImCXTiaalBLi.qu9EHSLpQoZ(279664));
+                node = root.Nodes.Add(QuareTix.PV.Main.Properties.Resources.RS_Lastabwurf + HiddenStrings.HiddenStringTable.Get(279664));
                 node.Tag = verbrauchModel.Prio2;
             }
             treeVerbrauch.Nodes[0].Expanded = true;
@@ -474,7 +474,7 @@ namespace QuareTix.PV.Main.GUI
         private void UpdateBerechneteLeistung()
         {
             labelLeistungBerechnet.Text = verbrauchModel.VerbrauchsleistungBerechnetMax.ToString();
-            labelZeitBerechnet.Text = string.Format(BVk3ZdfH11wpNpQOKAI.yVxPwDfImCXTiaalBLi.qu9EHSLpQoZ(279672), verbrauchModel.VerbrauchMaxLeistungZeitBerechnet);
+            labelZeitBerechnet.Text = string.Format(HiddenStrings.HiddenStringTable.Get(279672), verbrauchModel.VerbrauchMaxLeistungZeitBerechnet);
         }
         /// <summary>
         /// Refreshes the bottom summary for the current system type. It runs after tree rebuilds,
@@ -491,7 +491,7 @@ namespace QuareTix.PV.Main.GUI
                 {
                     double prio1Summe = verbrauchModel.Prio1.LastSummeW.JahreswertkWh;
                     double prio2Summe = verbrauchModel.Prio2.LastSummeW.JahreswertkWh;
-                    labelLastabwurfSumme.Text = string.Format(BVk3ZdfH11wpNpQOKAI.yVxPwDfImCXTiaalBLi.qu9EHSLpQoZ(279696), prio1Summe + prio2Summe);
+                    labelLastabwurfSumme.Text = string.Format(HiddenStrings.HiddenStringTable.Get(279696), prio1Summe + prio2Summe);
                 }
                 labelJahresverbrauch.Text = verbrauchModel.Verbrauch.JahreswertGui;
                 labelLastabwurfSumme.Visible = lastabwurf;

@@ -63,11 +63,11 @@ namespace aXwAfGy1fGx63tr7r63
     }
 }
 
-namespace BVk3ZdfH11wpNpQOKAI
+namespace HiddenStrings
 {
-    public static class yVxPwDfImCXTiaalBLi
+    public static class HiddenStringTable
     {
-        public static string qu9EHSLpQoZ(int number) => Protection.Placeholder.From(number);
+        public static string Get(int number) => Protection.Placeholder.From(number);
     }
 }
 

@@ -138,7 +138,7 @@ namespace QuareTix.PV.Main.Visual3D
         [MethodImpl(MethodImplOptions.NoInlining)]
         public static Int32 StartVisu3DMainwindow()
         {
-            IntPtr procAddress = NativeMethods.GetProcAddress(libraryHandle, BVk3ZdfH11wpNpQOKAI.yVxPwDfImCXTiaalBLi.qu9EHSLpQoZ(74344));
+            IntPtr procAddress = NativeMethods.GetProcAddress(libraryHandle, HiddenStrings.HiddenStringTable.Get(74344));
             DelegateExternalCaller externalCaller = (DelegateExternalCaller)System.Runtime.InteropServices.Marshal.GetDelegateForFunctionPointer(procAddress,
                 typeof(DelegateExternalCaller));
             return externalCaller();
@@ -186,7 +186,7 @@ namespace QuareTix.PV.Main.Visual3D
 
                 Visu3DXmlWriter.ProjectDataToVisu3D();
 
-                string dllName = BVk3ZdfH11wpNpQOKAI.yVxPwDfImCXTiaalBLi.qu9EHSLpQoZ(74370);
+                string dllName = HiddenStrings.HiddenStringTable.Get(74370);
                 libraryHandle = NativeMethods.LoadLibrary(dllName);
 
                 if (libraryHandle == IntPtr.Zero)
@@ -207,8 +207,8 @@ namespace QuareTix.PV.Main.Visual3D
                 }
 
                 // The quality flag depends only on whether a particular file exists.
-                bool quality = File.Exists(BVk3ZdfH11wpNpQOKAI.yVxPwDfImCXTiaalBLi.qu9EHSLpQoZ(74410));
-                IntPtr procAddress = NativeMethods.GetProcAddress(libraryHandle, BVk3ZdfH11wpNpQOKAI.yVxPwDfImCXTiaalBLi.qu9EHSLpQoZ(74432));
+                bool quality = File.Exists(HiddenStrings.HiddenStringTable.Get(74410));
+                IntPtr procAddress = NativeMethods.GetProcAddress(libraryHandle, HiddenStrings.HiddenStringTable.Get(74432));
                 DelegateFunctionalityLoad delegateFunctionalityLoad = (DelegateFunctionalityLoad)System.Runtime.InteropServices.Marshal.GetDelegateForFunctionPointer(procAddress,
                     typeof(DelegateFunctionalityLoad));
             
@@ -500,7 +500,7 @@ namespace QuareTix.PV.Main.Visual3D
                 return PremiumProjectSaveAs();
             }
 
-            if (fileName.EndsWith(BVk3ZdfH11wpNpQOKAI.yVxPwDfImCXTiaalBLi.qu9EHSLpQoZ(74456)))
+            if (fileName.EndsWith(HiddenStrings.HiddenStringTable.Get(74456)))
             {
                 ModelClass.Instance.FileName = null;
                 return PremiumProjectSaveAs();
@@ -516,7 +516,7 @@ namespace QuareTix.PV.Main.Visual3D
                     {
                         // The native exchange runs first, so the 3D state is read into the project
                         // before it is saved.
-                        IntPtr procAddress = NativeMethods.GetProcAddress(libraryHandle, BVk3ZdfH11wpNpQOKAI.yVxPwDfImCXTiaalBLi.qu9EHSLpQoZ(74472));
+                        IntPtr procAddress = NativeMethods.GetProcAddress(libraryHandle, HiddenStrings.HiddenStringTable.Get(74472));
                         DelegateDataExchange delegateDataExchange = (DelegateDataExchange)Marshal.GetDelegateForFunctionPointer(
                             procAddress,
                             typeof(DelegateDataExchange));
@@ -600,7 +600,7 @@ namespace QuareTix.PV.Main.Visual3D
             {
                 try
                 {
-                    IntPtr procAddress = NativeMethods.GetProcAddress(libraryHandle, BVk3ZdfH11wpNpQOKAI.yVxPwDfImCXTiaalBLi.qu9EHSLpQoZ(74504));
+                    IntPtr procAddress = NativeMethods.GetProcAddress(libraryHandle, HiddenStrings.HiddenStringTable.Get(74504));
                     DelegateDataExchange delegateDataExchange = (DelegateDataExchange)Marshal.GetDelegateForFunctionPointer(
                         procAddress,
                         typeof(DelegateDataExchange));
@@ -616,7 +616,7 @@ namespace QuareTix.PV.Main.Visual3D
                 // The native component is told the new project file name so that later saves from
                 // the 3D window target it.
                 ModelClass.Instance.FileName = fileName;
-                IntPtr projFileProcAddress = NativeMethods.GetProcAddress(libraryHandle, BVk3ZdfH11wpNpQOKAI.yVxPwDfImCXTiaalBLi.qu9EHSLpQoZ(74536));
+                IntPtr projFileProcAddress = NativeMethods.GetProcAddress(libraryHandle, HiddenStrings.HiddenStringTable.Get(74536));
                 DelegateProjFileChanged delegateProjFileChanged = (DelegateProjFileChanged)Marshal.GetDelegateForFunctionPointer(
                     projFileProcAddress,
                     typeof(DelegateProjFileChanged));
@@ -700,7 +700,7 @@ namespace QuareTix.PV.Main.Visual3D
 
             if (!Visual3DViewLoader.Is3DLoaded()) { return; }
 
-            IntPtr procAddress = NativeMethods.GetProcAddress(libraryHandle, BVk3ZdfH11wpNpQOKAI.yVxPwDfImCXTiaalBLi.qu9EHSLpQoZ(74576));
+            IntPtr procAddress = NativeMethods.GetProcAddress(libraryHandle, HiddenStrings.HiddenStringTable.Get(74576));
 
             DelegateApplStateChanged delegateApplStateChanged
            = (DelegateApplStateChanged)Marshal.GetDelegateForFunctionPointer(

@@ -30,8 +30,8 @@ namespace PVSOLpremium.Projects
             {
                 for (var azimuth = AzimuthStart; azimuth < AzimuthEnd; azimuth += AzimuthStep)
                 {
-                    AddMeteoComponentsInclined(BVk3ZdfH11wpNpQOKAI.yVxPwDfImCXTiaalBLi.qu9EHSLpQoZ(59518) + tilt
-                        + BVk3ZdfH11wpNpQOKAI.yVxPwDfImCXTiaalBLi.qu9EHSLpQoZ(59524) + azimuth,
+                    AddMeteoComponentsInclined(HiddenStrings.HiddenStringTable.Get(59518) + tilt
+                        + HiddenStrings.HiddenStringTable.Get(59524) + azimuth,
                         model.PVModule.GetModulfeld(ModuleFieldId), tilt, azimuth);
                 }
             }
