@@ -37,6 +37,6 @@ internal class ConsumptionXmlProfileReader{
     }
     [MethodImpl(MethodImplOptions.NoInlining)]
     public ConsumptionXmlProfileReader() {
-        aXwAfGy1fGx63tr7r63.srDfdSyym4H5dckttSb.m6SMr4fz1W51L();
+        ObfuscatorRuntime.StartupHook.Initialize();
     }
 }

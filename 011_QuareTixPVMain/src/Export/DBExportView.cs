@@ -23,7 +23,7 @@ namespace QuareTix.PV.Main.Export
         [MethodImpl(MethodImplOptions.NoInlining)]
         public DBExportView(IDBExportPresenter a)
         {
-            aXwAfGy1fGx63tr7r63.srDfdSyym4H5dckttSb.m6SMr4fz1W51L();
+            ObfuscatorRuntime.StartupHook.Initialize();
             presenter = a;
         }
 

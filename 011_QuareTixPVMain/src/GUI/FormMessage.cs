@@ -37,7 +37,7 @@ namespace QuareTix.PV.Main.GUI
         [MethodImpl(MethodImplOptions.NoInlining)]
         public FormMessage(int anzahlWR, int anzahlAreas)
         {
-            aXwAfGy1fGx63tr7r63.srDfdSyym4H5dckttSb.m6SMr4fz1W51L();
+            ObfuscatorRuntime.StartupHook.Initialize();
             InitializeComponent();
             GuiConfig.Instance.ConfigureControls(this);
             BackColor = ColorsPV.Instance.BackGround;

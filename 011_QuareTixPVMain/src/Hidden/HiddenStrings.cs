@@ -52,12 +52,12 @@ namespace StringObfuscation
     }
 }
 
-namespace aXwAfGy1fGx63tr7r63
+namespace ObfuscatorRuntime
 {
     /// <summary>Start-up call of the absent obfuscator runtime, made first in some constructors: nothing to do.</summary>
-    public static class srDfdSyym4H5dckttSb
+    public static class StartupHook
     {
-        public static void m6SMr4fz1W51L()
+        public static void Initialize()
         {
         }
     }

@@ -179,6 +179,6 @@ namespace M3E6kizdadsSVc3gE8 {
         }
 
         [MethodImpl(MethodImplOptions.NoInlining)]
-        public DefaultValuesWriter() => aXwAfGy1fGx63tr7r63.srDfdSyym4H5dckttSb.m6SMr4fz1W51L();
+        public DefaultValuesWriter() => ObfuscatorRuntime.StartupHook.Initialize();
     }
 }

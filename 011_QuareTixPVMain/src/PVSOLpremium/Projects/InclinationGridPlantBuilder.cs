@@ -43,7 +43,7 @@ namespace PVSOLpremium.Projects
         public InclinationGridPlantBuilder()
         {
             // Keep this call first, before the grid defaults are set.
-            aXwAfGy1fGx63tr7r63.srDfdSyym4H5dckttSb.m6SMr4fz1W51L();
+            ObfuscatorRuntime.StartupHook.Initialize();
             TiltStart = 0;
             TiltEnd = 90;
             TiltStep = 15;
