@@ -95,9 +95,9 @@ public static class DataConvertExtensionClass
 }
 
 /// <summary>Decoder of hidden format texts (result export): the placeholder is made from the code.</summary>
-public static class QUtdHJpAiq
+public static class HiddenStringsByCode
 {
-    public static string zYgB9acsRG(string code) => "#" + code;
+    public static string Get(string code) => "#" + code;
 }
 
 public static class EncodedStrings

@@ -328,14 +328,14 @@ namespace QuareTix.PV.Main.Model.Simulation
         [global::System.Runtime.CompilerServices.MethodImpl(global::System.Runtime.CompilerServices.MethodImplOptions.NoInlining)]
         private static string GetSiValue(double value, string name, string unit, double energyFactor, double temperatureOffset)
         {
-            if (name.Equals(QUtdHJpAiq.zYgB9acsRG("KtLd")))
+            if (name.Equals(HiddenStringsByCode.Get("KtLd")))
             {
                 // The time value is taken as seconds counted from the start of the year, shifted
                 // back one hour; a value of 3600 gives midnight on January 1.
                 DateTime timeStartingPoint = new DateTime(2013, 1, 1, 0, 0, 0);
                 DateTime time = timeStartingPoint.AddSeconds(value - 3600);
 
-                string entry = string.Format(QUtdHJpAiq.zYgB9acsRG("MtLx"), time);
+                string entry = string.Format(HiddenStringsByCode.Get("MtLx"), time);
 
                 return entry;
             }
@@ -343,13 +343,13 @@ namespace QuareTix.PV.Main.Model.Simulation
             {
                 // Energy is checked before temperature, so a unit matching both is only scaled by
                 // energyFactor.
-                if (unit.Contains(QUtdHJpAiq.zYgB9acsRG("LN5tJ2")))
+                if (unit.Contains(HiddenStringsByCode.Get("LN5tJ2")))
                 {
                     return FormatValue(value * energyFactor);
                 }
                 else
                 {
-                    if (unit.Contains(QUtdHJpAiq.zYgB9acsRG("MtJ2")))
+                    if (unit.Contains(HiddenStringsByCode.Get("MtJ2")))
                     {
                         return FormatValue(value - temperatureOffset);
                     }
@@ -364,7 +364,7 @@ namespace QuareTix.PV.Main.Model.Simulation
         [global::System.Runtime.CompilerServices.MethodImpl(global::System.Runtime.CompilerServices.MethodImplOptions.NoInlining)]
         private static string FormatValue(double value)
         {
-            return value.ToString(QUtdHJpAiq.zYgB9acsRG("fMt8"), System.Globalization.CultureInfo.CurrentCulture);
+            return value.ToString(HiddenStringsByCode.Get("fMt8"), System.Globalization.CultureInfo.CurrentCulture);
         }
 
         #endregion
