@@ -1,10 +1,10 @@
 // Stand-ins for the obfuscator's helper classes that Model/Company.cs calls (their code is absent).
 // The string table is not decoded: each number gives an opaque placeholder made from it.
-namespace LZisBA7fw3Amwpb2aI
+namespace HiddenStrings
 {
-    internal static class D94wmrHRuMvCY3L0Aq
+    internal static class HiddenStringTable
     {
-        internal static string QLN8KTLnZ6(int id)
+        internal static string Get(int id)
         {
             return "S" + id;
         }

@@ -2,7 +2,7 @@ using System;
 using System.Data.Objects.DataClasses;
 using System.Runtime.Serialization;
 using System.Xml.Serialization;
-using LZisBA7fw3Amwpb2aI;
+using HiddenStrings;
 using System.Runtime.CompilerServices;
 namespace QuareTix.PV.Contracts.Model
 {
@@ -51,11 +51,11 @@ namespace QuareTix.PV.Contracts.Model
                 // even when the same value is assigned, so the property is marked modified anyway.
                 if (_id != value)
                 {
-                    this.ReportPropertyChanging(D94wmrHRuMvCY3L0Aq.QLN8KTLnZ6(32906));
+                    this.ReportPropertyChanging(HiddenStringTable.Get(32906));
                     // The key may only change before the entity is attached; Entity Framework
                     // rejects key changes on tracked entities.
                     _id = StructuralObject.SetValidValue(value);
-                    this.ReportPropertyChanged(D94wmrHRuMvCY3L0Aq.QLN8KTLnZ6(32914));
+                    this.ReportPropertyChanged(HiddenStringTable.Get(32914));
                 }
             }
         }
@@ -75,9 +75,9 @@ namespace QuareTix.PV.Contracts.Model
                 // Each setter reports changing before and changed after the write, so change
                 // tracking records the original value; the two notifications must name this
                 // property.
-                this.ReportPropertyChanging(D94wmrHRuMvCY3L0Aq.QLN8KTLnZ6(32922));
+                this.ReportPropertyChanging(HiddenStringTable.Get(32922));
                 _isUserDefined = StructuralObject.SetValidValue(value);
-                this.ReportPropertyChanged(D94wmrHRuMvCY3L0Aq.QLN8KTLnZ6(32952));
+                this.ReportPropertyChanged(HiddenStringTable.Get(32952));
             }
         }
         private global::System.Nullable<global::System.Boolean> _isUserDefined;
@@ -93,9 +93,9 @@ namespace QuareTix.PV.Contracts.Model
             [MethodImpl(MethodImplOptions.NoInlining)]
             set
             {
-                this.ReportPropertyChanging(D94wmrHRuMvCY3L0Aq.QLN8KTLnZ6(32982));
+                this.ReportPropertyChanging(HiddenStringTable.Get(32982));
                 _version = StructuralObject.SetValidValue(value);
-                this.ReportPropertyChanged(D94wmrHRuMvCY3L0Aq.QLN8KTLnZ6(33000));
+                this.ReportPropertyChanged(HiddenStringTable.Get(33000));
             }
         }
         private global::System.Nullable<global::System.Int32> _version;
@@ -111,11 +111,11 @@ namespace QuareTix.PV.Contracts.Model
             [MethodImpl(MethodImplOptions.NoInlining)]
             set
             {
-                this.ReportPropertyChanging(D94wmrHRuMvCY3L0Aq.QLN8KTLnZ6(33018));
+                this.ReportPropertyChanging(HiddenStringTable.Get(33018));
                 // Passing false makes SetValidValue throw on null, matching IsNullable = false, so
                 // Name must always be set.
                 _name = StructuralObject.SetValidValue(value, false);
-                this.ReportPropertyChanged(D94wmrHRuMvCY3L0Aq.QLN8KTLnZ6(33030));
+                this.ReportPropertyChanged(HiddenStringTable.Get(33030));
             }
         }
         private global::System.String _name;
@@ -131,10 +131,10 @@ namespace QuareTix.PV.Contracts.Model
             [MethodImpl(MethodImplOptions.NoInlining)]
             set
             {
-                this.ReportPropertyChanging(D94wmrHRuMvCY3L0Aq.QLN8KTLnZ6(33042));
+                this.ReportPropertyChanging(HiddenStringTable.Get(33042));
                 // Passing true allows null, because the column is nullable.
                 _description = StructuralObject.SetValidValue(value, true);
-                this.ReportPropertyChanged(D94wmrHRuMvCY3L0Aq.QLN8KTLnZ6(33068));
+                this.ReportPropertyChanged(HiddenStringTable.Get(33068));
             }
         }
         private global::System.String _description;
@@ -152,9 +152,9 @@ namespace QuareTix.PV.Contracts.Model
             {
                 // UpdatedAt is a non-nullable DateTime, so an unset value is DateTime.MinValue,
                 // not null.
-                this.ReportPropertyChanging(D94wmrHRuMvCY3L0Aq.QLN8KTLnZ6(33094));
+                this.ReportPropertyChanging(HiddenStringTable.Get(33094));
                 _updatedAt = StructuralObject.SetValidValue(value);
-                this.ReportPropertyChanged(D94wmrHRuMvCY3L0Aq.QLN8KTLnZ6(33116));
+                this.ReportPropertyChanged(HiddenStringTable.Get(33116));
             }
         }
         private global::System.DateTime _updatedAt;
@@ -170,9 +170,9 @@ namespace QuareTix.PV.Contracts.Model
             [MethodImpl(MethodImplOptions.NoInlining)]
             set
             {
-                this.ReportPropertyChanging(D94wmrHRuMvCY3L0Aq.QLN8KTLnZ6(33138));
+                this.ReportPropertyChanging(HiddenStringTable.Get(33138));
                 _createdAt = StructuralObject.SetValidValue(value);
-                this.ReportPropertyChanged(D94wmrHRuMvCY3L0Aq.QLN8KTLnZ6(33160));
+                this.ReportPropertyChanged(HiddenStringTable.Get(33160));
             }
         }
         private global::System.DateTime _createdAt;
@@ -188,9 +188,9 @@ namespace QuareTix.PV.Contracts.Model
             [MethodImpl(MethodImplOptions.NoInlining)]
             set
             {
-                this.ReportPropertyChanging(D94wmrHRuMvCY3L0Aq.QLN8KTLnZ6(33182));
+                this.ReportPropertyChanging(HiddenStringTable.Get(33182));
                 _shortName = StructuralObject.SetValidValue(value, true);
-                this.ReportPropertyChanged(D94wmrHRuMvCY3L0Aq.QLN8KTLnZ6(33204));
+                this.ReportPropertyChanged(HiddenStringTable.Get(33204));
             }
         }
         private global::System.String _shortName;
@@ -206,9 +206,9 @@ namespace QuareTix.PV.Contracts.Model
             [MethodImpl(MethodImplOptions.NoInlining)]
             set
             {
-                this.ReportPropertyChanging(D94wmrHRuMvCY3L0Aq.QLN8KTLnZ6(33226));
+                this.ReportPropertyChanging(HiddenStringTable.Get(33226));
                 _webseite = StructuralObject.SetValidValue(value, true);
-                this.ReportPropertyChanged(D94wmrHRuMvCY3L0Aq.QLN8KTLnZ6(33246));
+                this.ReportPropertyChanged(HiddenStringTable.Get(33246));
             }
         }
         private global::System.String _webseite;
@@ -224,9 +224,9 @@ namespace QuareTix.PV.Contracts.Model
             [MethodImpl(MethodImplOptions.NoInlining)]
             set
             {
-                this.ReportPropertyChanging(D94wmrHRuMvCY3L0Aq.QLN8KTLnZ6(33266));
+                this.ReportPropertyChanging(HiddenStringTable.Get(33266));
                 _updatedBy = StructuralObject.SetValidValue(value, true);
-                this.ReportPropertyChanged(D94wmrHRuMvCY3L0Aq.QLN8KTLnZ6(33288));
+                this.ReportPropertyChanged(HiddenStringTable.Get(33288));
             }
         }
         private global::System.String _updatedBy;
@@ -242,10 +242,10 @@ namespace QuareTix.PV.Contracts.Model
             [MethodImpl(MethodImplOptions.NoInlining)]
             set
             {
-                this.ReportPropertyChanging(D94wmrHRuMvCY3L0Aq.QLN8KTLnZ6(33310));
+                this.ReportPropertyChanging(HiddenStringTable.Get(33310));
                 // Same null rule as Name: CreatedBy is required and null throws here.
                 _createdBy = StructuralObject.SetValidValue(value, false);
-                this.ReportPropertyChanged(D94wmrHRuMvCY3L0Aq.QLN8KTLnZ6(33332));
+                this.ReportPropertyChanged(HiddenStringTable.Get(33332));
             }
         }
         private global::System.String _createdBy;
@@ -266,7 +266,7 @@ namespace QuareTix.PV.Contracts.Model
             {
                 // The collection comes from the relationship manager, so it is loaded or filled
                 // through the relationship, not stored in a field.
-                return ((IEntityWithRelationships)this).RelationshipManager.GetRelatedCollection<LocalizedCompanyName>(D94wmrHRuMvCY3L0Aq.QLN8KTLnZ6(33354), D94wmrHRuMvCY3L0Aq.QLN8KTLnZ6(33470));
+                return ((IEntityWithRelationships)this).RelationshipManager.GetRelatedCollection<LocalizedCompanyName>(HiddenStringTable.Get(33354), HiddenStringTable.Get(33470));
             }
             [MethodImpl(MethodImplOptions.NoInlining)]
             set
@@ -275,7 +275,7 @@ namespace QuareTix.PV.Contracts.Model
                 // leaves the existing related end in place.
                 if ((value != null))
                 {
-                    ((IEntityWithRelationships)this).RelationshipManager.InitializeRelatedCollection<LocalizedCompanyName>(D94wmrHRuMvCY3L0Aq.QLN8KTLnZ6(33516), D94wmrHRuMvCY3L0Aq.QLN8KTLnZ6(33632), value);
+                    ((IEntityWithRelationships)this).RelationshipManager.InitializeRelatedCollection<LocalizedCompanyName>(HiddenStringTable.Get(33516), HiddenStringTable.Get(33632), value);
                 }
             }
         }
@@ -290,14 +290,14 @@ namespace QuareTix.PV.Contracts.Model
             [MethodImpl(MethodImplOptions.NoInlining)]
             get
             {
-                return ((IEntityWithRelationships)this).RelationshipManager.GetRelatedCollection<Product>(D94wmrHRuMvCY3L0Aq.QLN8KTLnZ6(33678), D94wmrHRuMvCY3L0Aq.QLN8KTLnZ6(33768));
+                return ((IEntityWithRelationships)this).RelationshipManager.GetRelatedCollection<Product>(HiddenStringTable.Get(33678), HiddenStringTable.Get(33768));
             }
             [MethodImpl(MethodImplOptions.NoInlining)]
             set
             {
                 if ((value != null))
                 {
-                    ((IEntityWithRelationships)this).RelationshipManager.InitializeRelatedCollection<Product>(D94wmrHRuMvCY3L0Aq.QLN8KTLnZ6(33788), D94wmrHRuMvCY3L0Aq.QLN8KTLnZ6(33878), value);
+                    ((IEntityWithRelationships)this).RelationshipManager.InitializeRelatedCollection<Product>(HiddenStringTable.Get(33788), HiddenStringTable.Get(33878), value);
                 }
             }
         }
