@@ -11,12 +11,12 @@ namespace HiddenStrings
     }
 }
 
-namespace NEiydwr5Xw3oZNg7Zc
+namespace ObfuscatorRuntime
 {
-    internal static class GVd9yjXN3jMqkMqDAi
+    internal static class StartupHook
     {
         /// <summary>Start-up hook of the obfuscator; nothing to start here.</summary>
-        internal static void diyvaldzPmEMU()
+        internal static void Initialize()
         {
         }
     }

@@ -315,6 +315,6 @@ namespace QuareTix.PV.Contracts.Model
             return ((object)(this));
         }
         [MethodImpl(MethodImplOptions.NoInlining)]
-        public Company() => NEiydwr5Xw3oZNg7Zc.GVd9yjXN3jMqkMqDAi.diyvaldzPmEMU();
+        public Company() => ObfuscatorRuntime.StartupHook.Initialize();
     }
 }
