@@ -20,11 +20,11 @@ namespace QuareTix.SimulationElectricalSystems
 		public EinspeiseAbregler(string name, SimulationInfo info)
 			: base(name, info)
 		{
-			MaxLeistung = new Parameter<double>(this, PMfE6914T6fpFyDb35.BwIN8DPfyZo0DdGbBJ.gMtDuO6g1e(14208));
-			InI = new Port<double>(this, PMfE6914T6fpFyDb35.BwIN8DPfyZo0DdGbBJ.gMtDuO6g1e(14234), info, CurrentContext.Instance, PortClassification.InPort);
-			InUNetz = new Port<double>(this, PMfE6914T6fpFyDb35.BwIN8DPfyZo0DdGbBJ.gMtDuO6g1e(14244), info, VoltageContext.Instance, PortClassification.InPort);
-			OutI = new Port<double>(this, PMfE6914T6fpFyDb35.BwIN8DPfyZo0DdGbBJ.gMtDuO6g1e(14262), info, CurrentContext.Instance, PortClassification.OutPort);
-			EinspeiseAbregelung = new SumPort(this, PMfE6914T6fpFyDb35.BwIN8DPfyZo0DdGbBJ.gMtDuO6g1e(14274), info, EnergyContext.Instance, PortClassification.OutPort);
+			MaxLeistung = new Parameter<double>(this, HiddenStrings.HiddenStringTable.Get(14208));
+			InI = new Port<double>(this, HiddenStrings.HiddenStringTable.Get(14234), info, CurrentContext.Instance, PortClassification.InPort);
+			InUNetz = new Port<double>(this, HiddenStrings.HiddenStringTable.Get(14244), info, VoltageContext.Instance, PortClassification.InPort);
+			OutI = new Port<double>(this, HiddenStrings.HiddenStringTable.Get(14262), info, CurrentContext.Instance, PortClassification.OutPort);
+			EinspeiseAbregelung = new SumPort(this, HiddenStrings.HiddenStringTable.Get(14274), info, EnergyContext.Instance, PortClassification.OutPort);
 		}
 
 		[MethodImpl(MethodImplOptions.NoInlining)]

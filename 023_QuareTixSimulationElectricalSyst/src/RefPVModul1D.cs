@@ -141,28 +141,28 @@ namespace QuareTix.SimulationElectricalSystems
         {
             TypesOfComponentThatUseThisClass.Add( typeof( PVGenerator ) );
 
-            NrOfCells = new Parameter<double>( this, PMfE6914T6fpFyDb35.BwIN8DPfyZo0DdGbBJ.gMtDuO6g1e( 13992 ), NumberOf.Instance );
+            NrOfCells = new Parameter<double>( this, HiddenStrings.HiddenStringTable.Get( 13992 ), NumberOf.Instance );
             
-            NrOfStrings = new Parameter<double>( this, PMfE6914T6fpFyDb35.BwIN8DPfyZo0DdGbBJ.gMtDuO6g1e( 14014 ), NumberOf.Instance );
+            NrOfStrings = new Parameter<double>( this, HiddenStrings.HiddenStringTable.Get( 14014 ), NumberOf.Instance );
            
-            EGap = new Parameter<double>( this, PMfE6914T6fpFyDb35.BwIN8DPfyZo0DdGbBJ.gMtDuO6g1e( 14040 ), EnergyContext.Instance );
+            EGap = new Parameter<double>( this, HiddenStrings.HiddenStringTable.Get( 14040 ), EnergyContext.Instance );
             
-            C1 = new Parameter<double>( this, PMfE6914T6fpFyDb35.BwIN8DPfyZo0DdGbBJ.gMtDuO6g1e( 14052 ), CurrentContext.Instance );
+            C1 = new Parameter<double>( this, HiddenStrings.HiddenStringTable.Get( 14052 ), CurrentContext.Instance );
 
-            C2 = new Parameter<double>( this, PMfE6914T6fpFyDb35.BwIN8DPfyZo0DdGbBJ.gMtDuO6g1e( 14060 ), CurrentContext.Instance );
+            C2 = new Parameter<double>( this, HiddenStrings.HiddenStringTable.Get( 14060 ), CurrentContext.Instance );
 
-            M = new Parameter<double>( this, PMfE6914T6fpFyDb35.BwIN8DPfyZo0DdGbBJ.gMtDuO6g1e( 14068 ), CurrentContext.Instance );
+            M = new Parameter<double>( this, HiddenStrings.HiddenStringTable.Get( 14068 ), CurrentContext.Instance );
             
-            Cs = new Parameter<double>( this, PMfE6914T6fpFyDb35.BwIN8DPfyZo0DdGbBJ.gMtDuO6g1e( 14074 ), CurrentContext.Instance );
+            Cs = new Parameter<double>( this, HiddenStrings.HiddenStringTable.Get( 14074 ), CurrentContext.Instance );
 
            
-            RsSTC = new Parameter<double>( this, PMfE6914T6fpFyDb35.BwIN8DPfyZo0DdGbBJ.gMtDuO6g1e( 14082 ), Resistance.Instance );
+            RsSTC = new Parameter<double>( this, HiddenStrings.HiddenStringTable.Get( 14082 ), Resistance.Instance );
             
-            RpSTC = new Parameter<double>( this, PMfE6914T6fpFyDb35.BwIN8DPfyZo0DdGbBJ.gMtDuO6g1e( 14098 ), Resistance.Instance );
+            RpSTC = new Parameter<double>( this, HiddenStrings.HiddenStringTable.Get( 14098 ), Resistance.Instance );
 
-            IphSTC = new Parameter<double>( this, PMfE6914T6fpFyDb35.BwIN8DPfyZo0DdGbBJ.gMtDuO6g1e( 14114 ), CurrentContext.Instance );
+            IphSTC = new Parameter<double>( this, HiddenStrings.HiddenStringTable.Get( 14114 ), CurrentContext.Instance );
 
-            Einbau = new Parameter<int>( this, PMfE6914T6fpFyDb35.BwIN8DPfyZo0DdGbBJ.gMtDuO6g1e( 14132 ), IndikatorNumber.Instance );
+            Einbau = new Parameter<int>( this, HiddenStrings.HiddenStringTable.Get( 14132 ), IndikatorNumber.Instance );
 
             
             // The module is created last, after all parameters exist.
@@ -284,11 +284,11 @@ namespace QuareTix.SimulationElectricalSystems
             if( Modul.KennlinieAusSTC == true )
             {
                 CalculateParameters();
-                Console.WriteLine( PMfE6914T6fpFyDb35.BwIN8DPfyZo0DdGbBJ.gMtDuO6g1e( 14148 ) + IU1DiodeModel.ModelParameter.C1 );
-                Console.WriteLine( PMfE6914T6fpFyDb35.BwIN8DPfyZo0DdGbBJ.gMtDuO6g1e( 14160 ) + IU1DiodeModel.ModelParameter.C2 );
-                Console.WriteLine( PMfE6914T6fpFyDb35.BwIN8DPfyZo0DdGbBJ.gMtDuO6g1e( 14172 ) + IU1DiodeModel.ModelParameter.Cs );
-                Console.WriteLine( PMfE6914T6fpFyDb35.BwIN8DPfyZo0DdGbBJ.gMtDuO6g1e( 14184 ) + IU1DiodeModel.ModelParameter.RsSTC );
-                Console.WriteLine( PMfE6914T6fpFyDb35.BwIN8DPfyZo0DdGbBJ.gMtDuO6g1e( 14196 ) + IU1DiodeModel.ModelParameter.RpSTC );
+                Console.WriteLine( HiddenStrings.HiddenStringTable.Get( 14148 ) + IU1DiodeModel.ModelParameter.C1 );
+                Console.WriteLine( HiddenStrings.HiddenStringTable.Get( 14160 ) + IU1DiodeModel.ModelParameter.C2 );
+                Console.WriteLine( HiddenStrings.HiddenStringTable.Get( 14172 ) + IU1DiodeModel.ModelParameter.Cs );
+                Console.WriteLine( HiddenStrings.HiddenStringTable.Get( 14184 ) + IU1DiodeModel.ModelParameter.RsSTC );
+                Console.WriteLine( HiddenStrings.HiddenStringTable.Get( 14196 ) + IU1DiodeModel.ModelParameter.RpSTC );
             }
             else
             {

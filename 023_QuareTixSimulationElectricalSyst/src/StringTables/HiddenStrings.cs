@@ -1,11 +1,11 @@
 // Stand-ins for the two absent string tables of this assembly. The real classes hide some port,
 // parameter and state variable names behind numbers; they are not recovered here. Every call
 // returns an opaque placeholder made from the number alone.
-namespace PMfE6914T6fpFyDb35
+namespace HiddenStrings
 {
-    internal static class BwIN8DPfyZo0DdGbBJ
+    internal static class HiddenStringTable
     {
-        internal static string gMtDuO6g1e(int number)
+        internal static string Get(int number)
         {
             return "s" + number.ToString(System.Globalization.CultureInfo.InvariantCulture);
         }
