@@ -80,7 +80,7 @@ namespace QuareTix.Simulation
 				catch (Exception)
 				{
 					Thread.Sleep(100);
-					this.ResultFilePath += eIOTCwgtN7fvJXNYMS.emYpxP33xAq8jO8oJ1.eopWKtZX1(2318) + new Random().NextDouble().ToString();
+					this.ResultFilePath += HiddenStrings.HiddenStringTable.Get(2318) + new Random().NextDouble().ToString();
 				}
 			}
 			// Append mode matters only for the renamed path, which is new; the original path was
@@ -112,14 +112,14 @@ namespace QuareTix.Simulation
 			this.WriteHeader();
 			string[] array = new string[]
 			{
-				eIOTCwgtN7fvJXNYMS.emYpxP33xAq8jO8oJ1.eopWKtZX1(2324),
-				eIOTCwgtN7fvJXNYMS.emYpxP33xAq8jO8oJ1.eopWKtZX1(2340),
-				eIOTCwgtN7fvJXNYMS.emYpxP33xAq8jO8oJ1.eopWKtZX1(2360),
-				eIOTCwgtN7fvJXNYMS.emYpxP33xAq8jO8oJ1.eopWKtZX1(2382),
-				eIOTCwgtN7fvJXNYMS.emYpxP33xAq8jO8oJ1.eopWKtZX1(2392),
-				eIOTCwgtN7fvJXNYMS.emYpxP33xAq8jO8oJ1.eopWKtZX1(2414),
-				eIOTCwgtN7fvJXNYMS.emYpxP33xAq8jO8oJ1.eopWKtZX1(2456),
-				eIOTCwgtN7fvJXNYMS.emYpxP33xAq8jO8oJ1.eopWKtZX1(2474)
+				HiddenStrings.HiddenStringTable.Get(2324),
+				HiddenStrings.HiddenStringTable.Get(2340),
+				HiddenStrings.HiddenStringTable.Get(2360),
+				HiddenStrings.HiddenStringTable.Get(2382),
+				HiddenStrings.HiddenStringTable.Get(2392),
+				HiddenStrings.HiddenStringTable.Get(2414),
+				HiddenStrings.HiddenStringTable.Get(2456),
+				HiddenStrings.HiddenStringTable.Get(2474)
 			};
 			double[] phaseDurations = new double[array.Length];
 			int num2 = phaseDurations.Length - 1;
@@ -343,7 +343,7 @@ namespace QuareTix.Simulation
 			// Each record is the time column followed by every logging component's values. The
 			// component set is built once and cached on the plant, so later changes to
 			// HasLogValues are not picked up.
-			this.logBuffer.Append(this.timeController.Logging() + eIOTCwgtN7fvJXNYMS.emYpxP33xAq8jO8oJ1.eopWKtZX1(2494));
+			this.logBuffer.Append(this.timeController.Logging() + HiddenStrings.HiddenStringTable.Get(2494));
 			if (this.plant.LogComponents == null)
 			{
 				this.plant.LogComponents = new List<Component>();
@@ -359,7 +359,7 @@ namespace QuareTix.Simulation
 			{
 				this.logBuffer.Append(logComponent.Logging());
 			}
-			this.logBuffer.Append(eIOTCwgtN7fvJXNYMS.emYpxP33xAq8jO8oJ1.eopWKtZX1(2500));
+			this.logBuffer.Append(HiddenStrings.HiddenStringTable.Get(2500));
 			// The buffer is written out whenever whole simulated hours are a multiple of 24, so
 			// every record logged during such an hour is flushed. The checked cast throws
 			// OverflowException once the hour count exceeds the int range.
@@ -372,43 +372,43 @@ namespace QuareTix.Simulation
 		private void WriteHeader()
 		{
 			StringBuilder stringBuilder = new StringBuilder();
-			stringBuilder.Append(eIOTCwgtN7fvJXNYMS.emYpxP33xAq8jO8oJ1.eopWKtZX1(2506));
+			stringBuilder.Append(HiddenStrings.HiddenStringTable.Get(2506));
 			foreach (Component component in this.plant.Components)
 			{
 				foreach (StateVariable stateVariable in component.StateVariables)
 				{
 					if (stateVariable.LogThis)
 					{
-						stringBuilder.Append(stateVariable.FullName + eIOTCwgtN7fvJXNYMS.emYpxP33xAq8jO8oJ1.eopWKtZX1(2520));
+						stringBuilder.Append(stateVariable.FullName + HiddenStrings.HiddenStringTable.Get(2520));
 					}
 				}
 				foreach (Port port in component.Ports)
 				{
 					if (port.LogThis)
 					{
-						stringBuilder.Append(port.FullName + eIOTCwgtN7fvJXNYMS.emYpxP33xAq8jO8oJ1.eopWKtZX1(2526));
+						stringBuilder.Append(port.FullName + HiddenStrings.HiddenStringTable.Get(2526));
 					}
 				}
 			}
-			stringBuilder.Append(eIOTCwgtN7fvJXNYMS.emYpxP33xAq8jO8oJ1.eopWKtZX1(2532));
+			stringBuilder.Append(HiddenStrings.HiddenStringTable.Get(2532));
 			foreach (Component unitComponent in this.plant.Components)
 			{
 				foreach (StateVariable unitVariable in unitComponent.StateVariables)
 				{
 					if (unitVariable.LogThis)
 					{
-						stringBuilder.Append(unitVariable.Unit + eIOTCwgtN7fvJXNYMS.emYpxP33xAq8jO8oJ1.eopWKtZX1(2540));
+						stringBuilder.Append(unitVariable.Unit + HiddenStrings.HiddenStringTable.Get(2540));
 					}
 				}
 				foreach (Port unitPort in unitComponent.Ports)
 				{
 					if (unitPort.LogThis)
 					{
-						stringBuilder.Append(unitPort.Context.Unit + eIOTCwgtN7fvJXNYMS.emYpxP33xAq8jO8oJ1.eopWKtZX1(2546));
+						stringBuilder.Append(unitPort.Context.Unit + HiddenStrings.HiddenStringTable.Get(2546));
 					}
 				}
 			}
-			stringBuilder.Append(eIOTCwgtN7fvJXNYMS.emYpxP33xAq8jO8oJ1.eopWKtZX1(2552));
+			stringBuilder.Append(HiddenStrings.HiddenStringTable.Get(2552));
 			this.writer.Write(stringBuilder.ToString());
 		}
 		[System.Runtime.CompilerServices.MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.NoInlining)]
@@ -445,12 +445,12 @@ namespace QuareTix.Simulation
 				if (num2 == num)
 				{
 					StringBuilder stringBuilder = new StringBuilder();
-					stringBuilder.Append(eIOTCwgtN7fvJXNYMS.emYpxP33xAq8jO8oJ1.eopWKtZX1(2558) + num.ToString() + eIOTCwgtN7fvJXNYMS.emYpxP33xAq8jO8oJ1.eopWKtZX1(2692) + this.timeController.Time.ToString() + eIOTCwgtN7fvJXNYMS.emYpxP33xAq8jO8oJ1.eopWKtZX1(2738) + this.timeController.StepSize.ToString() + eIOTCwgtN7fvJXNYMS.emYpxP33xAq8jO8oJ1.eopWKtZX1(2756));
+					stringBuilder.Append(HiddenStrings.HiddenStringTable.Get(2558) + num.ToString() + HiddenStrings.HiddenStringTable.Get(2692) + this.timeController.Time.ToString() + HiddenStrings.HiddenStringTable.Get(2738) + this.timeController.StepSize.ToString() + HiddenStrings.HiddenStringTable.Get(2756));
 					foreach (ComponentTime entry in componentTimes)
 					{
 						if (entry.Time < this.timeController.EndOfStepTime)
 						{
-							stringBuilder.Append(entry.Component.Name + eIOTCwgtN7fvJXNYMS.emYpxP33xAq8jO8oJ1.eopWKtZX1(2828) + entry.Time.ToString() + eIOTCwgtN7fvJXNYMS.emYpxP33xAq8jO8oJ1.eopWKtZX1(2852));
+							stringBuilder.Append(entry.Component.Name + HiddenStrings.HiddenStringTable.Get(2828) + entry.Time.ToString() + HiddenStrings.HiddenStringTable.Get(2852));
 						}
 					}
 					throw new SimulationException(stringBuilder.ToString());
@@ -460,10 +460,10 @@ namespace QuareTix.Simulation
 				if (componentTimes.Any(this.IsUnfinished) && list2.Count <= 0 && list.Count <= 0 && !this.stopRequested)
 				{
 					StringBuilder messageBuilder = new StringBuilder();
-					messageBuilder.Append(eIOTCwgtN7fvJXNYMS.emYpxP33xAq8jO8oJ1.eopWKtZX1(2858) + this.timeController.Time.ToString() + eIOTCwgtN7fvJXNYMS.emYpxP33xAq8jO8oJ1.eopWKtZX1(2914) + this.timeController.StepSize.ToString() + eIOTCwgtN7fvJXNYMS.emYpxP33xAq8jO8oJ1.eopWKtZX1(2932));
+					messageBuilder.Append(HiddenStrings.HiddenStringTable.Get(2858) + this.timeController.Time.ToString() + HiddenStrings.HiddenStringTable.Get(2914) + this.timeController.StepSize.ToString() + HiddenStrings.HiddenStringTable.Get(2932));
 					foreach (ComponentTime unfinished in componentTimes.Where(this.IsIncomplete))
 					{
-						messageBuilder.Append(unfinished.Component.Name + eIOTCwgtN7fvJXNYMS.emYpxP33xAq8jO8oJ1.eopWKtZX1(3040) + unfinished.Component.ToString() + eIOTCwgtN7fvJXNYMS.emYpxP33xAq8jO8oJ1.eopWKtZX1(3064));
+						messageBuilder.Append(unfinished.Component.Name + HiddenStrings.HiddenStringTable.Get(3040) + unfinished.Component.ToString() + HiddenStrings.HiddenStringTable.Get(3064));
 					}
 					throw new SimulationException(messageBuilder.ToString());
 				}
@@ -567,7 +567,7 @@ namespace QuareTix.Simulation
 								// ExceptionHandling.
 								if (!this.timeController.CanReduceStepSize)
 								{
-									SimulationException stepException = new SimulationException(eIOTCwgtN7fvJXNYMS.emYpxP33xAq8jO8oJ1.eopWKtZX1(3070) + component.Name + eIOTCwgtN7fvJXNYMS.emYpxP33xAq8jO8oJ1.eopWKtZX1(3094) + this.timeController.MinStepSize.ToString() + eIOTCwgtN7fvJXNYMS.emYpxP33xAq8jO8oJ1.eopWKtZX1(3230) + this.timeController.Time.ToString() + eIOTCwgtN7fvJXNYMS.emYpxP33xAq8jO8oJ1.eopWKtZX1(3276) + this.timeController.StepSize.ToString() + eIOTCwgtN7fvJXNYMS.emYpxP33xAq8jO8oJ1.eopWKtZX1(3294));
+									SimulationException stepException = new SimulationException(HiddenStrings.HiddenStringTable.Get(3070) + component.Name + HiddenStrings.HiddenStringTable.Get(3094) + this.timeController.MinStepSize.ToString() + HiddenStrings.HiddenStringTable.Get(3230) + this.timeController.Time.ToString() + HiddenStrings.HiddenStringTable.Get(3276) + this.timeController.StepSize.ToString() + HiddenStrings.HiddenStringTable.Get(3294));
 									if (ExceptionHandling.Throw(typeof(SimulationException)))
 									{
 										throw stepException;
@@ -582,7 +582,7 @@ namespace QuareTix.Simulation
 							{
 								if (simulationStatus == SimulationStatus.EndIterationProcessAndStep || simulationStatus == SimulationStatus.EndIterationProcessAndSuccess)
 								{
-									new SimulationException(eIOTCwgtN7fvJXNYMS.emYpxP33xAq8jO8oJ1.eopWKtZX1(3302) + component.Name + eIOTCwgtN7fvJXNYMS.emYpxP33xAq8jO8oJ1.eopWKtZX1(3326) + this.timeController.Time.ToString() + eIOTCwgtN7fvJXNYMS.emYpxP33xAq8jO8oJ1.eopWKtZX1(3476) + this.timeController.StepSize.ToString() + eIOTCwgtN7fvJXNYMS.emYpxP33xAq8jO8oJ1.eopWKtZX1(3494));
+									new SimulationException(HiddenStrings.HiddenStringTable.Get(3302) + component.Name + HiddenStrings.HiddenStringTable.Get(3326) + this.timeController.Time.ToString() + HiddenStrings.HiddenStringTable.Get(3476) + this.timeController.StepSize.ToString() + HiddenStrings.HiddenStringTable.Get(3494));
 								}
 								if (simulationStatus == SimulationStatus.StopSimulation)
 								{
@@ -653,7 +653,7 @@ namespace QuareTix.Simulation
 				// the run.
 				if (list4.Count > 0)
 				{
-					throw new SimulationException(eIOTCwgtN7fvJXNYMS.emYpxP33xAq8jO8oJ1.eopWKtZX1(3502));
+					throw new SimulationException(HiddenStrings.HiddenStringTable.Get(3502));
 				}
 				foreach (Component current2 in list3)
 				{
@@ -719,7 +719,7 @@ namespace QuareTix.Simulation
 					num3++;
 					if (num3 == this.maxIterations)
 					{
-						throw new SimulationException(eIOTCwgtN7fvJXNYMS.emYpxP33xAq8jO8oJ1.eopWKtZX1(3594) + this.timeController.Time.ToString());
+						throw new SimulationException(HiddenStrings.HiddenStringTable.Get(3594) + this.timeController.Time.ToString());
 					}
 				}
 				else if (simulationStatus == SimulationStatus.EndIterationProcessAndStep)
@@ -742,11 +742,11 @@ namespace QuareTix.Simulation
 					}
 					if (simulationStatus == SimulationStatus.RequestTimeStepReduction)
 					{
-						throw new SimulationException(eIOTCwgtN7fvJXNYMS.emYpxP33xAq8jO8oJ1.eopWKtZX1(3686) + iterationComponent.Name + eIOTCwgtN7fvJXNYMS.emYpxP33xAq8jO8oJ1.eopWKtZX1(3710) + this.timeController.MinStepSize.ToString() + eIOTCwgtN7fvJXNYMS.emYpxP33xAq8jO8oJ1.eopWKtZX1(3806) + this.timeController.Time.ToString() + eIOTCwgtN7fvJXNYMS.emYpxP33xAq8jO8oJ1.eopWKtZX1(3852) + this.timeController.StepSize.ToString() + eIOTCwgtN7fvJXNYMS.emYpxP33xAq8jO8oJ1.eopWKtZX1(3870));
+						throw new SimulationException(HiddenStrings.HiddenStringTable.Get(3686) + iterationComponent.Name + HiddenStrings.HiddenStringTable.Get(3710) + this.timeController.MinStepSize.ToString() + HiddenStrings.HiddenStringTable.Get(3806) + this.timeController.Time.ToString() + HiddenStrings.HiddenStringTable.Get(3852) + this.timeController.StepSize.ToString() + HiddenStrings.HiddenStringTable.Get(3870));
 					}
 					if (simulationStatus == SimulationStatus.Index)
 					{
-						SimulationWarning warning = new SimulationWarning(eIOTCwgtN7fvJXNYMS.emYpxP33xAq8jO8oJ1.eopWKtZX1(3878) + iterationComponent.Name + eIOTCwgtN7fvJXNYMS.emYpxP33xAq8jO8oJ1.eopWKtZX1(3980) + this.timeController.Time.ToString() + eIOTCwgtN7fvJXNYMS.emYpxP33xAq8jO8oJ1.eopWKtZX1(4004) + this.timeController.StepSize.ToString() + eIOTCwgtN7fvJXNYMS.emYpxP33xAq8jO8oJ1.eopWKtZX1(4022));
+						SimulationWarning warning = new SimulationWarning(HiddenStrings.HiddenStringTable.Get(3878) + iterationComponent.Name + HiddenStrings.HiddenStringTable.Get(3980) + this.timeController.Time.ToString() + HiddenStrings.HiddenStringTable.Get(4004) + this.timeController.StepSize.ToString() + HiddenStrings.HiddenStringTable.Get(4022));
 						if (ExceptionHandling.Throw(typeof(SimulationWarning)))
 						{
 							throw warning;
@@ -754,7 +754,7 @@ namespace QuareTix.Simulation
 					}
 					if (simulationStatus == SimulationStatus.RequestIteration)
 					{
-						throw new SimulationException(eIOTCwgtN7fvJXNYMS.emYpxP33xAq8jO8oJ1.eopWKtZX1(4070) + iterationComponent.Name + eIOTCwgtN7fvJXNYMS.emYpxP33xAq8jO8oJ1.eopWKtZX1(4102) + this.timeController.Time.ToString() + eIOTCwgtN7fvJXNYMS.emYpxP33xAq8jO8oJ1.eopWKtZX1(4216) + this.timeController.StepSize.ToString() + eIOTCwgtN7fvJXNYMS.emYpxP33xAq8jO8oJ1.eopWKtZX1(4234));
+						throw new SimulationException(HiddenStrings.HiddenStringTable.Get(4070) + iterationComponent.Name + HiddenStrings.HiddenStringTable.Get(4102) + this.timeController.Time.ToString() + HiddenStrings.HiddenStringTable.Get(4216) + this.timeController.StepSize.ToString() + HiddenStrings.HiddenStringTable.Get(4234));
 					}
 				}
 			}
@@ -769,14 +769,14 @@ namespace QuareTix.Simulation
 			this.OnSimStep = new SimStepDelegate(SimulationController.IgnoreSimStep);
 			this.maxIterations = 10;
 			this.logBuffer = new StringBuilder();
-			this.ResultFilePath = eIOTCwgtN7fvJXNYMS.emYpxP33xAq8jO8oJ1.eopWKtZX1(4242);
+			this.ResultFilePath = HiddenStrings.HiddenStringTable.Get(4242);
 		}
 		[System.Runtime.CompilerServices.MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.NoInlining)]
 		private void PrepareConnection(Connection connection)
 		{
 			if (!connection.NewValueAvailable)
 			{
-				throw new SimulationWarning(eIOTCwgtN7fvJXNYMS.emYpxP33xAq8jO8oJ1.eopWKtZX1(4302) + connection.Name + eIOTCwgtN7fvJXNYMS.emYpxP33xAq8jO8oJ1.eopWKtZX1(4328) + this.timeController.Time.ToString() + eIOTCwgtN7fvJXNYMS.emYpxP33xAq8jO8oJ1.eopWKtZX1(4372));
+				throw new SimulationWarning(HiddenStrings.HiddenStringTable.Get(4302) + connection.Name + HiddenStrings.HiddenStringTable.Get(4328) + this.timeController.Time.ToString() + HiddenStrings.HiddenStringTable.Get(4372));
 			}
 			connection.PrepareForNextStep();
 		}

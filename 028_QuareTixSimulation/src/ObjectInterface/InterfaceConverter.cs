@@ -1,6 +1,6 @@
 namespace QuareTix.Simulation.ObjectInterface
 {
-    using eIOTCwgtN7fvJXNYMS;
+    using HiddenStrings;
     using System;
     using System.Collections.Generic;
     using System.Globalization;
@@ -28,11 +28,11 @@ namespace QuareTix.Simulation.ObjectInterface
             bool logDetailedLocalDebugInformation = false;
             // A missing option leaves the flag false. A present value must parse as a Boolean
             // under the invariant culture, or Convert.ToBoolean throws.
-            if (c.Options.TryGetValue(emYpxP33xAq8jO8oJ1.eopWKtZX1(0x1128), out str))
+            if (c.Options.TryGetValue(HiddenStringTable.Get(0x1128), out str))
             {
                 logDebugInformation = Convert.ToBoolean(str, CultureInfo.InvariantCulture);
             }
-            if (c.Options.TryGetValue(emYpxP33xAq8jO8oJ1.eopWKtZX1(0x1144), out str2))
+            if (c.Options.TryGetValue(HiddenStringTable.Get(0x1144), out str2))
             {
                 logDetailedLocalDebugInformation = Convert.ToBoolean(str2, CultureInfo.InvariantCulture);
             }
@@ -141,7 +141,7 @@ namespace QuareTix.Simulation.ObjectInterface
                     else
                     {
                         port.SetConnection(connection);
-                        string str = connection.Name + emYpxP33xAq8jO8oJ1.eopWKtZX1(0x115A) + port.FullName;
+                        string str = connection.Name + HiddenStringTable.Get(0x115A) + port.FullName;
                         connection.name = str;
                     }
                     // checked makes an overflowing index throw instead of wrapping.

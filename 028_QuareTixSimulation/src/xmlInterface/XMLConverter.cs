@@ -24,13 +24,13 @@ namespace QuareTix.Simulation.xmlInterface
             XMLValidator.Validate(xmlSystem);
 
             //get info element
-            SimulationInfo info = ReadInfoData(xmlSystem.DocumentElement.SelectNodes(eIOTCwgtN7fvJXNYMS.emYpxP33xAq8jO8oJ1.eopWKtZX1(4452))[0]);
+            SimulationInfo info = ReadInfoData(xmlSystem.DocumentElement.SelectNodes(HiddenStrings.HiddenStringTable.Get(4452))[0]);
 
             Plant p = new Plant(info);
-            XmlNode plantData = xmlSystem.DocumentElement.SelectNodes(eIOTCwgtN7fvJXNYMS.emYpxP33xAq8jO8oJ1.eopWKtZX1(4476))[0];
+            XmlNode plantData = xmlSystem.DocumentElement.SelectNodes(HiddenStrings.HiddenStringTable.Get(4476))[0];
 
-            AddComponentsToPlant(p, plantData.SelectNodes(eIOTCwgtN7fvJXNYMS.emYpxP33xAq8jO8oJ1.eopWKtZX1(4490)));
-            AddConnectionsToPlant(p, plantData.SelectNodes(eIOTCwgtN7fvJXNYMS.emYpxP33xAq8jO8oJ1.eopWKtZX1(4512)));
+            AddComponentsToPlant(p, plantData.SelectNodes(HiddenStrings.HiddenStringTable.Get(4490)));
+            AddConnectionsToPlant(p, plantData.SelectNodes(HiddenStrings.HiddenStringTable.Get(4512)));
 
             return p;
         }
@@ -46,31 +46,31 @@ namespace QuareTix.Simulation.xmlInterface
             bool withConvergenceErrorHandling = false;
             bool exportVariables = false;
             //read Solvertype
-            if (infoNode.SelectNodes(eIOTCwgtN7fvJXNYMS.emYpxP33xAq8jO8oJ1.eopWKtZX1(4536)).Count > 0 && infoNode.SelectNodes(eIOTCwgtN7fvJXNYMS.emYpxP33xAq8jO8oJ1.eopWKtZX1(4554))[0].SelectNodes(eIOTCwgtN7fvJXNYMS.emYpxP33xAq8jO8oJ1.eopWKtZX1(4572)).Count > 0)
+            if (infoNode.SelectNodes(HiddenStrings.HiddenStringTable.Get(4536)).Count > 0 && infoNode.SelectNodes(HiddenStrings.HiddenStringTable.Get(4554))[0].SelectNodes(HiddenStrings.HiddenStringTable.Get(4572)).Count > 0)
             {
-                XmlNode solverNode = infoNode.SelectNodes(eIOTCwgtN7fvJXNYMS.emYpxP33xAq8jO8oJ1.eopWKtZX1(4590))[0].SelectNodes(eIOTCwgtN7fvJXNYMS.emYpxP33xAq8jO8oJ1.eopWKtZX1(4608))[0];
+                XmlNode solverNode = infoNode.SelectNodes(HiddenStrings.HiddenStringTable.Get(4590))[0].SelectNodes(HiddenStrings.HiddenStringTable.Get(4608))[0];
                 // When the solver element is present, both attributes must exist and parse as
                 // booleans, or Convert.ToBoolean throws.
-                withConvergenceErrorHandling = Convert.ToBoolean(solverNode.Attributes[eIOTCwgtN7fvJXNYMS.emYpxP33xAq8jO8oJ1.eopWKtZX1(4626)].InnerText);
-                exportVariables = Convert.ToBoolean(solverNode.Attributes[eIOTCwgtN7fvJXNYMS.emYpxP33xAq8jO8oJ1.eopWKtZX1(4648)].InnerText);
+                withConvergenceErrorHandling = Convert.ToBoolean(solverNode.Attributes[HiddenStrings.HiddenStringTable.Get(4626)].InnerText);
+                exportVariables = Convert.ToBoolean(solverNode.Attributes[HiddenStrings.HiddenStringTable.Get(4648)].InnerText);
             }
             SimulationInfo info = new SimulationInfo(withConvergenceErrorHandling, exportVariables);
 
             //readTimecontroller
 
-            double startTime = Convert.ToDouble(infoNode.SelectNodes(eIOTCwgtN7fvJXNYMS.emYpxP33xAq8jO8oJ1.eopWKtZX1(4676))[0].InnerText, CultureInfo.InvariantCulture);
-            double logInterval = Convert.ToDouble(infoNode.SelectNodes(eIOTCwgtN7fvJXNYMS.emYpxP33xAq8jO8oJ1.eopWKtZX1(4698))[0].InnerText, CultureInfo.InvariantCulture);
-            double stopTime = Convert.ToDouble(infoNode.SelectNodes(eIOTCwgtN7fvJXNYMS.emYpxP33xAq8jO8oJ1.eopWKtZX1(4718))[0].InnerText, CultureInfo.InvariantCulture);
+            double startTime = Convert.ToDouble(infoNode.SelectNodes(HiddenStrings.HiddenStringTable.Get(4676))[0].InnerText, CultureInfo.InvariantCulture);
+            double logInterval = Convert.ToDouble(infoNode.SelectNodes(HiddenStrings.HiddenStringTable.Get(4698))[0].InnerText, CultureInfo.InvariantCulture);
+            double stopTime = Convert.ToDouble(infoNode.SelectNodes(HiddenStrings.HiddenStringTable.Get(4718))[0].InnerText, CultureInfo.InvariantCulture);
             TimeController myTimeController = null;
             // Three cases: with no minimum step, the controller uses its own step defaults. A
             // minimum without a maximum caps the maximum at the stop time. With both, the maximum
             // is clamped as below.
-            if (infoNode.SelectNodes(eIOTCwgtN7fvJXNYMS.emYpxP33xAq8jO8oJ1.eopWKtZX1(4744)).Count != 0)
+            if (infoNode.SelectNodes(HiddenStrings.HiddenStringTable.Get(4744)).Count != 0)
             {
-                double minStepSize = Convert.ToDouble(infoNode.SelectNodes(eIOTCwgtN7fvJXNYMS.emYpxP33xAq8jO8oJ1.eopWKtZX1(4778))[0].InnerText, CultureInfo.InvariantCulture);
-                if (infoNode.SelectNodes(eIOTCwgtN7fvJXNYMS.emYpxP33xAq8jO8oJ1.eopWKtZX1(4812)).Count != 0)
+                double minStepSize = Convert.ToDouble(infoNode.SelectNodes(HiddenStrings.HiddenStringTable.Get(4778))[0].InnerText, CultureInfo.InvariantCulture);
+                if (infoNode.SelectNodes(HiddenStrings.HiddenStringTable.Get(4812)).Count != 0)
                 {
-                    double maxStepSize = Convert.ToDouble(infoNode.SelectNodes(eIOTCwgtN7fvJXNYMS.emYpxP33xAq8jO8oJ1.eopWKtZX1(4846))[0].InnerText, CultureInfo.InvariantCulture);
+                    double maxStepSize = Convert.ToDouble(infoNode.SelectNodes(HiddenStrings.HiddenStringTable.Get(4846))[0].InnerText, CultureInfo.InvariantCulture);
 
                     //make sure maxStepSize has viable values
                     if (maxStepSize < minStepSize)
@@ -108,9 +108,9 @@ namespace QuareTix.Simulation.xmlInterface
         {
             foreach (XmlNode componentNode in components)
             {
-                string name = componentNode.Attributes[eIOTCwgtN7fvJXNYMS.emYpxP33xAq8jO8oJ1.eopWKtZX1(4880)].InnerText;
-                string _namespace = componentNode.Attributes[eIOTCwgtN7fvJXNYMS.emYpxP33xAq8jO8oJ1.eopWKtZX1(4892)].InnerText;
-                string typeName = componentNode.Attributes[eIOTCwgtN7fvJXNYMS.emYpxP33xAq8jO8oJ1.eopWKtZX1(4904)].InnerText;
+                string name = componentNode.Attributes[HiddenStrings.HiddenStringTable.Get(4880)].InnerText;
+                string _namespace = componentNode.Attributes[HiddenStrings.HiddenStringTable.Get(4892)].InnerText;
+                string typeName = componentNode.Attributes[HiddenStrings.HiddenStringTable.Get(4904)].InnerText;
                 
                 Component newComponent = ComponentFactory.Instance.CreateComponent(name, typeName, _namespace, p.Info);
                 // The component is added to the plant before its values are read. Connections
@@ -118,10 +118,10 @@ namespace QuareTix.Simulation.xmlInterface
                 // place before AddConnectionsToPlant runs.
                 p.AddComponent(newComponent);
 
-                ReadParameterValues(newComponent, componentNode.SelectNodes(eIOTCwgtN7fvJXNYMS.emYpxP33xAq8jO8oJ1.eopWKtZX1(4922)));
-                ReadStatevariableInitalValuesFromXML(newComponent, componentNode.SelectNodes(eIOTCwgtN7fvJXNYMS.emYpxP33xAq8jO8oJ1.eopWKtZX1(4944)));
-                ReadPorts(newComponent, componentNode.SelectNodes(eIOTCwgtN7fvJXNYMS.emYpxP33xAq8jO8oJ1.eopWKtZX1(4974)));
-                ReadSubComponentValues(newComponent, componentNode.SelectNodes(eIOTCwgtN7fvJXNYMS.emYpxP33xAq8jO8oJ1.eopWKtZX1(4986)));
+                ReadParameterValues(newComponent, componentNode.SelectNodes(HiddenStrings.HiddenStringTable.Get(4922)));
+                ReadStatevariableInitalValuesFromXML(newComponent, componentNode.SelectNodes(HiddenStrings.HiddenStringTable.Get(4944)));
+                ReadPorts(newComponent, componentNode.SelectNodes(HiddenStrings.HiddenStringTable.Get(4974)));
+                ReadSubComponentValues(newComponent, componentNode.SelectNodes(HiddenStrings.HiddenStringTable.Get(4986)));
             }
         }
 
@@ -132,7 +132,7 @@ namespace QuareTix.Simulation.xmlInterface
 
             foreach (XmlNode paramNode in parameters)
             {
-                paramName = paramNode.Attributes[eIOTCwgtN7fvJXNYMS.emYpxP33xAq8jO8oJ1.eopWKtZX1(4998)].InnerText;
+                paramName = paramNode.Attributes[HiddenStrings.HiddenStringTable.Get(4998)].InnerText;
                 paramValueString = paramNode.InnerText;
                 // The parameter must already exist on the component under this name; values arrive
                 // as raw element text and are parsed by the parameter itself.
@@ -149,20 +149,20 @@ namespace QuareTix.Simulation.xmlInterface
 
             foreach (XmlNode statevarNode in statevariables)
             {
-                statevarName = statevarNode.Attributes[eIOTCwgtN7fvJXNYMS.emYpxP33xAq8jO8oJ1.eopWKtZX1(5010)].InnerText;
+                statevarName = statevarNode.Attributes[HiddenStrings.HiddenStringTable.Get(5010)].InnerText;
                 var = c.GetStateVariable(statevarName);
 
                 // The initial value is optional and is only set when its attribute is present;
                 // otherwise the variable keeps whatever the component set up.
-                if (statevarNode.Attributes[eIOTCwgtN7fvJXNYMS.emYpxP33xAq8jO8oJ1.eopWKtZX1(5022)] != null)
+                if (statevarNode.Attributes[HiddenStrings.HiddenStringTable.Get(5022)] != null)
                 {
-                    statevarInitValueString = statevarNode.Attributes[eIOTCwgtN7fvJXNYMS.emYpxP33xAq8jO8oJ1.eopWKtZX1(5050)].InnerText;
+                    statevarInitValueString = statevarNode.Attributes[HiddenStrings.HiddenStringTable.Get(5050)].InnerText;
                     var.SetInitalValueFromString(statevarInitValueString);
                 }
 
                 // The log flag, unlike the initial value, is required on every state-variable
                 // element.
-                logThis = Convert.ToBoolean(statevarNode.Attributes[eIOTCwgtN7fvJXNYMS.emYpxP33xAq8jO8oJ1.eopWKtZX1(5078)].InnerText, CultureInfo.InvariantCulture);
+                logThis = Convert.ToBoolean(statevarNode.Attributes[HiddenStrings.HiddenStringTable.Get(5078)].InnerText, CultureInfo.InvariantCulture);
                 var.LogThis = logThis;
             }
         }
@@ -174,9 +174,9 @@ namespace QuareTix.Simulation.xmlInterface
             bool logThis;
             foreach (XmlNode portNode in ports)
             {
-                portName = portNode.Attributes[eIOTCwgtN7fvJXNYMS.emYpxP33xAq8jO8oJ1.eopWKtZX1(5096)].InnerText;
+                portName = portNode.Attributes[HiddenStrings.HiddenStringTable.Get(5096)].InnerText;
                 p = c.GetPort(portName);
-                logThis = Convert.ToBoolean(portNode.Attributes[eIOTCwgtN7fvJXNYMS.emYpxP33xAq8jO8oJ1.eopWKtZX1(5108)].InnerText, CultureInfo.InvariantCulture);
+                logThis = Convert.ToBoolean(portNode.Attributes[HiddenStrings.HiddenStringTable.Get(5108)].InnerText, CultureInfo.InvariantCulture);
                 p.LogThis = logThis;
             }
         }
@@ -195,16 +195,16 @@ namespace QuareTix.Simulation.xmlInterface
 
             foreach (XmlNode subComponentNode in subComponents)
             {
-                subComponentName = subComponentNode.Attributes[eIOTCwgtN7fvJXNYMS.emYpxP33xAq8jO8oJ1.eopWKtZX1(5126)].InnerText;
-                subComponentTypeName = subComponentNode.Attributes[eIOTCwgtN7fvJXNYMS.emYpxP33xAq8jO8oJ1.eopWKtZX1(5138)].InnerText;
+                subComponentName = subComponentNode.Attributes[HiddenStrings.HiddenStringTable.Get(5126)].InnerText;
+                subComponentTypeName = subComponentNode.Attributes[HiddenStrings.HiddenStringTable.Get(5138)].InnerText;
                 
                 subComponent = ComponentFactory.Instance.CreateSubComponent(c, subComponentName, subComponentTypeName);
 
                 string paramName;
                 string paramValueString;
-                foreach (XmlNode paramNode in subComponentNode.SelectNodes(eIOTCwgtN7fvJXNYMS.emYpxP33xAq8jO8oJ1.eopWKtZX1(5150)))
+                foreach (XmlNode paramNode in subComponentNode.SelectNodes(HiddenStrings.HiddenStringTable.Get(5150)))
                 {
-                    paramName = paramNode.Attributes[eIOTCwgtN7fvJXNYMS.emYpxP33xAq8jO8oJ1.eopWKtZX1(5172)].InnerText;
+                    paramName = paramNode.Attributes[HiddenStrings.HiddenStringTable.Get(5172)].InnerText;
                     paramValueString = paramNode.InnerText;
                     subComponent.GetParameter(paramName).SetValueFromString(paramValueString);
                 }
@@ -212,20 +212,20 @@ namespace QuareTix.Simulation.xmlInterface
                 string portName;
                 Port p;
                 bool logThis;
-                foreach (XmlNode portNode in subComponentNode.SelectNodes(eIOTCwgtN7fvJXNYMS.emYpxP33xAq8jO8oJ1.eopWKtZX1(5184)))
+                foreach (XmlNode portNode in subComponentNode.SelectNodes(HiddenStrings.HiddenStringTable.Get(5184)))
                 {
-                    portName = portNode.Attributes[eIOTCwgtN7fvJXNYMS.emYpxP33xAq8jO8oJ1.eopWKtZX1(5196)].InnerText;
+                    portName = portNode.Attributes[HiddenStrings.HiddenStringTable.Get(5196)].InnerText;
                     p = subComponent.GetPort(portName);
-                    logThis = Convert.ToBoolean(portNode.Attributes[eIOTCwgtN7fvJXNYMS.emYpxP33xAq8jO8oJ1.eopWKtZX1(5208)].InnerText, CultureInfo.InvariantCulture);
+                    logThis = Convert.ToBoolean(portNode.Attributes[HiddenStrings.HiddenStringTable.Get(5208)].InnerText, CultureInfo.InvariantCulture);
                     p.LogThis = logThis;
                 }
 
                 string statevarName;
                 StateVariable var;
                 bool logThisVar;
-                foreach (XmlNode statevarNode in subComponentNode.SelectNodes(eIOTCwgtN7fvJXNYMS.emYpxP33xAq8jO8oJ1.eopWKtZX1(5226)))
+                foreach (XmlNode statevarNode in subComponentNode.SelectNodes(HiddenStrings.HiddenStringTable.Get(5226)))
                 {
-                    statevarName = statevarNode.Attributes[eIOTCwgtN7fvJXNYMS.emYpxP33xAq8jO8oJ1.eopWKtZX1(5256)].InnerText;
+                    statevarName = statevarNode.Attributes[HiddenStrings.HiddenStringTable.Get(5256)].InnerText;
                     // State-variable names may carry the sub-component type as a prefix. Example:
                     // with type "Pump", "Pump.speed" is looked up as "speed". A name without that
                     // exact prefix and dot is used unchanged.
@@ -234,14 +234,14 @@ namespace QuareTix.Simulation.xmlInterface
                         statevarName = statevarName.Remove(0, subComponentTypeName.Length + 1);
                     }
                     var = subComponent.GetStateVariable(statevarName);
-                    logThisVar = Convert.ToBoolean(statevarNode.Attributes[eIOTCwgtN7fvJXNYMS.emYpxP33xAq8jO8oJ1.eopWKtZX1(5268)].InnerText, CultureInfo.InvariantCulture);
+                    logThisVar = Convert.ToBoolean(statevarNode.Attributes[HiddenStrings.HiddenStringTable.Get(5268)].InnerText, CultureInfo.InvariantCulture);
                     var.LogThis = logThisVar;
 
                     // As for component state variables, the initial value is applied only when its
                     // attribute is present.
-                    if (statevarNode.Attributes[eIOTCwgtN7fvJXNYMS.emYpxP33xAq8jO8oJ1.eopWKtZX1(5286)] != null)
+                    if (statevarNode.Attributes[HiddenStrings.HiddenStringTable.Get(5286)] != null)
                     {
-                        var.SetInitalValueFromString(statevarNode.Attributes[eIOTCwgtN7fvJXNYMS.emYpxP33xAq8jO8oJ1.eopWKtZX1(5314)].InnerText);
+                        var.SetInitalValueFromString(statevarNode.Attributes[HiddenStrings.HiddenStringTable.Get(5314)].InnerText);
                     }
                 }
             }
@@ -261,10 +261,10 @@ namespace QuareTix.Simulation.xmlInterface
                 // Reset per connection element so ports of one element never join the previous
                 // element's connection.
                 conn = null;
-                foreach (XmlNode connectedPortNode in conNode.SelectNodes(eIOTCwgtN7fvJXNYMS.emYpxP33xAq8jO8oJ1.eopWKtZX1(5342)))
+                foreach (XmlNode connectedPortNode in conNode.SelectNodes(HiddenStrings.HiddenStringTable.Get(5342)))
                 {
-                    Component component = p.GetComponent(connectedPortNode.Attributes[eIOTCwgtN7fvJXNYMS.emYpxP33xAq8jO8oJ1.eopWKtZX1(5354)].InnerText);
-                    Port port = component.GetPort(connectedPortNode.Attributes[eIOTCwgtN7fvJXNYMS.emYpxP33xAq8jO8oJ1.eopWKtZX1(5384)].InnerText);
+                    Component component = p.GetComponent(connectedPortNode.Attributes[HiddenStrings.HiddenStringTable.Get(5354)].InnerText);
+                    Port port = component.GetPort(connectedPortNode.Attributes[HiddenStrings.HiddenStringTable.Get(5384)].InnerText);
 
                     if (conn == null)
                     {
@@ -273,16 +273,16 @@ namespace QuareTix.Simulation.xmlInterface
                     else
                     {
                         port.SetConnection(conn);
-                        string newName = conn.Name + eIOTCwgtN7fvJXNYMS.emYpxP33xAq8jO8oJ1.eopWKtZX1(5396) + port.FullName;
+                        string newName = conn.Name + HiddenStrings.HiddenStringTable.Get(5396) + port.FullName;
                         conn.name = newName;
                     }
                 }
 
                 // The initial value is applied only after all ports have joined, so it applies to
                 // the finished connection.
-                if (conNode.Attributes[eIOTCwgtN7fvJXNYMS.emYpxP33xAq8jO8oJ1.eopWKtZX1(5406)] != null)
+                if (conNode.Attributes[HiddenStrings.HiddenStringTable.Get(5406)] != null)
                 {
-                    conn.SetInitalValueFromString(conNode.Attributes[eIOTCwgtN7fvJXNYMS.emYpxP33xAq8jO8oJ1.eopWKtZX1(5434)].InnerText);
+                    conn.SetInitalValueFromString(conNode.Attributes[HiddenStrings.HiddenStringTable.Get(5434)].InnerText);
                 }
                 // Connections are added after all components exist, because GetComponent looks
                 // components up by name in the plant.
@@ -422,7 +422,7 @@ namespace QuareTix.Simulation.xmlInterface
             StringBuilder retStr = new StringBuilder();
             foreach (byte b in hashedDataBytes)
             {
-                retStr.Append(b.ToString(eIOTCwgtN7fvJXNYMS.emYpxP33xAq8jO8oJ1.eopWKtZX1(5462)).ToLower());
+                retStr.Append(b.ToString(HiddenStrings.HiddenStringTable.Get(5462)).ToLower());
             }
 
             return retStr.ToString();
@@ -443,57 +443,57 @@ namespace QuareTix.Simulation.xmlInterface
         {
             XmlDocument outDoc = new XmlDocument();
 
-            XmlNode root = outDoc.CreateElement(eIOTCwgtN7fvJXNYMS.emYpxP33xAq8jO8oJ1.eopWKtZX1(5470));
-            XmlAttribute version = outDoc.CreateAttribute(eIOTCwgtN7fvJXNYMS.emYpxP33xAq8jO8oJ1.eopWKtZX1(5490));
-            version.InnerText = eIOTCwgtN7fvJXNYMS.emYpxP33xAq8jO8oJ1.eopWKtZX1(5508);
+            XmlNode root = outDoc.CreateElement(HiddenStrings.HiddenStringTable.Get(5470));
+            XmlAttribute version = outDoc.CreateAttribute(HiddenStrings.HiddenStringTable.Get(5490));
+            version.InnerText = HiddenStrings.HiddenStringTable.Get(5508);
             root.Attributes.Append(version);
 
             // The root must be attached before the next lines, since they reach it through
             // DocumentElement.
             outDoc.AppendChild(root);
 
-            root = outDoc.CreateElement(eIOTCwgtN7fvJXNYMS.emYpxP33xAq8jO8oJ1.eopWKtZX1(5518));
+            root = outDoc.CreateElement(HiddenStrings.HiddenStringTable.Get(5518));
             outDoc.DocumentElement.AppendChild(root);
 
-            XmlNode globalData = outDoc.CreateElement(eIOTCwgtN7fvJXNYMS.emYpxP33xAq8jO8oJ1.eopWKtZX1(5542));
+            XmlNode globalData = outDoc.CreateElement(HiddenStrings.HiddenStringTable.Get(5542));
             globalData.InnerText = p.Info.StartTime.ToString(CultureInfo.InvariantCulture);
             // The indexer returns the first child element with that name, i.e. the info element
             // appended just above.
-            outDoc.DocumentElement[eIOTCwgtN7fvJXNYMS.emYpxP33xAq8jO8oJ1.eopWKtZX1(5564)].AppendChild(globalData);
-            globalData = outDoc.CreateElement(eIOTCwgtN7fvJXNYMS.emYpxP33xAq8jO8oJ1.eopWKtZX1(5588));
+            outDoc.DocumentElement[HiddenStrings.HiddenStringTable.Get(5564)].AppendChild(globalData);
+            globalData = outDoc.CreateElement(HiddenStrings.HiddenStringTable.Get(5588));
 
             globalData.InnerText = p.Info.StopTime.ToString(CultureInfo.InvariantCulture);
 
-            outDoc.DocumentElement[eIOTCwgtN7fvJXNYMS.emYpxP33xAq8jO8oJ1.eopWKtZX1(5608)].AppendChild(globalData);
-            globalData = outDoc.CreateElement(eIOTCwgtN7fvJXNYMS.emYpxP33xAq8jO8oJ1.eopWKtZX1(5632));
+            outDoc.DocumentElement[HiddenStrings.HiddenStringTable.Get(5608)].AppendChild(globalData);
+            globalData = outDoc.CreateElement(HiddenStrings.HiddenStringTable.Get(5632));
             globalData.InnerText = p.Info.LogInterval.ToString(CultureInfo.InvariantCulture);
-            outDoc.DocumentElement[eIOTCwgtN7fvJXNYMS.emYpxP33xAq8jO8oJ1.eopWKtZX1(5658)].AppendChild(globalData);
+            outDoc.DocumentElement[HiddenStrings.HiddenStringTable.Get(5658)].AppendChild(globalData);
 
-            globalData = outDoc.CreateElement(eIOTCwgtN7fvJXNYMS.emYpxP33xAq8jO8oJ1.eopWKtZX1(5682));
+            globalData = outDoc.CreateElement(HiddenStrings.HiddenStringTable.Get(5682));
             globalData.InnerText = p.Info.MinStepSize.ToString(CultureInfo.InvariantCulture);
-            outDoc.DocumentElement[eIOTCwgtN7fvJXNYMS.emYpxP33xAq8jO8oJ1.eopWKtZX1(5716)].AppendChild(globalData);
+            outDoc.DocumentElement[HiddenStrings.HiddenStringTable.Get(5716)].AppendChild(globalData);
 
-            globalData = outDoc.CreateElement(eIOTCwgtN7fvJXNYMS.emYpxP33xAq8jO8oJ1.eopWKtZX1(5740));
+            globalData = outDoc.CreateElement(HiddenStrings.HiddenStringTable.Get(5740));
             globalData.InnerText = p.Info.MaxStepSize.ToString(CultureInfo.InvariantCulture);
-            outDoc.DocumentElement[eIOTCwgtN7fvJXNYMS.emYpxP33xAq8jO8oJ1.eopWKtZX1(5774)].AppendChild(globalData);
+            outDoc.DocumentElement[HiddenStrings.HiddenStringTable.Get(5774)].AppendChild(globalData);
 
             string time = p.Info.ReturnTimeDataAsString();
             // The time element is written only when non-empty, the same rule PlantToHash uses.
             if (time != "")
             {
-                globalData = outDoc.CreateElement(eIOTCwgtN7fvJXNYMS.emYpxP33xAq8jO8oJ1.eopWKtZX1(5798));
+                globalData = outDoc.CreateElement(HiddenStrings.HiddenStringTable.Get(5798));
                 globalData.InnerText = time;
-                outDoc.DocumentElement[eIOTCwgtN7fvJXNYMS.emYpxP33xAq8jO8oJ1.eopWKtZX1(5810)].AppendChild(globalData);
+                outDoc.DocumentElement[HiddenStrings.HiddenStringTable.Get(5810)].AppendChild(globalData);
             }
 
-            globalData = outDoc.CreateElement(eIOTCwgtN7fvJXNYMS.emYpxP33xAq8jO8oJ1.eopWKtZX1(5834));
-            outDoc.DocumentElement[eIOTCwgtN7fvJXNYMS.emYpxP33xAq8jO8oJ1.eopWKtZX1(5852)].AppendChild(globalData);
-            XmlNode logtimes = outDoc.CreateElement(eIOTCwgtN7fvJXNYMS.emYpxP33xAq8jO8oJ1.eopWKtZX1(5876));
-            XmlAttribute attr = outDoc.CreateAttribute(eIOTCwgtN7fvJXNYMS.emYpxP33xAq8jO8oJ1.eopWKtZX1(5894));
+            globalData = outDoc.CreateElement(HiddenStrings.HiddenStringTable.Get(5834));
+            outDoc.DocumentElement[HiddenStrings.HiddenStringTable.Get(5852)].AppendChild(globalData);
+            XmlNode logtimes = outDoc.CreateElement(HiddenStrings.HiddenStringTable.Get(5876));
+            XmlAttribute attr = outDoc.CreateAttribute(HiddenStrings.HiddenStringTable.Get(5894));
             // Flags are lower-cased to "true"/"false"; Convert.ToBoolean reads either case back.
             attr.InnerText = p.Info.LogAllTimes.ToString().ToLower();
             logtimes.Attributes.Append(attr);
-            attr = outDoc.CreateAttribute(eIOTCwgtN7fvJXNYMS.emYpxP33xAq8jO8oJ1.eopWKtZX1(5922));
+            attr = outDoc.CreateAttribute(HiddenStrings.HiddenStringTable.Get(5922));
             attr.InnerText = p.Info.LogAllFields.ToString().ToLower();
             logtimes.Attributes.Append(attr);
             globalData.AppendChild(logtimes);
@@ -513,23 +513,23 @@ namespace QuareTix.Simulation.xmlInterface
         {
             // Components are written in the order of plant.Components, and connections are written
             // only after all components have been processed.
-            XmlNode allComponentsNode = outDoc.CreateElement(eIOTCwgtN7fvJXNYMS.emYpxP33xAq8jO8oJ1.eopWKtZX1(5944));
+            XmlNode allComponentsNode = outDoc.CreateElement(HiddenStrings.HiddenStringTable.Get(5944));
             outDoc.DocumentElement.AppendChild(allComponentsNode);
 
             //get component type and name, and all parameter
             foreach (Component c in plant.Components)
             {
-                XmlNode componentNode = outDoc.CreateElement(eIOTCwgtN7fvJXNYMS.emYpxP33xAq8jO8oJ1.eopWKtZX1(5958));
+                XmlNode componentNode = outDoc.CreateElement(HiddenStrings.HiddenStringTable.Get(5958));
 
-                XmlAttribute nAttr = outDoc.CreateAttribute(eIOTCwgtN7fvJXNYMS.emYpxP33xAq8jO8oJ1.eopWKtZX1(5980));
+                XmlAttribute nAttr = outDoc.CreateAttribute(HiddenStrings.HiddenStringTable.Get(5980));
                 nAttr.InnerText = c.Name;
                 componentNode.Attributes.Append(nAttr);
 
-                XmlAttribute namespaceAttr = outDoc.CreateAttribute(eIOTCwgtN7fvJXNYMS.emYpxP33xAq8jO8oJ1.eopWKtZX1(5992));
+                XmlAttribute namespaceAttr = outDoc.CreateAttribute(HiddenStrings.HiddenStringTable.Get(5992));
                 namespaceAttr.InnerText = c.GetType().Namespace;
                 componentNode.Attributes.Append(namespaceAttr);
 
-                XmlAttribute tAttr = outDoc.CreateAttribute(eIOTCwgtN7fvJXNYMS.emYpxP33xAq8jO8oJ1.eopWKtZX1(6010));
+                XmlAttribute tAttr = outDoc.CreateAttribute(HiddenStrings.HiddenStringTable.Get(6010));
                 tAttr.InnerText = c.GetType().Name;
                 componentNode.Attributes.Append(tAttr);
 
@@ -550,13 +550,13 @@ namespace QuareTix.Simulation.xmlInterface
 
                 foreach (SubComponent subComponent in c.SubComponents)
                 {
-                    XmlNode subComponentNode = outDoc.CreateElement(eIOTCwgtN7fvJXNYMS.emYpxP33xAq8jO8oJ1.eopWKtZX1(6022));
+                    XmlNode subComponentNode = outDoc.CreateElement(HiddenStrings.HiddenStringTable.Get(6022));
 
-                    XmlAttribute subComponentTypeAttr = outDoc.CreateAttribute(eIOTCwgtN7fvJXNYMS.emYpxP33xAq8jO8oJ1.eopWKtZX1(6034));
+                    XmlAttribute subComponentTypeAttr = outDoc.CreateAttribute(HiddenStrings.HiddenStringTable.Get(6034));
                     subComponentTypeAttr.InnerText = subComponent.Type;
                     subComponentNode.Attributes.Append(subComponentTypeAttr);
 
-                    XmlAttribute subComponentNameAttr = outDoc.CreateAttribute(eIOTCwgtN7fvJXNYMS.emYpxP33xAq8jO8oJ1.eopWKtZX1(6046));
+                    XmlAttribute subComponentNameAttr = outDoc.CreateAttribute(HiddenStrings.HiddenStringTable.Get(6046));
                     subComponentNameAttr.InnerText = subComponent.Name;
                     subComponentNode.Attributes.Append(subComponentNameAttr);
 
@@ -581,7 +581,7 @@ namespace QuareTix.Simulation.xmlInterface
                 }
 
                 //push to stack
-                outDoc.DocumentElement[eIOTCwgtN7fvJXNYMS.emYpxP33xAq8jO8oJ1.eopWKtZX1(6058)].AppendChild(componentNode);
+                outDoc.DocumentElement[HiddenStrings.HiddenStringTable.Get(6058)].AppendChild(componentNode);
             }
 
             //get connections and push it on the stack
@@ -605,7 +605,7 @@ namespace QuareTix.Simulation.xmlInterface
 
             foreach (var con in xmlConnections)
             {
-                outDoc.DocumentElement[eIOTCwgtN7fvJXNYMS.emYpxP33xAq8jO8oJ1.eopWKtZX1(6072)].AppendChild(con.Value);
+                outDoc.DocumentElement[HiddenStrings.HiddenStringTable.Get(6072)].AppendChild(con.Value);
             }
         }
 
@@ -619,8 +619,8 @@ namespace QuareTix.Simulation.xmlInterface
             {
                 if (!xmlConnections.ContainsKey(port.Connection))
                 {
-                    XmlNode con = outDoc.CreateElement(eIOTCwgtN7fvJXNYMS.emYpxP33xAq8jO8oJ1.eopWKtZX1(6086));
-                    XmlAttribute valueAttr = outDoc.CreateAttribute(eIOTCwgtN7fvJXNYMS.emYpxP33xAq8jO8oJ1.eopWKtZX1(6110));
+                    XmlNode con = outDoc.CreateElement(HiddenStrings.HiddenStringTable.Get(6086));
+                    XmlAttribute valueAttr = outDoc.CreateAttribute(HiddenStrings.HiddenStringTable.Get(6110));
                     try
                     {
                         //value of connection may be strange
@@ -649,11 +649,11 @@ namespace QuareTix.Simulation.xmlInterface
         /// </summary>
         private static void AddPortNodeToConnection(XmlDocument outDoc, XmlNode connectionNode, Port p, Component component)
         {
-            XmlNode portNode = outDoc.CreateElement(eIOTCwgtN7fvJXNYMS.emYpxP33xAq8jO8oJ1.eopWKtZX1(6138));
-            XmlAttribute compAttr = outDoc.CreateAttribute(eIOTCwgtN7fvJXNYMS.emYpxP33xAq8jO8oJ1.eopWKtZX1(6150));
+            XmlNode portNode = outDoc.CreateElement(HiddenStrings.HiddenStringTable.Get(6138));
+            XmlAttribute compAttr = outDoc.CreateAttribute(HiddenStrings.HiddenStringTable.Get(6150));
             compAttr.InnerText = component.Name;
             portNode.Attributes.Append(compAttr);
-            XmlAttribute portAttr = outDoc.CreateAttribute(eIOTCwgtN7fvJXNYMS.emYpxP33xAq8jO8oJ1.eopWKtZX1(6180));
+            XmlAttribute portAttr = outDoc.CreateAttribute(HiddenStrings.HiddenStringTable.Get(6180));
             portAttr.InnerText = p.Name;
             portNode.Attributes.Append(portAttr);
 
@@ -662,16 +662,16 @@ namespace QuareTix.Simulation.xmlInterface
 
         private static void AddPortNode(Port port, XmlDocument outDoc, XmlNode componentNode)
         {
-            XmlNode portNode = outDoc.CreateElement(eIOTCwgtN7fvJXNYMS.emYpxP33xAq8jO8oJ1.eopWKtZX1(6192));
+            XmlNode portNode = outDoc.CreateElement(HiddenStrings.HiddenStringTable.Get(6192));
             // The element text carries the port's data as a string; its name and lower-case log
             // flag go in attributes.
             portNode.InnerText = port.ReturnDataAsString();
 
-            XmlAttribute portAttr = outDoc.CreateAttribute(eIOTCwgtN7fvJXNYMS.emYpxP33xAq8jO8oJ1.eopWKtZX1(6204));
+            XmlAttribute portAttr = outDoc.CreateAttribute(HiddenStrings.HiddenStringTable.Get(6204));
             portAttr.InnerText = port.Name;
             portNode.Attributes.Append(portAttr);
 
-            XmlAttribute portLogThisAttr = outDoc.CreateAttribute(eIOTCwgtN7fvJXNYMS.emYpxP33xAq8jO8oJ1.eopWKtZX1(6216));
+            XmlAttribute portLogThisAttr = outDoc.CreateAttribute(HiddenStrings.HiddenStringTable.Get(6216));
             portLogThisAttr.InnerText = port.LogThis.ToString(CultureInfo.InvariantCulture).ToLower();
             portNode.Attributes.Append(portLogThisAttr);
 
@@ -680,20 +680,20 @@ namespace QuareTix.Simulation.xmlInterface
 
         private static void AddStateVariableNode(StateVariable varComp, XmlDocument outDoc, XmlNode componentNode)
         {
-            XmlNode stateNode = outDoc.CreateElement(eIOTCwgtN7fvJXNYMS.emYpxP33xAq8jO8oJ1.eopWKtZX1(6234));
+            XmlNode stateNode = outDoc.CreateElement(HiddenStrings.HiddenStringTable.Get(6234));
             stateNode.InnerText = varComp.ReturnDataAsString();
 
-            XmlAttribute stateAttr = outDoc.CreateAttribute(eIOTCwgtN7fvJXNYMS.emYpxP33xAq8jO8oJ1.eopWKtZX1(6264));
+            XmlAttribute stateAttr = outDoc.CreateAttribute(HiddenStrings.HiddenStringTable.Get(6264));
             stateAttr.InnerText = varComp.Name;
             stateNode.Attributes.Append(stateAttr);
 
-            XmlAttribute stateInitValueAttr = outDoc.CreateAttribute(eIOTCwgtN7fvJXNYMS.emYpxP33xAq8jO8oJ1.eopWKtZX1(6276));
+            XmlAttribute stateInitValueAttr = outDoc.CreateAttribute(HiddenStrings.HiddenStringTable.Get(6276));
             // The initial value is always written here, even though the reader treats this
             // attribute as optional.
             stateInitValueAttr.InnerText = varComp.InitalValueAsString();
             stateNode.Attributes.Append(stateInitValueAttr);
 
-            XmlAttribute stateLogThisAttr = outDoc.CreateAttribute(eIOTCwgtN7fvJXNYMS.emYpxP33xAq8jO8oJ1.eopWKtZX1(6304));
+            XmlAttribute stateLogThisAttr = outDoc.CreateAttribute(HiddenStrings.HiddenStringTable.Get(6304));
             stateLogThisAttr.InnerText = varComp.LogThis.ToString(CultureInfo.InvariantCulture).ToLower();
             stateNode.Attributes.Append(stateLogThisAttr);
 
@@ -702,8 +702,8 @@ namespace QuareTix.Simulation.xmlInterface
 
         private static void AddParameterNode(IParameter param, XmlDocument outDoc, XmlNode componentNode)
         {
-            XmlNode pNode = outDoc.CreateElement(eIOTCwgtN7fvJXNYMS.emYpxP33xAq8jO8oJ1.eopWKtZX1(6322));
-            XmlAttribute pAttr = outDoc.CreateAttribute(eIOTCwgtN7fvJXNYMS.emYpxP33xAq8jO8oJ1.eopWKtZX1(6344));
+            XmlNode pNode = outDoc.CreateElement(HiddenStrings.HiddenStringTable.Get(6322));
+            XmlAttribute pAttr = outDoc.CreateAttribute(HiddenStrings.HiddenStringTable.Get(6344));
             pAttr.InnerText = param.Name;
             pNode.Attributes.Append(pAttr);
             pNode.InnerText = param.ValueString;

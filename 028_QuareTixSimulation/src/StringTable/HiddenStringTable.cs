@@ -1,11 +1,11 @@
 // Stand-in for the absent string table of this assembly. The real class hides the framework's
 // own texts behind numbers; they are not recovered here. Every call returns an opaque
 // placeholder made from the number alone.
-namespace eIOTCwgtN7fvJXNYMS
+namespace HiddenStrings
 {
-    internal static class emYpxP33xAq8jO8oJ1
+    internal static class HiddenStringTable
     {
-        internal static string eopWKtZX1(int number)
+        internal static string Get(int number)
         {
             return "s" + number.ToString(System.Globalization.CultureInfo.InvariantCulture);
         }
