@@ -1,5 +1,5 @@
-// Stand-ins for the string decoders that the resource pieces (Properties/Resources.N.Designer.cs,
-// Resources1.cs) and some inline calls pass numbers (or codes) to, and for the obfuscator's start-up call. The real decoders are absent; nothing is
+// Stand-ins for the string decoders that the resource pieces (Properties/Resources.<FirstKey>To<LastKey>.cs,
+// one alphabetical range of keys each) and some inline calls pass numbers (or codes) to, and for the obfuscator's start-up call. The real decoders are absent; nothing is
 // decoded here: each returns an opaque placeholder made from the number, so a lookup of that key
 // finds no text.
 using System.Globalization;

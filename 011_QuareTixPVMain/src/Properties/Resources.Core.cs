@@ -1,5 +1,5 @@
-// The generated core of the string resources (the pieces Resources.Designer.cs, Resources.N.Designer.cs,
-// Resources1.cs and Resources.Added.cs hold only the properties): resource manager over
+// The generated core of the string resources (the pieces Resources.Designer.cs, Resources.<FirstKey>To<LastKey>.cs,
+// one alphabetical range of keys each, and Resources.Added.cs hold only the properties): resource manager over
 // Properties/Resources.resx and the culture override. Every plain key has its text there; a key
 // without a text gives the key itself, so texts whose keys are hidden (placeholders of the absent
 // decoders) read as their placeholder.
