@@ -209,7 +209,7 @@ namespace QuareTix.PV.Main
     /// <summary>Stores the given AC grid values as the user's defaults, which SetStandardParam reads back.</summary>
     public void ReCalcNetz(ACNetzModel acNetz)
     {
-      M3E6kizdadsSVc3gE8.DefaultValuesWriter.SaveAcGridDefaults(acNetz);
+      DefaultValuesWriter.SaveAcGridDefaults(acNetz);
     }
 
     /// <summary>The report settings of the project.</summary>

@@ -393,7 +393,7 @@ namespace QuareTix.PV.Main.GUI {
             var temp = new VerschaltungsGrenzen();
             var temp2 = new ACNetzModel();
             SpeicherSettings(temp, ModelClass.Instance.ACNetz);
-            M3E6kizdadsSVc3gE8.DefaultValuesWriter.SaveInterconnectionLimitDefaults(temp, temp2);
+            QuareTix.PV.Main.Serialization.DefaultValuesWriter.SaveInterconnectionLimitDefaults(temp, temp2);
         }
 
         private void BtnHelpRequested(object sender, HelpEventArgs hlpevent)

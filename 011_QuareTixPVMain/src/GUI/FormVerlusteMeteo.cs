@@ -1,6 +1,6 @@
 using System;
 using System.Windows.Forms;
-using M3E6kizdadsSVc3gE8;
+using QuareTix.PV.Main.Serialization;
 using QuareTix.Common.Forms;
 using QuareTix.PV.Main.Meteo;
 using QuareTix.PV.Main.Properties;

@@ -6,7 +6,7 @@ using QuareTix.Common.Forms;
 using QuareTix.PV.Main.GUI;
 using QuareTix.PV.Main.PvField;
 using QuareTix.PV.Main.ProgramConfiguration;
-using M3E6kizdadsSVc3gE8;
+using QuareTix.PV.Main.Serialization;
 
 namespace QuareTix.PV.Main.GUI
 {

@@ -207,7 +207,7 @@ namespace QuareTix.PV.Main.GUI
             BatterySystemModel temp = new BatterySystemModel();
             save(temp.EfficiencyPoints);
 
-            M3E6kizdadsSVc3gE8.DefaultValuesWriter.SaveEfficiencyPointDefaults(temp);
+            QuareTix.PV.Main.Serialization.DefaultValuesWriter.SaveEfficiencyPointDefaults(temp);
         }
 
         private void buttonLoadDefault_Click(object sender, EventArgs e)

@@ -16,7 +16,6 @@ using QuareTix.PV.Main.ProgramConfiguration;
 using QuareTix.PV.Main.PvField;
 using QuareTix.PV.Serialization;
 using Ionic.Zip;
-using M3E6kizdadsSVc3gE8;
 using OffGridProjectLoading;
 using PVSOLpremium.OffGrid;
 

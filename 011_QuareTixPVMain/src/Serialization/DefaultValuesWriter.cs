@@ -2,7 +2,7 @@ using System.IO;
 using System.Runtime.CompilerServices;
 using System.Xml.Serialization;
 
-namespace M3E6kizdadsSVc3gE8 {
+namespace QuareTix.PV.Main.Serialization {
 
     /// <summary>
     /// Writes user default settings into one zip archive in the user's folder. Plant-wide settings
