@@ -1,6 +1,5 @@
 namespace QuareTix.PV.Main.GUI
 {
-    using c3Jy6pTuIdgrliFrQ1;
     using Contracts.Model;
     using DB;
     using QuareTix.PV.Contracts.Model;
@@ -19,7 +18,6 @@ namespace QuareTix.PV.Main.GUI
     using System.Collections.Generic;
     using System.Drawing;
     using System.Windows.Forms;
-    using gsnarjfwlml3uNOXTSp;
 
     /// <summary>
     /// Page that assigns inverter systems to module areas: the tree on the left lists one row per
@@ -597,8 +595,8 @@ namespace QuareTix.PV.Main.GUI
                 ForeColor = SystemColors.ControlDarkDark
             };
             panel.Controls.Add(label);
-            KrmoplLmWrPrOSgNYR moduleAreaControl = new KrmoplLmWrPrOSgNYR();
-            moduleAreaControl.X6uABa8Y88(this, this.GetSelectedAreas());
+            ModuleAreaTable moduleAreaControl = new ModuleAreaTable();
+            moduleAreaControl.FillTable(this, this.GetSelectedAreas());
             this.detailsLayout.RowStyles[5].Height = panel.Height + moduleAreaControl.Height + 8;
             this.groupModuleAreas.Controls.Add(moduleAreaControl);
             this.groupModuleAreas.Controls.Add(panel);
@@ -902,8 +900,8 @@ namespace QuareTix.PV.Main.GUI
             this.Cursor = ColorsPV.Instance.GardazoWaitCursor;
 
             new DatabaseWrapper().SelectedInvertersStillExists();
-            BV4IfCfvh5uwnLhSvLQ configurator = BV4IfCfvh5uwnLhSvLQ.KoUQktlgylN();
-            configurator.UHqQk8mZhmq();
+            AutomaticConfigurator configurator = AutomaticConfigurator.GetInstance();
+            configurator.SetDefaultTolerance();
 
             FormMessage msg = new FormMessage(IniObj.Instance.LastSelectedInverters.Count, GetSelectedAreas().Count);
 
@@ -916,15 +914,15 @@ namespace QuareTix.PV.Main.GUI
 
             // Failure, or a result count of zero, shows a message and leaves the systems
             // unchanged.
-            if (!configurator.wDnQkOXAGIm(GetSelectedAreas(), 
-                new DatabaseWrapper().AllInverters(true, GetSelectedAreas()), msg) || (configurator.CH1Qks2qb7k() == 0))
+            if (!configurator.CalculateAllVariants(GetSelectedAreas(), 
+                new DatabaseWrapper().AllInverters(true, GetSelectedAreas()), msg) || (configurator.VariantCount() == 0))
             {
                 MessageBox.Show(Resources.RS_EsWurdenKeinePassendenWechselrichterkonfigurationenErmittelt);
                 this.Cursor = Cursors.Default;
             }
             else
             {
-                AutomaticPvSystem system = configurator.dd5QkwqMhkU();
+                AutomaticPvSystem system = configurator.GetBestVariant();
                 new DatabaseWrapper().LoadVerschaltung(system);
                 // An unassigned row has no list entry yet, so one is inserted before
                 // ChangedVerschaltung overwrites it by index.

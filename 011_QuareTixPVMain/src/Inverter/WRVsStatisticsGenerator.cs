@@ -1,5 +1,4 @@
 using System.Collections.Generic;
-using qoBgIaf0aHrqVUSQoOS;
 
 namespace QuareTix.PV.Main.Inverter
 {
@@ -7,7 +6,7 @@ namespace QuareTix.PV.Main.Inverter
     /// Computes every inverter wiring variant for the module areas and inverters of the
     /// parameters; the work is done by the variant generator it extends.
     /// </summary>
-    class WRVsStatisticsGenerator : LSDTExfWeAB7SeUJI8t
+    class WRVsStatisticsGenerator : VariantGenerator
     {
         private static WRVsStatisticsGenerator _instance;
 
@@ -22,13 +21,13 @@ namespace QuareTix.PV.Main.Inverter
 
         public void SetParameter(AutomaticVsDTO parameter)
         {
-            alhQnUhpFXI(parameter);
+            SetSettings(parameter);
         }
 
         /// <summary>setLabel reports progress; a true result stops the run.</summary>
         public List<AutomaticPvSystem> CalculateVariants(SetLabel setLabel)
         {
-            return L0dQnAB7YZ7(setLabel);
+            return Calculate(setLabel);
         }
     }
 }

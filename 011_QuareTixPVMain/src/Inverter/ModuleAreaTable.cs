@@ -2,15 +2,15 @@ using QuareTix.PV.Main.GUI;
 using QuareTix.PV.Main.Inverter;
 using QuareTix.PV.Main.PvField;
 
-namespace gsnarjfwlml3uNOXTSp
+namespace QuareTix.PV.Main.Inverter
 {
     /// <summary>
     /// Module area table of the inverter page (<see cref="ModuleAreaGrid"/> under the names the
     /// page calls).
     /// </summary>
-    class KrmoplLmWrPrOSgNYR : ModuleAreaGrid
+    class ModuleAreaTable : ModuleAreaGrid
     {
-        public void X6uABa8Y88(IInverterView view, ModuleAreaList areas)
+        public void FillTable(IInverterView view, ModuleAreaList areas)
         {
             FillModTab(view, areas);
         }

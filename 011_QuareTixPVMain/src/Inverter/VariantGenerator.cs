@@ -4,14 +4,14 @@ using System.Data;
 using System.Linq;
 using System.Windows.Forms;
 
-namespace qoBgIaf0aHrqVUSQoOS
+namespace QuareTix.PV.Main.Inverter
 {
-    class LSDTExfWeAB7SeUJI8t
+    class VariantGenerator
     {
         readonly List<QuareTix.PV.Main.Inverter.WrBerechnungsObj> _calculationObjects = new List<QuareTix.PV.Main.Inverter.WrBerechnungsObj>();
         readonly List<QuareTix.PV.Main.Inverter.ModulObj> _moduleObjects = new List<QuareTix.PV.Main.Inverter.ModulObj>();
         readonly List<int> _candidateCounts = new List<int>();
-        static LSDTExfWeAB7SeUJI8t _instance;
+        static VariantGenerator _instance;
         int _trackerCount;
         int _inverterObjectCount;
         int[] _divisors;
@@ -19,32 +19,32 @@ namespace qoBgIaf0aHrqVUSQoOS
         int _totalModuleCount;
         int _combinationCount;
         private List<int> _distinctCounts = new List<int>();
-        private VnyjD6fax8NoMQRWMXV.h5JM0DfmiDDrQnlpfij _evaluator;
+        private VariantEvaluator _evaluator;
         private List<QuareTix.PV.Main.Inverter.AutomaticPvSystem> _results;
         private QuareTix.PV.Main.Inverter.AutomaticVsDTO _settings;
         private List<int[]> _mppLists;
         private List<int> _offsets;
 
-        public QuareTix.PV.Main.Inverter.AutomaticVsDTO qtmQnnlbobc()
+        public QuareTix.PV.Main.Inverter.AutomaticVsDTO GetSettings()
         {
             return _settings;
         }
 
-        public void alhQnUhpFXI(QuareTix.PV.Main.Inverter.AutomaticVsDTO settings)
+        public void SetSettings(QuareTix.PV.Main.Inverter.AutomaticVsDTO settings)
         {
             _settings = settings;
         }
 
-        protected LSDTExfWeAB7SeUJI8t()
+        protected VariantGenerator()
         {
         }
 
         /// <summary>
         /// Single shared instance, created on first use.
         /// </summary>
-        public static LSDTExfWeAB7SeUJI8t y4sQnpukTiS()
+        public static VariantGenerator GetSharedInstance()
         {
-            return _instance ?? (_instance = new LSDTExfWeAB7SeUJI8t());
+            return _instance ?? (_instance = new VariantGenerator());
         }
 
         private List<int[]> MppLists
@@ -68,7 +68,7 @@ namespace qoBgIaf0aHrqVUSQoOS
         /// Settings must be set before calling this, because Reset reads the module areas from
         /// them.
         /// </summary>
-        public List<QuareTix.PV.Main.Inverter.AutomaticPvSystem> L0dQnAB7YZ7(QuareTix.PV.Main.Inverter.SetLabel setLabel)
+        public List<QuareTix.PV.Main.Inverter.AutomaticPvSystem> Calculate(QuareTix.PV.Main.Inverter.SetLabel setLabel)
         {
             Reset();
             return _settings.OneArea ? CalculateOneArea(setLabel) : CalculateMultipleAreas(setLabel);
@@ -83,7 +83,7 @@ namespace qoBgIaf0aHrqVUSQoOS
             var systems = new List<QuareTix.PV.Main.Inverter.AutomaticPvSystem>();
             if (_candidateCounts.Count == 0)
                 return systems;
-            var evaluator = new VnyjD6fax8NoMQRWMXV.h5JM0DfmiDDrQnlpfij(new QuareTix.PV.Main.Inverter.PvSystem(), new QuareTix.PV.Main.PvField.ModuleAreaList());
+            var evaluator = new VariantEvaluator(new QuareTix.PV.Main.Inverter.PvSystem(), new QuareTix.PV.Main.PvField.ModuleAreaList());
             var groups = _moduleObjects.GroupBy(modul => modul.Anzahl).ToList();
             foreach (var count in _candidateCounts)
             {
@@ -109,8 +109,8 @@ namespace qoBgIaf0aHrqVUSQoOS
                             if (firstGroup.Key != 0) system.Add(first.ErgObj);
                             if (secondGroup.Key != 0) system.Add(second.ErgObj);
                             evaluator.Verschaltung = system;
-                            evaluator.TyPQlIpAgLq(_settings.ModuleAreas.AreaList(system.ConnectedModulAreaIDs));
-                            evaluator.iTUQlb4NDwf(system);
+                            evaluator.SetModuleAreas(_settings.ModuleAreas.AreaList(system.ConnectedModulAreaIDs));
+                            evaluator.Evaluate(system);
                             systems.Add(system);
                         }
                     }
@@ -294,8 +294,8 @@ namespace qoBgIaf0aHrqVUSQoOS
                 system.Add(wrObj);
 
                 _evaluator.Verschaltung = system;
-                _evaluator.TyPQlIpAgLq(_settings.ModuleAreas.AreaList(system.ConnectedModulAreaIDs));
-                _evaluator.iTUQlb4NDwf(system);
+                _evaluator.SetModuleAreas(_settings.ModuleAreas.AreaList(system.ConnectedModulAreaIDs));
+                _evaluator.Evaluate(system);
                 // Only systems whose inverter validation reports orange are kept.
                 if (!new QuareTix.PV.Main.Inverter.ValidationWr(wrObj,
                     _settings.ModuleAreas.AreaList(wrObj.ConnectedModulAreaIDs)).IsWrOrange())
@@ -392,13 +392,13 @@ namespace qoBgIaf0aHrqVUSQoOS
 
         private List<QuareTix.PV.Main.Inverter.ParallelEintrag> GetParallelEntries(QuareTix.PV.Contracts.Model.Products_PVInvGridConn WrKonfig, int areasCount)
         {
-            var generator = new Bj2NFMfKQDdgRaiS8bi.Ar9CZMfBkL9CKQBN8CK(WrKonfig.Anzahl_MPP_Tracker, areasCount, QuareTix.PV.Main.Inverter.InverterExtensions.Parallelbetrieb(WrKonfig));
-            return generator.tuSQPgga1js();
+            var generator = new ParallelEntryCalc(WrKonfig.Anzahl_MPP_Tracker, areasCount, QuareTix.PV.Main.Inverter.InverterExtensions.Parallelbetrieb(WrKonfig));
+            return generator.ParallelEntries();
         }
 
         private List<QuareTix.PV.Main.Inverter.AutomaticPvSystem> CalculateForAllInverters(QuareTix.PV.Main.Inverter.SetLabel setLabel)
         {
-            _evaluator = new VnyjD6fax8NoMQRWMXV.h5JM0DfmiDDrQnlpfij(new QuareTix.PV.Main.Inverter.PvSystem(), new QuareTix.PV.Main.PvField.ModuleAreaList());
+            _evaluator = new VariantEvaluator(new QuareTix.PV.Main.Inverter.PvSystem(), new QuareTix.PV.Main.PvField.ModuleAreaList());
             _results = new List<QuareTix.PV.Main.Inverter.AutomaticPvSystem>();
 
             foreach (var inverter in _settings.Inverters)

@@ -4,42 +4,42 @@ using QuareTix.PV.Main.GUI;
 using QuareTix.PV.Main.Inverter;
 using QuareTix.PV.Main.PvField;
 
-namespace c3Jy6pTuIdgrliFrQ1
+namespace QuareTix.PV.Main.Inverter
 {
     /// <summary>
     /// The automatic configurator of the inverter page (<see cref="VerschaltungsCalculator"/>
     /// under the names the page calls).
     /// </summary>
-    class BV4IfCfvh5uwnLhSvLQ : VerschaltungsCalculator
+    class AutomaticConfigurator : VerschaltungsCalculator
     {
-        private static BV4IfCfvh5uwnLhSvLQ _instance;
+        private static AutomaticConfigurator _instance;
 
-        protected BV4IfCfvh5uwnLhSvLQ()
+        protected AutomaticConfigurator()
         {
         }
 
-        public static BV4IfCfvh5uwnLhSvLQ KoUQktlgylN()
+        public static AutomaticConfigurator GetInstance()
         {
-            return _instance ?? (_instance = new BV4IfCfvh5uwnLhSvLQ());
+            return _instance ?? (_instance = new AutomaticConfigurator());
         }
 
-        public void UHqQk8mZhmq()
+        public void SetDefaultTolerance()
         {
             SetDefaultToleranz();
         }
 
-        public bool wDnQkOXAGIm(ModuleAreaList areas, List<Products_PVInvGridConn> inverters, FormMessage message)
+        public bool CalculateAllVariants(ModuleAreaList areas, List<Products_PVInvGridConn> inverters, FormMessage message)
         {
             return AlleVsBerechnen(areas, inverters, message);
         }
 
-        public int CH1Qks2qb7k()
+        public int VariantCount()
         {
             return VsAnzahl;
         }
 
         /// <summary>The best variant; throws when there is none.</summary>
-        public AutomaticPvSystem dd5QkwqMhkU()
+        public AutomaticPvSystem GetBestVariant()
         {
             return GetFirstItem();
         }
