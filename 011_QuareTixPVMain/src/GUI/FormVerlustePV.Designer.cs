@@ -175,10 +175,10 @@ namespace QuareTix.PV.Main.GUI
             resources.ApplyResources(this.value_AlbedoCheck, "value_TemperaturabhaengigkeitCheck");
             this.value_AlbedoCheck.BorderStyle = Infragistics.Win.UIElementBorderStyle.None;
             valueListItem1.DataValue = "Item0";
-            resources.ApplyResources(valueListItem1, "PPQCFkxQXsRJ7zo1f4N");
+            resources.ApplyResources(valueListItem1, "valueListItem1");
             valueListItem1.ForceApplyResources = "";
             valueListItem2.DataValue = "Item1";
-            resources.ApplyResources(valueListItem2, "N63CfTpccGeMXatASu1vsBA");
+            resources.ApplyResources(valueListItem2, "valueListItem2");
             valueListItem2.ForceApplyResources = "";
             this.value_AlbedoCheck.Items.AddRange(new Infragistics.Win.ValueListItem[] {
             valueListItem1,
@@ -204,10 +204,10 @@ namespace QuareTix.PV.Main.GUI
             resources.ApplyResources(this.value_VerschmutzungCheck, "value_VerschmutzungCheck");
             this.value_VerschmutzungCheck.BorderStyle = Infragistics.Win.UIElementBorderStyle.None;
             valueListItem3.DataValue = "Item0";
-            resources.ApplyResources(valueListItem3, "gChOxPWn9sCoqLLNOsL1P4s");
+            resources.ApplyResources(valueListItem3, "valueListItem3");
             valueListItem3.ForceApplyResources = "";
             valueListItem4.DataValue = "Item1";
-            resources.ApplyResources(valueListItem4, "MouCf4b8cK2VwtKnKMRWtptg");
+            resources.ApplyResources(valueListItem4, "valueListItem4");
             valueListItem4.ForceApplyResources = "";
             this.value_VerschmutzungCheck.Items.AddRange(new Infragistics.Win.ValueListItem[] {
             valueListItem3,
