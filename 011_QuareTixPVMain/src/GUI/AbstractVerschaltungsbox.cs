@@ -235,8 +235,8 @@ namespace QuareTix.PV.Main.GUI
             // 
             // panel
             // 
-            resources.ApplyResources(this.panel, "sEkEyG94PPk");
-            this.panel.Name = "sEkEyG94PPk";
+            resources.ApplyResources(this.panel, "panel");
+            this.panel.Name = "panel";
             // 
             // toolTip
             // 
