@@ -281,7 +281,7 @@ namespace QuareTix.PV.Main.GUI
             // 
             // imageList
             // 
-            this.imageList.ImageStream = ((System.Windows.Forms.ImageListStreamer)(resources.GetObject("dxKQu1E6p4f.ImageStream")));
+            this.imageList.ImageStream = ((System.Windows.Forms.ImageListStreamer)(resources.GetObject("imageList.ImageStream")));
             this.imageList.TransparentColor = System.Drawing.Color.Transparent;
             this.imageList.Images.SetKeyName(0, "navigation_main1.ico");
             this.imageList.Images.SetKeyName(1, "software_code.ico");
