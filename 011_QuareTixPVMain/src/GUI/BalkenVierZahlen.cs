@@ -331,7 +331,7 @@ namespace QuareTix.PV.Main.GUI
 			absMaxEditor.BorderStyle = UIElementBorderStyle.Etched;
 			absMaxEditor.DisplayStyle = EmbeddableElementDisplayStyle.Office2007;
 			absMaxEditor.MaskInput = "43333333";
-			absMaxEditor.Name = "EavawiuLaH";
+			absMaxEditor.Name = "absMaxEditor";
 			absMaxEditor.NumericType = NumericType.Double;
 			absMaxEditor.PromptChar = ' ';
 			absMaxEditor.UseOsThemes = DefaultableBoolean.False;
@@ -341,7 +341,7 @@ namespace QuareTix.PV.Main.GUI
 			componentResourceManager.ApplyResources(relMaxEditor, "output_gui_balkenVierZahlen_pMaxPan");
 			relMaxEditor.BorderStyle = UIElementBorderStyle.Solid;
 			relMaxEditor.MaskInput = "43333333";
-			relMaxEditor.Name = "EabhceGnHzs";
+			relMaxEditor.Name = "relMaxEditor";
 			relMaxEditor.NumericType = NumericType.Double;
 			relMaxEditor.PromptChar = ' ';
 			relMaxEditor.UseOsThemes = DefaultableBoolean.False;
@@ -350,7 +350,7 @@ namespace QuareTix.PV.Main.GUI
 			relMinEditor.AlwaysInEditMode = true;
 			componentResourceManager.ApplyResources(relMinEditor, "output_gui_balkenVierZahlen_pMaxSys");
 			relMinEditor.MaskInput = "43333333";
-			relMinEditor.Name = "EabrEBnDosY";
+			relMinEditor.Name = "relMinEditor";
 			relMinEditor.NumericType = NumericType.Double;
 			relMinEditor.PromptChar = ' ';
 			relMinEditor.ValueChanged += Editor_ValueChanged;
@@ -360,13 +360,13 @@ namespace QuareTix.PV.Main.GUI
 			absMinEditor.MaskInput = "43333333";
 			absMinEditor.MaxValue = 2147;
 			absMinEditor.MinValue = -2147;
-			absMinEditor.Name = "EabEBeCcaom";
+			absMinEditor.Name = "absMinEditor";
 			absMinEditor.NumericType = NumericType.Double;
 			absMinEditor.PromptChar = ' ';
 			absMinEditor.ValueChanged += Editor_ValueChanged;
 			absMinEditor.ValidationError += Editor_ValidationError;
 			componentResourceManager.ApplyResources(barPictureBox, "balkenVierZahlen_balkenVierZahlen_bitMap");
-			barPictureBox.Name = "Bak7NwauZBe6c7G";
+			barPictureBox.Name = "barPictureBox";
 			barPictureBox.TabStop = false;
 			componentResourceManager.ApplyResources(this, "output_gui_balkenVierZahlen_sizeDimension");
 			AutoScaleMode = AutoScaleMode.Font;
@@ -375,7 +375,7 @@ namespace QuareTix.PV.Main.GUI
 			Controls.Add(relMinEditor);
 			Controls.Add(absMinEditor);
 			Controls.Add(barPictureBox);
-			Name = "ErYatwacaPTeZaLzpeIwVOkbTHgxbaCcayJwn";
+			Name = "BalkenVierZahlen";
 			((System.ComponentModel.ISupportInitialize)absMaxEditor).EndInit();
 			((System.ComponentModel.ISupportInitialize)relMaxEditor).EndInit();
 			((System.ComponentModel.ISupportInitialize)relMinEditor).EndInit();
