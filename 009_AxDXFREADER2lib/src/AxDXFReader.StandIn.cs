@@ -2,7 +2,7 @@ namespace AxDXFREADER2lib {
     using System.ComponentModel;
     using System.Runtime.InteropServices;
 
-    // Delegates of the wrapper's events (the event argument classes are in AxInterop.DXFREADER2lib.3.cs).
+    // Delegates of the wrapper's events (the event argument classes are in AxInterop.DXFREADER2lib.Events.cs).
     public delegate void __DXFReader_MouseDownEventHandler(object sender, __DXFReader_MouseDownEvent e);
     public delegate void __DXFReader_MouseMoveEventHandler(object sender, __DXFReader_MouseMoveEvent e);
     public delegate void __DXFReader_MouseUpEventHandler(object sender, __DXFReader_MouseUpEvent e);
