@@ -718,20 +718,20 @@ namespace AxDXFREADER2lib {
         /// methods follow the same pattern.
         /// </summary>
         internal void RaiseOnMouseDownEvent(object sender, __DXFReader_MouseDownEvent e) {
-            if ((this.a != null)) {
-                this.a(sender, e);
+            if ((this.mouseDownEvent != null)) {
+                this.mouseDownEvent(sender, e);
             }
         }
         
         internal void RaiseOnMouseMoveEvent(object sender, __DXFReader_MouseMoveEvent e) {
-            if ((this.b != null)) {
-                this.b(sender, e);
+            if ((this.mouseMoveEvent != null)) {
+                this.mouseMoveEvent(sender, e);
             }
         }
         
         internal void RaiseOnMouseUpEvent(object sender, __DXFReader_MouseUpEvent e) {
-            if ((this.c != null)) {
-                this.c(sender, e);
+            if ((this.mouseUpEvent != null)) {
+                this.mouseUpEvent(sender, e);
             }
         }
         
@@ -739,32 +739,32 @@ namespace AxDXFREADER2lib {
         /// This uses plain EventArgs because the component passes no data with this event.
         /// </summary>
         internal void RaiseOnClickEvent(object sender, System.EventArgs e) {
-            if ((this.d != null)) {
-                this.d(sender, e);
+            if ((this.clickEvent != null)) {
+                this.clickEvent(sender, e);
             }
         }
         
         internal void RaiseOnDblClick(object sender, System.EventArgs e) {
-            if ((this.f != null)) {
-                this.f(sender, e);
+            if ((this.dblClickEvent != null)) {
+                this.dblClickEvent(sender, e);
             }
         }
         
         internal void RaiseOnKeyDownEvent(object sender, __DXFReader_KeyDownEvent e) {
-            if ((this.g != null)) {
-                this.g(sender, e);
+            if ((this.keyDownEvent != null)) {
+                this.keyDownEvent(sender, e);
             }
         }
         
         internal void RaiseOnKeyPressEvent(object sender, __DXFReader_KeyPressEvent e) {
-            if ((this.h != null)) {
-                this.h(sender, e);
+            if ((this.keyPressEvent != null)) {
+                this.keyPressEvent(sender, e);
             }
         }
         
         internal void RaiseOnKeyUpEvent(object sender, __DXFReader_KeyUpEvent e) {
-            if ((this.i != null)) {
-                this.i(sender, e);
+            if ((this.keyUpEvent != null)) {
+                this.keyUpEvent(sender, e);
             }
         }
         
@@ -773,14 +773,14 @@ namespace AxDXFREADER2lib {
         /// subscriber.
         /// </summary>
         internal void RaiseOnError(object sender, __DXFReader_ErrorEvent e) {
-            if ((this.j != null)) {
-                this.j(sender, e);
+            if ((this.errorEvent != null)) {
+                this.errorEvent(sender, e);
             }
         }
         
         internal void RaiseOnRegenStatus(object sender, __DXFReader_RegenStatusEvent e) {
-            if ((this.k != null)) {
-                this.k(sender, e);
+            if ((this.regenStatusEvent != null)) {
+                this.regenStatusEvent(sender, e);
             }
         }
     }

@@ -16,22 +16,6 @@ namespace AxDXFREADER2lib {
     public delegate void __DXFReader_ReadStatusEventHandler(object sender, __DXFReader_ReadStatusEvent e);
 
     public partial class AxDXFReader : ISupportInitialize {
-        // The event accessors and Raise methods use the fields a..n; they are the handler fields
-        // declared in AxInterop.DXFREADER2lib.cs under their full names.
-        private __DXFReader_MouseDownEventHandler a { get { return mouseDownEvent; } set { mouseDownEvent = value; } }
-        private __DXFReader_MouseMoveEventHandler b { get { return mouseMoveEvent; } set { mouseMoveEvent = value; } }
-        private __DXFReader_MouseUpEventHandler c { get { return mouseUpEvent; } set { mouseUpEvent = value; } }
-        private System.EventHandler d { get { return clickEvent; } set { clickEvent = value; } }
-        private System.EventHandler f { get { return dblClickEvent; } set { dblClickEvent = value; } }
-        private __DXFReader_KeyDownEventHandler g { get { return keyDownEvent; } set { keyDownEvent = value; } }
-        private __DXFReader_KeyPressEventHandler h { get { return keyPressEvent; } set { keyPressEvent = value; } }
-        private __DXFReader_KeyUpEventHandler i { get { return keyUpEvent; } set { keyUpEvent = value; } }
-        private __DXFReader_ErrorEventHandler j { get { return errorEvent; } set { errorEvent = value; } }
-        private __DXFReader_RegenStatusEventHandler k { get { return regenStatusEvent; } set { regenStatusEvent = value; } }
-        private __DXFReader_PlotStatusEventHandler l { get { return plotStatusEvent; } set { plotStatusEvent = value; } }
-        private __DXFReader_WriteStatusEventHandler m { get { return writeStatusEvent; } set { writeStatusEvent = value; } }
-        private __DXFReader_ReadStatusEventHandler n { get { return readStatusEvent; } set { readStatusEvent = value; } }
-
         void ISupportInitialize.BeginInit() {
             base.BeginInit();
         }

@@ -283,28 +283,28 @@ namespace AxDXFREADER2lib {
         /// </summary>
         public event __DXFReader_MouseDownEventHandler MouseDownEvent {
             add {
-                this.a = ((__DXFReader_MouseDownEventHandler)(System.Delegate.Combine(this.a, value)));
+                this.mouseDownEvent = ((__DXFReader_MouseDownEventHandler)(System.Delegate.Combine(this.mouseDownEvent, value)));
             }
             remove {
-                this.a = ((__DXFReader_MouseDownEventHandler)(System.Delegate.Remove(this.a, value)));
+                this.mouseDownEvent = ((__DXFReader_MouseDownEventHandler)(System.Delegate.Remove(this.mouseDownEvent, value)));
             }
         }
         
         public event __DXFReader_MouseMoveEventHandler MouseMoveEvent {
             add {
-                this.b = ((__DXFReader_MouseMoveEventHandler)(System.Delegate.Combine(this.b, value)));
+                this.mouseMoveEvent = ((__DXFReader_MouseMoveEventHandler)(System.Delegate.Combine(this.mouseMoveEvent, value)));
             }
             remove {
-                this.b = ((__DXFReader_MouseMoveEventHandler)(System.Delegate.Remove(this.b, value)));
+                this.mouseMoveEvent = ((__DXFReader_MouseMoveEventHandler)(System.Delegate.Remove(this.mouseMoveEvent, value)));
             }
         }
         
         public event __DXFReader_MouseUpEventHandler MouseUpEvent {
             add {
-                this.c = ((__DXFReader_MouseUpEventHandler)(System.Delegate.Combine(this.c, value)));
+                this.mouseUpEvent = ((__DXFReader_MouseUpEventHandler)(System.Delegate.Combine(this.mouseUpEvent, value)));
             }
             remove {
-                this.c = ((__DXFReader_MouseUpEventHandler)(System.Delegate.Remove(this.c, value)));
+                this.mouseUpEvent = ((__DXFReader_MouseUpEventHandler)(System.Delegate.Remove(this.mouseUpEvent, value)));
             }
         }
         
@@ -314,46 +314,46 @@ namespace AxDXFREADER2lib {
         /// </summary>
         public event System.EventHandler ClickEvent {
             add {
-                this.d = ((System.EventHandler)(System.Delegate.Combine(this.d, value)));
+                this.clickEvent = ((System.EventHandler)(System.Delegate.Combine(this.clickEvent, value)));
             }
             remove {
-                this.d = ((System.EventHandler)(System.Delegate.Remove(this.d, value)));
+                this.clickEvent = ((System.EventHandler)(System.Delegate.Remove(this.clickEvent, value)));
             }
         }
         
         public event System.EventHandler DblClick {
             add {
-                this.f = ((System.EventHandler)(System.Delegate.Combine(this.f, value)));
+                this.dblClickEvent = ((System.EventHandler)(System.Delegate.Combine(this.dblClickEvent, value)));
             }
             remove {
-                this.f = ((System.EventHandler)(System.Delegate.Remove(this.f, value)));
+                this.dblClickEvent = ((System.EventHandler)(System.Delegate.Remove(this.dblClickEvent, value)));
             }
         }
         
         public event __DXFReader_KeyDownEventHandler KeyDownEvent {
             add {
-                this.g = ((__DXFReader_KeyDownEventHandler)(System.Delegate.Combine(this.g, value)));
+                this.keyDownEvent = ((__DXFReader_KeyDownEventHandler)(System.Delegate.Combine(this.keyDownEvent, value)));
             }
             remove {
-                this.g = ((__DXFReader_KeyDownEventHandler)(System.Delegate.Remove(this.g, value)));
+                this.keyDownEvent = ((__DXFReader_KeyDownEventHandler)(System.Delegate.Remove(this.keyDownEvent, value)));
             }
         }
         
         public event __DXFReader_KeyPressEventHandler KeyPressEvent {
             add {
-                this.h = ((__DXFReader_KeyPressEventHandler)(System.Delegate.Combine(this.h, value)));
+                this.keyPressEvent = ((__DXFReader_KeyPressEventHandler)(System.Delegate.Combine(this.keyPressEvent, value)));
             }
             remove {
-                this.h = ((__DXFReader_KeyPressEventHandler)(System.Delegate.Remove(this.h, value)));
+                this.keyPressEvent = ((__DXFReader_KeyPressEventHandler)(System.Delegate.Remove(this.keyPressEvent, value)));
             }
         }
         
         public event __DXFReader_KeyUpEventHandler KeyUpEvent {
             add {
-                this.i = ((__DXFReader_KeyUpEventHandler)(System.Delegate.Combine(this.i, value)));
+                this.keyUpEvent = ((__DXFReader_KeyUpEventHandler)(System.Delegate.Combine(this.keyUpEvent, value)));
             }
             remove {
-                this.i = ((__DXFReader_KeyUpEventHandler)(System.Delegate.Remove(this.i, value)));
+                this.keyUpEvent = ((__DXFReader_KeyUpEventHandler)(System.Delegate.Remove(this.keyUpEvent, value)));
             }
         }
         
@@ -363,46 +363,46 @@ namespace AxDXFREADER2lib {
         /// </summary>
         public event __DXFReader_ErrorEventHandler Error {
             add {
-                this.j = ((__DXFReader_ErrorEventHandler)(System.Delegate.Combine(this.j, value)));
+                this.errorEvent = ((__DXFReader_ErrorEventHandler)(System.Delegate.Combine(this.errorEvent, value)));
             }
             remove {
-                this.j = ((__DXFReader_ErrorEventHandler)(System.Delegate.Remove(this.j, value)));
+                this.errorEvent = ((__DXFReader_ErrorEventHandler)(System.Delegate.Remove(this.errorEvent, value)));
             }
         }
         
         public event __DXFReader_RegenStatusEventHandler RegenStatus {
             add {
-                this.k = ((__DXFReader_RegenStatusEventHandler)(System.Delegate.Combine(this.k, value)));
+                this.regenStatusEvent = ((__DXFReader_RegenStatusEventHandler)(System.Delegate.Combine(this.regenStatusEvent, value)));
             }
             remove {
-                this.k = ((__DXFReader_RegenStatusEventHandler)(System.Delegate.Remove(this.k, value)));
+                this.regenStatusEvent = ((__DXFReader_RegenStatusEventHandler)(System.Delegate.Remove(this.regenStatusEvent, value)));
             }
         }
         
         public event __DXFReader_PlotStatusEventHandler PlotStatus {
             add {
-                this.l = ((__DXFReader_PlotStatusEventHandler)(System.Delegate.Combine(this.l, value)));
+                this.plotStatusEvent = ((__DXFReader_PlotStatusEventHandler)(System.Delegate.Combine(this.plotStatusEvent, value)));
             }
             remove {
-                this.l = ((__DXFReader_PlotStatusEventHandler)(System.Delegate.Remove(this.l, value)));
+                this.plotStatusEvent = ((__DXFReader_PlotStatusEventHandler)(System.Delegate.Remove(this.plotStatusEvent, value)));
             }
         }
         
         public event __DXFReader_WriteStatusEventHandler WriteStatus {
             add {
-                this.m = ((__DXFReader_WriteStatusEventHandler)(System.Delegate.Combine(this.m, value)));
+                this.writeStatusEvent = ((__DXFReader_WriteStatusEventHandler)(System.Delegate.Combine(this.writeStatusEvent, value)));
             }
             remove {
-                this.m = ((__DXFReader_WriteStatusEventHandler)(System.Delegate.Remove(this.m, value)));
+                this.writeStatusEvent = ((__DXFReader_WriteStatusEventHandler)(System.Delegate.Remove(this.writeStatusEvent, value)));
             }
         }
         
         public event __DXFReader_ReadStatusEventHandler ReadStatus {
             add {
-                this.n = ((__DXFReader_ReadStatusEventHandler)(System.Delegate.Combine(this.n, value)));
+                this.readStatusEvent = ((__DXFReader_ReadStatusEventHandler)(System.Delegate.Combine(this.readStatusEvent, value)));
             }
             remove {
-                this.n = ((__DXFReader_ReadStatusEventHandler)(System.Delegate.Remove(this.n, value)));
+                this.readStatusEvent = ((__DXFReader_ReadStatusEventHandler)(System.Delegate.Remove(this.readStatusEvent, value)));
             }
         }
         #endregion

@@ -4,35 +4,35 @@ namespace AxDXFREADER2lib
         : System.Windows.Forms.AxHost
     {
         /// <summary>
-        /// Hands plot progress to the hosting program's handlers; with none attached (l is null)
+        /// Hands plot progress to the hosting program's handlers; with none attached (plotStatusEvent is null)
         /// the event is dropped and the arguments are left unchanged.
         /// </summary>
         internal void RaiseOnPlotStatus(object sender, __DXFReader_PlotStatusEvent e)
         {
             // The null check keeps a form with no handler from throwing when the component reports
             // progress.
-            if (l != null)
-                l(sender, e);
+            if (plotStatusEvent != null)
+                plotStatusEvent(sender, e);
         }
 
         /// <summary>
-        /// Same pattern as plot status: m is the attached write-status handler list, and a missing
+        /// Same pattern as plot status: writeStatusEvent is the attached write-status handler list, and a missing
         /// handler leaves the values as the component sent them.
         /// </summary>
         internal void RaiseOnWriteStatus(object sender, __DXFReader_WriteStatusEvent e)
         {
-            if (m != null)
-                m(sender, e);
+            if (writeStatusEvent != null)
+                writeStatusEvent(sender, e);
         }
 
         /// <summary>
-        /// n is the attached read-status handler list; progress here is counted in bytes, not
+        /// readStatusEvent is the attached read-status handler list; progress here is counted in bytes, not
         /// entities.
         /// </summary>
         internal void RaiseOnReadStatus(object sender, __DXFReader_ReadStatusEvent e)
         {
-            if (n != null)
-                n(sender, e);
+            if (readStatusEvent != null)
+                readStatusEvent(sender, e);
         }
     }
 
