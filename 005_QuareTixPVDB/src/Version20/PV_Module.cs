@@ -40,11 +40,11 @@ namespace QuareTix.PV.DB.Version20
                 // write it. The string passed to both calls must resolve to this property's name
                 // as declared in the model. A mismatch makes the tracker reject the call or record
                 // the change against the wrong property.
-                this.ReportPropertyChanging(LocalizedStrings.ResourceStrings.rytDZL2U9d(11628));
+                this.ReportPropertyChanging(LocalizedStrings.ResourceStrings.GetString(11628));
                 // For a nullable value type SetValidValue passes null through unchanged. Null is a
                 // legal stored value here because the model declares the column nullable.
                 this._Nennleistung = StructuralObject.SetValidValue(value);
-                this.ReportPropertyChanged(LocalizedStrings.ResourceStrings.rytDZL2U9d(11656));
+                this.ReportPropertyChanged(LocalizedStrings.ResourceStrings.GetString(11656));
             }
         }
         /// <summary>
@@ -63,9 +63,9 @@ namespace QuareTix.PV.DB.Version20
             }
             set
             {
-                this.ReportPropertyChanging(LocalizedStrings.ResourceStrings.rytDZL2U9d(11684));
+                this.ReportPropertyChanging(LocalizedStrings.ResourceStrings.GetString(11684));
                 this._Modulwirkungsgrad = StructuralObject.SetValidValue(value);
-                this.ReportPropertyChanged(LocalizedStrings.ResourceStrings.rytDZL2U9d(11722));
+                this.ReportPropertyChanged(LocalizedStrings.ResourceStrings.GetString(11722));
             }
         }
         private Nullable<double> _Modulwirkungsgrad;
@@ -80,9 +80,9 @@ namespace QuareTix.PV.DB.Version20
             }
             set
             {
-                this.ReportPropertyChanging(LocalizedStrings.ResourceStrings.rytDZL2U9d(11760));
+                this.ReportPropertyChanging(LocalizedStrings.ResourceStrings.GetString(11760));
                 this._Hoehe = StructuralObject.SetValidValue(value);
-                this.ReportPropertyChanged(LocalizedStrings.ResourceStrings.rytDZL2U9d(11774));
+                this.ReportPropertyChanged(LocalizedStrings.ResourceStrings.GetString(11774));
             }
         }
         private Nullable<double> _Hoehe;
@@ -97,9 +97,9 @@ namespace QuareTix.PV.DB.Version20
             }
             set
             {
-                this.ReportPropertyChanging(LocalizedStrings.ResourceStrings.rytDZL2U9d(11788));
+                this.ReportPropertyChanging(LocalizedStrings.ResourceStrings.GetString(11788));
                 this._Breite = StructuralObject.SetValidValue(value);
-                this.ReportPropertyChanged(LocalizedStrings.ResourceStrings.rytDZL2U9d(11804));
+                this.ReportPropertyChanged(LocalizedStrings.ResourceStrings.GetString(11804));
             }
         }
         private Nullable<double> _Breite;
@@ -114,9 +114,9 @@ namespace QuareTix.PV.DB.Version20
             }
             set
             {
-                this.ReportPropertyChanging(LocalizedStrings.ResourceStrings.rytDZL2U9d(11820));
+                this.ReportPropertyChanging(LocalizedStrings.ResourceStrings.GetString(11820));
                 this._Tiefe = StructuralObject.SetValidValue(value);
-                this.ReportPropertyChanged(LocalizedStrings.ResourceStrings.rytDZL2U9d(11834));
+                this.ReportPropertyChanged(LocalizedStrings.ResourceStrings.GetString(11834));
             }
         }
         private Nullable<double> _Tiefe;
@@ -131,9 +131,9 @@ namespace QuareTix.PV.DB.Version20
             }
             set
             {
-                this.ReportPropertyChanging(LocalizedStrings.ResourceStrings.rytDZL2U9d(11848));
+                this.ReportPropertyChanging(LocalizedStrings.ResourceStrings.GetString(11848));
                 this._Rahmenbreite = StructuralObject.SetValidValue(value);
-                this.ReportPropertyChanged(LocalizedStrings.ResourceStrings.rytDZL2U9d(11876));
+                this.ReportPropertyChanged(LocalizedStrings.ResourceStrings.GetString(11876));
             }
         }
         private Nullable<double> _Rahmenbreite;
@@ -148,9 +148,9 @@ namespace QuareTix.PV.DB.Version20
             }
             set
             {
-                this.ReportPropertyChanging(LocalizedStrings.ResourceStrings.rytDZL2U9d(11904));
+                this.ReportPropertyChanging(LocalizedStrings.ResourceStrings.GetString(11904));
                 this._Kurzschlussstrom = StructuralObject.SetValidValue(value);
-                this.ReportPropertyChanged(LocalizedStrings.ResourceStrings.rytDZL2U9d(11940));
+                this.ReportPropertyChanged(LocalizedStrings.ResourceStrings.GetString(11940));
             }
         }
         private Nullable<double> _Kurzschlussstrom;
@@ -165,9 +165,9 @@ namespace QuareTix.PV.DB.Version20
             }
             set
             {
-                this.ReportPropertyChanging(LocalizedStrings.ResourceStrings.rytDZL2U9d(11976));
+                this.ReportPropertyChanging(LocalizedStrings.ResourceStrings.GetString(11976));
                 this._Leerlaufspannung = StructuralObject.SetValidValue(value);
-                this.ReportPropertyChanged(LocalizedStrings.ResourceStrings.rytDZL2U9d(12012));
+                this.ReportPropertyChanged(LocalizedStrings.ResourceStrings.GetString(12012));
             }
         }
         private Nullable<double> _Leerlaufspannung;
@@ -182,9 +182,9 @@ namespace QuareTix.PV.DB.Version20
             }
             set
             {
-                this.ReportPropertyChanging(LocalizedStrings.ResourceStrings.rytDZL2U9d(12048));
+                this.ReportPropertyChanging(LocalizedStrings.ResourceStrings.GetString(12048));
                 this._Spannungskoeffizient = StructuralObject.SetValidValue(value);
-                this.ReportPropertyChanged(LocalizedStrings.ResourceStrings.rytDZL2U9d(12092));
+                this.ReportPropertyChanged(LocalizedStrings.ResourceStrings.GetString(12092));
             }
         }
         private Nullable<double> _Spannungskoeffizient;
@@ -199,9 +199,9 @@ namespace QuareTix.PV.DB.Version20
             }
             set
             {
-                this.ReportPropertyChanging(LocalizedStrings.ResourceStrings.rytDZL2U9d(12136));
+                this.ReportPropertyChanging(LocalizedStrings.ResourceStrings.GetString(12136));
                 this._Stromkoeffizient = StructuralObject.SetValidValue(value);
-                this.ReportPropertyChanged(LocalizedStrings.ResourceStrings.rytDZL2U9d(12172));
+                this.ReportPropertyChanged(LocalizedStrings.ResourceStrings.GetString(12172));
             }
         }
         private Nullable<double> _Stromkoeffizient;
@@ -216,9 +216,9 @@ namespace QuareTix.PV.DB.Version20
             }
             set
             {
-                this.ReportPropertyChanging(LocalizedStrings.ResourceStrings.rytDZL2U9d(12208));
+                this.ReportPropertyChanging(LocalizedStrings.ResourceStrings.GetString(12208));
                 this._Spannung_im_MPP = StructuralObject.SetValidValue(value);
-                this.ReportPropertyChanged(LocalizedStrings.ResourceStrings.rytDZL2U9d(12242));
+                this.ReportPropertyChanged(LocalizedStrings.ResourceStrings.GetString(12242));
             }
         }
         private Nullable<double> _Spannung_im_MPP;
@@ -233,9 +233,9 @@ namespace QuareTix.PV.DB.Version20
             }
             set
             {
-                this.ReportPropertyChanging(LocalizedStrings.ResourceStrings.rytDZL2U9d(12276));
+                this.ReportPropertyChanging(LocalizedStrings.ResourceStrings.GetString(12276));
                 this._Strom_im_MPP = StructuralObject.SetValidValue(value);
-                this.ReportPropertyChanged(LocalizedStrings.ResourceStrings.rytDZL2U9d(12304));
+                this.ReportPropertyChanged(LocalizedStrings.ResourceStrings.GetString(12304));
             }
         }
         private Nullable<double> _Strom_im_MPP;
@@ -250,9 +250,9 @@ namespace QuareTix.PV.DB.Version20
             }
             set
             {
-                this.ReportPropertyChanging(LocalizedStrings.ResourceStrings.rytDZL2U9d(12332));
+                this.ReportPropertyChanging(LocalizedStrings.ResourceStrings.GetString(12332));
                 this._Max_Systemspannung = StructuralObject.SetValidValue(value);
-                this.ReportPropertyChanged(LocalizedStrings.ResourceStrings.rytDZL2U9d(12372));
+                this.ReportPropertyChanged(LocalizedStrings.ResourceStrings.GetString(12372));
             }
         }
         private Nullable<double> _Max_Systemspannung;
@@ -267,9 +267,9 @@ namespace QuareTix.PV.DB.Version20
             }
             set
             {
-                this.ReportPropertyChanging(LocalizedStrings.ResourceStrings.rytDZL2U9d(12412));
+                this.ReportPropertyChanging(LocalizedStrings.ResourceStrings.GetString(12412));
                 this._Alpha = StructuralObject.SetValidValue(value);
-                this.ReportPropertyChanged(LocalizedStrings.ResourceStrings.rytDZL2U9d(12426));
+                this.ReportPropertyChanged(LocalizedStrings.ResourceStrings.GetString(12426));
             }
         }
         private Nullable<double> _Alpha;
@@ -284,9 +284,9 @@ namespace QuareTix.PV.DB.Version20
             }
             set
             {
-                this.ReportPropertyChanging(LocalizedStrings.ResourceStrings.rytDZL2U9d(12440));
+                this.ReportPropertyChanging(LocalizedStrings.ResourceStrings.GetString(12440));
                 this._Epsilon = StructuralObject.SetValidValue(value);
-                this.ReportPropertyChanged(LocalizedStrings.ResourceStrings.rytDZL2U9d(12458));
+                this.ReportPropertyChanged(LocalizedStrings.ResourceStrings.GetString(12458));
             }
         }
         private Nullable<double> _Epsilon;
@@ -301,9 +301,9 @@ namespace QuareTix.PV.DB.Version20
             }
             set
             {
-                this.ReportPropertyChanging(LocalizedStrings.ResourceStrings.rytDZL2U9d(12476));
+                this.ReportPropertyChanging(LocalizedStrings.ResourceStrings.GetString(12476));
                 this._Gewicht = StructuralObject.SetValidValue(value);
-                this.ReportPropertyChanged(LocalizedStrings.ResourceStrings.rytDZL2U9d(12494));
+                this.ReportPropertyChanged(LocalizedStrings.ResourceStrings.GetString(12494));
             }
         }
         private Nullable<double> _Gewicht;
@@ -318,9 +318,9 @@ namespace QuareTix.PV.DB.Version20
             }
             set
             {
-                this.ReportPropertyChanging(LocalizedStrings.ResourceStrings.rytDZL2U9d(12512));
+                this.ReportPropertyChanging(LocalizedStrings.ResourceStrings.GetString(12512));
                 this._ModKap = StructuralObject.SetValidValue(value);
-                this.ReportPropertyChanged(LocalizedStrings.ResourceStrings.rytDZL2U9d(12528));
+                this.ReportPropertyChanged(LocalizedStrings.ResourceStrings.GetString(12528));
             }
         }
         private Nullable<double> _ModKap;
@@ -335,9 +335,9 @@ namespace QuareTix.PV.DB.Version20
             }
             set
             {
-                this.ReportPropertyChanging(LocalizedStrings.ResourceStrings.rytDZL2U9d(12544));
+                this.ReportPropertyChanging(LocalizedStrings.ResourceStrings.GetString(12544));
                 this._Winkelk = StructuralObject.SetValidValue(value);
-                this.ReportPropertyChanged(LocalizedStrings.ResourceStrings.rytDZL2U9d(12562));
+                this.ReportPropertyChanged(LocalizedStrings.ResourceStrings.GetString(12562));
             }
         }
         private Nullable<double> _Winkelk;
@@ -352,9 +352,9 @@ namespace QuareTix.PV.DB.Version20
             }
             set
             {
-                this.ReportPropertyChanging(LocalizedStrings.ResourceStrings.rytDZL2U9d(12580));
+                this.ReportPropertyChanging(LocalizedStrings.ResourceStrings.GetString(12580));
                 this._Leistungskoeffizient = StructuralObject.SetValidValue(value);
-                this.ReportPropertyChanged(LocalizedStrings.ResourceStrings.rytDZL2U9d(12624));
+                this.ReportPropertyChanged(LocalizedStrings.ResourceStrings.GetString(12624));
             }
         }
         private Nullable<double> _Leistungskoeffizient;
@@ -369,9 +369,9 @@ namespace QuareTix.PV.DB.Version20
             }
             set
             {
-                this.ReportPropertyChanging(LocalizedStrings.ResourceStrings.rytDZL2U9d(12668));
+                this.ReportPropertyChanging(LocalizedStrings.ResourceStrings.GetString(12668));
                 this._Toleranz_proz = StructuralObject.SetValidValue(value);
-                this.ReportPropertyChanged(LocalizedStrings.ResourceStrings.rytDZL2U9d(12698));
+                this.ReportPropertyChanged(LocalizedStrings.ResourceStrings.GetString(12698));
             }
         }
         private Nullable<double> _Toleranz_proz;
@@ -386,9 +386,9 @@ namespace QuareTix.PV.DB.Version20
             }
             set
             {
-                this.ReportPropertyChanging(LocalizedStrings.ResourceStrings.rytDZL2U9d(12728));
+                this.ReportPropertyChanging(LocalizedStrings.ResourceStrings.GetString(12728));
                 this._Uoc2 = StructuralObject.SetValidValue(value);
-                this.ReportPropertyChanged(LocalizedStrings.ResourceStrings.rytDZL2U9d(12740));
+                this.ReportPropertyChanged(LocalizedStrings.ResourceStrings.GetString(12740));
             }
         }
         private Nullable<double> _Uoc2;
@@ -403,9 +403,9 @@ namespace QuareTix.PV.DB.Version20
             }
             set
             {
-                this.ReportPropertyChanging(LocalizedStrings.ResourceStrings.rytDZL2U9d(12752));
+                this.ReportPropertyChanging(LocalizedStrings.ResourceStrings.GetString(12752));
                 this._Isc2 = StructuralObject.SetValidValue(value);
-                this.ReportPropertyChanged(LocalizedStrings.ResourceStrings.rytDZL2U9d(12764));
+                this.ReportPropertyChanged(LocalizedStrings.ResourceStrings.GetString(12764));
             }
         }
         private Nullable<double> _Isc2;
@@ -420,9 +420,9 @@ namespace QuareTix.PV.DB.Version20
             }
             set
             {
-                this.ReportPropertyChanging(LocalizedStrings.ResourceStrings.rytDZL2U9d(12776));
+                this.ReportPropertyChanging(LocalizedStrings.ResourceStrings.GetString(12776));
                 this._Umpp2 = StructuralObject.SetValidValue(value);
-                this.ReportPropertyChanged(LocalizedStrings.ResourceStrings.rytDZL2U9d(12790));
+                this.ReportPropertyChanged(LocalizedStrings.ResourceStrings.GetString(12790));
             }
         }
         private Nullable<double> _Umpp2;
@@ -437,9 +437,9 @@ namespace QuareTix.PV.DB.Version20
             }
             set
             {
-                this.ReportPropertyChanging(LocalizedStrings.ResourceStrings.rytDZL2U9d(12804));
+                this.ReportPropertyChanging(LocalizedStrings.ResourceStrings.GetString(12804));
                 this._Impp2 = StructuralObject.SetValidValue(value);
-                this.ReportPropertyChanged(LocalizedStrings.ResourceStrings.rytDZL2U9d(12818));
+                this.ReportPropertyChanged(LocalizedStrings.ResourceStrings.GetString(12818));
             }
         }
         private Nullable<double> _Impp2;
@@ -454,9 +454,9 @@ namespace QuareTix.PV.DB.Version20
             }
             set
             {
-                this.ReportPropertyChanging(LocalizedStrings.ResourceStrings.rytDZL2U9d(12832));
+                this.ReportPropertyChanging(LocalizedStrings.ResourceStrings.GetString(12832));
                 this._G2 = StructuralObject.SetValidValue(value);
-                this.ReportPropertyChanged(LocalizedStrings.ResourceStrings.rytDZL2U9d(12840));
+                this.ReportPropertyChanged(LocalizedStrings.ResourceStrings.GetString(12840));
             }
         }
         private Nullable<double> _G2;
@@ -471,9 +471,9 @@ namespace QuareTix.PV.DB.Version20
             }
             set
             {
-                this.ReportPropertyChanging(LocalizedStrings.ResourceStrings.rytDZL2U9d(12848));
+                this.ReportPropertyChanging(LocalizedStrings.ResourceStrings.GetString(12848));
                 this._T2 = StructuralObject.SetValidValue(value);
-                this.ReportPropertyChanged(LocalizedStrings.ResourceStrings.rytDZL2U9d(12856));
+                this.ReportPropertyChanged(LocalizedStrings.ResourceStrings.GetString(12856));
             }
         }
         private Nullable<double> _T2;
@@ -488,9 +488,9 @@ namespace QuareTix.PV.DB.Version20
             }
             set
             {
-                this.ReportPropertyChanging(LocalizedStrings.ResourceStrings.rytDZL2U9d(12864));
+                this.ReportPropertyChanging(LocalizedStrings.ResourceStrings.GetString(12864));
                 this._MitStandardteillastverhalten = StructuralObject.SetValidValue(value);
-                this.ReportPropertyChanged(LocalizedStrings.ResourceStrings.rytDZL2U9d(12924));
+                this.ReportPropertyChanged(LocalizedStrings.ResourceStrings.GetString(12924));
             }
         }
         private Nullable<bool> _MitStandardteillastverhalten;
@@ -505,9 +505,9 @@ namespace QuareTix.PV.DB.Version20
             }
             set
             {
-                this.ReportPropertyChanging(LocalizedStrings.ResourceStrings.rytDZL2U9d(12984));
+                this.ReportPropertyChanging(LocalizedStrings.ResourceStrings.GetString(12984));
                 this._IstBeschaedigt = StructuralObject.SetValidValue(value);
-                this.ReportPropertyChanged(LocalizedStrings.ResourceStrings.rytDZL2U9d(13016));
+                this.ReportPropertyChanged(LocalizedStrings.ResourceStrings.GetString(13016));
             }
         }
         private Nullable<bool> _IstBeschaedigt;
@@ -522,9 +522,9 @@ namespace QuareTix.PV.DB.Version20
             }
             set
             {
-                this.ReportPropertyChanging(LocalizedStrings.ResourceStrings.rytDZL2U9d(13048));
+                this.ReportPropertyChanging(LocalizedStrings.ResourceStrings.GetString(13048));
                 this._NegProz = StructuralObject.SetValidValue(value);
-                this.ReportPropertyChanged(LocalizedStrings.ResourceStrings.rytDZL2U9d(13066));
+                this.ReportPropertyChanged(LocalizedStrings.ResourceStrings.GetString(13066));
             }
         }
         private Nullable<double> _NegProz;
@@ -539,9 +539,9 @@ namespace QuareTix.PV.DB.Version20
             }
             set
             {
-                this.ReportPropertyChanging(LocalizedStrings.ResourceStrings.rytDZL2U9d(13084));
+                this.ReportPropertyChanging(LocalizedStrings.ResourceStrings.GetString(13084));
                 this._PosProz = StructuralObject.SetValidValue(value);
-                this.ReportPropertyChanged(LocalizedStrings.ResourceStrings.rytDZL2U9d(13102));
+                this.ReportPropertyChanged(LocalizedStrings.ResourceStrings.GetString(13102));
             }
         }
         private Nullable<double> _PosProz;
@@ -556,9 +556,9 @@ namespace QuareTix.PV.DB.Version20
             }
             set
             {
-                this.ReportPropertyChanging(LocalizedStrings.ResourceStrings.rytDZL2U9d(13120));
+                this.ReportPropertyChanging(LocalizedStrings.ResourceStrings.GetString(13120));
                 this._NurTrafoWR = StructuralObject.SetValidValue(value);
-                this.ReportPropertyChanged(LocalizedStrings.ResourceStrings.rytDZL2U9d(13144));
+                this.ReportPropertyChanged(LocalizedStrings.ResourceStrings.GetString(13144));
             }
         }
         private Nullable<bool> _NurTrafoWR;
@@ -573,9 +573,9 @@ namespace QuareTix.PV.DB.Version20
             }
             set
             {
-                this.ReportPropertyChanging(LocalizedStrings.ResourceStrings.rytDZL2U9d(13168));
+                this.ReportPropertyChanging(LocalizedStrings.ResourceStrings.GetString(13168));
                 this._Erhoehung_U0 = StructuralObject.SetValidValue(value);
-                this.ReportPropertyChanged(LocalizedStrings.ResourceStrings.rytDZL2U9d(13196));
+                this.ReportPropertyChanged(LocalizedStrings.ResourceStrings.GetString(13196));
             }
         }
         private Nullable<double> _Erhoehung_U0;
@@ -590,9 +590,9 @@ namespace QuareTix.PV.DB.Version20
             }
             set
             {
-                this.ReportPropertyChanging(LocalizedStrings.ResourceStrings.rytDZL2U9d(13224));
+                this.ReportPropertyChanging(LocalizedStrings.ResourceStrings.GetString(13224));
                 this._AnzahlZellen = StructuralObject.SetValidValue(value);
-                this.ReportPropertyChanged(LocalizedStrings.ResourceStrings.rytDZL2U9d(13252));
+                this.ReportPropertyChanged(LocalizedStrings.ResourceStrings.GetString(13252));
             }
         }
         private Nullable<int> _AnzahlZellen;
@@ -607,9 +607,9 @@ namespace QuareTix.PV.DB.Version20
             }
             set
             {
-                this.ReportPropertyChanging(LocalizedStrings.ResourceStrings.rytDZL2U9d(13280));
+                this.ReportPropertyChanging(LocalizedStrings.ResourceStrings.GetString(13280));
                 this._AnzahlDioden = StructuralObject.SetValidValue(value);
-                this.ReportPropertyChanged(LocalizedStrings.ResourceStrings.rytDZL2U9d(13308));
+                this.ReportPropertyChanged(LocalizedStrings.ResourceStrings.GetString(13308));
             }
         }
         private Nullable<int> _AnzahlDioden;
@@ -624,9 +624,9 @@ namespace QuareTix.PV.DB.Version20
             }
             set
             {
-                this.ReportPropertyChanging(LocalizedStrings.ResourceStrings.rytDZL2U9d(13336));
+                this.ReportPropertyChanging(LocalizedStrings.ResourceStrings.GetString(13336));
                 this._IstStandardZellverschaltung = StructuralObject.SetValidValue(value);
-                this.ReportPropertyChanged(LocalizedStrings.ResourceStrings.rytDZL2U9d(13394));
+                this.ReportPropertyChanged(LocalizedStrings.ResourceStrings.GetString(13394));
             }
         }
         private Nullable<bool> _IstStandardZellverschaltung;
@@ -651,14 +651,14 @@ namespace QuareTix.PV.DB.Version20
                 // context. The two strings identify the relationship and the target role. They
                 // must name the FK_PV_Modules_CellType association and its cell type end as
                 // declared in the model.
-                return ((IEntityWithRelationships)this).RelationshipManager.GetRelatedReference<PV_CellTyp>(LocalizedStrings.ResourceStrings.rytDZL2U9d(13452), LocalizedStrings.ResourceStrings.rytDZL2U9d(13542)).Value;
+                return ((IEntityWithRelationships)this).RelationshipManager.GetRelatedReference<PV_CellTyp>(LocalizedStrings.ResourceStrings.GetString(13452), LocalizedStrings.ResourceStrings.GetString(13542)).Value;
             }
             // Assigning here changes the relationship through the relationship manager, and the
             // state manager tracks it as a relationship change rather than as a scalar property
             // change. Assigning null removes the link to the cell type.
             set
             {
-                ((IEntityWithRelationships)this).RelationshipManager.GetRelatedReference<PV_CellTyp>(LocalizedStrings.ResourceStrings.rytDZL2U9d(13570), LocalizedStrings.ResourceStrings.rytDZL2U9d(13660)).Value = value;
+                ((IEntityWithRelationships)this).RelationshipManager.GetRelatedReference<PV_CellTyp>(LocalizedStrings.ResourceStrings.GetString(13570), LocalizedStrings.ResourceStrings.GetString(13660)).Value = value;
             }
         }
     
@@ -675,7 +675,7 @@ namespace QuareTix.PV.DB.Version20
             {
                 // This returns the tracking object for the link, not the cell type itself. It is
                 // the same related end the PV_CellTyp property reads from.
-                return ((IEntityWithRelationships)this).RelationshipManager.GetRelatedReference<PV_CellTyp>(LocalizedStrings.ResourceStrings.rytDZL2U9d(13688), LocalizedStrings.ResourceStrings.rytDZL2U9d(13778));
+                return ((IEntityWithRelationships)this).RelationshipManager.GetRelatedReference<PV_CellTyp>(LocalizedStrings.ResourceStrings.GetString(13688), LocalizedStrings.ResourceStrings.GetString(13778));
             }
             set
             {
@@ -685,7 +685,7 @@ namespace QuareTix.PV.DB.Version20
                 // read.
                 if ((value != null))
                 {
-                    ((IEntityWithRelationships)this).RelationshipManager.InitializeRelatedReference<PV_CellTyp>(LocalizedStrings.ResourceStrings.rytDZL2U9d(13806), LocalizedStrings.ResourceStrings.rytDZL2U9d(13896), value);
+                    ((IEntityWithRelationships)this).RelationshipManager.InitializeRelatedReference<PV_CellTyp>(LocalizedStrings.ResourceStrings.GetString(13806), LocalizedStrings.ResourceStrings.GetString(13896), value);
                 }
             }
         }

@@ -30,10 +30,5 @@ namespace LocalizedStrings
         {
             return "S" + id;
         }
-
-        internal static string rytDZL2U9d(int id)
-        {
-            return "S" + id;
-        }
     }
 }
