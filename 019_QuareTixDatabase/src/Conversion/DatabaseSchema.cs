@@ -93,14 +93,13 @@ namespace QuareTix.Database.Conversion
 
         #region Converter methods. See TSOL_Database company reposiory for DDL-SQL-statements and more.
 
-        #region Tit: 753, 09/2017
+        #region 09/2017
 
         /// <summary>
         /// This converter method handles all schema changes  
         /// from schema version 11 to schema version 12.
         /// 
         /// New: Nothing.
-        /// Over flow from Tit_735, until issue has been closed.
         /// </summary>
         /// <see cref="MigrateDatabase"/>
         private static void ConvertSchemaToVersion_12(string connectionString, System.IO.TextWriter stdOut)
@@ -141,7 +140,7 @@ namespace QuareTix.Database.Conversion
 
         #endregion
 
-        #region Tit 753, 09/2017
+        #region 09/2017
 
         /// <summary>
         /// Adds table [Collector_Fresnelkollektoren]
@@ -219,7 +218,7 @@ namespace QuareTix.Database.Conversion
 
         #endregion
 
-        #region Tit: 726, 09/2017
+        #region 09/2017
 
         /// <summary>
         /// This converter method handles all schema changes  
@@ -238,7 +237,7 @@ namespace QuareTix.Database.Conversion
 
         #endregion
 
-        #region Tit: 617, 06/2017
+        #region 06/2017
 
         /// <summary>
         /// This converter method handles all schema changes  
@@ -256,7 +255,7 @@ namespace QuareTix.Database.Conversion
 
         #endregion
 
-        #region Tit: 576, 05/2017
+        #region 05/2017
 
         /// <summary>
         /// This converter method handles all schema changes  
@@ -273,7 +272,7 @@ namespace QuareTix.Database.Conversion
 
         #endregion
 
-        #region Tit: 569, 05/2017
+        #region 05/2017
 
         /// <summary>
         /// This converter method handles all schema changes  
@@ -293,7 +292,7 @@ namespace QuareTix.Database.Conversion
 
         #endregion
 
-        #region Tit: 505, 05/2017
+        #region 05/2017
         /// <summary>
         /// This converter method handles all schema changes  
         /// from schema version 6 to schema version 7.
@@ -323,7 +322,7 @@ namespace QuareTix.Database.Conversion
         }
         #endregion
 
-        #region Ticket: 315 and 316
+        #region Schema versions 3 to 5
         /// <summary>
         /// This converter method handles all schema changes  
         /// from schema version 4 to schema version 5.
@@ -395,7 +394,7 @@ namespace QuareTix.Database.Conversion
             }
         }
 
-        #region tit: 617, 06/2017
+        #region 06/2017
 
         /// <summary>
         /// Adds columns Common_SystemTemplates.[TemplateFeature, Kombispeicher, NameTSOL5_0, Grossanlage, Waermepumpenanlage]
@@ -471,7 +470,7 @@ namespace QuareTix.Database.Conversion
         
         #endregion
 
-        #region tit: 726, 09/2017
+        #region 09/2017
         /// <summary>
         /// Renames col TemplateTag to DataAllgClassname
         /// </summary>
@@ -520,7 +519,7 @@ namespace QuareTix.Database.Conversion
         }
         #endregion
 
-        #region tit: 569, 05/2017
+        #region 05/2017
         /// <summary>
         /// Adds columns Common_SystemTemplates.[TemplateTag]
         /// </summary>
@@ -554,7 +553,7 @@ namespace QuareTix.Database.Conversion
         }
         #endregion
 
-        #region tit: 569, 05/2017
+        #region 05/2017
         /// <summary>
         /// Adds columns Heatpump_Waermepumpen.[AusBAFAListe, BAFAListeErstelltAm]
         /// </summary>
@@ -591,7 +590,7 @@ namespace QuareTix.Database.Conversion
         }
         #endregion
 
-        #region tit: 569, 05/2017
+        #region 05/2017
         /// <summary>
         /// Adds columns Common_Products.ReadyForSimulation
         /// </summary>
@@ -625,7 +624,7 @@ namespace QuareTix.Database.Conversion
         }
         #endregion
 
-        #region Tit: 576, 05/2017
+        #region 05/2017
         /// <summary>
         /// Adds columns LastDatabaseRebuildAt  and removes LastUpdateRunAt;
         /// </summary>
@@ -714,7 +713,7 @@ namespace QuareTix.Database.Conversion
         }
         #endregion
 
-        #region Ticket: 315-316
+        #region Heat pump tables
         /// <summary>
         /// Removes columns [VolStromNennLuft], [VolStromMaxLuft]. [VolStromMinLuft],
         /// [HeizkreisPumpeIntern], [HeizkreisPumpeTauschbar]. [HeizkreisPumpeElLeistung],
@@ -827,7 +826,7 @@ namespace QuareTix.Database.Conversion
         }
         #endregion
 
-        #region Ticket: 257
+        #region Drainback column
         /// <summary>
         /// Adds column Collector_Kollektoren.Drainback;
         /// </summary>
@@ -870,7 +869,7 @@ namespace QuareTix.Database.Conversion
         }
         #endregion
 
-        #region ticket: 315, db-version 3.0
+        #region db-version 3.0
         /// <summary>
         /// Adds table WP-Einsatzgrenzen;
         /// </summary>
