@@ -20,8 +20,7 @@ namespace QuareTix.Common.Forms
 		{
 			get
 			{
-				DialogResult result = _DialogResult;
-				return result;
+				return _DialogResult;
 			}
 			set
 			{
@@ -33,8 +32,7 @@ namespace QuareTix.Common.Forms
 		{
 			get
 			{
-				string result = _Text;
-				return result;
+				return _Text;
 			}
 			set
 			{
@@ -57,8 +55,7 @@ namespace QuareTix.Common.Forms
 		{
 			get
 			{
-				string result = _CopyrightInfo;
-				return result;
+				return _CopyrightInfo;
 			}
 			set
 			{
@@ -70,8 +67,7 @@ namespace QuareTix.Common.Forms
 		{
 			get
 			{
-				int result = _SplashStartY;
-				return result;
+				return _SplashStartY;
 			}
 			set
 			{
@@ -83,8 +79,7 @@ namespace QuareTix.Common.Forms
 		{
 			get
 			{
-				string result = _VersionsnummerRelease;
-				return result;
+				return _VersionsnummerRelease;
 			}
 			set
 			{
@@ -96,8 +91,7 @@ namespace QuareTix.Common.Forms
 		{
 			get
 			{
-				Color result = _TextColor;
-				return result;
+				return _TextColor;
 			}
 			set
 			{
@@ -113,8 +107,7 @@ namespace QuareTix.Common.Forms
 				// 524288 is WS_EX_LAYERED. UpdateLayeredWindow only works on a window created with
 				// this style.
 				createParams.ExStyle = createParams.ExStyle | 524288;
-				CreateParams result = createParams;
-				return result;
+				return createParams;
 			}
 		}
 
