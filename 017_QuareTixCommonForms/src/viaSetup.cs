@@ -150,7 +150,7 @@ namespace QuareTix.Common.Forms
 		public void SetBitmap(Bitmap bitmap, byte opacity)
 		{
 			SetSplashInfoText(bitmap);
-			// Per-pixel blending (AlphaFormat 1) needs an alpha channel, so only 32bpp ARGB images
+			// Per-pixel blending (AcSrcAlpha) needs an alpha channel, so only 32bpp ARGB images
 			// are accepted.
 			if (bitmap.PixelFormat != System.Drawing.Imaging.PixelFormat.Format32bppArgb)
 			{
@@ -172,13 +172,13 @@ namespace QuareTix.Common.Forms
 				// The window's current Left and Top are used, so set the position before calling.
 				LayeredWindowNative.ScreenPoint pptDst = new LayeredWindowNative.ScreenPoint(Left, Top);
 				LayeredWindowNative.BlendOptions pblend = default(LayeredWindowNative.BlendOptions);
-				pblend.BlendOp = 0;
+				pblend.BlendOp = LayeredWindowNative.AcSrcOver;
 				pblend.BlendFlags = 0;
 				// Opacity 0–255 scales the whole image on top of its per-pixel alpha.
 				pblend.SourceConstantAlpha = opacity;
-				pblend.AlphaFormat = 1;
-				// Flag 2 is UlwAlpha. crKey 0 is ignored because no colour key flag is set.
-				LayeredWindowNative.UpdateLayeredWindow(base.Handle, dC, ref pptDst, ref pptSrc, hDC, ref pprSrc, 0, ref pblend, 2);
+				pblend.AlphaFormat = LayeredWindowNative.AcSrcAlpha;
+				// crKey 0 is ignored because no colour key flag is set.
+				LayeredWindowNative.UpdateLayeredWindow(base.Handle, dC, ref pptDst, ref pptSrc, hDC, ref pprSrc, 0, ref pblend, LayeredWindowNative.UlwAlpha);
 			}
 			finally
 			{
