@@ -142,7 +142,7 @@ namespace QuareTix.Common.Forms
 			{
 				if (graphics != null)
 				{
-					((IDisposable)graphics).Dispose();
+					graphics.Dispose();
 				}
 			}
 		}
