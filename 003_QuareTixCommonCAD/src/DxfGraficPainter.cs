@@ -192,7 +192,7 @@ namespace QuareTix.Common.CAD {
 				// own entity list.
 				dynamic indexOfEntity = blockEntity.Entities.Count();
 				dynamic entity = blockEntity.Entities.Item(indexOfEntity);
-				entity.Color = dxfReader.GetACIColor((Int32)ColorTranslator.ToOle((Color)element.LineColor));
+				entity.Color = dxfReader.GetACIColor(ColorTranslator.ToOle(element.LineColor));
 
 				if(element is PlanPolygon)
 					DrawPolygon(element as PlanPolygon, entity, indexOfEntity, block.BlockName);
@@ -319,15 +319,15 @@ namespace QuareTix.Common.CAD {
 			dxfReader.ACADVersion			= "AC1009";
 			// Colour 256 is the DXF BYLAYER value, so new entities take their layer's colour
 			// unless set otherwise.
-			dxfReader.CurrentColor			= (short)256;
+			dxfReader.CurrentColor			= 256;
 			dxfReader.BaseX					= 0;
 			dxfReader.BaseY					= 0;
 			dxfReader.MinX					= 0;
 			dxfReader.MinY					= 0;
 			dxfReader.MaxX					= 500;
 			dxfReader.MaxY					= 300;
-			((System.Windows.Forms.Control)dxfReader).Width		= 523;
-			((System.Windows.Forms.Control)dxfReader).Height	= 429;
+			dxfReader.Width		= 523;
+			dxfReader.Height	= 429;
 			dxfReader.ScaleX				= 1;
 			dxfReader.ScaleY				= 1;
 			dxfReader.ViewPortMinX			= 0;
