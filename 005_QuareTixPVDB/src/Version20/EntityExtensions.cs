@@ -213,7 +213,7 @@ namespace QuareTix.PV.DB.Version20
                 bool conversionWorked = double.TryParse(value, System.Globalization.NumberStyles.Number, CultureInfo.InvariantCulture, out result);
                 if (conversionWorked)
                 {
-                    ret = (double)result;
+                    ret = result;
                 }
                 else
                 {
