@@ -114,7 +114,7 @@ namespace QuareTix.Simulation
 			[System.Runtime.CompilerServices.MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.NoInlining)]
 			get
 			{
-				return (QuareTix.Simulation.Connection)connection;
+				return connection;
 			}
 		}
 
@@ -246,7 +246,7 @@ namespace QuareTix.Simulation
 		{
 			base.MakeConnection();
 			this.connection = new Connection<T>(this.FullName, info, contextType);
-			return (QuareTix.Simulation.Connection)connection;
+			return connection;
 		}
 		#endregion
 

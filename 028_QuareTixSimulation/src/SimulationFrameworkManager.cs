@@ -131,7 +131,7 @@ namespace QuareTix.Simulation
                     // The SubComponent constructor adds itself to parent.SubComponents; the
                     // iteration below relies on that, not on subCompList.
                     SubComponent component = (SubComponent)ctorSComponent.Invoke(new object[] { parent, compName });
-                    subCompList.Add((ISubComponent)component);
+                    subCompList.Add(component);
                 }
             }
             foreach (Component comp in compList)
