@@ -34,7 +34,7 @@ namespace QuareTix.PV.Calculation
             Mapper.CreateMap<Products_PVInvBidirectional, BatterieInvDb2Calc>();
 
             var viewModel = Mapper.Map<Products_PVInvBidirectional, BatterieInvDb2Calc>(dbInvBidirectional);
-            viewModel.CompanyName = ((Product)dbInvBidirectional).Company.Name;
+            viewModel.CompanyName = dbInvBidirectional.Company.Name;
 
             // The mapped collection is cleared and then refilled in ascending EtaX order, leaving
             // only the sorted points. Every point must have EtaX and EtaY set, because .Value
