@@ -698,7 +698,7 @@ namespace QuareTix.SimulationElectricalSystems {
                 case 0:
                     // Wait until both inputs of this iteration are available. Returning Complete
                     // without advancing loop repeats phase 0.
-                    if (((Port)InIcluster_soll).NewValueAvailable == false || ((Port)InUcluster).NewValueAvailable==false)
+                    if (InIcluster_soll.NewValueAvailable == false || InUcluster.NewValueAvailable==false)
                         return status;
                     double I_Soll = InIcluster_soll.NewValue;
                     // Cluster voltage is used as the converter-side voltage. The battery voltage
@@ -803,7 +803,7 @@ namespace QuareTix.SimulationElectricalSystems {
                 // again with the updated SOC.
                 case 1:
 
-                    if (((Port)InSOC).NewValueAvailable == false)
+                    if (InSOC.NewValueAvailable == false)
                         return status;
                     if (SwitchedToEntladen.Value)
                     {
