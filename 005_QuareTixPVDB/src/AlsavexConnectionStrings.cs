@@ -9,8 +9,7 @@ namespace QuareTix.PV.DB
         public static string ConnectionStringSqlServerCe()
         {
             // Store connection string of a SQL Compact file; the callers put the file path in {0}.
-            string cs = "Data Source='{0}'";
-            return cs;
+            return "Data Source='{0}'";
         }
 
 
