@@ -114,7 +114,7 @@ namespace QuareTix.SimulationElectricalSystems
             }
             else
             {
-                IU2DiodesModel.ModelParameter.Kappa1 = 3.0;
+                IU2DiodesModel.ModelParameter.Kappa1 = Kappa1Default;
                 IU2DiodesModel.ModelParameter.C1 = C1.Value;
                 IU2DiodesModel.ModelParameter.C2 = C2.Value;
                 IU2DiodesModel.ModelParameter.Cs1 = Cs1.Value;
@@ -199,9 +199,9 @@ namespace QuareTix.SimulationElectricalSystems
             double mppVoltage = 0.0;
             double mppCurrent = 0.0;
             double maxPower = 0.0;
-            double[] currents = new double[20];
-            double[] voltages = new double[20];
-            double[] powers = new double[20];
+            double[] currents = new double[NumberOfPoints];
+            double[] voltages = new double[NumberOfPoints];
+            double[] powers = new double[NumberOfPoints];
             double bandgapSiliciumInJoule = IUDiodeModel.GetBandgapSiliciumInJoule(298.15);
             double bandgapSiliciumInEV = bandgapSiliciumInJoule / 1.602176565E-19;
             double thermalVoltage = IUDiodeModel.GetThermalVoltage(Theta);
@@ -242,7 +242,7 @@ namespace QuareTix.SimulationElectricalSystems
             }
             // Points 10 to 19 add the rest of a sine quarter wave, ending at the full scaled
             // photocurrent at index 19.
-            for (int i = 11; i <= 20; i++)
+            for (int i = 11; i <= NumberOfPoints; i++)
             {
                 currents[i - 1] = Math.Round(photoCurrent * photoCurrentScale * mppCurrentRatio + Math.Sin((double)(i - 10) / 20.0 * Math.PI) * photoCurrent * photoCurrentScale * (1.0 - mppCurrentRatio), 3);
                 voltages[i - 1] = IU2DiodesModel.Iterate(currents[i - 1], voltages[i - 2], thermalVoltage, photoCurrent, saturationCurrent, saturationCurrent2, IU2DiodesModel.ModelParameter.RsSTC, parallelResistance, M1.Value, M2.Value);
@@ -250,7 +250,7 @@ namespace QuareTix.SimulationElectricalSystems
             // Only a strictly positive power can become the maximum. If none is, mppIndex stays 1,
             // so both neighbours exist.
             int mppIndex = 1;
-            for (int i = 1; i <= 20; i++)
+            for (int i = 1; i <= NumberOfPoints; i++)
             {
                 powers[i - 1] = currents[i - 1] * voltages[i - 1];
                 if (powers[i - 1] > maxPower)
@@ -314,7 +314,7 @@ namespace QuareTix.SimulationElectricalSystems
             modul.Impp = moduleMppCurrent;
             // The whole curve is rescaled only after the maximum power point has been taken from
             // the per-cell values.
-            for (int i = 0; i < 20; i++)
+            for (int i = 0; i < NumberOfPoints; i++)
             {
                 currents[i] *= (double)NrOfStrings.Value * irradianceFactor;
                 voltages[i] *= (double)modul.NrOfCells.Value / (double)NrOfStrings.Value;
