@@ -54,9 +54,8 @@ public class Components
 			// null, and the Products element is then left out.
 			get
 			{
-				bool flag = this._products == null;
 				Product[] result;
-				if (flag)
+				if (this._products == null)
 				{
 					result = null;
 				}
@@ -70,8 +69,7 @@ public class Components
 			// than empty.
 			set
 			{
-				bool flag = value == null;
-				if (flag)
+				if (value == null)
 				{
 					this._products = null;
 				}
