@@ -36,30 +36,30 @@ namespace QuareTix.SimulationElectricalSystems
 		[MethodImpl(MethodImplOptions.NoInlining)]
 		public static bool CalcutateStandardParameters(double UocSTC, double IscSTC, double UmppSTC, double ImppSTC, int cellId)
 		{
-			double[] array = GetCellTypeParameters(cellId);
-			double num = array[0];
-			double num2 = array[1];
-			double num3 = array[2];
-			double num4 = array[3];
-			ModelParameter.GTL = num;
+			double[] cellParameters = GetCellTypeParameters(cellId);
+			double gTL = cellParameters[0];
+			double g0 = cellParameters[1];
+			double currentMultiplier = cellParameters[2];
+			double fillFactorCorrection = cellParameters[3];
+			ModelParameter.GTL = gTL;
 			// Fill factor at STC scaled by the cell's correction, kept fixed while the low-light
 			// point is searched.
-			double num5 = num4 * ImppSTC * UmppSTC / (IscSTC * UocSTC);
+			double fillFactor = fillFactorCorrection * ImppSTC * UmppSTC / (IscSTC * UocSTC);
 			// Open-circuit voltage scales with the logarithm of irradiance, anchored at 1000 W/m².
-			ModelParameter.UocTL = UocSTC * Math.Log(num / num2) / Math.Log(1000.0 / num2);
+			ModelParameter.UocTL = UocSTC * Math.Log(gTL / g0) / Math.Log(1000.0 / g0);
 			// Short-circuit current scales linearly with irradiance, e.g. GTL 200 and Isc 8 A give
 			// 1.6 A.
-			ModelParameter.IscTL = num / 1000.0 * IscSTC;
+			ModelParameter.IscTL = gTL / 1000.0 * IscSTC;
 			// Starts above UocTL so the loop body runs at least once.
 			ModelParameter.UmppTL = 1.1 * ModelParameter.UocTL;
 			ModelParameter.ImppTL = 0.0;
 			// The multiplier cap of 2 bounds the loop; if it is exceeded, the last Umpp is kept
 			// and tested below.
-			while (ModelParameter.UmppTL > ModelParameter.UocTL && num3 < 2.0)
+			while (ModelParameter.UmppTL > ModelParameter.UocTL && currentMultiplier < 2.0)
 			{
 				if (IscSTC > 0.0)
 				{
-					ModelParameter.ImppTL = num3 * ImppSTC / IscSTC * ModelParameter.IscTL;
+					ModelParameter.ImppTL = currentMultiplier * ImppSTC / IscSTC * ModelParameter.IscTL;
 				}
 				else
 				{
@@ -67,7 +67,7 @@ namespace QuareTix.SimulationElectricalSystems
 				}
 				if (ModelParameter.ImppTL > 0.0)
 				{
-					ModelParameter.UmppTL = num5 * ModelParameter.IscTL * ModelParameter.UocTL / ModelParameter.ImppTL;
+					ModelParameter.UmppTL = fillFactor * ModelParameter.IscTL * ModelParameter.UocTL / ModelParameter.ImppTL;
 				}
 				else
 				{
@@ -76,7 +76,7 @@ namespace QuareTix.SimulationElectricalSystems
 				if (ModelParameter.UmppTL >= ModelParameter.UocTL)
 				{
 					// Raising the current multiplier lowers the derived Umpp on the next pass.
-					num3 = ModelParameter.UmppTL / ModelParameter.UocTL * 1.1;
+					currentMultiplier = ModelParameter.UmppTL / ModelParameter.UocTL * 1.1;
 				}
 			}
 			// False means no low-light MPP below open-circuit voltage was found; the results are
@@ -147,47 +147,47 @@ namespace QuareTix.SimulationElectricalSystems
 		[MethodImpl(MethodImplOptions.NoInlining)]
 		public static double[] GetFFValues(double ffSTC, double ffTL, double GTL)
 		{
-			double num = default(double);
-			double num2 = default(double);
-			double y = default(double);
-			double num3 = default(double);
-			double num4 = default(double);
-			double num5 = default(double);
-			double num6 = default(double);
-			double[] array = new double[3];
+			double g1 = default(double);
+			double ff1 = default(double);
+			double ff2 = default(double);
+			double g2 = default(double);
+			double a = default(double);
+			double b = default(double);
+			double c = default(double);
+			double[] coefficients = new double[3];
 			// Equal fill factors give a constant FF, so only the linear coefficient stays, and
 			// GetFF returns ffSTC.
 			if (Math.Abs(ffSTC - ffTL) < 1E-06)
 			{
-				num4 = 0.0;
-				num5 = 1.0 / ffSTC;
-				num6 = 0.0;
+				a = 0.0;
+				b = 1.0 / ffSTC;
+				c = 0.0;
 			}
 			else if (ffSTC > ffTL)
 			{
-				num = 1000.0;
-				num2 = ffSTC;
-				num3 = GTL;
-				y = ffTL;
+				g1 = 1000.0;
+				ff1 = ffSTC;
+				g2 = GTL;
+				ff2 = ffTL;
 				// Coefficients of the denominator a·G² + b·G + c used in GetFF.
-				num4 = num3 * (num2 - y) / num2 / y / Math.Pow(num - num3, 2.0);
-				num5 = (1.0 - 2.0 * num4 * num * num2) / num2;
-				num6 = num4 * num * num;
+				a = g2 * (ff1 - ff2) / ff1 / ff2 / Math.Pow(g1 - g2, 2.0);
+				b = (1.0 - 2.0 * a * g1 * ff1) / ff1;
+				c = a * g1 * g1;
 			}
 			else
 			{
-				num = GTL;
-				num2 = ffTL;
-				num3 = 1000.0;
-				y = ffSTC;
-				num4 = num3 * (num2 - y) / num2 / y / Math.Pow(num - num3, 2.0);
-				num5 = (1.0 - 2.0 * num4 * num * num2) / num2;
-				num6 = num4 * num * num;
+				g1 = GTL;
+				ff1 = ffTL;
+				g2 = 1000.0;
+				ff2 = ffSTC;
+				a = g2 * (ff1 - ff2) / ff1 / ff2 / Math.Pow(g1 - g2, 2.0);
+				b = (1.0 - 2.0 * a * g1 * ff1) / ff1;
+				c = a * g1 * g1;
 			}
-			array[0] = num4;
-			array[1] = num5;
-			array[2] = num6;
-			return array;
+			coefficients[0] = a;
+			coefficients[1] = b;
+			coefficients[2] = c;
+			return coefficients;
 		}
 
 		[MethodImpl(MethodImplOptions.NoInlining)]
@@ -331,59 +331,59 @@ namespace QuareTix.SimulationElectricalSystems
 		[MethodImpl(MethodImplOptions.NoInlining)]
 		public static double Invers(double y)
 		{
-			double[] array = new double[16]
+			double[] yTable = new double[16]
 			{
 				5.03391827, 4.07462944, 3.15718709, 2.31303529, 1.93082538, 1.58197671, 1.27074704, 1.0, 0.77074704, 0.58197671,
 				0.43082538, 0.31303529, 0.15718709, 0.07462944, 0.03391827, 0.00045402
 			};
-			double[] array2 = new double[16]
+			double[] xTable = new double[16]
 			{
 				-5.0, -4.0, -3.0, -2.0, -1.5, -1.0, -0.5, 0.0, 0.5, 1.0,
 				1.5, 2.0, 3.0, 4.0, 5.0, 10.0
 			};
-			double num = 0.0;
+			double x = 0.0;
 			if (Math.Abs(y - 1.0) < 1E-06)
 			{
-				num = 0.0;
+				x = 0.0;
 			}
 			else if (y > 1.0)
 			{
 				if (y >= 10.0)
 				{
-					num = -10.0;
+					x = -10.0;
 				}
-				else if (y >= array[0])
+				else if (y >= yTable[0])
 				{
 					// Between the first table value and 10 the result is the negated input.
-					num = 0.0 - y;
+					x = 0.0 - y;
 				}
 				else
 				{
-					int num2 = 0;
-					while (y < array[num2 + 1])
+					int index = 0;
+					while (y < yTable[index + 1])
 					{
-						num2++;
+						index++;
 					}
-					double num3 = (y - array[num2]) / (array[num2 + 1] - array[num2]);
-					num = array2[num2] + num3 * (array2[num2 + 1] - array2[num2]);
+					double fraction = (y - yTable[index]) / (yTable[index + 1] - yTable[index]);
+					x = xTable[index] + fraction * (xTable[index + 1] - xTable[index]);
 				}
 			}
-			else if (y < array[15])
+			else if (y < yTable[15])
 			{
-				num = array2[15];
+				x = xTable[15];
 			}
 			else
 			{
 				// Inputs below 1 start searching at index 6, just above the entry for 1.0.
-				int num2 = 6;
-				while (y < array[num2 + 1])
+				int index = 6;
+				while (y < yTable[index + 1])
 				{
-					num2++;
+					index++;
 				}
-				double num3 = (y - array[num2]) / (array[num2 + 1] - array[num2]);
-				num = array2[num2] + num3 * (array2[num2 + 1] - array2[num2]);
+				double fraction = (y - yTable[index]) / (yTable[index + 1] - yTable[index]);
+				x = xTable[index] + fraction * (xTable[index + 1] - xTable[index]);
 			}
-			return num;
+			return x;
 		}
 
 		[MethodImpl(MethodImplOptions.NoInlining)]
