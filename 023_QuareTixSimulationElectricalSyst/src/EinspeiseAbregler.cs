@@ -35,15 +35,15 @@ namespace QuareTix.SimulationElectricalSystems
 			// step waits for them.
 			if (InI.NewValueAvailable && InUNetz.NewValueAvailable)
 			{
-				double num = InI.NewValue * InUNetz.NewValue;
+				double leistung = InI.NewValue * InUNetz.NewValue;
 				// Only power above MaxLeistung is cut; negative power passes unchanged.
-				double num2 = Math.Min(num, MaxLeistung.Value);
+				double begrenzteLeistung = Math.Min(leistung, MaxLeistung.Value);
 				// A zero grid voltage makes this division yield a non-finite current.
-				double num3 = num2 / InUNetz.NewValue;
-				OutI.NewValue = num3;
+				double begrenzterStrom = begrenzteLeistung / InUNetz.NewValue;
+				OutI.NewValue = begrenzterStrom;
 				// Curtailed energy for this step is the removed current times voltage times step
 				// length, e.g. 2 A at 230 V over 900 s gives 414000.
-				EinspeiseAbregelung.NewValue = (InI.NewValue - num3) * InUNetz.NewValue * base.info.StepSize;
+				EinspeiseAbregelung.NewValue = (InI.NewValue - begrenzterStrom) * InUNetz.NewValue * base.info.StepSize;
 				result = SimulationStatus.Done;
 			}
 			return result;
