@@ -38,8 +38,8 @@ namespace QuareTix.PV.Calculation
 		/// </summary>
 		public bool CheckCellVoltage(Dictionary<string, string> errorList)
 		{
-			double num = Math.Round(Model.RatedVoltage, 0);
-			if (Math.Abs(num - 2.0) > 1E-06)
+			double cellVoltage = Math.Round(Model.RatedVoltage, 0);
+			if (Math.Abs(cellVoltage - 2.0) > 1E-06)
 			{
 				errorList.Add("PVBattery/Unom", Properties.Resource.RS_BattVerification_Zellspannung + "(== 2 V)");
 				return false;
@@ -85,16 +85,16 @@ namespace QuareTix.PV.Calculation
 				}
 				if (i > 0)
 				{
-					double item = Model.DurationCapacities[i - 1].Item1;
-					double item2 = Model.DurationCapacities[i].Item1;
-					double x = Model.DurationCapacities[i - 1].Item2 / item;
-					double x2 = Model.DurationCapacities[i].Item2 / item2;
+					double previousDuration = Model.DurationCapacities[i - 1].Item1;
+					double duration = Model.DurationCapacities[i].Item1;
+					double previousRate = Model.DurationCapacities[i - 1].Item2 / previousDuration;
+					double rate = Model.DurationCapacities[i].Item2 / duration;
 					// Derives an exponent from the ratio of durations and of discharge rates, e.g.
-					// (10 h, 100) and (20 h, 120) give rates 10 and 6, num = ln(0.5)/ln(0.6) ≈
+					// (10 h, 100) and (20 h, 120) give rates 10 and 6, exponent = ln(0.5)/ln(0.6) ≈
 					// 1.36.
-					double num = Math.Log(item / item2) / Math.Log(x2 / x);
+					double exponent = Math.Log(previousDuration / duration) / Math.Log(rate / previousRate);
 					// The exponent limit applies only when the shorter duration exceeds 1.
-					if (item > 1.0 && (num < 1.0 || num > 1.4))
+					if (previousDuration > 1.0 && (exponent < 1.0 || exponent > 1.4))
 					{
 						errorList.Add("PVBattery/DurationCapacities", Properties.Resource.RS_BattVerification_KapazitaetsverlaufUngueltig);
 						return false;
