@@ -110,8 +110,7 @@ namespace QuareTix.PV.Calculation
 		/// </summary>
 		public bool CheckProduct(Dictionary<string, string> errorList)
 		{
-			bool flag = CheckResistance(errorList) && CheckCapacities(errorList) && CheckCellVoltage(errorList) && CheckSelfDischarge(errorList);
-			return flag;
+			return CheckResistance(errorList) && CheckCapacities(errorList) && CheckCellVoltage(errorList) && CheckSelfDischarge(errorList);
 		}
 	}
 }
