@@ -655,8 +655,7 @@ namespace QuareTix.PV.DB
                         }
                         foreach(var invmpp in prod.InvMPP.ToArray())
                         {
-                            var im = invmpp as InvMPP;
-                            Context.DeleteObject(im);
+                            Context.DeleteObject(invmpp);
                         }
 
                         if (!prod.InvEfficiencyPoints.IsLoaded)
@@ -665,8 +664,7 @@ namespace QuareTix.PV.DB
                         }
                         foreach (var invEff in prod.InvEfficiencyPoints.ToArray())
                         {
-                            var eff = invEff as InvEfficiencyPoint;
-                            Context.DeleteObject(eff);
+                            Context.DeleteObject(invEff);
                         }
                         // The deletions are committed before the new children are attached.
                         // Incoming points may carry the same keys, and Context cannot track two
@@ -739,8 +737,7 @@ namespace QuareTix.PV.DB
                         }
                         foreach (var currPoint in prod.BatterieCapacityCurrentPoints.ToArray())
                         {
-                            var point = currPoint as BatterieCapacityCurrentPoints;
-                            Context.DeleteObject(point);
+                            Context.DeleteObject(currPoint);
                         }
 
                         // Deleted points are committed first, so incoming points with the same
@@ -848,8 +845,7 @@ namespace QuareTix.PV.DB
                         }
                         foreach(InvBiDirectEfficiencyPoints invBid in prod.InvBiDirectEfficiencyPoints.ToArray())
                         {
-                            var cachedEffocPoints = invBid as InvBiDirectEfficiencyPoints;
-                            Context.DeleteObject(cachedEffocPoints);
+                            Context.DeleteObject(invBid);
                         }
                         // Deletes are committed first so that incoming points with the same keys
                         // can be attached.
@@ -915,8 +911,7 @@ namespace QuareTix.PV.DB
                         }
                         foreach(var gen in prod.GeneratorFuelConsumptions.ToArray())
                         {
-                            var prodGen = gen as GeneratorFuelConsumptions;
-                            Context.DeleteObject(prodGen);
+                            Context.DeleteObject(gen);
                         }
                         // Deletes are committed before the replacements are attached, so equal
                         // keys do not collide.
