@@ -64,7 +64,7 @@ namespace QuareTix.MeteoSynModul
 
         public void MoveDataToWbvContent(MeteonormHours data)
         {
-            for (var i = 0; i < 8760; i++)
+            for (var i = 0; i < WbvContent.HoursPerYear; i++)
             {
                 // Rows 0 to 3 of fd map to G, T, F and H for hour i.
                 _wbvContent.TimeSteps[i].G = data.hours.fd[0, i];

@@ -74,12 +74,12 @@ namespace QuareTix.MeteoSynModul
         /// </summary>
         public static void CalcMeanTandG(WbvContent data, ref double t, ref double g)
         {
-            for (int i = 0; i < 8760; i++)
+            for (int i = 0; i < WbvContent.HoursPerYear; i++)
             {
                 t = t + data.TimeSteps[i].T;
                 g = g + data.TimeSteps[i].G;
             }
-            t = t / 8760d;
+            t = t / WbvContent.HoursPerYear;
         }
 
         /// <summary>
@@ -161,7 +161,7 @@ namespace QuareTix.MeteoSynModul
             IWBVFileWriter writer = new WBVFileWriter();
             var wbvContent = new WbvContent();
             int i;
-            for (i = 0; i < 8760; i++)
+            for (i = 0; i < WbvContent.HoursPerYear; i++)
             {
                 wbvContent.TimeSteps[i].G = hours[i].G;
                 wbvContent.TimeSteps[i].T = hours[i].T;

@@ -38,7 +38,7 @@ namespace QuareTix.MeteoSynModul.Infrastructure
         {
             // Fixed to 8760 hourly steps, one non-leap year; both source and target must hold at
             // least that many entries.
-            for (int i = 0; i < 8760; i++)
+            for (int i = 0; i < WbvContent.HoursPerYear; i++)
             {
                 // Row order of fd maps to G, T, F, H; changing it swaps the fields in the file.
                 _climateData.WbvContent.TimeSteps[i].G = _climateData.MeteonormHours.hours.fd[0, i];
