@@ -20,8 +20,7 @@ namespace QuareTix.Common.Forms
 		{
 			get
 			{
-				DialogResult result = _DialogResult;
-				return result;
+				return _DialogResult;
 			}
 			set
 			{
@@ -33,8 +32,7 @@ namespace QuareTix.Common.Forms
 		{
 			get
 			{
-				string result = _Text;
-				return result;
+				return _Text;
 			}
 			set
 			{
@@ -57,8 +55,7 @@ namespace QuareTix.Common.Forms
 		{
 			get
 			{
-				string result = _CopyrightInfo;
-				return result;
+				return _CopyrightInfo;
 			}
 			set
 			{
@@ -70,8 +67,7 @@ namespace QuareTix.Common.Forms
 		{
 			get
 			{
-				int result = _SplashStartY;
-				return result;
+				return _SplashStartY;
 			}
 			set
 			{
@@ -83,8 +79,7 @@ namespace QuareTix.Common.Forms
 		{
 			get
 			{
-				string result = _VersionsnummerRelease;
-				return result;
+				return _VersionsnummerRelease;
 			}
 			set
 			{
@@ -96,8 +91,7 @@ namespace QuareTix.Common.Forms
 		{
 			get
 			{
-				Color result = _TextColor;
-				return result;
+				return _TextColor;
 			}
 			set
 			{
@@ -113,8 +107,7 @@ namespace QuareTix.Common.Forms
 				// 524288 is WS_EX_LAYERED. UpdateLayeredWindow only works on a window created with
 				// this style.
 				createParams.ExStyle = createParams.ExStyle | 524288;
-				CreateParams result = createParams;
-				return result;
+				return createParams;
 			}
 		}
 
@@ -149,7 +142,7 @@ namespace QuareTix.Common.Forms
 			{
 				if (graphics != null)
 				{
-					((IDisposable)graphics).Dispose();
+					graphics.Dispose();
 				}
 			}
 		}
@@ -157,7 +150,7 @@ namespace QuareTix.Common.Forms
 		public void SetBitmap(Bitmap bitmap, byte opacity)
 		{
 			SetSplashInfoText(bitmap);
-			// Per-pixel blending (AlphaFormat 1) needs an alpha channel, so only 32bpp ARGB images
+			// Per-pixel blending (AcSrcAlpha) needs an alpha channel, so only 32bpp ARGB images
 			// are accepted.
 			if (bitmap.PixelFormat != System.Drawing.Imaging.PixelFormat.Format32bppArgb)
 			{
@@ -179,13 +172,13 @@ namespace QuareTix.Common.Forms
 				// The window's current Left and Top are used, so set the position before calling.
 				LayeredWindowNative.ScreenPoint pptDst = new LayeredWindowNative.ScreenPoint(Left, Top);
 				LayeredWindowNative.BlendOptions pblend = default(LayeredWindowNative.BlendOptions);
-				pblend.BlendOp = 0;
+				pblend.BlendOp = LayeredWindowNative.AcSrcOver;
 				pblend.BlendFlags = 0;
 				// Opacity 0–255 scales the whole image on top of its per-pixel alpha.
 				pblend.SourceConstantAlpha = opacity;
-				pblend.AlphaFormat = 1;
-				// Flag 2 is UlwAlpha. crKey 0 is ignored because no colour key flag is set.
-				LayeredWindowNative.UpdateLayeredWindow(base.Handle, dC, ref pptDst, ref pptSrc, hDC, ref pprSrc, 0, ref pblend, 2);
+				pblend.AlphaFormat = LayeredWindowNative.AcSrcAlpha;
+				// crKey 0 is ignored because no colour key flag is set.
+				LayeredWindowNative.UpdateLayeredWindow(base.Handle, dC, ref pptDst, ref pptSrc, hDC, ref pprSrc, 0, ref pblend, LayeredWindowNative.UlwAlpha);
 			}
 			finally
 			{

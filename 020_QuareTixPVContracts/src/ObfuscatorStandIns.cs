@@ -1,22 +1,22 @@
 // Stand-ins for the obfuscator's helper classes that Model/Company.cs calls (their code is absent).
 // The string table is not decoded: each number gives an opaque placeholder made from it.
-namespace LZisBA7fw3Amwpb2aI
+namespace HiddenStrings
 {
-    internal static class D94wmrHRuMvCY3L0Aq
+    internal static class HiddenStringTable
     {
-        internal static string QLN8KTLnZ6(int id)
+        internal static string Get(int id)
         {
             return "S" + id;
         }
     }
 }
 
-namespace NEiydwr5Xw3oZNg7Zc
+namespace ObfuscatorRuntime
 {
-    internal static class GVd9yjXN3jMqkMqDAi
+    internal static class StartupHook
     {
         /// <summary>Start-up hook of the obfuscator; nothing to start here.</summary>
-        internal static void diyvaldzPmEMU()
+        internal static void Initialize()
         {
         }
     }

@@ -20,11 +20,11 @@ namespace QuareTix.SimulationElectricalSystems
 		public EinspeiseAbregler(string name, SimulationInfo info)
 			: base(name, info)
 		{
-			MaxLeistung = new Parameter<double>(this, PMfE6914T6fpFyDb35.BwIN8DPfyZo0DdGbBJ.gMtDuO6g1e(14208));
-			InI = new Port<double>(this, PMfE6914T6fpFyDb35.BwIN8DPfyZo0DdGbBJ.gMtDuO6g1e(14234), info, CurrentContext.Instance, PortClassification.InPort);
-			InUNetz = new Port<double>(this, PMfE6914T6fpFyDb35.BwIN8DPfyZo0DdGbBJ.gMtDuO6g1e(14244), info, VoltageContext.Instance, PortClassification.InPort);
-			OutI = new Port<double>(this, PMfE6914T6fpFyDb35.BwIN8DPfyZo0DdGbBJ.gMtDuO6g1e(14262), info, CurrentContext.Instance, PortClassification.OutPort);
-			EinspeiseAbregelung = new SumPort(this, PMfE6914T6fpFyDb35.BwIN8DPfyZo0DdGbBJ.gMtDuO6g1e(14274), info, EnergyContext.Instance, PortClassification.OutPort);
+			MaxLeistung = new Parameter<double>(this, HiddenStrings.HiddenStringTable.Get(14208));
+			InI = new Port<double>(this, HiddenStrings.HiddenStringTable.Get(14234), info, CurrentContext.Instance, PortClassification.InPort);
+			InUNetz = new Port<double>(this, HiddenStrings.HiddenStringTable.Get(14244), info, VoltageContext.Instance, PortClassification.InPort);
+			OutI = new Port<double>(this, HiddenStrings.HiddenStringTable.Get(14262), info, CurrentContext.Instance, PortClassification.OutPort);
+			EinspeiseAbregelung = new SumPort(this, HiddenStrings.HiddenStringTable.Get(14274), info, EnergyContext.Instance, PortClassification.OutPort);
 		}
 
 		[MethodImpl(MethodImplOptions.NoInlining)]
@@ -35,15 +35,15 @@ namespace QuareTix.SimulationElectricalSystems
 			// step waits for them.
 			if (InI.NewValueAvailable && InUNetz.NewValueAvailable)
 			{
-				double num = InI.NewValue * InUNetz.NewValue;
+				double leistung = InI.NewValue * InUNetz.NewValue;
 				// Only power above MaxLeistung is cut; negative power passes unchanged.
-				double num2 = Math.Min(num, MaxLeistung.Value);
+				double begrenzteLeistung = Math.Min(leistung, MaxLeistung.Value);
 				// A zero grid voltage makes this division yield a non-finite current.
-				double num3 = num2 / InUNetz.NewValue;
-				OutI.NewValue = num3;
+				double begrenzterStrom = begrenzteLeistung / InUNetz.NewValue;
+				OutI.NewValue = begrenzterStrom;
 				// Curtailed energy for this step is the removed current times voltage times step
 				// length, e.g. 2 A at 230 V over 900 s gives 414000.
-				EinspeiseAbregelung.NewValue = (InI.NewValue - num3) * InUNetz.NewValue * base.info.StepSize;
+				EinspeiseAbregelung.NewValue = (InI.NewValue - begrenzterStrom) * InUNetz.NewValue * base.info.StepSize;
 				result = SimulationStatus.Done;
 			}
 			return result;

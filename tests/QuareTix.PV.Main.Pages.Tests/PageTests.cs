@@ -337,11 +337,11 @@ namespace QuareTix.PV.Main.Pages.Tests
                 page.LoadPage();
 
                 // fteDescription and fteAddress, under their designer names.
-                Assert.Equal("Roof of the barn", page.Controls.Find("nk5Qxmj1JCw", true).Single().Text);
-                Assert.Equal("Main street 1", page.Controls.Find("lyKQxYMZCWR", true).Single().Text);
+                Assert.Equal("Roof of the barn", page.Controls.Find("fteDescription", true).Single().Text);
+                Assert.Equal("Main street 1", page.Controls.Find("fteAddress", true).Single().Text);
 
                 // The user types a new description and leaves the editor.
-                page.Controls.Find("nk5Qxmj1JCw", true).Single().Text = "Roof of the stable";
+                page.Controls.Find("fteDescription", true).Single().Text = "Roof of the stable";
                 form.ValidateChildren();
 
                 Assert.Equal("Roof of the stable", m.ProjectData.Projektbeschreibung.Value);
@@ -727,8 +727,8 @@ namespace QuareTix.PV.Main.Pages.Tests
             {
                 form.Controls.Add(step);
                 form.Show();
-                var autonomy = (Infragistics.Win.UltraWinEditors.UltraNumericEditor)step.Controls.Find("epJQsXSfPo0", true).Single();
-                var period = (ComboBox)step.Controls.Find("jQAQs6pJxcu", true).Single();
+                var autonomy = (Infragistics.Win.UltraWinEditors.UltraNumericEditor)step.Controls.Find("numAutonomyTime", true).Single();
+                var period = (ComboBox)step.Controls.Find("cmbDesignPeriod", true).Single();
                 Assert.Equal(3.0, autonomy.Value);
                 Assert.Equal(4, period.SelectedIndex);
 
@@ -804,7 +804,7 @@ namespace QuareTix.PV.Main.Pages.Tests
                 timer.Start();
 
                 // "Batterien auswählen"
-                ((Button)step.Controls.Find("aTIQs9LMBLA", true).Single()).PerformClick();
+                ((Button)step.Controls.Find("btnSelectBatteries", true).Single()).PerformClick();
             }
             // The product table's check box column (DBProductPresenter) comes first.
             Assert.Equal("SelectionDS", columns[0]);

@@ -175,10 +175,10 @@ namespace QuareTix.PV.Main.GUI
             resources.ApplyResources(this.value_AlbedoCheck, "value_TemperaturabhaengigkeitCheck");
             this.value_AlbedoCheck.BorderStyle = Infragistics.Win.UIElementBorderStyle.None;
             valueListItem1.DataValue = "Item0";
-            resources.ApplyResources(valueListItem1, "PPQCFkxQXsRJ7zo1f4N");
+            resources.ApplyResources(valueListItem1, "valueListItem1");
             valueListItem1.ForceApplyResources = "";
             valueListItem2.DataValue = "Item1";
-            resources.ApplyResources(valueListItem2, "N63CfTpccGeMXatASu1vsBA");
+            resources.ApplyResources(valueListItem2, "valueListItem2");
             valueListItem2.ForceApplyResources = "";
             this.value_AlbedoCheck.Items.AddRange(new Infragistics.Win.ValueListItem[] {
             valueListItem1,
@@ -204,10 +204,10 @@ namespace QuareTix.PV.Main.GUI
             resources.ApplyResources(this.value_VerschmutzungCheck, "value_VerschmutzungCheck");
             this.value_VerschmutzungCheck.BorderStyle = Infragistics.Win.UIElementBorderStyle.None;
             valueListItem3.DataValue = "Item0";
-            resources.ApplyResources(valueListItem3, "gChOxPWn9sCoqLLNOsL1P4s");
+            resources.ApplyResources(valueListItem3, "valueListItem3");
             valueListItem3.ForceApplyResources = "";
             valueListItem4.DataValue = "Item1";
-            resources.ApplyResources(valueListItem4, "MouCf4b8cK2VwtKnKMRWtptg");
+            resources.ApplyResources(valueListItem4, "valueListItem4");
             valueListItem4.ForceApplyResources = "";
             this.value_VerschmutzungCheck.Items.AddRange(new Infragistics.Win.ValueListItem[] {
             valueListItem3,
@@ -239,11 +239,11 @@ namespace QuareTix.PV.Main.GUI
             this.value_AlbedoMonatswerte.RowHeadersVisible = false;
             this.value_AlbedoMonatswerte.SelectionMode = System.Windows.Forms.DataGridViewSelectionMode.CellSelect;
             this.colAlbedoMonatswert.AutoSizeMode = System.Windows.Forms.DataGridViewAutoSizeColumnMode.None;
-            this.colAlbedoMonatswert.DefaultNewRowValue = resources.GetObject("vWky4E9LZJ.DefaultNewRowValue");
+            this.colAlbedoMonatswert.DefaultNewRowValue = resources.GetObject("colAlbedoMonatswert.DefaultNewRowValue");
             this.colAlbedoMonatswert.DisplayStyle = Infragistics.Win.EmbeddableElementDisplayStyle.Default;
-            resources.ApplyResources(this.colAlbedoMonatswert, "vWky4E9LZJ");
+            resources.ApplyResources(this.colAlbedoMonatswert, "colAlbedoMonatswert");
             this.colAlbedoMonatswert.MaskInput = "{double:3.1}%";
-            this.colAlbedoMonatswert.Name = "vWky4E9LZJ";
+            this.colAlbedoMonatswert.Name = "colAlbedoMonatswert";
             this.colAlbedoMonatswert.PadChar = '\0';
             this.colAlbedoMonatswert.PromptChar = ' ';
             this.colAlbedoMonatswert.SortMode = System.Windows.Forms.DataGridViewColumnSortMode.Automatic;
@@ -259,11 +259,11 @@ namespace QuareTix.PV.Main.GUI
             this.value_VerschmutzungMonatswerte.RowHeadersVisible = false;
             this.value_VerschmutzungMonatswerte.SelectionMode = System.Windows.Forms.DataGridViewSelectionMode.CellSelect;
             this.colVerschmutzungMonatswert.AutoSizeMode = System.Windows.Forms.DataGridViewAutoSizeColumnMode.None;
-            this.colVerschmutzungMonatswert.DefaultNewRowValue = resources.GetObject("nIky26mMNk.DefaultNewRowValue");
+            this.colVerschmutzungMonatswert.DefaultNewRowValue = resources.GetObject("colVerschmutzungMonatswert.DefaultNewRowValue");
             this.colVerschmutzungMonatswert.DisplayStyle = Infragistics.Win.EmbeddableElementDisplayStyle.Default;
-            resources.ApplyResources(this.colVerschmutzungMonatswert, "nIky26mMNk");
+            resources.ApplyResources(this.colVerschmutzungMonatswert, "colVerschmutzungMonatswert");
             this.colVerschmutzungMonatswert.MaskInput = "{double:3.1}%";
-            this.colVerschmutzungMonatswert.Name = "nIky26mMNk";
+            this.colVerschmutzungMonatswert.Name = "colVerschmutzungMonatswert";
             this.colVerschmutzungMonatswert.PadChar = '\0';
             this.colVerschmutzungMonatswert.PromptChar = ' ';
             this.colVerschmutzungMonatswert.SortMode = System.Windows.Forms.DataGridViewColumnSortMode.Automatic;

@@ -1,6 +1,5 @@
 namespace QuareTix.PV.Main.GUI
 {
-    using c3Jy6pTuIdgrliFrQ1;
     using Contracts.Model;
     using DB;
     using QuareTix.PV.Contracts.Model;
@@ -19,7 +18,6 @@ namespace QuareTix.PV.Main.GUI
     using System.Collections.Generic;
     using System.Drawing;
     using System.Windows.Forms;
-    using gsnarjfwlml3uNOXTSp;
 
     /// <summary>
     /// Page that assigns inverter systems to module areas: the tree on the left lists one row per
@@ -101,13 +99,13 @@ namespace QuareTix.PV.Main.GUI
             ((System.ComponentModel.ISupportInitialize) this.groupMain).BeginInit();
             this.groupMain.SuspendLayout();
             base.SuspendLayout();
-            manager.ApplyResources(this.splitContainer, "TKsEOlscaG2");
+            manager.ApplyResources(this.splitContainer, "splitContainer");
             this.splitContainer.BackColor = System.Drawing.SystemColors.Control;
-            this.splitContainer.Name = "TKsEOlscaG2";
+            this.splitContainer.Name = "splitContainer";
             this.splitContainer.Panel1.BackColor = System.Drawing.Color.White;
             this.splitContainer.Panel1.Controls.Add(this.treeSystems);
             this.splitContainer.Panel1.Controls.Add(this.toolStrip);
-            manager.ApplyResources(this.splitContainer.Panel2, "TKsEOlscaG2.Panel2");
+            manager.ApplyResources(this.splitContainer.Panel2, "splitContainer.Panel2");
             this.splitContainer.Panel2.BackColor = System.Drawing.Color.White;
             this.splitContainer.Panel2.Controls.Add(this.panelDetails);
             appearance.ForeColor = System.Drawing.Color.Black;
@@ -157,19 +155,19 @@ namespace QuareTix.PV.Main.GUI
             this.treeSystems.ColumnSettings.ShowBandNodes = Infragistics.Win.UltraWinTree.ShowBandNodes.Never;
             this.treeSystems.ColumnSettings.ShowSortIndicators = Infragistics.Win.DefaultableBoolean.False;
             this.treeSystems.ContextMenuStrip = this.contextMenu;
-            manager.ApplyResources(this.treeSystems, "aFrEOnMJaq5");
+            manager.ApplyResources(this.treeSystems, "treeSystems");
             this.treeSystems.FullRowSelect = true;
             this.treeSystems.HideExpansionIndicators = Infragistics.Win.UltraWinTree.HideExpansionIndicators.Never;
             this.treeSystems.HideSelection = false;
             this.treeSystems.ImageTransparentColor = Color.Transparent;
-            this.treeSystems.Name = "aFrEOnMJaq5";
+            this.treeSystems.Name = "treeSystems";
             this.treeSystems.NodeConnectorColor = System.Drawing.SystemColors.ControlDark;
             this.treeSystems.NodeConnectorStyle = Infragistics.Win.UltraWinTree.NodeConnectorStyle.Dotted;
             node.AllowCellEdit = Infragistics.Win.UltraWinTree.AllowCellEdit.Disabled;
-            node.LeftImages.Add(manager.GetObject("aFrEOnMJaq5.Nodes"));
+            node.LeftImages.Add(manager.GetObject("treeSystems.Nodes"));
             manager.ApplyResources(node, "Node0");
             node.ForceApplyResources = "";
-            node2.LeftImages.Add(manager.GetObject("aFrEOnMJaq5.Nodes1"));
+            node2.LeftImages.Add(manager.GetObject("treeSystems.Nodes1"));
             manager.ApplyResources(node2, "Node1");
             node2.ForceApplyResources = "";
             this.treeSystems.Nodes.AddRange(new UltraTreeNode[] { node, node2 });
@@ -192,43 +190,43 @@ namespace QuareTix.PV.Main.GUI
             ToolStripItemCollection items = this.contextMenu.Items;
             ToolStripItem[] toolStripItems = new ToolStripItem[] { this.menuAddSystem, this.menuRemoveSystem };
             items.AddRange(toolStripItems);
-            this.contextMenu.Name = "hsmEOB5Dh39";
-            manager.ApplyResources(this.contextMenu, "hsmEOB5Dh39");
+            this.contextMenu.Name = "contextMenu";
+            manager.ApplyResources(this.contextMenu, "contextMenu");
             this.contextMenu.Opening += new System.ComponentModel.CancelEventHandler(this.contextMenu_Opening);
-            this.menuAddSystem.Name = "OOpEOqb0MPW";
-            manager.ApplyResources(this.menuAddSystem, "OOpEOqb0MPW");
+            this.menuAddSystem.Name = "menuAddSystem";
+            manager.ApplyResources(this.menuAddSystem, "menuAddSystem");
             this.menuAddSystem.Click += new EventHandler(this.AddSystem_Click);
-            this.menuRemoveSystem.Name = "rDiEOx4lUwF";
-            manager.ApplyResources(this.menuRemoveSystem, "rDiEOx4lUwF");
+            this.menuRemoveSystem.Name = "menuRemoveSystem";
+            manager.ApplyResources(this.menuRemoveSystem, "menuRemoveSystem");
             this.menuRemoveSystem.Click += new EventHandler(this.RemoveSystem_Click);
             this.toolStrip.BackColor = Color.White;
             ToolStripItemCollection items2 = this.toolStrip.Items;
             toolStripItems = new ToolStripItem[] { this.btnAddSystem, this.btnRemoveSystem };
             items2.AddRange(toolStripItems);
             this.toolStrip.LayoutStyle = ToolStripLayoutStyle.Flow;
-            manager.ApplyResources(this.toolStrip, "TXAEOG7W76d");
-            this.toolStrip.Name = "TXAEOG7W76d";
+            manager.ApplyResources(this.toolStrip, "toolStrip");
+            this.toolStrip.Name = "toolStrip";
             this.toolStrip.RenderMode = ToolStripRenderMode.System;
             this.btnAddSystem.DisplayStyle = ToolStripItemDisplayStyle.Image;
             this.btnAddSystem.Image = Images.anlage_hinzufuegen;
-            manager.ApplyResources(this.btnAddSystem, "WssEODlW671");
-            this.btnAddSystem.Name = "WssEODlW671";
+            manager.ApplyResources(this.btnAddSystem, "btnAddSystem");
+            this.btnAddSystem.Name = "btnAddSystem";
             this.btnAddSystem.Click += new EventHandler(this.AddSystem_Click);
             this.btnRemoveSystem.DisplayStyle = ToolStripItemDisplayStyle.Image;
             this.btnRemoveSystem.Image = Images.anlage_entfernen;
-            manager.ApplyResources(this.btnRemoveSystem, "I9TEO3Ne9Gg");
-            this.btnRemoveSystem.Name = "I9TEO3Ne9Gg";
+            manager.ApplyResources(this.btnRemoveSystem, "btnRemoveSystem");
+            this.btnRemoveSystem.Name = "btnRemoveSystem";
             this.btnRemoveSystem.Click += new EventHandler(this.RemoveSystem_Click);
             this.panelDetails.Controls.Add(this.detailsLayout);
-            manager.ApplyResources(this.panelDetails, "mGtEOhAFiOx");
-            this.panelDetails.Name = "mGtEOhAFiOx";
-            manager.ApplyResources(this.detailsLayout, "oEEEOrjESqv");
+            manager.ApplyResources(this.panelDetails, "panelDetails");
+            this.panelDetails.Name = "panelDetails";
+            manager.ApplyResources(this.detailsLayout, "detailsLayout");
             this.detailsLayout.Controls.Add(this.groupInverterSelection, 1, 0);
             this.detailsLayout.Controls.Add(this.panelTable, 1, 2);
             this.detailsLayout.Controls.Add(this.groupOptions, 1, 7);
             this.detailsLayout.Controls.Add(this.groupModuleAreas, 1, 5);
             this.detailsLayout.Controls.Add(this.panelSeparator, 1, 4);
-            this.detailsLayout.Name = "oEEEOrjESqv";
+            this.detailsLayout.Name = "detailsLayout";
             this.groupInverterSelection.BorderStyle = Infragistics.Win.Misc.GroupBoxBorderStyle.FlatControlDark;
             this.detailsLayout.SetColumnSpan(this.groupInverterSelection, 3);
             appearance7.BorderColor = System.Drawing.SystemColors.ControlDark;
@@ -241,42 +239,42 @@ namespace QuareTix.PV.Main.GUI
             this.groupInverterSelection.Controls.Add(this.lblTable);
             this.groupInverterSelection.Controls.Add(this.lblAutomatic);
             this.groupInverterSelection.Controls.Add(this.btnAutomatic);
-            manager.ApplyResources(this.groupInverterSelection, "glMEOUaODLK");
+            manager.ApplyResources(this.groupInverterSelection, "groupInverterSelection");
             this.groupInverterSelection.HeaderBorderStyle = Infragistics.Win.UIElementBorderStyle.None;
-            this.groupInverterSelection.Name = "glMEOUaODLK";
+            this.groupInverterSelection.Name = "groupInverterSelection";
             appearance8.ForeColor = System.Drawing.SystemColors.ControlDarkDark;
             manager.ApplyResources(appearance8.FontData, "appearance8.FontData");
             manager.ApplyResources(appearance8, "appearance8");
             appearance8.ForceApplyResources = "ForeColor|FontData";
             this.linkInverterSelection.Appearance = appearance8;
-            manager.ApplyResources(this.linkInverterSelection, "OQYEOZNuLgh");
+            manager.ApplyResources(this.linkInverterSelection, "linkInverterSelection");
             appearance9.Cursor = Cursors.Hand;
             manager.ApplyResources(appearance9.FontData, "appearance9.FontData");
             manager.ApplyResources(appearance9, "appearance9");
             appearance9.ForceApplyResources = "Cursor|FontData";
             this.linkInverterSelection.HotTrackLinkAppearance = appearance9;
-            this.linkInverterSelection.Name = "OQYEOZNuLgh";
+            this.linkInverterSelection.Name = "linkInverterSelection";
             this.linkInverterSelection.TabStop = true;
             this.linkInverterSelection.UnderlineLinks = Infragistics.Win.FormattedLinkLabel.UnderlineLink.OnHotTracking;
             this.linkInverterSelection.LinkClicked += new Infragistics.Win.FormattedLinkLabel.LinkClickedEventHandler(this.linkInverterSelection_LinkClicked);
             this.btnTable.Image = Images.tabelle;
-            manager.ApplyResources(this.btnTable, "YnQEOgSgUI5");
-            this.btnTable.Name = "YnQEOgSgUI5";
-            this.toolTip.SetToolTip(this.btnTable, manager.GetString("YnQEOgSgUI5.ToolTip"));
+            manager.ApplyResources(this.btnTable, "btnTable");
+            this.btnTable.Name = "btnTable";
+            this.toolTip.SetToolTip(this.btnTable, manager.GetString("btnTable.ToolTip"));
             this.btnTable.UseVisualStyleBackColor = true;
             this.btnTable.Click += new EventHandler(this.btnTable_Click);
-            manager.ApplyResources(this.lblTable, "QogEOpoq9s8");
-            this.lblTable.Name = "QogEOpoq9s8";
-            manager.ApplyResources(this.lblAutomatic, "jFHEOSRcqgk");
-            this.lblAutomatic.Name = "jFHEOSRcqgk";
-            manager.ApplyResources(this.btnAutomatic, "appEONA1eMI");
-            this.btnAutomatic.Name = "appEONA1eMI";
-            this.toolTip.SetToolTip(this.btnAutomatic, manager.GetString("appEONA1eMI.ToolTip"));
+            manager.ApplyResources(this.lblTable, "lblTable");
+            this.lblTable.Name = "lblTable";
+            manager.ApplyResources(this.lblAutomatic, "lblAutomatic");
+            this.lblAutomatic.Name = "lblAutomatic";
+            manager.ApplyResources(this.btnAutomatic, "btnAutomatic");
+            this.btnAutomatic.Name = "btnAutomatic";
+            this.toolTip.SetToolTip(this.btnAutomatic, manager.GetString("btnAutomatic.ToolTip"));
             this.btnAutomatic.UseVisualStyleBackColor = true;
             this.btnAutomatic.Click += new EventHandler(this.btnAutomatic_Click);
-            manager.ApplyResources(this.panelTable, "vYQEOJDpYkb");
+            manager.ApplyResources(this.panelTable, "panelTable");
             this.detailsLayout.SetColumnSpan(this.panelTable, 3);
-            this.panelTable.Name = "vYQEOJDpYkb";
+            this.panelTable.Name = "panelTable";
             this.groupOptions.BorderStyle = Infragistics.Win.Misc.GroupBoxBorderStyle.FlatControlDark;
             this.detailsLayout.SetColumnSpan(this.groupOptions, 3);
             this.groupOptions.Controls.Add(this.lblFavorites);
@@ -284,74 +282,74 @@ namespace QuareTix.PV.Main.GUI
             this.groupOptions.Controls.Add(this.chkOnlyFavorites);
             this.groupOptions.Controls.Add(this.linkConstraints);
             this.groupOptions.Controls.Add(this.linkCheckSystem);
-            manager.ApplyResources(this.groupOptions, "G4LEOm5mIHY");
+            manager.ApplyResources(this.groupOptions, "groupOptions");
             appearance10.ForeColor = System.Drawing.SystemColors.ControlDarkDark;
             manager.ApplyResources(appearance10.FontData, "appearance10.FontData");
             manager.ApplyResources(appearance10, "appearance10");
             appearance10.ForceApplyResources = "ForeColor|FontData";
             this.groupOptions.HeaderAppearance = appearance10;
-            this.groupOptions.Name = "G4LEOm5mIHY";
-            manager.ApplyResources(this.lblFavorites, "TpjEO4bSsn1");
+            this.groupOptions.Name = "groupOptions";
+            manager.ApplyResources(this.lblFavorites, "lblFavorites");
             this.lblFavorites.ForeColor = System.Drawing.SystemColors.ControlDarkDark;
-            this.lblFavorites.Name = "TpjEO4bSsn1";
+            this.lblFavorites.Name = "lblFavorites";
             manager.ApplyResources(appearance11.FontData, "appearance11.FontData");
             appearance11.ForceApplyResources = "FontData";
             this.linkFavorites.Appearance = appearance11;
             appearance12.Cursor = Cursors.Hand;
             this.linkFavorites.HotTrackLinkAppearance = appearance12;
-            manager.ApplyResources(this.linkFavorites, "P95EOv3WcTe");
-            this.linkFavorites.Name = "P95EOv3WcTe";
+            manager.ApplyResources(this.linkFavorites, "linkFavorites");
+            this.linkFavorites.Name = "linkFavorites";
             this.linkFavorites.TabStop = true;
             this.linkFavorites.UnderlineLinks = Infragistics.Win.FormattedLinkLabel.UnderlineLink.OnHotTracking;
             this.linkFavorites.LinkClicked += new Infragistics.Win.FormattedLinkLabel.LinkClickedEventHandler(this.linkFavorites_LinkClicked);
-            manager.ApplyResources(this.chkOnlyFavorites, "WaSEObeFuOx");
-            this.chkOnlyFavorites.Name = "WaSEObeFuOx";
+            manager.ApplyResources(this.chkOnlyFavorites, "chkOnlyFavorites");
+            this.chkOnlyFavorites.Name = "chkOnlyFavorites";
             this.chkOnlyFavorites.UseVisualStyleBackColor = true;
             this.chkOnlyFavorites.CheckedChanged += new EventHandler(this.chkOnlyFavorites_CheckedChanged);
-            manager.ApplyResources(this.linkConstraints, "sYaEOKpaVNK");
-            this.linkConstraints.Name = "sYaEOKpaVNK";
+            manager.ApplyResources(this.linkConstraints, "linkConstraints");
+            this.linkConstraints.Name = "linkConstraints";
             this.linkConstraints.TabStop = true;
             this.linkConstraints.Click += new EventHandler(this.linkConstraints_Click);
-            manager.ApplyResources(this.linkCheckSystem, "nSlEOkB7Pmk");
-            this.linkCheckSystem.Name = "nSlEOkB7Pmk";
+            manager.ApplyResources(this.linkCheckSystem, "linkCheckSystem");
+            this.linkCheckSystem.Name = "linkCheckSystem";
             this.linkCheckSystem.TabStop = true;
             this.linkCheckSystem.Click += new EventHandler(this.linkCheckSystem_Click);
             this.groupModuleAreas.BorderStyle = Infragistics.Win.Misc.GroupBoxBorderStyle.FlatControlDark;
             this.detailsLayout.SetColumnSpan(this.groupModuleAreas, 3);
-            manager.ApplyResources(this.groupModuleAreas, "mXwEOY8Q0OX");
-            this.groupModuleAreas.Name = "mXwEOY8Q0OX";
+            manager.ApplyResources(this.groupModuleAreas, "groupModuleAreas");
+            this.groupModuleAreas.Name = "groupModuleAreas";
             this.panelSeparator.BackColor = Color.Silver;
             this.detailsLayout.SetColumnSpan(this.panelSeparator, 3);
-            manager.ApplyResources(this.panelSeparator, "KSgEO0gf62F");
-            this.panelSeparator.Name = "KSgEO0gf62F";
-            this.toolStripSeparator.Name = "WDwEOLn2VOK";
-            manager.ApplyResources(this.toolStripSeparator, "WDwEOLn2VOK");
+            manager.ApplyResources(this.panelSeparator, "panelSeparator");
+            this.panelSeparator.Name = "panelSeparator";
+            this.toolStripSeparator.Name = "toolStripSeparator";
+            manager.ApplyResources(this.toolStripSeparator, "toolStripSeparator");
             this.toolStripButton1.DisplayStyle = ToolStripItemDisplayStyle.Image;
-            manager.ApplyResources(this.toolStripButton1, "ofwEOdi6rsT");
-            this.toolStripButton1.Name = "ofwEOdi6rsT";
+            manager.ApplyResources(this.toolStripButton1, "toolStripButton1");
+            this.toolStripButton1.Name = "toolStripButton1";
             this.toolStripButton2.DisplayStyle = ToolStripItemDisplayStyle.Image;
-            manager.ApplyResources(this.toolStripButton2, "FYjEO1hi0RT");
-            this.toolStripButton2.Name = "FYjEO1hi0RT";
+            manager.ApplyResources(this.toolStripButton2, "toolStripButton2");
+            this.toolStripButton2.Name = "toolStripButton2";
             this.toolStripButton3.DisplayStyle = ToolStripItemDisplayStyle.Image;
-            manager.ApplyResources(this.toolStripButton3, "oPEEO59FShf");
-            this.toolStripButton3.Name = "oPEEO59FShf";
+            manager.ApplyResources(this.toolStripButton3, "toolStripButton3");
+            this.toolStripButton3.Name = "toolStripButton3";
             this.toolStripButton4.DisplayStyle = ToolStripItemDisplayStyle.Image;
-            manager.ApplyResources(this.toolStripButton4, "varEO77T2ER");
-            this.toolStripButton4.Name = "varEO77T2ER";
-            manager.ApplyResources(this.mainLayout, "PnLEOfI1ToZ");
+            manager.ApplyResources(this.toolStripButton4, "toolStripButton4");
+            this.toolStripButton4.Name = "toolStripButton4";
+            manager.ApplyResources(this.mainLayout, "mainLayout");
             this.mainLayout.Controls.Add(this.groupMain, 1, 2);
             this.mainLayout.Controls.Add(this.lblMultipleAreasHint, 1, 5);
-            this.mainLayout.Name = "PnLEOfI1ToZ";
+            this.mainLayout.Name = "mainLayout";
             this.groupMain.BorderStyle = Infragistics.Win.Misc.GroupBoxBorderStyle.Office2003;
             this.mainLayout.SetColumnSpan(this.groupMain, 4);
             this.groupMain.Controls.Add(this.splitContainer);
-            manager.ApplyResources(this.groupMain, "qeCEOuXZJN9");
-            this.groupMain.Name = "qeCEOuXZJN9";
+            manager.ApplyResources(this.groupMain, "groupMain");
+            this.groupMain.Name = "groupMain";
             this.mainLayout.SetRowSpan(this.groupMain, 3);
             this.mainLayout.SetColumnSpan(this.lblMultipleAreasHint, 4);
-            manager.ApplyResources(this.lblMultipleAreasHint, "ymoEOFXmHRH");
+            manager.ApplyResources(this.lblMultipleAreasHint, "lblMultipleAreasHint");
             this.lblMultipleAreasHint.ForeColor = System.Drawing.SystemColors.ControlDarkDark;
-            this.lblMultipleAreasHint.Name = "ymoEOFXmHRH";
+            this.lblMultipleAreasHint.Name = "lblMultipleAreasHint";
             manager.ApplyResources(this, "$this");
             this.AutoScaleMode = AutoScaleMode.Dpi;
             this.BackColor = System.Drawing.SystemColors.HighlightText;
@@ -597,8 +595,8 @@ namespace QuareTix.PV.Main.GUI
                 ForeColor = SystemColors.ControlDarkDark
             };
             panel.Controls.Add(label);
-            KrmoplLmWrPrOSgNYR moduleAreaControl = new KrmoplLmWrPrOSgNYR();
-            moduleAreaControl.X6uABa8Y88(this, this.GetSelectedAreas());
+            ModuleAreaTable moduleAreaControl = new ModuleAreaTable();
+            moduleAreaControl.FillTable(this, this.GetSelectedAreas());
             this.detailsLayout.RowStyles[5].Height = panel.Height + moduleAreaControl.Height + 8;
             this.groupModuleAreas.Controls.Add(moduleAreaControl);
             this.groupModuleAreas.Controls.Add(panel);
@@ -902,8 +900,8 @@ namespace QuareTix.PV.Main.GUI
             this.Cursor = ColorsPV.Instance.GardazoWaitCursor;
 
             new DatabaseWrapper().SelectedInvertersStillExists();
-            BV4IfCfvh5uwnLhSvLQ configurator = BV4IfCfvh5uwnLhSvLQ.KoUQktlgylN();
-            configurator.UHqQk8mZhmq();
+            AutomaticConfigurator configurator = AutomaticConfigurator.GetInstance();
+            configurator.SetDefaultTolerance();
 
             FormMessage msg = new FormMessage(IniObj.Instance.LastSelectedInverters.Count, GetSelectedAreas().Count);
 
@@ -916,15 +914,15 @@ namespace QuareTix.PV.Main.GUI
 
             // Failure, or a result count of zero, shows a message and leaves the systems
             // unchanged.
-            if (!configurator.wDnQkOXAGIm(GetSelectedAreas(), 
-                new DatabaseWrapper().AllInverters(true, GetSelectedAreas()), msg) || (configurator.CH1Qks2qb7k() == 0))
+            if (!configurator.CalculateAllVariants(GetSelectedAreas(), 
+                new DatabaseWrapper().AllInverters(true, GetSelectedAreas()), msg) || (configurator.VariantCount() == 0))
             {
                 MessageBox.Show(Resources.RS_EsWurdenKeinePassendenWechselrichterkonfigurationenErmittelt);
                 this.Cursor = Cursors.Default;
             }
             else
             {
-                AutomaticPvSystem system = configurator.dd5QkwqMhkU();
+                AutomaticPvSystem system = configurator.GetBestVariant();
                 new DatabaseWrapper().LoadVerschaltung(system);
                 // An unassigned row has no list entry yet, so one is inserted before
                 // ChangedVerschaltung overwrites it by index.

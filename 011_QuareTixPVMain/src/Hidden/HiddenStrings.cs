@@ -1,5 +1,5 @@
-// Stand-ins for the string decoders that the resource pieces (Properties/Resources.N.Designer.cs,
-// Resources1.cs) and some inline calls pass numbers (or codes) to, and for the obfuscator's start-up call. The real decoders are absent; nothing is
+// Stand-ins for the string decoders that the resource pieces (Properties/Resources.<FirstKey>To<LastKey>.cs,
+// one alphabetical range of keys each) and some inline calls pass numbers (or codes) to, and for the obfuscator's start-up call. The real decoders are absent; nothing is
 // decoded here: each returns an opaque placeholder made from the number, so a lookup of that key
 // finds no text.
 using System.Globalization;
@@ -52,22 +52,22 @@ namespace StringObfuscation
     }
 }
 
-namespace aXwAfGy1fGx63tr7r63
+namespace ObfuscatorRuntime
 {
     /// <summary>Start-up call of the absent obfuscator runtime, made first in some constructors: nothing to do.</summary>
-    public static class srDfdSyym4H5dckttSb
+    public static class StartupHook
     {
-        public static void m6SMr4fz1W51L()
+        public static void Initialize()
         {
         }
     }
 }
 
-namespace BVk3ZdfH11wpNpQOKAI
+namespace HiddenStrings
 {
-    public static class yVxPwDfImCXTiaalBLi
+    public static class HiddenStringTable
     {
-        public static string qu9EHSLpQoZ(int number) => Protection.Placeholder.From(number);
+        public static string Get(int number) => Protection.Placeholder.From(number);
     }
 }
 
@@ -95,9 +95,9 @@ public static class DataConvertExtensionClass
 }
 
 /// <summary>Decoder of hidden format texts (result export): the placeholder is made from the code.</summary>
-public static class QUtdHJpAiq
+public static class HiddenStringsByCode
 {
-    public static string zYgB9acsRG(string code) => "#" + code;
+    public static string Get(string code) => "#" + code;
 }
 
 public static class EncodedStrings

@@ -1,473 +1,437 @@
-#region Using directives
+#region Using Directives
 
 using System;
 using System.Collections.Generic;
+using System.Data;
 using System.Linq;
-using QuareTix.Common;
-using QuareTix.PV.Calculation;
-using QuareTix.PV.Contracts;
+using System.Windows.Forms;
 
-using QuareTix.PV.Main.Authorization;
-using QuareTix.PV.Main.BackUpGenerator;
-using QuareTix.PV.Main.Consumption;
-using QuareTix.PV.Main.EconomyOffGrid;
-using QuareTix.PV.Main.EconomyPVSOL;
-using QuareTix.PV.Main.Inverter;
-using QuareTix.PV.Main.Meteo;
-using QuareTix.PV.Main.Netz;
+using QuareTix.PV.Main.ErrorHandling;
+using QuareTix.PV.Main.GUI;
+using QuareTix.PV.Main.ProgramConfiguration;
 using QuareTix.PV.Main.Project;
-using QuareTix.PV.Main.Battery;
-using QuareTix.PV.Main.PvField;
-using QuareTix.PV.Main.Cable;
-using QuareTix.PV.Main.Cluster;
-using QuareTix.PV.Main.Properties;
-using QuareTix.PV.Main.Visual3D;
+using QuareTix.PV.Main.Simulation;
+using QuareTix.PV.Main.Serialization;
+
+using QuareTix.PV.Contracts;
+using System.IO.Compression;
 
 #endregion
 
 namespace QuareTix.PV.Main.WorkflowManager
 {
-    public class Row : IRow
-    {
-        private string text1;
-        private string text2;
-
-        public Row(string aText1, string aText2)
-        {
-            Text1 = aText1;
-            Text2 = aText2;
-        }
-
-        protected Row()
-        {
-        }
-
-        public string Text1
-        {
-            get { return text1; }
-            set { text1 = value; }
-        }
-
-        public string Text2
-        {
-            get { return text2; }
-            set { text2 = value; }
-        }
-    }
-
-    public class Group : Row
-    {
-        private List<Row> content;
-        private Guid id;
-        private bool isExpanded;
-
-        public Group(string aText1, string aText2, bool aIsExpanded, Guid aId)
-        {
-            Text1 = aText1;
-            Text2 = aText2;
-            isExpanded = aIsExpanded;
-            Id = aId;
-            Content = new List<Row>();
-        }
-
-        public List<Row> Content
-        {
-            get { return content; }
-            set { content = value; }
-        }
-
-        public Guid Id
-        {
-            get { return id; }
-            set { id = value; }
-        }
-
-        public bool IsExpanded
-        {
-            get { return isExpanded; }
-            set { isExpanded = value; }
-        }
-    }
+    using System.Runtime.CompilerServices;
+    using QuareTix.PV.Contracts;
 
     /// <summary>
-    /// Builds the per-page status summary: each key is a page class name and each value is a
-    /// caption row followed by that page's detail rows.
+    ///     Manage the workflow of the Energieoptimierer.
     /// </summary>
-    internal class TiefeSeitenanzeige : Dictionary<string, List<IRow>>, IStatusReporter
+    public class WorkflowController
     {
-        public Dictionary<string, List<IRow>> StatusContent
+        #region Static Fields
+
+        /// <summary>
+        ///     Temporary mem byte memory for the project to check difference.
+        /// </summary>
+        private static byte[] TempMemBytes = null;
+
+        #endregion
+
+        #region Fields
+
+        /// <summary>
+        ///     Pages that need to be shown first.
+        /// </summary>
+        private readonly List<string> _firstPages;
+
+        /// <summary>
+        ///     The _button panel.
+        /// </summary>
+        private IUcBtnPanel _ucButtonPanel;
+
+        /// <summary>
+        ///     Identifier of the current page.
+        /// </summary>
+        private string _currentPageIdentifier;
+
+        /// <summary>
+        ///     The _main presenter.
+        /// </summary>
+        private IMainPresenter _mainPresenter;
+
+        /// <summary>
+        ///     List of all visible pages.
+        /// </summary>
+        private List<string> _visiblePageList;
+
+        #endregion
+
+        #region Constructors and Destructors
+        [MethodImpl(MethodImplOptions.NoInlining)]
+        public WorkflowController()
         {
-            get
-            {
-
-                // The dictionary is rebuilt from scratch on every read, so rows from pages that
-                // have since been disabled do not linger.
-                this.Clear();
-                foreach (var item in WorkflowSetting.Instance.PageItemList.Values)
-                {
-                    // Disabled pages get no entry at all, not even a caption row.
-                    if (!item.IsPageEnabled)
-                        continue;
-
-                    List<IRow> rowList = GetRowListForClassname(item.ClassName);
-                    // A null list means the page has no summary of its own; an empty list still
-                    // produces an entry holding only the caption row.
-                    if (rowList != null)
-                    {
-                        var content = new List<IRow> {new Row(item.CaptionName, string.Empty)};
-                        content.AddRange(rowList);
-                        Add(item.ClassName, content);
-                    }
-                }
-                return this;
-            }
+            this._firstPages = new List<string>();
         }
 
-        private List<IRow> GetRowListForClassname(string anClassName)
+        #endregion
+
+        #region Public Properties
+        /// <summary>
+        /// The Button Panel.
+        /// </summary>
+        ///
+        public IUcBtnPanel ButtonPanel
         {
-            switch (anClassName)
+            [MethodImpl(MethodImplOptions.NoInlining)]
+            set
             {
-                    #region Tag Projektdaten
-
-                case "ProjectView":
-                    return GetRowListForProjectdaten();
-
-                #endregion
-
-                    #region Verbrauch (Tag Stromverbrauch)
-
-                case "EnergyConsumptionView":
-                    return GetRowListForVerbrauch();
-
-                #endregion
-
-                    #region Generator
-
-                case "GeneratorView":
-                    return GetRowListForZusatzgenerator();
-
-                #endregion
-
-                    #region Batteriesystem
-
-                case "BatterySystemView":
-                    return GetRowListForBatteriesystem();
-
-                #endregion
-
-                    #region Clusterkonfiguration
-
-                case "ClusterConfigurationView":
-                    {
-                        return GetRowListForClusterkonfiguration();
-                    }
-
-                #endregion
-
-                    #region PV-Anlage
-
-                // This case adds its two entries directly under the keys "PVModuleView" and
-                // "Visual3DView3" and then returns null, so the caller adds nothing under
-                // "Visual3DView". If a later page adds either key again, Add throws.
-                case "Visual3DView":
-                    {
-                        // When the 3D project is empty, the layout page and the wiring page show
-                        // no summary.
-                        if (!Visual3DController.EmptyProjectAnd3D)
-                        {
-                            List<IRow> tn = new List<IRow>();
-                            tn.Add(new Row(Resources.RS_3D_Planung, string.Empty));
-                            tn.AddRange(GetRowListForPVAnlage());
-                            Add("PVModuleView", tn);
-
-                            tn = new List<IRow>();
-                            tn.Add(new Row(Resources.RS_Verschaltung, string.Empty));
-                            tn.AddRange(GetRowListForVerschaltung());
-                            Add("Visual3DView3", tn);
-                        }
-                        break;
-                    }
-
-                    #endregion
-
-                    #region Verschaltung
-
-                case "InverterConnectionView":
-                    {
-                        return GetRowListForVerschaltung();
-                    }
-
-                #endregion
-
-                    #region DC-Verkabelung
-
-                // The DC cabling page reuses the module area summary, not a cable summary of its
-                // own.
-                case "DCCableConnectionView":
-                    {
-                        return GetRowListForPVAnlage();
-                    }
-
-                #endregion
-
-                    #region Wirtschaftlichkeit
-
-                case "EconomicalEfficiencyView":
-                    {
-
-                        return GetRowListForWirtschaftlichkeit();
-                    }
-
-                case "EconomyView":
-                    {
-                        return GetRowListForInvestition();
-                    }
-
-                #endregion
-
-                    #region AC-Verkabelung
-
-                case "EnergyProductionView":
-                    {
-                        // The AC cabling summary is also hidden while the 3D project is empty; the
-                        // break falls through to the null return.
-                        if (!Visual3DController.EmptyProjectAnd3D)
-                        {
-                            return GetRowListForACVerkabelung();
-                        }
-                        break;
-                    }
-
-                #endregion
-
-                default:
-                    return null;
+                this._ucButtonPanel = value;
+                // Wires the panel's navigation callbacks to this controller; assigning null throws
+                // here, and a later assignment replaces the earlier panel's wiring only for the
+                // new panel.
+                this._ucButtonPanel.GoToSelectedItem = this.GoToSelectedItem;
+                this._ucButtonPanel.GoToNextPage = this.GoToNextPage;
+                this._ucButtonPanel.GoToPreviousPage = this.GoToPreviousPage;
             }
-
-            // Reached only by the cases that break instead of returning.
-            return null;
-        }
-
-        private List<IRow> GetRowListForACVerkabelung()
-        {
-            var consumerList = KabelToCalculateFactory.Create();
-
-            KabelController kCont = new KabelController(consumerList);
-            List<IRow> list = new List<IRow>();
-            list.Add(new Row(ModelClass.Instance.ACNetz.Gesamtverlust.ShortCaption, kCont.GesamtVerlustProText + "; " + kCont.GesamtVerlustLeistungText));
-
-            return list;
-        }
-
-        private List<IRow> GetRowListForVerschaltung()
-        {
-            var inverter2Pv = ModelClass.Instance.InverterData.Verschaltungen;
-            List<IRow> list = new List<IRow>();
-
-            for (int i = 0; i < inverter2Pv.Count; i++)
-            {
-                PvSystem pvSystem = inverter2Pv[i];
-                var moduleAreas = new ModuleAreaList(pvSystem.ConnectedModulAreaIDs);
-                // Only the first group starts expanded. The group Id is taken from the first
-                // module area, so a system with no connected areas would fail on the indexer.
-                var group = new Group(moduleAreas.Bezeichnung, string.Empty, i == 0,moduleAreas[0].ModulfeldId);
-
-                for (int j = 0; j < pvSystem.Count; j++)
-                {
-                    WrObj wrObj = pvSystem[j];
-
-                    // The inverter number is 1-based for display, for example "2: 3x" for the
-                    // second inverter entry used three times.
-                    string s1 = string.Format("{0} {1}: {2}x", Resources.RS_Wechselr, j + 1, wrObj.Haeufigkeit);
-                    string s2 = wrObj.Inverter.Name;
-                    group.Content.Add(new Row(s1,s2));
-
-
-                    string firma = wrObj.Inverter.Company;
-                    group.Content.Add(new Row(Resources.RS_Hersteller, firma));
-
-                    string verschaltung = wrObj.MppText;
-                    group.Content.Add(new Row(Resources.RS_Verschaltung, verschaltung));
-                }
-
-                list.Add(group);
-            }
-
-            return list;
         }
 
         /// <summary>
-        /// Module area rows followed by one empty row, which acts as a visual separator.
+        /// The Main Presenter.
         /// </summary>
-        private List<IRow> GetRowListForConvertToPv()
+        ///
+        public IMainPresenter MainPresenter
         {
-            List<IRow> list = new List<IRow>();
-            list.AddRange(GetRowListForPVAnlage());
-            list.Add(new Row("", ""));
-
-            return list;
+            [MethodImpl(MethodImplOptions.NoInlining)]
+            set
+            {
+                this._mainPresenter = value;
+                // SetPagesForProjectType and ResetPagesForTranslation are handed to the presenter
+                // so it can trigger them on project or language changes.
+                this._mainPresenter.GoToSelectedItem = this.GoToSelectedItem;
+                this._mainPresenter.SetPagesForProjectType = this.SetPagesForProjectType;
+                this._mainPresenter.ResetPagesForTranslation = this.ResetPagesForTranslation;
+                this._mainPresenter.GoToNextPage = this.GoToNextPage;
+                this._mainPresenter.GoToPreviousPage = this.GoToPreviousPage;
+            }
         }
 
-        private List<IRow> GetRowListForPVAnlage()
+        #endregion
+
+        #region Public Methods and Operators
+
+        /// <summary>
+        /// The add first pages.
+        /// </summary>
+        [MethodImpl(MethodImplOptions.NoInlining)]
+        public void AddFirstPages()
         {
-            var modulfelder = ModelClass.Instance.PVModule.Modulfelder;
-            List<IRow> list = new List<IRow>();
-
-            for (int i = 0; i < modulfelder.Count; i++)
-            {
-                // The first module area group starts expanded and the rest start collapsed.
-                var group = new Group(modulfelder[i].ModulflaechenName, string.Empty, i == 0, modulfelder[i].ModulfeldId);
-                group.Content.Add(new Row(Resources.RS_Moduldaten, modulfelder[i].Modul.Name));
-                group.Content.Add(new Row(Resources.RS_Hersteller, modulfelder[i].Modul.Company.ToString()));
-                group.Content.Add(new Row(modulfelder[i].ModulanzahlDirekteEingabe.ShortCaption, modulfelder[i].UsedModulAnzahl.ToString()));
-                group.Content.Add(new Row(Resources.RS_PVGeneratorleistung, modulfelder[i].GeneratorleistungText));
-                group.Content.Add(new Row(modulfelder[i].ModulausrichtungDirekteEingabe.ShortCaption, modulfelder[i].UsedModulausrichtungAndUnit));
-                group.Content.Add(new Row(modulfelder[i].ModulneigungDirekteEingabe.ShortCaption, modulfelder[i].UsedModulneigungAndUnit));
-
-
-                group.Content.Add(new Row(modulfelder[i].EinbausituationDirekteEingabe.ShortCaption, modulfelder[i].GetEinbausituation()));
-                list.Add(group);
-            }
-
-            return list;
+            this._firstPages.Add("ucWelcome");
+            this._firstPages.Add("ucLanguageSelection");
         }
 
-        private List<IRow> GetRowListForInvestition()
+        /// <summary>
+        /// The go to next page.
+        /// </summary>
+        [MethodImpl(MethodImplOptions.NoInlining)]
+        public void GoToNextPage()
         {
-            List<IRow> list = new List<IRow>();
-            EconomyModel economyModel = ModelClass.Instance.EconomyModel;
-            EconomyOffGridModel economyOffGridModel = ModelClass.Instance.EconomyOffGridModel;
-
-            string investition = string.Format("{0} {1}", economyModel.Investitionen.Summe.Round(2), economyModel.InvestitionskostenEinheit);
-            // Off-grid systems show the off-grid total cost as a whole number with no unit,
-            // replacing the rounded grid investment and its unit.
-            if (ModelClass.Instance.SystemData.OffGrid)
+            // NextPage is evaluated twice; with no next page (last page) nothing happens.
+            if (WorkflowSetting.Instance.NextPage(this._currentPageIdentifier) != null)
             {
-                investition = string.Format("{0}", economyOffGridModel.Gesamtkosten.ToInt());
+                this.GoToSelectedItem(WorkflowSetting.Instance.NextPage(this._currentPageIdentifier).Identifier);
             }
-            list.Add(new Row(Resources.RS_Investitionskosten, investition));
+        }
 
-            if (ModelClass.Instance.SystemData.WithPVSOLEconomy)
+        /// <summary>
+        /// The go to previous page.
+        /// </summary>
+        [MethodImpl(MethodImplOptions.NoInlining)]
+        public void GoToPreviousPage()
+        {
+            if (WorkflowSetting.Instance.PreviousPage(this._currentPageIdentifier) != null)
             {
-                int index = 0;
-                foreach (ProductionTariffModel tariff in ModelClass.Instance.ProductionTariffList.ProductionTariffModels)
+                this.GoToSelectedItem(WorkflowSetting.Instance.PreviousPage(this._currentPageIdentifier).Identifier);
+            }
+        }
+
+        /// <summary>
+        /// The go to page.
+        /// </summary>
+        /// <param name="aSymbol">
+        /// The identifier.
+        /// </param>
+        [MethodImpl(MethodImplOptions.NoInlining)]
+        public void GoToSelectedItem(string aSymbol)
+        {
+            // Throws KeyNotFoundException when aSymbol is not a key of PageItemList; callers pass
+            // identifiers taken from the workflow settings or the button panel.
+            MainPageItem newMainPageItem = WorkflowSetting.Instance.PageItemList[aSymbol];
+            // When the error controller blocks the change, the current page, cursor and button
+            // states stay as they are.
+            if (ErrorController.Instance.NoPageChange(newMainPageItem.AfterSimulation, newMainPageItem.After3D))
+            {
+                return;
+            }
+           
+
+            bool isSimulatingNecessary = newMainPageItem.AfterSimulation;
+
+            // A null current page means nothing has been shown yet, so a target that needs
+            // simulation always triggers one.
+            if (this._currentPageIdentifier != null && isSimulatingNecessary)
+            {
+                // Coming from "ucSting" or from "ucView3DMain" skips the simulation; from
+                // "ucView3DMain" it still runs when the stored model string is empty.
+                isSimulatingNecessary &= !this._currentPageIdentifier.Equals("ucSting");
+                isSimulatingNecessary &= !this._currentPageIdentifier.Equals("ucView3DMain")
+                                         || ModelClass.Instance.Result.SimulationResults.ModelString.Equals(string.Empty);
+            }
+
+            if (isSimulatingNecessary)
+            {
+                this._mainPresenter.SetCursorWaiting();
+
+                var item = new SimulationController {MainPresenter = this._mainPresenter};
+                // A successful run always redirects to the presentation page, whatever result page
+                // was requested.
+                if (item.StartSimulation())
                 {
-                    // Only the first tariff row carries the caption, so the tariffs read as one
-                    // labelled block.
-                    string caption = index == 0 ? Resources.RS_Einspeisetarife : string.Empty;
-                    list.Add(new Row(caption, tariff.FullName));
-                    index++;
+                    newMainPageItem = WorkflowSetting.Instance.GetPageItem(MainPagesEnum.ucPresentation);
+                }
+            }
+
+            // Must be set before HandleNewMainPage, which reads the current identifier for the
+            // active button and the page lookup.
+            this._currentPageIdentifier = newMainPageItem.Identifier;
+
+            this.HandleNewMainPage(newMainPageItem);
+           
+
+            // Only the default cursor is restored here, so the waiting cursor set before the
+            // simulation stays until this point.
+            this._mainPresenter.SetCursorDefault();
+        }
+
+        /// <summary>
+        /// The set pages for project type.
+        /// </summary>
+        [MethodImpl(MethodImplOptions.NoInlining)]
+        public void SetPagesForProjectType()
+        {
+            SystemTypeInfo systemTypeInfo = ModelClass.Instance.SystemData;
+            var pt = new ProjectTypeController();
+
+            // Pages come from the system type ID; the financial analysis page is appended only
+            // when the project type asks for one.
+            List<MainPagesEnum> finA = pt.FindPagesFromId(systemTypeInfo.ID);
+            if (systemTypeInfo.WithFinancialAnalysis)
+            {
+                finA.Add(pt.FindFianacialAnalysisPageFromId(systemTypeInfo.EcononmyID));
+            }
+
+            // Enum names are used as identifiers, e.g. MainPagesEnum.ucPresentation becomes
+            // "ucPresentation", matching the keys after the prefix strip below.
+            List<string> visiblePages = finA.Select(p => Enum.GetName(p.GetType(), p)).ToList();
+            // The welcome and language pages are always enabled, whatever project type is chosen.
+            visiblePages.AddRange(this._firstPages);
+
+            this.SetVisiblePages(visiblePages);
+        }
+        
+        [MethodImpl(MethodImplOptions.NoInlining)]
+        public static bool NeedSave()
+        {
+            // Compares the snapshot taken by SetTempMemBytes with a fresh in-memory save; a failed
+            // save (null) counts as needing a save.
+            var bytesBefore = TempMemBytes;
+            var bytesAfter = Save.SaveProjectToMemory();
+
+            if (bytesAfter == null)
+                return true;
+
+            // The result is returned as ByteArrayCompare gives it; callers read true as "save
+            // needed".
+            return Save.ByteArrayCompare(bytesBefore, bytesAfter);
+        }
+
+        [MethodImpl(MethodImplOptions.NoInlining)]
+        public static void SetTempMemBytes()
+        {
+            TempMemBytes = Save.SaveProjectToMemory();
+        }
+
+        [MethodImpl(MethodImplOptions.NoInlining)]
+        public static void ResetTempMemBytes()
+        {
+            TempMemBytes = null;
+        }
+
+        #endregion
+
+        #region Methods
+        [MethodImpl(MethodImplOptions.NoInlining)]
+        internal void ResetMainMethods(IUpdateStatus update)
+        {
+            // AddFirstPages appends without checking, so each call adds the two start pages again
+            // to _firstPages.
+            this.AddFirstPages();
+            // The visible list covers pages of every project type combination, so buttons exist
+            // for all of them while only some are enabled.
+            this._visiblePageList = this.CreateFullVisiblePageList();
+            this.ShowSelectedPages(this._visiblePageList);
+            this.ResetPagesForTranslation(update);
+            // Start on the first workflow page; this also takes the initial snapshot when none
+            // exists.
+            this.GoToSelectedItem(WorkflowSetting.Instance.FirstPage().Identifier);
+        }
+
+        /// <summary>
+        /// The handle new main page.
+        /// </summary>
+        /// <param name="newMainPageItem">
+        /// The new main page item.
+        /// </param>
+        [MethodImpl(MethodImplOptions.NoInlining)]
+        private void HandleNewMainPage(MainPageItem newMainPageItem)
+        {
+
+            // The snapshot is taken only once, on the first page change after a reset, so later
+            // changes are measured against that state.
+            if (TempMemBytes == null)
+            {
+                WorkflowController.SetTempMemBytes();
+            }
+
+            this._ucButtonPanel.ActivateButton(this._currentPageIdentifier);
+            // Next and Back are disabled on the last and first page by reference comparison with
+            // the settings' items.
+            this._ucButtonPanel.SetStatusBtnNext(newMainPageItem != WorkflowSetting.Instance.LastPage());
+            this._ucButtonPanel.SetStatusBtnBack(newMainPageItem != WorkflowSetting.Instance.FirstPage());
+
+            Page newPage = WorkflowSetting.Instance.PageList[this._currentPageIdentifier];
+
+            // Resizing is allowed before LoadPage so the page can lay itself out for the host.
+            newPage.CanResize = true;
+            newPage.LoadPage();
+
+            this._mainPresenter.LoadPage(newPage);
+        }
+
+        /// <summary>
+        /// Method to reset the translation in forms
+        /// </summary>
+        [MethodImpl(MethodImplOptions.NoInlining)]
+        private void ResetPagesForTranslation(IUpdateStatus update)
+        {
+            // Reset translation
+            WorkflowSetting.Instance.SetTranslation(update);
+
+            // Add event on button clicked
+            Page welcomeFIX = WorkflowSetting.Instance.PageList.ContainsKey("ucWelcome")
+                ? WorkflowSetting.Instance.PageList["ucWelcome"]
+                : null;
+
+            // The start page's open, open-fixed and new project actions are routed to the
+            // presenter; without a presenter the links stay unset.
+            if (this._mainPresenter != null && welcomeFIX != null)
+            {
+                (welcomeFIX as ucWelcomePicture).OpenFixProject = this._mainPresenter.OpenFixProject;
+                (welcomeFIX as ucWelcomePicture).OpenProject = this._mainPresenter.OpenProject;
+                (welcomeFIX as ucWelcomePicture).NewProject = this._mainPresenter.NewProject;
+            }
+
+            // Re-linked after every translation reset because SetTranslation may supply new page
+            // instances.
+            Page ucSystemPage = WorkflowSetting.Instance.PageList.ContainsKey("ucSystem")
+                ? WorkflowSetting.Instance.PageList["ucSystem"]
+                : null;
+            if (ucSystemPage != null)
+            {
+                (ucSystemPage as ucSystem).MakeNewProjectPages = this.SetPagesForProjectType;
+            }
+        }
+
+        [MethodImpl(MethodImplOptions.NoInlining)]
+        private List<string> CreateFullVisiblePageList()
+        {
+            // Uses the feature settings so only combinations allowed by the current features
+            // contribute pages.
+            var pt = new ProjectTypeController(FeatureSettings.Inst);
+
+            var stringList = new List<string>();
+            foreach (ProjectType projectType in pt.FindAllProjektTypeCombinations())
+            {
+                foreach (MainPagesEnum visiblePage in projectType.SystemType.PageList)
+                {
+                    var id = Enum.GetName(visiblePage.GetType(), visiblePage);
+                    if (!stringList.Contains(id))
+                    {
+                        stringList.Add(id);
+                    }
                 }
 
-                // A demand tariff row appears only when the system has consumption.
-                if (ModelClass.Instance.SystemData.HasConsumption)
+                if (!projectType.WithFinancialAnalysis)
                 {
-                    list.Add(new Row(Resources.RS_Bezugstarif, ModelClass.Instance.DemandTariffModel.FullName));
+                    continue;
+                }
+
+                var finanValueId = Enum.GetName(typeof(MainPagesEnum), projectType.FinancialAnalysisType.Page);
+                if (!stringList.Contains(finanValueId))
+                {
+                    stringList.Add(finanValueId);
                 }
             }
 
-            return list;
+            // Start pages are added without the duplicate check used for the other pages.
+            stringList.AddRange(this._firstPages);
+            return stringList;
         }
 
-        private List<IRow> GetRowListForWirtschaftlichkeit()
+        /// <summary>
+        /// Method who set visible buttons
+        /// </summary>
+        /// <param name="visiblePages">
+        /// Pages that need to be visible
+        /// </param>
+        [MethodImpl(MethodImplOptions.NoInlining)]
+        private void ShowSelectedPages(ICollection<string> visiblePages)
         {
-            MeteoModel meteoModel = ModelClass.Instance.Meteo;
-            ACNetzModel acNetzModel = ModelClass.Instance.ACNetz;
-
-            var liste = new List<IRow>
-                            {
-                                new Row(meteoModel.GetMeteoValueForGui.ShortCaption, meteoModel.MeteoName),
-                                new Row(Resources.RS_AC_Netz, acNetzModel.AcGridText)
-                            };
-
-            // The curtailment row appears only when the feature setting is enabled.
-            if (ProgramConfiguration.FeatureSettings.Inst.WithEinspeiseAbregelung)
+            foreach (KeyValuePair<string, MainPageItem> kvp in WorkflowSetting.Instance.PageItemList)
             {
-                liste.Add(new Row(Resources.RS_EinspeiseAbregelung, acNetzModel.TextAbregelung()));
+                // Item keys may carry a "MainPagesEnum_" prefix, while identifiers in the lists do
+                // not; the button panel still gets the original key.
+                string identifier = kvp.Key.Replace("MainPagesEnum_", string.Empty);
+                kvp.Value.IsPageVisible = visiblePages.Contains(identifier);
+
+                // The button shows IsPageShown, which may combine visibility with other state such
+                // as being enabled.
+                this._ucButtonPanel.SetButtonVisibility(kvp.Key, kvp.Value.IsPageShown);
             }
-            liste.Add(new Row(Resources.RS_Anlagenart, new SystemAndEconomySelect().SelectedProjectType.DisplayName));
-            return liste;
+
+            // Buttons are arranged after all visibility changes so the layout is done once.
+            this._ucButtonPanel.ArrangeButtons();
         }
 
-        private List<IRow> GetRowListForBatteriesystem()
+        /// <summary>
+        /// Method who set the active buttons
+        /// </summary>
+        /// <param name="enabledPages">
+        /// Pages that needs to be enabled.
+        /// </param>
+        [MethodImpl(MethodImplOptions.NoInlining)]
+        private void SetVisiblePages(ICollection<string> enabledPages)
         {
-            BatterySystemModel batterySystemModel = ModelClass.Instance.BatterySystem;
-            var list = new List<IRow>
-                           {
-                               new Row(batterySystemModel.SystemName.ShortCaption, batterySystemModel.SystemName.Value),
-                               new Row(batterySystemModel.NominalPower.ShortCaption, batterySystemModel.NominalPower.ValueAndUnit),
-                               new Row(batterySystemModel.NumberOfBatteries + " x " + Resources.RS_Batterie, batterySystemModel.BatteryType.Name),
-                               new Row(Resources.RS_Batteriekapazitaet, batterySystemModel.C10)
-                           };
-
-            return list;
-        }
-
-        private List<IRow> GetRowListForProjectdaten()
-        {
-            var projektdatenModel = ModelClass.Instance.ProjectData;
-            var list = new List<IRow>
-                           {
-                               new Row(projektdatenModel.Projekttitel.ShortCaption, projektdatenModel.Projekttitel.Value),
-                               new Row(projektdatenModel.Projektnummer.ShortCaption, projektdatenModel.Projektnummer.Value),
-                               new Row(projektdatenModel.Bearbeiterin.ShortCaption, projektdatenModel.Bearbeiterin.Value),
-                               new Row(projektdatenModel.InbetriebnahmeDatum.ShortCaption, projektdatenModel.InbetriebnahmeDatum.Value.ToShortDateString()),
-                               new Row(projektdatenModel.AnlagenStandort.City.ShortCaption, projektdatenModel.AnlagenStandort.City.Value)
-
-                           };
-            return list;
-        }
-
-        private List<IRow> GetRowListForVerbrauch()
-        {
-            VerbrauchModel verbrauchData = ModelClass.Instance.VerbrauchData;
-
-            var list = new List<IRow>
-                           {
-                               new Row(Resources.RS_Gesamtverbrauch,verbrauchData.Verbrauch.JahreswertGui),
-                               new Row(Resources.RS_Spitzenlast,verbrauchData.VerbrauchsleistungMaxText)
-                           };
-            return list;
-        }
-
-        private List<IRow> GetRowListForZusatzgenerator()
-        {
-            ZusatzgeneratorModel zusatzgeneratorData = ModelClass.Instance.ZusatzgeneratorData;
-            var list = new List<IRow>
-                           {
-                               new Row(Resources.RS_Dauerleistung, zusatzgeneratorData.Dauerleistung_GesamtPhasen + " kVA")
-                           };
-            return list;
-        }
-
-        private List<IRow> GetRowListForClusterkonfiguration()
-        {
-            ClusterkonfigurationModel clusterkonfiguration = ModelClass.Instance.Clusterkonfiguration;
-            var list = new List<IRow> 
-            { 
-            new Row(Resources.RS_Gesamtleistung,clusterkonfiguration.GesamtLeistungEineNachkommastelle + " W"),
-            new Row(Resources.RS_Gesamtbatterieenergie,clusterkonfiguration.GesamtBatterieenergieKwh.Round(0) + " kWh")
-            };
-
-            // Cluster groups are always expanded, and all of them share an empty Guid, so Id
-            // cannot tell clusters apart.
-            for (int i = 0; i < clusterkonfiguration.Clusters.Count(); i++)
+            foreach (KeyValuePair<string, MainPageItem> kvp in WorkflowSetting.Instance.PageItemList)
             {
-                var cluster = clusterkonfiguration.Clusters[i];
-                var clusterGroup = new Group(cluster.ClusterName, string.Empty, true, new Guid());
+                string identifier = kvp.Key.Replace("MainPagesEnum_", string.Empty);
+                kvp.Value.IsPageEnabled = enabledPages.Contains(identifier);
 
-                clusterGroup.Content.Add(new Row(Resources.RS_Wechselrichter, string.Format("{0} x {1}", cluster.AnzahlWR.Value, cluster.BattWechselrichter.Parameter.Name)));
-                clusterGroup.Content.Add(new Row(Resources.RS_Batterie, string.Format("{0} x {1}", cluster.AnzahlBatt.Value, cluster.Batterie.BatterieDBParameter.Name)));
-                // Cluster power is read through the list index; this refers to the same object as
-                // cluster.
-                clusterGroup.Content.Add(new Row(Resources.RS_Leistung, clusterkonfiguration.Clusters[i].GetClusterleistung + " W"));
-                clusterGroup.Content.Add(new Row(Resources.RS_Batterieenergie, cluster.BattKapKWh.Round(0) + " kWh"));
-
-                list.Add(clusterGroup);
-
+                this._ucButtonPanel.SetButtonEnabled(kvp.Key, kvp.Value.IsPageEnabled);
             }
-            return list;
-        }
 
+            // Re-applies visibility because IsPageShown may depend on the enabled flag just set.
+            this.ShowSelectedPages(this._visiblePageList);
+        }
+        #endregion
     }
 }

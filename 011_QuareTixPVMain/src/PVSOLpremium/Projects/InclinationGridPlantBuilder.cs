@@ -30,8 +30,8 @@ namespace PVSOLpremium.Projects
             {
                 for (var azimuth = AzimuthStart; azimuth < AzimuthEnd; azimuth += AzimuthStep)
                 {
-                    AddMeteoComponentsInclined(BVk3ZdfH11wpNpQOKAI.yVxPwDfImCXTiaalBLi.qu9EHSLpQoZ(59518) + tilt
-                        + BVk3ZdfH11wpNpQOKAI.yVxPwDfImCXTiaalBLi.qu9EHSLpQoZ(59524) + azimuth,
+                    AddMeteoComponentsInclined(HiddenStrings.HiddenStringTable.Get(59518) + tilt
+                        + HiddenStrings.HiddenStringTable.Get(59524) + azimuth,
                         model.PVModule.GetModulfeld(ModuleFieldId), tilt, azimuth);
                 }
             }
@@ -43,7 +43,7 @@ namespace PVSOLpremium.Projects
         public InclinationGridPlantBuilder()
         {
             // Keep this call first, before the grid defaults are set.
-            aXwAfGy1fGx63tr7r63.srDfdSyym4H5dckttSb.m6SMr4fz1W51L();
+            ObfuscatorRuntime.StartupHook.Initialize();
             TiltStart = 0;
             TiltEnd = 90;
             TiltStep = 15;
