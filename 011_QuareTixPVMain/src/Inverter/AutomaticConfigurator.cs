@@ -1,7 +1,6 @@
 using System.Collections.Generic;
 using QuareTix.PV.Contracts.Model;
 using QuareTix.PV.Main.GUI;
-using QuareTix.PV.Main.Inverter;
 using QuareTix.PV.Main.PvField;
 
 namespace QuareTix.PV.Main.Inverter

@@ -1,5 +1,4 @@
 using QuareTix.PV.Main.GUI;
-using QuareTix.PV.Main.Inverter;
 using QuareTix.PV.Main.PvField;
 
 namespace QuareTix.PV.Main.Inverter
