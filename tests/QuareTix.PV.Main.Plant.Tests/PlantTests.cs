@@ -80,6 +80,17 @@ namespace QuareTix.PV.Main.Plant.Tests
         }
 
         [Fact]
+        public void InverterWithoutStringsIsReportedBelowItsMinimumPower()
+        {
+            var run = InProgramDomain(r => r.CheckInverterWithoutStrings());
+
+            Assert.True(run.Error == null, run.Error);
+            // No module area is wired, so the power is compared in kW: 0 kW is below the minimum.
+            Assert.Single(run.Messages);
+            Assert.Contains("0kW", run.Messages[0]);
+        }
+
+        [Fact]
         public void StringCableLossIsCurrentSquaredTimesResistancePerString()
         {
             var run = InProgramDomain(r => r.StringCableLoss());
@@ -153,6 +164,13 @@ namespace QuareTix.PV.Main.Plant.Tests
         public bool TenInSeriesValid;
         public bool TwentyInSeriesValid;
         public int AbsMaxInReihe;
+    }
+
+    [Serializable]
+    public class InverterCheckRun
+    {
+        public string Error;
+        public List<string> Messages = new List<string>();
     }
 
     [Serializable]
@@ -243,6 +261,27 @@ namespace QuareTix.PV.Main.Plant.Tests
                 run.TenInSeriesValid = validation.AbsMaxReiheValid();
                 run.TwentyInSeriesValid = validation.AbsMaxReiheValid(20);
                 run.AbsMaxInReihe = grenzen.AbsMaxInReihe;
+            }
+            catch (Exception ex)
+            {
+                run.Error = ex.ToString();
+            }
+            return run;
+        }
+
+        /// <summary>The limit messages of a 5 kW inverter on the wiring page before any string is wired to it.</summary>
+        public InverterCheckRun CheckInverterWithoutStrings()
+        {
+            var run = new InverterCheckRun();
+            try
+            {
+                Start();
+                var wr = new WrObj
+                {
+                    Inverter = new InverterWrapper(new Products_PVInvGridConn { ID = Guid.NewGuid(), Name = "Test inverter", MaxInputVoltageDC = 600, AC_PowerRating = 5 })
+                };
+                var areas = ModelClass.Instance.PVModule.Modulfelder.AreaList(wr.ConnectedModulAreaIDs);
+                run.Messages = new ValidationWr(wr, areas).ErrorStrings;
             }
             catch (Exception ex)
             {

@@ -189,10 +189,9 @@ namespace QuareTix.PV.Main.PvField
         {
             get
             {
-                Boolean lRetval = true;
-                // Compared against the first area's module; on an empty list this[0] throws
-                // ArgumentOutOfRangeException.
-                Guid first = this[0].Modul.ID; 
+                // Compared against the first area's module; an empty list gives false.
+                Boolean lRetval = Count > 0;
+                Guid first = lRetval ? this[0].Modul.ID : Guid.Empty; 
                 foreach (ModuleArea lArea in this)
                 {
                     lRetval = lRetval && lArea.Modul.ID == first;
