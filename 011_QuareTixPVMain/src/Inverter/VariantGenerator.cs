@@ -524,14 +524,14 @@ namespace QuareTix.PV.Main.Inverter
             }
 
 
-            // Starting at index 2 leaves out the two smallest distinct counts as the larger half
-            // of a pair.
-            for (int index = 2; index < _distinctCounts.Count; index++)
+            // Starting at index 1 leaves out the zero placeholder, the smallest distinct count.
+            for (int index = 1; index < _distinctCounts.Count; index++)
             {
                 int count = _distinctCounts[index];
                 int remainder = _totalModuleCount - count;
-                // Only the larger member of each pair is recorded, so each pair is combined once.
-                if (remainder >= count || count == _totalModuleCount)
+                // Only the larger member of each pair is recorded, so each pair is combined once;
+                // a count of half the total is its own pair.
+                if (remainder > count || count == _totalModuleCount)
                     continue;
                 if (sortedCounts.ContainsKey(remainder))
                     _candidateCounts.Add(count);
