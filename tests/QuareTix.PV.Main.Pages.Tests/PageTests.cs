@@ -265,6 +265,24 @@ namespace QuareTix.PV.Main.Pages.Tests
         }
     }
 
+    /// <summary>Message bar below the pages: the checks' messages, sorted by their kind.</summary>
+    [Collection("program")]
+    public class MessageBarTests
+    {
+        [Fact]
+        public void HintsAreListedAfterErrors()
+        {
+            ProgramEnvironment.Model();
+            using (var bar = new QuareTix.PV.Main.ErrorHandling.UcErrorBar())
+            {
+                bar.SetErrorMessages(new[] { new Error("No consumption", ErrorType.Info), new Error("Too many modules", ErrorType.Error) }.ToList());
+
+                // Row 0 is the bar's spacer.
+                Assert.Equal(new object[] { "Too many modules", "No consumption" }, bar.DgvFehler.Rows.Cast<DataGridViewRow>().Skip(1).Select(row => row.Cells[1].Value));
+            }
+        }
+    }
+
     /// <summary>Project data page: the page loaded with the project, and the ZIP look-up at the geo names service (its loopback stand-in).</summary>
     [Collection("program")]
     public class ProjectPageTests

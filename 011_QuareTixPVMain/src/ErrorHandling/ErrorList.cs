@@ -27,6 +27,7 @@ namespace QuareTix.PV.Main.ErrorHandling
             AddRange(result.Where(a => a.Typ == ErrorType.Ergebnisse));
             AddRange(result.Where(a => a.Typ == ErrorType.KeineSimulation));
             AddRange(result.Where(a => a.Typ == ErrorType.Warning));
+            AddRange(result.Where(a => a.Typ == ErrorType.Information));
         }
 
         /// <summary>
