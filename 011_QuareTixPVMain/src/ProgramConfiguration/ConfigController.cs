@@ -310,10 +310,10 @@ namespace QuareTix.PV.Main.ProgramConfiguration
             ConfigInfo.UserDir = contentDocumentsDir;
             ConfigInfo.InterUpdateUrl = "http://updates.example/online/update/";
 
-            // Argument 0 is the executable path, so an install path containing "-u" would also
-            // match this search.
+            // Argument 0 is the executable path and is skipped; only an argument that starts with
+            // the switch counts, so a path or file name containing "-u" does not.
             var commandLineArgs = Environment.GetCommandLineArgs();
-            var updateArg = commandLineArgs.FirstOrDefault(a => a.ToLower().Contains("-u"));
+            var updateArg = commandLineArgs.Skip(1).FirstOrDefault(a => a.ToLower().StartsWith("-u"));
             if (commandLineArgs.Length > 0 && updateArg != null)
             {
                 // IndexOf looks for an exact, case-sensitive "-u", so "-U" gives -1 and the
@@ -323,7 +323,7 @@ namespace QuareTix.PV.Main.ProgramConfiguration
                 {
                     // An inline URL turns test mode off; a URL given as a separate argument turns
                     // it on.
-                    ConfigInfo.InterUpdateUrl = updateArg.Replace("-u", string.Empty).Trim();
+                    ConfigInfo.InterUpdateUrl = updateArg.Substring(2).Trim();
                     ConfigInfo.TestMode = false;
                 }
                 else if (updateArgIndex >= 0 && commandLineArgs.Length > updateArgIndex + 1)
