@@ -50,6 +50,28 @@ namespace QuareTix.PV.Main.Tests
         }
 
         [Fact]
+        public void ResetIniTakesTheSettingsOfTheDefaultsIni()
+        {
+            // A defaults ini as the program writes one, with the company and the update choice set.
+            var ini = IniObj.Instance;
+            ini.UserData.Unternehmen = "Sonnenhof GmbH";
+            var onceADay = !ini.Update.IsOnceADay;
+            ini.Update.IsOnceADay = onceADay;
+            ini.Save();
+            ConfigInfo.IniDefaultPath = Path.Combine(_dir, "Default.ini");
+            File.Copy(ConfigInfo.IniPath, ConfigInfo.IniDefaultPath);
+
+            // As the settings' reset does on closing (DeleteIniFile, then SaveIni): with no user ini
+            // the fresh ini is made from the defaults.
+            IniObj.Instance.DeleteIniFile();
+            IniObj.SaveIni();
+            var read = IniObj.Instance;
+
+            Assert.Equal("Sonnenhof GmbH", read.UserData.Unternehmen);
+            Assert.Equal(onceADay, read.Update.IsOnceADay);
+        }
+
+        [Fact]
         public void FavouritesAreReadBackFromTheIni()
         {
             Guid maker = Guid.NewGuid(), module = Guid.NewGuid();

@@ -44,18 +44,15 @@ namespace QuareTix.PV.Main.ProgramConfiguration
       this.LastBatIDs                   = new List<Guid>();
       this.RecentProjects               = new List<string>();
       this.ProgramGUIConfig             = new ProgramGuiConfig();
-      // Runs before ProjectNew, UserData and Update are created, so default values for those
-      // sections cannot land in objects that survive this constructor.
-      this.DefaultLoad();
       this.ProjectNew                   = new ProjectNewConfig();
       this.UserData                     = new Benutzerdaten();
       this.Update                       = new Internet_Update();
       this.Schaltplan                   = new SchaltplanConfig();
       this.Results                      = new ResultsVerwaltung();
       // Order matters: defaults are loaded first and the user file second, so saved values
-      // override defaults. Sub-objects are created between the two calls, so DefaultLoad's
-      // loadSection only reaches ProgramGUIConfig, which already exists; the others are replaced
-      // afterwards and see only the user file.
+      // override defaults. Both run after every section object exists, so each section takes
+      // its defaults.
+      this.DefaultLoad();
       this.Load();
       }
 
