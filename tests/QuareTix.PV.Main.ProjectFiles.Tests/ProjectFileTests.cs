@@ -2,6 +2,7 @@ using System;
 using System.IO;
 using System.IO.Compression;
 using System.Linq;
+using System.Reflection;
 using System.Windows.Forms;
 using System.Xml.Serialization;
 using QuareTix.Common.UnitConversion;
@@ -94,6 +95,38 @@ namespace QuareTix.PV.Main.ProjectFiles.Tests
             var loaded = new ACNetzModel();
             ModelClass.Instance.SetStandardParam(loaded);
             Assert.Equal(277, loaded.NetzSpannung.Value);
+        }
+
+        /// <summary>
+        /// The user defaults a new off-grid project takes (ModelClass.NewProject calls Serializer.LoadProjekt; New
+        /// stays out, see above): off-grid defaults saved without a cluster leave the project's clusters as they are,
+        /// and the consumption priorities are still taken.
+        /// </summary>
+        [Fact]
+        public void OffGridDefaultsWithoutAClusterStillGiveThePriorities()
+        {
+            new ConfigController().ForceCopyDefaultFile();
+            var serializer = typeof(ModelClass).Assembly.GetType("QuareTix.PV.Main.Serialization.Serializer");
+            var defaults = (OffGridData)serializer.GetMethod("GetOffGridDefault", BindingFlags.NonPublic | BindingFlags.Static).Invoke(null, null);
+            defaults.ClustersData.Cluster = new ClusterType[0];
+            defaults.Verbrauch.Prio1.SOC1 = "45";
+            typeof(ModelClass).Assembly.GetType("QuareTix.PV.Main.Serialization.DefaultValuesWriter")
+                .GetMethod("SaveOffGridDefaults").Invoke(null, new object[] { defaults });
+            ModelClass m = ModelClass.Instance;
+            string systemId = m.SystemData.ID;
+            m.SystemData.ID = "221";
+            try
+            {
+                Assert.NotEmpty(m.Clusterkonfiguration.Clusters);
+                serializer.GetMethod("LoadProjekt").Invoke(null, new object[] { m });
+
+                Assert.Equal(45, m.VerbrauchData.Prio1.Prio.SOC1.Value);
+            }
+            finally
+            {
+                m.SystemData.ID = systemId;
+                new ConfigController().ForceCopyDefaultFile();
+            }
         }
 
         /// <summary>

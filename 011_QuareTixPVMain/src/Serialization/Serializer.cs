@@ -64,11 +64,17 @@ namespace QuareTix.PV.Main.Serialization
                     // the single-item loaders below use ProgramInfo.FileVersion.
                     OffGridFileLoader loader = new OffGridFileLoader(projectData.Versionsnummer.ToInt());
                     // The off-grid defaults are read once and reused for every cluster; each
-                    // cluster receives the values of the first default cluster.
+                    // cluster receives the values of the first default cluster, and keeps its own
+                    // when the defaults hold none, as in the single helpers below.
                     OffGridData defaultValues = GetOffGridDefault();
 
                     foreach (ClusterModel cluster in modelClass.Clusterkonfiguration.Clusters)
                     {
+                        if (defaultValues.ClustersData.Cluster.Length == 0)
+                        {
+                            break;
+                        }
+
                         loader.LoadBatteryInverter(cluster.BattWechselrichter,
                             defaultValues.ClustersData.Cluster[0].Batteriewechselrichter);
                         loader.LoadBattery(cluster.Batterie, defaultValues.ClustersData.Cluster[0].Batterie);
