@@ -255,9 +255,9 @@ namespace QuareTix.PV.Main
             else if(Id== GUIValueIds.CO2kWh)
             return new ValueForGui<T>(_=>Resources.RS_SpezifischeCO2EinsparungdurchPV) { Id = Id, Value = (T)Convert.ChangeType(600, typeof(T)), Min = 200, Max = 900, UnitText = "kWh/t" };
             else if(Id== GUIValueIds.MeteoFile)
-            return new ValueForGui<T>(_=>Resources.RS_Klimadaten) { Value = (T)Convert.ChangeType(ProgramConfiguration.ConfigInfo.MeteoDefaultPath, typeof(T)) };
+            return new ValueForGui<T>(_=>Resources.RS_Klimadaten) { Id = Id, Value = (T)Convert.ChangeType(ProgramConfiguration.ConfigInfo.MeteoDefaultPath, typeof(T)) };
             else if(Id== GUIValueIds.MeteoName3D)
-            return new ValueForGui<T>(_=>Resources.RS_Klimadaten) { Value = (T)Convert.ChangeType("3_10_E_48_N", typeof(T)) };
+            return new ValueForGui<T>(_=>Resources.RS_Klimadaten) { Id = Id, Value = (T)Convert.ChangeType("3_10_E_48_N", typeof(T)) };
             else if(Id== GUIValueIds.VerlusteDurchSpektrumsAbweichung)
             return new ValueForGui<T>(_=>Resources.RS_Abweichung_vom_Standardspektrum) { Id = Id, Value = (T)Convert.ChangeType(.01, typeof(T)), Min = .0001, Max = 0.1 , Quantity=Quantity.Prozent };
             else if(Id== GUIValueIds.MismatchHersteller)
