@@ -509,6 +509,32 @@ namespace QuareTix.PV.Main.Database.Tests
         }
 
         /// <summary>
+        /// The list presenter of PVDBViewLoader.ShowInverterGridConnWithFilter (DbListableItemPresenter_) on the feed-in
+        /// tariffs: its table lists them, and a search text leaves only the tariff it finds.
+        /// </summary>
+        [Fact]
+        public void TariffListOfTheFilterPresenterShowsOnlyTheTariffTheSearchFinds()
+        {
+            var canada = AddCanada();
+            using (var context = IoCFactory.Resolve<PvDbContext>())
+            {
+                var service = new TariffService(context) { IsDemandTarif = false, TranslatedCountries = new Dictionary<Guid, string> { { canada, "Canada" } } };
+                service.SaveViewModel(service.GetNewViewModel());
+                var summer = service.GetNewViewModel();
+                summer.Name = "Summer tariff";
+                service.SaveViewModel(summer);
+                var tariffs = new View<ListableItemViewModel>();
+                new DbListableItemPresenter_<ProductionTariffViewModel>(tariffs, new PVDBViewLoader(), service, new DbListableItemPresenterConfiguration(), Guid.Empty).Initialize();
+                Assert.Equal(2, tariffs.ViewModel.ItemsTable.Rows.Count);
+
+                tariffs.ViewModel.SearchText = "summer";
+                tariffs.ViewModel.OnSearchItemsFromText.Execute(null);
+
+                Assert.Equal(new[] { "Summer tariff" }, tariffs.ViewModel.ItemsTable.Rows.Cast<DataRow>().Select(r => r["Name"]));
+            }
+        }
+
+        /// <summary>
         /// A feed-in tariff of two bands, opened from the tariff list in its window (PVDBViewLoader.EditProductionTarif):
         /// the grid shows each band's rate and share, and a rate and valid-from date changed there are saved and shown again, with the payout duration kept.
         /// </summary>

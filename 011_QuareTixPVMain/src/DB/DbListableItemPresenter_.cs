@@ -99,6 +99,7 @@ public class DbListableItemPresenter_< T > where T : class, IDbItem {
       // The deleted ID must not stay selected. With Guid.Empty, UpdateSelectableCommands below
       // disables all item commands.
       viewModel.SelectedItem = Guid.Empty;
+      currentFilteredItemList = GetItemInRightListableItem ( );
       UpdateFilteredItemTable ( );
       // UpdateFavoritesCommands enables delete, copy and edit from the list count alone.
       // UpdateSelectableCommands runs after it so the empty selection wins.
@@ -272,9 +273,16 @@ public class DbListableItemPresenter_< T > where T : class, IDbItem {
     }
 
     private void UpdateFilteredItemTable ( ) {
-      // Clear removes the rows but keeps the columns made in CreateColumns.
+      // Clear removes the rows but keeps the columns made in CreateColumns. The rows are the
+      // filtered list's items, each field read from T by its FieldName.
       viewModel.ItemsTable.Clear ( );
-      ( service as PvModuleService_ ).FillDataTable ( viewModel.ItemsTable );
+      foreach ( IDbItem item in currentFilteredItemList ) {
+        DataRow row = viewModel.ItemsTable.NewRow ( );
+        foreach ( ProductFieldInfo fieldInfo in fieldInfos ) {
+          row[fieldInfo.FieldName] = typeof(T).GetProperty ( fieldInfo.FieldName ).GetValue ( item, null ) ?? DBNull.Value;
+        }
+        viewModel.ItemsTable.Rows.Add ( row );
+      }
     }
 
     /// <summary>
