@@ -6,7 +6,7 @@ using Xunit;
 namespace QuareTix.PV.Main.Pages.Tests
 {
     /// <summary>
-    /// The battery dialogs the off-grid cluster panel (battery protection times, FormBatterieschonbetrieb) and the
+    /// The battery dialogs the off-grid cluster panel (battery protection times, FormBatterieschonbetrieb; charge control, FormLaderegelung) and the
     /// battery system page (charge strategy, FormLadestrategieBatterie) open on the project's model, typed into as a user does.
     /// </summary>
     [Collection("program")]
@@ -51,6 +51,24 @@ namespace QuareTix.PV.Main.Pages.Tests
                 ((Button)form.Controls.Find("buttonDefaults", true).Single()).PerformClick();
 
                 Assert.Equal(ValueForGUIFactory.GenerateValueForGUI<double>(GUIValueIds.SocMin).ValueGui, ((Infragistics.Win.UltraWinEditors.UltraNumericEditor)socMin).Value);
+            }
+        }
+
+        /// <summary>The charge control dialog (FormLaderegelung, as the cluster panel opens it) takes a typed cycle count with OK.</summary>
+        [Fact]
+        public void ChargeControlTakesATypedCycleCountWithOk()
+        {
+            ModelClass m = ProgramEnvironment.Model();
+            var battery = m.Clusterkonfiguration.Clusters[0].Batterie;
+            battery.UseStandardLoadValues.Value = false;
+            using (var form = new FormLaderegelung(m.Clusterkonfiguration, 0))
+            {
+                form.Show();
+
+                Type(form, form.Controls.Find("numericCycle2", true).Single(), "30");
+                ((Button)form.Controls.Find("buttonOk", true).Single()).PerformClick();
+
+                Assert.Equal(30.0, battery.Zyklus2.Value);
             }
         }
 

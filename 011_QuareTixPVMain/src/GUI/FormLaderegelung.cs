@@ -142,16 +142,6 @@ namespace QuareTix.PV.Main.GUI
             numericCycle2.DataBindings.Add(new System.Windows.Forms.Binding("Value", a.Batterie.Zyklus2, "Value"));
             numericCycle3.DataBindings.Add(new System.Windows.Forms.Binding("Value", a.Batterie.Zyklus3, "Value"));
 
-            this.numericFloatVoltage.DataBindings.Add(new System.Windows.Forms.Binding("Value", a.Batterie.ULadeFloat, "Value"));
-            numericChargeVoltage1.DataBindings.Add(new System.Windows.Forms.Binding("Value", a.Batterie.ULade1, "Value"));
-            numericChargeVoltage2.DataBindings.Add(new System.Windows.Forms.Binding("Value", a.Batterie.ULade2, "Value"));
-            numericChargeVoltage3.DataBindings.Add(new System.Windows.Forms.Binding("Value", a.Batterie.ULade3, "Value"));
-            numericChargeTime1.DataBindings.Add(new System.Windows.Forms.Binding("Value", a.Batterie.Lade1, "Value"));
-            numericChargeTime2.DataBindings.Add(new System.Windows.Forms.Binding("Value", a.Batterie.Lade2, "Value"));
-            numericChargeTime3.DataBindings.Add(new System.Windows.Forms.Binding("Value", a.Batterie.Lade3, "Value"));
-            numericCycle2.DataBindings.Add(new System.Windows.Forms.Binding("Value", a.Batterie.Zyklus2, "Value"));
-            numericCycle3.DataBindings.Add(new System.Windows.Forms.Binding("Value", a.Batterie.Zyklus3, "Value"));
-
             //
             // INITIAL BINDINGS DONE
             //
