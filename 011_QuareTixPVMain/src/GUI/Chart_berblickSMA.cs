@@ -81,8 +81,8 @@ namespace QuareTix.PV.Main.GUI
             //
             chartArea1.Name = "ChartArea1";
             chart1.ChartAreas.Add(chartArea1);
+            chart1.ContextMenuStrip = contextMenuStrip1;
             chart1.Dock = DockStyle.Fill;
-            chart1.Enabled = false;
             legend1.Alignment = StringAlignment.Center;
             legend1.Docking = Docking.Bottom;
             legend1.Name = "Legend1";
