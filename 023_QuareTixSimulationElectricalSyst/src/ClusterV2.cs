@@ -152,7 +152,7 @@ namespace QuareTix.SimulationElectricalSystems
             T2Stufe2 = new Parameter<int>(this, "ClusterV2.LAstufe2.bis", TimeContext.Instance);
             SOCStufe1 = new Parameter<double>(this, "ClusterV2.LAStufe1.SOC", Faktor0bis1.Instance);
             SOCStufe2 = new Parameter<double>(this, "ClusterV2.LAStufe2.SOC", Faktor0bis1.Instance);
-            SOCStufe3 = new Parameter<double>(this, "ClusterV2.LAStufe2.SOC", Faktor0bis1.Instance);
+            SOCStufe3 = new Parameter<double>(this, "ClusterV2.LAStufe3.SOC", Faktor0bis1.Instance);
             GeneratorVorhanden = new Parameter<bool>(this, "ClusterV2.GeneratorVorhanden", YesNoDefaultYes.Instance);
             ILadeMax = new Parameter<double>(this, "ClusterV2.ILadeMax", CurrentContext.Instance);
             TLade1 = new Parameter<double>(this, "ClusterV2.TLade1", TimeContext.Instance);

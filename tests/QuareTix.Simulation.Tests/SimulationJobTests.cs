@@ -215,6 +215,18 @@ namespace QuareTix.Simulation.Tests
         }
 
         [Fact]
+        public void OffGridClusterTakesItsOwnDeepDischargeThresholdBesideTheSecondLevelOne()
+        {
+            // Level 2 (standby) at 50 %, level 3 (cut-off) at 20 %: each is a parameter of its own.
+            PlantDto plant = new PlantDto();
+            plant.ComponentInterfaces.Add(new ComponentDto("Cluster", "ClusterV2", Electrical)
+                .With("ClusterV2.LAStufe2.SOC", "0.5").With("ClusterV2.LAStufe3.SOC", "0.2"));
+            SimulationFrameworkManager manager = new SimulationFrameworkManager();
+
+            manager.LoadSystem(plant, OneYearHourly());
+        }
+
+        [Fact]
         public void RunStoppedByTheUserKeepsEveryHourLoggedUpToTheStop()
         {
             // Two days, hourly: the stop comes with the progress of hour 29 (604 per mille),
