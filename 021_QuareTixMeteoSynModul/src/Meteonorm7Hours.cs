@@ -99,7 +99,7 @@ namespace QuareTix.MeteoSynModul
 
         public void SetMn7Hours(mnd_70.mnd_class1.f8763_4s data)
         {
-            _data = data;
+            _data = hours = data;
         }
     }
 

@@ -191,5 +191,23 @@ namespace MeteoSynModul.Tests
             Assert.Equal(2012, location.GEnd);
             Assert.Equal(52 + 22 / 60.0, location.Lat, 6);
         }
+
+        [Fact]
+        public void Meteonorm7HoursGiveBackTheHourlyValuesAndSummaryTheyWereSetWith()
+        {
+            var data = new mnd_70.mnd_class1.f8763_4s { fd = new float[4, 8763] };
+            data.fd[0, 10] = 2.5f;
+            data.fd[1, 10] = 12;
+            data.fd[0, 8761] = 12;
+            data.fd[1, 8762] = 1;
+            var hours = new Meteonorm7Hours();
+
+            hours.SetMn7Hours(data);
+
+            Assert.Equal(3, hours.G(10));
+            Assert.Equal(12, hours.T(10));
+            Assert.Equal("Meteodaten nicht gefunden", hours.ErrorMessage);
+            Assert.Equal(1, hours.TZone);
+        }
     }
 }
