@@ -78,7 +78,7 @@ namespace QuareTix.PV.Contracts {
         /// <summary>
         /// GUID in string
         /// </summary>
-		public const string Diesel = "fafceb7c-151a-45cb-a9c1-ea95565b0c42";
+		public const string Diesel = "e83ee9fc-43f4-476c-938d-0a3f98c23ae4";
 
         /// <summary>
         /// GUID in string
@@ -88,7 +88,7 @@ namespace QuareTix.PV.Contracts {
         /// <summary>
         /// GUID in string
         /// </summary>
-		public const string DemandTariff = "fafceb7c-151a-45cb-a9c1-ea95565b0c42";
+		public const string DemandTariff = "134fe57a-98f4-424b-b6e8-1b9b56be9fc6";
 
         /// <summary>
         /// GUID in string
@@ -98,7 +98,7 @@ namespace QuareTix.PV.Contracts {
         /// <summary>
         /// GUID in string
         /// </summary>
-		public const string UtilityCompany = "9F5DD392-597F-4569-B9CB-A65FEA177167";
+		public const string UtilityCompany = "B0D4AFE2-060D-400D-B4BA-FFC06BBA811C";
 		#endregion
 		
         /// <summary>
