@@ -279,7 +279,10 @@ public class DbListableItemPresenter_< T > where T : class, IDbItem {
       foreach ( IDbItem item in currentFilteredItemList ) {
         DataRow row = viewModel.ItemsTable.NewRow ( );
         foreach ( ProductFieldInfo fieldInfo in fieldInfos ) {
-          row[fieldInfo.FieldName] = typeof(T).GetProperty ( fieldInfo.FieldName ).GetValue ( item, null ) ?? DBNull.Value;
+          object value = typeof(T).GetProperty ( fieldInfo.FieldName ).GetValue ( item, null );
+          // Float values are shown multiplied by the field factor, as the column caption's unit says.
+          if ( fieldInfo.FieldType == typeof(float) ) value = Convert.ToSingle ( value ) * fieldInfo.FieldFaktor;
+          row[fieldInfo.FieldName] = value ?? DBNull.Value;
         }
         viewModel.ItemsTable.Rows.Add ( row );
       }
