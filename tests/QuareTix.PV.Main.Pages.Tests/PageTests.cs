@@ -77,6 +77,31 @@ namespace QuareTix.PV.Main.Pages.Tests
             Assert.Equal("Potsdam", view.ViewModel.Locations[view.ViewModel.SelectedLoactionId]);
         }
 
+        /// <summary>A climate file of a country MeteoSyn doesn't list (USA) leaves the fast selection as it is.</summary>
+        [Fact]
+        public void FastSelectionKeepsItsLocationForAClimateFileOfAnUnlistedCountry()
+        {
+            ProgramEnvironment.Model();
+            string folder = Path.Combine(Path.GetTempPath(), "PagesTests", Guid.NewGuid().ToString("N"));
+            string aachen = ClimateFile(folder, "Aachen", 50.8);
+            new global::QuareTix.MeteoSynApi.MeteoSynApi().ImportWbv(aachen);
+            string boulder = Path.Combine(folder, "Boulder.wbv");
+            new WBVFileWriter().Write(boulder, new WbvHeader { Name = "Boulder", Country = "USA", Lat = 40.0, Lon = 105.3, TZone = 7, Alt = 1655, Gm = 1600000, Tm = 11,
+                ZeitraumVon = new DateTime(1991, 1, 1), ZeitraumBis = new DateTime(2010, 12, 31), DSource = "NREL" }, new WbvContent());
+            global::QuareTix.MeteoSyn.Location notified = null;
+            var view = new FastSelectionView();
+            var presenter = new MeteoFastSelectionPresenter(view, () => Guid.Empty, location => notified = location, aachen);
+            presenter.Initialize();
+            view.ViewModel.OnRefreshView = new DelegateCommand(() => { });
+
+            presenter.SelectLocation(boulder);
+
+            Assert.Equal("Aachen", view.ViewModel.Locations[view.ViewModel.SelectedLoactionId]);
+            notified = null;
+            new MeteoFastSelectionPresenter(new FastSelectionView(), () => Guid.Empty, location => notified = location, boulder).Initialize();
+            Assert.Null(notified);
+        }
+
         /// <summary>
         /// The page as the workflow loads it, on a model whose climate file MeteoSyn knows: the project types are
         /// listed by name, and the fast selection shows the climate's location (and hands it to the model, whose

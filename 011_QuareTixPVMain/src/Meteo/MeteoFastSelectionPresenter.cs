@@ -49,7 +49,7 @@ namespace QuareTix.PV.Main.Meteo
 
         /// <summary>
         /// A null name leaves the current selection as it is; any other name is stored even when
-        /// the file does not exist, in which case nothing is reselected.
+        /// the file does not exist or its country is not listed, in which case nothing is reselected.
         /// </summary>
         public void SelectLocation(string meteoFileName)
         {
@@ -89,8 +89,9 @@ namespace QuareTix.PV.Main.Meteo
                 var locationName = wbvFile.Header.Name;
                 var selectedCountryWMO3 = wbvFile.Header.Country;
                 var selectedId = m_Countries.FirstOrDefault(x => x.Value.wmo3.Equals(selectedCountryWMO3)).Value;
-                // This assumes some country has a matching WMO3 code; otherwise FirstOrDefault
-                // yields null and reading ID throws.
+                // A file whose country is not listed leaves the selection as it is.
+                if (selectedId == null)
+                    return;
                 m_ControlModel.SelectedCountryId = selectedId.ID;
                 // Loads the country's locations before the name lookup below, because that lookup
                 // searches m_Locations.
