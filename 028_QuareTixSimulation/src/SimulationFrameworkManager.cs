@@ -399,7 +399,7 @@ namespace QuareTix.Simulation
             {
                 smartMethodUsed = true;
                 //lets find a column with appropriate Title
-                int indexOfColumnToReturn = 0;
+                int indexOfColumnToReturn = -1;
                 for (int i = 0; i < results.Count; i++)
                 {
                     if (results[i][0].Equals(componentName + "_" + resultName))
@@ -407,6 +407,13 @@ namespace QuareTix.Simulation
                         indexOfColumnToReturn = i;
                         break;
                     }
+                }
+                // With no matching title, no values and no unit are returned.
+                if (indexOfColumnToReturn == -1)
+                {
+                    values = new T[0];
+                    unitName = "";
+                    return smartMethodUsed;
                 }
                 unitName = results[indexOfColumnToReturn][1];
                 List<T> valuesTemp = new List<T>();
@@ -468,8 +475,6 @@ namespace QuareTix.Simulation
                     string[] split = line.Split(separator);
                     if (columnToReturn == -1)
                     {
-                        // With no matching title, column 0 is used.
-                        columnToReturn = 0;
                         //lets find a column with appropriate componentname and searchname
                         for (int i = 0; i < split.Length; i++)
                         {
@@ -478,6 +483,11 @@ namespace QuareTix.Simulation
                                 columnToReturn = i;
                                 break;
                             }
+                        }
+                        // With no matching title, no values and no unit are returned.
+                        if (columnToReturn == -1)
+                        {
+                            return columnValues;
                         }
                     }
                     else if (!unitLineRead)

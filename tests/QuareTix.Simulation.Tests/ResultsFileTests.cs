@@ -34,6 +34,23 @@ namespace QuareTix.Simulation.Tests
         }
 
         [Fact]
+        public void MissingResultGivesNoValuesInsteadOfTheTimeColumn()
+        {
+            string unit;
+            List<double> fromFile = SimulationFrameworkManager.GetResultsColumnOfFile<double>(resultFile, "Bedarf", "leistung", out unit);
+            SimulationFrameworkManager manager = new SimulationFrameworkManager();
+            manager.FilePath = resultFile;
+            double[] cached;
+            string cachedUnit;
+            manager.ReturnResult("Bedarf", "leistung", out cached, out cachedUnit);
+
+            Assert.Empty(fromFile);
+            Assert.Equal("", unit);
+            Assert.Empty(cached);
+            Assert.Equal("", cachedUnit);
+        }
+
+        [Fact]
         public void ResultsFileStillOpenForWritingIsRead()
         {
             SimulationFrameworkManager manager = new SimulationFrameworkManager();
