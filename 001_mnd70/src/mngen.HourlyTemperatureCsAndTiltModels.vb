@@ -488,7 +488,8 @@ Partial Module mngen
     End Function
     'Letztes Update 20.06.2013
     Public Function differbs_min(ByVal GHx As Single, ByVal INull As Single) As Single ' 20.06.2013
-        ' Below clearness 0.2 the diffuse part is 0, so the share jumps to about 0.99*GHx at 0.2.
+        ' Up to clearness 0.2 the Erbs low-clearness branch 1 - 0.09*RI applies: about 0.98*GHx at 0.2,
+        ' where the polynomial gives about 0.99*GHx.
         ' Above 0.9 the polynomial is held at its 0.9 value, about 0.365*GHx.
         Dim rapid, RI2, RI1 As Single
 
@@ -500,7 +501,7 @@ Partial Module mngen
         If RI2 <= 0 Then
             rapid = 0
         ElseIf RI2 <= 0.2 Then
-            rapid = 0.0
+            rapid = GHx * (1.0 - 0.09 * RI2)
         ElseIf (RI2 > 0.2 And RI2 <= 0.9) Then
             rapid = GHx * (1.0369 - 0.8686 * RI2 + 6.6256 * (RI2 ^ 2) - 19.7542 * (RI2 ^ 3) + 13.9367 * (RI2 ^ 4))
             If rapid > GHx Then rapid = GHx

@@ -63,6 +63,14 @@ namespace mnd70.Tests
         }
 
         [Fact]
+        public void OvercastMinuteIsNearlyAllDiffuse()
+        {
+            // Clearness 0.1 and 0.15 of 1000 W/m2 extraterrestrial: Erbs 1 - 0.09 * clearness.
+            Assert.InRange(mngen.differbs_min(100f, 1000f), 98.9f, 99.2f);
+            Assert.InRange(mngen.differbs_min(150f, 1000f), 147.8f, 148.2f);
+        }
+
+        [Fact]
         public void SkartveitBeamIsContinuousWhereTheDiffuseBranchesJoin()
         {
             // Zenith 30 degrees, no neighbour readings; maxK = 0.95 * (0.83 - 0.56 * exp(-0.06 * 60)).
