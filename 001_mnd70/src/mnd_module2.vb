@@ -196,6 +196,9 @@ Module mnd_module2
             ' table.
             If SIndex > 100 Then ' database
                 If stypt <= 0 Then STyp = 3
+                ' read_wmonr picks the station's period bounds by these flags, so they are set first.
+                If period_GHX >= 0 And period_GHX <= 1 Then Period_AdaptionR = period_GHX Else Period_AdaptionR = 1
+                If period_TTX >= 0 And period_TTX <= 1 Then Period_Adaption = period_TTX Else Period_Adaption = 1
                 Call read_wmonr()
             Else
                 If STyp = 0 Then STyp = 5 ' nested 
@@ -565,6 +568,9 @@ Module mnd_module2
 
             If SIndex > 100 Then ' database
                 If stypt <= 0 Then STyp = 3
+                ' read_wmonr picks the station's period bounds by these flags, so they are set first.
+                If period_GHX >= 0 And period_GHX <= 1 Then Period_AdaptionR = period_GHX Else Period_AdaptionR = 1
+                If period_TTX >= 0 And period_TTX <= 1 Then Period_Adaption = period_TTX Else Period_Adaption = 1
                 Call read_wmonr()
             Else
                 If STyp = 0 Then STyp = 5 ' nested 
@@ -885,6 +891,9 @@ Module mnd_module2
 
             If SIndex > 100 Then ' database
                 If stypt <= 0 Then STyp = 3
+                ' read_wmonr picks the station's period bounds by these flags, so they are set first.
+                If period_GHX >= 0 And period_GHX <= 1 Then Period_AdaptionR = period_GHX Else Period_AdaptionR = 1
+                If period_TTX >= 0 And period_TTX <= 1 Then Period_Adaption = period_TTX Else Period_Adaption = 1
                 Call read_wmonr()
             Else
                 If STyp = 0 Then STyp = 5 ' nested 
@@ -1120,6 +1129,9 @@ Module mnd_module2
 
             If SIndex > 100 Then ' database
                 If stypt <= 0 Then STyp = 3
+                ' read_wmonr picks the station's period bounds by these flags, so they are set first.
+                If period_GHX >= 0 And period_GHX <= 1 Then Period_AdaptionR = period_GHX Else Period_AdaptionR = 1
+                If period_TTX >= 0 And period_TTX <= 1 Then Period_Adaption = period_TTX Else Period_Adaption = 1
                 Call read_wmonr()
             Else
                 If STyp = 0 Then STyp = 5 ' nested 
@@ -1456,6 +1468,9 @@ Module mnd_module2
 
             If SIndex > 100 Then ' database
                 If stypt <= 0 Then STyp = 3
+                ' read_wmonr picks the station's period bounds by these flags, so they are set first.
+                If period_GHX >= 0 And period_GHX <= 1 Then Period_AdaptionR = period_GHX Else Period_AdaptionR = 1
+                If period_TTX >= 0 And period_TTX <= 1 Then Period_Adaption = period_TTX Else Period_Adaption = 1
                 Call read_wmonr()
             Else
                 If STyp = 0 Then STyp = 5 ' nested 
@@ -1764,6 +1779,9 @@ Module mnd_module2
 
             If SIndex > 100 Then ' database
                 If stypt <= 0 Then STyp = 3
+                ' read_wmonr picks the station's period bounds by these flags, so they are set first.
+                If period_GHX >= 0 And period_GHX <= 1 Then Period_AdaptionR = period_GHX Else Period_AdaptionR = 1
+                If period_TTX >= 0 And period_TTX <= 1 Then Period_Adaption = period_TTX Else Period_Adaption = 1
                 Call read_wmonr()
             Else
                 If STyp = 0 Then STyp = 5 ' nested 
@@ -2001,6 +2019,9 @@ Module mnd_module2
 
             If SIndex > 100 Then ' database
                 If stypt <= 0 Then STyp = 3
+                ' read_wmonr picks the station's period bounds by these flags, so they are set first.
+                If period_GHX >= 0 And period_GHX <= 1 Then Period_AdaptionR = period_GHX Else Period_AdaptionR = 1
+                If period_TTX >= 0 And period_TTX <= 1 Then Period_Adaption = period_TTX Else Period_Adaption = 1
                 Call read_wmonr()
             Else
                 If STyp = 0 Then STyp = 5 ' nested 
@@ -2229,6 +2250,9 @@ Module mnd_module2
 
             If SIndex > 100 Then ' database
                 If stypt <= 0 Then STyp = 3
+                ' read_wmonr picks the station's period bounds by these flags, so they are set first.
+                If period_GHX >= 0 And period_GHX <= 1 Then Period_AdaptionR = period_GHX Else Period_AdaptionR = 1
+                If period_TTX >= 0 And period_TTX <= 1 Then Period_Adaption = period_TTX Else Period_Adaption = 1
                 Call read_wmonr()
             Else
                 If STyp = 0 Then STyp = 5 ' nested 
@@ -2766,8 +2790,7 @@ Module mnd_module2
                     ' conventions must not be mixed.
                     IZzoneProv = CSng(-dbRead.Item("izzonedb"))
                     ' Period_Adaption and Period_AdaptionR are read here. The get_meteo_* callers
-                    ' call read_wmonr before they assign those two flags, so the values used here
-                    ' are the ones left from the previous call.
+                    ' set both flags from their arguments before they call read_wmonr.
                     If Period_Adaption = 0 Then
                         beginnPT = CShort(dbRead.Item("tyearbeg"))
                         endPT = CShort(dbRead.Item("tyearend"))
