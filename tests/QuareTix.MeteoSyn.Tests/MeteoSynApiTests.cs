@@ -1,4 +1,5 @@
 using System;
+using System.Data.SqlServerCe;
 using System.IO;
 using System.Linq;
 using QuareTix.Common;
@@ -72,6 +73,22 @@ namespace QuareTix.MeteoSyn.Tests
 
             Assert.Equal("DEU", german[0]);
             Assert.Equal("AUT", english[0]);
+        }
+
+        [Fact]
+        public void BoundingsQueryReturnsTheStoredRadiationPeriods()
+        {
+            var connectionString = "Data Source=" + Path.Combine(dir, "MeteoSyn.sdf");
+            using (var connection = new SqlCeConnection(connectionString))
+            {
+                connection.Open();
+                new SqlCeCommand("INSERT INTO tblGstart VALUES (1991, 2010)", connection).ExecuteNonQuery();
+            }
+
+            var bounding = new BoundingsQuery(new PetaPoco.Database(connectionString, new SqlCeProviderFactory())).Execute().Single();
+
+            Assert.Equal(1991, bounding.Gmin);
+            Assert.Equal(2010, bounding.Gmax);
         }
 
         [Fact]
