@@ -298,9 +298,9 @@ namespace QuareTix.SimulationElectricalSystems
             }
 
             //Rückgabe
-            if(GenBetrieb.Value == Betriebsart.BETRIEB)
+            if(GenBetrieb.Value == Betriebsart.BETRIEB || GenBetrieb.Value == Betriebsart.STOP)
             {
-                return 0;  //Generator deckt die Last nicht mit ab
+                return 0;  //Generator deckt die Last nicht mit ab bzw. ist gestoppt
             }
             else return Math.Min(Igen.Value, Imax_AC.Value);
         }

@@ -2,8 +2,10 @@ using System;
 using System.Globalization;
 using System.IO;
 using System.Linq;
+using System.Reflection;
 using System.Threading;
 using System.Threading.Tasks;
+using QuareTix.SimulationElectricalSystems;
 using Xunit;
 
 namespace QuareTix.Simulation.Tests
@@ -42,6 +44,23 @@ namespace QuareTix.Simulation.Tests
             double[] demand = row.Skip(1).Select(v => Convert.ToDouble(v, CultureInfo.InvariantCulture)).ToArray();
             // Second hour: 1400 s of 1, 100 s of 2, 100 s of 3 and 2000 s of 4.
             Assert.Equal(9900.0 / 3600, demand[1], 6);
+        }
+
+        [Fact]
+        public void IslandGeneratorStoppedByPvSurplusRequestsNoCurrent()
+        {
+            Inselnetz net = new Inselnetz("Insel", new SimulationInfo(false, false));
+            net.Igen.SetValueFromString("30");
+            net.Imax_AC.SetValueFromString("50");
+            MethodInfo request = typeof(Inselnetz).GetMethod("Set_Generator_Ladestrom", BindingFlags.NonPublic | BindingFlags.Instance);
+
+            // Requested by the SOC: the generator charges with Igen.
+            net.GenBetrieb.Value = Betriebsart.BETRIEB;
+            Assert.Equal(30.0, (double)request.Invoke(net, new object[] { 0.0, true, 0.0, false }));
+            // Not requested, with 5 A of surplus: the mode becomes STOP and nothing is drawn.
+            net.GenBetrieb.Value = Betriebsart.BETRIEB;
+            Assert.Equal(0.0, (double)request.Invoke(net, new object[] { 5.0, false, 0.0, false }));
+            Assert.Equal(Betriebsart.STOP, net.GenBetrieb.Value);
         }
     }
 }
