@@ -42,7 +42,7 @@ namespace QuareTix.SimulationElectricalSystems
         /// </summary>
         private double[] m_Zeiten = new double[4];
         /// <summary>
-        /// Holds the result for the last module handled in the loop, not for any module. Phase 1
+        /// True when any reference module has irradiance after soiling in this step. Phase 1
         /// reads it again, so the value must survive between the two calls.
         /// </summary>
         private Boolean einstrahlungsegalzero = false;
@@ -140,10 +140,10 @@ namespace QuareTix.SimulationElectricalSystems
                     //INPUT VALUES
                     m_temperaturAtDach = InTumgebung.NewValue;   //umgebungstemperatur
 
-                    // Each module overwrites this flag, so it ends up reflecting only the last
-                    // module in m_LMods. An empty module list leaves it false, and every field
-                    // then reports zero.
-                    einstrahlungsegalzero = false;
+                    // The flag holds when any module has irradiance after soiling (the product
+                    // below is the value the loop leaves in Einstrahlung). An empty module list
+                    // leaves it false, and every field then reports zero.
+                    einstrahlungsegalzero = m_LMods.Any(a => a.Modul.G.NewValue * (1 - a.Modul.Verschmutzung(monat)) > 0);
                     foreach (IRefModul a in m_LMods)
                     {
                         if (a.Type == typeof(RefPVModulSandia).Name)
@@ -167,13 +167,13 @@ namespace QuareTix.SimulationElectricalSystems
                         // 800 with 5 % soiling leaves 760.
                         a.Modul.Einstrahlung *= (1 - a.Modul.Verschmutzung(monat));
                         a.Modul.DiffusEinstrahlung *= (1 - a.Modul.Verschmutzung(monat));
-                        einstrahlungsegalzero = a.Modul.Einstrahlung > 0;
 
 
                         if (einstrahlungsegalzero)
                         {
-                            // The module is simulated only when its soiled irradiance is positive.
-                            // Otherwise it keeps the state from its last simulated step.
+                            // Every module is simulated when any module has irradiance, a dark one
+                            // to its zero curve; otherwise each keeps the state from its last
+                            // simulated step.
                             Boolean modulZustand = PruefeModulZustand(a);
                             a.Simulate(modulZustand);
                         }

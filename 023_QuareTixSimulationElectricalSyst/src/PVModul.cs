@@ -130,7 +130,8 @@ namespace QuareTix.SimulationElectricalSystems
 
             var ZeilenLuecke1 = Berechne_Anzahl_abgeschatteter_Reihen(Abschattungsgrad2, Abschattungsgrad, Anzahl_der_Dioden_Reihen, ZellenKonfigQH_Reihenverschaltung);
 
-            var p = RefMod.Modul.DiffusEinstrahlung / RefMod.Modul.Einstrahlung;
+            // A reference module without irradiance (dark beside a lit one) has no diffuse share.
+            var p = RefMod.Modul.Einstrahlung > 0 ? RefMod.Modul.DiffusEinstrahlung / RefMod.Modul.Einstrahlung : 0;
             // The share p of the reference module's two values is weighted with the diffuse
             // shading, and the rest with the product of both shading degrees. For example, with p
             // = 0.2, diffuse 0.1 and degrees 0.5 and 0.4, the result is 0.2*0.9 + 0.8*0.8 = 0.82.

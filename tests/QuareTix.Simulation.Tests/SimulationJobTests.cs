@@ -5,6 +5,7 @@ using System.IO;
 using System.Linq;
 using System.Threading;
 using QuareTix.Simulation;
+using QuareTix.Simulation.ObjectInterface;
 using Xunit;
 
 namespace QuareTix.Simulation.Tests
@@ -115,15 +116,7 @@ namespace QuareTix.Simulation.Tests
                 .With("time", "0;8760").With("einstrahlung", "0.2;0.6").With("temperatur", "10;10").With("ZeitEinheit", "3600"));
             plant.ComponentInterfaces.Add(new ComponentDto("Diffus", "KonstanteVorgabe", General).With("()", "0"));
             ComponentDto generator = new ComponentDto("PVGen", "PVGenerator", Electrical);
-            generator.PartInterfaces.Add(new PartDto("Ref1", "RefPVModulPVSol")
-                .With("ID", "R1").With("Area", "1.63").With("Temperatur-Berechnungsmodell", "True")
-                .With("NoOfDiodes", "3").With("NrOfCells", "60").With("CellTypeID", "2")
-                .With("StringOrientation", "1")
-                .With("I0-STC", "8.8").With("U0-STC", "37.5").With("Impp-STC", "8.2").With("Umpp-STC", "30.5")
-                .With("dU_dT", "-0.12").With("dI_dT", "0.004").With("dEta_dT", "-0.0045")
-                .With("Spezifikationsabweichung", "0").With("Ver_Herstellerangaben (%)", "0").With("Ver_Dioden (%)", "0").With("Ver_Verschmutzung (%)", "0")
-                .With("G_TL", "200").With("I0_TL", "1.76").With("U0_TL", "35.6")
-                .With("Umpp_TL", "29.6").With("Impp_TL", "1.62").With("Montageart", "0"));
+            generator.PartInterfaces.Add(ReferenceModule("Ref1", "R1"));
             generator.PartInterfaces.Add(new PartDto("Feld1", "PVFeld").With("ID", "F1").With("Rstrang", "0").With("R_kabelDC", "0").With("Strings", "1").With("Leistungsoptimierer Info", ""));
             for (int i = 1; i <= 10; i++)
             {
@@ -144,6 +137,62 @@ namespace QuareTix.Simulation.Tests
             plant.ConnectionInterfaces.Add(new ConnectionDto("Tracker", "MPPTracker_OutPPoptimizerAbregelung", "PVGen", "Feld1.InPPoptimizerAbregelung"));
             plant.ConnectionInterfaces.Add(new ConnectionDto("Tracker", "OutPDCTest", "Rueckfuehrung", "WertIn"));
             plant.ConnectionInterfaces.Add(new ConnectionDto("Rueckfuehrung", "WertOut", "Tracker", "InPDCmaxACAbregelung"));
+            return plant;
+        }
+
+        private static PartDto ReferenceModule(string name, string id)
+        {
+            return new PartDto(name, "RefPVModulPVSol")
+                .With("ID", id).With("Area", "1.63").With("Temperatur-Berechnungsmodell", "True")
+                .With("NoOfDiodes", "3").With("NrOfCells", "60").With("CellTypeID", "2")
+                .With("StringOrientation", "1")
+                .With("I0-STC", "8.8").With("U0-STC", "37.5").With("Impp-STC", "8.2").With("Umpp-STC", "30.5")
+                .With("dU_dT", "-0.12").With("dI_dT", "0.004").With("dEta_dT", "-0.0045")
+                .With("Spezifikationsabweichung", "0").With("Ver_Herstellerangaben (%)", "0").With("Ver_Dioden (%)", "0").With("Ver_Verschmutzung (%)", "0")
+                .With("G_TL", "200").With("I0_TL", "1.76").With("U0_TL", "35.6")
+                .With("Umpp_TL", "29.6").With("Impp_TL", "1.62").With("Montageart", "0");
+        }
+
+        /// <summary>
+        /// The plant above with a second reference module Ref2 (same data) fed from secondG, added
+        /// last: with a second field, five modules of its own behind a second tracker; without,
+        /// modules M6 to M10 of the one string become Ref2 modules.
+        /// </summary>
+        private static PlantDto TwoReferenceModules(string secondG, bool secondField, string optimizer = "")
+        {
+            PlantDto plant = PvPlant();
+            ComponentDto generator = (ComponentDto)plant.ComponentInterfaces.Single(c => c.Name == "PVGen");
+            ((ParameterDto)generator.PartInterfaces.Single(p => p.Name == "Feld1").ParameterInterfaces.Single(p => p.Name == "Leistungsoptimierer Info")).ValueString = optimizer;
+            generator.PartInterfaces.Add(ReferenceModule("Ref2", "R2"));
+            // An output feeding several inputs is one connection listing them all.
+            IConnection radiation = plant.ConnectionInterfaces.Single(c => c.Components[0] == secondG && c.Ports[1] == "Ref1part_" + (secondG == "Meteo" ? "G" : "einstrahlungDiffusIn"));
+            radiation.Components.Add("PVGen");
+            radiation.Ports.Add("Ref2part_G");
+            IConnection diffuse = plant.ConnectionInterfaces.Single(c => c.Ports[1] == "Ref1part_einstrahlungDiffusIn");
+            diffuse.Components.Add("PVGen");
+            diffuse.Ports.Add("Ref2part_einstrahlungDiffusIn");
+            if (!secondField)
+            {
+                foreach (PartDto module in generator.PartInterfaces.OfType<PartDto>().Where(p => p.Name.StartsWith("M") && int.Parse(p.Name.Substring(1)) > 5))
+                    ((ParameterDto)module.ParameterInterfaces.Single(p => p.Name == "Pv-Modul")).ValueString = "R2";
+                return plant;
+            }
+            generator.PartInterfaces.Add(new PartDto("Feld2", "PVFeld").With("ID", "F2").With("Rstrang", "0").With("R_kabelDC", "0").With("Strings", "1").With("Leistungsoptimierer Info", ""));
+            for (int i = 11; i <= 15; i++)
+            {
+                generator.PartInterfaces.Add(new PartDto("M" + i, "PVModul").With("Pv-Modul", "R2").With("PV-Feld", "F2").With("Strang", "1")
+                    .With("ZeitReihe", "0").With("AbschattungsgradHorizontal", "0").With("AbschattungsgradVertikal", "0").With("Abschattung diffus (%)", "0"));
+            }
+            plant.ComponentInterfaces.Add(new ComponentDto("Tracker2", "MPPTracker", Electrical)
+                .With("WRcheck", "0").With("Uwr_min", "0").With("Uwr_max", "1000").With("P_DC_nenn", "1").With("P_DCmax", "100000").With("I_DCmax", "1000")
+                .With("Wirkungsgrad EtaMpp 20%", "1").With("Wirkungsgrad EtaMpp 100%", "1"));
+            plant.ComponentInterfaces.Add(new ComponentDto("Rueckfuehrung2", "AusgangGleichEingang", General));
+            plant.ConnectionInterfaces.Add(new ConnectionDto("PVGen", "Feld2.OutKennlinie", "Tracker2", "MPPTracker_InKennlinie"));
+            plant.ConnectionInterfaces.Add(new ConnectionDto("PVGen", "Feld2.PMAX_PV_STC", "Tracker2", "InSTCPower"));
+            plant.ConnectionInterfaces.Add(new ConnectionDto("Tracker2", "MPPTracker_OutIFeld", "PVGen", "Feld2part_InIFeldTracker"));
+            plant.ConnectionInterfaces.Add(new ConnectionDto("Tracker2", "MPPTracker_OutPPoptimizerAbregelung", "PVGen", "Feld2.InPPoptimizerAbregelung"));
+            plant.ConnectionInterfaces.Add(new ConnectionDto("Tracker2", "OutPDCTest", "Rueckfuehrung2", "WertIn"));
+            plant.ConnectionInterfaces.Add(new ConnectionDto("Rueckfuehrung2", "WertOut", "Tracker2", "InPDCmaxACAbregelung"));
             return plant;
         }
 
@@ -171,6 +220,26 @@ namespace QuareTix.Simulation.Tests
             // A year at 400 W/m² on average is 3504 kWh/m²; the field yields close to 2.5 kWp times that.
             double kWh = generator.Sum() / 3.6e6;
             Assert.InRange(kWh, 0.9 * 2.5 * 3504, 2.5 * 3504);
+        }
+
+        [Fact]
+        public void FieldsReportTheirEnergyWhenTheLastReferenceModuleIsDark()
+        {
+            // Ref2, the last reference module, gets no irradiance at all; field 1 still yields
+            // its ten modules' power, and field 2 nothing, with a finite shading ratio.
+            SimulationFrameworkManager manager = new SimulationFrameworkManager();
+            manager.LoadSystem(TwoReferenceModules("Diffus", true), new SimulationInfosDto { startTime = 0, stopTime = 86400, logInterval = 3600, minimalTimeStep = 60 });
+            manager.SetLogging("PVGen", "E");
+            manager.SetLogging("PVGen", "Feld2.E_PV");
+            manager.SetLogging("PVGen", "Feld2.E_ideal_unverschattet");
+            manager.FilePath = resultFile;
+
+            manager.StartSimulation();
+
+            List<object[]> results = manager.ReturnResults();
+            Assert.InRange(Column(results, "PVGen_E")[0] / 3600, 450, 520);
+            Assert.Equal(0, Column(results, "PVGen_Feld2.E_PV").Sum());
+            Assert.False(double.IsNaN(Column(results, "PVGen_Feld2.E_ideal_unverschattet").Sum()));
         }
 
         [Fact]
