@@ -1,5 +1,6 @@
 using System;
 using System.Collections.Generic;
+using System.Globalization;
 using System.Linq;
 using QuareTix.Simulation;
 using QuareTix.Simulation.MathHelpers;
@@ -130,12 +131,13 @@ namespace QuareTix.SimulationElectricalSystems
 
             if (hasLeistungsoptimierer)
             {
-                // The expected form is "<power>_W,<current>_A". Fewer than two fields throw.
-                // Double.Parse uses the current culture.
-                String[] powerOptiData = LeistungsOptimiererInfo.Value.Split(Convert.ToChar(","));
+                // The plant builder writes "<Imax>;<U>;" (the tracker's maximum current and the
+                // voltage, invariant culture); the comma and the "_W"/"_A" suffixes are read as
+                // well. Fewer than two fields throw.
+                String[] powerOptiData = LeistungsOptimiererInfo.Value.Split(Convert.ToChar(","), Convert.ToChar(";"));
 
-                LeistungsOptiMaxPowerPerString = Double.Parse(powerOptiData[0].Replace("_W", ""));
-                LeistungsOptiMaxCurrentPerString = Double.Parse(powerOptiData[1].Replace("_A", ""));
+                LeistungsOptiMaxPowerPerString = Double.Parse(powerOptiData[0].Replace("_W", ""), CultureInfo.InvariantCulture);
+                LeistungsOptiMaxCurrentPerString = Double.Parse(powerOptiData[1].Replace("_A", ""), CultureInfo.InvariantCulture);
             }
         }
 

@@ -243,6 +243,27 @@ namespace QuareTix.Simulation.Tests
         }
 
         [Fact]
+        public void FieldOfTwoModuleTypesBehindPowerOptimizersYieldsItsPower()
+        {
+            // The optimizer data as the plant builder writes it: the tracker's maximum current
+            // and the voltage, invariant and separated by semicolons, read on a German system.
+            SimulationFrameworkManager manager = new SimulationFrameworkManager();
+            manager.LoadSystem(TwoReferenceModules("Meteo", false, "20;400.5;"), new SimulationInfosDto { startTime = 0, stopTime = 86400, logInterval = 3600, minimalTimeStep = 60 });
+            manager.SetLogging("PVGen", "E");
+            manager.SetLogging("PVGen", "Feld1.UOC");
+            manager.FilePath = resultFile;
+
+            Thread.CurrentThread.CurrentCulture = new CultureInfo("de-DE");
+            try { manager.StartSimulation(); }
+            finally { Thread.CurrentThread.CurrentCulture = CultureInfo.InvariantCulture; }
+
+            List<object[]> results = manager.ReturnResults();
+            Assert.InRange(Column(results, "PVGen_E")[0] / 3600, 450, 520);
+            // The optimizers hold the string at the given voltage at most.
+            Assert.Equal(400.5, Column(results, "PVGen_Feld1.UOC")[0], 6);
+        }
+
+        [Fact]
         public void ShadingRowsStartingAfterTheRunStartAreReadAcrossTheYearEnd()
         {
             // Before the first row (3600 s) the last row of the year is in force: no shading.
