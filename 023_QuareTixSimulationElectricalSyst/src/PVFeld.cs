@@ -412,9 +412,10 @@ namespace QuareTix.SimulationElectricalSystems
                             yValue += temp_tempPVModul.UvonIKennlinie.GetY(xValue);
                         }
                         double correctionFactor = 1;
-                        // With optimizers, points whose summed value exceeds 1.2 times the current
-                        // limit are dropped. Example: a 10 A limit drops points above 12 A.
-                        // correctionFactor stays 1 here.
+                        // With optimizers, points whose summed string voltage exceeds 1.2 times
+                        // the optimizer voltage are dropped (LeistungsOptiMaxCurrentPerString holds
+                        // the second value of the optimizer data, the voltage U). Example: 400 V
+                        // drops points above 480 V. correctionFactor stays 1 here.
                         if (hasLeistungsoptimierer && yValue > 1.2 * LeistungsOptiMaxCurrentPerString)
                         {
                             continue;
