@@ -418,7 +418,11 @@ namespace QuareTix.PV.Main.GUI
         private void BindData()
         {
             verbrauchModel = ModelClass.Instance.VerbrauchData;
+            // The binding sets the stored flag into the box; its handler, which rebuilds the tree and
+            // selects a node, must not run before the detail-control cache below exists.
+            checkBoxLastabwurf.CheckedChanged -= new System.EventHandler(this.checkBoxLastabwurf_CheckedChanged);
             SetOrResetDataBinding(checkBoxLastabwurf, new System.Windows.Forms.Binding(HiddenStrings.HiddenStringTable.Get(279566), verbrauchModel.Lastabwurf, HiddenStrings.HiddenStringTable.Get(279584)));
+            checkBoxLastabwurf.CheckedChanged += new System.EventHandler(this.checkBoxLastabwurf_CheckedChanged);
             SetOrResetDataBinding(numericLeistungEingabe, new System.Windows.Forms.Binding(HiddenStrings.HiddenStringTable.Get(279598), verbrauchModel.LeistungEingabe, HiddenStrings.HiddenStringTable.Get(279612)));
             // Both buttons are set explicitly from the model. Setting radioButtonEingeben raises
             // its CheckedChanged handler, which enables or disables the numeric editor to match.
