@@ -640,6 +640,52 @@ namespace QuareTix.PV.Main.Pages.Tests
         }
     }
 
+    /// <summary>Results page, built once by the workflow and loaded on each visit, on the results of a simulated plant.</summary>
+    [Collection("program")]
+    public class ResultsPageTests
+    {
+        [Fact]
+        public void ResultsWithoutFinancialAnalysisHideTheSystemBox()
+        {
+            OnResultsPage((m, page) =>
+            {
+                m.SystemData.WithFinancialAnalysis = false;
+                page.LoadPage();
+
+                Assert.False(page.Controls.Find("ultraGroupBox2", true).Single().Visible);
+            });
+        }
+
+        /// <summary>Runs the job on a shown results page, with the results of one module area and one inverter; the model's results and financial analysis are put back afterwards.</summary>
+        private static void OnResultsPage(Action<ModelClass, QuareTix.PV.Main.GUI.ucResults> job)
+        {
+            ModelClass m = ProgramEnvironment.ModelWithWiredModuleArea();
+            bool financial = m.SystemData.WithFinancialAnalysis;
+            var results = m.Result.SimulationResults;
+            m.Result.SimulationResults = new QuareTix.PV.Main.Simulation.SimulationResults { ModelString = "Model" };
+            m.Result.SimulationResults.EnergiebilanzResultsPVFields.Add(new QuareTix.PV.Main.Simulation.EnergiebilanzResultsPVFeld());
+            m.Result.SimulationResults.EnergiebilanzResultsVerschaltungen.Add(new QuareTix.PV.Main.Simulation.EnergiebilanzResultsVerschaltung());
+            m.Result.SimulationResults.EnergiebilanzResultsWrs.Add(new QuareTix.PV.Main.Simulation.EnergiebilanzResultsWr());
+            m.Result.SimulationResults.ResultsPVModule.Add(new QuareTix.PV.Main.Simulation.PVModuleResult());
+            m.Result.SimulationResults.InverterResults.Add(new QuareTix.PV.Main.Simulation.InverterResult());
+            try
+            {
+                using (var form = new Form { ClientSize = new System.Drawing.Size(1000, 700) })
+                {
+                    var page = new QuareTix.PV.Main.GUI.ucResults("Results") { Dock = DockStyle.Fill };
+                    form.Controls.Add(page);
+                    form.Show();
+                    job(m, page);
+                }
+            }
+            finally
+            {
+                m.SystemData.WithFinancialAnalysis = financial;
+                m.Result.SimulationResults = results;
+            }
+        }
+    }
+
     /// <summary>
     /// Battery system page: its fast selection (stored procedure Parameter_fastDS2_PvBatterySystem) preselects the
     /// shipped database's default system; choosing it hands the system's values and battery to the model.

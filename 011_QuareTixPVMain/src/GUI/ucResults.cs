@@ -436,8 +436,8 @@ namespace QuareTix.PV.Main.GUI
             // boxes move up into row 0.
             this.ultraGroupBox2.Visible = false;
             this.tableLayoutPanelGroups.SetColumn(this.ultraGroupBox3, 0);
-            this.tableLayoutPanelGroups.SetColumn(this.ultraGroupBox4, 1);
             this.tableLayoutPanelGroups.SetColumnSpan(this.ultraGroupBox4, 1);
+            this.tableLayoutPanelGroups.SetColumn(this.ultraGroupBox4, 1);
             this.tableLayoutPanelGroups.SetRow(this.ultraGroupBox4, 0);
             this.tableLayoutPanelGroups.RowCount = 2;
 
