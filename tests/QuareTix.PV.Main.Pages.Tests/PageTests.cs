@@ -656,6 +656,30 @@ namespace QuareTix.PV.Main.Pages.Tests
             });
         }
 
+        /// <summary>Results shown without financial analysis, then again with it: the system box and the designer's places come back.</summary>
+        [Fact]
+        public void ResultsWithFinancialAnalysisAfterOnesWithoutShowTheSystemBox()
+        {
+            OnResultsPage((m, page) =>
+            {
+                m.SystemData.WithFinancialAnalysis = false;
+                page.LoadPage();
+
+                m.SystemData.WithFinancialAnalysis = true;
+                page.LoadPage();
+
+                var groups = (TableLayoutPanel)page.Controls.Find("tableLayoutPanelGroups", true).Single();
+                var environment = (TableLayoutPanel)page.Controls.Find("tableLayoutPanelEnvironment", true).Single();
+                Assert.True(page.Controls.Find("ultraGroupBox2", true).Single().Visible);
+                Assert.Equal(new[] { new TableLayoutPanelCellPosition(1, 0), new TableLayoutPanelCellPosition(0, 1) },
+                    new[] { "ultraGroupBox3", "ultraGroupBox4" }.Select(name => groups.GetCellPosition(groups.Controls[name])));
+                Assert.Equal(2, groups.GetColumnSpan(groups.Controls["ultraGroupBox4"]));
+                Assert.Equal(new[] { new TableLayoutPanelCellPosition(3, 0), new TableLayoutPanelCellPosition(4, 0) },
+                    new[] { "lblCF", "lblSPA" }.Select(name => environment.GetCellPosition(environment.Controls[name])));
+                Assert.Equal(new[] { 5, 1 }, new[] { environment.ColumnCount, environment.RowCount });
+            });
+        }
+
         /// <summary>Runs the job on a shown results page, with the results of one module area and one inverter; the model's results and financial analysis are put back afterwards.</summary>
         private static void OnResultsPage(Action<ModelClass, QuareTix.PV.Main.GUI.ucResults> job)
         {

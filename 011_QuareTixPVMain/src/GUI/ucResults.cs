@@ -199,6 +199,19 @@ namespace QuareTix.PV.Main.GUI
                     // ShowResults has just filled.
                     hideFinances();
                 }
+                else
+                {
+                    // The page is built once, so an earlier load without financial analysis may have
+                    // run hideFinances: the designer's layout is put back.
+                    this.ultraGroupBox2.Visible = true;
+                    this.tableLayoutPanelGroups.SetCellPosition(this.ultraGroupBox3, new TableLayoutPanelCellPosition(1, 0));
+                    this.tableLayoutPanelGroups.SetCellPosition(this.ultraGroupBox4, new TableLayoutPanelCellPosition(0, 1));
+                    this.tableLayoutPanelGroups.SetColumnSpan(this.ultraGroupBox4, 2);
+                    this.tableLayoutPanelEnvironment.SetCellPosition(lblCF, new TableLayoutPanelCellPosition(3, 0));
+                    this.tableLayoutPanelEnvironment.SetCellPosition(lblSPA, new TableLayoutPanelCellPosition(4, 0));
+                    this.tableLayoutPanelEnvironment.ColumnCount = 5;
+                    this.tableLayoutPanelEnvironment.RowCount = 1;
+                }
             }
 
             // Runs last, since it reads the _resultsList that was set just above.
