@@ -638,6 +638,37 @@ namespace QuareTix.PV.Main.Pages.Tests
                 Assert.Equal(108.5, editor.MaxValue);
             }
         }
+
+        /// <summary>The unit selection opened and closed without a choice keeps the generator current the user entered.</summary>
+        [Fact]
+        public void SelectionClosedWithoutAChoiceKeepsTheEnteredCurrent()
+        {
+            ModelClass m = ProgramEnvironment.ModelWithWiredModuleArea();
+            m.ZusatzgeneratorData.Parameter = new GeneratorDb2Calc { Name = "Test generator", AC_RatedPower = 5, AC_RatedVoltage = 230, NumberOfPhases = 1 };
+            var page = new QuareTix.PV.Main.GUI.ucZusatzgenerator("Generator") { Dock = DockStyle.Fill };
+            using (var form = new Form { ClientSize = new System.Drawing.Size(1000, 700) })
+            using (var timer = new Timer { Interval = 300 })
+            {
+                form.Controls.Add(page);
+                form.Show();
+                Record.Exception(() => page.LoadPage());
+                var editor = page.Controls.Find("neSollstromGeneratorAuswahl", true).Cast<Infragistics.Win.UltraWinEditors.UltraNumericEditor>().Single();
+                editor.Value = 30.0;
+                timer.Tick += (sender, e) =>
+                {
+                    var selection = Application.OpenForms.OfType<QuareTix.PV.Main.GUI.FormProduct>().SingleOrDefault();
+                    if (selection == null) return;
+                    timer.Stop();
+                    selection.Close();
+                };
+                timer.Start();
+
+                ((Button)page.Controls.Find("buttonGeneratorAuswahlWechseln", true).Single()).PerformClick();
+
+                Assert.Equal(30.0, m.ZusatzgeneratorData.Generatorstrom.Value);
+                Assert.Equal(30.0, editor.Value);
+            }
+        }
     }
 
     /// <summary>Results page, built once by the workflow and loaded on each visit, on the results of a simulated plant.</summary>

@@ -206,14 +206,13 @@ namespace QuareTix.PV.Main.GUI
             bool changes = false;
             var dbViewLoader = new PVDBViewLoader();
             var genList = dbViewLoader.LoadGeneratorView(false, test, ref changes, controller.GetFilter(true));
-            // The unit is replaced only when the selection view reports a change; closing without
-            // a change keeps the current unit.
+            // The unit is replaced, and the current reset to its continuous current, only when the
+            // selection view reports a change; closing without a change keeps the unit and current.
             if (changes)
+            {
                 model.Parameter = genList.FirstOrDefault();
-
-            // Runs on every close of the selection view, changed or not, so the current is reset
-            // to the unit's continuous current either way.
-            OnGeneratorAuswahlButton_Click();
+                OnGeneratorAuswahlButton_Click();
+            }
             ZeichneGeneratorleistungsbild();
             ErrorController.Instance.CollectErrorsAndSend();
             SetzeMeldungen();
