@@ -1,6 +1,8 @@
 using System;
+using System.Collections.Generic;
 using System.IO;
 using System.Xml.Linq;
+using QuareTix.PV.Contracts;
 using QuareTix.PV.Main.ProgramConfiguration;
 using QuareTix.PV.Main.Updater;
 using Xunit;
@@ -84,6 +86,42 @@ namespace QuareTix.PV.Main.Tests
         {
             _server.Dispose();
             try { Directory.Delete(_dir, true); } catch (IOException) { }
+        }
+    }
+
+    /// <summary>Import of the configuration folder's database (UpdatePresenter.UpdateDBFromConfigDir).</summary>
+    public class ConfigDatabaseImportTests
+    {
+        private sealed class MissingDatabase : IAlsavexDataBase
+        {
+            public DateTime GetLastUpdateDate() { return DateTime.MinValue; }
+
+            public bool Import(string fileName, bool includeUserDS, AlsavexUpdateEventHandler handler, IDBVersionChecker checker)
+            {
+                throw new FileNotFoundException("Database not found.", fileName);
+            }
+        }
+
+        private sealed class Progress : IDBUpdateProgress
+        {
+            public bool IsDialogVisible { get; set; }
+            public bool Terminated;
+            public void AddUpdateInfos(List<string> list) { }
+            public void UpdateTerminated() { Terminated = true; }
+            public void _ShowDialog() { IsDialogVisible = true; }
+        }
+
+        [Fact]
+        public void FailedImportEndsTheProgressAndReportsItsError()
+        {
+            var messages = new List<string>();
+            var progress = new Progress();
+            var presenter = new UpdatePresenter((s, e) => messages.AddRange(e.Messages), new MissingDatabase(), null, false) { iDBUpdateProgress = progress };
+
+            presenter.UpdateDBFromConfigDir("missing.sdf");
+
+            Assert.True(progress.Terminated);
+            Assert.Equal(new[] { "Database not found." }, messages);
         }
     }
 }

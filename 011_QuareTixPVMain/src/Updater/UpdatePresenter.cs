@@ -71,11 +71,16 @@ namespace QuareTix.PV.Main.Updater
             List<string> updateResults = new List<string>();
             try
             {
-                // Import failures are swallowed, so UpdateTerminated is still called and the
-                // progress dialog can close.
                 _ALSAVEXDataBase.Import(configDatabaseName, false, UpdateProgressEvent, null);
             }
-            catch (Exception){}
+            catch (Exception ex)
+            {
+                // A failed import still ends the progress dialog, so that it can close, and its
+                // message is then reported through the event handler.
+                _IDBUpdateProgress.UpdateTerminated();
+                _ALSAVEX_EventHandler(this, new AlsavexEventArgs(new List<string>(new string[] { ex.Message })));
+                return;
+            }
             _IDBUpdateProgress.UpdateTerminated();
         }
 
