@@ -573,6 +573,23 @@ namespace QuareTix.PV.Main.Pages.Tests
 
             Assert.Throws<InvalidDataException>(() => xml.XmlToConsumption2Calc());
         }
+
+        [Fact]
+        public void QuarterHourProfileAddedToAnEmptyListKeepsItsMonths()
+        {
+            // January's 2976 quarter hours at 1000 W, the rest of the year 0.
+            var quarterHours = new Verbrauchsliste(true, 35040) { IsLeapYear = true };
+            for (int i = 0; i < 2976; i++)
+            {
+                quarterHours[i] = 1000;
+            }
+
+            Verbrauchsliste sum = new Verbrauchsliste(false) + quarterHours;
+
+            Assert.Equal(35040, sum.NoOfValues);
+            Assert.True(sum.IsLeapYear);
+            Assert.Equal(2976 * 1000.0, sum.Monate[0]);
+        }
     }
 
     /// <summary>3D page: the project data written for the 3D component, a session with its stand-in, and the page loaded without a 3D picture.</summary>

@@ -366,7 +366,9 @@ namespace QuareTix.PV.Main.Consumption
 
 		public Verbrauchsliste Copy()
 		{
-            var newVerbrauchsliste = new Verbrauchsliste(false);
+            // The copy keeps the value count and the leap-year flag, which the monthly sums and
+            // daily averages read.
+            var newVerbrauchsliste = new Verbrauchsliste(false, Count) { IsLeapYear = IsLeapYear };
             newVerbrauchsliste.AddRange(this);
             return newVerbrauchsliste;
 		}
