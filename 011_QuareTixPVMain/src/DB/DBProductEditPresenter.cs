@@ -87,8 +87,9 @@ namespace QuareTix.PV.Main.DB
             // Alle Einträge in das ViewModel
             IRepository<Company> repository = QuareTix.PV.IoC.IoCFactory.Resolve<IRepository<Company>>();
             // The list is ordered by name so the edit dialog shows companies alphabetically; this
-            // list also serves as the lookup for existing entities below.
-            List<Company> companies = QuareTix.PV.IoC.IoCFactory.Resolve<IRepository<Company>>().GetAll().OrderBy(a => a.Name).ToList();
+            // list also serves as the lookup for existing entities below, so it is read through
+            // the repository whose context commits the changes.
+            List<Company> companies = repository.GetAll().OrderBy(a => a.Name).ToList();
             foreach (var item in companies)
             {
                 viewModel.Items.Add(
@@ -105,6 +106,15 @@ namespace QuareTix.PV.Main.DB
             // shows the stored state afterwards.
             this.dbBasicDataViewModel.AvailableCompanies.Clear();
             this.iDBViewLoader.EditListsElements(viewModel);
+            // Companies no longer in the edited list were deleted in the dialog, which allows it
+            // only for those without products.
+            foreach (Company company in companies)
+            {
+                if (viewModel.Items.FirstOrDefault(c => c.Id.Equals(company.ID)) == null)
+                {
+                    repository.Remove(company);
+                }
+            }
             // Änderungen aus dem ViewModel in die Datenbank bringen.
             foreach (var item in viewModel.Items)
             {
