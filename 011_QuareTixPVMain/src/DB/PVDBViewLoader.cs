@@ -1316,6 +1316,15 @@ namespace QuareTix.PV.Main.DB
                         );
                 }
                 EditListsElements(viewModel);
+                // Companies no longer in the edited list were deleted in the dialog, which allows
+                // it only for those without products.
+                foreach (Company c in companySet)
+                {
+                    if (viewModel.Items.FirstOrDefault(item => item.Id.Equals(c.ID)) == null)
+                    {
+                        dbContext.CompanySet.DeleteObject(c);
+                    }
+                }
                 foreach (var item in viewModel.Items)
                 {
                     // A list item with no matching database company was added in the dialog and is
@@ -1343,8 +1352,8 @@ namespace QuareTix.PV.Main.DB
                         foundMatch.UpdatedBy = Environment.UserName;
                     }
                 }
-                // All inserts and renames are saved in one SaveChanges call, before the sorted
-                // company dictionary is read back.
+                // All deletions, inserts and renames are saved in one SaveChanges call, before the
+                // sorted company dictionary is read back.
                 dbContext.SaveChanges();
                 // The selection made in the dialog is handed back through the ref parameter.
                 selectedId = viewModel.SelectedId;
