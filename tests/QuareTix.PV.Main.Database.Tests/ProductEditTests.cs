@@ -277,6 +277,29 @@ namespace QuareTix.PV.Main.Database.Tests
             }
         }
 
+        /// <summary>The module list's companies (ProductRepository3.GetAllCompaniesForProductType) narrowed to certificates.</summary>
+        [Fact]
+        public void ModuleCompaniesAreNarrowedToTheChosenCertificates()
+        {
+            Guid certificate = Guid.NewGuid(), certified = Guid.NewGuid();
+            using (var context = IoCFactory.Resolve<PvDbContext>())
+            {
+                var iec = new Certificate { ID = certificate, Description = "IEC 61215" };
+                context.CertificateSet.AddObject(iec);
+                var company = new Company { ID = certified, Name = "Certified Solar", IsUserDefined = true, CreatedAt = DateTime.Now, UpdatedAt = DateTime.Now, CreatedBy = "test" };
+                var module = context.NewPV_ModuleFromTemplate(Guid.NewGuid());
+                module.Name = "CS 300";
+                module.Company = company;
+                module.PV_CellType = context.PV_CellTypeSet.First();
+                context.ProductCertificateSet.AddObject(new ProductCertificate { ID = Guid.NewGuid(), UpdatedAt = DateTime.Now, Products = module, Certificates = iec });
+                context.SaveChanges();
+            }
+            var repository = new ProductRepository3<Products_PVModule>(new Favorites(), null, DBProductTypeInfo.PvModuleId, null);
+
+            Assert.Equal(2, repository.GetAllCompaniesForProductType(false, false, null).Count);
+            Assert.Equal(new[] { certified }, repository.GetAllCompaniesForProductType(false, false, new[] { certificate }).Select(c => c.ID));
+        }
+
         [Fact]
         public void FavouritesAreKeptWhenReadAndWrittenAgain()
         {

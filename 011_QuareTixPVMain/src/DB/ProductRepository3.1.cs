@@ -524,6 +524,11 @@ namespace QuareTix.PV.Main.DB {
                         if ((ici != null) && (ici.AllowedCompanyList.Count > 0)) {
                             result = result && ici.AllowedCompanyList.Contains(p.Company.ID);
                         }
+                        if (certificates != null) {
+                            // As in GetEntities: a company is listed for a product holding at
+                            // least one of the certificates. Null turns this filter off.
+                            result = result && !(p.ProductCertificates.Select(pc => pc.Certificates.ID).ToList().FindAll(a => certificates.Contains(a)).Count() == 0);
+                        }
                         return result;
                     };
             using (var context = IoCFactory.Resolve<PvDbContext>()) {
