@@ -72,6 +72,34 @@ namespace QuareTix.PV.Main.Pages.Tests
             }
         }
 
+        /// <summary>
+        /// Charge times (hours in the dialog, minutes in the model) and voltages typed into the charge control dialog reach the
+        /// model only through OK: Cancel leaves 90 minutes and 2.4 V, OK turns 3 hours into 180 minutes.
+        /// </summary>
+        [Fact]
+        public void ChargeControlCancelLeavesTheModelAndOkStoresHoursAsMinutes()
+        {
+            ModelClass m = ProgramEnvironment.Model();
+            var battery = m.Clusterkonfiguration.Clusters[0].Batterie;
+            battery.UseStandardLoadValues.Value = false;
+            battery.Lade1.Value = 90;
+            battery.ULade1.Value = 2.4;
+            foreach (string button in new[] { "buttonCancel", "buttonOk" })
+            {
+                using (var form = new FormLaderegelung(m.Clusterkonfiguration, 0))
+                {
+                    form.Show();
+
+                    Type(form, form.Controls.Find("numericChargeTime1", true).Single(), "3");
+                    Type(form, form.Controls.Find("numericChargeVoltage1", true).Single(), "2");
+                    ((Button)form.Controls.Find(button, true).Single()).PerformClick();
+
+                    Assert.Equal(button == "buttonOk" ? 180.0 : 90.0, battery.Lade1.Value);
+                    Assert.Equal(button == "buttonOk" ? 2.0 : 2.4, battery.ULade1.Value);
+                }
+            }
+        }
+
         /// <summary>Types the digits into the editor and leaves it by Tab.</summary>
         private static void Type(Form form, Control editor, string digits)
         {

@@ -132,15 +132,18 @@ namespace QuareTix.PV.Main.GUI
             //
             // INITIAL BINDINGS
             //
-            this.numericFloatVoltage.DataBindings.Add(new System.Windows.Forms.Binding("Value", a.Batterie.ULadeFloat, "Value"));
-            numericChargeVoltage1.DataBindings.Add(new System.Windows.Forms.Binding("Value", a.Batterie.ULade1, "Value"));
-            numericChargeVoltage2.DataBindings.Add(new System.Windows.Forms.Binding("Value", a.Batterie.ULade2, "Value"));
-            numericChargeVoltage3.DataBindings.Add(new System.Windows.Forms.Binding("Value", a.Batterie.ULade3, "Value"));
-            numericChargeTime1.DataBindings.Add(new System.Windows.Forms.Binding("Value", a.Batterie.Lade1, "Value"));
-            numericChargeTime2.DataBindings.Add(new System.Windows.Forms.Binding("Value", a.Batterie.Lade2, "Value"));
-            numericChargeTime3.DataBindings.Add(new System.Windows.Forms.Binding("Value", a.Batterie.Lade3, "Value"));
-            numericCycle2.DataBindings.Add(new System.Windows.Forms.Binding("Value", a.Batterie.Zyklus2, "Value"));
-            numericCycle3.DataBindings.Add(new System.Windows.Forms.Binding("Value", a.Batterie.Zyklus3, "Value"));
+            // The bindings only read the model: the editors show the charge times in hours where
+            // the model holds minutes, and Cancel must leave the model as it was, so only OK
+            // writes back, through SaveChanges.
+            this.numericFloatVoltage.DataBindings.Add(new System.Windows.Forms.Binding("Value", a.Batterie.ULadeFloat, "Value", false, DataSourceUpdateMode.Never));
+            numericChargeVoltage1.DataBindings.Add(new System.Windows.Forms.Binding("Value", a.Batterie.ULade1, "Value", false, DataSourceUpdateMode.Never));
+            numericChargeVoltage2.DataBindings.Add(new System.Windows.Forms.Binding("Value", a.Batterie.ULade2, "Value", false, DataSourceUpdateMode.Never));
+            numericChargeVoltage3.DataBindings.Add(new System.Windows.Forms.Binding("Value", a.Batterie.ULade3, "Value", false, DataSourceUpdateMode.Never));
+            numericChargeTime1.DataBindings.Add(new System.Windows.Forms.Binding("Value", a.Batterie.Lade1, "Value", false, DataSourceUpdateMode.Never));
+            numericChargeTime2.DataBindings.Add(new System.Windows.Forms.Binding("Value", a.Batterie.Lade2, "Value", false, DataSourceUpdateMode.Never));
+            numericChargeTime3.DataBindings.Add(new System.Windows.Forms.Binding("Value", a.Batterie.Lade3, "Value", false, DataSourceUpdateMode.Never));
+            numericCycle2.DataBindings.Add(new System.Windows.Forms.Binding("Value", a.Batterie.Zyklus2, "Value", false, DataSourceUpdateMode.Never));
+            numericCycle3.DataBindings.Add(new System.Windows.Forms.Binding("Value", a.Batterie.Zyklus3, "Value", false, DataSourceUpdateMode.Never));
 
             //
             // INITIAL BINDINGS DONE
