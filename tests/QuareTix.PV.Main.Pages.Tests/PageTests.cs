@@ -970,6 +970,40 @@ namespace QuareTix.PV.Main.Pages.Tests
             // The product table's check box column (DBProductPresenter) comes first.
             Assert.Equal("SelectionDS", columns[0]);
         }
+
+        /// <summary>
+        /// The remembered 12 V battery doesn't fit a 30 V battery inverter: OK in the battery list returns no battery, and the
+        /// step's label then tells the same as its calculation, that none is selected.
+        /// </summary>
+        [Fact]
+        public void BatteryStepLabelAgreesWithTheCalculationWhenTheListReturnsNoBattery()
+        {
+            ModelClass m = ProgramEnvironment.Model();
+            IniObj.Instance.LastBatIDs = new System.Collections.Generic.List<Guid> { new Guid("5d0c3a6e-2f41-4b8a-9c1e-7a2b4f6d8e05") };
+            var inverter = new BatterieInvDb2Calc { Name = "Test battery inverter", Batt_RatedInputVoltage = 30 };
+            var step = new QuareTix.PV.Main.GUI.ucBatterieAuswahl(null, new System.Collections.Generic.List<Cluster.Cluster> { new Cluster.Cluster(1, inverter, 1, 1, null, 1, 1) }, m.Clusterkonfiguration);
+            using (var form = new Form { ClientSize = new System.Drawing.Size(800, 600) })
+            using (var timer = new Timer { Interval = 300 })
+            {
+                form.Controls.Add(step);
+                form.Show();
+                var label = step.Controls.Find("labelSelectedBatteries", true).Single();
+                Assert.Equal("1 Batteriemodell ausgewählt", label.Text);
+                timer.Tick += (sender, e) =>
+                {
+                    foreach (Form list in Application.OpenForms.OfType<QuareTix.PV.Main.GUI.FormProduct>().ToList())
+                    {
+                        ((Button)list.Controls.Find("btnOK", true).Single()).PerformClick();
+                    }
+                };
+                timer.Start();
+
+                ((Button)step.Controls.Find("btnSelectBatteries", true).Single()).PerformClick();
+                timer.Stop();
+
+                Assert.Equal("0 Batteriemodelle ausgewählt", label.Text);
+            }
+        }
     }
 
     /// <summary>Economy page: the feed-in tariff grid shows the tariff's period of use, and an edited start moves its end.</summary>

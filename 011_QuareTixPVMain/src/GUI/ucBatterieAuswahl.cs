@@ -241,10 +241,11 @@ namespace QuareTix.PV.Main.GUI
             // The selection dialog is preloaded with the last remembered IDs and restricted by a
             // battery filter built from the current inverter configuration.
             List<Guid> list2 = pvdbViewLoader.LoadBatterieWithSelectionList(lastbatidle, new ClusterController().GetBatterieFilterForAllClusters(true, this.InverterConfig));
-            // An empty result leaves the remembered IDs unchanged. The calculation list was
-            // already cleared above, so a calculation now reports that no battery is selected.
+            // An empty result is not stored. The calculation list cleared above is rebuilt from
+            // the remembered IDs, so it and the label show the same batteries.
             if (list2.Count == 0)
             {
+                this.LoadSelectedBatteries();
                 return;
             }
             // Stored so the choice is preselected next time, and because LoadSelectedBatteries
