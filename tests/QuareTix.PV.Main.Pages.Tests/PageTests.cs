@@ -934,8 +934,12 @@ namespace QuareTix.PV.Main.Pages.Tests
                 var header = entry.Controls.OfType<QuareTix.PV.Main.GUI.BidiInvHeaderBox>().Single();
                 Assert.Equal(new[] { string.Format("{0} kW", 6.8), "", "1", "" }, header.Controls.Cast<Control>().Select(c => c.Text));
 
-                ((Button)dialog.Controls.Find("okButton", true).Single()).PerformClick();
+                // OK reads "next" (">") on the inverter step, where it goes on, and "OK" on the battery step, which it closes.
+                var ok = (Button)dialog.Controls.Find("okButton", true).Single();
+                Assert.Equal(">", ok.Text);
+                ok.PerformClick();
                 Assert.Same(step.SelectedInvConfig, ((QuareTix.PV.Main.GUI.ucBatterieAuswahl)page.Controls[0]).InverterConfig);
+                Assert.Equal("OK", ok.Text);
             }
         }
 

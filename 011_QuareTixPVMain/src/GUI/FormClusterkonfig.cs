@@ -324,7 +324,7 @@ namespace QuareTix.PV.Main.GUI
             // The configuration button's Tag holds this same path, which is how
             // ChangeSelectedOption finds it.
             ChangeSelectedOption(ProgramConfiguration.ConfigInfo.ImageBatterieConfigPath);
-            okButton.Text = ProgramConfiguration.ConfigInfo.volgendButtonName;
+            okButton.Text = ProgramConfiguration.ConfigInfo.okButtonName;
             _ucConfigurationSelection.CloseDialog = OnCloseDialog;
         }
 
@@ -344,7 +344,7 @@ namespace QuareTix.PV.Main.GUI
             volgendeButton.Enabled = true;
 
             ChangeSelectedOption(ProgramConfiguration.ConfigInfo.ImageBatterieInvConfigPath);
-            okButton.Text = ProgramConfiguration.ConfigInfo.okButtonName;
+            okButton.Text = ProgramConfiguration.ConfigInfo.volgendButtonName;
         }
 
         protected override void Dispose(bool disposing)
