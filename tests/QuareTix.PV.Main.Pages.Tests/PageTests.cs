@@ -535,6 +535,35 @@ namespace QuareTix.PV.Main.Pages.Tests
 
             Assert.Equal(new[] { "Standard inverter 5 kW" }, table.NameListForCompany[maker.Id].Select(i => i.Name));
         }
+
+        /// <summary>
+        /// The automatic wiring's quality dialog (FormGuete, for more than one area) fills its efficiency bar by the share its
+        /// points give (0.5 for half the 10 % loss limit) and writes it in percent, "50 %".
+        /// </summary>
+        [Fact]
+        public void QualityDialogWritesItsBarsShareInPercent()
+        {
+            ProgramEnvironment.Model();
+            // No sizing step: the sizing bar reads "keine Auswertung".
+            var points = new QuareTix.PV.Main.Inverter.PunkteAnlagenWr { AbstandDim = 0 };
+            using (var form = new QuareTix.PV.Main.GUI.FormGuete(new QuareTix.PV.Main.Inverter.AutomaticPvSystem { Wirkungsgradverlust = 0.05 }, points, false))
+            {
+                var bar = (PictureBox)form.Controls.Find("pictureBoxAnzTypen", true).Single();
+                var expected = new System.Drawing.Bitmap(bar.Width, bar.Height);
+                using (var g = System.Drawing.Graphics.FromImage(expected))
+                using (var pen = new System.Drawing.Pen(ColorsPV.Instance.BordersMainMenuFonts))
+                using (var fill = new System.Drawing.SolidBrush(ColorsPV.Instance.BorderAndHeaderWiring))
+                using (var text = new System.Drawing.SolidBrush(ColorsPV.Instance.HeadersAndDiagram))
+                {
+                    g.Clear(System.Drawing.Color.White);
+                    g.DrawRectangle(pen, 4, 0, bar.Width - 5, bar.Height - 1);
+                    g.FillRectangle(fill, 5, 1, Convert.ToInt32(0.5 * (bar.Width - 6)), bar.Height - 2);
+                    g.DrawString("50 %", QuareTix.Common.Forms.GuiConfig.Instance.SmallFont, text, new System.Drawing.PointF(35, 2));
+                }
+                var shown = (System.Drawing.Bitmap)bar.Image;
+                Assert.True(Enumerable.Range(0, bar.Width * bar.Height).All(i => shown.GetPixel(i % bar.Width, i / bar.Width) == expected.GetPixel(i % bar.Width, i / bar.Width)));
+            }
+        }
     }
 
     /// <summary>Consumption page: a load profile from the consumption database, scaled to the chosen yearly total.</summary>

@@ -98,10 +98,10 @@ namespace QuareTix.PV.Main.GUI
 					var penBorder = new Pen(brushBorder);
 					graph.DrawRectangle(penBorder, 4, 0, b.Width - 5, b.Height - 1);
 					// Scales the fill by the bar's inner width, so a must be a fraction from 0 to
-					// 1: 0.5 on a 206-pixel box fills 100 pixels; values above 1 overrun the
-					// border.
+					// 1 (as the Prozent methods give it): 0.5 on a 206-pixel box fills 100 pixels
+					// and reads "50 %"; values above 1 overrun the border.
 					graph.FillRectangle(brushBar, 5, 1, Convert.ToInt32(a*(b.Width - 6)), b.Height - 2);
-					graph.DrawString(string.Format("{0} %", a), GuiConfig.Instance.SmallFont, brushFont,
+					graph.DrawString(string.Format("{0} %", Math.Round(a*100, 1)), GuiConfig.Instance.SmallFont, brushFont,
 						new PointF(35, 2));
 					penBorder.Dispose();
 					brushBorder.Dispose();
