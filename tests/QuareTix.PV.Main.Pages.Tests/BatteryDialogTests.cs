@@ -73,11 +73,11 @@ namespace QuareTix.PV.Main.Pages.Tests
         }
 
         /// <summary>
-        /// Charge times (hours in the dialog, minutes in the model) and voltages typed into the charge control dialog reach the
-        /// model only through OK: Cancel leaves 90 minutes and 2.4 V, OK turns 3 hours into 180 minutes.
+        /// Charge times (minutes in the dialog, seconds in the model) and voltages typed into the charge control dialog reach the
+        /// model only through OK: Cancel leaves 90 seconds and 2.4 V, OK turns 3 minutes into 180 seconds.
         /// </summary>
         [Fact]
-        public void ChargeControlCancelLeavesTheModelAndOkStoresHoursAsMinutes()
+        public void ChargeControlCancelLeavesTheModelAndOkStoresMinutesAsSeconds()
         {
             ModelClass m = ProgramEnvironment.Model();
             var battery = m.Clusterkonfiguration.Clusters[0].Batterie;

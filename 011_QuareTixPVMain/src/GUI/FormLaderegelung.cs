@@ -132,8 +132,8 @@ namespace QuareTix.PV.Main.GUI
             //
             // INITIAL BINDINGS
             //
-            // The bindings only read the model: the editors show the charge times in hours where
-            // the model holds minutes, and Cancel must leave the model as it was, so only OK
+            // The bindings only read the model: the editors show the charge times in minutes where
+            // the model holds seconds, and Cancel must leave the model as it was, so only OK
             // writes back, through SaveChanges.
             this.numericFloatVoltage.DataBindings.Add(new System.Windows.Forms.Binding("Value", a.Batterie.ULadeFloat, "Value", false, DataSourceUpdateMode.Never));
             numericChargeVoltage1.DataBindings.Add(new System.Windows.Forms.Binding("Value", a.Batterie.ULade1, "Value", false, DataSourceUpdateMode.Never));
@@ -156,8 +156,8 @@ namespace QuareTix.PV.Main.GUI
             numericChargeVoltage1.Value = a.Batterie.ULade1.Value;
             numericChargeVoltage2.Value = a.Batterie.ULade2.Value;
             numericChargeVoltage3.Value = a.Batterie.ULade3.Value;
-            // The model stores charge times in minutes while the editors show hours, so each value
-            // is divided by 60 here; 90 minutes appears as 1.5.
+            // The model stores charge times in seconds, as the simulation counts them, while the
+            // editors show minutes, so each value is divided by 60 here; 90 seconds appears as 1.5.
             numericChargeTime1.Value = a.Batterie.Lade1.Value / 60.0;
             numericChargeTime2.Value = a.Batterie.Lade2.Value / 60.0;
             numericChargeTime3.Value = a.Batterie.Lade3.Value / 60.0;
@@ -177,7 +177,7 @@ namespace QuareTix.PV.Main.GUI
             a.Batterie.ULade1.Value = Convert.ToDouble(numericChargeVoltage1.Value);
             a.Batterie.ULade2.Value = Convert.ToDouble(numericChargeVoltage2.Value);
             a.Batterie.ULade3.Value = Convert.ToDouble(numericChargeVoltage3.Value);
-            // This multiplies by 60 to turn the hours shown in the editor back into the minutes
+            // This multiplies by 60 to turn the minutes shown in the editor back into the seconds
             // the model holds, the reverse of SetOsgValues; 1.5 is stored as 90.
             a.Batterie.Lade1.Value = Convert.ToDouble(numericChargeTime1.Value) * 60;
             a.Batterie.Lade2.Value = Convert.ToDouble(numericChargeTime2.Value) * 60;
