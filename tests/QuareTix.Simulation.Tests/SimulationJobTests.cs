@@ -8,6 +8,10 @@ using QuareTix.Simulation;
 using QuareTix.Simulation.ObjectInterface;
 using Xunit;
 
+// The simulation's component factory is one per process and fills its type lists on first use
+// without a lock, as the program runs one simulation at a time: the test classes run one after another.
+[assembly: CollectionBehavior(DisableTestParallelization = true)]
+
 namespace QuareTix.Simulation.Tests
 {
     public class SimulationJobTests : IDisposable
