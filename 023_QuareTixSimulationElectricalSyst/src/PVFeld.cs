@@ -1,5 +1,6 @@
 using System;
 using System.Collections.Generic;
+using System.Globalization;
 using System.Linq;
 using QuareTix.Simulation;
 using QuareTix.Simulation.MathHelpers;
@@ -130,12 +131,13 @@ namespace QuareTix.SimulationElectricalSystems
 
             if (hasLeistungsoptimierer)
             {
-                // The expected form is "<power>_W,<current>_A". Fewer than two fields throw.
-                // Double.Parse uses the current culture.
-                String[] powerOptiData = LeistungsOptimiererInfo.Value.Split(Convert.ToChar(","));
+                // The plant builder writes "<Imax>;<U>;" (the tracker's maximum current and the
+                // voltage, invariant culture); the comma and the "_W"/"_A" suffixes are read as
+                // well. Fewer than two fields throw.
+                String[] powerOptiData = LeistungsOptimiererInfo.Value.Split(Convert.ToChar(","), Convert.ToChar(";"));
 
-                LeistungsOptiMaxPowerPerString = Double.Parse(powerOptiData[0].Replace("_W", ""));
-                LeistungsOptiMaxCurrentPerString = Double.Parse(powerOptiData[1].Replace("_A", ""));
+                LeistungsOptiMaxPowerPerString = Double.Parse(powerOptiData[0].Replace("_W", ""), CultureInfo.InvariantCulture);
+                LeistungsOptiMaxCurrentPerString = Double.Parse(powerOptiData[1].Replace("_A", ""), CultureInfo.InvariantCulture);
             }
         }
 
@@ -410,9 +412,10 @@ namespace QuareTix.SimulationElectricalSystems
                             yValue += temp_tempPVModul.UvonIKennlinie.GetY(xValue);
                         }
                         double correctionFactor = 1;
-                        // With optimizers, points whose summed value exceeds 1.2 times the current
-                        // limit are dropped. Example: a 10 A limit drops points above 12 A.
-                        // correctionFactor stays 1 here.
+                        // With optimizers, points whose summed string voltage exceeds 1.2 times
+                        // the optimizer voltage are dropped (LeistungsOptiMaxCurrentPerString holds
+                        // the second value of the optimizer data, the voltage U). Example: 400 V
+                        // drops points above 480 V. correctionFactor stays 1 here.
                         if (hasLeistungsoptimierer && yValue > 1.2 * LeistungsOptiMaxCurrentPerString)
                         {
                             continue;

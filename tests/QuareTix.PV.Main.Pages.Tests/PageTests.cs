@@ -77,6 +77,31 @@ namespace QuareTix.PV.Main.Pages.Tests
             Assert.Equal("Potsdam", view.ViewModel.Locations[view.ViewModel.SelectedLoactionId]);
         }
 
+        /// <summary>A climate file of a country MeteoSyn doesn't list (USA) leaves the fast selection as it is.</summary>
+        [Fact]
+        public void FastSelectionKeepsItsLocationForAClimateFileOfAnUnlistedCountry()
+        {
+            ProgramEnvironment.Model();
+            string folder = Path.Combine(Path.GetTempPath(), "PagesTests", Guid.NewGuid().ToString("N"));
+            string aachen = ClimateFile(folder, "Aachen", 50.8);
+            new global::QuareTix.MeteoSynApi.MeteoSynApi().ImportWbv(aachen);
+            string boulder = Path.Combine(folder, "Boulder.wbv");
+            new WBVFileWriter().Write(boulder, new WbvHeader { Name = "Boulder", Country = "USA", Lat = 40.0, Lon = 105.3, TZone = 7, Alt = 1655, Gm = 1600000, Tm = 11,
+                ZeitraumVon = new DateTime(1991, 1, 1), ZeitraumBis = new DateTime(2010, 12, 31), DSource = "NREL" }, new WbvContent());
+            global::QuareTix.MeteoSyn.Location notified = null;
+            var view = new FastSelectionView();
+            var presenter = new MeteoFastSelectionPresenter(view, () => Guid.Empty, location => notified = location, aachen);
+            presenter.Initialize();
+            view.ViewModel.OnRefreshView = new DelegateCommand(() => { });
+
+            presenter.SelectLocation(boulder);
+
+            Assert.Equal("Aachen", view.ViewModel.Locations[view.ViewModel.SelectedLoactionId]);
+            notified = null;
+            new MeteoFastSelectionPresenter(new FastSelectionView(), () => Guid.Empty, location => notified = location, boulder).Initialize();
+            Assert.Null(notified);
+        }
+
         /// <summary>
         /// The page as the workflow loads it, on a model whose climate file MeteoSyn knows: the project types are
         /// listed by name, and the fast selection shows the climate's location (and hands it to the model, whose
@@ -510,6 +535,35 @@ namespace QuareTix.PV.Main.Pages.Tests
 
             Assert.Equal(new[] { "Standard inverter 5 kW" }, table.NameListForCompany[maker.Id].Select(i => i.Name));
         }
+
+        /// <summary>
+        /// The automatic wiring's quality dialog (FormGuete, for more than one area) fills its efficiency bar by the share its
+        /// points give (0.5 for half the 10 % loss limit) and writes it in percent, "50 %".
+        /// </summary>
+        [Fact]
+        public void QualityDialogWritesItsBarsShareInPercent()
+        {
+            ProgramEnvironment.Model();
+            // No sizing step: the sizing bar reads "keine Auswertung".
+            var points = new QuareTix.PV.Main.Inverter.PunkteAnlagenWr { AbstandDim = 0 };
+            using (var form = new QuareTix.PV.Main.GUI.FormGuete(new QuareTix.PV.Main.Inverter.AutomaticPvSystem { Wirkungsgradverlust = 0.05 }, points, false))
+            {
+                var bar = (PictureBox)form.Controls.Find("pictureBoxAnzTypen", true).Single();
+                var expected = new System.Drawing.Bitmap(bar.Width, bar.Height);
+                using (var g = System.Drawing.Graphics.FromImage(expected))
+                using (var pen = new System.Drawing.Pen(ColorsPV.Instance.BordersMainMenuFonts))
+                using (var fill = new System.Drawing.SolidBrush(ColorsPV.Instance.BorderAndHeaderWiring))
+                using (var text = new System.Drawing.SolidBrush(ColorsPV.Instance.HeadersAndDiagram))
+                {
+                    g.Clear(System.Drawing.Color.White);
+                    g.DrawRectangle(pen, 4, 0, bar.Width - 5, bar.Height - 1);
+                    g.FillRectangle(fill, 5, 1, Convert.ToInt32(0.5 * (bar.Width - 6)), bar.Height - 2);
+                    g.DrawString("50 %", QuareTix.Common.Forms.GuiConfig.Instance.SmallFont, text, new System.Drawing.PointF(35, 2));
+                }
+                var shown = (System.Drawing.Bitmap)bar.Image;
+                Assert.True(Enumerable.Range(0, bar.Width * bar.Height).All(i => shown.GetPixel(i % bar.Width, i / bar.Width) == expected.GetPixel(i % bar.Width, i / bar.Width)));
+            }
+        }
     }
 
     /// <summary>Consumption page: a load profile from the consumption database, scaled to the chosen yearly total.</summary>
@@ -547,6 +601,23 @@ namespace QuareTix.PV.Main.Pages.Tests
             xml.Element("values").Value = "-1";
 
             Assert.Throws<InvalidDataException>(() => xml.XmlToConsumption2Calc());
+        }
+
+        [Fact]
+        public void QuarterHourProfileAddedToAnEmptyListKeepsItsMonths()
+        {
+            // January's 2976 quarter hours at 1000 W, the rest of the year 0.
+            var quarterHours = new Verbrauchsliste(true, 35040) { IsLeapYear = true };
+            for (int i = 0; i < 2976; i++)
+            {
+                quarterHours[i] = 1000;
+            }
+
+            Verbrauchsliste sum = new Verbrauchsliste(false) + quarterHours;
+
+            Assert.Equal(35040, sum.NoOfValues);
+            Assert.True(sum.IsLeapYear);
+            Assert.Equal(2976 * 1000.0, sum.Monate[0]);
         }
     }
 
@@ -611,6 +682,107 @@ namespace QuareTix.PV.Main.Pages.Tests
                 var editor = page.Controls.Find("neSollstromGeneratorAuswahl", true).Cast<Infragistics.Win.UltraWinEditors.UltraNumericEditor>().Single();
                 Assert.Equal(21.7, editor.Value);
                 Assert.Equal(108.5, editor.MaxValue);
+            }
+        }
+
+        /// <summary>The unit selection opened and closed without a choice keeps the generator current the user entered.</summary>
+        [Fact]
+        public void SelectionClosedWithoutAChoiceKeepsTheEnteredCurrent()
+        {
+            ModelClass m = ProgramEnvironment.ModelWithWiredModuleArea();
+            m.ZusatzgeneratorData.Parameter = new GeneratorDb2Calc { Name = "Test generator", AC_RatedPower = 5, AC_RatedVoltage = 230, NumberOfPhases = 1 };
+            var page = new QuareTix.PV.Main.GUI.ucZusatzgenerator("Generator") { Dock = DockStyle.Fill };
+            using (var form = new Form { ClientSize = new System.Drawing.Size(1000, 700) })
+            using (var timer = new Timer { Interval = 300 })
+            {
+                form.Controls.Add(page);
+                form.Show();
+                Record.Exception(() => page.LoadPage());
+                var editor = page.Controls.Find("neSollstromGeneratorAuswahl", true).Cast<Infragistics.Win.UltraWinEditors.UltraNumericEditor>().Single();
+                editor.Value = 30.0;
+                timer.Tick += (sender, e) =>
+                {
+                    var selection = Application.OpenForms.OfType<QuareTix.PV.Main.GUI.FormProduct>().SingleOrDefault();
+                    if (selection == null) return;
+                    timer.Stop();
+                    selection.Close();
+                };
+                timer.Start();
+
+                ((Button)page.Controls.Find("buttonGeneratorAuswahlWechseln", true).Single()).PerformClick();
+
+                Assert.Equal(30.0, m.ZusatzgeneratorData.Generatorstrom.Value);
+                Assert.Equal(30.0, editor.Value);
+            }
+        }
+    }
+
+    /// <summary>Results page, built once by the workflow and loaded on each visit, on the results of a simulated plant.</summary>
+    [Collection("program")]
+    public class ResultsPageTests
+    {
+        [Fact]
+        public void ResultsWithoutFinancialAnalysisHideTheSystemBox()
+        {
+            OnResultsPage((m, page) =>
+            {
+                m.SystemData.WithFinancialAnalysis = false;
+                page.LoadPage();
+
+                Assert.False(page.Controls.Find("ultraGroupBox2", true).Single().Visible);
+            });
+        }
+
+        /// <summary>Results shown without financial analysis, then again with it: the system box and the designer's places come back.</summary>
+        [Fact]
+        public void ResultsWithFinancialAnalysisAfterOnesWithoutShowTheSystemBox()
+        {
+            OnResultsPage((m, page) =>
+            {
+                m.SystemData.WithFinancialAnalysis = false;
+                page.LoadPage();
+
+                m.SystemData.WithFinancialAnalysis = true;
+                page.LoadPage();
+
+                var groups = (TableLayoutPanel)page.Controls.Find("tableLayoutPanelGroups", true).Single();
+                var environment = (TableLayoutPanel)page.Controls.Find("tableLayoutPanelEnvironment", true).Single();
+                Assert.True(page.Controls.Find("ultraGroupBox2", true).Single().Visible);
+                Assert.Equal(new[] { new TableLayoutPanelCellPosition(1, 0), new TableLayoutPanelCellPosition(0, 1) },
+                    new[] { "ultraGroupBox3", "ultraGroupBox4" }.Select(name => groups.GetCellPosition(groups.Controls[name])));
+                Assert.Equal(2, groups.GetColumnSpan(groups.Controls["ultraGroupBox4"]));
+                Assert.Equal(new[] { new TableLayoutPanelCellPosition(3, 0), new TableLayoutPanelCellPosition(4, 0) },
+                    new[] { "lblCF", "lblSPA" }.Select(name => environment.GetCellPosition(environment.Controls[name])));
+                Assert.Equal(new[] { 5, 1 }, new[] { environment.ColumnCount, environment.RowCount });
+            });
+        }
+
+        /// <summary>Runs the job on a shown results page, with the results of one module area and one inverter; the model's results and financial analysis are put back afterwards.</summary>
+        private static void OnResultsPage(Action<ModelClass, QuareTix.PV.Main.GUI.ucResults> job)
+        {
+            ModelClass m = ProgramEnvironment.ModelWithWiredModuleArea();
+            bool financial = m.SystemData.WithFinancialAnalysis;
+            var results = m.Result.SimulationResults;
+            m.Result.SimulationResults = new QuareTix.PV.Main.Simulation.SimulationResults { ModelString = "Model" };
+            m.Result.SimulationResults.EnergiebilanzResultsPVFields.Add(new QuareTix.PV.Main.Simulation.EnergiebilanzResultsPVFeld());
+            m.Result.SimulationResults.EnergiebilanzResultsVerschaltungen.Add(new QuareTix.PV.Main.Simulation.EnergiebilanzResultsVerschaltung());
+            m.Result.SimulationResults.EnergiebilanzResultsWrs.Add(new QuareTix.PV.Main.Simulation.EnergiebilanzResultsWr());
+            m.Result.SimulationResults.ResultsPVModule.Add(new QuareTix.PV.Main.Simulation.PVModuleResult());
+            m.Result.SimulationResults.InverterResults.Add(new QuareTix.PV.Main.Simulation.InverterResult());
+            try
+            {
+                using (var form = new Form { ClientSize = new System.Drawing.Size(1000, 700) })
+                {
+                    var page = new QuareTix.PV.Main.GUI.ucResults("Results") { Dock = DockStyle.Fill };
+                    form.Controls.Add(page);
+                    form.Show();
+                    job(m, page);
+                }
+            }
+            finally
+            {
+                m.SystemData.WithFinancialAnalysis = financial;
+                m.Result.SimulationResults = results;
             }
         }
     }
@@ -791,8 +963,12 @@ namespace QuareTix.PV.Main.Pages.Tests
                 var header = entry.Controls.OfType<QuareTix.PV.Main.GUI.BidiInvHeaderBox>().Single();
                 Assert.Equal(new[] { string.Format("{0} kW", 6.8), "", "1", "" }, header.Controls.Cast<Control>().Select(c => c.Text));
 
-                ((Button)dialog.Controls.Find("okButton", true).Single()).PerformClick();
+                // OK reads "next" (">") on the inverter step, where it goes on, and "OK" on the battery step, which it closes.
+                var ok = (Button)dialog.Controls.Find("okButton", true).Single();
+                Assert.Equal(">", ok.Text);
+                ok.PerformClick();
                 Assert.Same(step.SelectedInvConfig, ((QuareTix.PV.Main.GUI.ucBatterieAuswahl)page.Controls[0]).InverterConfig);
+                Assert.Equal("OK", ok.Text);
             }
         }
 
@@ -826,6 +1002,40 @@ namespace QuareTix.PV.Main.Pages.Tests
             }
             // The product table's check box column (DBProductPresenter) comes first.
             Assert.Equal("SelectionDS", columns[0]);
+        }
+
+        /// <summary>
+        /// The remembered 12 V battery doesn't fit a 30 V battery inverter: OK in the battery list returns no battery, and the
+        /// step's label then tells the same as its calculation, that none is selected.
+        /// </summary>
+        [Fact]
+        public void BatteryStepLabelAgreesWithTheCalculationWhenTheListReturnsNoBattery()
+        {
+            ModelClass m = ProgramEnvironment.Model();
+            IniObj.Instance.LastBatIDs = new System.Collections.Generic.List<Guid> { new Guid("5d0c3a6e-2f41-4b8a-9c1e-7a2b4f6d8e05") };
+            var inverter = new BatterieInvDb2Calc { Name = "Test battery inverter", Batt_RatedInputVoltage = 30 };
+            var step = new QuareTix.PV.Main.GUI.ucBatterieAuswahl(null, new System.Collections.Generic.List<Cluster.Cluster> { new Cluster.Cluster(1, inverter, 1, 1, null, 1, 1) }, m.Clusterkonfiguration);
+            using (var form = new Form { ClientSize = new System.Drawing.Size(800, 600) })
+            using (var timer = new Timer { Interval = 300 })
+            {
+                form.Controls.Add(step);
+                form.Show();
+                var label = step.Controls.Find("labelSelectedBatteries", true).Single();
+                Assert.Equal("1 Batteriemodell ausgewählt", label.Text);
+                timer.Tick += (sender, e) =>
+                {
+                    foreach (Form list in Application.OpenForms.OfType<QuareTix.PV.Main.GUI.FormProduct>().ToList())
+                    {
+                        ((Button)list.Controls.Find("btnOK", true).Single()).PerformClick();
+                    }
+                };
+                timer.Start();
+
+                ((Button)step.Controls.Find("btnSelectBatteries", true).Single()).PerformClick();
+                timer.Stop();
+
+                Assert.Equal("0 Batteriemodelle ausgewählt", label.Text);
+            }
         }
     }
 

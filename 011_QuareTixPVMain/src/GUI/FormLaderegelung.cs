@@ -132,15 +132,18 @@ namespace QuareTix.PV.Main.GUI
             //
             // INITIAL BINDINGS
             //
-            this.numericFloatVoltage.DataBindings.Add(new System.Windows.Forms.Binding("Value", a.Batterie.ULadeFloat, "Value"));
-            numericChargeVoltage1.DataBindings.Add(new System.Windows.Forms.Binding("Value", a.Batterie.ULade1, "Value"));
-            numericChargeVoltage2.DataBindings.Add(new System.Windows.Forms.Binding("Value", a.Batterie.ULade2, "Value"));
-            numericChargeVoltage3.DataBindings.Add(new System.Windows.Forms.Binding("Value", a.Batterie.ULade3, "Value"));
-            numericChargeTime1.DataBindings.Add(new System.Windows.Forms.Binding("Value", a.Batterie.Lade1, "Value"));
-            numericChargeTime2.DataBindings.Add(new System.Windows.Forms.Binding("Value", a.Batterie.Lade2, "Value"));
-            numericChargeTime3.DataBindings.Add(new System.Windows.Forms.Binding("Value", a.Batterie.Lade3, "Value"));
-            numericCycle2.DataBindings.Add(new System.Windows.Forms.Binding("Value", a.Batterie.Zyklus2, "Value"));
-            numericCycle3.DataBindings.Add(new System.Windows.Forms.Binding("Value", a.Batterie.Zyklus3, "Value"));
+            // The bindings only read the model: the editors show the charge times in minutes where
+            // the model holds seconds, and Cancel must leave the model as it was, so only OK
+            // writes back, through SaveChanges.
+            this.numericFloatVoltage.DataBindings.Add(new System.Windows.Forms.Binding("Value", a.Batterie.ULadeFloat, "Value", false, DataSourceUpdateMode.Never));
+            numericChargeVoltage1.DataBindings.Add(new System.Windows.Forms.Binding("Value", a.Batterie.ULade1, "Value", false, DataSourceUpdateMode.Never));
+            numericChargeVoltage2.DataBindings.Add(new System.Windows.Forms.Binding("Value", a.Batterie.ULade2, "Value", false, DataSourceUpdateMode.Never));
+            numericChargeVoltage3.DataBindings.Add(new System.Windows.Forms.Binding("Value", a.Batterie.ULade3, "Value", false, DataSourceUpdateMode.Never));
+            numericChargeTime1.DataBindings.Add(new System.Windows.Forms.Binding("Value", a.Batterie.Lade1, "Value", false, DataSourceUpdateMode.Never));
+            numericChargeTime2.DataBindings.Add(new System.Windows.Forms.Binding("Value", a.Batterie.Lade2, "Value", false, DataSourceUpdateMode.Never));
+            numericChargeTime3.DataBindings.Add(new System.Windows.Forms.Binding("Value", a.Batterie.Lade3, "Value", false, DataSourceUpdateMode.Never));
+            numericCycle2.DataBindings.Add(new System.Windows.Forms.Binding("Value", a.Batterie.Zyklus2, "Value", false, DataSourceUpdateMode.Never));
+            numericCycle3.DataBindings.Add(new System.Windows.Forms.Binding("Value", a.Batterie.Zyklus3, "Value", false, DataSourceUpdateMode.Never));
 
             //
             // INITIAL BINDINGS DONE
@@ -153,8 +156,8 @@ namespace QuareTix.PV.Main.GUI
             numericChargeVoltage1.Value = a.Batterie.ULade1.Value;
             numericChargeVoltage2.Value = a.Batterie.ULade2.Value;
             numericChargeVoltage3.Value = a.Batterie.ULade3.Value;
-            // The model stores charge times in minutes while the editors show hours, so each value
-            // is divided by 60 here; 90 minutes appears as 1.5.
+            // The model stores charge times in seconds, as the simulation counts them, while the
+            // editors show minutes, so each value is divided by 60 here; 90 seconds appears as 1.5.
             numericChargeTime1.Value = a.Batterie.Lade1.Value / 60.0;
             numericChargeTime2.Value = a.Batterie.Lade2.Value / 60.0;
             numericChargeTime3.Value = a.Batterie.Lade3.Value / 60.0;
@@ -174,7 +177,7 @@ namespace QuareTix.PV.Main.GUI
             a.Batterie.ULade1.Value = Convert.ToDouble(numericChargeVoltage1.Value);
             a.Batterie.ULade2.Value = Convert.ToDouble(numericChargeVoltage2.Value);
             a.Batterie.ULade3.Value = Convert.ToDouble(numericChargeVoltage3.Value);
-            // This multiplies by 60 to turn the hours shown in the editor back into the minutes
+            // This multiplies by 60 to turn the minutes shown in the editor back into the seconds
             // the model holds, the reverse of SetOsgValues; 1.5 is stored as 90.
             a.Batterie.Lade1.Value = Convert.ToDouble(numericChargeTime1.Value) * 60;
             a.Batterie.Lade2.Value = Convert.ToDouble(numericChargeTime2.Value) * 60;
