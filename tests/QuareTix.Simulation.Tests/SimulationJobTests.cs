@@ -121,27 +121,38 @@ namespace QuareTix.Simulation.Tests
             plant.ComponentInterfaces.Add(new ComponentDto("Diffus", "KonstanteVorgabe", General).With("()", "0"));
             ComponentDto generator = new ComponentDto("PVGen", "PVGenerator", Electrical);
             generator.PartInterfaces.Add(ReferenceModule("Ref1", "R1"));
-            generator.PartInterfaces.Add(new PartDto("Feld1", "PVFeld").With("ID", "F1").With("Rstrang", "0").With("R_kabelDC", "0").With("Strings", "1").With("Leistungsoptimierer Info", ""));
-            for (int i = 1; i <= 10; i++)
-            {
-                generator.PartInterfaces.Add(new PartDto("M" + i, "PVModul").With("Pv-Modul", "R1").With("PV-Feld", "F1").With("Strang", "1")
-                    .With("ZeitReihe", shadingTimes).With("AbschattungsgradHorizontal", shading).With("AbschattungsgradVertikal", shading).With("Abschattung diffus (%)", "0"));
-            }
             plant.ComponentInterfaces.Add(generator);
-            plant.ComponentInterfaces.Add(new ComponentDto("Tracker", "MPPTracker", Electrical)
-                .With("WRcheck", "0").With("Uwr_min", "0").With("Uwr_max", "1000").With("P_DC_nenn", "1").With("P_DCmax", "100000").With("I_DCmax", "1000")
-                .With("Wirkungsgrad EtaMpp 20%", "1").With("Wirkungsgrad EtaMpp 100%", "1"));
-            plant.ComponentInterfaces.Add(new ComponentDto("Rueckfuehrung", "AusgangGleichEingang", General));
             plant.ConnectionInterfaces.Add(new ConnectionDto("Meteo", "OutT", "PVGen", "InTumgebung"));
             plant.ConnectionInterfaces.Add(new ConnectionDto("Meteo", "OutG", "PVGen", "Ref1part_G"));
             plant.ConnectionInterfaces.Add(new ConnectionDto("Diffus", "WertOut", "PVGen", "Ref1part_einstrahlungDiffusIn"));
-            plant.ConnectionInterfaces.Add(new ConnectionDto("PVGen", "Feld1.OutKennlinie", "Tracker", "MPPTracker_InKennlinie"));
-            plant.ConnectionInterfaces.Add(new ConnectionDto("PVGen", "Feld1.PMAX_PV_STC", "Tracker", "InSTCPower"));
-            plant.ConnectionInterfaces.Add(new ConnectionDto("Tracker", "MPPTracker_OutIFeld", "PVGen", "Feld1part_InIFeldTracker"));
-            plant.ConnectionInterfaces.Add(new ConnectionDto("Tracker", "MPPTracker_OutPPoptimizerAbregelung", "PVGen", "Feld1.InPPoptimizerAbregelung"));
-            plant.ConnectionInterfaces.Add(new ConnectionDto("Tracker", "OutPDCTest", "Rueckfuehrung", "WertIn"));
-            plant.ConnectionInterfaces.Add(new ConnectionDto("Rueckfuehrung", "WertOut", "Tracker", "InPDCmaxACAbregelung"));
+            AddFieldBehindTracker(plant, generator, 1, "R1", 1, 10, shadingTimes, shading);
             return plant;
+        }
+
+        /// <summary>
+        /// Adds field Feld{n} (ID F{n}), one string of modules M{first} to M{last} of the reference
+        /// module, behind its own MPP tracker (Tracker, Tracker2, ...) whose DC power is fed back
+        /// through Rueckfuehrung, Rueckfuehrung2, ...
+        /// </summary>
+        private static void AddFieldBehindTracker(PlantDto plant, ComponentDto generator, int n, string reference, int first, int last, string shadingTimes, string shading)
+        {
+            string field = "Feld" + n, tracker = n == 1 ? "Tracker" : "Tracker" + n, feedback = n == 1 ? "Rueckfuehrung" : "Rueckfuehrung" + n;
+            generator.PartInterfaces.Add(new PartDto(field, "PVFeld").With("ID", "F" + n).With("Rstrang", "0").With("R_kabelDC", "0").With("Strings", "1").With("Leistungsoptimierer Info", ""));
+            for (int i = first; i <= last; i++)
+            {
+                generator.PartInterfaces.Add(new PartDto("M" + i, "PVModul").With("Pv-Modul", reference).With("PV-Feld", "F" + n).With("Strang", "1")
+                    .With("ZeitReihe", shadingTimes).With("AbschattungsgradHorizontal", shading).With("AbschattungsgradVertikal", shading).With("Abschattung diffus (%)", "0"));
+            }
+            plant.ComponentInterfaces.Add(new ComponentDto(tracker, "MPPTracker", Electrical)
+                .With("WRcheck", "0").With("Uwr_min", "0").With("Uwr_max", "1000").With("P_DC_nenn", "1").With("P_DCmax", "100000").With("I_DCmax", "1000")
+                .With("Wirkungsgrad EtaMpp 20%", "1").With("Wirkungsgrad EtaMpp 100%", "1"));
+            plant.ComponentInterfaces.Add(new ComponentDto(feedback, "AusgangGleichEingang", General));
+            plant.ConnectionInterfaces.Add(new ConnectionDto("PVGen", field + ".OutKennlinie", tracker, "MPPTracker_InKennlinie"));
+            plant.ConnectionInterfaces.Add(new ConnectionDto("PVGen", field + ".PMAX_PV_STC", tracker, "InSTCPower"));
+            plant.ConnectionInterfaces.Add(new ConnectionDto(tracker, "MPPTracker_OutIFeld", "PVGen", field + "part_InIFeldTracker"));
+            plant.ConnectionInterfaces.Add(new ConnectionDto(tracker, "MPPTracker_OutPPoptimizerAbregelung", "PVGen", field + ".InPPoptimizerAbregelung"));
+            plant.ConnectionInterfaces.Add(new ConnectionDto(tracker, "OutPDCTest", feedback, "WertIn"));
+            plant.ConnectionInterfaces.Add(new ConnectionDto(feedback, "WertOut", tracker, "InPDCmaxACAbregelung"));
         }
 
         private static PartDto ReferenceModule(string name, string id)
@@ -181,22 +192,7 @@ namespace QuareTix.Simulation.Tests
                     ((ParameterDto)module.ParameterInterfaces.Single(p => p.Name == "Pv-Modul")).ValueString = "R2";
                 return plant;
             }
-            generator.PartInterfaces.Add(new PartDto("Feld2", "PVFeld").With("ID", "F2").With("Rstrang", "0").With("R_kabelDC", "0").With("Strings", "1").With("Leistungsoptimierer Info", ""));
-            for (int i = 11; i <= 15; i++)
-            {
-                generator.PartInterfaces.Add(new PartDto("M" + i, "PVModul").With("Pv-Modul", "R2").With("PV-Feld", "F2").With("Strang", "1")
-                    .With("ZeitReihe", "0").With("AbschattungsgradHorizontal", "0").With("AbschattungsgradVertikal", "0").With("Abschattung diffus (%)", "0"));
-            }
-            plant.ComponentInterfaces.Add(new ComponentDto("Tracker2", "MPPTracker", Electrical)
-                .With("WRcheck", "0").With("Uwr_min", "0").With("Uwr_max", "1000").With("P_DC_nenn", "1").With("P_DCmax", "100000").With("I_DCmax", "1000")
-                .With("Wirkungsgrad EtaMpp 20%", "1").With("Wirkungsgrad EtaMpp 100%", "1"));
-            plant.ComponentInterfaces.Add(new ComponentDto("Rueckfuehrung2", "AusgangGleichEingang", General));
-            plant.ConnectionInterfaces.Add(new ConnectionDto("PVGen", "Feld2.OutKennlinie", "Tracker2", "MPPTracker_InKennlinie"));
-            plant.ConnectionInterfaces.Add(new ConnectionDto("PVGen", "Feld2.PMAX_PV_STC", "Tracker2", "InSTCPower"));
-            plant.ConnectionInterfaces.Add(new ConnectionDto("Tracker2", "MPPTracker_OutIFeld", "PVGen", "Feld2part_InIFeldTracker"));
-            plant.ConnectionInterfaces.Add(new ConnectionDto("Tracker2", "MPPTracker_OutPPoptimizerAbregelung", "PVGen", "Feld2.InPPoptimizerAbregelung"));
-            plant.ConnectionInterfaces.Add(new ConnectionDto("Tracker2", "OutPDCTest", "Rueckfuehrung2", "WertIn"));
-            plant.ConnectionInterfaces.Add(new ConnectionDto("Rueckfuehrung2", "WertOut", "Tracker2", "InPDCmaxACAbregelung"));
+            AddFieldBehindTracker(plant, generator, 2, "R2", 11, 15, "0", "0");
             return plant;
         }
 
