@@ -68,7 +68,17 @@ namespace QuareTix.SimulationElectricalSystems
             // per cell. A BattParal of zero divides by zero.
             this.cellCurrent = ((this.packCurrent / this.BattParal.Value));
             this.OutIbatt.NewValue = this.cellCurrent;
-            // Returns to pass 0 so each step takes the voltage before the current.
+            // Returns to pass 0 so each step takes the voltage before the current; with the cells'
+            // state of charge wired in, pass 2 hands it on first.
+            this.loop = this.InSOC.Connection == null ? 0 : 2;
+            status = this.loop == 0 ? SimulationStatus.OK : SimulationStatus.MoreIterations;
+          }
+          return status;
+        case 2:
+          // The cells' state of charge, which follows from the cell current, is the pack's.
+          if (this.InSOC.NewValueAvailable)
+          {
+            this.OutSOC.NewValue = this.InSOC.NewValue;
             this.loop = 0;
             status = SimulationStatus.OK;
           }

@@ -47,6 +47,34 @@ namespace QuareTix.Simulation.Tests
         }
 
         [Fact]
+        public void BatteryPackPassesItsCellsStateOfChargeOn()
+        {
+            // Cell voltage 3.7 V, pack current 20 A and cell charge 0.5; the pack's own port and
+            // parameter names are taken from a pack.
+            Batterienpack names = new Batterienpack("Pack", new SimulationInfo(false, false));
+            PlantDto plant = new PlantDto();
+            plant.ComponentInterfaces.Add(new ComponentDto("Zelle", "KonstanteVorgabe", General).With("()", "3.7"));
+            plant.ComponentInterfaces.Add(new ComponentDto("Strom", "KonstanteVorgabe", General).With("()", "20"));
+            plant.ComponentInterfaces.Add(new ComponentDto("Ladezustand", "KonstanteVorgabe", General).With("()", "0.5"));
+            plant.ComponentInterfaces.Add(new ComponentDto("Pack", "Batterienpack", "QuareTix.SimulationElectricalSystems")
+                .With(names.BattReihe.Name, "10").With(names.BattParal.Name, "4"));
+            plant.ComponentInterfaces.Add(new ComponentDto("Anzeige", "AusgangGleichEingang", General));
+            plant.ConnectionInterfaces.Add(new ConnectionDto("Zelle", "WertOut", "Pack", names.InUbatt.Name));
+            plant.ConnectionInterfaces.Add(new ConnectionDto("Strom", "WertOut", "Pack", names.InI.Name));
+            plant.ConnectionInterfaces.Add(new ConnectionDto("Ladezustand", "WertOut", "Pack", names.InSOC.Name));
+            plant.ConnectionInterfaces.Add(new ConnectionDto("Pack", names.OutSOC.Name, "Anzeige", "WertIn"));
+            SimulationFrameworkManager manager = new SimulationFrameworkManager();
+            manager.LoadSystem(plant, new SimulationInfosDto { startTime = 0, stopTime = 2 * 3600, logInterval = 3600, minimalTimeStep = 60 });
+            manager.SetLogging("Anzeige", "WertOut");
+            manager.FilePath = resultFile;
+
+            manager.StartSimulation();
+
+            object[] row = manager.ReturnResults().Single(r => "Anzeige_WertOut".Equals(r[0]));
+            Assert.Equal(new[] { 0.5, 0.5 }, row.Skip(1).Select(v => Convert.ToDouble(v, CultureInfo.InvariantCulture)));
+        }
+
+        [Fact]
         public void IslandGeneratorStoppedByPvSurplusRequestsNoCurrent()
         {
             Inselnetz net = new Inselnetz("Insel", new SimulationInfo(false, false));
