@@ -211,10 +211,8 @@ namespace QuareTix.Simulation
 		{
 			base.SetConnection(connection);
 
-			// Connections of type object are accepted as well, but the cast below then requires
-			// the instance to actually be a Connection<T>.
-			if ((connection.DataType != typeof(T))
-				&& (connection.DataType != typeof(object)))
+			// Only a connection of T can be taken over by the cast below.
+			if (connection.DataType != typeof(T))
 			{
 				throw new SimulationFrameworkException("The connection data type of port '" + Name +
 					"' does not match the connection '" + connection.Name + "'.");

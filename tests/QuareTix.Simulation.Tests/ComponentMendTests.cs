@@ -75,6 +75,19 @@ namespace QuareTix.Simulation.Tests
         }
 
         [Fact]
+        public void TypedPortRefusesAConnectionOfObjects()
+        {
+            SimulationInfo info = new SimulationInfo(false, false);
+            Batterienpack pack = new Batterienpack("Pack", info);
+            Port<object> source = new Port<object>(pack, "Quelle", info, SOCContext.Instance);
+            BindingFlags internals = BindingFlags.NonPublic | BindingFlags.Instance;
+            object connection = typeof(Port<object>).GetMethod("MakeConnection", internals).Invoke(source, null);
+
+            TargetInvocationException e = Assert.Throws<TargetInvocationException>(() => typeof(Port<double>).GetMethod("SetConnection", internals).Invoke(pack.InSOC, new[] { connection }));
+            Assert.IsType<SimulationFrameworkException>(e.InnerException);
+        }
+
+        [Fact]
         public void IslandGeneratorStoppedByPvSurplusRequestsNoCurrent()
         {
             Inselnetz net = new Inselnetz("Insel", new SimulationInfo(false, false));
