@@ -166,8 +166,13 @@ Partial Module mnd_module1
             Try
                 Call calculate_x()
             Catch ex As Exception
-                ' The exception message is taken as the numeric status code.
-                myRet_d.fd(0, 366) = Fix(ex.Message)
+                ' The exception message is taken as the numeric status code; any other message
+                ' gives -999.
+                If IsNumeric(ex.Message) Then
+                    myRet_d.fd(0, 366) = Fix(ex.Message)
+                Else
+                    myRet_d.fd(0, 366) = -999
+                End If
             End Try
 
             ' Both counters start at -1 and are raised before use. s2 is the hour index across the

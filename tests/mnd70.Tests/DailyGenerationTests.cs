@@ -1,4 +1,6 @@
 using System;
+using System.IO;
+using System.Reflection;
 using mnd_70;
 using Xunit;
 
@@ -45,6 +47,25 @@ namespace mnd70.Tests
 
             Assert.True(withoutDewPoint > 0);
             Assert.Equal(0.2, cold / withoutDewPoint, 4);
+        }
+
+        [Fact]
+        public void FailedCalculationWithATextMessageStillFillsTheTable()
+        {
+            // An empty database file and no data files: the calculation fails with a message that is not a number.
+            string dir = Path.Combine(Path.GetTempPath(), "mnd70-" + Guid.NewGuid().ToString("N")) + Path.DirectorySeparatorChar;
+            Directory.CreateDirectory(dir);
+            File.WriteAllText(dir + "dat2010pw.mdb", "");
+            globaldefinitions.userdir = "";
+            var daily = typeof(mnd_class1).Assembly.GetType("mnd_70.mnd_module1").GetMethod("get_meteo_etu_d", BindingFlags.NonPublic | BindingFlags.Static);
+            var ret = (mnd_class1.f367_15s)daily.Invoke(null, new object[] { 47f, 8f, 500f, 1f, (short)0, dir, dir, "-999",
+                (short)1, (short)1, (short)0, (short)0, (short)0, (short)0, (short)0, (short)0, (short)0, (short)0, (short)1 });
+            globaldefinitions.userdir = "";
+            Directory.Delete(dir, true);
+
+            // Status -999 as in the other routines, and the table is still filled (reference period 2000-2009).
+            Assert.Equal(-999f, ret.fd[0, 366]);
+            Assert.Equal(2000f, ret.fd[0, 365]);
         }
     }
 }
