@@ -8,7 +8,7 @@ Partial Public Module mnd_module1
     ''' Builds one year of minute weather for the site as a 15 x 525602 array: columns 0 to 525599
     ''' hold the 525600 minutes of a 365-day year, column 525600 holds base-period years and column
     ''' 525601 holds annual figures, with the status code in row 0. Any exception not caught inside
-    ''' returns the array as filled so far.
+    ''' returns the array as filled so far, with status -999 unless an error code is already set.
     ''' </summary>
     Private Function get_meteo_etu_min(ByVal lat As Single, ByVal lon As Single, ByVal alt As Single, ByVal tzone As Single, ByVal lage As Int16, _
                                        ByVal datapath As String, ByVal outpath As String, ByVal horname As String, ByVal period_TTX As Int16, ByVal period_GHX As Int16, _
@@ -237,6 +237,7 @@ Partial Public Module mnd_module1
             ' CInt of a VB Boolean gives -1 for True and 0 for False.
             f525602_15.fd(14, 525601) = CInt(SHF)
         Catch ex As Exception
+            If f525602_15.fd(0, 525601) = 0 Then f525602_15.fd(0, 525601) = -999
         End Try
 outp1:
         Return f525602_15
