@@ -123,9 +123,9 @@ Partial Module InterPolation
             Else
                 k = -999
             End If
-            ' With gcsi = 100, 112 is clamped to 110 and 12 is raised to 15. Zero, 18, and
-            ' anything at or above 115 become -999.
-            If k > -999 AndAlso (k = 0 Or k < 0.2 * gcsi(mo) Or k > 1.1 * gcsi(mo)) Then
+            ' With gcsi = 100, 112 is clamped to 110 and 12 is raised to 15. Zero, 10 or less,
+            ' and anything at or above 115 become -999.
+            If k > -999 AndAlso (k = 0 Or k < 0.15 * gcsi(mo) Or k > 1.1 * gcsi(mo)) Then
                 If k > 1.1 * gcsi(mo) And k < 1.15 * gcsi(mo) Then
                     k = 1.1 * gcsi(mo)
                 ElseIf k > 0.1 * gcsi(mo) And k < 0.15 * gcsi(mo) Then

@@ -57,6 +57,21 @@ namespace mnd70.Tests
         }
 
         [Fact]
+        public void ValueJustAboveTheRaisedLimitIsKept()
+        {
+            Sonne.Monatsname_dll();
+            globaldefinitions.datadir = WriteGrid("Gsat_01_v72.rdm", 2160, 10);
+            // 150 is 17.6 % of the clear-sky 850: above the 15 % to which values from 10 % are raised.
+            globaldefinitions.gcsi[0] = 850f;
+            globaldefinitions.latitude = 60.9f;
+            globaldefinitions.longitude = 179.9f;
+            float v = InterPolation.GhInt_Sat(0);
+            Directory.Delete(globaldefinitions.datadir, true);
+
+            Assert.Equal(150f, v, 2);
+        }
+
+        [Fact]
         public void ZonalTemperatureAtThePoleReadsTheLastZone()
         {
             string dir = Path.Combine(Path.GetTempPath(), "mnd70-" + Guid.NewGuid().ToString("N")) + Path.DirectorySeparatorChar;
