@@ -23,7 +23,7 @@ Partial Module mngen
         Try
             ' The file holds 32 rows of 8 values. Rows 0-7 fill a, rows 8-15 fill b, rows 16-23
             ' fill c and rows 24-31 fill dd, with the second index being the row within each
-            ' block. If reading stops early, the file is closed and any unread entries stay zero.
+            ' block. If reading fails, the file is closed and the routine ends with message "4".
             FileOpen(filenr, datadir & "acsd_all4_mes_c.txt", OpenMode.Input, OpenAccess.Read)
             For im = 0 To 31
                 If im >= 0 And im <= 7 Then
@@ -50,6 +50,7 @@ Partial Module mngen
             FileClose(filenr)
         Catch
             FileClose(filenr)
+            Throw New Exception("4")
         End Try
 
         Try

@@ -257,7 +257,7 @@ dox2:
                 FileOpen(i, datadir + "acsd_all4_mes_c.txt", OpenMode.Input, OpenAccess.Read)
 
                 ' The file holds 32 rows of 8 values: rows 0-7 ktd_med, 8-15 rho_med, 16-23 rho_u,
-                ' 24-31 ktd_u. Rows after a read error stay 0.
+                ' 24-31 ktd_u. A missing or unreadable file ends the routine with message "4".
                 For z = 0 To 31
                     If z >= 0 And z <= 7 Then
                         For y = 0 To 7
@@ -283,6 +283,7 @@ dox2:
                 FileClose(i)
             Catch
                 FileClose(i)
+                Throw
             End Try
             SetAlbedoN()
             Ghhr = 0.0 : statmittel = 0.0

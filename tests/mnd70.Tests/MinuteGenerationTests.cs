@@ -54,6 +54,24 @@ namespace mnd70.Tests
         }
 
         [Fact]
+        public void MinuteGenerationWithoutItsCoefficientFileFailsWithCode4()
+        {
+            string dir = Path.Combine(Path.GetTempPath(), "mnd70-" + Guid.NewGuid().ToString("N")) + Path.DirectorySeparatorChar;
+            Directory.CreateDirectory(dir);
+            globaldefinitions.datadir = dir;
+            SunTests.SetSite();
+            Array.Clear(globaldefinitions.sy, 0, globaldefinitions.sy.Length);
+            Sonne.DayNrofMonth_dll();
+            Array.Clear(globaldefinitions.Gh, 0, globaldefinitions.Gh.Length);
+
+            // acsd_all4_mes_c.txt is missing: the callers' status 4 instead of minutes from zero tables.
+            var ex = Record.Exception(() => mngen.ktmin_gen2());
+            Directory.Delete(dir, true);
+
+            Assert.Equal("4", ex?.Message);
+        }
+
+        [Fact]
         public void MinuteWithoutGlobalAddsNoBeam()
         {
             SunTests.SetSite();
