@@ -87,9 +87,9 @@ namespace QuareTix.PV.Calculation
 
 	    public IEnumerable<BatterieDb2Calc> GetAllBatterieForCalculation()
 		{
-			// The empty list is passed straight to GetBatteriesForCalculation, which treats it by
-			// the rule of GetDBObjectListByProductIds.
-			return GetBatteriesForCalculation(new List<Guid>());
+			// A null list means no filter to GetDBObjectListByProductIds, so every battery is
+			// returned.
+			return GetBatteriesForCalculation(null);
 		}
 
 		public BatterieDb2Calc GetBatterieForCalculation(Guid id)
@@ -497,9 +497,11 @@ namespace QuareTix.PV.Calculation
 			BatterieRepository batterieRepository = new BatterieRepository(Context);
 
 			IEnumerable<Products_PVBattery> batterieList = null;
-			// An empty ID list leaves the result null instead of returning all batteries. Callers
+			// A null list returns all batteries; an empty ID list leaves the result null. Callers
 			// must handle null.
-			if(idList.Count != 0)
+			if(idList == null)
+				batterieList = batterieRepository.GetAll<Products_PVBattery>();
+			else if(idList.Count != 0)
 				batterieList =
 					batterieRepository.GetAll<Products_PVBattery>().Where(p => idList.Contains(p.ID)).
 						Select(a => a);

@@ -138,6 +138,7 @@ namespace QuareTix.PV.Calculation.Tests
                 Assert.Equal("Manufacturer", battery.CompanyName);
                 Assert.Equal(new[] { 0.1666666666, 0.5, 1.0, 5.0, 10.0, 100.0 }, battery.CapacityCurrentCurve1.Select(p => p.Value1));
                 Assert.Equal(72.9, battery.CapacityCurrentCurve1.Last().Value2);
+                Assert.Contains(service.GetAllBatterieForCalculation(), b => b.ID == id);
             }
         }
     }
