@@ -153,7 +153,7 @@ namespace QuareTix.PV.Calculation
                 result.AddRange(q.FindAll(fc => idList.Contains(fc.ProductOrTariffId)));
 
                 // Pricing model 0 is tagged as ProductionTariffId here, as in buildProductTypeQuery.
-                // Discontinued is not inverted on this path, unlike GetAllDataSetsFromProductType.
+                // Discontinued is inverted as in GetAllDataSetsFromProductType.
                 query = string.Format("EXEC [Parameter_fastDS2_Tariffs] 0,null");
                 q = new List<DbFastDataset2ViewModel>(db.ExecuteStoreQuery<DbFastDataset2ViewModel>(query));
 
@@ -161,6 +161,7 @@ namespace QuareTix.PV.Calculation
                 {
                     DbFastDataset2ViewModel fc = tariff;
                     fc.ProductTypeId = DBProductTypeInfo.ProductionTariffId;
+                    fc.Discontinued = !fc.Discontinued;
                 }
 
                 result.AddRange(q.FindAll(fc => idList.Contains(fc.ProductOrTariffId)));
@@ -173,6 +174,7 @@ namespace QuareTix.PV.Calculation
                 {
                     DbFastDataset2ViewModel fc = tariff;
                     fc.ProductTypeId = DBProductTypeInfo.DemandTariffId;
+                    fc.Discontinued = !fc.Discontinued;
                 }
 
                 result.AddRange(q.FindAll(fc => idList.Contains(fc.ProductOrTariffId)));

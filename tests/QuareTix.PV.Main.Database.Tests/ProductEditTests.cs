@@ -343,6 +343,7 @@ namespace QuareTix.PV.Main.Database.Tests
             Assert.Equal("Canada", view.ViewModel.CompaniesOrCountries[view.ViewModel.SelectedCompanyOrCountry]);
             Assert.Equal(new object[] { "Residential 2016" }, view.ViewModel.ProductOrTarifsTable.Rows.Cast<DataRow>().Select(r => r["ProdName"]));
             Assert.Equal(new object[] { "Residential 2016" }, view.ViewModel.FavoritesTable.Rows.Cast<DataRow>().Select(r => r["ProdName"]));
+            Assert.False(new ProductService2().GetAllFromFavorites().Single(p => p.ProductOrTariffId == tariff).Discontinued);
         }
 
         [Fact]
