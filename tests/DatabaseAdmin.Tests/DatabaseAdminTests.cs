@@ -271,6 +271,19 @@ namespace DatabaseAdmin.Tests
         }
 
         [Fact]
+        public void SystemTemplates_AfterTheHotWaterList_AreAllListedAndFoundByID()
+        {
+            string db = NewDatabase("templates.sdf");
+            AddProduct(db, new SystemTemplate { Name = "Hot Water", Trinkwarmwasser = true }, "Template Maker");
+            Guid heating = AddProduct(db, new SystemTemplate { Name = "Heating", Heizung = true }, "Template Maker");
+            var repository = new SystemTemplateRepository { SessionFactory = new NHibernateSessionFactory(db, Password) };
+
+            Assert.Single(repository.GetDomesticHotWaterTemplates());
+            Assert.Equal(2, repository.GetSystemTemplates().Count);
+            Assert.NotNull(repository.GetSystemTemplateByID(heating));
+        }
+
+        [Fact]
         public void Favorites_AreWrittenToAFileThatDoesNotExistYet()
         {
             string file = Path.Combine(_dir, "favorites.txt");

@@ -168,12 +168,13 @@ namespace QuareTix.Database.Repositories
 		{
 			using (ISession session = SessionFactory.OpenSession())
 			{
-				// Clears all earlier flags so only the hot water restriction applies; as a side
-				// effect the instance keeps this single flag for later queries.
+				// Clears all earlier flags so only the hot water restriction applies; the flag is
+				// cleared again once the criteria hold it, so later queries do not inherit it.
 				InitFilterFlags();
 				_hasHotwater = true;
 
 				var criteria = AddSystemTemplateFilter(session.CreateCriteria(typeof(SystemTemplate)));
+				InitFilterFlags();
 				criteria = criteria.AddOrder(Order.Asc("Name"));
 				criteria = AddLicenseDependentSystemTemplateFilter(criteria);
 				criteria = AddAvailabilityFilter(criteria);
@@ -186,12 +187,12 @@ namespace QuareTix.Database.Repositories
 		{
 			using (ISession session = SessionFactory.OpenSession())
 			{
-				// Same reset as for hot water: afterwards only the space heating flag is set on
-				// the instance.
+				// Same reset as for hot water: the space heating flag applies to this query only.
 				InitFilterFlags();
 				_hasSpaceheating = true;
 
 				var criteria = AddSystemTemplateFilter(session.CreateCriteria(typeof(SystemTemplate)));
+				InitFilterFlags();
 				criteria = criteria.AddOrder(Order.Asc("Name"));
 				criteria = AddLicenseDependentSystemTemplateFilter(criteria);
 				criteria = AddAvailabilityFilter(criteria);
@@ -204,12 +205,12 @@ namespace QuareTix.Database.Repositories
 		{
 			using (ISession session = SessionFactory.OpenSession())
 			{
-				// Same reset as above: afterwards only the swimming pool flag is set on the
-				// instance.
+				// Same reset as above: the swimming pool flag applies to this query only.
 				InitFilterFlags();
 				_hasSwimmingpool = true;
 
 				var criteria = AddSystemTemplateFilter(session.CreateCriteria(typeof(SystemTemplate)));
+				InitFilterFlags();
 				criteria = criteria.AddOrder(Order.Asc("Name"));
 				criteria = AddLicenseDependentSystemTemplateFilter(criteria);
 				criteria = AddAvailabilityFilter(criteria);
