@@ -151,9 +151,8 @@ namespace QuareTix.MeteoSynModul
             var result = new List<string>();
 
             result.Add("\"" + location.Name + "\"");
-            // Here the time zone is written unchanged, while CreateHeader negates it; both negate
-            // longitude.
-            result.Add(GeoHelper.GetDecimalToGradString(location.Lat) + "," + GeoHelper.GetDecimalToGradString(-1 * location.Lon) + "," + String.Format(CultureInfo.InvariantCulture, "{0:0}", location.Alt) + "," + String.Format(CultureInfo.InvariantCulture, "{0:0}", location.TZone) + ",-30");
+            // Longitude and time zone are written negated, as CreateHeader writes them.
+            result.Add(GeoHelper.GetDecimalToGradString(location.Lat) + "," + GeoHelper.GetDecimalToGradString(-1 * location.Lon) + "," + String.Format(CultureInfo.InvariantCulture, "{0:0}", location.Alt) + "," + String.Format(CultureInfo.InvariantCulture, "{0:0}", -1 * location.TZone) + ",-30");
             result.Add(String.Empty);
             result.Add("Ta\tGh\tFF\tRH");
 

@@ -209,5 +209,18 @@ namespace MeteoSynModul.Tests
             Assert.Equal("Meteodaten nicht gefunden", hours.ErrorMessage);
             Assert.Equal(1, hours.TZone);
         }
+
+        [Fact]
+        public void DatFileFromHourlyDataWritesTheTimeZoneWestPositiveAsTheOtherHeader()
+        {
+            var hours = new MeteonormHours();
+            hours.SetMn7Hours(new mnd_70.mnd_class1.f8763_4s { fd = new float[4, 8763] });
+            var location = new Location { Name = "Berlin", Lat = 52.5, Lon = 13.4, Alt = 34, TZone = 1 };
+
+            var header = new DatFileFormat().GetDatFileFormat(location, hours)[1];
+
+            Assert.EndsWith(",34,-1,-30", header);
+            Assert.Equal(DatFileFormat.GetDatFileFormat(location, new SelraTorHours(hours))[1], header);
+        }
     }
 }
