@@ -4,7 +4,8 @@ using PetaPoco;
 namespace QuareTix.MeteoSyn
     {
     /// <summary>
-    /// One country with its two WMO codes and its name in seven languages.
+    /// One country with its two WMO codes and its name in seven languages, or with the name and code
+    /// that CountriesWithWeatherFilesQuery selects.
     /// </summary>
     public class Country
         {
@@ -18,6 +19,9 @@ namespace QuareTix.MeteoSyn
         public string esp { get; set; }
         public string pol { get; set; }
         public string rus { get; set; }
+        /// <summary>Name in the chosen language and country code, as CountriesWithWeatherFilesQuery selects them.</summary>
+        public string Name { get; set; }
+        public string Description { get; set; }
 
 
         /// <summary>

@@ -92,6 +92,19 @@ namespace QuareTix.MeteoSyn.Tests
         }
 
         [Fact]
+        public void CountriesWithWeatherFilesQueryReturnsTheNameAndCodeItSelects()
+        {
+            WriteWbv(Path.Combine(dir, "climate"), "Berlin", 2001, 2010);
+            new MeteoSynApi.MeteoSynApi(dir).InitializeDatabase();
+            var db = new PetaPoco.Database("Data Source=" + Path.Combine(dir, "MeteoSyn.sdf"), new SqlCeProviderFactory());
+
+            var country = new CountriesWithWeatherFilesQuery(db) { Lang = "English" }.Execute().Single();
+
+            Assert.Equal("Berlin", country.Name);
+            Assert.Equal("DEU", country.Description);
+        }
+
+        [Fact]
         public void ImportWbvCopiesTheFileOnceAndReusesTheLocation()
         {
             var source = WriteWbv(Path.Combine(dir, "incoming"), "Potsdam", 1991, 2010);
