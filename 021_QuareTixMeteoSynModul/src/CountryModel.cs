@@ -1,11 +1,13 @@
 using System.Collections.Generic;
 using System.Threading;
 using QuareTix.Common;
+using log4net;
 
 namespace QuareTix.MeteoSynModul
 {
     public class CountryModel : Handles<LocationIsSelected>, ICountryModel
     {
+        public static ILog Log = LogManager.GetLogger(typeof(CountryModel));
         private readonly AllCountriesQuery _allCountriesQuery;
         private readonly BoundingsQuery _boundingsQuery;
         private readonly CountriesWithWeatherFilesQuery _countriesWithWeatherFilesQuery;
@@ -19,8 +21,8 @@ namespace QuareTix.MeteoSynModul
             _allCountriesQuery = allCountriesQuery;
             _countriesWithWeatherFilesQuery = countriesWithWeatherFilesQuery;
             _selectedLocationChanged = false;
-            // Loading runs in the constructor; on failure Boundings stays empty and the country
-            // lists stay null.
+            // Loading runs in the constructor; on failure the error is logged and reported, and
+            // lists not loaded stay empty.
             RefreshMembers();
         }
 
@@ -94,8 +96,8 @@ namespace QuareTix.MeteoSynModul
 
         private void RefreshMembers()
         {
-            // Any exception is swallowed, so callers keep the previous lists; each list is
-            // replaced in turn, so a failure midway mixes new and old lists.
+            // An exception is logged and reported as ErrorOccured; each list is replaced in turn,
+            // so a failure midway mixes new and old lists, and a country list never loaded is empty.
             try
             {
                 var isoLanguageName = Thread.CurrentThread.CurrentUICulture.ThreeLetterISOLanguageName;
@@ -110,8 +112,12 @@ namespace QuareTix.MeteoSynModul
                 _countriesWithWeatherFilesQuery.Lang = isoLanguageName;
                 CountriesWithWeatherFiles = _countriesWithWeatherFilesQuery.Execute();
             }
-            catch (System.Exception)
+            catch (System.Exception e)
             {
+                Log.Error(e);
+                DomainEvents.Raise(new ErrorOccured { Message = e.Message });
+                AllCountries = AllCountries ?? new List<Country>();
+                CountriesWithWeatherFiles = CountriesWithWeatherFiles ?? new List<Country>();
             }
         }
     }

@@ -113,6 +113,29 @@ namespace MeteoSynModul.Tests
         }
 
         [Fact]
+        public void CountryListsOfADatabaseWithoutTablesAreEmptyAndTheErrorIsReported()
+        {
+            var connectionString = "Data Source=" + Path.Combine(_f.Root, "tableless.sdf");
+            new System.Data.SqlServerCe.SqlCeEngine(connectionString).CreateDatabase();
+            var db = new PetaPoco.Database(connectionString, new System.Data.SqlServerCe.SqlCeProviderFactory());
+            string error = null;
+            Action<ErrorOccured> report = e => error = e.Message;
+            DomainEvents.Register(report);
+            try
+            {
+                var model = new CountryModel(new BoundingsQuery(db), new AllCountriesQuery(db), new CountriesWithWeatherFilesQuery(db));
+
+                Assert.Contains("Bounding", error);
+                Assert.Empty(model.CountriesWithWeatherFiles);
+                Assert.Equal("--", model.Iso3ToIso2("DEU"));
+            }
+            finally
+            {
+                DomainEvents.Unregister(report);
+            }
+        }
+
+        [Fact]
         public void WbvImportCopiesTheFileIntoTheUserFolderOfItsCountry()
         {
             var file = _f.WriteWbv(Path.Combine(_f.Root, "incoming"), "Potsdam", "DEU", 52.38, 13.06, 1991, 2010);
