@@ -108,7 +108,7 @@ namespace QuareTix.PV.Main
                 return new ValueForGui<T>(_=>Resources.RS_UeberschreitenDesEingangsstromsAbsolutesMaximum,
                                           _=>Resources.RS_UeberschreitenDesEingangsstroms) { Id = Id, Max = 2, UnitText = "%", Value = (T)Convert.ChangeType(.4, typeof(T)), Quantity = Quantity.Prozent };
             else if (Id == GUIValueIds.TemperaturMinMPP)
-                return new ValueForGui<T>(_=>Resources.RS_Temperatur) { Id = Id, Min = -20, Max = 61, Unit = Unit.Celsius, Quantity = Quantity.Temperatur, Value = (T)Convert.ChangeType(70, typeof(T)) };
+                return new ValueForGui<T>(_=>Resources.RS_Temperatur) { Id = Id, Min = -20, Max = 100, Unit = Unit.Celsius, Quantity = Quantity.Temperatur, Value = (T)Convert.ChangeType(70, typeof(T)) };
             else if (Id == GUIValueIds.TemperaturMaxMPP)
                 return new ValueForGui<T>(_=>Resources.RS_Temperatur) { Id = Id, Min = 0, Max = 66, Unit = Unit.Celsius, Quantity = Quantity.Temperatur, Value = (T)Convert.ChangeType(15, typeof(T)) };
             else if (Id == GUIValueIds.TemperaturULeer)

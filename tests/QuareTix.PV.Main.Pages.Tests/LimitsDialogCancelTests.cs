@@ -47,5 +47,46 @@ namespace QuareTix.PV.Main.Pages.Tests
                 limits.IstDimFaktorBerechnen = calculated;
             }
         }
+
+        /// <summary>
+        /// The temperature of the minimum MPP voltage, typed below its default 70 °C and left with Tab, is taken with OK.
+        /// </summary>
+        [Fact]
+        public void TypedTemperatureOfTheMinimumMppVoltageIsTakenWithOk()
+        {
+            ModelClass m = ProgramEnvironment.Model();
+            VerschaltungsGrenzen limits = m.InverterData.Verschaltungsgrenzen;
+            double before = limits.TminMppU.Value;
+            try
+            {
+                using (var timer = new Timer { Interval = 200 })
+                using (var form = new FormRandbedingungen(m.PVModule.Modulfelder))
+                {
+                    timer.Tick += (sender, e) =>
+                    {
+                        timer.Stop();
+                        // The user opens the second tab, where the temperatures are.
+                        var tabs = (Infragistics.Win.UltraWinTabControl.UltraTabControl)form.Controls.Find("tabControl", true).Single();
+                        tabs.SelectedTab = tabs.Tabs[1];
+                        var temperatures = (TableLayoutPanel)form.Controls.Find("tableLayoutPanel_Grenzen2", true).Single();
+                        var editor = (TextBox)temperatures.GetControlFromPosition(2, 5).Controls.Find("numericEditor2", true).Single();
+                        editor.Focus();
+                        editor.SelectAll();
+                        XWindows.Type(editor.Handle, "65");
+                        for (int i = 0; i < 10; i++) Application.DoEvents();
+                        editor.Parent.SelectNextControl(editor, true, true, true, true);
+                        GuiConfig.GetAllControls(form).OfType<Button>().Single(b => b.Name == "btn_OK").PerformClick();
+                    };
+                    timer.Start();
+                    Assert.Equal(DialogResult.OK, form.ShowDialog());
+                }
+
+                Assert.Equal(65, limits.TminMppU.Value, 6);
+            }
+            finally
+            {
+                limits.TminMppU.Value = before;
+            }
+        }
     }
 }
