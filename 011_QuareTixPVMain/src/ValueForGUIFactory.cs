@@ -155,7 +155,7 @@ namespace QuareTix.PV.Main
             else if (Id == GUIValueIds.GewuenschteGeneratorleistung)
                 return new ValueForGui<T>(_=>Resources.RS_GewuenschteGeneratorleistung,
                                           _=>Resources.RS_GewuenschteGeneratorleistung,
-                                          _=>Resources.RS_kWp) { Id = Id, Min = 0.5, Max = 60, Value = (T)Convert.ChangeType(500, typeof(T)) };
+                                          _=>Resources.RS_kWp) { Id = Id, Min = 0.5, Max = 60, Value = (T)Convert.ChangeType(5, typeof(T)) };
             else if(Id== GUIValueIds.ProzentualeVerschattung)
             return new ValueForGui<T>(_=>Resources.RS_Verschattung) { Id = Id, Min = 0, Max = 100, UnitText = "%" };
             else if(Id== GUIValueIds.LeistungNachJahr1)

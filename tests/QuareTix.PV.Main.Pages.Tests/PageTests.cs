@@ -482,6 +482,31 @@ namespace QuareTix.PV.Main.Pages.Tests
             Assert.Equal(module.ID, selection.SelectedDataset2Id);
         }
 
+        /// <summary>The desired generator power dialog of a new module area opens on its default power, 5 kWp, and OK gives the module count for it.</summary>
+        [Fact]
+        public void GeneratorPowerDialogOfANewAreaGivesTheModulesOfItsDefaultPower()
+        {
+            Products_PVModule module = ProgramEnvironment.ModelWithWiredModuleArea().PVModule.ModulfeldSelected.Modul;
+            var presenter = new PvFieldPresenter(new View());
+            presenter.NewModulArea();
+            ModuleArea area = ProgramEnvironment.Model().PVModule.ModulfeldSelected;
+            area.Modul = module;
+            using (var timer = new Timer { Interval = 200 })
+            {
+                timer.Tick += (sender, e) =>
+                {
+                    timer.Stop();
+                    var dialog = Application.OpenForms.OfType<QuareTix.PV.Main.GUI.FormDimensionierungsfaktor>().Single();
+                    QuareTix.Common.Forms.GuiConfig.GetAllControls(dialog).OfType<Button>().Single(b => b.Text == QuareTix.PV.Main.Properties.Resources.RS_Ok).PerformClick();
+                };
+                timer.Start();
+                presenter.ShowDimensionerungsfaktor();
+            }
+
+            // 5 kWp of 250 W modules.
+            Assert.Equal(20, area.ModulanzahlDirekteEingabe.Value);
+        }
+
         [Theory]
         [InlineData("400", "10")]
         [InlineData("180", "95")]
