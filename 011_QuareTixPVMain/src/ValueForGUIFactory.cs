@@ -251,7 +251,7 @@ namespace QuareTix.PV.Main
             else if(Id== GUIValueIds.Verschiebefaktor)
             return new ValueForGui<T>(_=>Resources.RS_Verschiebefaktor) { Id = Id, Min = 0, Max = 1, Value = (T)Convert.ChangeType(1, typeof(T)) };
             else if(Id== GUIValueIds.ProzentualeAbregelung)
-            return new ValueForGui<T>(_=>Resources.RS_ProzentualeAbregelung) { Id = Id, Min = 10, Max = 100, Value = (T)Convert.ChangeType(0.7, typeof(T)), Quantity=Quantity.Prozent };
+            return new ValueForGui<T>(_=>Resources.RS_ProzentualeAbregelung) { Id = Id, Min = 0.1, Max = 1, Value = (T)Convert.ChangeType(0.7, typeof(T)), Quantity=Quantity.Prozent };
             else if(Id== GUIValueIds.CO2kWh)
             return new ValueForGui<T>(_=>Resources.RS_SpezifischeCO2EinsparungdurchPV) { Id = Id, Value = (T)Convert.ChangeType(600, typeof(T)), Min = 200, Max = 900, UnitText = "kWh/t" };
             else if(Id== GUIValueIds.MeteoFile)

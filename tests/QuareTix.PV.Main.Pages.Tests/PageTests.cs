@@ -128,6 +128,51 @@ namespace QuareTix.PV.Main.Pages.Tests
         }
 
         /// <summary>
+        /// The grid dialog of the system page (FormACNetz) with curtailment on: a share typed into it, 60 %, and left with Tab,
+        /// is taken with OK as the fraction the simulation reads.
+        /// </summary>
+        [Fact]
+        public void GridDialogTakesATypedCurtailmentShareWithOk()
+        {
+            ModelClass m = ProgramEnvironment.Model();
+            bool feature = FeatureSettings.Inst.WithEinspeiseAbregelung;
+            bool curtailed = m.ACNetz.IstProzentualeAbregelung;
+            double share = m.ACNetz.ProzentualeAbregelung.Value;
+            // An edition with the curtailment feature (features item "abregelung"); the shipped one hides it.
+            var withCurtailment = typeof(FeatureSettings).GetProperty(nameof(FeatureSettings.WithEinspeiseAbregelung));
+            withCurtailment.SetValue(FeatureSettings.Inst, true);
+            m.ACNetz.IstProzentualeAbregelung = true;
+            try
+            {
+                using (var timer = new Timer { Interval = 200 })
+                using (var dialog = new QuareTix.PV.Main.GUI.FormACNetz())
+                {
+                    timer.Tick += (sender, e) =>
+                    {
+                        timer.Stop();
+                        var editor = (TextBox)dialog.Controls.Find("ultraNumericAbregelung", true).Single();
+                        editor.Focus();
+                        editor.SelectAll();
+                        XWindows.Type(editor.Handle, "60");
+                        for (int i = 0; i < 10; i++) Application.DoEvents();
+                        dialog.SelectNextControl(editor, true, true, true, true);
+                        ((Button)dialog.Controls.Find("btnOk", true).Single()).PerformClick();
+                    };
+                    timer.Start();
+                    dialog.ShowDialog();
+                }
+
+                Assert.Equal(0.6, m.ACNetz.ProzentualeAbregelung.Value, 6);
+            }
+            finally
+            {
+                withCurtailment.SetValue(FeatureSettings.Inst, feature);
+                m.ACNetz.IstProzentualeAbregelung = curtailed;
+                m.ACNetz.ProzentualeAbregelung.Value = share;
+            }
+        }
+
+        /// <summary>
         /// The hand-off with MeteoSyn: the climate selection (the full one, by this edition's features) starts the
         /// MeteoSyn program its profile names, as MeteoSyn's installer enters it, and takes the file of the location
         /// chosen there with OK; Cancel leaves the one chosen before. MeteoSyn builds a fresh location database of
