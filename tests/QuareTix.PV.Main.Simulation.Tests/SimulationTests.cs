@@ -90,6 +90,17 @@ namespace QuareTix.PV.Main.Simulation.Tests
         }
 
         [Fact]
+        public void OffGridInverterSpecificYieldIsItsEnergyPerKilowattPeak()
+        {
+            var run = InProgramDomain(r => r.EvaluateOffGridInverter());
+
+            Assert.True(run.Error == null, run.Error);
+            // The plain model's inverter: 2 of it, each with 9 modules of 250 W, give 4.5 kWp.
+            Assert.Equal(4.5, run.DcPower, 6);
+            Assert.Equal(run.Energy / 4.5, run.SpecificYield, 0);
+        }
+
+        [Fact]
         public void HourlyResultsAreWrittenToCsv()
         {
             var run = InProgramDomain(r => r.WriteHourlyCsv());
@@ -217,6 +228,15 @@ namespace QuareTix.PV.Main.Simulation.Tests
     }
 
     [Serializable]
+    public class InverterYieldRun
+    {
+        public string Error;
+        public double Energy;
+        public double DcPower;
+        public double SpecificYield;
+    }
+
+    [Serializable]
     public class CsvRun
     {
         public string Error;
@@ -316,6 +336,37 @@ namespace QuareTix.PV.Main.Simulation.Tests
                 run.Monthly = manager.Radiation.MonthlyValuesSI;
                 run.January = run.Monthly[0];
                 run.YearlyInUserUnit = manager.Radiation.ValueInCurrentUnitSystemAsDouble(UnitTypes.Radiation);
+            }
+            catch (Exception ex)
+            {
+                run.Error = ex.ToString();
+            }
+            return run;
+        }
+
+        /// <summary>The off-grid results of the plain model with a 250 W module, each logging 1 kWh an hour.</summary>
+        public InverterYieldRun EvaluateOffGridInverter()
+        {
+            var run = new InverterYieldRun();
+            try
+            {
+                Start(false);
+                ModelClass.Instance.PVModule.Modulfelder[0].Modul = new PV.Contracts.Model.Products_PVModule
+                {
+                    ID = Guid.NewGuid(), Name = "Test module", SpecifiedOutputPower = 250, StandardPartLoadOperation = true, CellCount = 60,
+                    OpenCircuitVoltage = 40, MPP_Voltage = 32, MPP_Current = 7.8, ShortCircuitCurrent = 8.3
+                };
+                var manager = new OffGridResultsManager();
+                double[] time = Enumerable.Range(1, 8760).Select(h => h * 3600.0).ToArray();
+                foreach (var logging in manager.ResultGroups.SelectMany(g => g.Loggings))
+                    logging.Values = Enumerable.Repeat(3.6e6, 8760).ToArray();
+
+                manager.CalculateResults(time);
+
+                var inverter = manager.Results.InverterResults.Single();
+                run.Energy = inverter.PVGeneratorenergieAC.YearlyValueSI;
+                run.DcPower = inverter.DCPower;
+                run.SpecificYield = inverter.SpezJahresErtrag.YearlyValueSI;
             }
             catch (Exception ex)
             {

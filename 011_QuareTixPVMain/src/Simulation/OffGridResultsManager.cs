@@ -202,6 +202,8 @@ namespace QuareTix.PV.Main.Simulation
                     wr.DCPower = val.GeneratorleistungWr * w.Haeufigkeit;
 
                     SimulationManagerResult resultWR = new SimulationManagerResult();
+                    // The specific yield entry is registered here but overwritten by
+                    // CalculateDerivedResults.
                     // ReSharper disable AssignNullToNotNullAttribute
                     resultWR.DirectResultsList.Add(wr.PVGeneratorenergieAC,
                         CalculateSumOfPositiveValues);
@@ -268,6 +270,10 @@ namespace QuareTix.PV.Main.Simulation
                 }
                 iNumWr++;
             }
+
+            // The energy balance lists (entry 0 the total) that Results.PR reads in
+            // CalculateDerivedResults, created as the grid-connected manager does.
+            Results.InitializeEnergieBilanzresultTypes();
 
             //metoData
             SimulationManagerResult meteoresult = new SimulationManagerResult();
@@ -397,6 +403,12 @@ namespace QuareTix.PV.Main.Simulation
                 {
                     Results.PR.MonthlyValuesSI[i] = 0;
                 }
+            }
+
+            // Spez. Jahresertrag je Wechselrichter: AC energy per kWp of its DC power (held in kW)
+            foreach (InverterResult res in Results.InverterResults)
+            {
+                res.SpezJahresErtrag = SimulationResults.CalculateSpezJahresErtrag(res.PVGeneratorenergieAC, res.DCPower * 1000); //W
             }
 
             // Systemverluste
