@@ -129,6 +129,17 @@ namespace QuareTix.PV.Main.ProjectFiles.Tests
             }
         }
 
+        /// <summary>The off-grid defaults after the regional settings deleted the user defaults archive: the factory ones.</summary>
+        [Fact]
+        public void OffGridDefaultsAreReadWhenTheUserDefaultsAreMissing()
+        {
+            File.Delete(ConfigInfo.DefaultValuesUserPath);
+            var serializer = typeof(ModelClass).Assembly.GetType("QuareTix.PV.Main.Serialization.Serializer");
+
+            var defaults = (OffGridData)serializer.GetMethod("GetOffGridDefault", BindingFlags.NonPublic | BindingFlags.Static).Invoke(null, null);
+            Assert.NotNull(defaults.Verbrauch.Prio1);
+        }
+
         /// <summary>
         /// An older-edition archive that the converter (Pvsoldll) can't convert is not imported: result 0,
         /// the open project stays.

@@ -219,8 +219,13 @@ namespace QuareTix.PV.Main.Serialization
         {
             OffGridData loadedPVData;
 
-            // Unlike GetProject, this neither creates the user defaults file when it is missing
-            // nor resets the temp directory afterwards.
+            // As in GetProject, the factory defaults are copied first when no user copy exists
+            // yet; unlike GetProject, the temp directory is not reset afterwards.
+            if (!File.Exists(ConfigInfo.DefaultValuesUserPath))
+            {
+                new ConfigController().ForceCopyDefaultFile();
+            }
+
             using (ZipFile zip = new ZipFile(ConfigInfo.DefaultValuesUserPath))
             {
                 zip.ExtractAll(ConfigInfo.DefaultTempDir, ExtractExistingFileAction.OverwriteSilently);
