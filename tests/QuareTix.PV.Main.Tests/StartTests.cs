@@ -5,6 +5,7 @@ using System.Linq;
 using System.Reflection;
 using System.Threading;
 using System.Windows.Forms;
+using QuareTix.PV.Main.ProgramConfiguration;
 using Xunit;
 
 namespace QuareTix.PV.Main.Tests
@@ -80,6 +81,29 @@ namespace QuareTix.PV.Main.Tests
             Assert.True(run.Windows.Any(w => w.Contains("Titelbild.bmp")), string.Join(Environment.NewLine, run.Windows));
             Assert.DoesNotContain(run.Windows, w => w.StartsWith("QuareTix.PV.Main.GUI.FormMain"));
             Assert.Equal(1, run.ExitCode);
+        }
+
+        /// <summary>
+        /// The start's check of an outdated user database whose backup can't be written: a folder has the backup's
+        /// name (Mono copies into a folder, so that holds a folder of the database's name as well).
+        /// </summary>
+        [Fact]
+        public void OutdatedUserDatabaseThatCannotBeBackedUpIsKept()
+        {
+            var dir = Path.Combine(Path.GetTempPath(), "qtpv-db-" + Guid.NewGuid().ToString("N"));
+            Directory.CreateDirectory(Path.Combine(dir, "user.pvsdat.backup", "user.pvsdat"));
+            File.WriteAllText(Path.Combine(dir, "user.pvsdat"), "user data");
+            ConfigInfo.DbConfigPath = Path.Combine(dir, "shipped.pvsdat");
+            File.WriteAllText(ConfigInfo.DbConfigPath, "shipped");
+            using (var timer = new System.Windows.Forms.Timer { Interval = 200 })
+            {
+                timer.Tick += (s, e) => Application.OpenForms.Cast<Form>().ToList().ForEach(f => f.Close());
+                timer.Start();
+                new ConfigController().UserDatabase(dir, dir, "user.pvsdat");
+            }
+
+            Assert.Equal("user data", File.ReadAllText(Path.Combine(dir, "user.pvsdat")));
+            Directory.Delete(dir, true);
         }
     }
 

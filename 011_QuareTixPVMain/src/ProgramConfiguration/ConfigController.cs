@@ -497,9 +497,9 @@ namespace QuareTix.PV.Main.ProgramConfiguration
         }
 
         /// <summary>
-        /// Returns the path of the user database to use. A file that cannot be read or written is
-        /// returned as it is; an outdated one is backed up and replaced with a fresh copy of the
-        /// shipped database.
+        /// Returns the path of the user database to use. A file that cannot be read, written or
+        /// backed up is returned as it is; an outdated one is backed up and replaced with a fresh
+        /// copy of the shipped database.
         /// </summary>
         public string UserDatabase(string aDbIniFolder, string aAllUsersDbDir, string aDbFile)
         {
@@ -553,13 +553,14 @@ namespace QuareTix.PV.Main.ProgramConfiguration
                     Resources.RS_Fehler);
                 try
                 {
-                    // The backup failure is ignored so the fresh copy below still runs. The backup
-                    // suffix comes from PH_BackupDatabase, while the message text uses ".backup".
+                    // The backup suffix comes from PH_BackupDatabase, while the message text uses
+                    // ".backup".
                     File.Copy(res, res + ProjectInfo.PH_BackupDatabase, true);
                 }
                 catch (Exception)
                 {
-                    // nix
+                    // Without a backup the outdated file is not overwritten but returned as it is.
+                    return res;
                 }
             }
 
