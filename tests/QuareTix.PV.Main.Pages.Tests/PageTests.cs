@@ -711,6 +711,25 @@ namespace QuareTix.PV.Main.Pages.Tests
             Assert.Equal("P-17", written.Proj_DatenAllg.Proj_Nr);
         }
 
+        /// <summary>The 3D component's wiring names an inverter the database lacks: the database's inverter with as many trackers takes its place.</summary>
+        [Fact]
+        public void WiringWithAnInverterMissingFromTheDatabaseTakesTheDefaultInverter()
+        {
+            ProgramEnvironment.Model();
+            Directory.CreateDirectory(ConfigInfo.Visu3DDir);
+            File.WriteAllText(ConfigInfo.Visu3DImportModulflaechen, "<Modulverschaltung_PVSol><Verschaltung><TeilAnlage><AllgDaten><GUID_XML>"
+                + Guid.NewGuid() + "</GUID_XML></AllgDaten><WechselRichter><AllgDaten><GUID_XML>" + Guid.NewGuid() + "</GUID_XML>"
+                + "<HaeufigkeitGleicherElektrKnoten>1</HaeufigkeitGleicherElektrKnoten><HatLeistungsOptimierer>nein</HatLeistungsOptimierer>"
+                + "<IndexGleicherElektrKnoten>1</IndexGleicherElektrKnoten></AllgDaten><MPP_Tracker><AllgDaten><GUID_XML /><Nummer>1</Nummer>"
+                + "</AllgDaten></MPP_Tracker></WechselRichter></TeilAnlage></Verschaltung></Modulverschaltung_PVSol>");
+
+            // The replacement then stops where any database product does when it goes into the project's save
+            // list: at Company's hidden relationship names (README, What stays out), not at a missing inverter.
+            Assert.IsType<ArgumentException>(Record.Exception(() => new Visual3DXmlReader().Read3DAndImportToWiring()).GetBaseException());
+            Assert.True(QuareTix.PV.Main.Serialization.Load.InverterNotInDB);
+            File.Delete(ConfigInfo.Visu3DImportModulflaechen);
+        }
+
         [Fact]
         public void PageLoadsWithTheNoPictureTextOnTheProjectPicture()
         {

@@ -6,6 +6,7 @@ using System.Xml;
 using System.Xml.Serialization;
 using QuareTix.Common;
 using QuareTix.PV.IoC;
+using QuareTix.PV.Main.DB;
 using QuareTix.PV.Main.Inverter;
 using QuareTix.PV.Main.Model.Simulation;
 using QuareTix.PV.Main.PvField;
@@ -374,8 +375,16 @@ namespace QuareTix.PV.Main.Visual3D
                 InverterGridConService service = new InverterGridConService();
                 service.Context = context;
                 var inverter = service.GetInverterFromId(new Guid(wrXML.AllgDaten.GUID_XML));
+                // As when a project is loaded: an inverter missing from the database is replaced
+                // by a default inverter with as many trackers, and marked as replaced.
+                var importChangedInverter = inverter == null;
+                if (importChangedInverter)
+                {
+                    Load.InverterNotInDB = true;
+                    inverter = service.GetInverterFromId(new DatabaseWrapper().DefaultInverter(wrXML.MPP_Tracker.Count()).ID);
+                }
 
-                wr.Inverter = new InverterWrapper(inverter);
+                wr.Inverter = new InverterWrapper(inverter) { ImportChangedInverter = importChangedInverter };
                 // The inverter is registered with its database entry so it is written out when the
                 // project is saved.
                 Save.AddDbEntryToSaveXmlList(inverter.ID, inverter, context);
