@@ -89,10 +89,12 @@ namespace QuareTix.PV.Main.Simulation.Tests
             Assert.Equal(4380, run.YearlyInUserUnit, 2);
         }
 
-        [Fact]
-        public void OffGridInverterSpecificYieldIsItsEnergyPerKilowattPeak()
+        [Theory]
+        [InlineData(true)]
+        [InlineData(false)]
+        public void InverterSpecificYieldIsItsEnergyPerKilowattPeak(bool offGrid)
         {
-            var run = InProgramDomain(r => r.EvaluateOffGridInverter());
+            var run = InProgramDomain(r => r.EvaluateInverter(offGrid));
 
             Assert.True(run.Error == null, run.Error);
             // The plain model's inverter: 2 of it, each with 9 modules of 250 W, give 4.5 kWp.
@@ -344,8 +346,8 @@ namespace QuareTix.PV.Main.Simulation.Tests
             return run;
         }
 
-        /// <summary>The off-grid results of the plain model with a 250 W module, each logging 1 kWh an hour.</summary>
-        public InverterYieldRun EvaluateOffGridInverter()
+        /// <summary>The off-grid or grid-connected results of the plain model with a 250 W module, each logging 1 kWh an hour.</summary>
+        public InverterYieldRun EvaluateInverter(bool offGrid)
         {
             var run = new InverterYieldRun();
             try
@@ -354,9 +356,11 @@ namespace QuareTix.PV.Main.Simulation.Tests
                 ModelClass.Instance.PVModule.Modulfelder[0].Modul = new PV.Contracts.Model.Products_PVModule
                 {
                     ID = Guid.NewGuid(), Name = "Test module", SpecifiedOutputPower = 250, StandardPartLoadOperation = true, CellCount = 60,
-                    OpenCircuitVoltage = 40, MPP_Voltage = 32, MPP_Current = 7.8, ShortCircuitCurrent = 8.3
+                    OpenCircuitVoltage = 40, MPP_Voltage = 32, MPP_Current = 7.8, ShortCircuitCurrent = 8.3, ModuleEfficiency = 0.15
                 };
-                var manager = new OffGridResultsManager();
+                ModelClass.Instance.InverterData.Verschaltungen[0][0].Inverter =
+                    new QuareTix.PV.Main.Inverter.InverterWrapper(new PV.Contracts.Model.Products_PVInvGridConn { ID = Guid.NewGuid(), Name = "Test inverter" });
+                SimulationFrameworkResultsManager manager = offGrid ? (SimulationFrameworkResultsManager)new OffGridResultsManager() : new OnGridResultsManager();
                 double[] time = Enumerable.Range(1, 8760).Select(h => h * 3600.0).ToArray();
                 foreach (var logging in manager.ResultGroups.SelectMany(g => g.Loggings))
                     logging.Values = Enumerable.Repeat(3.6e6, 8760).ToArray();

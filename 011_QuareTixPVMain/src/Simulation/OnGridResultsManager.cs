@@ -1072,8 +1072,8 @@ namespace QuareTix.PV.Main.Simulation
         // PR 
         res.PR = SimulationResults.CalculatePr(res.PVGeneratorenergieAC, res.WrStandBy, res.MeteoReflexion, res.MeteoGlobalAufModul, pvEffGeneratorware[this.Results.InverterResults.IndexOf(res)], generatorAreaEffGeneratorware[this.Results.InverterResults.IndexOf(res)]);
 
-        // Spez. Jahresertrag
-        res.SpezJahresErtrag = SimulationResults.CalculateSpezJahresErtrag(res.PVGeneratorenergieAC, res.DCPower);
+        // Spez. Jahresertrag (DCPower is held in kW)
+        res.SpezJahresErtrag = SimulationResults.CalculateSpezJahresErtrag(res.PVGeneratorenergieAC, res.DCPower * 1000); //W
       }
 
       if (ModelClass.Instance.SystemData.HasConsumption)
