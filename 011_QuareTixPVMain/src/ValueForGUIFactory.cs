@@ -145,7 +145,7 @@ namespace QuareTix.PV.Main
                                       _=>Resources.RS_Kabellaenge) { Id = Id, Min = 12, Max = 180, UnitText = "m", Quantity=Quantity.Laenge, Value = (T)Convert.ChangeType(0, typeof(T)) };
             else if(Id== GUIValueIds.Gesamtverlust)
             return new ValueForGui<T>(_=>Resources.RS_MaxGesamtverlustBeiSTC,
-                                      _=>Resources.RS_Gesamtverlust) { Id = Id, Min = 0.4, Max = 4, UnitText = "%", Quantity=Quantity.Prozent};
+                                      _=>Resources.RS_Gesamtverlust) { Id = Id, Min = 0.004, Max = 0.04, UnitText = "%", Quantity=Quantity.Prozent};
             else if (Id == GUIValueIds.Netzspannung)
                 return new ValueForGui<T>(_ => Resources.RS_Netzspannung) { Id = Id, Min = 207, Max = 253, UnitText = "V", Value = (T)Convert.ChangeType(230, typeof(T)) };
             else if (Id == GUIValueIds.Deckungsrate)

@@ -968,6 +968,27 @@ namespace QuareTix.PV.Main.Pages.Tests
             }
         }
 
+        /// <summary>With the losses given as one total, a total typed in percent (2 %) and left with Tab is held as the fraction.</summary>
+        [Fact]
+        public void TypedTotalLossIsTakenAsAFraction()
+        {
+            ModelClass m = ProgramEnvironment.ModelWithWiredModuleArea();
+            m.ACNetz.IsGesamtverlust = true;
+            var page = new QuareTix.PV.Main.GUI.ucCable("Kabel") { Dock = DockStyle.Fill };
+            using (var form = new Form { ClientSize = new System.Drawing.Size(1000, 700) })
+            {
+                form.Controls.Add(page);
+                form.Show();
+                page.LoadPage();
+                var editor = page.Controls.Find("umGesamtverlust", true).Single();
+
+                Type(editor, "2");
+                Assert.True(page.SelectNextControl(editor, true, true, true, true));
+
+                Assert.Equal(0.02, m.ACNetz.Gesamtverlust.Value, 6);
+            }
+        }
+
         private static void Type(Control editor, string digits)
         {
             editor.Focus();
