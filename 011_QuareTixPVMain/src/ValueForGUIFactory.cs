@@ -108,7 +108,7 @@ namespace QuareTix.PV.Main
                 return new ValueForGui<T>(_=>Resources.RS_UeberschreitenDesEingangsstromsAbsolutesMaximum,
                                           _=>Resources.RS_UeberschreitenDesEingangsstroms) { Id = Id, Max = 2, UnitText = "%", Value = (T)Convert.ChangeType(.4, typeof(T)), Quantity = Quantity.Prozent };
             else if (Id == GUIValueIds.TemperaturMinMPP)
-                return new ValueForGui<T>(_=>Resources.RS_Temperatur) { Id = Id, Min = -20, Max = 61, Unit = Unit.Celsius, Quantity = Quantity.Temperatur, Value = (T)Convert.ChangeType(70, typeof(T)) };
+                return new ValueForGui<T>(_=>Resources.RS_Temperatur) { Id = Id, Min = -20, Max = 100, Unit = Unit.Celsius, Quantity = Quantity.Temperatur, Value = (T)Convert.ChangeType(70, typeof(T)) };
             else if (Id == GUIValueIds.TemperaturMaxMPP)
                 return new ValueForGui<T>(_=>Resources.RS_Temperatur) { Id = Id, Min = 0, Max = 66, Unit = Unit.Celsius, Quantity = Quantity.Temperatur, Value = (T)Convert.ChangeType(15, typeof(T)) };
             else if (Id == GUIValueIds.TemperaturULeer)
@@ -145,7 +145,7 @@ namespace QuareTix.PV.Main
                                       _=>Resources.RS_Kabellaenge) { Id = Id, Min = 12, Max = 180, UnitText = "m", Quantity=Quantity.Laenge, Value = (T)Convert.ChangeType(0, typeof(T)) };
             else if(Id== GUIValueIds.Gesamtverlust)
             return new ValueForGui<T>(_=>Resources.RS_MaxGesamtverlustBeiSTC,
-                                      _=>Resources.RS_Gesamtverlust) { Id = Id, Min = 0.4, Max = 4, UnitText = "%", Quantity=Quantity.Prozent};
+                                      _=>Resources.RS_Gesamtverlust) { Id = Id, Min = 0.004, Max = 0.04, UnitText = "%", Quantity=Quantity.Prozent};
             else if (Id == GUIValueIds.Netzspannung)
                 return new ValueForGui<T>(_ => Resources.RS_Netzspannung) { Id = Id, Min = 207, Max = 253, UnitText = "V", Value = (T)Convert.ChangeType(230, typeof(T)) };
             else if (Id == GUIValueIds.Deckungsrate)
@@ -155,7 +155,7 @@ namespace QuareTix.PV.Main
             else if (Id == GUIValueIds.GewuenschteGeneratorleistung)
                 return new ValueForGui<T>(_=>Resources.RS_GewuenschteGeneratorleistung,
                                           _=>Resources.RS_GewuenschteGeneratorleistung,
-                                          _=>Resources.RS_kWp) { Id = Id, Min = 0.5, Max = 60, Value = (T)Convert.ChangeType(500, typeof(T)) };
+                                          _=>Resources.RS_kWp) { Id = Id, Min = 0.5, Max = 60, Value = (T)Convert.ChangeType(5, typeof(T)) };
             else if(Id== GUIValueIds.ProzentualeVerschattung)
             return new ValueForGui<T>(_=>Resources.RS_Verschattung) { Id = Id, Min = 0, Max = 100, UnitText = "%" };
             else if(Id== GUIValueIds.LeistungNachJahr1)
@@ -251,7 +251,7 @@ namespace QuareTix.PV.Main
             else if(Id== GUIValueIds.Verschiebefaktor)
             return new ValueForGui<T>(_=>Resources.RS_Verschiebefaktor) { Id = Id, Min = 0, Max = 1, Value = (T)Convert.ChangeType(1, typeof(T)) };
             else if(Id== GUIValueIds.ProzentualeAbregelung)
-            return new ValueForGui<T>(_=>Resources.RS_ProzentualeAbregelung) { Id = Id, Min = 10, Max = 100, Value = (T)Convert.ChangeType(0.7, typeof(T)), Quantity=Quantity.Prozent };
+            return new ValueForGui<T>(_=>Resources.RS_ProzentualeAbregelung) { Id = Id, Min = 0.1, Max = 1, Value = (T)Convert.ChangeType(0.7, typeof(T)), Quantity=Quantity.Prozent };
             else if(Id== GUIValueIds.CO2kWh)
             return new ValueForGui<T>(_=>Resources.RS_SpezifischeCO2EinsparungdurchPV) { Id = Id, Value = (T)Convert.ChangeType(600, typeof(T)), Min = 200, Max = 900, UnitText = "kWh/t" };
             else if(Id== GUIValueIds.MeteoFile)

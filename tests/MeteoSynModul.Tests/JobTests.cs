@@ -113,6 +113,29 @@ namespace MeteoSynModul.Tests
         }
 
         [Fact]
+        public void CountryListsOfADatabaseWithoutTablesAreEmptyAndTheErrorIsReported()
+        {
+            var connectionString = "Data Source=" + Path.Combine(_f.Root, "tableless.sdf");
+            new System.Data.SqlServerCe.SqlCeEngine(connectionString).CreateDatabase();
+            var db = new PetaPoco.Database(connectionString, new System.Data.SqlServerCe.SqlCeProviderFactory());
+            string error = null;
+            Action<ErrorOccured> report = e => error = e.Message;
+            DomainEvents.Register(report);
+            try
+            {
+                var model = new CountryModel(new BoundingsQuery(db), new AllCountriesQuery(db), new CountriesWithWeatherFilesQuery(db));
+
+                Assert.Contains("Bounding", error);
+                Assert.Empty(model.CountriesWithWeatherFiles);
+                Assert.Equal("--", model.Iso3ToIso2("DEU"));
+            }
+            finally
+            {
+                DomainEvents.Unregister(report);
+            }
+        }
+
+        [Fact]
         public void WbvImportCopiesTheFileIntoTheUserFolderOfItsCountry()
         {
             var file = _f.WriteWbv(Path.Combine(_f.Root, "incoming"), "Potsdam", "DEU", 52.38, 13.06, 1991, 2010);
@@ -208,6 +231,19 @@ namespace MeteoSynModul.Tests
             Assert.Equal(12, hours.T(10));
             Assert.Equal("Meteodaten nicht gefunden", hours.ErrorMessage);
             Assert.Equal(1, hours.TZone);
+        }
+
+        [Fact]
+        public void DatFileFromHourlyDataWritesTheTimeZoneWestPositiveAsTheOtherHeader()
+        {
+            var hours = new MeteonormHours();
+            hours.SetMn7Hours(new mnd_70.mnd_class1.f8763_4s { fd = new float[4, 8763] });
+            var location = new Location { Name = "Berlin", Lat = 52.5, Lon = 13.4, Alt = 34, TZone = 1 };
+
+            var header = new DatFileFormat().GetDatFileFormat(location, hours)[1];
+
+            Assert.EndsWith(",34,-1,-30", header);
+            Assert.Equal(DatFileFormat.GetDatFileFormat(location, new SelraTorHours(hours))[1], header);
         }
     }
 }

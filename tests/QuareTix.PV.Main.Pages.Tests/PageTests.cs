@@ -128,6 +128,51 @@ namespace QuareTix.PV.Main.Pages.Tests
         }
 
         /// <summary>
+        /// The grid dialog of the system page (FormACNetz) with curtailment on: a share typed into it, 60 %, and left with Tab,
+        /// is taken with OK as the fraction the simulation reads.
+        /// </summary>
+        [Fact]
+        public void GridDialogTakesATypedCurtailmentShareWithOk()
+        {
+            ModelClass m = ProgramEnvironment.Model();
+            bool feature = FeatureSettings.Inst.WithEinspeiseAbregelung;
+            bool curtailed = m.ACNetz.IstProzentualeAbregelung;
+            double share = m.ACNetz.ProzentualeAbregelung.Value;
+            // An edition with the curtailment feature (features item "abregelung"); the shipped one hides it.
+            var withCurtailment = typeof(FeatureSettings).GetProperty(nameof(FeatureSettings.WithEinspeiseAbregelung));
+            withCurtailment.SetValue(FeatureSettings.Inst, true);
+            m.ACNetz.IstProzentualeAbregelung = true;
+            try
+            {
+                using (var timer = new Timer { Interval = 200 })
+                using (var dialog = new QuareTix.PV.Main.GUI.FormACNetz())
+                {
+                    timer.Tick += (sender, e) =>
+                    {
+                        timer.Stop();
+                        var editor = (TextBox)dialog.Controls.Find("ultraNumericAbregelung", true).Single();
+                        editor.Focus();
+                        editor.SelectAll();
+                        XWindows.Type(editor.Handle, "60");
+                        for (int i = 0; i < 10; i++) Application.DoEvents();
+                        dialog.SelectNextControl(editor, true, true, true, true);
+                        ((Button)dialog.Controls.Find("btnOk", true).Single()).PerformClick();
+                    };
+                    timer.Start();
+                    dialog.ShowDialog();
+                }
+
+                Assert.Equal(0.6, m.ACNetz.ProzentualeAbregelung.Value, 6);
+            }
+            finally
+            {
+                withCurtailment.SetValue(FeatureSettings.Inst, feature);
+                m.ACNetz.IstProzentualeAbregelung = curtailed;
+                m.ACNetz.ProzentualeAbregelung.Value = share;
+            }
+        }
+
+        /// <summary>
         /// The hand-off with MeteoSyn: the climate selection (the full one, by this edition's features) starts the
         /// MeteoSyn program its profile names, as MeteoSyn's installer enters it, and takes the file of the location
         /// chosen there with OK; Cancel leaves the one chosen before. MeteoSyn builds a fresh location database of
@@ -482,6 +527,31 @@ namespace QuareTix.PV.Main.Pages.Tests
             Assert.Equal(module.ID, selection.SelectedDataset2Id);
         }
 
+        /// <summary>The desired generator power dialog of a new module area opens on its default power, 5 kWp, and OK gives the module count for it.</summary>
+        [Fact]
+        public void GeneratorPowerDialogOfANewAreaGivesTheModulesOfItsDefaultPower()
+        {
+            Products_PVModule module = ProgramEnvironment.ModelWithWiredModuleArea().PVModule.ModulfeldSelected.Modul;
+            var presenter = new PvFieldPresenter(new View());
+            presenter.NewModulArea();
+            ModuleArea area = ProgramEnvironment.Model().PVModule.ModulfeldSelected;
+            area.Modul = module;
+            using (var timer = new Timer { Interval = 200 })
+            {
+                timer.Tick += (sender, e) =>
+                {
+                    timer.Stop();
+                    var dialog = Application.OpenForms.OfType<QuareTix.PV.Main.GUI.FormDimensionierungsfaktor>().Single();
+                    QuareTix.Common.Forms.GuiConfig.GetAllControls(dialog).OfType<Button>().Single(b => b.Text == QuareTix.PV.Main.Properties.Resources.RS_Ok).PerformClick();
+                };
+                timer.Start();
+                presenter.ShowDimensionerungsfaktor();
+            }
+
+            // 5 kWp of 250 W modules.
+            Assert.Equal(20, area.ModulanzahlDirekteEingabe.Value);
+        }
+
         [Theory]
         [InlineData("400", "10")]
         [InlineData("180", "95")]
@@ -639,6 +709,25 @@ namespace QuareTix.PV.Main.Pages.Tests
             var written = Visual3DXmlReader.ReadXml<ProjektDaten_XML>(ConfigInfo.Visu3DProjDatenPath);
             Assert.Equal("Barn roof", written.Proj_DatenAllg.Proj_Bezeichnung);
             Assert.Equal("P-17", written.Proj_DatenAllg.Proj_Nr);
+        }
+
+        /// <summary>The 3D component's wiring names an inverter the database lacks: the database's inverter with as many trackers takes its place.</summary>
+        [Fact]
+        public void WiringWithAnInverterMissingFromTheDatabaseTakesTheDefaultInverter()
+        {
+            ProgramEnvironment.Model();
+            Directory.CreateDirectory(ConfigInfo.Visu3DDir);
+            File.WriteAllText(ConfigInfo.Visu3DImportModulflaechen, "<Modulverschaltung_PVSol><Verschaltung><TeilAnlage><AllgDaten><GUID_XML>"
+                + Guid.NewGuid() + "</GUID_XML></AllgDaten><WechselRichter><AllgDaten><GUID_XML>" + Guid.NewGuid() + "</GUID_XML>"
+                + "<HaeufigkeitGleicherElektrKnoten>1</HaeufigkeitGleicherElektrKnoten><HatLeistungsOptimierer>nein</HatLeistungsOptimierer>"
+                + "<IndexGleicherElektrKnoten>1</IndexGleicherElektrKnoten></AllgDaten><MPP_Tracker><AllgDaten><GUID_XML /><Nummer>1</Nummer>"
+                + "</AllgDaten></MPP_Tracker></WechselRichter></TeilAnlage></Verschaltung></Modulverschaltung_PVSol>");
+
+            // The replacement then stops where any database product does when it goes into the project's save
+            // list: at Company's hidden relationship names (README, What stays out), not at a missing inverter.
+            Assert.IsType<ArgumentException>(Record.Exception(() => new Visual3DXmlReader().Read3DAndImportToWiring()).GetBaseException());
+            Assert.True(QuareTix.PV.Main.Serialization.Load.InverterNotInDB);
+            File.Delete(ConfigInfo.Visu3DImportModulflaechen);
         }
 
         [Fact]
@@ -876,6 +965,27 @@ namespace QuareTix.PV.Main.Pages.Tests
                 Assert.True(strand.uNEKabelLänge.Focused);
                 Assert.Equal(30, cable.KabellaengeAc.Value);
                 Assert.NotEqual(loss, ac.labelKabelVerlust.Text);
+            }
+        }
+
+        /// <summary>With the losses given as one total, a total typed in percent (2 %) and left with Tab is held as the fraction.</summary>
+        [Fact]
+        public void TypedTotalLossIsTakenAsAFraction()
+        {
+            ModelClass m = ProgramEnvironment.ModelWithWiredModuleArea();
+            m.ACNetz.IsGesamtverlust = true;
+            var page = new QuareTix.PV.Main.GUI.ucCable("Kabel") { Dock = DockStyle.Fill };
+            using (var form = new Form { ClientSize = new System.Drawing.Size(1000, 700) })
+            {
+                form.Controls.Add(page);
+                form.Show();
+                page.LoadPage();
+                var editor = page.Controls.Find("umGesamtverlust", true).Single();
+
+                Type(editor, "2");
+                Assert.True(page.SelectNextControl(editor, true, true, true, true));
+
+                Assert.Equal(0.02, m.ACNetz.Gesamtverlust.Value, 6);
             }
         }
 

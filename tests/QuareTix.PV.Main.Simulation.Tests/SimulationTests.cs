@@ -89,6 +89,19 @@ namespace QuareTix.PV.Main.Simulation.Tests
             Assert.Equal(4380, run.YearlyInUserUnit, 2);
         }
 
+        [Theory]
+        [InlineData(true)]
+        [InlineData(false)]
+        public void InverterSpecificYieldIsItsEnergyPerKilowattPeak(bool offGrid)
+        {
+            var run = InProgramDomain(r => r.EvaluateInverter(offGrid));
+
+            Assert.True(run.Error == null, run.Error);
+            // The plain model's inverter: 2 of it, each with 9 modules of 250 W, give 4.5 kWp.
+            Assert.Equal(4.5, run.DcPower, 6);
+            Assert.Equal(run.Energy / 4.5, run.SpecificYield, 0);
+        }
+
         [Fact]
         public void HourlyResultsAreWrittenToCsv()
         {
@@ -217,6 +230,15 @@ namespace QuareTix.PV.Main.Simulation.Tests
     }
 
     [Serializable]
+    public class InverterYieldRun
+    {
+        public string Error;
+        public double Energy;
+        public double DcPower;
+        public double SpecificYield;
+    }
+
+    [Serializable]
     public class CsvRun
     {
         public string Error;
@@ -316,6 +338,39 @@ namespace QuareTix.PV.Main.Simulation.Tests
                 run.Monthly = manager.Radiation.MonthlyValuesSI;
                 run.January = run.Monthly[0];
                 run.YearlyInUserUnit = manager.Radiation.ValueInCurrentUnitSystemAsDouble(UnitTypes.Radiation);
+            }
+            catch (Exception ex)
+            {
+                run.Error = ex.ToString();
+            }
+            return run;
+        }
+
+        /// <summary>The off-grid or grid-connected results of the plain model with a 250 W module, each logging 1 kWh an hour.</summary>
+        public InverterYieldRun EvaluateInverter(bool offGrid)
+        {
+            var run = new InverterYieldRun();
+            try
+            {
+                Start(false);
+                ModelClass.Instance.PVModule.Modulfelder[0].Modul = new PV.Contracts.Model.Products_PVModule
+                {
+                    ID = Guid.NewGuid(), Name = "Test module", SpecifiedOutputPower = 250, StandardPartLoadOperation = true, CellCount = 60,
+                    OpenCircuitVoltage = 40, MPP_Voltage = 32, MPP_Current = 7.8, ShortCircuitCurrent = 8.3, ModuleEfficiency = 0.15
+                };
+                ModelClass.Instance.InverterData.Verschaltungen[0][0].Inverter =
+                    new QuareTix.PV.Main.Inverter.InverterWrapper(new PV.Contracts.Model.Products_PVInvGridConn { ID = Guid.NewGuid(), Name = "Test inverter" });
+                SimulationFrameworkResultsManager manager = offGrid ? (SimulationFrameworkResultsManager)new OffGridResultsManager() : new OnGridResultsManager();
+                double[] time = Enumerable.Range(1, 8760).Select(h => h * 3600.0).ToArray();
+                foreach (var logging in manager.ResultGroups.SelectMany(g => g.Loggings))
+                    logging.Values = Enumerable.Repeat(3.6e6, 8760).ToArray();
+
+                manager.CalculateResults(time);
+
+                var inverter = manager.Results.InverterResults.Single();
+                run.Energy = inverter.PVGeneratorenergieAC.YearlyValueSI;
+                run.DcPower = inverter.DCPower;
+                run.SpecificYield = inverter.SpezJahresErtrag.YearlyValueSI;
             }
             catch (Exception ex)
             {
