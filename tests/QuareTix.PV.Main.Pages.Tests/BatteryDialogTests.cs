@@ -103,14 +103,7 @@ namespace QuareTix.PV.Main.Pages.Tests
         /// <summary>Types the digits into the editor and leaves it by Tab.</summary>
         private static void Type(Form form, Control editor, string digits)
         {
-            editor.Focus();
-            ((TextBoxBase)editor).SelectAll();
-            XWindows.Type(editor.Handle, digits);
-            for (int i = 0; i < 10; i++)
-            {
-                System.Threading.Thread.Sleep(50);
-                Application.DoEvents();
-            }
+            XWindows.Type(editor, digits);
             Assert.True(form.SelectNextControl(editor, true, true, true, true));
         }
     }

@@ -70,10 +70,7 @@ namespace QuareTix.PV.Main.Pages.Tests
                         tabs.SelectedTab = tabs.Tabs[1];
                         var temperatures = (TableLayoutPanel)form.Controls.Find("tableLayoutPanel_Grenzen2", true).Single();
                         var editor = (TextBox)temperatures.GetControlFromPosition(2, 5).Controls.Find("numericEditor2", true).Single();
-                        editor.Focus();
-                        editor.SelectAll();
-                        XWindows.Type(editor.Handle, "65");
-                        for (int i = 0; i < 10; i++) Application.DoEvents();
+                        XWindows.Type(editor, "65");
                         editor.Parent.SelectNextControl(editor, true, true, true, true);
                         GuiConfig.GetAllControls(form).OfType<Button>().Single(b => b.Name == "btn_OK").PerformClick();
                     };

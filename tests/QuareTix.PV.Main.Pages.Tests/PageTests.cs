@@ -151,10 +151,7 @@ namespace QuareTix.PV.Main.Pages.Tests
                     {
                         timer.Stop();
                         var editor = (TextBox)dialog.Controls.Find("ultraNumericAbregelung", true).Single();
-                        editor.Focus();
-                        editor.SelectAll();
-                        XWindows.Type(editor.Handle, "60");
-                        for (int i = 0; i < 10; i++) Application.DoEvents();
+                        XWindows.Type(editor, "60");
                         dialog.SelectNextControl(editor, true, true, true, true);
                         ((Button)dialog.Controls.Find("btnOk", true).Single()).PerformClick();
                     };
@@ -952,13 +949,13 @@ namespace QuareTix.PV.Main.Pages.Tests
                 string loss = ac.labelKabelVerlust.Text;
 
                 // Tab, as the editor's user control handles it (ContainerControl.ProcessTabKey).
-                Type(ac.uNEKabelLänge, "40");
+                XWindows.Type(ac.uNEKabelLänge, "40");
                 Assert.True(ac.SelectNextControl(ac.uNEKabelLänge, true, true, true, false));
 
                 Assert.Equal(40, cable.KabellaengeAc.Value);
                 Assert.NotEqual(loss, loss = ac.labelKabelVerlust.Text);
 
-                Type(ac.uNEKabelLänge, "30");
+                XWindows.Type(ac.uNEKabelLänge, "30");
                 XWindows.Click(strand.uNEKabelLänge.Handle, 10, 10);
                 DoEvents();
 
@@ -982,19 +979,11 @@ namespace QuareTix.PV.Main.Pages.Tests
                 page.LoadPage();
                 var editor = page.Controls.Find("umGesamtverlust", true).Single();
 
-                Type(editor, "2");
+                XWindows.Type(editor, "2");
                 Assert.True(page.SelectNextControl(editor, true, true, true, true));
 
                 Assert.Equal(0.02, m.ACNetz.Gesamtverlust.Value, 6);
             }
-        }
-
-        private static void Type(Control editor, string digits)
-        {
-            editor.Focus();
-            ((TextBox)editor).SelectAll();
-            XWindows.Type(editor.Handle, digits);
-            DoEvents();
         }
 
         private static void DoEvents()

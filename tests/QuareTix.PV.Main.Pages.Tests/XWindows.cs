@@ -113,5 +113,18 @@ namespace QuareTix.PV.Main.Pages.Tests
                     XFlush(Display);
                 }
         }
+
+        /// <summary>Focuses the editor, selects its text and types the digits over it, as a user does.</summary>
+        public static void Type(System.Windows.Forms.Control editor, string digits)
+        {
+            editor.Focus();
+            ((System.Windows.Forms.TextBoxBase)editor).SelectAll();
+            Type(editor.Handle, digits);
+            for (int i = 0; i < 10; i++)
+            {
+                Thread.Sleep(50);
+                System.Windows.Forms.Application.DoEvents();
+            }
+        }
     }
 }
