@@ -119,7 +119,6 @@ Partial Module InterPolation
                             m = Sqrt((j * da - k * dis) ^ 2 + (j * d - k * i) ^ 2 + (t - ti) ^ 2)
                             am = 2 * Asin(m / 2)
                             If am < 0 Then am = -am
-                            If am > PI / 2 Then am = am - PI / 2
                             ' The altitude difference is added at one tenth, combined in
                             ' quadrature with the ground distance. Stations 1° apart along a
                             ' meridian give 6378 * 0.01745 ≈ 111. A 500 altitude difference adds a
