@@ -119,5 +119,20 @@ namespace QuareTix.MeteoSyn.Tests
             Assert.Single(api.GetLocationNamesForCountry("DEU"));
             Assert.Throws<FileNotFoundException>(() => api.ImportWbv(Path.Combine(dir, "missing.wbv")));
         }
+
+        [Fact]
+        public void ImportWbvAddsTheFileToAStoredStationWithoutOne()
+        {
+            var db = new PetaPoco.Database("Data Source=" + Path.Combine(dir, "MeteoSyn.sdf"), new SqlCeProviderFactory());
+            var id = new LocationInsertQuery(db) { Location = new Location { WmoId = "10379", Name = "Potsdam", Country = "DEU", GStart = 1991, GEnd = 2010 } }.Execute();
+            var source = WriteWbv(Path.Combine(dir, "incoming"), "Potsdam", 1991, 2010);
+
+            Assert.Equal(id, new MeteoSynApi.MeteoSynApi(dir).ImportWbv(source));
+
+            var stored = new LocationGetQuery(db) { ID = id }.Execute();
+            Assert.Equal(Path.Combine(dir, "Weather", "DEU", "Potsdam.wbv"), stored.FileName);
+            Assert.True(File.Exists(stored.FileName));
+            Assert.Equal("10379", stored.WmoId);
+        }
     }
 }

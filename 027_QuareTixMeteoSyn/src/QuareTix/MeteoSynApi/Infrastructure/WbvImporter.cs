@@ -28,9 +28,9 @@ namespace QuareTix.MeteoSynApi.Infrastructure {
       var locIdQ = new LocationIsInDb(db) { Location = lp };
       var existingId = locIdQ.Execute();
       if (existingId != Guid.Empty) {
-        // For an existing location, the database row is updated only when the parsed file name is
-        // empty.
-        AddFileNameToLocationIfEmpty();
+        // For an existing location, the database row is updated only when its stored file name is
+        // empty: the file is copied as for a new location and its name added.
+        AddFileNameToLocationIfEmpty(existingId);
         return existingId;
       }
 
@@ -51,9 +51,14 @@ namespace QuareTix.MeteoSynApi.Infrastructure {
       return q.Execute();
     }
 
-    private void AddFileNameToLocationIfEmpty() {
-      if (string.IsNullOrEmpty(lp.FileName)) {
-        var uq = new LocationUpateQuery(db) { Location = lp };
+    private void AddFileNameToLocationIfEmpty(Guid id) {
+      var stored = new LocationGetQuery(db) { ID = id }.Execute();
+      if (string.IsNullOrEmpty(stored.FileName)) {
+        stored.FileName = GetTargetFileName();
+        if (!File.Exists(stored.FileName)) {
+          File.Copy(sourceFileName, stored.FileName);
+        }
+        var uq = new LocationUpateQuery(db) { Location = stored };
         uq.Execute();
       }
     }
