@@ -544,9 +544,8 @@ namespace QuareTix.PV.DB
 
             foreach (DataRow row in c.Rows)
             {
-                // Any failure in a single row is swallowed, so a bad module row is skipped and the
-                // remaining rows are still imported. Fields assigned before the failure stay on
-                // the entity.
+                // A failure in a row is passed on to the caller, as for inverters, so the import
+                // stops before the modules are saved and no partly written module is stored.
                 try
                 {
                     var guid = new Guid(row[PvsolDb20Structure._DB_GUID].ToString());
@@ -581,7 +580,7 @@ namespace QuareTix.PV.DB
                                       select b;
 
                     // Without a matching manufacturer, first stays null and the progress call
-                    // below throws, so the row is skipped by the catch.
+                    // below throws, which stops the import.
                     var first = hersteller1.FirstOrDefault();
                     if (first != null)
                     {
@@ -596,7 +595,7 @@ namespace QuareTix.PV.DB
 
                     // Missing cell types are treated as 0 before the lookup. First then requires
                     // that a matching PV_CellType exists in the catalogue; otherwise the row fails
-                    // and is skipped by the catch below.
+                    // and the import stops.
                     Guid cellTypId = PVCellTypNames.GetGuidForCellType(cellType);
 
                     module.PV_CellType = _context.PV_CellTypeSet
@@ -605,8 +604,7 @@ namespace QuareTix.PV.DB
                                             .First();
 
 
-                    // The GUID is recorded only after the cell type lookup succeeds, so a row that
-                    // failed earlier does not block a later duplicate with the same GUID.
+                    // The GUID is recorded only after the cell type lookup succeeds.
                     expDic.Add(guid, module.Name);
 
                     RaiseVersionUpdateServiceMessage(expList, ProductTypeInfo._PVModuleType,
@@ -712,6 +710,7 @@ namespace QuareTix.PV.DB
                 }
                 catch (Exception)
                 {
+                    throw;
                 }
             }
         }

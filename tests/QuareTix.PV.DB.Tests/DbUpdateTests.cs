@@ -1,7 +1,9 @@
 using System;
 using System.Collections.Generic;
+using System.Data;
 using System.Data.SqlServerCe;
 using System.IO;
+using System.Reflection;
 using QuareTix.PV.Contracts.Model;
 using QuareTix.PV.DB;
 using Xunit;
@@ -10,7 +12,7 @@ namespace QuareTix.PV.DB.Tests
 {
     /// <summary>
     /// A former 3.1 user database converted into the current one (Db31To35Converter); a user's
-    /// product database updated from a shipped one (SqlCeUpdater).
+    /// product database updated from a shipped one (SqlCeUpdater); a catalogue's modules read into it (AccessImporter30).
     /// </summary>
     public sealed class DbUpdateTests : IDisposable
     {
@@ -131,6 +133,28 @@ namespace QuareTix.PV.DB.Tests
                 connection.Open();
                 Assert.Equal("My utility", Scalar(connection, "SELECT Name FROM UTL_Company"));
                 Assert.Equal("My modules", Scalar(connection, "SELECT Name FROM PV_Company"));
+            }
+        }
+    
+        [Fact]
+        public void AModuleRowWithoutItsManufacturerFailsTheImport()
+        {
+            string file = Path.Combine(folder, "products.sdf");
+            new SqlCeEngine("Data Source=" + file).CreateDatabase();
+            SqlCeProviderFactory.Register();
+            using (var context = new PvDbContext("metadata=res://*/EfModel.csdl|res://*/EfModel.ssdl|res://*/EfModel.msl;provider=System.Data.SqlServerCe.3.5;provider connection string=\"Data Source=" + file + "\""))
+            {
+                EmptyDatabase.CreateTables(context);
+                var modules = new DataTable();
+                foreach (var column in new[] { "GUID", "Typ", "herstellerGuid", "Zelltyp" })
+                {
+                    modules.Columns.Add(column);
+                }
+                modules.Rows.Add(Guid.NewGuid().ToString(), "Module", Guid.NewGuid().ToString(), "1");
+                var import = typeof(AccessImporter30).GetMethod("ImportModulesFromDataTable", BindingFlags.NonPublic | BindingFlags.Instance);
+
+                var error = Assert.Throws<TargetInvocationException>(() => import.Invoke(new AccessImporter30(context, "catalogue.mdb"), new object[] { modules }));
+                Assert.IsType<NullReferenceException>(error.InnerException);
             }
         }
     }
