@@ -445,7 +445,7 @@ namespace QuareTix.PV.Main
 			var productIDList = new List<Guid>();
 			for (int i = 0; i < _productDataTable.Rows.Count; i++)
 			{
-				productIDList.Add(new Guid(_productDataTable.Rows[i][COMPANY_ID].ToString()));
+				productIDList.Add(new Guid(_productDataTable.Rows[i][ID].ToString()));
 			}
 			productIDList.RemoveAll(a => settings().SelectionList.Exists(id => id.Equals(a))); ;
 
@@ -652,7 +652,7 @@ namespace QuareTix.PV.Main
 			var productIDList = new List<Guid>();
 			for (int i = 0; i < _productDataTable.Rows.Count; i++)
 			{
-				productIDList.Add(new Guid(_productDataTable.Rows[i][COMPANY_ID].ToString()));
+				productIDList.Add(new Guid(_productDataTable.Rows[i][ID].ToString()));
 			}
 			settings().SelectionList.RemoveAll(id => productIDList.Contains(id));
 

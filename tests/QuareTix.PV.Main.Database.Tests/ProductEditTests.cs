@@ -233,7 +233,7 @@ namespace QuareTix.PV.Main.Database.Tests
         }
     
         /// <summary>A product list (PV modules, batteries) as PVDBViewLoader.LoadPVModuleView / LoadBatterieView sets it up (the presenter is internal).</summary>
-        private static IProductPresenter ProductList<T>(Guid productTypeId, bool registered, ListView view) where T : Product, new()
+        private static IProductPresenter ProductList<T>(Guid productTypeId, bool registered, ListView view, Action<DBProductPresenterConfiguration> configure = null) where T : Product, new()
         {
             var constraints = new ConstraintManager { IsRegistered = registered };
             var configuration = new DBProductPresenterConfiguration
@@ -243,6 +243,7 @@ namespace QuareTix.PV.Main.Database.Tests
                 IdbViewLoader = new PVDBViewLoader(),
                 ProductTypeId = productTypeId,
             };
+            configure?.Invoke(configuration);
             var type = typeof(PVDBViewLoader).Assembly.GetType("QuareTix.PV.Main.DBProductPresenter`1").MakeGenericType(typeof(T));
             var presenter = (IProductPresenter)Activator.CreateInstance(type, configuration);
             presenter.IProductView = view;
@@ -275,6 +276,42 @@ namespace QuareTix.PV.Main.Database.Tests
             {
                 Assert.False(context.Products.Any(p => p.ID == moduleId));
             }
+        }
+
+        /// <summary>Gives the product list its ID column, as FormProduct reads it (the product types' field lists are hidden strings).</summary>
+        private sealed class IdColumn : Castle.DynamicProxy.IInterceptor
+        {
+            public void Intercept(Castle.DynamicProxy.IInvocation invocation)
+            {
+                if (invocation.Method.Name == "GetFieldInfo")
+                    invocation.ReturnValue = new List<ProductFieldInfo> { new ProductFieldInfo { FieldName = "ID", Id = Guid.NewGuid() } };
+                else
+                    invocation.Proceed();
+            }
+        }
+
+        /// <summary>
+        /// The battery selection's (PVDBViewLoader.LoadBatterieWithSelectionList) menu of the company node in the product list:
+        /// adding the company's products ticks its module in the selection, and removing them unticks it.
+        /// </summary>
+        [Fact]
+        public void CompanysProductsAreAddedToTheSelectionAndRemovedAgain()
+        {
+            var selection = new List<Guid>();
+            var list = ProductList<Products_PVModule>(DBProductTypeInfo.PvModuleId, true, new ListView(), configuration =>
+            {
+                configuration.IProductRepository = new Castle.DynamicProxy.ProxyGenerator().CreateInterfaceProxyWithTarget(configuration.IProductRepository, new IdColumn());
+                configuration.ShowSelection = true;
+                configuration.SelectionList = selection;
+            });
+            list.SelectedProductID = moduleId;
+            list.AddProductToFavorites();
+            list.SelectedCompanyID = list.SelectedCompanyID;
+
+            list.AddCompanyToCategory();
+            Assert.Equal(new[] { moduleId }, selection);
+            list.RemoveCompanyFromCategory();
+            Assert.Empty(selection);
         }
 
         /// <summary>The module list's companies (ProductRepository3.GetAllCompaniesForProductType) narrowed to certificates.</summary>
