@@ -149,7 +149,7 @@ namespace QuareTix.PV.Main
             else if (Id == GUIValueIds.Netzspannung)
                 return new ValueForGui<T>(_ => Resources.RS_Netzspannung) { Id = Id, Min = 207, Max = 253, UnitText = "V", Value = (T)Convert.ChangeType(230, typeof(T)) };
             else if (Id == GUIValueIds.Deckungsrate)
-                return new ValueForGui<T>(_=>Resources.RS_Netzspannung) { Id = Id, Min = 55, Max = 85, UnitText = "%", Value = (T)Convert.ChangeType(65, typeof(T)) };
+                return new ValueForGui<T>(_=>Resources.RS_SolareDeckungsrate) { Id = Id, Min = 55, Max = 85, UnitText = "%", Value = (T)Convert.ChangeType(65, typeof(T)) };
             else if (Id == GUIValueIds.Verbrauch)
                 return new ValueForGui<T>() { Id = Id, Min = 0, Max = 60000, UnitText = "Wh", Value = (T)Convert.ChangeType(5000, typeof(T)) };
             else if (Id == GUIValueIds.GewuenschteGeneratorleistung)
